@@ -1,0 +1,517 @@
+Imports System.Xml.Serialization.XmlSerializer
+Imports System.Data.SqlClient
+Imports System.Deployment.Application
+Imports System.Configuration.Install
+Imports System.Runtime.CompilerServices
+Imports Renci.SshNet
+
+Partial Public Class Admin
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Cancelling the grid's data error stops Windows Forms from showing its default error dialog
+    ''' for a cell value it cannot format or parse.
+    ''' </summary>
+    Private Sub UlastDGV_DataError(ByVal sender As Object, ByVal e As DataGridViewDataErrorEventArgs) Handles UdstilDGV.DataError
+        e.Cancel = True
+
+    End Sub
+    ''' <summary>
+    ''' The form size is derived from the tab control, so resizing by hand snaps back to the tab
+    ''' control plus margins. Both access grids then stretch to 30 pixels above the tab control's
+    ''' bottom edge.
+    ''' </summary>
+    Private Sub Admin_Resize() Handles Me.Resize
+        Height = TabControl1.Top + TabControl1.Height + 80
+        Width = TabControl1.Left * 2 + TabControl1.Width
+
+        AdgangDGV.Height = TabControl1.Height - AdgangDGV.Top - 30
+        AlleAdgangDGV.Height = TabControl1.Height - AlleAdgangDGV.Top - 30
+    End Sub
+
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+
+        Plan_AdminUsers.Show()
+        Plan_AdminUsers.BringToFront()
+
+    End Sub
+    Private Sub Afd11fil_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Afd11fil.Click
+
+    End Sub
+
+
+    Private Sub Bhupdate11_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Bhupdate11.Click
+
+    End Sub
+    ''' <summary>
+    ''' The robot tab is only usable when TopInst is "8S". For any other value the controls are
+    ''' hidden and nothing is loaded.
+    ''' </summary>
+    Private Sub LoadRobot()
+        If ParameterGrouddata.TopInst <> "8S" Then
+            GroupBox1.Visible = False
+            DataGridViewRobot.Visible = False
+            OpretnyRobot.Visible = False
+            Robot.Text = "R..."
+            Exit Sub
+        End If
+        ' Columns are rebuilt on every call because LoadRobot also runs after each save, delete
+        ' and cancel.
+        DataGridViewRobot.Columns.Clear()
+        DataGridViewRobot.Rows.Clear()
+
+        DataGridViewRobot.Columns.Add("Id1", "Id1")
+        DataGridViewRobot.Columns.Add("Lnogle", "Lnogle")
+        DataGridViewRobot.Columns.Add("Inst", "Inst")
+        DataGridViewRobot.Columns.Add("AfdCode", "Afd kode")
+        DataGridViewRobot.Columns.Add("AfdName", "Afd navn")
+        DataGridViewRobot.Columns.Add("SendEmailfailure", "Mail")
+
+        ' Id1 and Lnogle stay as hidden columns because a cell click reads Id1 from the row to
+        ' reload it.
+        DataGridViewRobot.Columns("Id1").Visible = False
+        DataGridViewRobot.Columns("Lnogle").Visible = False
+
+        '---LOAD AfdPlan ----
+
+        Dim ds As DataSet = connect_db.SQL_con("SELECT * FROM PlanToRobot WHERE  Lnogle = '" & ParameterGrouddata.Lokalnogle & "'", "Robot", "", Nothing, False, True, "", "")
+        For i As Integer = 0 To ds.Tables("Robot").Rows.Count - 1
+
+            DataGridViewRobot.Rows.Add(ds.Tables("Robot").Rows(i)("Id1"), ds.Tables("Robot").Rows(i)("Lnogle"), ds.Tables("Robot").Rows(i)("Inst"), ds.Tables("Robot").Rows(i)("AfdCode"), ds.Tables("Robot").Rows(i)("AfdName"), ds.Tables("Robot").Rows(i)("SendEmailfailure"))
+
+        Next
+
+        ' Index 0 always holds "Vælg" as the no-choice entry. Save rejects it, and the TextChanged
+        ' handler clears the name when it is chosen.
+        ComboBoxInstFromPlan.Items.Clear()
+        Dim ds2 As DataSet = connect_db.SQL_con("SELECT * FROM [Plan] WHERE  Lnogle = '" & ParameterGrouddata.Lokalnogle & "'", "Plan", "", Nothing, False, True, "", "")
+        ComboBoxInstFromPlan.Items.Add("Vælg")
+
+        ' AfdCode in Plan can hold several comma-separated codes, and empty pieces are skipped.
+        ' Each code is listed once across all plans. The "-code-" markers keep one code from
+        ' matching inside a longer one. For example, plans with "A1,B2" and "A1" give Vælg, A1,
+        ' B2, with tjekliste ending as "-A1-B2-".
+        Dim tjekliste As String = "-"
+        For ii As Integer = 0 To ds2.Tables("Plan").Rows.Count - 1
+            If ds2.Tables("Plan").Rows(ii)("AfdCode").ToString <> "" Then
+                Dim strOrg() As String = ds2.Tables("Plan").Rows(ii)("AfdCode").ToString.Split(",")
+                For iii As Integer = 0 To strOrg.Length - 1
+                    If strOrg(iii) <> "" Then
+
+                        If InStr(tjekliste, "-" & strOrg(iii) & "-") = 0 Then
+                            ComboBoxInstFromPlan.Items.Add(strOrg(iii))
+                            tjekliste += strOrg(iii) & "-"
+                        End If
+                    End If
+                Next
+
+            End If
+
+        Next
+        ComboBoxInstFromPlan.SelectedIndex = 0
+
+        ClearRobotGroup()
+    End Sub
+    ''' <summary>
+    ''' The header row has index -1 and is ignored. The row is reread from the database by Id1
+    ''' rather than taken from the grid.
+    ''' </summary>
+    Private Sub DataGridViewRobotenter(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridViewRobot.CellClick
+
+        If DataGridViewRobot.RowCount = 0 Then Exit Sub
+        If e.RowIndex = -1 Then Exit Sub
+        Dim ds As DataSet = connect_db.SQL_con("SELECT * FROM PlanToRobot WHERE  Lnogle = '" & ParameterGrouddata.Lokalnogle & "' and Id1 = " & DataGridViewRobot.Rows(e.RowIndex).Cells("Id1").Value, "Robot", "", Nothing, False, True, "", "")
+
+        TextBoxId1Robot.Text = ds.Tables("Robot").Rows(0)("Id1").ToString
+        TextBoxInst.Text = ds.Tables("Robot").Rows(0)("Inst").ToString
+        ' Setting the combo text fires its TextChanged handler, which may fill the name from Org.
+        ' The stored AfdName is assigned after it, so the saved name wins.
+        ComboBoxInstFromPlan.Text = ds.Tables("Robot").Rows(0)("AfdCode").ToString
+        TextBox3.Text = ds.Tables("Robot").Rows(0)("AfdName").ToString
+
+        ' Save always writes three parts joined by two commas, with commas stripped from each
+        ' address, so the split yields three entries.
+        Dim emailstring As String() = ds.Tables("Robot").Rows(0)("SendEmailfailure").ToString.Split(",")
+        TextBox4.Text = emailstring(0)
+        TextBox5.Text = emailstring(1)
+        TextBox6.Text = emailstring(2)
+
+        GroupBox1.Enabled = True
+    End Sub
+
+    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles AfbrydRobot.Click
+        ClearRobotGroup()
+        LoadRobot()
+
+    End Sub
+    ''' <summary>
+    ''' Selecting index 0 fires TextChanged with "Vælg", which also clears the name box.
+    ''' TextBoxId1Robot keeps its value.
+    ''' </summary>
+    Private Sub ClearRobotGroup()
+        TextBoxInst.Text = ""
+        ComboBoxInstFromPlan.SelectedIndex = 0
+        TextBox3.Text = ""
+        TextBox4.Text = ""
+        TextBox5.Text = ""
+        TextBox6.Text = ""
+        GroupBox1.Enabled = False
+        Button3.Enabled = True
+    End Sub
+    Private Sub Button3_Click(ByVal sender As Object, ByVal e As EventArgs) Handles GemRobot.Click
+
+
+        ' AndAlso binds tighter than OrElse. Emails 1 and 2 are required and must contain both "."
+        ' and "@". Email 3 may be blank, but if filled it must pass the same check.
+        If TextBox4.Text <> "" AndAlso (InStr(TextBox4.Text, ".") = 0) OrElse
+           TextBox4.Text <> "" AndAlso (InStr(TextBox4.Text, "@") = 0) OrElse
+           TextBox4.Text = "" Then
+
+            MsgBox("Email 1 er ikke en valid email")
+            Exit Sub
+        End If
+
+        If TextBox5.Text <> "" AndAlso (InStr(TextBox5.Text, ".") = 0) OrElse
+           TextBox5.Text <> "" AndAlso (InStr(TextBox5.Text, "@") = 0) OrElse
+           TextBox5.Text = "" Then
+
+            MsgBox("Email 2 er ikke en valid email")
+            Exit Sub
+        End If
+
+        If TextBox6.Text <> "" AndAlso (InStr(TextBox6.Text, ".") = 0) OrElse
+           TextBox6.Text <> "" AndAlso (InStr(TextBox6.Text, "@") = 0) Then
+            MsgBox("Email 3 er ikke en valid email")
+            Exit Sub
+        End If
+
+        If ComboBoxInstFromPlan.Text = "Vælg" Then
+            MsgBox("Afd. kode skal vælges")
+            Exit Sub
+        End If
+
+        If TextBox3.Text = "" Then
+            MsgBox("Afdelings tekst må ikke være blank")
+            Exit Sub
+        End If
+
+        Dim ds As New DataSet
+        Dim adapters As SqlClient.SqlDataAdapter
+
+
+        ' Id1 "0" is set by OpretnyRobot and means a new row. Any other number updates the
+        ' existing row. Non-numeric text reports an error and saves nothing.
+        If IsNumeric(TextBoxId1Robot.Text) Then
+
+            Dim cmd As Object() = connect_db.SQL_con("SELECT * FROM PlanToRobot WHERE  Lnogle = '" & ParameterGrouddata.Lokalnogle & "' and Id1 = " & IdTilSql(TextBoxId1Robot.Text), "Robot", "Robot", Nothing, True, True, "", "")
+
+            ds = cmd(0)
+            adapters = cmd(1)
+
+            If CDbl(TextBoxId1Robot.Text) = 0 Then
+                Dim dsRow As DataRow
+                dsRow = ds.Tables("Robot").NewRow
+                dsRow.Item("Lnogle") = ParameterGrouddata.Lokalnogle
+                dsRow.Item("Inst") = TextBoxInst.Text
+                dsRow.Item("AfdCode") = ComboBoxInstFromPlan.Text
+                dsRow.Item("AfdName") = TextBox3.Text
+                ' Commas are removed from each address so the stored value always splits back into
+                ' exactly three parts.
+                dsRow.Item("SendEmailfailure") = TextBox4.Text.Replace(",", "") & "," & TextBox5.Text.Replace(",", "") & "," & TextBox6.Text.Replace(",", "")
+                ds.Tables("Robot").Rows.Add(dsRow)
+                FullLog("Robot", Logon_user.Navn, "Oprettet " & TextBoxInst.Text & " / " & ComboBoxInstFromPlan.Text & " / " & TextBox3.Text, "")
+            Else
+                ' An update changes only code, name and mails; Inst keeps its stored value.
+                ds.Tables("Robot").Rows(0)("AfdCode") = ComboBoxInstFromPlan.Text
+                ds.Tables("Robot").Rows(0)("AfdName") = TextBox3.Text
+                ds.Tables("Robot").Rows(0)("SendEmailfailure") = TextBox4.Text.Replace(",", "") & "," & TextBox5.Text.Replace(",", "") & "," & TextBox6.Text.Replace(",", "")
+                FullLog("Robot", Logon_user.Navn, "Rettet " & TextBoxInst.Text & " / " & ComboBoxInstFromPlan.Text & " / " & TextBox3.Text, "")
+            End If
+
+            connect_db.SQL_SaveDataset(ds, adapters, "Robot", "OpretSomVikar", Nothing, True, "", "", "")
+
+        Else
+                MsgBox("Fejl i opdatering")
+        End If
+        ClearRobotGroup()
+
+        LoadRobot()
+
+    End Sub
+    Private Sub Button3_Click_1(sender As Object, e As EventArgs) Handles Button3.Click
+
+        Dim message As String = "Er du sikker på at du vil slette?"
+        Dim caption As String = "Slette?"
+        ' The grouping is cleared and the grid reloaded whether or not the delete is confirmed.
+        Dim result = MessageBox.Show(Me, message, caption, MessageBoxButtons.YesNo)
+        If result = DialogResult.Yes Then
+            Dim ds As New DataSet
+            Dim adapters As SqlClient.SqlDataAdapter
+            Dim cmd As Object() = connect_db.SQL_con("SELECT * FROM PlanToRobot WHERE  Lnogle = '" & ParameterGrouddata.Lokalnogle & "' and Id1 = " & IdTilSql(TextBoxId1Robot.Text), "Robot", "Robot", Nothing, True, True, "", "")
+            ds = cmd(0)
+            adapters = cmd(1)
+
+            ' Delete only marks the row; the DELETE is sent when the dataset is saved through the
+            ' adapter.
+            ds.Tables("Robot").Rows(0).Delete()
+            connect_db.SQL_SaveDataset(ds, adapters, "Robot", "OpretSomVikar", Nothing, True, "", "", "")
+            FullLog("Robot", Logon_user.Navn, "Slettet " & TextBoxInst.Text & " / " & ComboBoxInstFromPlan.Text & " / " & TextBox3.Text, "")
+        End If
+
+        ClearRobotGroup()
+
+
+        LoadRobot()
+    End Sub
+
+    Private Sub OpretnyRobot_Click(sender As Object, e As EventArgs) Handles OpretnyRobot.Click
+        ClearRobotGroup()
+        TextBoxTopInst.Text = ParameterGrouddata.TopInst
+        TextBoxInst.Text = ParameterGrouddata.Inst
+        ' Id1 "0" marks a new row for the save handler. Delete is disabled because there is no
+        ' stored row yet.
+        TextBoxId1Robot.Text = "0"
+        GroupBox1.Enabled = True
+        Button3.Enabled = False
+
+    End Sub
+
+    Private Sub ComboBoxInstFromPlan_TextChanged(sender As Object, e As EventArgs) Handles ComboBoxInstFromPlan.TextChanged
+        If ComboBoxInstFromPlan.Text = "Vælg" Then
+            TextBox3.Text = ""
+            Exit Sub
+        End If
+        ' TextBoxInst may hold several comma-separated Inst values, and each gets its own numbered
+        ' parameter. SQL AND binds tighter than OR, so "A,B" gives "TopInst = @TopInst and Inst =
+        ' @Inst0 and AfdCode = @AfdCode or TopInst = @TopInst and Inst = @Inst1 and AfdCode =
+        ' @AfdCode".
+        Dim sshimp() As String = TextBoxInst.Text.Split(",")
+        Dim sqlimpa As String = ""
+        For arra As Integer = 0 To sshimp.Length - 1
+            If sqlimpa <> "" Then
+                sqlimpa += " or "
+            End If
+            sqlimpa += " TopInst =  @TopInst and Inst = @Inst" & arra & " and AfdCode = @AfdCode"
+        Next
+
+        Dim selectstring As String = "SELECT * FROM   Org where " & sqlimpa
+
+        Dim ds As New DataSet
+        Dim sqlConOrg As SqlClient.SqlConnection
+
+        sqlConOrg = New SqlClient.SqlConnection
+        sqlConOrg.ConnectionString = TripleDES.Decrypt(ConnectPersonWithImport.StringToByteArray("5e664f476460d2758060cd8684b6542c58db9d762c81cdee662ab90ba0d36a22f0214bbf2c462de833c321f940466a77729dd7fcee52d1db26399ee6f3e544ece195a5f5410c8d8c851a48fadb36200c89cf7237d28966e251a7f30a8e5aad33ff513d3c014fd4ac200afeb6cbd34409e12938de2a5239a984049de08e1b5de00846a4e19ce36679"))
+
+        ' With an empty connection string no lookup runs, and the name box keeps its current text.
+        If sqlConOrg.ConnectionString <> "" Then
+            sqlConOrg.Open()
+            Dim sqlCmdOrg As New SqlClient.SqlDataAdapter(selectstring, sqlConOrg)
+            sqlCmdOrg.SelectCommand.Parameters.AddWithValue("@TopInst", TextBoxTopInst.Text)
+            sqlCmdOrg.SelectCommand.Parameters.AddWithValue("@AfdCode", ComboBoxInstFromPlan.Text)
+            For arra As Integer = 0 To sshimp.Length - 1
+                sqlCmdOrg.SelectCommand.Parameters.AddWithValue("@Inst" & arra, sshimp(arra))
+            Next
+            sqlCmdOrg.Fill(ds, "org")
+            ' The name is filled only on exactly one match. No match or several matches clear it.
+            If ds.Tables("org").Rows.Count = 1 Then
+                TextBox3.Text = ds.Tables("org").Rows(0)("Name").ToString.Trim
+                Exit Sub
+            Else
+                TextBox3.Text = ""
+            End If
+
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' Id1 "-1" from NedlukLicensNy makes the save handler insert instead of update.
+    ''' </summary>
+    Private Sub Button6_Click(sender As Object, e As EventArgs) Handles NyNedluk.Click
+        NedlukLicensNy()
+        Dim message As String = "Vil du bruge denne computers navn? " & SystemInformation.ComputerName
+        Dim caption As String = "Computernavn?"
+        Dim result = MessageBox.Show(Me, message, caption, MessageBoxButtons.YesNo)
+        If result = DialogResult.Yes Then
+            TextBox1.Text = SystemInformation.ComputerName
+            Exit Sub
+        End If
+        TextBox1.Focus()
+
+    End Sub
+
+    Private Sub DataGridView1_CellMouseDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView1.CellMouseDoubleClick
+        If e.RowIndex = -1 Then Exit Sub
+        NedlukLicensRette()
+        Id1Nedluk.Text = DataGridView1.Rows(e.RowIndex).Cells("Id1").Value.ToString
+        Dim ds As DataSet = connect_db.SQL_con("SELECT * FROM NedlukLicens WHERE  Lnogle = '" & ParameterGrouddata.Lokalnogle & "' and Id1 =  " & IdTilSql(Id1Nedluk.Text), "NedlukLicens", "NedlukLicens", Nothing, False, True, "", "")
+        TextBox1.Text = ds.Tables("NedlukLicens").Rows(0)("PC").ToString
+        KommentarNedluk.Text = ds.Tables("NedlukLicens").Rows(0)("Kommentar").ToString
+
+        ' Rettigheder is stored as "-v1-v2-", for example "-3-7-". Each item is selected in turn
+        ' because SelectedValue reads the selected item. The "-v-" markers keep value 3 from
+        ' matching inside 13.
+        For i = 0 To TypeListBox1.Items.Count - 1
+
+            TypeListBox1.SelectedIndex = i
+            If InStr(ds.Tables("NedlukLicens").Rows(0)("Rettigheder").ToString, "-" & TypeListBox1.SelectedValue & "-") > 0 Then
+                TypeListBox1.SetItemChecked(i, True)
+            Else
+                TypeListBox1.SetItemChecked(i, False)
+
+            End If
+
+        Next i
+
+        ' Selection is reset to the first item after the loop has moved it.
+        TypeListBox1.SelectedIndex = 0
+
+    End Sub
+
+    Private Sub Button5_Click(sender As Object, e As EventArgs) Handles GemNedluk.Click
+        ' valgtpc starts as "-" and gains "value-" per checked plan, so "-" alone means nothing
+        ' was checked. Two checked plans with values 3 and 7 give "-3-7-".
+        Dim valgtpc As String = "-"
+        For i = 0 To TypeListBox1.Items.Count - 1
+            If TypeListBox1.GetItemCheckState(i) = CheckState.Checked Then
+                TypeListBox1.SelectedIndex = i
+                valgtpc += TypeListBox1.SelectedValue & "-"
+            End If
+        Next
+        If valgtpc = "-" Then
+            MsgBox("Der skal vælges mindst 1 plan!")
+            Exit Sub
+        End If
+        If TextBox1.Text.Trim = "" Then
+            MsgBox("Der skal vælges et PC navn!")
+            Exit Sub
+        End If
+
+
+        ' "-1" means a new entry; any other Id1 updates that row within the current Lnogle.
+        If Id1Nedluk.Text <> "-1" Then
+            ' RettetAfDato holds the user Id1, "_", and Date.Now formatted by the current culture.
+            ' Single quotes in PC and comment are doubled for the SQL literal.
+            connect_db.SQL_command("Update NedlukLicens set PC = '" & TextBox1.Text.Trim.Replace("'", "''") & "', Rettigheder = '" & valgtpc & "',RettetAfDato = '" & Logon_user.Id1 & "_" & Date.Now & "',Kommentar ='" & KommentarNedluk.Text.Replace("'", "''") & "' where Id1 = " & IdTilSql(Id1Nedluk.Text) & " and  Lnogle = '" & ParameterGrouddata.Lokalnogle & "'", "", Nothing, True, "")
+
+        Else
+            connect_db.SQL_command("INSERT INTO NedlukLicens (Lnogle,PC,Rettigheder,RettetAfDato,Kommentar) VALUES('" & ParameterGrouddata.Lokalnogle & "','" & TextBox1.Text.Replace("'", "''") & "','" & valgtpc & "','" & Logon_user.Id1 & "_" & Date.Now & "','" & KommentarNedluk.Text.Replace("'", "''") & "')", "", Nothing, True, "")
+        End If
+        LoadListNedluk_allowedPC()
+        NedlukLicensDisable()
+
+    End Sub
+
+    Private Sub AfbrydNedluk_Click(sender As Object, e As EventArgs) Handles AfbrydNedluk.Click
+        NedlukLicensDisable()
+
+    End Sub
+    Private Sub NedlukLicensDisable()
+        TypeListBox1.Enabled = False
+        TextBox1.Enabled = False
+        KommentarNedluk.Enabled = False
+        DataGridView1.Enabled = True
+        TextBox1.Text = ""
+        KommentarNedluk.Text = ""
+        For i = 0 To TypeListBox1.Items.Count - 1
+            If TypeListBox1.GetItemCheckState(i) = CheckState.Checked Then
+                TypeListBox1.SelectedIndex = i
+                TypeListBox1.SetItemChecked(i, False)
+            End If
+        Next
+        GemNedluk.Enabled = False
+        AfbrydNedluk.Enabled = False
+        NyNedluk.Enabled = True
+        SletNedluk.Visible = False
+    End Sub
+    Private Sub NedlukLicensRette()
+        TypeListBox1.Enabled = True
+        TextBox1.Enabled = True
+        KommentarNedluk.Enabled = True
+        DataGridView1.Enabled = False
+        GemNedluk.Enabled = True
+        AfbrydNedluk.Enabled = True
+        NyNedluk.Enabled = False
+        SletNedluk.Visible = True
+    End Sub
+
+    Private Sub NedlukLicensNy()
+        TypeListBox1.Enabled = True
+        TextBox1.Enabled = True
+        KommentarNedluk.Enabled = True
+        DataGridView1.Enabled = False
+        GemNedluk.Enabled = True
+        AfbrydNedluk.Enabled = True
+        NyNedluk.Enabled = False
+        Id1Nedluk.Text = "-1"
+
+    End Sub
+
+    ''' <summary>
+    ''' The grid shows plan names (item text) instead of the stored values, one per line. The row is
+    ''' auto-sized so every line is visible.
+    ''' </summary>
+    Private Sub LoadListNedluk_allowedPC()
+
+        DataGridView1.Columns.Clear()
+        DataGridView1.Rows.Clear()
+        DataGridView1.Columns.Add("Id1", "Id1")
+        DataGridView1.Columns.Add("PC", "PC")
+        DataGridView1.Columns.Add("Plannavn", "Plannavn")
+        DataGridView1.Columns.Add("Kommentar", "Kommentar")
+
+
+        DataGridView1.Columns("Id1").Visible = False
+
+        Dim ds As DataSet = connect_db.SQL_con("SELECT * FROM NedlukLicens WHERE  Lnogle = '" & ParameterGrouddata.Lokalnogle & "' ", "NedlukLicens", "NedlukLicens", Nothing, False, True, "", "")
+        For i As Integer = 0 To ds.Tables("NedlukLicens").Rows.Count - 1
+            Dim Planrettigheder As String = ""
+            For a = 0 To TypeListBox1.Items.Count - 1
+
+                TypeListBox1.SelectedIndex = a
+                If InStr(ds.Tables("NedlukLicens").Rows(i)("Rettigheder").ToString, "-" & TypeListBox1.SelectedValue & "-") > 0 Then
+                    Planrettigheder += TypeListBox1.Text & vbNewLine
+                End If
+
+            Next a
+            ' The trims remove the trailing line break left after the last plan name.
+            DataGridView1.Rows.Add(ds.Tables("NedlukLicens").Rows(i)("Id1").ToString, ds.Tables("NedlukLicens").Rows(i)("PC").ToString, Planrettigheder.Trim(vbNewLine).Trim(vbLf).Trim(vbCr), ds.Tables("NedlukLicens").Rows(i)("Kommentar").ToString)
+            DataGridView1.AutoResizeRow(DataGridView1.Rows.Count - 1)
+        Next i
+
+    End Sub
+
+    ''' <summary>
+    ''' The list reloads every time the panel is shown or hidden.
+    ''' </summary>
+    Private Sub Panel2_VisibleChanged(sender As Object, e As EventArgs) Handles Panel2.VisibleChanged
+        LoadListNedluk_allowedPC()
+
+    End Sub
+
+    Private Sub Button4_Click_1(sender As Object, e As EventArgs) Handles SletNedluk.Click
+        Dim message As String = "Er du sikker på at du vil slette?"
+        Dim caption As String = "Slette?"
+        Dim result = MessageBox.Show(Me, message, caption, MessageBoxButtons.YesNo)
+        If result = DialogResult.Yes Then
+
+            ' An entry with "-1" was never saved, so there is nothing to delete.
+            If Id1Nedluk.Text <> "-1" Then
+                connect_db.SQL_command("Delete NedlukLicens   where Id1 = " & IdTilSql(Id1Nedluk.Text) & " and  Lnogle = '" & ParameterGrouddata.Lokalnogle & "'", "", Nothing, True, "")
+
+            End If
+
+        End If
+        LoadListNedluk_allowedPC()
+        NedlukLicensDisable()
+    End Sub
+
+    Private Shared Function IdTilSql(ByVal value As String) As String
+        Return CDbl(value).ToString(System.Globalization.CultureInfo.InvariantCulture)
+    End Function
+
+    Public Structure PermittedAfdStructure
+        Public FullName As String
+        Public ShortName As String
+    End Structure
+End Class

@@ -1,0 +1,4 @@
+Partial Class Admin
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,57 @@
+Partial Class Adminrum
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Uge2Dag6 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents Uge2Dag1 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents ToUger As System.Windows.Forms.RadioButton
+    Friend WithEvents EnUge As System.Windows.Forms.RadioButton
+    Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
+    Friend WithEvents KonfliktDGV As System.Windows.Forms.DataGridView
+    Friend WithEvents KontrolLabel As System.Windows.Forms.Label
+    Friend WithEvents ColorDialog1 As System.Windows.Forms.ColorDialog
+    Friend WithEvents Arbejdstidsaftaler As System.Windows.Forms.TabPage
+    Friend WithEvents Kodepanel As System.Windows.Forms.Panel
+    Friend WithEvents Kodebox As System.Windows.Forms.TextBox
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents PanelBeskrivelse As System.Windows.Forms.Panel
+    Friend WithEvents Funktionsbeskrivelse As System.Windows.Forms.TextBox
+    Friend WithEvents Label35 As System.Windows.Forms.Label
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents PanelForetrukne As System.Windows.Forms.Panel
+    Friend WithEvents Foretrukne_listbox As System.Windows.Forms.CheckedListBox
+    Friend WithEvents FortrukneKoder As System.Windows.Forms.Label
+    Friend WithEvents down As System.Windows.Forms.Button
+    Friend WithEvents up As System.Windows.Forms.Button
+    Friend WithEvents Up1 As System.Windows.Forms.Button
+    Friend WithEvents Down1 As System.Windows.Forms.Button
+    Friend WithEvents Genereltab As System.Windows.Forms.TabPage
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents Besked_antal_dage As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label31 As System.Windows.Forms.Label
+    Friend WithEvents Wizard_knap As System.Windows.Forms.Button
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Rest_tid_vises As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents Label40 As System.Windows.Forms.Label
+    Friend WithEvents Label39 As System.Windows.Forms.Label
+    Friend WithEvents C As System.Windows.Forms.PictureBox
+    Friend WithEvents Label41 As System.Windows.Forms.Label
+    Friend WithEvents Funktionspage As System.Windows.Forms.TabPage
+    Friend WithEvents Gem_funktionregler As System.Windows.Forms.Button
+    Friend WithEvents Label45 As System.Windows.Forms.Label
+    Friend WithEvents Label44 As System.Windows.Forms.Label
+    Friend WithEvents Label43 As System.Windows.Forms.Label
+    Friend WithEvents Label42 As System.Windows.Forms.Label
+    Friend WithEvents Nm_min As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Nm_Max_antal_efter As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Nm_Max_antal As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Funktion_regler As System.Windows.Forms.TextBox
+    Friend WithEvents dgv_Funktions_regler As System.Windows.Forms.DataGridView
+End Class

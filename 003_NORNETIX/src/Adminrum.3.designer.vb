@@ -1,0 +1,57 @@
+Partial Class Adminrum
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Cancel As System.Windows.Forms.Button
+    Friend WithEvents Opret_ny_Fregel As System.Windows.Forms.Button
+    Friend WithEvents Id11 As System.Windows.Forms.TextBox
+    Friend WithEvents Funktions_regel_box As System.Windows.Forms.GroupBox
+    Friend WithEvents Slet_funktions_regel As System.Windows.Forms.Button
+    Friend WithEvents SendMessageOnlyAccepted As System.Windows.Forms.CheckBox
+    Friend WithEvents Panel6 As System.Windows.Forms.Panel
+    Friend WithEvents PictureBoxForkertArbejdstid As System.Windows.Forms.PictureBox
+    Friend WithEvents Label52 As System.Windows.Forms.Label
+    Friend WithEvents PictureBoxVikar As System.Windows.Forms.PictureBox
+    Friend WithEvents Label51 As System.Windows.Forms.Label
+    Friend WithEvents PictureBoxSog As System.Windows.Forms.PictureBox
+    Friend WithEvents Label49 As System.Windows.Forms.Label
+    Friend WithEvents PictureBoxKonflikt As System.Windows.Forms.PictureBox
+    Friend WithEvents Label48 As System.Windows.Forms.Label
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents VisNonKompetence As System.Windows.Forms.CheckBox
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents PictureBox10 As System.Windows.Forms.PictureBox
+    Friend WithEvents PictureBox9 As System.Windows.Forms.PictureBox
+    Friend WithEvents PictureBox7 As System.Windows.Forms.PictureBox
+    Friend WithEvents PictureBox6 As System.Windows.Forms.PictureBox
+    Friend WithEvents PictureBox11 As System.Windows.Forms.PictureBox
+    Friend WithEvents PictureBoxUkendt As System.Windows.Forms.PictureBox
+    Friend WithEvents Label53 As System.Windows.Forms.Label
+    Friend WithEvents CheckBox2 As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label50 As System.Windows.Forms.Label
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents PictureBoxOffTime As System.Windows.Forms.PictureBox
+    Friend WithEvents Label54 As System.Windows.Forms.Label
+    Friend WithEvents KontrolNewLabel As System.Windows.Forms.Label
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents ToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents Panel7 As System.Windows.Forms.Panel
+    Friend WithEvents ListBox1 As System.Windows.Forms.ListBox
+    Friend WithEvents Label55 As System.Windows.Forms.Label
+    Friend WithEvents AutofordelFaaKompetencer As System.Windows.Forms.CheckBox
+    Friend WithEvents TrackBar1 As System.Windows.Forms.TrackBar
+    Friend WithEvents Label56 As System.Windows.Forms.Label
+    Friend WithEvents Label57 As System.Windows.Forms.Label
+    Friend WithEvents Panel8 As System.Windows.Forms.Panel
+    Friend WithEvents ShowOnlyAcceptPlans As System.Windows.Forms.CheckBox
+    Friend WithEvents Label58 As System.Windows.Forms.Label
+    Friend WithEvents ArbejdstidsreglerChecked As Windows.Forms.CheckBox
+    Friend WithEvents Label61 As Windows.Forms.Label
+    Friend WithEvents Label60 As Windows.Forms.Label
+    Friend WithEvents CheckedListBoxFunktioner As Windows.Forms.CheckedListBox
+    Friend WithEvents Panel9 As Windows.Forms.Panel
+    Friend WithEvents Label62 As Windows.Forms.Label
+    Friend WithEvents Label63 As Windows.Forms.Label
+End Class

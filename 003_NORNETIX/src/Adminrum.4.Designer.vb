@@ -1,0 +1,53 @@
+Partial Class Adminrum
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label64 As Label
+    Friend WithEvents LogoutTime As NumericUpDown
+    Friend WithEvents Label65 As Label
+    Friend WithEvents LabelFunk As Label
+    Friend WithEvents Panel5 As Panel
+    Friend WithEvents Label46 As Label
+    Friend WithEvents Label47 As Label
+    Friend WithEvents Label66 As Label
+    Friend WithEvents TimerPrUgeNorm As NumericUpDown
+    Friend WithEvents Label67 As Label
+    Friend WithEvents Panel10 As Panel
+    Friend WithEvents VisAntalICelle As CheckBox
+    Friend WithEvents Label68 As Label
+    Friend WithEvents VisAntalICelleBruger As CheckBox
+    Friend WithEvents Label69 As Label
+    Friend WithEvents PictureBox2 As PictureBox
+    Friend WithEvents PictureBoxFerie As PictureBox
+    Friend WithEvents Label70 As Label
+    Friend WithEvents Button2 As Button
+    Friend WithEvents NoBlockUserRulesWishPlan As CheckBox
+    Friend WithEvents GroupBox2 As GroupBox
+    Friend WithEvents StregSunday As CheckBox
+    Friend WithEvents StregSaturday As CheckBox
+    Friend WithEvents StregFriday As CheckBox
+    Friend WithEvents StregThursday As CheckBox
+    Friend WithEvents StregWednesday As CheckBox
+    Friend WithEvents StregTuesday As CheckBox
+    Friend WithEvents StregMonday As CheckBox
+    Friend WithEvents Label59 As Label
+    Friend WithEvents NonCodesWeekendsHolydays As TextBox
+    Friend WithEvents Panel11 As Panel
+    Friend WithEvents WishFromDate As Label
+    Friend WithEvents Label72 As Label
+    Friend WithEvents ForespoergselCantWishWeeksFromNow As NumericUpDown
+    Friend WithEvents Label71 As Label
+    Friend WithEvents Optælling As TabPage
+    Friend WithEvents ComboBoxCountToDay As ComboBox
+    Friend WithEvents ComboBoxCountFromDay As ComboBox
+    Friend WithEvents TextBoxCountToDayTime As TextBox
+    Friend WithEvents TextBoxCountFromDayTime As TextBox
+    Friend WithEvents Label75 As Label
+    Friend WithEvents Label74 As Label
+    Friend WithEvents Label73 As Label
+    Friend WithEvents TabPage1 As TabPage
+    Friend WithEvents SeeOtherChoise As CheckBox
+    Friend WithEvents TabPage5 As TabPage
+    Friend WithEvents Label76 As Label
+    Friend WithEvents VagsedlerNorm As NumericUpDown
+    Friend WithEvents VagsedlerDGV As DataGridView
+End Class

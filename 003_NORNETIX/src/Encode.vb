@@ -1,0 +1,3 @@
+Friend Class Encode
+
+End Class

@@ -1,0 +1,57 @@
+Partial Class FunktionWIZ
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents dag1 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents Ejfjern As System.Windows.Forms.CheckBox
+    Friend WithEvents Aktuelbemanding As System.Windows.Forms.CheckBox
+    Friend WithEvents mtt As System.Windows.Forms.CheckBox
+    Friend WithEvents Kodepanel As System.Windows.Forms.Panel
+    Friend WithEvents Kodebox As System.Windows.Forms.TextBox
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents Button4 As System.Windows.Forms.Button
+    Friend WithEvents PanelForetrukne As System.Windows.Forms.Panel
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents Foretrukne_listbox As System.Windows.Forms.CheckedListBox
+    Friend WithEvents FortrukneKoder As System.Windows.Forms.Label
+    Friend WithEvents Button5 As System.Windows.Forms.Button
+    Friend WithEvents PanelBeskrivelse As System.Windows.Forms.Panel
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents Funktionsbeskrivelse As System.Windows.Forms.TextBox
+    Friend WithEvents Label35 As System.Windows.Forms.Label
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents Button6 As System.Windows.Forms.Button
+    Friend WithEvents Button7 As System.Windows.Forms.Button
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents B As System.Windows.Forms.PictureBox
+    Friend WithEvents C As System.Windows.Forms.PictureBox
+    Friend WithEvents MF As System.Windows.Forms.PictureBox
+    Friend WithEvents TabPage9 As System.Windows.Forms.TabPage
+    Friend WithEvents Printdgv1 As System.Windows.Forms.DataGridView
+    Friend WithEvents Up1 As RepeatButton
+    Friend WithEvents Down1 As RepeatButton
+    Friend WithEvents ColorDialog1 As System.Windows.Forms.ColorDialog
+    Friend WithEvents Label39 As System.Windows.Forms.Label
+    Friend WithEvents AntalDageITræk As System.Windows.Forms.NumericUpDown
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents GB2 As System.Windows.Forms.GroupBox
+    Friend WithEvents GB3 As System.Windows.Forms.GroupBox
+    Friend WithEvents GB4 As System.Windows.Forms.GroupBox
+    Friend WithEvents GB5 As System.Windows.Forms.GroupBox
+    Friend WithEvents GB6 As System.Windows.Forms.GroupBox
+    Friend WithEvents GB7 As System.Windows.Forms.GroupBox
+    Friend WithEvents GB8 As System.Windows.Forms.GroupBox
+    Friend WithEvents GB9 As System.Windows.Forms.GroupBox
+    Friend WithEvents ErrorProvider1 As System.Windows.Forms.ErrorProvider
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents Tid1 As System.Windows.Forms.TextBox
+    Friend WithEvents Tid2 As System.Windows.Forms.TextBox
+    Friend WithEvents dgvCombo As System.Windows.Forms.ComboBox
+    Friend WithEvents Avanceret_forklaring As System.Windows.Forms.Label
+    Friend WithEvents SlutTil1 As System.Windows.Forms.NumericUpDown
+End Class

@@ -1,0 +1,52 @@
+Partial Class FunktionWIZ
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents SlutFra1 As NumericUpDown
+    Friend WithEvents StartTil1 As NumericUpDown
+    Friend WithEvents StartFra1 As NumericUpDown
+    Friend WithEvents Label40 As Label
+    Friend WithEvents Farve_baggrund_funktion As PictureBox
+    Friend WithEvents CheckBox1 As CheckBox
+    Friend WithEvents Kan_rettes_af_alle_checkbox As CheckBox
+    Friend WithEvents Dif_modetider As CheckBox
+    Friend WithEvents Avanceret_moedetider_GB1 As GroupBox
+    Friend WithEvents Label42 As Label
+    Friend WithEvents Label41 As Label
+    Friend WithEvents son_fra_1 As TextBox
+    Friend WithEvents man_fra_1 As TextBox
+    Friend WithEvents son_til_1 As TextBox
+    Friend WithEvents man_til_1 As TextBox
+    Friend WithEvents lor_fra_1 As TextBox
+    Friend WithEvents tir_til_1 As TextBox
+    Friend WithEvents lor_til_1 As TextBox
+    Friend WithEvents tir_fra_1 As TextBox
+    Friend WithEvents fre_fra_1 As TextBox
+    Friend WithEvents ons_til_1 As TextBox
+    Friend WithEvents fre_til_1 As TextBox
+    Friend WithEvents ons_fra_1 As TextBox
+    Friend WithEvents tor_fra_1 As TextBox
+    Friend WithEvents tor_til_1 As TextBox
+    Friend WithEvents Avanceret_moedetider_GB2 As GroupBox
+    Friend WithEvents Label43 As Label
+    Friend WithEvents Label44 As Label
+    Friend WithEvents son_fra_2 As TextBox
+    Friend WithEvents man_fra_2 As TextBox
+    Friend WithEvents son_til_2 As TextBox
+    Friend WithEvents man_til_2 As TextBox
+    Friend WithEvents lor_fra_2 As TextBox
+    Friend WithEvents tir_til_2 As TextBox
+    Friend WithEvents lor_til_2 As TextBox
+    Friend WithEvents tir_fra_2 As TextBox
+    Friend WithEvents fre_fra_2 As TextBox
+    Friend WithEvents ons_til_2 As TextBox
+    Friend WithEvents fre_til_2 As TextBox
+    Friend WithEvents ons_fra_2 As TextBox
+    Friend WithEvents tor_fra_2 As TextBox
+    Friend WithEvents tor_til_2 As TextBox
+    Friend WithEvents Beskrivelse_link As TextBox
+    Friend WithEvents Label45 As Label
+    Friend WithEvents Label46 As Label
+    Friend WithEvents Funktions_regler As ComboBox
+    Friend WithEvents Panel1 As Panel
+    Friend WithEvents u6 As TextBox
+End Class

@@ -1,0 +1,33 @@
+Option Strict On
+Option Explicit On
+
+
+Namespace Local_Gem_arbejdsplan
+    
+    ''' <summary>
+    ''' This contract mirrors Gem_arbejdsplaner_HTML.Gem_arbejdsplanSoap operation for operation,
+    ''' with identical Action URIs. The same calls therefore work against whichever server this
+    ''' ConfigurationName's endpoint points to. Its message types belong to this namespace and
+    ''' cannot be passed to the other contract.
+    ''' </summary>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0"),  _
+     System.ServiceModel.ServiceContractAttribute(ConfigurationName:="Local_Gem_arbejdsplan.Gem_arbejdsplanSoap")>  _
+    Public Interface Gem_arbejdsplanSoap
+        
+        <System.ServiceModel.OperationContractAttribute(Action:="http://tempuri.org/ICAL2Webserver2", ReplyAction:="*")>  _
+        Function ICAL2Webserver2(ByVal request As ICAL2Webserver2Request) As ICAL2Webserver2Response
+        
+        <System.ServiceModel.OperationContractAttribute(Action:="http://tempuri.org/ICAL2Webserver", ReplyAction:="*")>  _
+        Function ICAL2Webserver(ByVal request As ICAL2WebserverRequest) As ICAL2WebserverResponse
+        
+        <System.ServiceModel.OperationContractAttribute(Action:="http://tempuri.org/Gem_arbjdsplanerWithIdNew3", ReplyAction:="*")>  _
+        Function Gem_arbjdsplanerWithIdNew3(ByVal request As Gem_arbjdsplanerWithIdNew3Request) As Gem_arbjdsplanerWithIdNew3Response
+        
+        <System.ServiceModel.OperationContractAttribute(Action:="http://tempuri.org/Gem_arbjdsplaner", ReplyAction:="*")>  _
+        Function Gem_arbjdsplaner(ByVal request As Gem_arbjdsplanerRequest) As Gem_arbjdsplanerResponse
+        
+        <System.ServiceModel.OperationContractAttribute(Action:="http://tempuri.org/Gem_arbjdsplanerWithId", ReplyAction:="*")>  _
+        Function Gem_arbjdsplanerWithId(ByVal request As Gem_arbjdsplanerWithIdRequest) As Gem_arbjdsplanerWithIdResponse
+    End Interface
+    
+End Namespace

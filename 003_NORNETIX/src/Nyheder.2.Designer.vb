@@ -1,0 +1,56 @@
+Partial Class Nyheder
+    Inherits System.Windows.Forms.Form
+
+    Private WithEvents toolStripSeparator4 As ToolStripSeparator
+    Private WithEvents bulletsToolStripButton As ToolStripButton
+    Private WithEvents toolStripSeparator3 As ToolStripSeparator
+    Private WithEvents cutToolStripButton As ToolStripButton
+    Private WithEvents copyToolStripButton As ToolStripButton
+    Private WithEvents pasteToolStripButton As ToolStripButton
+    Friend WithEvents rtfHidden As RichTextBox
+    Friend WithEvents rtf1 As RichTextBox
+    Friend WithEvents dlgRTFDialogsColor As ColorDialog
+    Friend WithEvents Forward_email As PictureBox
+    Friend WithEvents SvarEmail As PictureBox
+    Friend WithEvents SvarAlleEmail As PictureBox
+    Friend WithEvents Panelsvar As Panel
+    Friend WithEvents KalenderPanel As Panel
+    Friend WithEvents Tab As TabControl
+    Friend WithEvents Alle As TabPage
+    Friend WithEvents TabPage2 As TabPage
+    Friend WithEvents Ny_Email As PictureBox
+    Public WithEvents TreeView11 As TreeView
+    Friend WithEvents ToolTip2 As ToolTip
+    Friend WithEvents Last_tekstbox As TextBox
+    Friend WithEvents Back_Panel As Panel
+    Friend WithEvents SvarbeskedPanel As Panel
+    Friend WithEvents SvarKnap2 As Button
+    Friend WithEvents SvarAlleKnap2 As Button
+    Friend WithEvents Nav_email As Panel
+    Friend WithEvents ComboBox3 As ComboBox
+    Friend WithEvents Label9 As Label
+    Friend WithEvents Frem As Label
+    Public WithEvents Slutmail As TextBox
+    Public WithEvents Startmail As TextBox
+    Friend WithEvents Viser_email As Label
+    Friend WithEvents Slet_mail As PictureBox
+    Public WithEvents Email_ProgressBar As ProgressBar
+    Friend WithEvents FileSystemWatcher1 As IO.FileSystemWatcher
+    Friend WithEvents Vidersend_besked1 As Button
+    Friend WithEvents Vidersend_besked As Button
+    Friend WithEvents Hoj_prioitet As CheckBox
+    Friend WithEvents Label10 As Label
+    Public WithEvents HentPanel As Panel
+    Public WithEvents Hent_PM As CheckBox
+    Public WithEvents Hent_email As CheckBox
+    Public WithEvents TimerEmailEnable As Timer
+    Friend WithEvents SogPanel As GroupBox
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents Label12 As Label
+    Friend WithEvents SogBeskedMappeCombo As ComboBox
+    Friend WithEvents Label11 As Label
+    Friend WithEvents SogEmailCHk As CheckBox
+    Friend WithEvents Sogbeskedchk As CheckBox
+    Friend WithEvents SogNyhedCHK As CheckBox
+    Friend WithEvents Fundet As Label
+End Class

@@ -1,0 +1,614 @@
+Imports System.Data.SqlClient
+
+Partial Public Class Nyheder
+    Inherits Form
+
+    ''' <summary>
+    ''' Setgem holds a dash-delimited list of user IDs that marked the item. Ticking appends "ID-"
+    ''' and unticking replaces "-ID-" with "-". Example: "-12-" with ID 7 becomes "-12-7-", and
+    ''' unticking gives "-12-" again. Appending only keeps the format if the stored value already
+    ''' ends with "-".
+    ''' </summary>
+    Private Sub Foretruknebox_CheckedChanged(sender As Object, e As EventArgs)
+        ' Setting Checked raises this handler again, and this same test makes that second call
+        ' exit as well.
+        If EmailDGV.Rows.Count = 0 Or EmailDGV.CurrentRow Is Nothing Then
+            Foretruknebox.Checked = False
+            Exit Sub
+        End If
+
+
+        ' Held at 1 for the whole handler and set back to 0 at its end.
+        webbrowserbusy = 1
+        Dim dsn As New DataSet
+        Dim da As SqlDataAdapter
+        Dim result As Object()
+        Dim row As Integer
+        row = EmailDGV.CurrentCellAddress.Y
+        ' Messages are read from Mail by the row's Id1, and news from Nyheder by Id1nyhed and the
+        ' local key. A row of any other type changes no stored record.
+        If EmailDGV.CurrentRow.Cells("Type").Value = "Besked" Then
+
+            result = connect_db.SQL_con("select TOP 1 * from Mail where Id1 =" & EmailDGV.CurrentRow.Cells("Id1").Value & "", "Nyheder", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name + " " + System.Reflection.MethodBase.GetCurrentMethod().Name, Nothing, True, True, "", "")
+            dsn = DirectCast(result(0), DataSet)
+            da = DirectCast(result(1), SqlDataAdapter)
+            ' Rows(0) assumes the query found the item.
+            Dim foretrukneudv As String = dsn.Tables("Nyheder").Rows(0).Item("Setgem").ToString
+            If Foretruknebox.Checked = True Then
+                foretrukneudv = dsn.Tables("Nyheder").Rows(0).Item("Setgem") & Plan_funk.Logon_user.FatherID & "-"
+                dsn.Tables("Nyheder").Rows(0).Item("Setgem") = foretrukneudv
+                da.Update(dsn, "Nyheder")
+                ' The grid cell is changed the same way as the database value, so the list shows
+                ' the new state without a reload.
+                EmailDGV.Rows(EmailDGV.CurrentCellAddress.Y).Cells("Setgem").Value = EmailDGV.Rows(EmailDGV.CurrentCellAddress.Y).Cells("Setgem").Value.ToString + Plan_funk.Logon_user.FatherID + "-"
+
+            Else
+                dsn.Tables("Nyheder").Rows(0).Item("Setgem") = dsn.Tables("Nyheder").Rows(0).Item("Setgem").replace("-" + Plan_funk.Logon_user.FatherID + "-", "-")
+                EmailDGV.Rows(EmailDGV.CurrentCellAddress.Y).Cells("Setgem").Value = EmailDGV.Rows(EmailDGV.CurrentCellAddress.Y).Cells("Setgem").Value.ToString.Replace("-" + Plan_funk.Logon_user.FatherID + "-", "-")
+                connect_db.SQL_SaveDataset(dsn, da, "Nyheder", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name + " " + System.Reflection.MethodBase.GetCurrentMethod().Name, Nothing, True, "", "", "")
+
+            End If
+
+        End If
+        If EmailDGV.CurrentRow.Cells("Type").Value = "Nyhed" Then
+            result = connect_db.SQL_con("select TOP 1 * from Nyheder where Id1 =" & Id1nyhed & " and Lnogle = '" + ParameterGrouddata.Lokalnogle + "'", "Nyheder", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name + " " + System.Reflection.MethodBase.GetCurrentMethod().Name, Nothing, True, True, "", "")
+            dsn = DirectCast(result(0), DataSet)
+            da = DirectCast(result(1), SqlDataAdapter)
+            Dim foretrukneudv As String = dsn.Tables("Nyheder").Rows(0).Item("Setgem").ToString
+            If Foretruknebox.Checked = True Then
+                foretrukneudv = dsn.Tables("Nyheder").Rows(0).Item("Setgem") & Plan_funk.Logon_user.FatherID & "-"
+                dsn.Tables("Nyheder").Rows(0).Item("Setgem") = foretrukneudv
+                connect_db.SQL_SaveDataset(dsn, da, "Nyheder", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name + " " + System.Reflection.MethodBase.GetCurrentMethod().Name, Nothing, True, "", "", "")
+                EmailDGV.Rows(EmailDGV.CurrentCellAddress.Y).Cells("Setgem").Value = EmailDGV.Rows(EmailDGV.CurrentCellAddress.Y).Cells("Setgem").Value.ToString + Plan_funk.Logon_user.FatherID + "-"
+
+            Else
+                dsn.Tables("Nyheder").Rows(0).Item("Setgem") = dsn.Tables("Nyheder").Rows(0).Item("Setgem").replace("-" + Plan_funk.Logon_user.FatherID + "-", "-")
+                EmailDGV.Rows(EmailDGV.CurrentCellAddress.Y).Cells("Setgem").Value = EmailDGV.Rows(EmailDGV.CurrentCellAddress.Y).Cells("Setgem").Value.ToString.Replace("-" + Plan_funk.Logon_user.FatherID + "-", "-")
+                connect_db.SQL_SaveDataset(dsn, da, "Nyheder", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name + " " + System.Reflection.MethodBase.GetCurrentMethod().Name, Nothing, True, "", "", "")
+            End If
+        End If
+        If Foretruknebox.Checked = False Then
+            If TextBox3.Text = "Foretrukne" Then
+
+                Dim breaker As String = "Down"
+                'VIS foretrukne side.
+                'hvis vi fjerner markeringen på en udvist mail skal den fjernes fra Liste vi lige har set på (row)
+                Do While breaker <> "Stop" AndAlso row >= 0 AndAlso row <= Maxid1 AndAlso InStr(EmailDGV.Rows(row).Cells("Setgem").Value.ToString, "-" + Plan_funk.Logon_user.FatherID + "-") = 0
+
+                    If breaker = "Down" AndAlso breaker <> "Stop" Then
+                        row = row - 1
+                        If row = -1 Then
+                            row = 0
+                            breaker = "up"
+                        End If
+
+                    Else
+                        row = row + 1
+
+                        If row > Maxid1 - 1 Then
+                            row = 0
+                            breaker = "Stop"
+                        End If
+
+                    End If
+
+                Loop
+
+                ' DataGridView will not hide the row that holds the current cell, so the current
+                ' cell is cleared first and the row index is kept in hjaelper.
+                If EmailDGV.CurrentCell IsNot Nothing Then
+                    Dim hjaelper As Integer = EmailDGV.CurrentCellAddress.Y
+                    EmailDGV.CurrentCell = Nothing
+                    Me.EmailDGV.Rows(hjaelper).Visible = False    ' Skjuler rækken fra liste ført 'profil'.
+                End If
+                If breaker <> "Stop" Then
+                    EmailDGV.Rows(row).Cells("bmp").Selected = True
+                    EmailDGV.ClearSelection()
+                    Dim OverskriftVal As String = EmailDGV.Rows(row).Cells("Overskrift").Value
+                    EmailDGV.CurrentCell = EmailDGV.Rows(row).Cells("bmp")
+                    EmailDGV.Rows(row).Cells("bmp").Selected = True
+                    Last.Checked = False
+                End If
+                ' No marked row is left in the favourites list, so nothing is shown. Foretruknebox
+                ' is already unticked in this branch, so setting it here does not run the handler
+                ' again.
+                If breaker = "Stop" Then
+                    Id1nyhed = -1
+                    Rowid1 = 0
+                    WebBrowser1.DocumentText = ""
+                    Last.Checked = False
+                    Foretruknebox.Checked = False
+
+                End If
+            End If
+
+
+        End If
+        ' Errors from filling the browser are ignored so that webbrowserbusy is still set back to
+        ' 0.
+        If row >= 0 Then
+            Try
+                webbrowserudfyld(row)
+            Catch ex As Exception
+
+            End Try
+
+        End If
+        webbrowserbusy = 0
+
+    End Sub
+    Private Sub Tlf_Click(sender As Object, e As EventArgs)
+
+        ' An open window is closed first, so Show always opens it anew.
+        If Telefon.Created Then
+            Telefon.Close()
+        End If
+        Telefon.Show()
+
+    End Sub
+
+    Private Sub Printer_Click(sender As Object, e As EventArgs)
+
+        ' Printing needs document text, and an empty page only shows a message.
+        If Not WebBrowser1.DocumentText = "" Then
+            WebBrowser1.Name = "NorneTix_udskrift"
+            WebBrowser1.ShowPrintDialog()
+        Else
+            MsgBox("Kalenderen er tom - ingen udprint")
+        End If
+    End Sub
+
+    Private Sub RumBox_click(sender As Object, e As EventArgs)
+
+        RumBox.DroppedDown = True
+
+    End Sub
+
+    Private Sub RumBox_SelectedIndexChanged(sender As Object, e As EventArgs)
+
+        a1b1.Enabled = False
+        a1b2.Enabled = False
+        a1b3.Enabled = False
+        a1b4.Enabled = False
+        a2b1.Enabled = False
+        a2b2.Enabled = False
+        a2b3.Enabled = False
+        a2b4.Enabled = False
+        a3b1.Enabled = False
+        a3b2.Enabled = False
+        a3b3.Enabled = False
+        a3b4.Enabled = False
+        a4b1.Enabled = False
+        a4b2.Enabled = False
+        a4b3.Enabled = False
+        a4b4.Enabled = False
+        Afd1.Enabled = False
+        Afd2.Enabled = False
+        Afd3.Enabled = False
+        Afd4.Enabled = False
+        Afd1.Checked = False
+        Afd2.Checked = False
+        Afd3.Checked = False
+        Afd4.Checked = False
+        ' All boxes stay disabled and unticked when ShowPlansWhenSendingNews is set. Otherwise
+        ' only the user's own department is enabled, or all four if the room is marked "Ja".
+        If Not ShowPlansWhenSendingNews Then
+
+            Select Case TextBox2.Text
+                Case 1
+                    a1b1.Enabled = True
+                    a1b2.Enabled = True
+                    a1b3.Enabled = True
+                    a1b4.Enabled = True
+                    Afd1.Enabled = True
+                Case 2
+                    a2b1.Enabled = True
+                    a2b2.Enabled = True
+                    a2b3.Enabled = True
+                    a2b4.Enabled = True
+                    Afd2.Enabled = True
+                Case 3
+                    a3b1.Enabled = True
+                    a3b2.Enabled = True
+                    a3b3.Enabled = True
+                    a3b4.Enabled = True
+                    Afd3.Enabled = True
+                Case 4
+                    a4b1.Enabled = True
+                    a4b2.Enabled = True
+                    a4b3.Enabled = True
+                    a4b4.Enabled = True
+                    Afd4.Enabled = True
+            End Select
+
+            If Rumtextalle(RumBox.Text) = "Ja" Then
+                a1b1.Enabled = True
+                a1b2.Enabled = True
+                a1b3.Enabled = True
+                a1b4.Enabled = True
+                a2b1.Enabled = True
+                a2b2.Enabled = True
+                a2b3.Enabled = True
+                a2b4.Enabled = True
+                a3b1.Enabled = True
+                a3b2.Enabled = True
+                a3b3.Enabled = True
+                a3b4.Enabled = True
+                a4b1.Enabled = True
+                a4b2.Enabled = True
+                a4b3.Enabled = True
+                a4b4.Enabled = True
+                Afd1.Enabled = True
+                Afd2.Enabled = True
+                Afd3.Enabled = True
+                Afd4.Enabled = True
+
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Every call sets all sixteen group boxes from their department boxes, so a group box ticked
+    ''' by hand is overwritten by its department's state.
+    ''' </summary>
+    Private Sub Afd1_CheckedChanged(sender As Object, e As EventArgs)
+        Dim chk As Boolean
+        If Afd1.Checked = True Then chk = True Else chk = False
+        a1b1.Checked = chk
+        a1b2.Checked = chk
+        a1b3.Checked = chk
+        a1b4.Checked = chk
+
+        If Afd2.Checked = True Then chk = True Else chk = False
+        a2b1.Checked = chk
+        a2b2.Checked = chk
+        a2b3.Checked = chk
+        a2b4.Checked = chk
+
+        If Afd3.Checked = True Then chk = True Else chk = False
+        a3b1.Checked = chk
+        a3b2.Checked = chk
+        a3b3.Checked = chk
+        a3b4.Checked = chk
+
+        If Afd4.Checked = True Then chk = True Else chk = False
+        a4b1.Checked = chk
+        a4b2.Checked = chk
+        a4b3.Checked = chk
+        a4b4.Checked = chk
+
+
+    End Sub
+
+    ''' <summary>
+    ''' Runs once, because the timer switches itself off. Department and role numbers start at 1 and
+    ''' combo indexes at 0, so Afd 3 selects index 2. An out-of-range value is dropped by the empty
+    ''' Catch.
+    ''' </summary>
+    Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
+        TextBox1.Text = Logon_user.Bet
+        TextBox2.Text = Logon_user.Afd
+        TextBox3.Text = "Ej læste"
+        Timer1.Enabled = False
+        Try
+            If Nyheder_Afd_combo.Items.Count > 0 Then
+                Nyheder_Afd_combo.SelectedIndex = Logon_user.Afd - 1
+            End If
+
+            If ComboBox2.Items.Count > 0 Then
+                ComboBox2.SelectedIndex = Logon_user.Bet - 1
+            End If
+
+        Catch
+        End Try
+
+        Knappanel1.Enabled = True
+        Knappanel2.Enabled = True
+        List_Folder_treeview()
+
+
+    End Sub
+
+    Private Sub PrintDocument1_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
+
+    End Sub
+
+    Private Sub EgneDataToolStripMenuItem_Click(sender As Object, e As EventArgs)
+
+        Dim objForm As New egnedata
+        objForm.ShowDialog(Me)
+
+
+    End Sub
+
+    Private Sub PlejegruppenToolStripMenuItem_Click(sender As Object, e As EventArgs)
+        Dim plannummer As Integer
+        Try
+            If Plan_new.Created Then Plan_new.Close()
+        Catch ex As Exception
+        End Try
+
+        plannummer = sender.tag
+        Plan_new.plannr = plannummer
+        Plan_new.Show()
+
+
+    End Sub
+
+    ''' <summary>
+    ''' A missing or zero Tag converts to 0 and opens nothing.
+    ''' </summary>
+    Private Sub dPlejegruppenToolStripMenuItem_Click(sender As Object, e As EventArgs)
+        Dim plannummer As Integer
+        plannummer = 0
+        plannummer = sender.tag
+        If plannummer = 0 Then Exit Sub
+
+        ' Two read-only plan windows exist, and the first free one is used.
+        If Planread1_new.Created AndAlso Planread2_new.Created Then MsgBox("Alle planer er optaget - luk en plan og prøv igen") : Exit Sub
+        If Not Planread1_new.Created Then
+            Planread1_new.plannr = plannummer
+            Planread1_new.Show()
+            Exit Sub
+        End If
+        If Not Planread2_new.Created Then
+            Planread2_new.plannr = plannummer
+            Planread2_new.Show()
+            Exit Sub
+        End If
+
+    End Sub
+
+    Private Sub Undervisning_Click(sender As Object, e As EventArgs)
+
+        If PlanPersonlig.Created Then PlanPersonlig.Close()
+        PlanPersonlig.Show()
+
+    End Sub
+
+    Private Sub LinksToolStripMenuItem_Click(sender As Object, e As EventArgs)
+        If Link.Created Then
+            If ParameterGrouddata.Dokument_Version = "1" Then
+                Dokumenter.Close()
+            Else
+                Link.Close()
+            End If
+
+
+        End If
+
+        ' Dokument_Version "1" selects the Dokumenter window, and any other value selects Link.
+        If ParameterGrouddata.Dokument_Version = "1" Then
+            Dokumenter.Show()
+        Else
+            Link.Show()
+        End If
+
+    End Sub
+
+    Private Sub VagtsedlerToolStripMenuItem_Click(sender As Object, e As EventArgs)
+
+        ' Both deviation forms are closed and their tags cleared so that an earlier tag is not
+        ' reused. Only AfvigerV2 is opened.
+        If AfvigerSkema.Created Then AfvigerSkema.Close()
+        AfvigerSkema.Tag = ""
+        If AfvigerV2.Created Then AfvigerV2.Close()
+        AfvigerV2.Tag = ""
+        If Not sender.tag Is Nothing Then
+            If Not sender.tag.ToString = "" Then AfvigerV2.Tag = sender.tag
+        End If
+
+        AfvigerV2.Show()
+
+
+    End Sub
+
+    Private Sub UndervisningToolStripMenuItem_Click(sender As Object, e As EventArgs)
+
+        If PlanPersonlig.Created Then PlanPersonlig.Close()
+        PlanPersonlig.Show()
+
+    End Sub
+
+    Private Sub Nyheder_Load1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Label3.Text = tim
+        tim = tim + 1
+        If UserLog_Ud_Tid = "0" Then Exit Sub
+        ' The idle count closes the form only when it exactly equals UserLog_Ud_Tid times 60, and
+        ' "0" turns the auto-close off. Example: "15" closes it on the 900th call.
+        If tim = CInt(UserLog_Ud_Tid) * 60 Then
+            Me.Close()
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' Resets the idle count. Typing in the heading or text calls this through PerformClick, which
+    ''' raises Click only while the button is visible and enabled.
+    ''' </summary>
+    Private Sub Timeroutbutton_Click(sender As Object, e As EventArgs)
+        tim = 0
+
+    End Sub
+
+    Private Sub Overskrift_TextChanged(sender As Object, e As EventArgs)
+        Timeroutbutton.PerformClick()
+
+    End Sub
+
+    Private Sub opretindlag_TextChanged(sender As Object, e As EventArgs) Handles rtf1.KeyPress
+
+        Timeroutbutton.PerformClick()
+
+    End Sub
+
+    Private Sub Sog_hover(sender As Object, e As EventArgs)
+        enmaned.Visible = True
+        enmanedalt.Visible = True
+        ' Under LockCrossPlans the cross-plan search is only enabled for SuperUser values
+        ' containing "admin" or "-1-".
+        If LockCrossPlans = True AndAlso Not (InStr(Logon_user.SuperUser.ToLower, "admin") > 0 OrElse InStr(Logon_user.SuperUser.ToLower, "-1-") > 0) Then
+            enmanedalt.Enabled = False
+        Else
+            enmanedalt.Enabled = True
+        End If
+        SeEgneIndlag.Visible = True
+
+    End Sub
+
+    ''' <summary>
+    ''' Hovering over the text box or the tab hides the search options again.
+    ''' </summary>
+    Private Sub Sog_leave(sender As Object, e As EventArgs) Handles rtf1.MouseHover, Tab.MouseHover
+
+        enmaned.Visible = False
+        enmanedalt.Visible = False
+        SeEgneIndlag.Visible = False
+
+    End Sub
+
+    Private Sub VagterTilSalgToolStripMenuItem_Click(sender As Object, e As EventArgs)
+
+        If Vagtsalg.Created Then Vagtsalg.Close()
+        Vagtsalg.Tag = ""
+        If Not sender.tag Is Nothing Then
+            If Not sender.tag.ToString = "" Then Vagtsalg.Tag = sender.tag
+        End If
+        Vagtsalg.Show()
+        Vagtsalg.BringToFront()
+
+
+    End Sub
+
+    Private Sub Skrivalleknap_Click(sender As Object, e As EventArgs)
+
+        SkrivNyhederPanel.Visible = True
+        Skrivalleknap.BackColor = Color.SkyBlue
+        SkrivEnPanel.Visible = False
+        Skrivenknap.BackColor = Color.WhiteSmoke
+        DBModule.Udfyld_Rum()
+    End Sub
+
+    Private Sub Skrivenknap_Click(sender As Object, e As EventArgs)
+        'indsæt en nyhed og vælg hvem du vil sende den til. Denne nyhed må først kunne oprettes i retning
+        SkrivNyhederPanel.Visible = False
+        Skrivalleknap.BackColor = Color.WhiteSmoke
+        SkrivEnPanel.Visible = True
+        Skrivenknap.BackColor = Color.SkyBlue
+        SkrivEndgv.Rows.Clear()
+        SkrivEnTil.Rows.Clear()
+        Dim ds_funk As New DataSet
+        Dim dsn As New DataSet
+
+
+        dsn = connect_db.SQL_con("select * from Grupper where Lnogle = '" + ParameterGrouddata.Lokalnogle + "' and Medlemmer <> '' order by Gruppenavn", "Grupper", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name + " " + System.Reflection.MethodBase.GetCurrentMethod().Name, Nothing, False, True, "", "")
+
+        Dim i As Integer = 0
+        While i < dsn.Tables("Grupper").Rows.Count
+
+            ' Groups are added first with an empty UserID and their members in the fourth cell.
+            SkrivEndgv.Rows.Add(False, dsn.Tables("Grupper").Rows(i).Item("Gruppenavn"), "", dsn.Tables("Grupper").Rows(i).Item("Medlemmer"))
+
+            i = i + 1
+        End While
+        i = 0
+
+        ds_funk = connect_db.SQL_con("SELECT Id1,Navn,UserID,Plan_Ansat FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = FatherID where Lnogle = '" + ParameterGrouddata.Lokalnogle + "' and Aktive = 1 and  Bruger <> 'Admin' and SuperUser not like '%Admin%' order by Navn", "Bruger", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name + " " + System.Reflection.MethodBase.GetCurrentMethod().Name, Nothing, False, True, "", "")
+        ' SenderList collects added user IDs as "-4-9-". The join can return a user more than
+        ' once, and the check keeps one grid row per user.
+        Dim SenderList As String = "-"
+        If LockCrossPlans = "True" Then
+            'Vi finder bruger Plan_Ansat filteret
+            ' Bygger først dette filter
+            Dim listplans As String = FindActivePlans()
+            Dim pcurrentplanfilter As String = "-"
+            If Not Logon_user Is Nothing Then
+                ' Users whose SuperUser contains "admin" or "-1-" (any case) skip the filter and
+                ' see every active user.
+                If Not (InStr(Logon_user.SuperUser.ToLower, "admin") > 0 OrElse InStr(Logon_user.SuperUser.ToLower, "-1-") > 0) Then
+                    Dim t As Integer = 1
+                    ' Only plan numbers 1 to 200 are tested against the dash-delimited list from
+                    ' FindActivePlans.
+                    While t <= 200
+                        If InStr(listplans, "-" + t.ToString + "-") > 0 Then
+                            If Ansat_I_Fremtid(t.ToString, Logon_user.PlanAnsat, "", -31) = "Ja" Then
+                                pcurrentplanfilter = pcurrentplanfilter + t.ToString + "-"
+                            End If
+
+                        End If
+                        t = t + 1
+                    End While
+
+                    Dim allfind As String = FindPlansAllowToSee(pcurrentplanfilter)
+
+                    pcurrentplanfilter = pcurrentplanfilter + allfind
+                    ' Example: "-3-7-" becomes {"3", "7"}. A user is kept when Ansat_I_Fremtid
+                    ' answers "Ja" for at least one of these plans.
+                    Dim currentplans = pcurrentplanfilter.Trim("-"c).Split("-"c)
+                    For t = 0 To ds_funk.Tables("Bruger").Rows.Count - 1
+                        Dim hit As Boolean = False
+                        For q = 0 To currentplans.Length - 1
+                            If Ansat_I_Fremtid(currentplans(q), ds_funk.Tables("Bruger").Rows(t).Item("Plan_Ansat").ToString, "", 0) = "Ja" Then
+                                hit = True
+                                Exit For
+                            End If
+                        Next
+                        If hit = False Then
+                            ds_funk.Tables("Bruger").Rows(t).Delete()
+                        End If
+
+                    Next
+                    ' AcceptChanges removes the rows marked by Delete, so the count and loop below
+                    ' only cover users that passed the plan filter.
+                    ds_funk.Tables("Bruger").AcceptChanges()
+                End If
+
+            Else
+                ' Without a logged-on user no colleague is offered under LockCrossPlans.
+                ds_funk.Tables("Bruger").Rows.Clear()
+
+
+            End If
+
+        End If
+        Dim countminus As Integer = ds_funk.Tables("Bruger").Rows.Count
+
+
+        While i < ds_funk.Tables("Bruger").Rows.Count
+            ' bygger send liste
+            If InStr(SenderList, "-" & ds_funk.Tables("Bruger").Rows(i).Item("Id1") & "-") = 0 Then
+                SenderList += ds_funk.Tables("Bruger").Rows(i).Item("Id1") & "-"
+                SkrivEndgv.Rows.Add(False, ds_funk.Tables("Bruger").Rows(i).Item("Navn"), ds_funk.Tables("Bruger").Rows(i).Item("UserID"), "")
+            End If
+
+            i = i + 1
+        End While
+
+        ' Only group rows have a member list, because user rows are added with an empty fourth
+        ' cell. A group stays visible only if at least one member is in SenderList. Each
+        ' comma-separated member is compared by the text before its first "(" with square brackets
+        ' removed.
+        Dim D As Integer = 0
+        While D <= SkrivEndgv.Rows.Count - 1
+            If Not SkrivEndgv.Rows(D).Cells(3).Value.ToString = "" Then
+                Dim medlem() = SkrivEndgv.Rows(D).Cells(3).Value.ToString.Split(",")
+                Dim vis As Boolean = False
+                For f = 0 To medlem.Length - 1
+                    Dim medlemu = medlem(f).Split("(")
+                    If Not medlemu(0) = "" Then
+                        If InStr("-" + SenderList + "-", "-" + medlemu(0).Replace("[", "").Replace("]", "") + "-") > 0 Then vis = True : Exit For
+
+                    End If
+                Next
+                If vis = False Then
+                    SkrivEndgv.Rows(D).Visible = False
+
+                End If
+            End If
+            D = D + 1
+
+        End While
+
+    End Sub
+
+End Class

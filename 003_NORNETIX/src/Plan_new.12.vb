@@ -1,0 +1,583 @@
+Partial Public Class Plan_new
+    Inherits System.Windows.Forms.Form
+
+    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
+        Dim DG2 As New DataGridView
+        DG2.Columns.Clear()
+        DG2.Rows.Clear()
+        DG2.AllowUserToAddRows = False
+        DG2.AllowUserToDeleteRows = False
+        DG2.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+        DG2.ReadOnly = True
+        DG2.Columns.Add("Ialt", "Ialt")
+        If Not Person.Checked Then
+            ' Values is read as a 3-D array whose last dimension has 3 slots and whose middle
+            ' dimension has Allemaxnavnid1 + 1 slots, so this gives the first-dimension length
+            ' minus the header slot 0. Example: Length 297 with Allemaxnavnid1 = 10 gives 297 / 11
+            ' / 3 - 1 = 8 date columns.
+            For i = 1 To Plan_AntalGangeIFunktion.Values.Length / ((Allemaxnavnid1 + 1)) / 3 - 1
+                Dim t As String = Plan_AntalGangeIFunktion.Values(i, 0, 0)
+                ' A slot without a date ends the columns, so unused trailing slots add no empty
+                ' columns.
+                If t Is Nothing Then Exit For
+                Dim tdag As Integer = CDate(t).DayOfWeek
+                DG2.Columns.Add(t, t & vbNewLine & DatoHelper.Dagiugen(tdag, False))
+            Next
+            For i = 0 To Allemaxnavnid1 - 1
+                Dim NameOfRow As String
+                DG2.Rows.Add()
+                ' First-dimension slot 0 holds each row's name in [,,1] and its total in [,,2];
+                ' the date columns start at 1.
+                NameOfRow = Plan_AntalGangeIFunktion.Values(0, i, 1)
+                If Not NameOfRow Is Nothing Then
+                    DG2.Rows(i).HeaderCell.Value = NameOfRow
+                    DG2.Rows(i).Cells(0).Value = Plan_AntalGangeIFunktion.Values(0, i, 2)
+                End If
+
+            Next
+            For i = 1 To Plan_AntalGangeIFunktion.Values.Length / ((Allemaxnavnid1 + 1)) / 3 - 1
+                If Plan_AntalGangeIFunktion.Values(i, 0, 0) Is Nothing Then Exit For
+                For t = 0 To Allemaxnavnid1
+                    Dim Slet = Plan_AntalGangeIFunktion.Values(i, t, 1)
+                    Dim kode = Plan_AntalGangeIFunktion.Values(i, t, 2)
+                    ' Empty codes are skipped, so cells with nothing to count stay blank.
+                    If kode <> "" Then
+                        DG2.Rows(t).Cells(i).Value = kode
+                    End If
+                Next
+
+            Next
+
+
+            DG2.MultiSelect = True
+            ' Rows are walked from the end so that RemoveAt does not shift rows that are still to
+            ' be visited. Rows without a name are dropped.
+            For i = Allemaxnavnid1 - 1 To 0 Step -1
+                If DG2.Rows(i).HeaderCell.Value Is Nothing Then
+                    DG2.Rows.RemoveAt(i)
+                Else
+                    DG2.Rows(i).Selected = True
+                End If
+            Next
+        Else
+            ' Only function rows whose period covers the whole chosen range are counted: they must
+            ' start on or before the start date and end on or after the end date. Rows fetched
+            ' from another plan and negative Fremmode_kategori are left out. Single quotes in
+            ' Lokalnogle are doubled to keep the string literal closed.
+            Plan_AntalGangeIFunktion.DsSkabelon = SQL_con("select Navn," +
+                                                          "Funktions_Start,Funktions_Slut, " +
+                                                          " Nr, Skabelon from Ugeplanadmin " +
+                                                          "where Aplan = " & plannr &
+                                                          " and Lnogle = '" & Replace(Lokalnogle, "'", "''") &
+                                                          "' and Funktions_Start <= " & datotodate(DateTimePickerTaelFunktionStart.Value) &
+                                                          " and Funktions_Slut >= " & datotodate(DateTimePickerTaelFunktionSlut.Value) &
+                                                          " and Hent_Fra_Anden_Plan <> 'True' and Fremmode_kategori >= 0  order by Gruppenr",
+                                                          "UgeplanAdmin", "Plan_AntalGangeIFunktion SogPersonFuktion", Nothing, False, True, "", "")
+            ' The returned row count is used as the middle dimension of Values. If it differs from
+            ' the size Values was built with, the number of columns comes out wrong.
+            For i = 1 To Plan_AntalGangeIFunktion.Values.Length / Plan_AntalGangeIFunktion.DsSkabelon.Tables("UgeplanAdmin").Rows.Count / 3 - 1
+                Dim t As String = Plan_AntalGangeIFunktion.Values(i, 0, 0)
+                If t Is Nothing Then Exit For
+                Dim tdag As Integer = CDate(t).DayOfWeek
+                DG2.Columns.Add(t, t & vbNewLine & DatoHelper.Dagiugen(tdag, False))
+            Next
+            For i = 0 To Plan_AntalGangeIFunktion.DsSkabelon.Tables("UgeplanAdmin").Rows.Count - 1
+                Dim NameOfRow As String
+                DG2.Rows.Add()
+                NameOfRow = Plan_AntalGangeIFunktion.Values(0, i, 1)
+                If Not NameOfRow Is Nothing Then
+                    DG2.Rows(i).HeaderCell.Value = NameOfRow
+                    DG2.Rows(i).Cells(0).Value = Plan_AntalGangeIFunktion.Values(0, i, 2)
+                End If
+
+            Next
+            For i = 1 To Plan_AntalGangeIFunktion.Values.Length / Plan_AntalGangeIFunktion.DsSkabelon.Tables("UgeplanAdmin").Rows.Count / 3 - 1
+                If Plan_AntalGangeIFunktion.Values(i, 0, 0) Is Nothing Then Exit For
+                For t = 0 To Plan_AntalGangeIFunktion.DsSkabelon.Tables("UgeplanAdmin").Rows.Count - 1
+                    Dim Slet = Plan_AntalGangeIFunktion.Values(i, t, 1)
+                    Dim kode = Plan_AntalGangeIFunktion.Values(i, t, 2)
+                    If kode <> "" Then
+                        DG2.Rows(t).Cells(i).Value = kode
+                    End If
+                Next
+
+            Next
+
+
+            DG2.MultiSelect = True
+            For i = Plan_AntalGangeIFunktion.DsSkabelon.Tables("UgeplanAdmin").Rows.Count - 1 To 0 Step -1
+                If DG2.Rows(i).HeaderCell.Value Is Nothing Then
+                    DG2.Rows.RemoveAt(i)
+                Else
+                    DG2.Rows(i).Selected = True
+                End If
+            Next
+
+        End If
+
+        ' The column headers are repeated as a data row below the counts, followed by one blank
+        ' row before the footer lines.
+        DG2.Rows.Add()
+        For i = 0 To DG2.Columns.Count - 1
+
+            DG2.Rows(DG2.Rows.Count - 1).Cells(i).Value = DG2.Columns(i).HeaderText
+        Next
+        DG2.Rows.Add()
+        DG2.Rows.Add()
+        DG2.Rows(DG2.Rows.Count - 1).Cells(0).Value = "Kopieret d. " & Date.Now.ToShortDateString
+        ' The footer lines record which filters produced the numbers, so the pasted block can be
+        ' read on its own.
+        If OptaelTimer.Checked Then
+            DG2.Rows.Add()
+            DG2.Rows(DG2.Rows.Count - 1).Cells(0).Value = "Optæller timer (Der tælles normtimer)"
+        End If
+        If OptaelKode.Text.Trim <> "" Then
+            DG2.Rows.Add()
+            DG2.Rows(DG2.Rows.Count - 1).Cells(0).Value = "Optæller koder: " & OptaelKode.Text
+        End If
+        If Person.Checked Then
+            Dim objSelectItem As Object
+            objSelectItem = ComboboxPersonFunktion.SelectedItem
+            Dim id1func As String = ""
+            ' With no employee selected, an empty id is passed on to Id1toNavn.
+            If Not objSelectItem Is Nothing Then
+                id1func = objSelectItem.ID.ToString
+            End If
+            DG2.Rows.Add()
+            DG2.Rows(DG2.Rows.Count - 1).Cells(0).Value = "Optæller ansat: " & DatoHelper.Id1toNavn(id1func)
+        Else
+            Dim VikarName As String = ""
+            Dim Rowview As Object
+            For Each Rowview In CheckedListBox1.CheckedItems
+                ' Every checked item must be a DataRowView with a "Navn" column; any other item
+                ' leaves RowView1 Nothing, and the next line throws.
+                Dim RowView1 As DataRowView = TryCast(Rowview, DataRowView)
+                Dim Medarbejder As String
+                Medarbejder = RowView1.Item("Navn")
+                Dim NavnFunktion As String = RowView1.Item("Navn")
+                If VikarName <> "" Then
+                    VikarName = VikarName & ", "
+                End If
+                VikarName = VikarName & NavnFunktion.ToString
+            Next
+            DG2.Rows.Add()
+            DG2.Rows(DG2.Rows.Count - 1).Cells(0).Value = "Optæller funktioner: " & VikarName
+        End If
+        DG2.SelectAll()
+        ' The grid is never shown. SelectAll together with EnableAlwaysIncludeHeaderText makes the
+        ' clipboard hold the whole grid with its column and row headers.
+        DG2.ClipboardCopyMode = DataGridViewClipboardCopyMode.EnableAlwaysIncludeHeaderText
+        Clipboard.SetDataObject(DG2.GetClipboardContent)
+        MsgBox("Kopieret til udklipsholder!")
+
+
+    End Sub
+    Public Sub Refresh_Page()
+        Dim temp = DataGridView1.FirstDisplayedScrollingRowIndex
+        Plan_udfyld("Update")
+
+        Try
+            ' -1 means no row was displayed before the reload. If the setter still fails, the
+            ' error is dropped and the default scroll is kept.
+            If temp >= 0 AndAlso DataGridView1.Rows.Count >= temp Then
+                DataGridView1.FirstDisplayedScrollingRowIndex = temp
+            End If
+        Catch ex As Exception
+
+        End Try
+
+    End Sub
+
+    Private Sub TimerBringMeToFront_Tick(sender As Object, e As EventArgs) Handles TimerBringMeToFront.Tick
+        ' While AutoStart is open this form does not push itself in front of it.
+        If Not AutoStart.Created Then Me.BringToFront()
+        TimerBringMeToFrontTick += 1
+        ' After 245 ticks the timer stops itself. The counter is reset so that enabling the timer
+        ' again gives a full run.
+        If TimerBringMeToFrontTick >= 245 Then
+            TimerBringMeToFront.Enabled = False
+            TimerBringMeToFrontTick = 0
+        End If
+    End Sub
+
+
+    Private Sub DataGridView1_KeyDown_(sender As Object, e As KeyEventArgs) Handles DataGridView1.KeyDown
+        If My.Computer.Keyboard.AltKeyDown Then
+            DataGridView1.EndEdit()
+            DataGridView1.CurrentCell = Nothing
+        End If
+        If My.Computer.Keyboard.CtrlKeyDown Then
+            ' The guard avoids a repaint on every auto-repeated key while Ctrl is held. KeyUp of
+            ' any key clears the flag.
+            If Not ShowTextIconFromWishplan Then
+                ShowTextIconFromWishplan = True
+                DataGridView1.Refresh()
+            End If
+        End If
+    End Sub
+
+    Private Sub DataGridView1_KeyUp(sender As Object, e As KeyEventArgs) Handles DataGridView1.KeyUp
+        If ShowTextIconFromWishplan Then
+            ShowTextIconFromWishplan = False
+            DataGridView1.Refresh()
+        End If
+    End Sub
+
+
+    ''' <summary>
+    ''' Returns the zero-based line index of the end of the text when it is wrapped to the cell's
+    ''' size, so one line gives 0. Any failure, such as a Nothing cell value or invalid indices,
+    ''' returns 0.
+    ''' </summary>
+    Private Function GetNumberOfLines(TextInField As String, X As Integer, Y As Integer)
+        Dim Antal As Integer = 0
+        Try
+            Dim RekPlace As Rectangle = DataGridView1.GetCellDisplayRectangle(X, Y, True)
+            Dim TextboxForMaling As New TextBox
+            TextboxForMaling.Multiline = True
+            TextboxForMaling.Height = RekPlace.Height
+            TextboxForMaling.Width = RekPlace.Width
+            TextboxForMaling.Text = TextInField
+            Dim ekstraforhvisMereende = TextInField.Length
+            ' The longer of the given text and the stored cell value is measured.
+            If DataGridView1.Rows(Y).Cells(X).Value.ToString.Length > TextInField.Length Then
+                ekstraforhvisMereende = DataGridView1.Rows(Y).Cells(X).Value.ToString.Length
+            End If
+            Antal = TextboxForMaling.GetLineFromCharIndex(ekstraforhvisMereende)
+        Catch ex As Exception
+            Return Antal
+        End Try
+        Return Antal
+    End Function
+
+    Private Function FindTextHeightInCell(Text As String, X As Integer, Y As Integer)
+        Dim height As Integer = GetNumberOfLines(Text, X, Y)
+        Dim totalHeight As Integer = 0
+        Dim font As Integer = 13
+        Try
+            If Not DataGridView1.Rows(Y).Cells(X).Style.Font Is Nothing Then
+                font = DataGridView1.Rows(Y).Cells(X).Style.Font.Height()
+            Else
+                font = DataGridView1.Rows(Y).DefaultCellStyle.Font.Height
+            End If
+            ' The line index is turned into a count by adding 1, plus 3 px of padding. Example:
+            ' font height 13 and index 1 give 13 * 2 + 3 = 29. Any failure returns 0.
+            totalHeight = (font * (height + 1)) + 3
+        Catch ex As Exception
+
+        End Try
+
+        Return totalHeight
+    End Function
+
+
+    Private Sub LedigVagtPanel_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles LedigVagtPanel.MouseDoubleClick
+
+        Dim FoundString As String = VikarHelper.FindIdForVagtsalgString(VagterTilSalg, DataGridView1.CurrentCellAddress.X, DataGridView1.CurrentCellAddress.Y).ToString
+        Dim SplittedValue = FoundString.Split("-")
+        Dim ReverseSplittedValue =
+            CType(SplittedValue, IEnumerable(Of String)).Reverse
+        contextMenuForColumn1.menuitems.clear 'Removes it!
+        Dim Heigth As Integer = CType(LedigVagtPanel.Height / SplittedValue.Length, Integer)
+        ' Band index counted from the top. Example: panel 78 px with 3 shifts gives Heigth 26, so
+        ' a double-click at Y 60 gives 2.
+        Dim Value1 As Integer = Math.Floor(e.Location.Y / Heigth)
+
+        Dim vikarDialog As New Vikar
+        rowx = DataGridView1.CurrentCellAddress.X
+
+        Dim individualvalue = VagterTilSalg(ReverseSplittedValue(Value1))
+        vikarDialog.VikarId1Function = VagterTilSalg(ReverseSplittedValue(Value1)).Id1
+
+        vikarDialog.ShowDialog(Me)
+        ' Sent after the modal dialog closes, so the End key goes to whichever control has focus
+        ' then.
+        System.Windows.Forms.SendKeys.Send("{end}")
+
+    End Sub
+
+    Private Sub LedigVagtPanel_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles LedigVagtPanel.Paint
+        Dim FoundString As String = VikarHelper.FindIdForVagtsalgString(VagterTilSalg, DataGridView1.CurrentCellAddress.X, DataGridView1.CurrentCellAddress.Y)
+        If FoundString <> "" Then
+
+            Dim RekPlace As Rectangle = DataGridView1.GetCellDisplayRectangle(DataGridView1.CurrentCellAddress.X, DataGridView1.CurrentCellAddress.Y, True)
+            TextInField = DataGridView1.Rows(DataGridView1.CurrentCellAddress.Y).Cells(DataGridView1.CurrentCellAddress.X).Value.ToString
+
+            Dim totalHeight As Integer = FindTextHeightInCell(TextInField, DataGridView1.CurrentCellAddress.X, DataGridView1.CurrentCellAddress.Y)
+
+            Dim SplittedValue = FoundString.ToString.Split("-")
+            ' Band i is drawn upward from the bottom of the panel, so the reversed order puts the
+            ' first id of the string in the top band.
+            Array.Reverse(SplittedValue)
+            LedigVagtPanel.Width = RekPlace.Width
+            ' This reduces to 26 pixels per open shift, independent of the cell height. Example: 3
+            ' shifts give a 78 px panel.
+            LedigVagtPanel.Height = RekPlace.Height - (RekPlace.Height - (26 * SplittedValue.Length))
+            LedigVagtPanel.Left = RekPlace.X + DataGridView1.Left
+            ' The panel sits under the text already in the cell, moved by the integer held in its
+            ' Tag.
+            LedigVagtPanel.Top = RekPlace.Y + DataGridView1.Top + totalHeight + CInt(LedigVagtPanel.Tag)
+            RekPlace.Height = LedigVagtPanel.Height
+
+            For i = 0 To SplittedValue.Length - 1
+                ' Each band is 25 px inside a 26 px step, which leaves a 1 px gap between shifts.
+                Dim rekGen = New Rectangle(1, RekPlace.Height - 26 - (26 * i), RekPlace.Width - 1, 25)
+                Dim myBrushBag As New SolidBrush(ColorTranslator.FromHtml("#D90000"))
+                Dim myBrushFor As New SolidBrush(Color.White)
+                ' Shifts that already have sign-ups are drawn yellow with black text; the others
+                ' stay red with white text.
+                If VagterTilSalg(SplittedValue(i)).AntalTilmeldte > 0 Then
+                    myBrushBag = New SolidBrush(Color.Yellow)
+                    myBrushFor = New SolidBrush(Color.Black)
+                End If
+                e.Graphics.FillRectangle(myBrushBag, rekGen)
+                e.Graphics.DrawString(Plan_Wish_Module.PresentCode("|" & VagterTilSalg(SplittedValue(i)).Coding, 1, DataGridView1.Columns(5).HeaderCell.Tag, True), New Font("Tamoha", 10, FontStyle.Regular), myBrushFor, 1, RekPlace.Height - 28 - (26 * i))
+                e.Graphics.DrawString(VagterTilSalg(SplittedValue(i)).Tekst, New Font("Tamoha", 8, FontStyle.Regular), myBrushFor, 1, RekPlace.Height - 14 - (26 * i))
+            Next
+        Else
+            ' An empty result means the current cell has no shifts for sale.
+            LedigVagtPanel.Visible = False
+        End If
+
+    End Sub
+
+    Private Sub DataGridView1_RowHeightChanged(sender As Object, e As DataGridViewRowEventArgs) Handles DataGridView1.RowHeightChanged
+        ' The panel's top depends on the cell rectangle and the text height, so a row height
+        ' change must repaint it.
+        LedigVagtPanel.Refresh()
+    End Sub
+
+    Private Sub DataGridView1_EditingControlShowings(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles DataGridView1.EditingControlShowing
+        If TypeOf e.Control Is TextBox Then
+            Dim tb As New TextBox
+            Try
+                tb = CType(e.Control, TextBox)
+                'Adding keydown event to the text box.
+                If Not _handlersAddedToTextbox Then
+                    AddHandler tb.KeyDown, AddressOf DataGridView1_EditingModeKeyDowns
+                    _handlersAddedToTextbox = True
+                End If
+            Catch ex As Exception
+
+            End Try
+            TextInField = DataGridView1.Rows(DataGridView1.CurrentCellAddress.Y).Cells(DataGridView1.CurrentCellAddress.X).Value.ToString
+            ' This is the baseline line count; the key handler grows the row only when the wrapped
+            ' text goes beyond it.
+            NumberOfLines = GetNumberOfLines(TextInField, DataGridView1.CurrentCellAddress.X, DataGridView1.CurrentCellAddress.Y)
+        End If
+    End Sub
+
+    Private Sub DataGridView1_EditingModeKeyDowns(sender As Object, e As KeyEventArgs)
+        TextInField = sender.text
+        If DataGridView1.CurrentCellAddress.X <> -1 Then
+            If DataGridView1.CurrentCellAddress.Y <> -1 Then
+                Dim numberOfLines1 As Integer = GetNumberOfLines(TextInField, DataGridView1.CurrentCellAddress.X, DataGridView1.CurrentCellAddress.Y)
+                ' The row only grows, one font height for each new wrapped line, and is never
+                ' shrunk here.
+                If numberOfLines1 > NumberOfLines Then
+                    NumberOfLines = numberOfLines1
+                    DataGridView1.Rows(DataGridView1.CurrentCellAddress.Y).Height += DataGridView1.Rows(DataGridView1.CurrentCellAddress.Y).DefaultCellStyle.Font.Height
+                End If
+                If e.Shift Then
+                    ' On KeyDown the new line is not yet in the text, so the CR LF is added before
+                    ' measuring and the panel is moved below it.
+                    If e.KeyValue = 13 Then
+                        NumberOfLines = GetNumberOfLines(sender.text & CType(vbCr, Char) & CType(vbLf, Char), DataGridView1.CurrentCellAddress.X, DataGridView1.CurrentCellAddress.Y)
+                        TextInField = sender.text & CType(vbCr, Char) & CType(vbLf, Char)
+                        LedigVagtPanel.Refresh()
+                    End If
+                End If
+            End If
+        End If
+
+    End Sub
+
+    Private Sub DataGridView2_CellMouseUp(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView2.CellMouseUp
+
+
+    End Sub
+
+    Private Sub Plan_new_CursorChanged(sender As Object, e As EventArgs)
+    End Sub
+
+    Private Sub Plan_new_MarginChanged(sender As Object, e As EventArgs)
+
+    End Sub
+
+    Private Sub GodkendToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles GodkendToolStripMenuItem.Click
+        AccpetUsersCheckInOut.Plannr = plannr
+        AccpetUsersCheckInOut.Show()
+    End Sub
+
+    Private Sub OpsætningToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OpsætningToolStripMenuItem.Click
+        SettingsCheckInOut.Plannr = plannr
+        SettingsCheckInOut.Show()
+    End Sub
+
+    Private Sub Label32_Click(sender As Object, e As EventArgs) Handles LabelTaelTil.Click
+
+    End Sub
+
+    Private Sub PanelAntalIFunktion_Paint(sender As Object, e As PaintEventArgs) Handles PanelAntalIFunktion.Paint
+
+
+    End Sub
+
+    Private Sub OptællingToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OptællingToolStripMenuItem.Click
+        OptaelTimerStat.Show()
+        OptaelTimerStat.BringToFront()
+    End Sub
+
+    Private Sub LedigVagtPanel_VisibleChanged(sender As Object, e As EventArgs) Handles LedigVagtPanel.VisibleChanged
+
+    End Sub
+
+    Private Sub FileForSDlønToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles FileForSDlønToolStripMenuItem.Click
+        UploadUserFileToFTP.MakeLonFileForWeek(plannr, Ugedato, Lokalnogle)
+    End Sub
+
+    Private Sub TimerReload_Tick(sender As Object, e As EventArgs) Handles TimerReload.Tick
+        ' The timer is disabled first, so each enable causes exactly one reload.
+        TimerReload.Enabled = False
+        DataGridView1.CurrentCell = DataGridView1(0, 0)
+        OK.PerformClick()
+        Me.Cursor = Cursors.Default
+        Plan_new_OversigtLon.Opdate_From_Plannew(plannr)
+    End Sub
+
+    Private Sub IndsætAnsatteToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles IndsætAnsatteToolStripMenuItem.Click
+        Dim frm As New AdminInsertPeople
+        frm.ShowDialog(Me)
+        Plan_funk.LoadGrounddataPlan(Me)
+        LoadFunkNamesData()
+        LoadKompData()
+        ' Here the grid is refreshed before Alle_Users is rebuilt and before the pay overview is
+        ' updated.
+        OK.PerformClick()
+        Plan_funk.Alle_Users = New All_Users(True)
+        Plan_new_OversigtLon.Update_DGV(plannr)
+    End Sub
+
+    Private Sub IntegrationToSDlønToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles IntegrationToSDlønToolStripMenuItem.Click
+        Sydabex_to_SD.MakeLonFileForWeek(plannr, Ugedato, Lokalnogle)
+    End Sub
+
+    Private Sub HastighedstestToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles HastighedstestToolStripMenuItem.Click
+        HastighedsTest.Show()
+    End Sub
+
+    Private Sub Label9_Click(sender As Object, e As EventArgs) Handles Label9.Click
+
+    End Sub
+
+    Private Sub PersonUpdateFromSDToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PersonUpdateFromSDToolStripMenuItem.Click
+        ' The end-session timer is off while the import dialog runs and is turned back on after
+        ' the reload below.
+        TimerEndsession.Enabled = False
+        Dim dt As New DataSet
+        dt = SQL_con("SELECT Inst,Afdcode FROM [plan] where Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and id = " & plannr,
+            "Plan", "", Nothing, False, True, "", "")
+        ' The query must return a row for this plan, or Rows(0) throws.
+        ConnectPersonWithImport.AfsCodes = dt.Tables("Plan").Rows(0).Item("AfdCode").ToString
+        Dim Frm As New ConnectPersonWithImport
+        Frm.Plannr = plannr
+        Frm.AfsCodes = dt.Tables("Plan").Rows(0).Item("AfdCode").ToString
+        Frm.Inst = dt.Tables("Plan").Rows(0).Item("Inst").ToString
+        ' An empty Inst on the plan falls back to the ground-data Inst. If both Inst and AfsCodes
+        ' are empty, nothing is opened.
+        If dt.Tables("Plan").Rows(0).Item("Inst").ToString = "" Then
+            Frm.Inst = ParameterGrouddata.Inst
+        End If
+        If Frm.Inst = "" AndAlso Frm.AfsCodes = "" Then
+            Exit Sub
+        End If
+        Frm.ShowDialog(Me)
+        Me.Cursor = Cursors.WaitCursor
+        ' After an import the users are rebuilt before the ground data and the grid are reloaded.
+        Plan_funk.Alle_Users = New All_Users(True)
+        Plan_funk.LoadGrounddataPlan(Me)
+        LoadFunkNamesData()
+        LoadKompData()
+        OK.PerformClick()
+        Plan_new_OversigtLon.Update_DGV(plannr)
+        TimerEndsession.Enabled = True
+        Me.Cursor = Cursors.Default
+
+    End Sub
+
+    Private Sub GodkendTilLønToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles GodkendTilLønToolStripMenuItem1.Click
+        LonV1.AfdCode = AfdCode
+        LonV1.Plannr = plannr
+        LonV1.Show()
+    End Sub
+
+    Private Sub Refresh_Page(sender As Object, e As EventArgs) Handles PictureBox11.Click
+
+    End Sub
+
+
+    Private Sub RapporterToolStripMenuItem_Click(sender As Object, e As EventArgs)
+        Dim frm As New Rapporter
+        frm.AfdCode = AfdCode
+        frm.Plannr = plannr
+        frm.Text1 = Text
+        frm.ShowDialog(Me)
+    End Sub
+
+    Private Sub ManualToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ManualToolStripMenuItem.Click
+
+    End Sub
+
+    Private Sub RuleplanToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RuleplanToolStripMenuItem.Click
+
+    End Sub
+
+    Private Sub AutoplanToolStripMenuItem_Click(sender As Object, e As EventArgs)
+        AutoStart.Plannr = plannr
+        AutoStart.Show()
+    End Sub
+
+    Private Sub Ugefrem_Click(sender As Object, e As MouseEventArgs) Handles PictureBox2.MouseClick
+
+
+    End Sub
+
+    Private Sub LeaveArrow(sender As Object, e As EventArgs) Handles PictureBox1.MouseLeave, PictureBox2.MouseLeave
+
+    End Sub
+
+    Private Sub NormperiodeOpgørelseToolStripMenuItem_Click(sender As Object, e As EventArgs)
+
+        Dim NormframForm As New NormOversigt
+        NormframForm.Ugedato = Ugedato
+        NormframForm.Plannr = plannr
+        NormframForm.NormParameter = NormParameter
+        NormframForm.NormTimerAdminDS = NormTimerAdminDS
+
+        NormframForm.ShowDialog(Me)
+    End Sub
+
+
+    Private Sub DataGridView1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles DataGridView1.Paint
+    End Sub
+
+    Private Sub ProjektNrAdminToolStripMenuItem_Click(sender As Object, e As EventArgs)
+        Dim obj As New Projektnr
+        obj.Plannr = plannr
+        obj.ShowDialog(Me)
+    End Sub
+
+    Private Sub ToolStripMenuItem2_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem2.Click
+
+    End Sub
+
+    Private Sub PictureBox7_Clicked(sender As Object, e As EventArgs) Handles PictureBox7.Click
+        ' The Click event's arguments are cast to MouseEventArgs, so this path expects a
+        ' mouse-raised click.
+        PictureBox7_Click(sender, CType(e, MouseEventArgs))
+    End Sub
+
+    Private Sub PictureBox7_MouseClicked(sender As Object, e As MouseEventArgs) Handles PictureBox7.MouseClick
+        PictureBox7_Click()
+    End Sub
+End Class

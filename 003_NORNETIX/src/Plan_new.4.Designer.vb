@@ -1,0 +1,50 @@
+Partial Class Plan_new
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Panel2 As Panel
+    Friend WithEvents Label8 As Label
+    Public WithEvents Hvem_er_ikke_indsat_box_new As DataGridView
+    Friend WithEvents ManualArbejdsplanerToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem4 As ToolStripMenuItem
+    Friend WithEvents SeFeriesaldoToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents IndsætNyFeriesaldoToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents Oversigt As Button
+    Friend WithEvents ToolStripMenuItem5 As ToolStripMenuItem
+    Friend WithEvents SeAfspSaldoToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents IndsætNyAfspSaldoToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents Panel3 As Panel
+    Friend WithEvents Kommentar_label As Label
+    Friend WithEvents Kommentar_plan As TextBox
+    Friend WithEvents Kommentar_optaget_label As Label
+    Friend WithEvents SeTidligerePlanerToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents TextMouseOver As TextBox
+    Friend WithEvents Indsat_Streg As PictureBox
+    Friend WithEvents Fejl22 As MyCheckedListbox
+    Friend WithEvents SletAccepteredeKonflikterToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents Send_kode_til_bruger As CheckBox
+    Friend WithEvents TimerFordelt_vagter As Timer
+    Friend WithEvents Id1_for_enkelt_view As TextBox
+    Public WithEvents Uge6 As PictureBox
+    Public WithEvents Uge5 As PictureBox
+    Public WithEvents Uge4 As PictureBox
+    Public WithEvents Uge3 As PictureBox
+    Public WithEvents Uge2 As PictureBox
+    Public WithEvents Uge0 As PictureBox
+    Public WithEvents Uge1 As PictureBox
+    Public WithEvents ToolTip3 As ToolTip
+    Public WithEvents ToolTip1 As ToolTip
+    Public WithEvents ToolTip2 As ToolTip
+    Friend WithEvents MonthCalendar1 As MonthCalendar
+    Friend WithEvents NormPanel As Panel
+    Friend WithEvents NormLabel As Label
+    Friend WithEvents NormLabelStor As Label
+    Friend WithEvents Normtimer_enkeltperson As Label
+    Public WithEvents Normtimer_enkelt As Timer
+    Friend WithEvents Timer_Normtimer_begin_dowork As Timer
+    Friend WithEvents PanelHelp As Panel
+    Friend WithEvents Helplabel As Label
+    Friend WithEvents Label12 As Label
+    Friend WithEvents PictureBox6 As PictureBox
+    Friend WithEvents Label11 As Label
+    Friend WithEvents PictureBox5 As PictureBox
+End Class

@@ -1,0 +1,56 @@
+Partial Class Plan_new
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label10 As Label
+    Friend WithEvents PictureBox4 As PictureBox
+    Friend WithEvents Label9 As Label
+    Friend WithEvents Label15 As Label
+    Friend WithEvents Label14 As Label
+    Friend WithEvents Label13 As Label
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents Label16 As Label
+    Public WithEvents CheckBoxKoder As CheckBox
+    Friend WithEvents Label17 As Label
+    Friend WithEvents PictureBox8 As PictureBox
+    Friend WithEvents Skraldespand As PictureBox
+    Public WithEvents ID As Label
+    Friend WithEvents Panel11 As Panel
+    Friend WithEvents Panel10 As Panel
+    Friend WithEvents Panel9 As Panel
+    Friend WithEvents Label18 As Label
+    Friend WithEvents Panel8 As Panel
+    Friend WithEvents Label25 As Label
+    Friend WithEvents Label23 As Label
+    Friend WithEvents Label22 As Label
+    Friend WithEvents Label21 As Label
+    Friend WithEvents Label20 As Label
+    Friend WithEvents Label19 As Label
+    Friend WithEvents Label24 As Label
+    Friend WithEvents GroupBox2 As GroupBox
+    Friend WithEvents HighlightMTT As CheckBox
+    Friend WithEvents Beskrivelse_panel As Panel
+    Friend WithEvents Beskrivelse_luk As Label
+    Friend WithEvents Beskrivelse_link_label As LinkLabel
+    Friend WithEvents Beskrivelse_Label_for_link As Label
+    Friend WithEvents ComboBoxGrupper As ComboBox
+    Friend WithEvents Slet_sog As Label
+    Friend WithEvents DGV_beskriv As ClassFastDataGridView
+    Public WithEvents SkabelonToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents Exchange_Textbox As TextBox
+    Public WithEvents ExchangePIX As PictureBox
+    Friend WithEvents NormTimeSaldoToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents SeNormTimeSaldoToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents IndsætNyNormTimeSaldoToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents SeOpdateringerToolStripMenuItem As ToolStripMenuItem
+    Public WithEvents ForvalgMTTkoder As ComboBox
+    Friend WithEvents PanelAntalIFunktion As Panel
+    Friend WithEvents DateTimePickerTaelFunktionSlut As DateTimePicker
+    Friend WithEvents DateTimePickerTaelFunktionStart As DateTimePicker
+    Friend WithEvents Funktion As RadioButton
+    Friend WithEvents Person As RadioButton
+    Public WithEvents ComboboxPersonFunktion As ComboBox
+    Public WithEvents DataGridViewAntalIFunktion As DataGridView
+    Friend WithEvents Label2 As Label
+    Friend WithEvents NumericUpDownVisAntal As NumericUpDown
+    Friend WithEvents CheckBoxVisKompIAntalIFunktion As CheckBox
+End Class

@@ -1,0 +1,678 @@
+Imports System.Data.SqlClient
+
+Partial Public Class Plan_new
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Handles MouseClick for the whole grid, so it also fires outside cells. A miss leaves
+    ''' RowIndex and ColumnIndex at -1, and every branch works from hti.
+    ''' </summary>
+    Private Sub DataGridView1_CellMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DataGridView1.MouseClick
+
+        Dim mypoint As Point = Nothing 'Respresents the (X,Y) coordinates
+        mypoint = PointToClient(Control.MousePosition)
+
+        Dim hti As DataGridView.HitTestInfo
+        ' PointToClient gives form coordinates. DataGridView1.Left and Top are relative to the
+        ' grid's parent, so this gives grid coordinates when that parent is the form.
+        hti = DataGridView1.HitTest(mypoint.X - DataGridView1.Left, mypoint.Y - DataGridView1.Top)
+        Dim Columnddate As Integer = hti.ColumnIndex
+        ' Maps the grid column to a day offset from Datestart: columns 1, 3 and 5 give 0, 1 and 2.
+        ' "/" divides as floating point and the result is rounded when stored in the Integer. A
+        ' miss (ColumnIndex -1) gives -1.
+        Columnddate = (Columnddate + 1) / 2 - 1
+
+        ' Ctrl+left-click on a category "0" name cell opens the work-hour dialog modally. The
+        ' method carries on after the dialog closes, so the same click still toggles the row
+        ' highlight below.
+        If hti.ColumnIndex = 0 AndAlso hti.RowIndex > -1 AndAlso e.Button = System.Windows.Forms.MouseButtons.Left Then
+            If DGV1ST(hti.RowIndex).Fremmode_kategori() = "0" Then
+                If My.Computer.Keyboard.CtrlKeyDown = True Then
+                    Dim form As New Plan_new_ChangeWorkHour
+                    form.Tag = DGV1ST(hti.RowIndex).Nr
+                    form.ShowDialog(Me)
+                End If
+            End If
+
+
+        End If
+
+        ' CInt(RowIndex) - 1 <> 0 excludes only row index 1. The column header row (-1) passes, so
+        ' right-clicking a day header also gets these items, with Tag "-1|column". The right-click
+        ' branch below clears and reshows the same menu, so this one stays open only when that
+        ' branch does not run.
+        If RoomPlan AndAlso e.Button = System.Windows.Forms.MouseButtons.Right AndAlso CInt(hti.RowIndex) - 1 <> 0 AndAlso hti.ColumnIndex >= 1 Then
+            contextMenuForColumn2.Items.Clear()
+            'Fordel dag
+            Dim fordelerDagItem As System.Windows.Forms.ToolStripMenuItem
+            If Not ModulsInApp.IsModuleInApp("autoDistributionOff") Then
+                fordelerDagItem = New System.Windows.Forms.ToolStripMenuItem("Fordel denne dag")
+                fordelerDagItem.Tag = hti.RowIndex & "|" & hti.ColumnIndex
+                AddHandler fordelerDagItem.Click, AddressOf FordelPlanOneDay
+                contextMenuForColumn2.Items.Add(fordelerDagItem)
+            End If
+
+            'Slet planen kun for den dag
+            Dim deleteDagItem As System.Windows.Forms.ToolStripMenuItem
+
+            deleteDagItem = New System.Windows.Forms.ToolStripMenuItem("Slet plan denne dag")
+            deleteDagItem.Tag = hti.RowIndex & "|" & hti.ColumnIndex
+            AddHandler deleteDagItem.Click, AddressOf DeletePlanOnlyFunktions
+            contextMenuForColumn2.Items.Add(deleteDagItem)
+
+            ' Show takes a point in the form's client coordinates. All Show calls here use the
+            ' same -50 offset.
+            contextMenuForColumn2.Show(Me, New Point(Control.MousePosition.X - Me.Left, Control.MousePosition.Y - 50 - Me.Top))
+        End If
+
+
+        ' The header row leaves here, so every DGV1ST(hti.RowIndex) lookup below has an index of 0
+        ' or more. The Ctrl check above guards its own lookup with RowIndex > -1.
+        If hti.RowIndex = -1 Then
+            Exit Sub
+        End If
+        If DGV1ST(hti.RowIndex).Fremmode_kategori() = "-3" Then
+            Exit Sub
+        End If
+
+        ' While LogudPanel is shown, the grid ignores clicks and the panel flashes instead. Sleep
+        ' blocks the UI thread, so the Refresh calls are what make the white show before the panel
+        ' turns red again.
+        If LogudPanel.Visible = True Then
+            LogudPanel.BackColor = Color.WhiteSmoke
+            LogudPanel.Refresh()
+            System.Threading.Thread.Sleep(100)
+            LogudPanel.BackColor = Color.Red
+            LogudPanel.Refresh()
+            Exit Sub
+        End If
+
+
+        If hti.RowIndex > -1 AndAlso hti.ColumnIndex = 0 AndAlso e.Button = System.Windows.Forms.MouseButtons.Left Then
+
+
+            ' Clicking the highlighted row again clears the highlight to -1, and clicking another
+            ' row moves it. sidstevalg keeps the previous row so it is redrawn too.
+            Dim sidstevalg As Integer = HighlightFunktionRow  'Den hvor musen kom fra row index
+            If HighlightFunktionRow = hti.RowIndex Then
+                HighlightFunktionRow = -1
+            Else
+                HighlightFunktionRow = hti.RowIndex
+            End If
+            AllowCellPainting = True
+
+
+            ' Each toggle makes the new and the previous row one pixel taller. The Try swallows a
+            ' stored previous index that is out of range for the current rows.
+            If HighlightFunktionRow > -1 Then DataGridView1.Rows(HighlightFunktionRow).Height += 1
+
+            Try
+                If sidstevalg > -1 Then DataGridView1.Rows(sidstevalg).Height += 1
+            Catch ex As Exception
+            End Try
+
+        End If
+        ' Runs for every click that got this far, not only for highlight toggles.
+        AllowCellPainting = True
+        DataGridView1.Refresh()
+
+
+
+        ' There is no button check here, so a left or right click on the name cell of a category
+        ' "2" row calls SorterFravarCeller and ends.
+        If hti.RowIndex > -1 AndAlso hti.ColumnIndex = 0 AndAlso DGV1ST(hti.RowIndex).Fremmode_kategori() = "2" Then
+            SorterFravarCeller(hti.RowIndex, False)
+            Exit Sub
+        End If
+
+        ' Holding Ctrl suppresses every cell context menu below.
+        If My.Computer.Keyboard.CtrlKeyDown = True Then
+            Exit Sub
+        End If
+
+        Dim Celletext As String = ""
+        If e.Button = System.Windows.Forms.MouseButtons.Right AndAlso hti.RowIndex >= 0 AndAlso hti.ColumnIndex >= 1 AndAlso DGV1ST(hti.RowIndex).AndreListe <> "-1" Then
+            Dim yyCelletext As String = DataGridView1(hti.ColumnIndex, hti.RowIndex).FormattedValue
+
+            If String.IsNullOrEmpty(yyCelletext) Then
+            End If
+
+            contextMenuForColumn2.Items.Clear()
+
+            Celletext = DataGridView1.Rows(hti.RowIndex).Cells(hti.ColumnIndex).Value
+
+            If DGV1ST(hti.RowIndex).Fremmode_kategori() = "4" Then
+                Dim allerofferiPersonaleMenu As System.Windows.Forms.ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem("Indsæt timelønnet")
+                ' Hvem_er_vikar_denne_dag returns bracketed ids run together. "[12][34]" becomes
+                ' "[12],[34]" and splits into two entries. An empty result gives one "" entry,
+                ' which is skipped below.
+                Dim UserArr() As String = Hvem_er_vikar_denne_dag(Columnddate).Replace("][", "],[").Split(",")
+                For uad As Integer = 0 To UserArr.Count - 1
+                    If UserArr(uad) <> "" Then
+                        Dim EnUserId As Integer = UserArr(uad).Replace("[", "").Replace("]", "")
+                        Dim EnUser
+                        EnUser = New SingleUser
+                        All_Users.GetSingelUserFromId1(EnUser, EnUserId)
+
+                        ' Only people for whom this check returns "Ja" for plannr are listed. The
+                        ' submenu is added even when it ends up empty.
+                        If Plan_funk.Ansat_I_Fremtid_Som_Fast_Timelønnede_Paa_Min_1_Plan_UdenAutomatiskoprettelse(plannr, EnUser.PlanAnsat) = "Ja" Then
+                            Dim navntext As String = DatoHelper.Id1toNavn(UserArr(uad).Replace("[", "").Replace("]", ""))
+                            Dim EntFrivillige As System.Windows.Forms.ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem(navntext)
+                            AddHandler EntFrivillige.Click, AddressOf Indsat_vikar
+                            ' Tag is "id|column|row". Tag field order differs between items in
+                            ' this menu: some use "row|column", some "column|row". Each click
+                            ' handler has to split its own layout.
+                            EntFrivillige.Tag = DatoHelper.Id1toID(UserArr(uad).Replace("[", "").Replace("]", ""), "") & "|" & hti.ColumnIndex & "|" & hti.RowIndex
+                            allerofferiPersonaleMenu.DropDownItems.Add(EntFrivillige)
+                        End If
+                    End If
+                Next
+                contextMenuForColumn2.Items.Add(allerofferiPersonaleMenu)
+            End If
+
+            ' Rette_af_alle is compared as the text "True". Such rows get none of the sale or
+            ' function-log items, only "Se log..." further down.
+            If DGV1ST(hti.RowIndex).Rette_af_alle = "True" Then
+                'Do noting
+            Else
+                ' Only the clicked day and later, compared with today, gets sale and staffing
+                ' items.
+                If DatoHelper.datotodate(Datestart.Value.AddDays(Columnddate)) >= DatoHelper.datotodate(DateTime.Now.ToShortDateString) Then
+
+                    If VikarModul Then
+                        Dim sletvagttilsalg As New System.Windows.Forms.ToolStripMenuItem("Opret vagt i 'til salg' Vikar")
+                        AddHandler sletvagttilsalg.Click, AddressOf vagtsalgopret
+                        sletvagttilsalg.Tag = hti.ColumnIndex & "|" & hti.RowIndex
+                        contextMenuForColumn2.Items.Add(sletvagttilsalg)
+                    End If
+
+                    ' A shift counts as for sale when the cell text contains "SALG" or
+                    ' VagterTilSalg has an entry for this column and row.
+                    If InStr(Celletext, "SALG") > 0 OrElse (VagterTilSalg IsNot Nothing AndAlso VikarHelper.FindIdForVagtsalgString(VagterTilSalg, hti.ColumnIndex, hti.RowIndex).ToString <> "") Then
+                        Dim pesoanleITilsalg As New System.Windows.Forms.ToolStripMenuItem("Tildel personale i'Vagter til salg'")
+                        pesoanleITilsalg.Tag = hti.RowIndex & "|" & hti.ColumnIndex
+                        AddHandler pesoanleITilsalg.Click, AddressOf hentpersonale
+                        contextMenuForColumn2.Items.Add(pesoanleITilsalg)
+                        If VikarModul Then
+                            Dim SendNotificationIgen As New System.Windows.Forms.ToolStripMenuItem("Send notifikation igen")
+                            SendNotificationIgen.Tag = hti.RowIndex & "|" & hti.ColumnIndex
+                            AddHandler SendNotificationIgen.Click, AddressOf SendNotification
+                            contextMenuForColumn2.Items.Add(SendNotificationIgen)
+                        End If
+
+                        If VikarModul = False Then
+                            Dim sletvagttilsalg As New System.Windows.Forms.ToolStripMenuItem("Ændre vagt 'til salg'")
+                            AddHandler sletvagttilsalg.Click, AddressOf vagtsalgopret
+                            If VagterTilSalg IsNot Nothing AndAlso VikarHelper.FindIdForVagtsalgString(VagterTilSalg, hti.ColumnIndex, hti.RowIndex).ToString <> "" Then
+                                Dim tempArr() As String = VikarHelper.FindIdForVagtsalgString(VagterTilSalg, hti.ColumnIndex, hti.RowIndex).ToString().Split("-")
+                            End If
+                            sletvagttilsalg.Tag = hti.ColumnIndex & "|" & hti.RowIndex
+                            contextMenuForColumn2.Items.Add(sletvagttilsalg)
+                        End If
+                    Else
+                        If VikarModul = False Then
+                            Dim sletvagttilsalg As New System.Windows.Forms.ToolStripMenuItem("Opret vagt 'til salg'")
+                            AddHandler sletvagttilsalg.Click, AddressOf vagtsalgopret
+                            sletvagttilsalg.Tag = hti.ColumnIndex & "|" & hti.RowIndex
+                            contextMenuForColumn2.Items.Add(sletvagttilsalg)
+
+                        End If
+                    End If
+
+                    ' Offered for every day from today on, whether or not the shift is for sale.
+                    Dim PesoanleVedSalg = New System.Windows.Forms.ToolStripMenuItem("Vælg mulige personale")
+                    AddHandler PesoanleVedSalg.Click, AddressOf ValgMuligPersonal
+                    PesoanleVedSalg.Tag = hti.ColumnIndex & "|" & hti.RowIndex
+                    contextMenuForColumn2.Items.Add(PesoanleVedSalg)
+
+                End If
+
+                Dim ShowLogForFunktion As String = "Se log for funktionen"
+                Dim ShowLogForFunktionItem = New System.Windows.Forms.ToolStripMenuItem(ShowLogForFunktion)
+                ' Image.FromFile throws when the file is missing under
+                ' Application.StartupPath\Resources, which ends the handler before any menu is
+                ' shown. Every icon in this method depends on that folder.
+                ShowLogForFunktionItem.Image = Image.FromFile(Application.StartupPath & "\Resources\log.jpg")
+                AddHandler ShowLogForFunktionItem.Click, AddressOf ShowLogForPerson
+                ' "-1" in the person slot marks the function log. The person log item below uses
+                ' the same handler with Id1_Over in that slot. Fields: person, date tag, column,
+                ' row.
+                ShowLogForFunktionItem.Tag = "-1|" & Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag & "|" & hti.ColumnIndex & "|" & hti.RowIndex
+                contextMenuForColumn2.Items.Add(ShowLogForFunktionItem)
+            End If
+
+
+            If Id1_Over < 1 Then
+                ' KompetenceForThisFunctionWeek holds seven "-"-separated day entries, each
+                ' "main|id/id/...". Any other count skips the list.
+                Dim kompetencearray() As String = DGV1ST(hti.RowIndex).KompetenceForThisFunctionWeek.Split("-")
+                If kompetencearray.Length = 7 Then
+                    ' DayOfWeek is 0 for Sunday, so subtracting 1 and folding -1 to 6 indexes
+                    ' Monday as 0 and Sunday as 6.
+                    Dim DagIUge As Integer = DatoHelper.datetodato(Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag, "").DayOfWeek - 1
+                    If DagIUge = -1 Then DagIUge = 6
+                    Dim Klik_Komp() As String = kompetencearray(DagIUge).Split("|")
+                    If Klik_Komp.Length > 1 Then
+                        Dim tempArr2() As String = (Klik_Komp(1).Split("/"))
+                        For i As Integer = 0 To tempArr2.Length - 1
+                            ' Skips the main id and blank parts, so "5|5/7/" lists only 7. Each
+                            ' label gets its own separator and has no click handler.
+                            If tempArr2(i) <> Klik_Komp(0) AndAlso tempArr2(i) <> "" Then
+
+                                Dim Skompname As String = "Specialkompetence: " & DatoHelper.Nr2RumSpckomp(plannr, tempArr2(i))
+                                Dim tempKompmenutrem As New System.Windows.Forms.ToolStripMenuItem(Skompname)
+                                Dim myToolStripSeparator As New System.Windows.Forms.ToolStripSeparator()
+                                contextMenuForColumn2.Items.Add(myToolStripSeparator)
+                                contextMenuForColumn2.Items.Add(tempKompmenutrem)
+
+                            End If
+                        Next
+                    End If
+
+                End If
+
+            End If
+
+
+            If Id1_Over > 0 Then
+                ' Set as soon as the menu is built, before any item is clicked.
+                LogForm.FunktionNR = DGV1ST(hti.RowIndex).Nr() 'Dette er det mest unikke...
+                contextMenuForColumn2.Items.Add("-")
+                Dim Flyt_tilstring As String = "Flyt '" & DatoHelper.Id1toID(Id1_Over, "") & "' til ->"
+                Dim Flyt_til_menu = New System.Windows.Forms.ToolStripMenuItem(Flyt_tilstring)
+                Flyt_til_menu.Image = Image.FromFile(Application.StartupPath & "\Resources\pilned.png")
+                Flyt_til_menu.Tag = DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag
+                ' The move targets are the first category "3" row and the first category "2" row,
+                ' skipping the category the clicked row already has. The Tag carries row indexes,
+                ' so it is valid only while the grid rows stay unchanged.
+                Dim IndexOfTheEnHeltFunktion = -1
+                If DGV1ST(hti.RowIndex).Fremmode_kategori <> "3" Then
+                    Dim IndexOfTheEnHeltFunktionString As String = ""
+                    For dss As Integer = 0 To DataGridView1.Rows.Count - 1
+                        If DGV1ST(dss).Fremmode_kategori = "3" Then
+                            IndexOfTheEnHeltFunktion = dss
+                            IndexOfTheEnHeltFunktionString = DGV1ST(dss).Rum
+                            Exit For
+                        End If
+                    Next
+                    If IndexOfTheEnHeltFunktion > -1 Then
+                        Dim Flytningitem = New System.Windows.Forms.ToolStripMenuItem(IndexOfTheEnHeltFunktionString)
+                        AddHandler Flytningitem.Click, AddressOf IndsatI
+                        ' Chr(255)-separated fields: column, target row, person, source row.
+                        Flytningitem.Tag = hti.ColumnIndex & Chr(255) & IndexOfTheEnHeltFunktion & Chr(255) & Id1_Over & Chr(255) & hti.RowIndex
+                        Flyt_til_menu.DropDownItems.Add(Flytningitem)
+                    End If
+                End If
+
+                If DGV1ST(hti.RowIndex).Fremmode_kategori <> "2" Then
+                    IndexOfTheEnHeltFunktion = -1
+                    Dim IndexOfTheEnHeltFunktionString As String = ""
+                    For dss As Integer = 0 To DataGridView1.Rows.Count - 1
+                        If DGV1ST(dss).Fremmode_kategori = "2" Then
+                            IndexOfTheEnHeltFunktion = dss
+                            IndexOfTheEnHeltFunktionString = DGV1ST(dss).Rum
+                            Exit For
+                        End If
+                    Next
+                    If IndexOfTheEnHeltFunktion > -1 Then
+                        Dim Flytningitem = New System.Windows.Forms.ToolStripMenuItem(IndexOfTheEnHeltFunktionString)
+                        AddHandler Flytningitem.Click, AddressOf IndsatI
+                        Flytningitem.Tag = hti.ColumnIndex & Chr(255) & IndexOfTheEnHeltFunktion & Chr(255) & Id1_Over & Chr(255) & hti.RowIndex
+                        Flyt_til_menu.DropDownItems.Add(Flytningitem)
+                    End If
+                End If
+                contextMenuForColumn2.Items.Add(Flyt_til_menu)
+
+
+                contextMenuForColumn2.Items.Add("-")
+                Dim ShowLogForPersonString As String = "Se log for '" & DatoHelper.Id1toID(Id1_Over, "") & "'"
+                Dim ShowLogForPersonItem = New System.Windows.Forms.ToolStripMenuItem(ShowLogForPersonString)
+                ShowLogForPersonItem.Image = Image.FromFile(Application.StartupPath & "\Resources\log.jpg")
+                AddHandler ShowLogForPersonItem.Click, AddressOf ShowLogForPerson
+                ShowLogForPersonItem.Tag = Id1_Over & "|" & DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag & "|" & hti.ColumnIndex & "|" & hti.RowIndex
+                contextMenuForColumn2.Items.Add(ShowLogForPersonItem)
+
+                ' Created unattached so the Tag assignment in the search-conflict loop below has
+                ' an object even when the edit item is not added.
+                Dim rediger_person_redigerMenuItem = New System.Windows.Forms.ToolStripMenuItem
+                ' A Super string containing "-" & plannr & "(" (for plan 12, "-12(") hides the
+                ' edit-data and competence items.
+                If InStr(Plan_funk.Logon_user.Super, "-" & plannr & "(") = 0 Then
+                    Dim redperstext As String = "Rediger data (" & DatoHelper.Id1toID(Id1_Over, "") & ")"
+                    rediger_person_redigerMenuItem = New System.Windows.Forms.ToolStripMenuItem(redperstext, Image.FromFile(Application.StartupPath & "\Resources\person.jpg"), AddressOf RedigerPersonale)
+                    rediger_person_redigerMenuItem.Tag = Id1_Over
+                    contextMenuForColumn2.Items.Add(rediger_person_redigerMenuItem)
+                End If
+
+
+                ' Stays -1 when Id1_Over is not among the first Maxnavnid1 navn entries. The
+                ' competence icon lookups are then skipped.
+                Dim SendFastIkon As Integer = -1
+                For aa As Integer = 0 To Maxnavnid1 - 1
+                    If Id1_Over = navn(aa, 0, 0) Then
+                        SendFastIkon = aa
+                        Exit For
+                    End If
+                Next
+
+                Dim rediger_kompetence_Item As System.Windows.Forms.ToolStripMenuItem
+
+                If InStr(Plan_funk.Logon_user.Super, "-" & plannr & "(") = 0 Then
+                    Dim redperstext As String = "Rediger Kompetencer (" & DatoHelper.Id1toID(Id1_Over, "") & ")"
+                    rediger_kompetence_Item = New System.Windows.Forms.ToolStripMenuItem(redperstext, Image.FromFile(Application.StartupPath & "\Resources\AutoKomp.JPG"), AddressOf RedigerKompetence)
+
+                    Dim HasAutokomp As Boolean = False
+                    Dim HasSpecial As Boolean = False
+
+                    If SendFastIkon > -1 Then
+                        ' navn slot 10 feeds HasAutokomp and slot 11 feeds HasSpecial, both
+                        ' checked over the seven days from Datestart.
+                        HasAutokomp = KompetenceModule.HasUserKomp(navn(SendFastIkon, 10, 0), plannr, DGV1ST(hti.RowIndex).Nr, DatoHelper.datotodate(Datestart.Value), DatoHelper.datotodate(Datestart.Value.AddDays(6)))
+                        HasSpecial = KompetenceModule.HasUserKomp(navn(SendFastIkon, 11, 0), plannr, DGV1ST(hti.RowIndex).Nr, DatoHelper.datotodate(Datestart.Value), DatoHelper.datotodate(Datestart.Value.AddDays(6)))
+
+                        rediger_kompetence_Item.Image = Nothing
+                        If HasSpecial Then rediger_kompetence_Item.Image = Image.FromFile(Application.StartupPath & "\Resources\kompe.JPG")
+                        ' Set after the special icon, so a person with both shows the AutoKomp
+                        ' icon.
+                        If HasAutokomp Then rediger_kompetence_Item.Image = Image.FromFile(Application.StartupPath & "\Resources\AutoKomp.JPG")
+                    End If
+
+                    rediger_kompetence_Item.Tag = Id1_Over
+                    ' Only the missing kinds are offered. Tag is "K" or "A", then person, date tag
+                    ' and function Nr.
+                    If HasSpecial = False Then
+                        Dim tempFordelKompMenu As New System.Windows.Forms.ToolStripMenuItem("Tilføj kompetence", Image.FromFile(Application.StartupPath & "\Resources\kompe.JPG"), AddressOf KompetenceModule.KompDGVsave)
+                        tempFordelKompMenu.Tag = "K" & "|" & Id1_Over & "|" & Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag & "|" & DGV1ST(hti.RowIndex).Nr
+                        rediger_kompetence_Item.DropDownItems.Add(tempFordelKompMenu)
+                    End If
+
+                    If HasAutokomp = False Then
+                        Dim tempFordelKompMenu As New System.Windows.Forms.ToolStripMenuItem("Tilføj kompetence og autofordeling", Image.FromFile(Application.StartupPath & "\Resources\AutoKomp.JPG"), AddressOf KompetenceModule.KompDGVsave)
+                        tempFordelKompMenu.Tag = "A" & "|" & Id1_Over & "|" & Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag & "|" & DGV1ST(hti.RowIndex).Nr
+                        rediger_kompetence_Item.DropDownItems.Add(tempFordelKompMenu)
+                    End If
+
+                    contextMenuForColumn2.Items.Add(rediger_kompetence_Item)
+
+                    ' Same day-entry parsing as in the no-person case, but each special competence
+                    ' becomes a clickable item with its own icon check.
+                    Dim kompetencearray() As String = DGV1ST(hti.RowIndex).KompetenceForThisFunctionWeek.Split("-")
+                    If kompetencearray.Length = 7 Then
+                        Dim DagIUge As Integer = DatoHelper.datetodato(Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag, "").DayOfWeek - 1
+                        If DagIUge = -1 Then DagIUge = 6
+                        Dim Klik_Komp() As String = kompetencearray(DagIUge).Split("|")
+                        If Klik_Komp.Length > 1 Then
+                            Dim tempArr2() As String = (Klik_Komp(1).Split("/"))
+                            For i As Integer = 0 To tempArr2.Length - 1
+                                If tempArr2(i) <> Klik_Komp(0) AndAlso tempArr2(i) <> "" Then
+                                    Dim Skompname As String = "Specialkompetence: " & DatoHelper.Nr2RumSpckomp(plannr, tempArr2(i))
+                                    Dim tempKompmenutrem As New System.Windows.Forms.ToolStripMenuItem(Skompname, Image.FromFile(Application.StartupPath & "\Resources\AutoKomp.JPG"), AddressOf RedigerKompetence)
+                                    If SendFastIkon > -1 Then
+                                        HasAutokomp = KompetenceModule.HasUserKomp(navn(SendFastIkon, 10, 0), plannr, tempArr2(i), DatoHelper.datotodate(Datestart.Value), DatoHelper.datotodate(Datestart.Value.AddDays(6)))
+
+                                        HasSpecial = KompetenceModule.HasUserKomp(navn(SendFastIkon, 11, 0), plannr, tempArr2(i), DatoHelper.datotodate(Datestart.Value), DatoHelper.datotodate(Datestart.Value.AddDays(6)))
+
+                                        tempKompmenutrem.Image = Nothing
+                                        If HasSpecial Then tempKompmenutrem.Image = Image.FromFile(Application.StartupPath & "\Resources\kompe.JPG")
+                                        If HasAutokomp Then tempKompmenutrem.Image = Image.FromFile(Application.StartupPath & "\Resources\AutoKomp.JPG")
+                                    End If
+                                    contextMenuForColumn2.Items.Add(tempKompmenutrem)
+                                End If
+                            Next
+                        End If
+                    End If
+
+                End If
+
+
+                Dim createcommentString As String = "Opret kommentar..."
+                Dim createcomment = New System.Windows.Forms.ToolStripMenuItem(createcommentString, Image.FromFile(Application.StartupPath & "\Resources\skriv.jpg"), AddressOf Me.CreateComment)
+                createcomment.Tag = Id1_Over & "|" & DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag
+
+                Dim foundRows As List(Of String())
+                ' CommentParameter rows hold the person id in 0, the date tag in 1 and the text in
+                ' 3. Every comment for this person and day becomes an edit item.
+                foundRows = CommentParameter.FindAll(Function(ByVal arr As String()) (arr(0) = Id1_Over AndAlso arr(1) = DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag))
+
+                For i As Integer = 0 To foundRows.Count - 1
+                    Dim fundComment As String() = foundRows(i)
+                    Dim kommentarVis As String = fundComment(3)
+                    ' Texts over 15 characters show only the first 14. A 16-character comment
+                    ' shows 14 characters; a 15-character one shows whole.
+                    If kommentarVis.Length > 15 Then
+                        kommentarVis = kommentarVis.Substring(0, 14)
+                    End If
+                    Dim editcomment = New System.Windows.Forms.ToolStripMenuItem("Rediger kommentar: " & kommentarVis)
+                    AddHandler editcomment.Click, AddressOf Me.EditComment
+                    editcomment.Tag = foundRows(i)
+                    createcomment.DropDownItems.Add(editcomment)
+                Next
+                contextMenuForColumn2.Items.Add(createcomment)
+
+                Dim sendbeskedtekst As String = "Send besked til " & DatoHelper.Id1toID(Id1_Over, "") & ""
+                Dim sendbeskedtil_bruger_direkte_Item As New System.Windows.Forms.ToolStripMenuItem(sendbeskedtekst, Image.FromFile(Application.StartupPath & "\Resources\skriv.jpg"), AddressOf SendMail)
+                ' Chr(255) separates the recipients from the subject line passed to SendMail.
+                sendbeskedtil_bruger_direkte_Item.Tag = Id1_Over & Chr(255) & "Ang. d. " & DatoHelper.datetodato(Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag, "")
+                contextMenuForColumn2.Items.Add(sendbeskedtil_bruger_direkte_Item)
+
+
+                Dim SecratierString As String = "-"
+                Dim sparameter = New SqlParameter(1) {}
+                sparameter(0) = New SqlParameter("@Id1_Over", Id1_Over.ToString())
+                sparameter(1) = New SqlParameter("@Lokalnogle", ParameterGrouddata.Lokalnogle)
+                ' The id goes in as a parameter wrapped in dashes, so an InterestGroup of "-3-17-"
+                ' matches person 17 but not 1 or 7. This query runs on every right-click on a
+                ' person cell.
+                Dim SQLtext = " SELECT  * FROM ViewLog where InterestGroup like '%-' + @Id1_Over + '-%' and Lnogle = @Lokalnogle"
+                Dim ds As New DataSet
+                ds = connect_db.SQL_conV2(SQLtext, "Viewlog", "NyPerson Load_allepersoner", sparameter, False, False, "", "")
+                If ds.Tables("Viewlog").Rows.Count > 0 Then
+                    Dim sendbeskedtekstILasistenString As String = "Send besked til sekretær for: " & DatoHelper.Id1toID(Id1_Over, "") & ""
+                    Dim sendbeskedtil_assistent_Item As New System.Windows.Forms.ToolStripMenuItem(sendbeskedtekstILasistenString, Image.FromFile(Application.StartupPath & "\Resources\skriv.jpg"))
+                    For i As Integer = 0 To ds.Tables("Viewlog").Rows.Count - 1
+                        ' The recipient list starts and ends with "-": users 4 and 9 give "-4-9-".
+                        SecratierString = SecratierString & ds.Tables("Viewlog").Rows(i).Item("UserID").ToString & "-"
+                    Next
+                    Dim SendAllItemString As String = "Alle"
+                    Dim SendAllItem As New System.Windows.Forms.ToolStripMenuItem(SendAllItemString)
+                    AddHandler SendAllItem.Click, AddressOf SendMail
+                    SendAllItem.Tag = SecratierString & Chr(255) & "Ang. " & DatoHelper.Id1toID(Id1_Over, "") & " d. " & DatoHelper.datetodato(Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag, "")
+                    sendbeskedtil_assistent_Item.Tag = SecratierString & Chr(255) & "Ang. " & DatoHelper.Id1toID(Id1_Over, "") & " d. " & DatoHelper.datetodato(Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag, "")
+                    Dim SendAllItemAssistentJoinBrugerString As String = "Alle + " & DatoHelper.Id1toID(Id1_Over, "")
+                    Dim SendAllItemAssistentJoinBruger As New System.Windows.Forms.ToolStripMenuItem(SendAllItemAssistentJoinBrugerString)
+                    AddHandler SendAllItemAssistentJoinBruger.Click, AddressOf SendMail
+                    ' Appends the person, so person 17 gives "-4-9-17-".
+                    SendAllItemAssistentJoinBruger.Tag = SecratierString & Id1_Over & "-" & Chr(255) & "Ang. " & DatoHelper.Id1toID(Id1_Over, "") & " d. " & DatoHelper.datetodato(Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag, "")
+                    SendAllItem.DropDownItems.Add(SendAllItemAssistentJoinBruger)
+                    sendbeskedtil_assistent_Item.DropDownItems.Add(SendAllItem)
+                    For i As Integer = 0 To ds.Tables("Viewlog").Rows.Count - 1
+                        Dim sendbeskedtil_enassitent_Item_string As String = DatoHelper.Id1toNavn(ds.Tables("Viewlog").Rows(i).Item("UserID").ToString)
+                        Dim sendbeskedtil_enassitent_Item As New System.Windows.Forms.ToolStripMenuItem(sendbeskedtil_enassitent_Item_string)
+                        AddHandler sendbeskedtil_enassitent_Item.Click, AddressOf SendMail
+                        sendbeskedtil_enassitent_Item.Tag = ds.Tables("Viewlog").Rows(i).Item("UserID").ToString & Chr(255) & "Ang. " & DatoHelper.Id1toID(Id1_Over, "") & " d. " & DatoHelper.datetodato(Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag, "")
+
+                        Dim SendTilEnAssistentString As String = DatoHelper.Id1toNavn(ds.Tables("Viewlog").Rows(i).Item("UserID").ToString) & " + " & DatoHelper.Id1toID(Id1_Over, "")
+                        Dim SendTilEnAssistentJoinBruger As New System.Windows.Forms.ToolStripMenuItem(SendTilEnAssistentString)
+                        AddHandler SendTilEnAssistentJoinBruger.Click, AddressOf SendMail
+                        ' The single-secretary form has no leading dash: "4-17-".
+                        SendTilEnAssistentJoinBruger.Tag = ds.Tables("Viewlog").Rows(i).Item("UserID").ToString & "-" & Id1_Over & "-" & Chr(255) & "Ang. " & DatoHelper.Id1toID(Id1_Over, "") & " d. " & DatoHelper.datetodato(Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag, "")
+                        sendbeskedtil_enassitent_Item.DropDownItems.Add(SendTilEnAssistentJoinBruger)
+
+                        sendbeskedtil_assistent_Item.DropDownItems.Add(sendbeskedtil_enassitent_Item)
+                    Next
+
+                    contextMenuForColumn2.Items.Add(sendbeskedtil_assistent_Item)
+
+                End If
+                Dim EnUser
+                EnUser = New SingleUser
+                All_Users.GetSingelUserFromId1(EnUser, Id1_Over)
+
+                Dim hasfastPlan As Boolean = False
+
+                ' FindActivePlans is searched for "-n-", and only plan numbers 0 to 100 are tried.
+                ' A plan counts only if it is in that list and Ansat_denne_dag_som_Fast returns
+                ' "Ja" for the clicked day.
+                Dim PlanerOrHjaelpeplanFindActivePlans As String = Plan_funk.FindActivePlans() 'Skal kun være med til at sikre mod fejl.
+                For i As Integer = 0 To 100
+                    If Plan_funk.Ansat_denne_dag_som_Fast(i, EnUser.PlanAnsat, DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag) = "Ja" AndAlso InStr(PlanerOrHjaelpeplanFindActivePlans, "-" & i & "-") > 0 Then
+                        hasfastPlan = True
+                        Exit For
+                    End If
+                Next
+                If hasfastPlan Then
+
+                    contextMenuForColumn2.Items.Add("-")
+
+                    Dim showOtherPlanForPersonString As String = "Se plan for '" & DatoHelper.Id1toID(Id1_Over, "") & "'"
+                    Dim showOtherPlanForPersonItem = New System.Windows.Forms.ToolStripMenuItem(showOtherPlanForPersonString)
+                    showOtherPlanForPersonItem.Image = Image.FromFile(Application.StartupPath & "\Resources\log.jpg")
+                    AddHandler showOtherPlanForPersonItem.Click, AddressOf ShowPlanForPerson
+                    showOtherPlanForPersonItem.Tag = plannr & "|" & Id1_Over & "|" & DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag
+                    contextMenuForColumn2.Items.Add(showOtherPlanForPersonItem)
+                End If
+
+                contextMenuForColumn2.Items.Add("-")
+
+                If Id1_Timer(SendFastIkon, 49) <> "" Then
+                    ' Slot 49 holds CR-separated lines with LF dropped. Lines over 10 characters
+                    ' start with a date in their first 10 characters. That date is converted with
+                    ' the current culture and throws if it is not a date. Only lines for the
+                    ' clicked day are listed.
+                    Dim referarray() As String = Id1_Timer(SendFastIkon, 49).Replace(vbLf, "").Split(vbCr)
+
+                    For i As Integer = 0 To referarray.Count - 1
+                        If referarray(i).Length > 10 Then
+                            Dim JsonDateString As String = referarray(i).Substring(0, 10)
+                            Dim dato As Date = JsonDateString
+                            If Datestart.Value.AddDays(Columnddate) = dato Then
+                                Dim Accepterkonflikt As New System.Windows.Forms.ToolStripMenuItem(referarray(i))
+                                Accepterkonflikt.Image = Image.FromFile(Application.StartupPath & "\Resources\A20.png")
+
+                                Dim AccepterkonflikttoolTip As New System.Windows.Forms.ToolStripMenuItem("Accepter konflikt")
+                                AddHandler AccepterkonflikttoolTip.Click, AddressOf AcceptereKonflikt
+                                ' Chr(23)-separated fields: plan, date, whole line, person. The
+                                ' search conflicts below build the same four-field layout.
+                                AccepterkonflikttoolTip.Tag = plannr & Chr(23) & DatoHelper.datotodate(dato) & Chr(23) & referarray(i) & Chr(23) & Id1_Over
+                                Accepterkonflikt.DropDownItems.Add(AccepterkonflikttoolTip)
+
+                                contextMenuForColumn2.Items.Add(Accepterkonflikt)
+
+                            End If
+                        End If
+                    Next
+                End If
+
+
+                ' Sogtext entries are Chr(255)-separated records of Chr(254) fields: row, column,
+                ' person id text, kind. A Nothing slot is set to "" so Split has a string to work
+                ' on.
+                If Sogtext(hti.RowIndex, hti.ColumnIndex) Is Nothing Then Sogtext(hti.RowIndex, hti.ColumnIndex) = ""
+                Dim sogrskArray() As String = Sogtext(hti.RowIndex, hti.ColumnIndex).Split(Chr(255))
+                For si As Integer = 0 To sogrskArray.Length - 1
+                    Dim sogrsk() As String = sogrskArray(si).Split(Chr(254)) 'Passer ikke ved langs søgning
+                    If sogrsk.Length >= 4 AndAlso sogrsk(0) = hti.RowIndex AndAlso sogrsk(1) = hti.ColumnIndex AndAlso sogrsk(2) = DatoHelper.Id1toID(Id1_Over, "") Then
+                        ' Only these three kinds produce an "Accepter konflikt" item.
+                        If sogrsk(3) = "NoKompetence" OrElse sogrsk(3) = "Ikke_korrekt_indsat" OrElse sogrsk(3) = "Fejl" Then
+                            Dim Tooltiptext As String = ""
+                            Dim Ikon_det_valgt_bru As String = ""
+                            Dim tagitem2 As String = ""
+                            If sogrsk(3) = "NoKompetence" Then
+                                Tooltiptext = "Ej kompetence"
+                                Ikon_det_valgt_bru = "\Resources\A20.png"
+                                tagitem2 = plannr & Chr(23) & Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag & Chr(23) & DatoHelper.Dagiugen(DatoHelper.datetodato(Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag, "").DayOfWeek, True) & ": " & DatoHelper.Id1toID(Id1_Over, "") & " Har ikke kompetence til: " & DGV1ST(hti.RowIndex).Rum.ToString.Replace(vbCrLf, " ") & Chr(23) & Id1_Over
+                            End If
+                            If sogrsk(3) = "Ikke_korrekt_indsat" Then
+                                Tooltiptext = "Ikke korrekt indsat"
+                                Ikon_det_valgt_bru = "\Resources\A20.png"
+                                tagitem2 = plannr & Chr(23) & Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag & Chr(23) & DatoHelper.Dagiugen(DatoHelper.datetodato(Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag, "").DayOfWeek, True) & ": " & DGV1ST(hti.RowIndex).Rum.ToString.Replace(vbCrLf, " ") & " " & DatoHelper.Id1toID(Id1_Over, "") & " Ikke korrekt indsat" & Chr(23) & Id1_Over
+                            End If
+
+                            If sogrsk(3) = "Fejl" Then
+                                Tooltiptext = "Kan ikke være i to rum"
+                                Ikon_det_valgt_bru = "\Resources\A20.png"
+                                Dim findfejlString As String = ""
+
+                                For FE As Integer = 0 To Fejl22.Items.Count - 1
+                                    ' Not binds looser than "=" in VB, so this reads Not
+                                    ' (InStr(...) = 0), and the test passes when the Fejl22 text
+                                    ' contains the weekday and person prefix. A later match
+                                    ' overwrites an earlier one. With no match, findfejlString
+                                    ' stays "" and the tag is still built.
+                                    If Not InStr(Fejl22.Items(FE), DatoHelper.Dagiugen(DatoHelper.datetodato(Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag, "").DayOfWeek, True) & ": " & DatoHelper.Id1toID(Id1_Over, "") & " kan ikke både være i rum: ") = 0 Then
+                                        If InStr(Fejl22.Items(FE), DGV1ST(hti.RowIndex).Rum.ToString.Replace(vbCrLf, " ")) > 0 Then
+                                            findfejlString = Fejl22.Items(FE)
+                                        End If
+                                    End If
+                                Next
+
+
+                                tagitem2 = plannr & Chr(23) & Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag & Chr(23) & findfejlString & Chr(23) & Id1_Over
+                            End If
+
+                            Dim Manglerkompetence_PeronelKanIkkeVærIToRum As New System.Windows.Forms.ToolStripMenuItem(Tooltiptext)
+                            Manglerkompetence_PeronelKanIkkeVærIToRum.Image = Image.FromFile(Application.StartupPath & Ikon_det_valgt_bru)
+                            rediger_person_redigerMenuItem.Tag = Id1_Over
+                            Dim ManglerkompetencetoolTip As New System.Windows.Forms.ToolStripMenuItem("Accepter konflikt")
+                            AddHandler ManglerkompetencetoolTip.Click, AddressOf AcceptereKonflikt
+                            ManglerkompetencetoolTip.Tag = tagitem2
+                            Manglerkompetence_PeronelKanIkkeVærIToRum.DropDownItems.Add(ManglerkompetencetoolTip)
+
+                            contextMenuForColumn2.Items.Add(Manglerkompetence_PeronelKanIkkeVærIToRum)
+                        End If
+                    End If
+
+                Next
+
+            End If
+
+            Dim ReturToLog_funktion_alle As Boolean = (DGV1ST(hti.RowIndex).Rette_af_alle = "True")
+            If ReturToLog_funktion_alle Then
+                ' These fields are set when the menu opens, not on click, so the latest
+                ' right-click decides what Rette_felt_alle_logShow sees.
+                Rette_felt_alle_log.dato = DatoHelper.datotodate(Datestart.Value.AddDays(Columnddate))
+                Rette_felt_alle_log.FunktionNr = DGV1ST(hti.RowIndex).Nr
+                Rette_felt_alle_log.Plan = plannr
+                Dim ShowInfoText As String = "Se log..."
+                Dim ShowInfoTextItem As New System.Windows.Forms.ToolStripMenuItem(ShowInfoText)
+
+                AddHandler ShowInfoTextItem.Click, AddressOf Rette_felt_alle_logShow
+
+                contextMenuForColumn2.Items.Add(ShowInfoTextItem)
+            End If
+
+
+            Sog.Focus()
+            contextMenuForColumn2.Show(Me, New Point(Control.MousePosition.X - Me.Left, Control.MousePosition.Y - 50 - Me.Top))
+            DataGridView1.ContextMenuStrip = Nothing 'Virker ikke..
+        End If
+
+
+        'Det sker kun for ikke søgetekster..
+        If e.Button = System.Windows.Forms.MouseButtons.Right AndAlso hti.RowIndex >= 0 AndAlso hti.ColumnIndex >= 1 AndAlso DGV1ST(hti.RowIndex).AndreListe = "-1" AndAlso DGV1ST(hti.RowIndex).Fremmode_kategori() = "4" Then
+            ' hti.ColumnX and RowY are grid coordinates, so adding the grid's Left and Top gives
+            ' the cursor offset inside the cell.
+            Dim x As Integer = mypoint.X - (hti.ColumnX + DataGridView1.Left)
+            Dim y As Integer = mypoint.Y - (hti.RowY + DataGridView1.Top)
+
+            ' The text comes from the cell to the right (ColumnIndex + 1). The result splits on
+            ' "|": part 0 is the name shown and part 2 goes into the Tag. An empty part 0 shows no
+            ' menu.
+            Dim wordUnderCursor() As String = GetWordUnderCursorImportFunktion(x, y, hti.ColumnIndex, DataGridView1.Rows(hti.RowIndex).Cells(hti.ColumnIndex + 1).Value).Split("|")
+            If wordUnderCursor(0) <> "" Then
+                contextMenuForColumn2.Items.Clear()
+                Dim indsatpersonalstring = "Opret '" & wordUnderCursor(0) & "' som timelønnet på planen"
+                Dim SendMail_til_nbk_skabelon = New System.Windows.Forms.ToolStripMenuItem(indsatpersonalstring)
+                ' Tag fields: part 2, function Nr, date tag.
+                SendMail_til_nbk_skabelon.Tag = wordUnderCursor(2) & "|" & DGV1ST(hti.RowIndex).Nr & "|" & DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag
+                AddHandler SendMail_til_nbk_skabelon.Click, AddressOf OpretSomVikar
+                contextMenuForColumn2.Items.Add(SendMail_til_nbk_skabelon)
+                contextMenuForColumn2.Show(Me, New Point(Control.MousePosition.X - Me.Left, Control.MousePosition.Y - 50 - Me.Top))
+                DataGridView1.ContextMenuStrip = Nothing 'Virker ikke..
+            End If
+
+        End If
+    End Sub
+
+End Class

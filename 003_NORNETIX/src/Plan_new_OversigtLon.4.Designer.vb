@@ -1,0 +1,50 @@
+Partial Class Plan_new_OversigtLon
+    Inherits System.Windows.Forms.Form
+
+    Private WithEvents printPreviewDialog1 As PrintPreviewDialog
+    Private WithEvents printDocument1 As System.Drawing.Printing.PrintDocument
+    Friend WithEvents Tilpasskaermbredde As System.Windows.Forms.CheckBox
+    Public WithEvents Uge6 As System.Windows.Forms.PictureBox
+    Public WithEvents Uge5 As System.Windows.Forms.PictureBox
+    Public WithEvents Uge4 As System.Windows.Forms.PictureBox
+    Public WithEvents Uge3 As System.Windows.Forms.PictureBox
+    Public WithEvents Uge2 As System.Windows.Forms.PictureBox
+    Public WithEvents Uge0 As System.Windows.Forms.PictureBox
+    Public WithEvents Uge1 As System.Windows.Forms.PictureBox
+    Public WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Public WithEvents PrintDGV As System.Windows.Forms.DataGridView
+    Public WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents BGWorkerRules As System.ComponentModel.BackgroundWorker
+    Friend WithEvents Timer_Normtimer_begin_dowork As System.Windows.Forms.Timer
+    Friend WithEvents Dag As System.Windows.Forms.Label
+    Friend WithEvents VisSaldi As System.Windows.Forms.Button
+    Friend WithEvents VisVagtkoder As System.Windows.Forms.CheckBox
+    Friend WithEvents TimerBringMeToFront As System.Windows.Forms.Timer
+    Friend WithEvents VisOptaelling As System.Windows.Forms.CheckBox
+    Friend WithEvents Button4 As System.Windows.Forms.Button
+    Friend WithEvents VisEnDag As System.Windows.Forms.CheckBox
+    Friend WithEvents NormtimerLabel As System.Windows.Forms.Label
+    Friend WithEvents NormLabel As System.Windows.Forms.Label
+    Friend WithEvents MinutInterval As System.Windows.Forms.CheckBox
+    Friend WithEvents SortTime As System.Windows.Forms.CheckBox
+    Friend WithEvents TransCodePanel As System.Windows.Forms.Panel
+    Friend WithEvents TextBoxTransCode As System.Windows.Forms.TextBox
+    Friend WithEvents ListViewTransCode As System.Windows.Forms.ListView
+    Friend WithEvents Button5 As System.Windows.Forms.Button
+    Friend WithEvents ListView1 As System.Windows.Forms.ListView
+    Friend WithEvents UniTestConvertToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Afbryd As System.Windows.Forms.Button
+    Friend WithEvents TextBoxNormFremTil As System.Windows.Forms.TextBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents DGVSaldi As System.Windows.Forms.DataGridView
+    Friend WithEvents Sigma As System.Windows.Forms.Button
+    Friend WithEvents ClosedgvSaldiBig As System.Windows.Forms.Label
+    Friend WithEvents SaldiPanel As System.Windows.Forms.Panel
+    Friend WithEvents OmsSeniorButton As System.Windows.Forms.Button
+    Friend WithEvents Fe6Button As System.Windows.Forms.Button
+    Friend WithEvents FeButton As System.Windows.Forms.Button
+    Friend WithEvents AfspButton As System.Windows.Forms.Button
+    Friend WithEvents Typebox As System.Windows.Forms.PictureBox
+    Friend WithEvents TimerWeekChange As System.Windows.Forms.Timer
+    Public WithEvents dgvSaldiBig As ClassFastDataGridView
+End Class

@@ -1,0 +1,201 @@
+Imports System.ComponentModel
+Imports System.Globalization, System.IO, System.Net.Mail, System.Security.Cryptography
+Imports System.Data.OleDb
+Imports Independentsoft.Exchange
+Imports Independentsoft.Webdav.Exchange
+Imports System.Windows.Forms.DataVisualization.Charting
+Imports System.Drawing.Text
+Imports Newtonsoft.Json.Linq
+Imports Calendar
+Imports OBNETOR
+Imports System.Drawing.Printing
+Imports NORNETIX.Plan_new
+Imports System.Net.NetworkInformation
+Imports System.Web.UI
+
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
+Partial Public Class Plan_new_OversigtLon
+    Inherits System.Windows.Forms.Form
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    ''' <summary>
+    ''' Assigning a new object to a WithEvents field detaches Handles-bound handlers from the old
+    ''' object and attaches them to the new one. Setting the field to Nothing detaches them.
+    ''' </summary>
+    Friend WithEvents header As VagtplanHeader
+    Friend WithEvents navBar As NavBar
+    Friend WithEvents filterBar As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents searchBox As PillSearchBox
+    Friend WithEvents statusStrip As System.Windows.Forms.StatusStrip
+    Friend WithEvents statusLabel As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents RadioButtonAktiviteter As System.Windows.Forms.RadioButton
+    Friend WithEvents Panel5 As System.Windows.Forms.Panel
+
+    ''' <summary>
+    ''' Point compares by X and Y, so adding the same cell twice keeps only one entry.
+    ''' </summary>
+    Private _previousSelectedCells As HashSet(Of Point)
+    Private _previousSelectedRow As Integer
+    ''' <summary>
+    ''' Dim at class level declares a Private field.
+    ''' </summary>
+    Dim Lock_pic As Image
+    Dim update_pic As Image
+    ''' <summary>
+    ''' Shared fields hold one value for every open instance of this form, so setting a colour in
+    ''' one window changes it for all. Until assigned they hold Color.Empty.
+    ''' </summary>
+    Public Shared ErrorColorConflikt As Color
+    Public Shared ErrorColorSearch As Color
+    Public Shared ErrorColorVikar As Color
+    Public Shared ErrorColorWrongTime As Color
+    Public Shared ErrorColorUnknow As Color
+    Public Shared ErrorColorOffTime As Color
+    Public Shared ErrorColorFerie As Color
+
+    ''' <summary>
+    ''' Shared across all instances, like the colours above, so a second open plan sees and changes
+    ''' the same DataSet.
+    ''' </summary>
+    Public Shared NormTimerAdminDS As DataSet
+    Public Shared Send_besked_til_bruger_ved_andring_dage_for As Integer
+    Public NormParameter As Norm.NormParameter
+    Dim dsForesporgsel As DataSet
+    Dim dsComment As DataSet
+    ''' <summary>
+    ''' These stacks, like the arrays and collections declared here, stay Nothing until assigned.
+    ''' Reading Count or Length before that throws a NullReferenceException.
+    ''' </summary>
+    Dim stackTableBackward As Stack(Of StakIndhold)
+    Dim stackTableForward As Stack(Of StakIndhold)
+    Dim CopyUp As String
+    ''' <summary>
+    ''' The same rule holds for every multi-dimensional array below: ReDim Preserve only resizes the
+    ''' last dimension, so the index that grows must be the last one.
+    ''' </summary>
+    Dim CellTagValue(,) As String
+    Dim TransfereNormToNextPeriode(,) As String 'Her gemmes normen der er sidste dag i lukkeperioden, så der kan blive kigget på den, når der laves ny periode
+    ''' <summary>
+    ''' ReDim Preserve can resize only the last dimension of an array, so the employee counter has
+    ''' to stay in the last index here; changing any other dimension with Preserve raises an error
+    ''' at run time.
+    ''' </summary>
+    Dim AnsatParameter(,,) As String ' (1,,) = Alle ansatte; (2,,); (3,,) As string = Alle værdier; (,1, MyCounter) = ID; (,2,) = Navn; (,3),= Afdeling; 4,2,y) = Cpr; (,6,) = Timeløn Hvis der er tre ekstra afdelinger, så skal arrayet hænge sammen med nogle af De nedenstående (Skal retteop) og det skal schecks der hvor det er relevant: (,7,) = LevDato; (,8,) = LevBegrundelse; (,9,) ForlængetBopelDato; (,10,) = ForlængetBopelUnderskrift; ,11,) = ForsikringUdløbDato; 
+    Dim ForesporgselParameter(,,,) As String
+    Public CommentParameter(,,,) As String ' (n,,,)
+    Public CommentSallary(,,) As String 'Commentar der passer ind i lon.
+    ''' <summary>
+    ''' Public and Shared, so any code can replace the whole array, and every instance of the form
+    ''' reads the same one.
+    ''' </summary>
+    Public Shared OpenAbcenseArray(,) As String
+    Public sharedEployeesParameter(,,,) As String
+    Dim Godkendt() As String
+    Dim LastUpdate() As String
+    Dim ChangeSinceLastUpdate() As String
+    Dim PlanNavn As String
+    Dim Load_end As String
+    ''' <summary>
+    ''' Arrays are reference types, so a Public array field hands out the array itself. A caller
+    ''' that writes into it changes what this form sees.
+    ''' </summary>
+    Public MTTKoder(,) As String
+    Dim MaxMTTKoder As Integer
+    Public MTTKoderColor(,) As String ' x = 0; y = MTTKoder_nr;   x =1; y =0 : Skal ikke bruges; x=1; y=1-12: Kalenderbilakke
+    Dim MaxMTTKoderColor As Integer
+    Dim SwitchMode As Boolean
+    Dim CellTagSwitch1 As String
+    Dim CellTagSwitch2 As String
+    Dim MyCheckbox() As CheckBox
+    Dim MyCheckboxTextAfter() As String
+    Dim LoadPage As Boolean
+    Public DateForCountNorm As Integer
+    Dim OverviewAllPermission As String
+    Dim AddingNewLine As Boolean 'Den sikre at normopgørelsen kun tages, når der tilføjes en ny række (normatimer = 0 summo, kun når ansættelsesdatoen sættes til en tidligere dato )
+    Public PlanOversigtCountds3 As DataSet 'Viser saldi!
+    Dim ShowOptalSaldi As String
+    Dim SortNameList() As String
+    Dim SortNameListString As String
+    Dim CountSaldi As Boolean
+    Dim TimerBringMeToFrontTick As Integer
+    Dim ShowTextIconFromWishplan As Boolean
+    Dim dsWishPlanTekst As DataSet
+    Dim CellWhisText(,) As String
+    Private VagterTilSalg() As VagterTilsalgStructure
+    Public ShowCodeAndPay As Boolean
+
+    Dim SymbolA20 As Image
+    Dim SymbolA12 As Image
+    Dim Exchange_picGulT As Image
+
+#Region "Pill Tool Strip Buttons"
+    ''' <summary>
+    ''' These pill controls are not declared WithEvents, so Handles clauses cannot name them. Their
+    ''' events have to be wired with AddHandler, and nothing rewires them if a field is given a new
+    ''' instance.
+    ''' </summary>
+    Private pillVisVagtkoder As PillButton
+    Private pillVisArbejdstider As PillButton
+    Private pillVisFunktioner As PillButton
+    Private pillFarveFunktion As PillButton
+    Private pillFarveArbejdstid As PillButton
+    Private pillSorter As PillButton
+    Private pillVis As PillButton
+    Private visDropdown As VisToggleDropdown
+    Private pillVisEnDag As PillButton
+    Private pillMinutInterval As PillButton
+    Private pillSortTime As PillButton
+    Private pillZoom As PillSlider
+    Private pillUger As PillNumericInput
+    Private pillTilpas As PillButton
+    Private pillAktivitet As PillButton
+    Private pillSubAktiviteter As PillButton
+    Private pillSubVagtkoder As PillButton
+    Private pillSubKontering As PillButton
+    Private showAktivitetPopup As Action
+    Private pillDato As PillDateNavigator
+    Private pillGrupper As PillDropdown
+    Private pillTilbage As PillIconButton
+    Private pillFrem As PillIconButton
+    Private pillByt As PillIconButton
+    Private pillSaldi As PillIconButton
+    Private pillSaldiPopup As ToolStripDropDown
+    Private pillUgeIndikator As PillWeekIndicator
+    Private pillTyper As PillIconButton
+    Private pillMenu As PillIconButton
+    Private pillPrint As PillIconButton
+    Private pillOpdater As PillIconButton
+#End Region
+
+    ''' <summary>
+    ''' Boolean fields start as False and Integer fields as 0, so FirstDayToSave and LastDayToSave
+    ''' read 0 until they are set.
+    ''' </summary>
+    Dim Pasting As Boolean
+    Dim FirstDayToSave As Integer
+    Dim LastDayToSave As Integer
+    Public StopWatch As Stopwatch
+    Public Plan_Week_StopWatch As String
+    Public StopWatch_tag As String
+    Public StopWatchCheckpointNumbers As Integer
+
+    Dim Panel1_load As Boolean
+    Dim MTTKoderRetteDGVOld As System.Windows.Forms.DataGridView
+    Dim OpdaterDates As String
+    Dim LastNormDatToCount As Integer
+    Dim NormId1ToDO As String 'Her gemmes normdagen, som der skal beregnes for.
+    Dim ShowToolTip As String
+    Dim PrintdgvHidden As String
+    Dim PrintdgvHiddenUsed As String
+    Dim PrintdgvNow As String
+    Dim AllowPaintPrint As Boolean
+    Dim bitmap As System.Drawing.Bitmap
+    Dim ShowNormPrint As Boolean
+    Dim allPersonWorkRules(,) As String
+    Dim AlleArbejdsKonflikter As String
+    Dim AlleArbejdsKonflikterDagen() As String
+    Dim LastCode As String
+
+End Class

@@ -1,0 +1,57 @@
+Partial Class RedigerData
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents Ansat_Oversigt As System.Windows.Forms.ListView
+    Friend WithEvents Opret_Ny_Periode As System.Windows.Forms.Button
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents ID_Fejl As System.Windows.Forms.TextBox
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents Tjenestenummer As System.Windows.Forms.TextBox
+    Friend WithEvents Opret_periode As System.Windows.Forms.Label
+    Friend WithEvents Slet_periode As System.Windows.Forms.Button
+    Friend WithEvents Opret_Ny_Periode_OK As System.Windows.Forms.Button
+    Friend WithEvents Button4 As System.Windows.Forms.Button
+    Friend WithEvents Vikar_new As System.Windows.Forms.CheckBox
+    Friend WithEvents DateTimePicker1 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents DateTimePicker2 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents UserID_tjek As System.Windows.Forms.TextBox
+    Friend WithEvents ID_tjek As System.Windows.Forms.TextBox
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents Normtimer As System.Windows.Forms.Label
+    Friend WithEvents Normtimer_antal As System.Windows.Forms.TextBox
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents OverenskomstCombo As System.Windows.Forms.ComboBox
+    Public WithEvents Personale As System.Windows.Forms.DataGridView
+    Friend WithEvents AddSymbol As System.Windows.Forms.Button
+    Friend WithEvents SymbolDGV As System.Windows.Forms.DataGridView
+    Friend WithEvents SymbolPanel As System.Windows.Forms.Panel
+    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+    Friend WithEvents SymbolAlleFunktionerCheckbox As System.Windows.Forms.CheckBox
+    Friend WithEvents SymbolListBox As System.Windows.Forms.CheckedListBox
+    Friend WithEvents ComboBox1 As System.Windows.Forms.ComboBox
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents SymbolText As System.Windows.Forms.TextBox
+    Friend WithEvents RetteSymbolString As System.Windows.Forms.TextBox
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents NormtidComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents NedskrivSHCheckbox As System.Windows.Forms.CheckBox
+    Friend WithEvents Titel As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Friend WithEvents Seegen As System.Windows.Forms.RadioButton
+    Friend WithEvents Seaktive As System.Windows.Forms.RadioButton
+    Friend WithEvents Se3 As System.Windows.Forms.RadioButton
+    Friend WithEvents Filternavn As System.Windows.Forms.TextBox
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents GemOgLuk As System.Windows.Forms.Button
+    Friend WithEvents Fast As System.Windows.Forms.CheckBox
+    Friend WithEvents Timeloenned As System.Windows.Forms.CheckBox
+    Friend WithEvents paaroerendelabel As System.Windows.Forms.LinkLabel
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+End Class

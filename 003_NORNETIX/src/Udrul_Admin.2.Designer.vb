@@ -1,0 +1,51 @@
+Partial Class Udrul_Admin
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents DataGridViewOversigt As DataGridView
+    Friend WithEvents DataGridView2 As ClassFastDataGridView
+    Friend WithEvents PersonDGV As System.Windows.Forms.DataGridView
+    Friend WithEvents AntalRul As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Rul As System.Windows.Forms.RadioButton
+    Friend WithEvents RulIkke As System.Windows.Forms.RadioButton
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents AntalUger As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents MonthCalendar1 As System.Windows.Forms.MonthCalendar
+    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents DataGridView1 As ClassFastDataGridView
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents LR As System.Windows.Forms.Label
+    Friend WithEvents Rulleplan As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents Ballance As System.Windows.Forms.Label
+    Friend WithEvents TimerIRul As System.Windows.Forms.Label
+    Friend WithEvents PanelNorm As System.Windows.Forms.Panel
+    Friend WithEvents TilFojPerson As System.Windows.Forms.Button
+    Friend WithEvents RedigerPersonale As System.Windows.Forms.Button
+    Friend WithEvents GroupBoxPerson As GroupBox
+    Friend WithEvents Button2 As Button
+    Friend WithEvents GemPerson As Button
+    Friend WithEvents DateTimePicker1 As DateTimePicker
+    Friend WithEvents Label9 As Label
+    Friend WithEvents DateTimePicker2 As DateTimePicker
+    Friend WithEvents Label8 As Label
+    Friend WithEvents ComboBoxRul As ComboBox
+    Friend WithEvents Label7 As Label
+    Friend WithEvents ComboBoxMedarbejder As ComboBox
+    Friend WithEvents Label6 As Label
+    Friend WithEvents Id1 As TextBox
+    Friend WithEvents KodePanel As Panel
+    Friend WithEvents AlleKoderLabel As Label
+    Friend WithEvents Label12 As Label
+    Friend WithEvents Label11 As Label
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents GemKoder As Button
+    Friend WithEvents CancelKoder As Button
+    Friend WithEvents Label10 As Label
+    Friend WithEvents FunktionDGV As DataGridView
+End Class

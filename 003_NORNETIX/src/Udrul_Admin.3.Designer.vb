@@ -1,0 +1,53 @@
+Partial Class Udrul_Admin
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents MTTKoderRetteDGV As System.Windows.Forms.DataGridView
+    Friend WithEvents Id1Row As System.Windows.Forms.TextBox
+    Friend WithEvents DataGridView3 As ClassFastDataGridView
+    Friend WithEvents BGWorker As System.ComponentModel.BackgroundWorker
+    Friend WithEvents Timer_Normtimer_begin_dowork As System.Windows.Forms.Timer
+    Public WithEvents MTTKoderRetteDGV1 As DataGridView
+    Friend WithEvents MenuStrip1 As MenuStrip
+    Friend WithEvents FilToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents LukToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents RedigerToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents KopierToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents PasteToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents OpretNytRulToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents Slet As Button
+    Public WithEvents FunktionCheckedListBox As CheckedListBox
+    Friend WithEvents TextBox3 As TextBox
+    Friend WithEvents TabPage4 As TabPage
+    Friend WithEvents DataGridView4 As DataGridView
+    Friend WithEvents ToolTip4 As ToolTip
+    Friend WithEvents KopiereCellerToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents Checkarbejdstidsregler As CheckBox
+    Friend WithEvents DateTimePicker3 As DateTimePicker
+    Friend WithEvents Label13 As Label
+    Friend WithEvents TrackBar1 As TrackBar
+    Friend WithEvents SplitContainer1 As SplitContainer
+    Friend WithEvents Timer1 As Timer
+    Friend WithEvents RadioButtonSorterRul As RadioButton
+    Friend WithEvents RadioButtonSorterNavn As RadioButton
+    Friend WithEvents RadioButtonSorterOpsaetning As RadioButton
+    Friend WithEvents GroupBox2 As GroupBox
+    Friend WithEvents OpretRulleplanFraNorneTixToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents PanelOpretrul As Panel
+    Friend WithEvents Button3 As Button
+    Friend WithEvents Button1 As Button
+    Friend WithEvents CheckedListBoxOpretrul As CheckedListBox
+    Friend WithEvents Label16 As Label
+    Friend WithEvents NumericUpDownOpretrul As NumericUpDown
+    Friend WithEvents Label15 As Label
+    Friend WithEvents DateTimePickerOpretrul As DateTimePicker
+    Friend WithEvents Label14 As Label
+    Friend WithEvents TextBoxOpretrul As TextBox
+    Friend WithEvents ToolStripMenuItem3 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As ToolStripMenuItem
+    Friend WithEvents Label17 As Label
+    Friend WithEvents SletteRul As Button
+    Friend WithEvents DGVSaldi As DataGridView
+    Friend WithEvents NormtimerLabel As Label
+    Friend WithEvents NormLabel As Label
+    Friend WithEvents DateToShow As Label
+End Class

@@ -1,0 +1,428 @@
+Imports NORNETIX.Udrul_Admin
+Imports Independentsoft.Exchange
+Imports System.Data.SqlClient
+Imports NORNETIX.Plan_funk
+Partial Public Class Udrul_Admin
+    Inherits System.Windows.Forms.Form
+
+    Dim CellValue(,,) As String
+    Public Shared Plannr As String
+    Public Shared PlanType As String
+    Dim UdfylderMTTDGV As Boolean
+    Dim KoderFromDate As Integer
+    Public Shared dsVagtkoder, dsUgeplanadmin As DataSet
+    Dim _ToolTip As ToolTip
+
+    Friend WithEvents NameLabel As Label
+    Friend WithEvents ComboBox1 As ComboBox
+    Friend WithEvents DataGridViewProject As DataGridView
+
+    Private Sub DataGridView2_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView2.CellDoubleClick
+        If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then
+            DataGridView2.Enabled = False
+            KodePanel.Visible = True
+            Dim ComboArray As New ArrayList()
+            ' Uses DataGridView1's current row index on DataGridView2, which relies on the two
+            ' grids having matching rows. The header tag holds comma-separated ids, and each one
+            ' becomes a choice in ComboBox1.
+            Dim Id1 = DataGridView2.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Tag.ToString
+            Dim IdArray() As String = Id1.Split(",")
+            For iº = 0 To IdArray.Length - 1 Step 1
+                ComboArray.Add(New class8(Id1toNavn(IdArray(iº)), IdArray(iº)))
+            Next
+            If IdArray.Length = 1 Then
+                ComboBox1.Visible = False
+            Else
+                ComboBox1.Visible = True
+            End If
+
+            ComboBox1.DataSource = ComboArray
+            ComboBox1.DisplayMember = "FullName"
+            ComboBox1.ValueMember = "ShortName"
+            ComboBox1.SelectedIndex = 0
+            FunktionDGV.Columns.Clear()
+            FunktionDGV.Rows.Clear()
+            MTTKoderRetteDGV.Rows.Clear()
+            FunktionDGV.Columns.Add("Nr", "Nr")
+            FunktionDGV.Columns.Add("Funktion", "Funktion")
+            FunktionDGV.Columns.Add("Kodning", "Kodning")
+            FunktionDGV.Columns.Add("Tekst", "Tekst")
+            Dim Img As New DataGridViewImageColumn()
+            FunktionDGV.Columns.Add(Img)
+
+            FunktionDGV.Columns("Nr").Visible = False
+            FunktionDGV.Columns("Kodning").Visible = False
+            If PlanType = "WishPlan" Then
+                FunktionDGV.Columns("Tekst").Visible = False
+            End If
+
+            ' Column 3 is Tekst.
+            FunktionDGV.Columns(3).Width = 25
+
+            DataGridView2.CurrentCell = DataGridView2.Rows(e.RowIndex).Cells(e.ColumnIndex)
+            If CellValue(e.RowIndex, e.ColumnIndex, 1) Is Nothing Then CellValue(e.RowIndex, e.ColumnIndex, 1) = ""
+            ' Layer 1 of CellValue holds the day's entries, separated by Chr(254). An entry is a
+            ' bare function number or "Nr|Fra|Til|Kode…" with repeated triples.
+            Dim Values() As String = CellValue(e.RowIndex, e.ColumnIndex, 1).Split(Chr(254))
+            For iº = 0 To Values.Length - 1 Step 1
+                Dim Values1() As String = Values(iº).Split("|")
+                Dim Kode As String = ""
+                If Values(iº) <> "" Then
+                    Dim Tekst As String = ""
+
+                    If Values1.Length = 1 Then
+                        If PlanType = "WishPlan" Then
+                            Kode = GetStandardCodeFromFunk2(Values1(0), DataGridView2.Columns(e.ColumnIndex).Tag, Plan_Wish_Planner.FunktionValue, KoderFromDate, "", Plannr)
+                        Else
+                            ' Entries starting with "{R" get no lookup. The trailing "|" stops the
+                            ' single-field branch from being taken again on save.
+                            If Values1(0).Length >= 2 AndAlso Values1(0).Substring(0, 2) = "{R" Then
+                                Kode = Values1(0) & "|"
+                            Else
+                                Kode = GetStandardCodeFromVagtkode(Values1(0), FunktionCheckedListBox, dsVagtkoder)
+                                For ii = 0 To dsVagtkoder.Tables("Koder").Rows.Count - 1 Step 1
+                                    ' Codes in the dataset have no braces, so they are stripped
+                                    ' before comparing.
+                                    If dsVagtkoder.Tables("Koder").Rows(ii).Item("Id1").ToString = Values1(0).Replace("{", "").Replace("}", "") Then
+                                        Tekst = dsVagtkoder.Tables("Koder").Rows(ii).Item("Tekst").ToString
+                                        Exit For
+                                    End If
+                                Next
+
+                            End If
+
+                        End If
+                    Else
+                        ' An entry that already carries time fields is kept as stored, not
+                        ' replaced by a standard code.
+                        Kode = Values(iº)
+                    End If
+
+                    ' Wish plans have no text per function, and their Tekst column is hidden.
+                    If PlanType = "WishPlan" Then
+                        FunktionDGV.Rows.Add(Values1(0), Nr2Funk(Values1(0), Plan_Wish_Planner.FunktionValue), Kode, "", Image.FromFile(Application.StartupPath & "\Resources\minus.jpg"))
+                    Else
+                        FunktionDGV.Rows.Add(Values1(0), ConvertNumberToVagtkode(Values1(0), dsVagtkoder, dsUgeplanadmin, False), Kode, Tekst, Image.FromFile(Application.StartupPath & "\Resources\minus.jpg"))
+                    End If
+
+                End If
+            Next
+
+            If FunktionDGV.Rows.Count > 0 Then
+                FunktionDGV.Rows(0).Cells(0).Selected = True
+            End If
+
+            VisAlleKoder()
+
+            ' Drawn straight onto the screen, so the next repaint of either grid erases the
+            ' marker. Both grids use DataGridView2's cell rectangle, which relies on equal row
+            ' heights.
+            Dim G = DataGridView2.CreateGraphics()
+            Dim G1 = DataGridView1.CreateGraphics()
+            Using p As New Pen(Color.Red, 2)
+                Dim aRect As Rectangle = DataGridView2.GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, True)
+                G.DrawLine(p, New Point(0, aRect.Top), New Point(DataGridView2.Width, aRect.Top))
+                G1.DrawLine(p, New Point(0, aRect.Top), New Point(DataGridView1.Width, aRect.Top))
+                G.DrawLine(p, New Point(0, aRect.Bottom), New Point(DataGridView2.Width, aRect.Bottom))
+                G1.DrawLine(p, New Point(0, aRect.Bottom), New Point(DataGridView1.Width, aRect.Bottom))
+            End Using
+        End If
+    End Sub
+
+    Private Sub DataGridView2_EnabledChanged(sender As Object, e As EventArgs) Handles DataGridView2.EnabledChanged
+
+    End Sub
+
+    Private Sub GemKoder_Click(sender As Object, e As EventArgs) Handles GemKoder.Click
+        ' Keeps the placeholder row out of both checks.
+        MTTKoderRetteDGV.AllowUserToAddRows = False
+        ' MTTKoderRetteDGV1 holds the codes of all functions of the day. A failed check leaves the
+        ' panel open, and nothing is written.
+        If MTTKoderRetteDGV1.Rows.Count > 0 Then
+            If PlanType = "WishPlan" Then
+                MTTKoder_indsat_Funk.Tjek_DGVKoder(Plannr, 0, MTTKoderRetteDGV1, KoderFromDate, True)
+            Else
+                MTTKoder_indsat_Funk.Tjek_DGVKoder(Plannr, 0, MTTKoderRetteDGV1, KoderFromDate, True)
+            End If
+            If MTTKoder_indsat_Funk.Koder_OK = "Nej" Then
+                Exit Sub
+            End If
+        End If
+        ' A non-empty result names the failing line, and saving stops with the panel still open.
+        Dim grp As String = ProjectNumber.TjekProjectCodes(MTTKoderRetteDGV, DataGridViewProject)
+        If grp <> "" Then
+            MsgBox("Der er fejl i linie " & grp)
+            DataGridViewProject.Visible = False
+
+            Exit Sub
+        End If
+        Dim Farve As String = ""
+        Dim Kodning As String = ""
+        For iº = 0 To FunktionDGV.Rows.Count - 1 Step 1
+            ' Kodning holds "Nr|Fra|Til|Kode…". Field 0 is the function number used to look up its
+            ' standard code.
+            Dim tmp() As String = FunktionDGV.Rows(iº).Cells("Kodning").Value.ToString.Split("|")
+            If Kodning <> "" Then Kodning &= Chr(254)
+            Kodning &= FunktionDGV.Rows(iº).Cells("Kodning").Value.ToString
+            If PlanType = "WishPlan" Then
+                ' A row whose Kodning equals its function's standard code is stored as the bare
+                ' function number, so only changed rows keep full time codes.
+                If GetStandardCodeFromFunk2(tmp(0), DataGridView2.Columns(DataGridView2.CurrentCellAddress.X).Tag, Plan_Wish_Planner.FunktionValue, KoderFromDate, "", Plannr) = FunktionDGV.Rows(iº).Cells("Kodning").Value.ToString Then
+                    Farve &= tmp(0) & Chr(254)
+                Else
+                    Farve &= FunktionDGV.Rows(iº).Cells("Kodning").Value.ToString & Chr(254)
+                End If
+            Else
+                If tmp(0).Length >= 2 AndAlso tmp(0).Substring(0, 2) = "{R" Then
+                    Farve &= tmp(0) & Chr(254)
+                ElseIf GetStandardCodeFromVagtkode(tmp(0), FunktionCheckedListBox, dsVagtkoder) = FunktionDGV.Rows(iº).Cells("Kodning").Value.ToString Then
+                    Farve &= tmp(0) & Chr(254)
+                Else
+                    Farve &= FunktionDGV.Rows(iº).Cells("Kodning").Value.ToString & Chr(254)
+                End If
+            End If
+
+        Next
+        ' Every row appends Chr(254), so the last separator is trimmed here.
+        Farve = Farve.Trim(Chr(254))
+        Farve = Plan_Wish_Module.SorterCodesCompare(Plan_Wish_Planner.SorterCodes(Kodning), Farve)
+        DataGridView2.Enabled = True
+        KodePanel.Visible = False
+
+        ' The four CellValue layers hold display text (0), stored codes (1), converted codes (2)
+        ' and colour text (3). An empty result clears them all.
+        If Farve <> "" Then
+            CellValue(DataGridView2.CurrentCellAddress.Y, DataGridView2.CurrentCellAddress.X, 0) = ConvertToPresentFunction(Farve, PlanType, dsVagtkoder, dsUgeplanadmin)
+            CellValue(DataGridView2.CurrentCellAddress.Y, DataGridView2.CurrentCellAddress.X, 1) = Farve
+            CellValue(DataGridView2.CurrentCellAddress.Y, DataGridView2.CurrentCellAddress.X, 2) = ConvertToNorneTixKoder3(Farve, DataGridView2.Columns(DataGridView2.CurrentCellAddress.X).Tag, PlanType, FunktionCheckedListBox, KoderFromDate, dsVagtkoder, "", Plannr, False, 0)
+            If PlanType = "WishPlan" Then
+                Dim Values() As String = Farve.Split(Chr(254))
+                For iº = 0 To Values.Count - 1 Step 1
+                    Dim Values1() As String = Values(iº).Split("|")
+                    If Values1.Length = 1 Then
+                        CellValue(DataGridView2.CurrentCellAddress.Y, DataGridView2.CurrentCellAddress.X, 3) = Nr2Color(Values1(0)) & Chr(13) & Chr(10)
+                    Else
+                        Try
+                            CellValue(DataGridView2.CurrentCellAddress.Y, DataGridView2.CurrentCellAddress.X, 3) = Nr2Color(Values1(0)) & Chr(13) & Chr(10)
+                        Catch ex As Exception
+
+                        End Try
+                    End If
+                Next
+            Else
+                CellValue(DataGridView2.CurrentCellAddress.Y, DataGridView2.CurrentCellAddress.X, 3) = ConvertToNorneTixKoder3Color(Farve, DataGridView2.Columns(DataGridView2.CurrentCellAddress.X).Tag, PlanType, FunktionCheckedListBox, KoderFromDate, dsVagtkoder, dsUgeplanadmin, "", Plannr, False) & Chr(13) & Chr(10)
+            End If
+        Else
+            CellValue(DataGridView2.CurrentCellAddress.Y, DataGridView2.CurrentCellAddress.X, 0) = ""
+            CellValue(DataGridView2.CurrentCellAddress.Y, DataGridView2.CurrentCellAddress.X, 1) = ""
+            CellValue(DataGridView2.CurrentCellAddress.Y, DataGridView2.CurrentCellAddress.X, 2) = ""
+            CellValue(DataGridView2.CurrentCellAddress.Y, DataGridView2.CurrentCellAddress.X, 3) = ""
+        End If
+        DataGridView2.Rows(DataGridView2.CurrentCellAddress.Y).Cells(DataGridView2.CurrentCellAddress.X).Value = CellValue(DataGridView2.CurrentCellAddress.Y, DataGridView2.CurrentCellAddress.X, 0)
+
+        ' DataGridView1 gets the same height so its rows stay aligned with DataGridView2. Several
+        ' places use one grid's row index on the other.
+        DataGridView2.AutoResizeRow(DataGridView2.CurrentCellAddress.Y)
+        DataGridView1.Rows(DataGridView2.CurrentCellAddress.Y).Height = DataGridView2.Rows(DataGridView2.CurrentCellAddress.Y).Height
+
+        UdregnNorm(DataGridView2.CurrentCellAddress.Y)
+    End Sub
+
+
+    ''' <summary>
+    ''' Only closes the panel. Edits in FunktionDGV are dropped, and CellValue keeps its previous
+    ''' content.
+    ''' </summary>
+    Private Sub CancelKoder_Click(sender As Object, e As EventArgs) Handles CancelKoder.Click
+        DataGridView2.Enabled = True
+        KodePanel.Visible = False
+    End Sub
+
+    Private Sub VisAlleKoder()
+        AlleKoderLabel.Text = ""
+        MTTKoderRetteDGV1.Rows.Clear()
+        For iº = 0 To FunktionDGV.Rows.Count - 1 Step 1
+            Dim tmp() As String = FunktionDGV.Rows(iº).Cells("Kodning").Value.ToString.Split("|")
+
+            Dim Text As String = ""
+            If tmp.Count > 2 Then
+                ' Fields after the function number come in triples Fra, Til, Kode, so Kodning must
+                ' have 1 + 3n fields. "12|0800|1600|A" gives one row. A short final triple would
+                ' index past the end.
+                For kº = 1 To tmp.Length - 1 Step 3
+                    Text = Text & tmp(kº) & " - " & tmp(kº + 1) & "   " & tmp(kº + 2) & vbNewLine
+                    MTTKoderRetteDGV1.Rows.Add(0, tmp(kº), tmp(kº + 1), Plan_funk.ConvertToNewCode(tmp(kº + 2)), SplitCode1(tmp(kº + 2), "Tj.kode"), SplitCode1(tmp(kº + 2), "Afd"), "")
+                Next
+            End If
+            AlleKoderLabel.Text &= Text
+        Next
+        GetNormForDay()
+
+    End Sub
+
+
+    Private Sub FunktionDGV_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles FunktionDGV.CellEnter
+        If e.RowIndex >= 0 Then
+            UdfylderMTTDGV = True
+            MTTKoderRetteDGV.Columns.Clear()
+            MTTKoderRetteDGV.Rows.Clear()
+
+            ' Id1 stores the FunktionDGV row index of each code row.
+            MTTKoderRetteDGV.Columns.Add("Id1", "Id1")
+            MTTKoderRetteDGV.Columns.Add("Fra", "Fra")
+            MTTKoderRetteDGV.Columns.Add("Til", "Til")
+            MTTKoderRetteDGV.Columns.Add("Kode", "Kode")
+            MTTKoderRetteDGV.Columns.Add("Forklaring", "Forklaring")
+            MTTKoderRetteDGV.Columns.Add("Tj.kode", "Tj.k.")
+            MTTKoderRetteDGV.Columns.Add("Afd", "Afd")
+
+            MTTKoderRetteDGV.Columns("Fra").Width = 35
+            MTTKoderRetteDGV.Columns("Til").Width = 35
+            MTTKoderRetteDGV.Columns("Kode").Width = 35
+            Dim GS As Boolean = False
+            MTTKoderRetteDGV.Columns("Id1").Visible = GS
+            MTTKoderRetteDGV.Columns("Forklaring").Visible = GS
+            Dim Values() As String = FunktionDGV.Rows(e.RowIndex).Cells("Kodning").Value.ToString.Split("|")
+
+            If Values.Count > 2 Then
+                For iº = 1 To Values.Length - 1 Step 3
+                    MTTKoderRetteDGV.Rows.Add(e.RowIndex, FormaterTid(Values(iº)), FormaterTid(Values(iº + 1)), Plan_funk.ConvertToNewCode(Values(iº + 2)), DatoHelper.MTTKode2Forklaring(Values(iº + 2), Nothing), SplitCode1(Values(iº + 2), "Tj.kode"), SplitCode1(Values(iº + 2), "Afd"))
+                Next
+            End If
+            ' Read back by the CellValueChanged handler to know which function row to rewrite.
+            Id1Row.Text = e.RowIndex
+            TextBox3.Text = FunktionDGV.Rows(e.RowIndex).Cells("Tekst").Value.ToString
+            If TextBox3.Text <> "" Then
+                TextBox3.Visible = True
+            Else
+                TextBox3.Visible = False
+            End If
+            If MTTKoderRetteDGV.Rows.Count > 0 Then
+                MTTKoderRetteDGV.Rows(0).Cells(1).Selected = True
+            End If
+
+            MTTKoderRetteDGV.Focus()
+            ' Rows can be added only after the fill above is done.
+            MTTKoderRetteDGV.AllowUserToAddRows = True
+            UdfylderMTTDGV = False
+
+        End If
+    End Sub
+
+    Private Sub FunktionDGV_LostFocus(sender As Object, e As DataGridViewCellEventArgs) Handles MTTKoderRetteDGV.CellValueChanged
+        If FunktionDGV.Rows.Count = 0 Then Exit Sub
+        UdfylderMTTDGV = True
+        Dim Senddata As String
+        If MTTKoderRetteDGV.Rows.Count > 0 Then
+            Try
+                MTTKoderRetteDGV.AllowUserToAddRows = False
+            Catch ex As Exception
+
+            End Try
+            ' Id1Row holds the FunktionDGV row chosen in the CellEnter handler, so the rebuilt
+            ' Kodning goes back to that row.
+            Senddata = FunktionDGV.Rows(Id1Row.Text).Cells("Nr").Value.ToString & "|"
+            Dim CodeCount As Integer = 0
+            For iº = 0 To MTTKoderRetteDGV.Rows.Count - 1
+                ' Empty new cells are Nothing. They are set to "" so the comparisons and the
+                ' concatenation below work.
+                If MTTKoderRetteDGV.Rows(iº).Cells("Fra").Value Is Nothing Then MTTKoderRetteDGV.Rows(iº).Cells("Fra").Value = ""
+                If MTTKoderRetteDGV.Rows(iº).Cells("Til").Value Is Nothing Then MTTKoderRetteDGV.Rows(iº).Cells("Til").Value = ""
+                If MTTKoderRetteDGV.Rows(iº).Cells("Kode").Value Is Nothing Then MTTKoderRetteDGV.Rows(iº).Cells("Kode").Value = ""
+
+                If MTTKoderRetteDGV.Rows(iº).Cells("Tj.kode").Value Is Nothing Then MTTKoderRetteDGV.Rows(iº).Cells("Tj.kode").Value = ""
+                If MTTKoderRetteDGV.Rows(iº).Cells("Afd").Value Is Nothing Then MTTKoderRetteDGV.Rows(iº).Cells("Afd").Value = ""
+
+                ' A row is kept only if Fra, Til or Kode is set. Tj.kode or Afd alone is
+                ' discarded.
+                If MTTKoderRetteDGV.Rows(iº).Cells("Fra").Value <> "" OrElse MTTKoderRetteDGV.Rows(iº).Cells("Til").Value <> "" OrElse MTTKoderRetteDGV.Rows(iº).Cells("Kode").Value <> "" Then
+                    Dim extCode As String = (MTTKoderRetteDGV.Rows(iº).Cells("Kode").Value & "\" & MTTKoderRetteDGV.Rows(iº).Cells("Tj.kode").Value & "\" & MTTKoderRetteDGV.Rows(iº).Cells("Afd").Value)
+                    ' Trim only removes separators at the ends. "A" with empty Tj.kode and Afd
+                    ' becomes "A\\" and then "A", but an empty middle part stays, as in "A\\7".
+                    extCode = extCode.Trim("\")
+
+                    If CodeCount > 0 Then
+                        Senddata &= "|"
+                    End If
+                    ' Colons are dropped, so "08:00" is stored as "0800".
+                    Senddata &= MTTKoderRetteDGV.Rows(iº).Cells("Fra").Value.ToString.Replace(":", "") & "|" & MTTKoderRetteDGV.Rows(iº).Cells("Til").Value.ToString.Replace(":", "") & "|" & extCode.ToString
+                    CodeCount += 1
+                End If
+            Next
+            FunktionDGV.Rows(Id1Row.Text).Cells("Kodning").Value = Senddata
+        Else
+            ' With no code rows, even the function number is dropped from Kodning.
+            FunktionDGV.Rows(Id1Row.Text).Cells("Kodning").Value = ""
+        End If
+        MTTKoderRetteDGV.AllowUserToAddRows = True
+        UdfylderMTTDGV = False
+
+        VisAlleKoder()
+
+    End Sub
+
+    Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs)
+        GetNormForDay()
+    End Sub
+
+    Private Sub GetNormForDay()
+        ' A row without ids has no employee to load.
+        If DataGridView2.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Tag = "" Then Exit Sub
+        DGVSaldi.Rows.Clear()
+        NormtimerLabel.Text = "--:--"
+        Dim DayFromMonth As Integer = Math.Floor(DataGridView2.CurrentCell.ColumnIndex / 7)
+
+
+        ' The selected value may carry brackets. Only the first id is used.
+        Dim Id1 As String() = ComboBox1.SelectedValue.ToString.Replace("[", "").Replace("]", "").Split(",")
+
+        Dim Id1Value As String = Id1(0)
+
+        DateToShow.Text = ""
+        Dim ColumnCount As Integer = DataGridView2.ColumnCount - 1
+        Dim Toolti As String = ""
+        Dim ColumnIndex As Integer
+        ColumnIndex = DataGridView2.CurrentCell.ColumnIndex
+        Dim I1 As Integer = 0
+        For i = 1 To 1000 Step 1
+            ' Steps one whole plan period per pass, because ColumnCount is the column count minus
+            ' one. With 14 columns (ColumnCount 13) and column 3 selected, pass 1 gives start + 17
+            ' days and pass 2 gives start + 31. Pass 0 is never tried.
+            Dim ActiveDate As DateTime = DatoHelper.datetodato(TextBox1.Tag, "").AddDays(i * ColumnCount + ColumnIndex + i)
+
+            If ActiveDate >= DateTimePicker3.Value Then
+
+                Toolti &= "Uge: " & DatoHelper.Date2Weeknumber(ActiveDate) & " - " & ActiveDate.ToShortDateString & vbLf
+                I1 += 1
+                If ActiveDate >= DateTimePicker3.Value Then
+                    If DateToShow.Text = "" Then DateToShow.Text = "Uge: " & DatoHelper.Date2Weeknumber(ActiveDate) & " - " & ActiveDate.ToShortDateString
+                End If
+            End If
+            ' At most six dates on or after DateTimePicker3 are collected, and none later than a
+            ' year from now.
+            If I1 > 5 Then Exit For
+            If ActiveDate > DateTime.Now.AddYears(1) Then Exit For
+        Next
+
+        ' The date list is kept in Tag instead of being shown as a tooltip here.
+        _ToolTip.SetToolTip(DateToShow, "")
+        DateToShow.Tag = Toolti
+
+        Dim SingelUser As Object = New SingleUser()
+        All_Users.GetSingelUserFromId1(SingelUser, Id1Value.Replace("[", "").Replace("]", "").ToString)
+        NameLabel.Text = SingelUser.ID
+        Dim Arguments = New Plan_new_OversigtLon.ArgumentTypeUserCode
+        Arguments.DGV = MTTKoderRetteDGV1
+        Arguments.DGV1 = DataGridView2
+        ' The background load starts only for a numeric id. A new worker is created on every call.
+        If IsNumeric(Id1(0)) Then
+            Arguments.Id1 = Id1(0)
+            Dim BackgroundWorker2 As New System.ComponentModel.BackgroundWorker()
+            AddHandler BackgroundWorker2.DoWork, AddressOf BackgroundWorker2_DoWork
+            AddHandler BackgroundWorker2.RunWorkerCompleted, AddressOf BackgroundWorker2_Completed
+
+            ' Start the asynchronous operation.
+            BackgroundWorker2.RunWorkerAsync(Arguments)
+        End If
+    End Sub
+End Class

@@ -1,0 +1,54 @@
+Partial Class opsatning
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Panel_Profil As Panel
+    Friend WithEvents Label_Profil As Label
+    Friend WithEvents ComboBox_Profil As ComboBox
+    Friend WithEvents Button_NyProfil As Button
+    Friend WithEvents Button_OmdoebProfil As Button
+    Friend WithEvents Button_SletProfil As Button
+    Friend WithEvents Button_Indstillinger As Button
+    Friend WithEvents PanelMaster As Panel
+    Friend WithEvents ListBox_Vagter As ListBox
+    Friend WithEvents Button_NyVagt As Button
+    Friend WithEvents Button_SletVagt As Button
+    Friend WithEvents Button_FlytOp As Button
+    Friend WithEvents Button_FlytNed As Button
+    Friend WithEvents Label_Vagter As Label
+    Friend WithEvents PanelDetail As Panel
+    Friend WithEvents ScrollPanel As Panel
+    Friend WithEvents GroupBox_Grund As GroupBox
+    Friend WithEvents Label_Navn As Label
+    Friend WithEvents TextBox_Navn As TextBox
+    Friend WithEvents Label_Farve As Label
+    Friend WithEvents Panel_FarvePreview As Panel
+    Friend WithEvents Button_VaelgFarve As Button
+    Friend WithEvents CheckBox_PairShift As CheckBox
+    Friend WithEvents CheckBox_Activ As CheckBox
+    Friend WithEvents ColorDialog1 As ColorDialog
+    Friend WithEvents GroupBox_Tid As GroupBox
+    Friend WithEvents Label_Start As Label
+    Friend WithEvents GroupBox_Ugedage As GroupBox
+    Friend WithEvents CheckBox_ToUger As CheckBox
+    Friend WithEvents TableLayout_Ugedage As TableLayoutPanel
+    Friend WithEvents CheckBox_SammeKodeAlleDage As CheckBox
+    Friend WithEvents Label_UgeplanKode As Label
+    Friend WithEvents ComboBox_UgeplanKode As ComboBox
+    Friend WithEvents Panel_UgeplanKoder As Panel
+    Friend WithEvents Label_UgeplanKode_Man As Label
+    Friend WithEvents ComboBox_UgeplanKode_Man As ComboBox
+    Friend WithEvents Label_UgeplanKode_Tir As Label
+    Friend WithEvents ComboBox_UgeplanKode_Tir As ComboBox
+    Friend WithEvents Label_UgeplanKode_Ons As Label
+    Friend WithEvents ComboBox_UgeplanKode_Ons As ComboBox
+    Friend WithEvents Label_UgeplanKode_Tor As Label
+    Friend WithEvents ComboBox_UgeplanKode_Tor As ComboBox
+    Friend WithEvents Label_UgeplanKode_Fre As Label
+    Friend WithEvents ComboBox_UgeplanKode_Fre As ComboBox
+    Friend WithEvents Label_UgeplanKode_Lor As Label
+    Friend WithEvents ComboBox_UgeplanKode_Lor As ComboBox
+    Friend WithEvents Label_UgeplanKode_Son As Label
+    Friend WithEvents ComboBox_UgeplanKode_Son As ComboBox
+    Friend WithEvents GroupBox_Regler As GroupBox
+    Friend WithEvents CheckBox_NextDayOff As CheckBox
+End Class

@@ -1,0 +1,95 @@
+Imports System.IO
+Imports System.Windows.Forms
+
+Module Write_to_file_txt
+    Function Get_value_from_txt(parameter As String)
+        Dim path As String = DrevC("n") & "\Nornetix\Sydabex\Nornetix\info.txt"
+        If File.Exists(path) Then
+            ' Create a StreamReader object
+            Dim NorneTixEXE As New StreamReader(path)
+            Try
+
+                Dim strRead As String = ""
+                Dim strWrite As String = ""
+
+                Do Until NorneTixEXE.Peek = -1
+                    Dim strLine As String = NorneTixEXE.ReadLine
+                    If InStr(strLine, parameter & "=") > 0 Then
+                        Dim strArray() As String
+                        strArray = strLine.Split("=")
+                        NorneTixEXE.Close()
+                        Return strArray(1)
+                    End If
+                Loop
+                NorneTixEXE.Close()
+                Return strRead
+            Catch exp As Exception
+                Return ""
+            End Try
+        Else
+            Return ""
+        End If
+
+
+    End Function
+
+    Sub Write_value_to_txt(parameter As String, value As String)
+        Dim path As String = DrevC("n") & "\Nornetix\Sydabex\Nornetix\info.txt"
+        If Not File.Exists(path) Then
+            Dim objWriter As New System.IO.StreamWriter(path)
+            objWriter.Write(parameter & "=" & value)
+            objWriter.Close()
+        Else
+            Dim objReader As New StreamReader(path)
+            Dim sLine As String = ""
+
+            sLine = objReader.ReadToEnd()
+
+            objReader.Close()
+            If InStr(sLine & vbCr, parameter & "=" & value & vbCr) = 0 Then
+                If InStr(sLine, parameter & "=") = 0 Then
+                    'Create a new line at end
+                    Dim Lines() As String = sLine.Split(vbCrLf)
+                    Dim newText As String = ""
+                    For i = 0 To Lines.Count - 1
+                        Lines(i) = Lines(i).Replace(vbCrLf, "")
+                        Lines(i) = Lines(i).Replace(vbLf, "")
+
+                        If Lines(i) = "" Then
+                        Else
+                            newText = newText & Lines(i) & vbCrLf
+                        End If
+                    Next
+                    newText = newText & parameter & "=" & value
+
+                    Dim objWriter As New System.IO.StreamWriter(path)
+                    objWriter.Write(newText)
+                    objWriter.Close()
+
+                Else
+
+                    Dim Lines() As String = sLine.Split(vbCrLf)
+                    Dim newText As String = ""
+                    For i = 0 To Lines.Count - 1
+                        If InStr(Lines(i), parameter & "=") > 0 Then
+                            Lines(i) = parameter & "=" & value 'replace value
+                        End If
+
+                        Lines(i) = Lines(i).Replace(vbCrLf, "")
+                        Lines(i) = Lines(i).Replace(vbLf, "")
+                        If Lines(i) = "" Then
+                        Else
+                            newText = newText & Lines(i) & vbCrLf
+                        End If
+                    Next
+
+                    Dim objWriter As New System.IO.StreamWriter(path)
+                    objWriter.Write(newText)
+                    objWriter.Close()
+                End If
+            End If
+
+        End If
+    End Sub
+
+End Module

@@ -1,0 +1,4 @@
+namespace RsaDotNet
+{
+    internal class bn_blind { }
+}

@@ -1,0 +1,46 @@
+using System;
+
+namespace RsaDotNet
+{
+    public class rsa_gen
+    {
+        public static bool RSA_generate_key_ex(ref rsa_st rsa, int bits, bignum_st e_value, bn_gencb_st cb)
+        {
+            int num = (bits + 1) / 2;
+            int num2 = bits - num;
+            new Random();
+            bool flag = false;
+            Random random = new Random();
+
+            while (!flag)
+            {
+                rsa.p = bignum_class.genPseudoPrime(num, 64, random);
+                rsa.q = bignum_class.genPseudoPrime(num2, 64, random);
+                if (rsa.p != 0)
+                {
+                    if (rsa.q < rsa.p)
+                    {
+                        bignum_class a = rsa.q;
+                        rsa.q = rsa.p;
+                        rsa.p = a;
+                    }
+                    rsa.t = rsa.p.gcd(rsa.q);
+                    if (!(rsa.t != 1))
+                    {
+                        rsa.dmp1 = rsa.p - 1L;
+                        rsa.dmq1 = rsa.q - 1L;
+                        rsa.phi = rsa.dmp1 * rsa.dmq1;
+                        rsa.G = rsa.dmp1.gcd(rsa.dmq1);
+                        rsa.F = (rsa.phi) / (rsa.G);
+                        rsa.e = (bignum_class)65537L;
+                        rsa.d = rsa.e.modInverse(rsa.phi);
+                        rsa.n = rsa.p * rsa.q;
+                        rsa.u = rsa.p.modInverse(rsa.q);
+                        flag = true;
+                    }
+                }
+            }
+            return true;
+        }
+    }
+}
