@@ -87,7 +87,7 @@ Public Class Form1
     End Sub
 
     Private Sub replace_files(ByVal sti As String)
-
+        sti = sti.Replace("/", "\")
         Try
 
             If Directory.Exists(sti + "\old\") Then
@@ -100,6 +100,7 @@ Public Class Form1
             Dim count = 0
             Dim folder = 0
             For Each datei As String In filer
+                datei = datei.Replace("/", "\")
                 Dim str As String = datei
                 str = str.Replace(sti, "")
                 If str <> "NorneTix_UpdateV3.exe" Then
@@ -129,7 +130,7 @@ Public Class Form1
             Dim folder = 0
             For Each datei As String In filer
                 count = count + 1
-                Dim stri As String = datei
+                Dim stri As String = datei.Replace("/", "\")
                 stri = stri.Replace(sti + "\upgrade", "")
 
                 If System.IO.File.Exists(sti + stri) Then
@@ -153,7 +154,7 @@ Public Class Form1
             Dim count = 0
             Dim folder = 0
             For Each datei As String In filer
-                Dim stri As String = datei
+                Dim stri As String = datei.Replace("/", "\")
                 stri = stri.Replace(sti, "")
                 Try
                     If System.IO.File.Exists(sti + stri.Replace("\old", "")) Then

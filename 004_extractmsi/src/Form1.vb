@@ -37,7 +37,7 @@ Public Class Form1
             ' msiexec /a performs an administrative install, which only unpacks the package into
             ' TARGETDIR, and /q keeps it silent. parts(0) and parts(1) are joined with no
             ' separator, so parts(0) must end with a backslash.
-            install.StartInfo.Arguments = "/a " & parts(0) & parts(1) & "\Nornetix_Install.msi TARGETDIR=" & parts(2) & "\upgrade /q"
+            install.StartInfo.Arguments = "/a " & parts(0) & parts(1) & IO.Path.DirectorySeparatorChar & "Nornetix_Install.msi TARGETDIR=" & parts(2) & IO.Path.DirectorySeparatorChar & "upgrade /q"
 
             install.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             install.StartInfo.CreateNoWindow = True
@@ -82,7 +82,7 @@ Public Class Form1
     ''' failure in either phase restores the backup.
     ''' </summary>
     Private Sub replace_files(ByVal sti As String)
-
+        sti = sti.Replace("/", "\")
         Try
 
             If IO.Directory.Exists(sti & "\old\") Then
@@ -94,6 +94,7 @@ Public Class Form1
 
             Dim temp_i As Integer = 0
             For Each foundFile As String In My.Computer.FileSystem.GetFiles(sti, FileIO.SearchOption.SearchAllSubDirectories)
+                foundFile = foundFile.Replace("/", "\")
                 Dim file_name As String = foundFile
                 ' The relative path keeps its leading backslash, e.g. "C:\App\sub\a.dll" gives
                 ' "\sub\a.dll".
@@ -128,7 +129,7 @@ Public Class Form1
             Dim temp_i As Integer = 0
             For Each foundFile As String In filessssss
                 temp_i += 1
-                Dim file_name As String = foundFile
+                Dim file_name As String = foundFile.Replace("/", "\")
                 file_name = file_name.Replace(sti & "\upgrade", "")
 
 
@@ -158,7 +159,7 @@ Public Class Form1
 
             Dim temp_i As Integer = 0
             For Each foundFile As String In filessssss
-                Dim file_name As String = foundFile
+                Dim file_name As String = foundFile.Replace("/", "\")
                 file_name = file_name.Replace(sti, "")
 
                 ' Errors are handled per file, so one locked file does not stop the rest from
