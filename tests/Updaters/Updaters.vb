@@ -6,7 +6,8 @@ Imports System.Threading
 ' Helpers for the updater tests: folders made from "path=content" lines, an install folder with the
 ' built updater and a NorneTix.exe stand-in, a small HTTP server on 127.0.0.1, and runs under Mono.
 Public Module Updater
-    Public ReadOnly Root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
+    Public ReadOnly Bin As String = Path.GetDirectoryName(GetType(Updater).Assembly.Location) & "/"
+    Public ReadOnly Root As String = Path.GetFullPath(Path.Combine(Bin, "..", "..", "..", ".."))
 
     ' A new folder with the given files, each "path=content"; a path ending in "/" is made a folder.
     Function Folder(ParamArray files As String()) As String
@@ -23,7 +24,7 @@ Public Module Updater
     ' An install folder: the files, the part's build output and a NorneTix.exe that writes its arguments to args.txt.
     Function Install(part As String, ParamArray files As String()) As String
         Dim dir = Folder(files)
-        For Each f In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory.Replace("/tests/bin/", "/" & part & "/src/bin/"))
+        For Each f In Directory.GetFiles(Bin.Replace("/tests/bin/", "/" & part & "/src/bin/"))
             File.Copy(f, Path.Combine(dir, Path.GetFileName(f)))
         Next
         File.WriteAllText(Path.Combine(dir, "NorneTix.exe"), "#!/bin/sh" & vbLf & "echo ""$@"" > ""$(dirname ""$0"")/args.txt""" & vbLf)

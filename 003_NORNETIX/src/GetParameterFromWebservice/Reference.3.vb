@@ -52,7 +52,7 @@ Namespace GetParameterFromWebservice
         ''' explicitly before use. Arguments are copied into the request without checks, so Nothing
         ''' or empty strings are sent to the service as given.
         ''' </summary>
-        Public Function SalaryCode(ByVal AuthenticationHeader As NORNETIX.Hash.AuthenticationHeader, ByVal TopInst As String, ByVal Inst As String, ByVal Afdcode As String, ByVal SendMonthNew As String) As Object
+        Public Function SalaryCode(ByVal AuthenticationHeader As NORNETIX.GetParameterFromWebservice.AuthenticationHeader, ByVal TopInst As String, ByVal Inst As String, ByVal Afdcode As String, ByVal SendMonthNew As String) As Object
             Dim inValue As NORNETIX.GetParameterFromWebservice.SalaryCodeRequest = New NORNETIX.GetParameterFromWebservice.SalaryCodeRequest()
             inValue.AuthenticationHeader = AuthenticationHeader
             inValue.TopInst = TopInst
@@ -77,7 +77,7 @@ Namespace GetParameterFromWebservice
         ''' Like SalaryCode, this returns Object, so the caller must convert the result under Option
         ''' Strict On.
         ''' </summary>
-        Public Function SalaryCodeBatch(ByVal AuthenticationHeader As NORNETIX.Hash.AuthenticationHeader, ByVal TopInst As String, ByVal AllInstAfdCode As String) As Object
+        Public Function SalaryCodeBatch(ByVal AuthenticationHeader As NORNETIX.GetParameterFromWebservice.AuthenticationHeader, ByVal TopInst As String, ByVal AllInstAfdCode As String) As Object
             Dim inValue As NORNETIX.GetParameterFromWebservice.SalaryCodeBatchRequest = New NORNETIX.GetParameterFromWebservice.SalaryCodeBatchRequest()
             inValue.AuthenticationHeader = AuthenticationHeader
             inValue.TopInst = TopInst
@@ -95,7 +95,7 @@ Namespace GetParameterFromWebservice
         ''' GetFPT returns raw bytes, and interpreting them is left entirely to the caller.
         ''' GetToInfo and GetLocation behave the same way.
         ''' </summary>
-        Public Function GetFPT(ByVal AuthenticationHeader As NORNETIX.Hash.AuthenticationHeader, ByVal Lnogle As String, ByVal Key As String) As Byte()
+        Public Function GetFPT(ByVal AuthenticationHeader As NORNETIX.GetParameterFromWebservice.AuthenticationHeader, ByVal Lnogle As String, ByVal Key As String) As Byte()
             Dim inValue As NORNETIX.GetParameterFromWebservice.GetFPTRequest = New NORNETIX.GetParameterFromWebservice.GetFPTRequest()
             inValue.AuthenticationHeader = AuthenticationHeader
             inValue.Lnogle = Lnogle
@@ -109,7 +109,7 @@ Namespace GetParameterFromWebservice
             Return MyBase.Channel.GetToInfo(request)
         End Function
         
-        Public Function GetToInfo(ByVal AuthenticationHeader As NORNETIX.Hash.AuthenticationHeader, ByVal Info As String) As Byte()
+        Public Function GetToInfo(ByVal AuthenticationHeader As NORNETIX.GetParameterFromWebservice.AuthenticationHeader, ByVal Info As String) As Byte()
             Dim inValue As NORNETIX.GetParameterFromWebservice.GetToInfoRequest = New NORNETIX.GetParameterFromWebservice.GetToInfoRequest()
             inValue.AuthenticationHeader = AuthenticationHeader
             inValue.Info = Info
@@ -122,7 +122,7 @@ Namespace GetParameterFromWebservice
             Return MyBase.Channel.GetLocation(request)
         End Function
         
-        Public Function GetLocation(ByVal AuthenticationHeader As NORNETIX.Hash.AuthenticationHeader, ByVal Lnogle As String) As Byte()
+        Public Function GetLocation(ByVal AuthenticationHeader As NORNETIX.GetParameterFromWebservice.AuthenticationHeader, ByVal Lnogle As String) As Byte()
             Dim inValue As NORNETIX.GetParameterFromWebservice.GetLocationRequest = New NORNETIX.GetParameterFromWebservice.GetLocationRequest()
             inValue.AuthenticationHeader = AuthenticationHeader
             inValue.Lnogle = Lnogle
@@ -135,7 +135,7 @@ Namespace GetParameterFromWebservice
             Return MyBase.Channel.GetPermissionForOtherDepartments(request)
         End Function
         
-        Public Function GetPermissionForOtherDepartments(ByVal AuthenticationHeader As NORNETIX.Hash.AuthenticationHeader, ByVal Lnogle As String) As String
+        Public Function GetPermissionForOtherDepartments(ByVal AuthenticationHeader As NORNETIX.GetParameterFromWebservice.AuthenticationHeader, ByVal Lnogle As String) As String
             Dim inValue As NORNETIX.GetParameterFromWebservice.GetPermissionForOtherDepartmentsRequest = New NORNETIX.GetParameterFromWebservice.GetPermissionForOtherDepartmentsRequest()
             inValue.AuthenticationHeader = AuthenticationHeader
             inValue.Lnogle = Lnogle
@@ -152,7 +152,7 @@ Namespace GetParameterFromWebservice
         ''' Dat is the only Integer argument in this client, so it cannot carry Nothing, and zero is
         ''' sent like any other value.
         ''' </summary>
-        Public Function GetFunctionForAWeek(ByVal AuthenticationHeader As NORNETIX.Hash.AuthenticationHeader, ByVal FromLnogle As String, ByVal Info As String, ByVal Dat As Integer) As String
+        Public Function GetFunctionForAWeek(ByVal AuthenticationHeader As NORNETIX.GetParameterFromWebservice.AuthenticationHeader, ByVal FromLnogle As String, ByVal Info As String, ByVal Dat As Integer) As String
             Dim inValue As NORNETIX.GetParameterFromWebservice.GetFunctionForAWeekRequest = New NORNETIX.GetParameterFromWebservice.GetFunctionForAWeekRequest()
             inValue.AuthenticationHeader = AuthenticationHeader
             inValue.FromLnogle = FromLnogle
@@ -170,7 +170,7 @@ Namespace GetParameterFromWebservice
         ''' <summary>
         ''' V2 adds FromPlan to the arguments of GetFunctionForAWeek.
         ''' </summary>
-        Public Function GetFunctionForAWeekV2(ByVal AuthenticationHeader As NORNETIX.Hash.AuthenticationHeader, ByVal FromLnogle As String, ByVal Info As String, ByVal Dat As Integer, ByVal FromPlan As String) As String
+        Public Function GetFunctionForAWeekV2(ByVal AuthenticationHeader As NORNETIX.GetParameterFromWebservice.AuthenticationHeader, ByVal FromLnogle As String, ByVal Info As String, ByVal Dat As Integer, ByVal FromPlan As String) As String
             Dim inValue As NORNETIX.GetParameterFromWebservice.GetFunctionForAWeekV2Request = New NORNETIX.GetParameterFromWebservice.GetFunctionForAWeekV2Request()
             inValue.AuthenticationHeader = AuthenticationHeader
             inValue.FromLnogle = FromLnogle
@@ -190,7 +190,7 @@ Namespace GetParameterFromWebservice
         ''' V2 and V3 take identical arguments but are separate service operations. Switching
         ''' between them changes which server operation runs, not the shape of the request.
         ''' </summary>
-        Public Function GetFunctionForAWeekV3(ByVal AuthenticationHeader As NORNETIX.Hash.AuthenticationHeader, ByVal FromLnogle As String, ByVal Info As String, ByVal Dat As Integer, ByVal FromPlan As String) As String
+        Public Function GetFunctionForAWeekV3(ByVal AuthenticationHeader As NORNETIX.GetParameterFromWebservice.AuthenticationHeader, ByVal FromLnogle As String, ByVal Info As String, ByVal Dat As Integer, ByVal FromPlan As String) As String
             Dim inValue As NORNETIX.GetParameterFromWebservice.GetFunctionForAWeekV3Request = New NORNETIX.GetParameterFromWebservice.GetFunctionForAWeekV3Request()
             inValue.AuthenticationHeader = AuthenticationHeader
             inValue.FromLnogle = FromLnogle
@@ -206,7 +206,7 @@ Namespace GetParameterFromWebservice
             Return MyBase.Channel.GetFunctionName(request)
         End Function
         
-        Public Function GetFunctionName(ByVal AuthenticationHeader As NORNETIX.Hash.AuthenticationHeader, ByVal Lnogle As String, ByVal Aplan As String, ByVal Nr As String) As String
+        Public Function GetFunctionName(ByVal AuthenticationHeader As NORNETIX.GetParameterFromWebservice.AuthenticationHeader, ByVal Lnogle As String, ByVal Aplan As String, ByVal Nr As String) As String
             Dim inValue As NORNETIX.GetParameterFromWebservice.GetFunctionNameRequest = New NORNETIX.GetParameterFromWebservice.GetFunctionNameRequest()
             inValue.AuthenticationHeader = AuthenticationHeader
             inValue.Lnogle = Lnogle
@@ -221,7 +221,7 @@ Namespace GetParameterFromWebservice
             Return MyBase.Channel.GetPermissionForPlans(request)
         End Function
         
-        Public Function GetPermissionForPlans(ByVal AuthenticationHeader As NORNETIX.Hash.AuthenticationHeader, ByVal Lnogle As String) As String
+        Public Function GetPermissionForPlans(ByVal AuthenticationHeader As NORNETIX.GetParameterFromWebservice.AuthenticationHeader, ByVal Lnogle As String) As String
             Dim inValue As NORNETIX.GetParameterFromWebservice.GetPermissionForPlansRequest = New NORNETIX.GetParameterFromWebservice.GetPermissionForPlansRequest()
             inValue.AuthenticationHeader = AuthenticationHeader
             inValue.Lnogle = Lnogle
@@ -234,7 +234,7 @@ Namespace GetParameterFromWebservice
             Return MyBase.Channel.IsThisFunctionSharedToOthers(request)
         End Function
         
-        Public Function IsThisFunctionSharedToOthers(ByVal AuthenticationHeader As NORNETIX.Hash.AuthenticationHeader, ByVal Ln As String, ByVal Plan As String) As String
+        Public Function IsThisFunctionSharedToOthers(ByVal AuthenticationHeader As NORNETIX.GetParameterFromWebservice.AuthenticationHeader, ByVal Ln As String, ByVal Plan As String) As String
             Dim inValue As NORNETIX.GetParameterFromWebservice.IsThisFunctionSharedToOthersRequest = New NORNETIX.GetParameterFromWebservice.IsThisFunctionSharedToOthersRequest()
             inValue.AuthenticationHeader = AuthenticationHeader
             inValue.Ln = Ln
@@ -248,7 +248,7 @@ Namespace GetParameterFromWebservice
             Return MyBase.Channel.GetSetPermissionGivenToOthers(request)
         End Function
         
-        Public Function GetSetPermissionGivenToOthers(ByVal AuthenticationHeader As NORNETIX.Hash.AuthenticationHeader, ByVal Lnogle As String, ByVal Permission As String) As String
+        Public Function GetSetPermissionGivenToOthers(ByVal AuthenticationHeader As NORNETIX.GetParameterFromWebservice.AuthenticationHeader, ByVal Lnogle As String, ByVal Permission As String) As String
             Dim inValue As NORNETIX.GetParameterFromWebservice.GetSetPermissionGivenToOthersRequest = New NORNETIX.GetParameterFromWebservice.GetSetPermissionGivenToOthersRequest()
             inValue.AuthenticationHeader = AuthenticationHeader
             inValue.Lnogle = Lnogle
@@ -266,7 +266,7 @@ Namespace GetParameterFromWebservice
         ''' Licens is sent as a byte array. GetP and GetParaForUserCode forward it unmodified
         ''' alongside the header.
         ''' </summary>
-        Public Function GetP(ByVal AuthenticationHeader As NORNETIX.Hash.AuthenticationHeader, ByVal Licens() As Byte, ByVal Parameter As String) As String
+        Public Function GetP(ByVal AuthenticationHeader As NORNETIX.GetParameterFromWebservice.AuthenticationHeader, ByVal Licens() As Byte, ByVal Parameter As String) As String
             Dim inValue As NORNETIX.GetParameterFromWebservice.GetPRequest = New NORNETIX.GetParameterFromWebservice.GetPRequest()
             inValue.AuthenticationHeader = AuthenticationHeader
             inValue.Licens = Licens
@@ -280,7 +280,7 @@ Namespace GetParameterFromWebservice
             Return MyBase.Channel.GetParaForUserCode(request)
         End Function
         
-        Public Function GetParaForUserCode(ByVal AuthenticationHeader As NORNETIX.Hash.AuthenticationHeader, ByVal Licens() As Byte) As String
+        Public Function GetParaForUserCode(ByVal AuthenticationHeader As NORNETIX.GetParameterFromWebservice.AuthenticationHeader, ByVal Licens() As Byte) As String
             Dim inValue As NORNETIX.GetParameterFromWebservice.GetParaForUserCodeRequest = New NORNETIX.GetParameterFromWebservice.GetParaForUserCodeRequest()
             inValue.AuthenticationHeader = AuthenticationHeader
             inValue.Licens = Licens
@@ -303,7 +303,7 @@ Namespace GetParameterFromWebservice
         ''' Returns an array of KMDStrukture taken directly from the response, with no copying or
         ''' checks.
         ''' </summary>
-        Public Function GetDataTableKMD(ByVal AuthenticationHeader As NORNETIX.Hash.AuthenticationHeader) As NORNETIX.GetParameterFromWebservice.KMDStrukture()
+        Public Function GetDataTableKMD(ByVal AuthenticationHeader As NORNETIX.GetParameterFromWebservice.AuthenticationHeader) As NORNETIX.GetParameterFromWebservice.KMDStrukture()
             Dim inValue As NORNETIX.GetParameterFromWebservice.GetDataTableKMDRequest = New NORNETIX.GetParameterFromWebservice.GetDataTableKMDRequest()
             inValue.AuthenticationHeader = AuthenticationHeader
             ' The cast to GetParameterSoap is the only route to the channel call here, because the
@@ -317,8 +317,7 @@ End Namespace
 Namespace Hash
     
     ''' <summary>
-    ''' SOAP header type used by both GetParameterSoapClient and HashSoapClient, so one instance can
-    ''' be passed to calls on either client. XmlSerializer writes it in the namespace given here,
+    ''' SOAP header type used by HashSoapClient. XmlSerializer writes it in the namespace given here,
     ''' which has to match the namespace the service declares for the header to be read.
     ''' </summary>
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "4.8.9032.0"),  _
