@@ -427,7 +427,7 @@ Partial Public Class AutoStart
             Next
         End Sub
 
-        Protected Overrides Function ProcessCmdKey(ByRef msg As Message, keyData As Keys) As Boolean
+        Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, keyData As Keys) As Boolean
             If keyData = Keys.Escape Then
                 DialogResult = System.Windows.Forms.DialogResult.Cancel
                 Close()

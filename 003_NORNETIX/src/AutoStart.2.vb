@@ -147,7 +147,7 @@ Partial Public Class AutoStart
             ' The column headers (month/week) are set below inside the
             ' coverage loop, using cc*7+pp as the column index.
 
-            For Each spc In SchedulerModuleV2.specs
+            For Each spc As SchedulerModuleV2.FunctionSpec In SchedulerModuleV2.specs
                 ' Rows are added in specs order, so the row index equals the spec's index.
                 ' RefreshDGVOptal relies on this.
                 DGVOptal.Rows.Add()
@@ -393,7 +393,7 @@ Partial Public Class AutoStart
         Dim pillBtnDefs As New List(Of Tuple(Of Button, Color)) From {
             Tuple.Create(DirectCast(ButtonV3, Button), VagtplanColors.PillGreen),
             Tuple.Create(DirectCast(Button3, Button), VagtplanColors.PillBlue),
-            Tuple.Create(DirectCast(Button10, Button), VagtplanColors.PillOrange),
+            Tuple.Create(DirectCast(C, Button), VagtplanColors.PillOrange),
             Tuple.Create(DirectCast(ButtonPrint, Button), VagtplanColors.PillBlue),
             Tuple.Create(DirectCast(ButtonUndo, Button), VagtplanColors.PillBlue),
             Tuple.Create(DirectCast(ButtonRedo, Button), VagtplanColors.PillBlue),
@@ -532,14 +532,14 @@ Partial Public Class AutoStart
         ' PillDateNavigator is the sole visible date control – DateTimePicker1 stays hidden.
 
         ' ═══ VagtplanSlider (replaces Weeks NumericUpDown) ═════
-        Dim pSlider As VagtplanSlider = VagtplanUI.MakeSlider("Uger", 150, VagtplanColors.PillTeal, 1, 20, CInt(Weeks.Value))
+        Dim pSlider As PillSlider = VagtplanUI.MakeSlider("Uger", 150, VagtplanColors.PillTeal, 1, 20, CInt(Weeks.Value))
 
         ' Position to the right of PillDateNavigator
         pSlider.Location = New Point(_pillDato.Right + 10, _pillDato.Top)
 
         ' Sync NumericUpDown → Slider and Slider → NumericUpDown
         AddHandler pSlider.ValueChanged, Sub(s, ev)
-                                             Dim sl = DirectCast(s, VagtplanSlider)
+                                             Dim sl = DirectCast(s, PillSlider)
                                              ' Comparing before setting stops the slider and Weeks
                                              ' from updating each other in a loop.
                                              If CInt(Weeks.Value) <> sl.Value Then
@@ -600,7 +600,7 @@ Partial Public Class AutoStart
         If _topPillButtons IsNot Nothing Then
             ' Lays the top pills out left to right from the weeks slider's left edge.
             ' ButtonSavedSchedules is left out and is placed by AutoStart_Resize instead.
-            Dim pillOrder As Button() = {Button3, ButtonV3, ButtonUndo, ButtonRedo, ButtonPrint, Button10}
+            Dim pillOrder As Button() = {Button3, ButtonV3, ButtonUndo, ButtonRedo, ButtonPrint, C}
             Dim pillX As Integer = pSlider.Left
             Dim pillGap As Integer = 6
             For Each orderBtn In pillOrder

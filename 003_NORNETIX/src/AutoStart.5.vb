@@ -3,7 +3,6 @@ Partial Public Class AutoStart
 
 #Region "Fields"
 
-    Private WithEvents CheckBoxAnonymize As CheckBox
 
     ' ── DGV interaction ──
     Private _cellWarnings As Dictionary(Of String, List(Of String))

@@ -6,13 +6,11 @@ Partial Public Class AutoStart
     ' Plan highlighting
 
     ' Lock week
-    Private Property _lockWeekContextMenu As ContextMenuStrip
 
     ' Dirty flag — sat når brugeren foretager ændringer der ikke er pushet til váginfo
 
     Private _clipboard As List(Of CopiedCellData)
 
-    Public Property Plannr As Integer
 
     ''' <summary>
     ''' Toggle valgt medarbejder — klik på samme række igen fjerner highlight
@@ -413,7 +411,7 @@ Partial Public Class AutoStart
             End If
 
             Dim startColumn = DGV.CurrentCell.ColumnIndex
-            For Each data In _clipboard
+            For Each data As CopiedCellData In _clipboard
                 ' Offsets are relative to the leftmost copied column. Offsets 0 and 2 pasted at
                 ' column 10 land in columns 10 and 12.
                 pasteList.Add(Tuple.Create(startColumn + data.ColumnOffset, data))

@@ -7,7 +7,6 @@ Partial Public Class AutoStart
     Private _normWorker As System.ComponentModel.BackgroundWorker
     Private _normCalculationPending As Boolean
 
-    Public Property Plannr As Integer
 
     ''' <summary>
     ''' Reapplies a swap from the redo stack. For two employees, the source gets TargetValues and

@@ -9,8 +9,16 @@ Partial Public Class AutoStart
 
     Private _lockedWeeksBitmap As Long
 
-    Private WithEvents _lockWeekContextMenu As ContextMenuStrip
+    Private WithEvents _lockWeekContextMenu As New ContextMenuStrip
     Private _planIsDirty As Boolean
+    Private rnd As New Random()
+
+    ' Pill controls that StyleControls puts in place of the designer's buttons and sliders
+    Private _pillSavedSchedules As PillButton
+    Private _topPillButtons As Dictionary(Of Button, PillButton)
+    Private _pillDato As PillDateNavigator
+    Private _pillZoom As PillSlider
+    Private _pillHolidayPeriod As PillButton
 
 #End Region
 
@@ -287,6 +295,66 @@ Partial Public Class AutoStart
                 _planIsDirty = False
             End If
         End Using
+    End Sub
+
+#End Region
+
+#Region "Shifts and holiday periods"
+
+    ''' <summary>Loads the plan's shifts (Plan_Autoroaster_Vagter) into SchedulerModuleV2.specs.</summary>
+    Private Sub LoadVagterFromDatabase()
+        SchedulerModuleV2.specs = opsatning.ReadVagterFromDatabase(Plannr)
+    End Sub
+
+    ''' <summary>
+    ''' Loads the plan's active holiday periods, each with the blocking rules it suspends, into
+    ''' SchedulerModuleV3.HolidayPeriods, which the scheduler shares with V2.
+    ''' </summary>
+    Private Sub LoadHolidayPeriods()
+        SchedulerModuleV3.HolidayPeriods.Clear()
+        Try
+            Dim parms() As SqlClient.SqlParameter = {New SqlClient.SqlParameter("@lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@plannr", Plannr)}
+            Dim ds = SQL_conV2("SELECT PeriodID, Navn, FromDate, ToDate FROM Plan_Autoroaster_HolidayPeriods WHERE Lnogle = @lnogle AND Plannr = @plannr AND Enabled = 1 ORDER BY FromDate",
+                               "Periods", "Henter ferieperioder", parms, False, True, "", "")
+            If ds IsNot Nothing Then
+                For Each row As DataRow In ds.Tables("Periods").Rows
+                    Dim hp As New HolidayPeriodInfo With {.PeriodID = CInt(row("PeriodID")), .Navn = row("Navn").ToString(),
+                        .FromDate = CDate(row("FromDate")), .ToDate = CDate(row("ToDate")), .Enabled = True}
+                    Dim cparms() As SqlClient.SqlParameter = {New SqlClient.SqlParameter("@periodID", hp.PeriodID)}
+                    Dim dsC = SQL_conV2("SELECT ConfigID FROM Plan_Autoroaster_HolidayPeriodConfigs WHERE PeriodID = @periodID",
+                                        "Configs", "Henter ferieperiodens regler", cparms, False, True, "", "")
+                    If dsC IsNot Nothing Then
+                        For Each c As DataRow In dsC.Tables("Configs").Rows
+                            hp.SuspendedConfigIDs.Add(CInt(c("ConfigID")))
+                        Next
+                    End If
+                    SchedulerModuleV3.HolidayPeriods.Add(hp)
+                Next
+            End If
+        Catch ex As Exception
+            Console.WriteLine($"[FERIE] Fejl ved indlæsning af ferieperioder: {ex.Message}")
+        End Try
+        UpdateHolidayPill()
+    End Sub
+
+    ''' <summary>Opens the holiday period editor for this plan and reloads the periods after it closes.</summary>
+    Private Sub ShowHolidayPeriodDialog(sender As Object, e As EventArgs) Handles ButtonHolidayPeriod.Click
+        Using dlg As New HolidayPeriodDialog With {.Plannr = Plannr}
+            dlg.ShowDialog(Me)
+        End Using
+        LoadHolidayPeriods()
+    End Sub
+
+    ''' <summary>
+    ''' Names on the holiday pill the first active period that overlaps the weeks shown from
+    ''' DateTimePicker1, or shows "Ferie..." when none does.
+    ''' </summary>
+    Private Sub UpdateHolidayPill()
+        If _pillHolidayPeriod Is Nothing Then Return
+        Dim fra As Date = DateTimePicker1.Value.Date
+        Dim til As Date = fra.AddDays(CInt(Weeks.Value) * 7 - 1)
+        Dim hp = SchedulerModuleV3.HolidayPeriods.FirstOrDefault(Function(p) p.FromDate <= til AndAlso p.ToDate >= fra)
+        _pillHolidayPeriod.Text = If(hp Is Nothing, "Ferie...", "Ferie: " & hp.Navn)
     End Sub
 
 #End Region

@@ -1,5 +1,9 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Class Kompetence
     Inherits System.Windows.Forms.Form
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -715,4 +719,51 @@ Partial Class Kompetence
 
     End Sub
 
+    Friend WithEvents kompetencelabel As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents ComboBoxGrupper As System.Windows.Forms.ComboBox
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents KompDGV As NORNETIX.ClassFastDataGridView
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents TrackBar2 As System.Windows.Forms.TrackBar
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents PictureBox7 As System.Windows.Forms.PictureBox
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents Fortryd As System.Windows.Forms.Button
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents CheckBox2 As System.Windows.Forms.CheckBox
+    Friend WithEvents ButtonRemoveGreen As System.Windows.Forms.Button
+    Friend WithEvents CheckBoxRemove As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents OplaeringButton As System.Windows.Forms.Button
+    Friend WithEvents ButtonGreen As System.Windows.Forms.Button
+    Friend WithEvents CheckBoxSet As System.Windows.Forms.CheckBox
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
+    Friend WithEvents TrackbarTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents PersonComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents TrackBar1 As System.Windows.Forms.TrackBar
+    Friend WithEvents DataGridView1 As NORNETIX.ClassFastDataGridView
+    Friend WithEvents TypePanel As System.Windows.Forms.Panel
+    Friend WithEvents CheckBox3 As System.Windows.Forms.CheckBox
+    Friend WithEvents TypeListBox1 As System.Windows.Forms.CheckedListBox
+    Friend WithEvents LabelM1 As System.Windows.Forms.Label
+    Friend WithEvents LabelM2 As System.Windows.Forms.Label
+    Friend WithEvents LabelM4 As System.Windows.Forms.Label
+    Friend WithEvents LabelM3 As System.Windows.Forms.Label
+    Friend WithEvents LabelM10 As System.Windows.Forms.Label
+    Friend WithEvents LabelM9 As System.Windows.Forms.Label
+    Friend WithEvents LabelM8 As System.Windows.Forms.Label
+    Friend WithEvents LabelM7 As System.Windows.Forms.Label
+    Friend WithEvents LabelM6 As System.Windows.Forms.Label
+    Friend WithEvents LabelM5 As System.Windows.Forms.Label
+    Friend WithEvents LabelM11 As System.Windows.Forms.Label
+    Friend WithEvents LabelM12 As System.Windows.Forms.Label
+    Friend WithEvents Kopi As System.Windows.Forms.Button
 End Class

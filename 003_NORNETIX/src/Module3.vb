@@ -469,14 +469,14 @@ sprunghop:
             Dim index9 As Integer = 0
             Dim index10 As Integer = 0
 
-            Dim treenode As System.Windows.Forms.TreeNode = listfolder_treenode.Nodes.Add(NORNETIX.ReplaceFileChars("Ulæst"))
+            Dim treenode As System.Windows.Forms.TreeNode = listfolder_treenode.Nodes.Add(ReplaceFileChars("Ulæst"))
             treenode.Tag = "Ulæst"
 
             For m = 0 To liste.Count - 1
 
                 'Root
                 If InStr(liste(m), "/") = 0 And Not liste(m) = "Journal" Then
-                    treenode = listfolder_treenode.Nodes.Add(NORNETIX.ReplaceFileChars(liste(m)))
+                    treenode = listfolder_treenode.Nodes.Add(ReplaceFileChars(liste(m)))
                     treenode.Tag = Find_folderID(liste(m), folder)
                     rod1 = liste(m)
 
@@ -487,7 +487,7 @@ sprunghop:
                         '1. 
 
                         If InStr(liste(n), rod1 & "/") > 0 And liste(n).Length = liste(n).Replace("/", "").Length + 1 Then
-                            treenode.Nodes.Add(NORNETIX.ReplaceFileChars(liste(n).Replace(rod1 & "/", "")))
+                            treenode.Nodes.Add(ReplaceFileChars(liste(n).Replace(rod1 & "/", "")))
                             treenode.Nodes.Item(index).Tag = Find_folderID(liste(n), folder)
 
                             rod2 = liste(n)
@@ -498,7 +498,7 @@ sprunghop:
                             For o = 0 To liste.Count - 1
                                 '2.
                                 If InStr(liste(o), rod2 & "/") > 0 And liste(o).Length = liste(o).Replace("/", "").Length + 2 Then
-                                    treenode.Nodes.Item(index).Nodes.Add(NORNETIX.ReplaceFileChars(liste(o).Replace(rod2 & "/", "")))
+                                    treenode.Nodes.Item(index).Nodes.Add(ReplaceFileChars(liste(o).Replace(rod2 & "/", "")))
                                     treenode.Nodes.Item(index).Nodes.Item(index2).Tag = Find_folderID(liste(o), folder)
 
                                     rod3 = liste(o)
@@ -508,7 +508,7 @@ sprunghop:
                                     For p = 0 To liste.Count - 1
                                         '3.
                                         If InStr(liste(p), rod3 & "/") > 0 And liste(p).Length = liste(p).Replace("/", "").Length + 3 Then
-                                            treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Add(NORNETIX.ReplaceFileChars(liste(p).Replace(rod3 & "/", "")))
+                                            treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Add(ReplaceFileChars(liste(p).Replace(rod3 & "/", "")))
                                             treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Item(index3).Tag = Find_folderID(liste(p), folder)
 
                                             rod4 = liste(p)
@@ -518,7 +518,7 @@ sprunghop:
                                             For q = 0 To liste.Count - 1
                                                 '4.
                                                 If InStr(liste(q), rod4 & "/") > 0 And liste(q).Length = liste(q).Replace("/", "").Length + 4 Then
-                                                    treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Item(index3).Nodes.Add(NORNETIX.ReplaceFileChars(liste(q).Replace(rod4 & "/", "")))
+                                                    treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Item(index3).Nodes.Add(ReplaceFileChars(liste(q).Replace(rod4 & "/", "")))
                                                     treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Item(index3).Nodes.Item(index4).Tag = Find_folderID(liste(q), folder)
 
                                                     rod5 = liste(q)
@@ -528,7 +528,7 @@ sprunghop:
                                                     For r = 0 To liste.Count - 1
                                                         '5.
                                                         If InStr(liste(r), rod5 & "/") > 0 And liste(r).Length = liste(r).Replace("/", "").Length + 5 Then
-                                                            treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Item(index3).Nodes.Item(index4).Nodes.Add(NORNETIX.ReplaceFileChars(liste(r).Replace(rod5 & "/", "")))
+                                                            treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Item(index3).Nodes.Item(index4).Nodes.Add(ReplaceFileChars(liste(r).Replace(rod5 & "/", "")))
                                                             treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Item(index3).Nodes.Item(index4).Nodes.Item(index5).Tag = Find_folderID(liste(r), folder)
 
                                                             rod6 = liste(r)
@@ -538,7 +538,7 @@ sprunghop:
                                                             For s = 0 To liste.Count - 1
                                                                 '6.
                                                                 If InStr(liste(s), rod6 & "/") > 0 And liste(s).Length = liste(s).Replace("/", "").Length + 6 Then
-                                                                    treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Item(index3).Nodes.Item(index4).Nodes.Item(index5).Nodes.Add(NORNETIX.ReplaceFileChars(liste(s).Replace(rod6 & "/", "")))
+                                                                    treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Item(index3).Nodes.Item(index4).Nodes.Item(index5).Nodes.Add(ReplaceFileChars(liste(s).Replace(rod6 & "/", "")))
                                                                     treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Item(index3).Nodes.Item(index4).Nodes.Item(index5).Nodes.Item(index6).Tag = Find_folderID(liste(s), folder)
 
                                                                     rod7 = liste(s)
@@ -548,7 +548,7 @@ sprunghop:
                                                                     For t = 0 To liste.Count - 1
                                                                         '7.
                                                                         If InStr(liste(t), rod7 & "/") > 0 And liste(t).Length = liste(t).Replace("/", "").Length + 7 Then
-                                                                            treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Item(index3).Nodes.Item(index4).Nodes.Item(index5).Nodes.Item(index6).Nodes.Add(NORNETIX.ReplaceFileChars(liste(t).Replace(rod7 & "/", "")))
+                                                                            treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Item(index3).Nodes.Item(index4).Nodes.Item(index5).Nodes.Item(index6).Nodes.Add(ReplaceFileChars(liste(t).Replace(rod7 & "/", "")))
                                                                             treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Item(index3).Nodes.Item(index4).Nodes.Item(index5).Nodes.Item(index6).Nodes.Item(index7).Tag = Find_folderID(liste(t), folder)
 
                                                                             rod8 = liste(t)
@@ -558,7 +558,7 @@ sprunghop:
                                                                             For u = 0 To liste.Count - 1
                                                                                 '8.
                                                                                 If InStr(liste(u), rod8 & "/") > 0 And liste(u).Length = liste(u).Replace("/", "").Length + 8 Then
-                                                                                    treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Item(index3).Nodes.Item(index4).Nodes.Item(index5).Nodes.Item(index6).Nodes.Item(index7).Nodes.Add(NORNETIX.ReplaceFileChars(liste(u).Replace(rod8 & "/", "")))
+                                                                                    treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Item(index3).Nodes.Item(index4).Nodes.Item(index5).Nodes.Item(index6).Nodes.Item(index7).Nodes.Add(ReplaceFileChars(liste(u).Replace(rod8 & "/", "")))
                                                                                     treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Item(index3).Nodes.Item(index4).Nodes.Item(index5).Nodes.Item(index6).Nodes.Item(index7).Nodes.Item(index8).Tag = Find_folderID(liste(u), folder)
 
                                                                                     rod9 = liste(u)
@@ -568,7 +568,7 @@ sprunghop:
                                                                                     For v = 0 To liste.Count - 1
                                                                                         '9.
                                                                                         If InStr(liste(v), rod9 & "/") > 0 And liste(v).Length = liste(v).Replace("/", "").Length + 9 Then
-                                                                                            treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Item(index3).Nodes.Item(index4).Nodes.Item(index5).Nodes.Item(index6).Nodes.Item(index7).Nodes.Item(index8).Nodes.Add(NORNETIX.ReplaceFileChars(liste(v).Replace(rod9 & "/", "")))
+                                                                                            treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Item(index3).Nodes.Item(index4).Nodes.Item(index5).Nodes.Item(index6).Nodes.Item(index7).Nodes.Item(index8).Nodes.Add(ReplaceFileChars(liste(v).Replace(rod9 & "/", "")))
                                                                                             treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Item(index3).Nodes.Item(index4).Nodes.Item(index5).Nodes.Item(index6).Nodes.Item(index7).Nodes.Item(index8).Nodes.Item(index9).Tag = Find_folderID(liste(v), folder)
 
                                                                                             rod10 = liste(v)
@@ -578,7 +578,7 @@ sprunghop:
                                                                                             For w = 0 To liste.Count - 1
                                                                                                 '10.
                                                                                                 If InStr(liste(w), rod10 & "/") > 0 And liste(w).Length = liste(w).Replace("/", "").Length + 10 Then
-                                                                                                    treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Item(index3).Nodes.Item(index4).Nodes.Item(index5).Nodes.Item(index6).Nodes.Item(index7).Nodes.Item(index8).Nodes.Item(index9).Nodes.Add(NORNETIX.ReplaceFileChars(liste(w).Replace(rod10 & "/", "")))
+                                                                                                    treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Item(index3).Nodes.Item(index4).Nodes.Item(index5).Nodes.Item(index6).Nodes.Item(index7).Nodes.Item(index8).Nodes.Item(index9).Nodes.Add(ReplaceFileChars(liste(w).Replace(rod10 & "/", "")))
                                                                                                     treenode.Nodes.Item(index).Nodes.Item(index2).Nodes.Item(index3).Nodes.Item(index4).Nodes.Item(index5).Nodes.Item(index6).Nodes.Item(index7).Nodes.Item(index8).Nodes.Item(index9).Nodes.Item(index10).Tag = Find_folderID(liste(w), folder)
 
                                                                                                     index10 = index10 + 1
@@ -1306,7 +1306,7 @@ sprunghop:
     End Function
     Public Sub Look_for_unread_message_EWS(Optional ByVal IsReadAndNotRead As Boolean = False, Optional ByVal sti As String = "Ulæst", Optional ByVal start As Integer = 0, Optional ByVal slut As Integer = 20, Optional ByVal Front As Boolean = False)
 
-        If NORNETIX.EWS_server = "" Then Exit Sub
+        If ParameterGrouddata.EWS_server = "" Then Exit Sub
         If Logon_user.Navn.ToString.ToLower.IndexOf("admin") = 0 Then Exit Sub
         If Lokalnogle = "Testdb999" Then Exit Sub
 
@@ -2009,6 +2009,52 @@ sprunghop:
 
             Nyheder.WebBrowser1.DocumentText = Info
             Nyheder.Last.Visible = False
+
+        Catch ex As System.Exception
+            MsgBox(ex.Message.ToString)
+        End Try
+
+    End Sub
+
+    ''' <summary>
+    ''' Viser en mødeindkaldelse: emne, afsender, modtagere, sted og tid, og dens tekst.
+    ''' </summary>
+    Public Sub viewCalendar_EWS(header As Independentsoft.Exchange.ItemId, Id1 As String, Folder As Independentsoft.Exchange.FolderId)
+
+        Try
+            Nyheder.Foretruknebox.Visible = False
+            Nyheder.EmailTop.Visible = True
+            Nyheder.EmailListView.Visible = False
+            Nyheder.VedhaftLabel.Visible = False
+            Nyheder.Panelsvar.Visible = False
+            Nyheder.KalenderPanel.Visible = True
+
+            Dim email_reg As New Independentsoft.Exchange.Service
+            If LoginMetodeAD = "WindowsAuthentication" Then
+                email_reg = New Independentsoft.Exchange.Service(EWS_server, CredentialCache.DefaultCredentials)
+            Else
+                Dim nc As New System.Net.NetworkCredential(OutlookLoginUsername, LoginPassword)
+                If EWS_server_version = "Office365" Then
+                    nc = New System.Net.NetworkCredential(Logon_user.ExchangeEmail, LoginPassword)
+                End If
+                email_reg = New Independentsoft.Exchange.Service(EWS_server, nc)
+            End If
+
+            If EWS_server_version <> "Office365" Then
+                email_reg.RequestServerVersion = NORNETIX.GetEWSVersion(EWS_server_version)
+            End If
+
+            Dim meeting As Independentsoft.Exchange.MeetingMessage = email_reg.GetMeetingMessage(header)
+            Nyheder.EmneLabel.Text = meeting.Subject
+            Nyheder.FraLabel.Text = "Afsender: " & meeting.From.Name
+            Nyheder.TilLabel.Text = "Til: " & meeting.DisplayTo
+            Nyheder.Email_Address.Text = header.ToString()
+
+            Dim Body1 As String = "Sted: " & meeting.Location & "<br>"
+            Body1 = Body1 & "Start: " & meeting.StartTime & "<br>"
+            Body1 = Body1 & "Slut: " & meeting.EndTime & "<br>"
+            Nyheder.WebBrowser1.DocumentText = Body1 & "<br>" & meeting.BodyHtmlText
+            Nyheder.Last.Visible = Not meeting.IsRead
 
         Catch ex As System.Exception
             MsgBox(ex.Message.ToString)

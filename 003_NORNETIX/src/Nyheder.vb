@@ -249,7 +249,7 @@ Partial Public Class Nyheder
     Friend WithEvents MailTag As TextBox
     Friend WithEvents Noteknap As Button
     Friend WithEvents Noter As ToolStripMenuItem
-    Friend WithEvents Beskedblink As Timer
+    Friend WithEvents Beskedblink As System.Windows.Forms.Timer
     Friend WithEvents TextBox4 As TextBox
     Friend WithEvents Label6 As Label
     Friend WithEvents AdminToolStripMenuItem As ToolStripMenuItem
@@ -257,7 +257,7 @@ Partial Public Class Nyheder
     Friend WithEvents Afdkat1 As ToolStripMenuItem
     Friend WithEvents Afdkat2 As ToolStripMenuItem
     Friend WithEvents Afdkat3 As ToolStripMenuItem
-    Friend WithEvents LoadTimer As Timer
+    Friend WithEvents LoadTimer As System.Windows.Forms.Timer
     Friend WithEvents UdskrivToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents UdskrivPersonaleGrupperToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents UdskrivPersonligPlanToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
@@ -283,7 +283,7 @@ Partial Public Class Nyheder
     Friend WithEvents KnapPanel3 As Panel
     Friend WithEvents GroupPanelsog As Panel
     Friend WithEvents SeEgneIndlag As Button
-    Friend WithEvents Update_Egne_Nyheder As Timer
+    Friend WithEvents Update_Egne_Nyheder As System.Windows.Forms.Timer
     Friend WithEvents SøgIIndlægToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents Findfil As Button
     Friend WithEvents OpenFileDialog1 As OpenFileDialog

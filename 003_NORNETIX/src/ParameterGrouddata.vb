@@ -225,7 +225,7 @@ Public Class ParameterGrouddata
                 ' Holidays from 2015 onward gain an integer Date in yyyymmdd form (2024, 5, 9
                 ' gives 20240509) and a DayInWeek from Monday=1 to Sunday=7.
                 DS = GetDataset("SDHolyday", "SELECT * FROM   Holyday WHERE     (YEAR >= 2015) order by year,month, day")
-                DS.Tables(0).Columns.Add("Date", Type.GetType("System.Int32"))
+                DS.Tables(0).Columns.Add("Date", GetType(Integer))
                 DS.Tables(0).Columns.Add("DayInWeek")
                 For i As Integer = 0 To DS.Tables(0).Rows.Count - 1
                     Dim y As String = DS.Tables(0).Rows(i).Item("YEAR")

@@ -329,7 +329,7 @@ Module Plan_Wish_Module
         Dim UpdatedDate = DatoHelper.datotodate(DateAndTime.Now.Date) & DateTime.Now.ToLongTimeString.ToString.Replace(":", "").Replace(".", "") & DateTime.Now.Millisecond & "000000"
 
         '** Delete Norm and rows from WishPlanNorm
-        DeleteNorm(Id1, DateInt, DateInt, Plannr, "", "", True, False, False, False)
+        CodeToFromDB.DeleteNorm(Id1, DateInt, DateInt, Plannr, "", "", True, False, False, False)
 
 
         If Form = "User" Then
@@ -370,7 +370,7 @@ Module Plan_Wish_Module
 
         '** Gem det der skal slettes til Forward stak
         If rowcount > 0 AndAlso BackForwardReturn = "Back" Then
-            Dim stakrecord As New Plan_Wish_Planner.StakIndhold
+            Dim stakrecord As New Plan_wish.StakIndhold
             stakrecord.Dateint = DateInt
             stakrecord.Id1 = Id1
             stakrecord.OldCode = oldcode
@@ -384,7 +384,7 @@ Module Plan_Wish_Module
         End If
         '** Gem det der skal slettes til Undo stak
         If (rowcount > 0 AndAlso BackForwardReturn = "") OrElse (rowcount > 0 AndAlso BackForwardReturn = "Forward") Then
-            Dim stakrecord As New Plan_Wish_Planner.StakIndhold
+            Dim stakrecord As New Plan_wish.StakIndhold
             stakrecord.Dateint = DateInt
             stakrecord.Id1 = Id1
             stakrecord.OldCode = oldcode

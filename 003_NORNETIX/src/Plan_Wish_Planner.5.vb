@@ -237,7 +237,7 @@ Partial Public Class Plan_Wish_Planner
     Sub Back_Click()
         Try
             If stackTable.Count > 0 Then
-                Dim stak As StakIndhold = Nothing
+                Dim stak As Plan_wish.StakIndhold = Nothing
                 stak = stackTable.Pop
                 Dim DayCol As Integer = -1
                 For c As Integer = 0 To DataGridView1.Columns.Count - 1

@@ -182,8 +182,8 @@ Partial Public Class Plan_Wish_Planner
     ''' Both stacks are Shared, so their entries outlive a closed form and are seen by every
     ''' instance. Pop returns the most recently pushed entry first.
     ''' </summary>
-    Public Shared stackTable As New Stack(Of StakIndhold)
-    Public Shared stackTableForward As Stack(Of Plan_Wish_Planner.StakIndhold) = New Stack(Of Plan_Wish_Planner.StakIndhold)()
+    Public Shared stackTable As New Stack(Of Plan_wish.StakIndhold)
+    Public Shared stackTableForward As Stack(Of Plan_wish.StakIndhold) = New Stack(Of Plan_wish.StakIndhold)()
     ''' <summary>
     ''' The value -1 lies outside any valid index, so nothing matches it until it is set.
     ''' </summary>

@@ -1037,4 +1037,66 @@ Partial Class Plan_Wish_Planner_Overview
 
     End Sub
 
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents MonthCalendar1 As System.Windows.Forms.MonthCalendar
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Normtid As System.Windows.Forms.Label
+    Friend WithEvents FerieLabel As System.Windows.Forms.Label
+    Friend WithEvents AfspLabel As System.Windows.Forms.Label
+    Friend WithEvents Periode As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Underbemand As System.Windows.Forms.CheckBox
+    Friend WithEvents Overbemand As System.Windows.Forms.CheckBox
+    Friend WithEvents IdeMoveLabel As System.Windows.Forms.Label
+    Friend WithEvents PanelPakker As System.Windows.Forms.Panel
+    Friend WithEvents PakkeDGV As System.Windows.Forms.DataGridView
+    Friend WithEvents Afbrydpakker As System.Windows.Forms.Button
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents PanelText As System.Windows.Forms.Panel
+    Friend WithEvents OverforBox As System.Windows.Forms.CheckBox
+    Friend WithEvents ErIfunkTionerLabel As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Datolabel As System.Windows.Forms.Label
+    Friend WithEvents AfbrydPanelText As System.Windows.Forms.Button
+    Friend WithEvents GemPanelText As System.Windows.Forms.Button
+    Friend WithEvents NavnLabel As System.Windows.Forms.Label
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents LasAlle As System.Windows.Forms.Button
+    Friend WithEvents LasAlleOp As System.Windows.Forms.Button
+    Friend WithEvents UnlockButton As System.Windows.Forms.Button
+    Friend WithEvents LockButton As System.Windows.Forms.Button
+    Friend WithEvents ValgtNavn As System.Windows.Forms.Label
+    Friend WithEvents MarkerID As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents Button4 As System.Windows.Forms.Button
+    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents DateTimePicker1 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents CheckedListBox1 As System.Windows.Forms.CheckedListBox
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents OptaelKunHelligdage As System.Windows.Forms.CheckBox
+    Friend WithEvents Dag7 As System.Windows.Forms.CheckBox
+    Friend WithEvents Dag6 As System.Windows.Forms.CheckBox
+    Friend WithEvents Dag5 As System.Windows.Forms.CheckBox
+    Friend WithEvents Dag4 As System.Windows.Forms.CheckBox
+    Friend WithEvents Dag3 As System.Windows.Forms.CheckBox
+    Friend WithEvents Dag2 As System.Windows.Forms.CheckBox
+    Friend WithEvents Dag1 As System.Windows.Forms.CheckBox
+    Friend WithEvents AlleDageCHK As System.Windows.Forms.CheckBox
+    Friend WithEvents AltIOenskePlan As System.Windows.Forms.RadioButton
+    Friend WithEvents DennePeriode As System.Windows.Forms.RadioButton
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents ButtonOverview_Planner As System.Windows.Forms.Button
+    Friend WithEvents ButtonOpNed As System.Windows.Forms.Button
+    Friend WithEvents ButtonPlanner_Overview As System.Windows.Forms.Button
+    Friend WithEvents CheckBoxShowAllFunctioner As System.Windows.Forms.CheckBox
+    Friend WithEvents Frem As System.Windows.Forms.Button
+    Friend WithEvents Tilbage As System.Windows.Forms.Button
+    Friend WithEvents DataGridView2 As NORNETIX.ClassFastDataGridView
+    Friend WithEvents PictureBox11 As System.Windows.Forms.PictureBox
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents OtherOnPlanText As System.Windows.Forms.TextBox
 End Class

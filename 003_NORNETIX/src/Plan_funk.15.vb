@@ -411,8 +411,8 @@ Partial Module Plan_funk
 		Dim row As DataRow = oDs.Tables("Nyheder").NewRow
 		row("Til") = Brugere
 		row("Dato") = datotodate(Date.Now.ToShortDateString)
-		row("Overskrift_bin") = Encrypt(Overskrift)
-		row("Nyheder_bin") = Encrypt(Tekst)
+		row("Overskrift_bin") = TripleDES.Encrypt(Overskrift)
+		row("Nyheder_bin") = TripleDES.Encrypt(Tekst)
 		row("Set1") = "d-"
 		row("Setgem") = "d-"
 		row("Rumnr") = "0"

@@ -2,18 +2,6 @@ Imports System.Reflection
 
 Partial Module Plan_funk
 
-    Private Structure PlustidPeriod
-        Public DateFromInt As Integer
-        Public DateToInt As Integer
-        Public Percentage As Decimal
-    End Structure
-
-    Private Structure DateSegment
-        Public StartDate As Integer
-        Public EndDate As Integer
-        Public PlustidPercentage As Decimal
-    End Structure
-
     Public Function FindUsersSuperPermitDateTo(ByVal Super As String, ByVal Plannr As String)
 
         If InStr(Logon_user.Super, "-" & Plannr & "(") > 0 AndAlso InStr(Logon_user.Super, "-" & Plannr & "(Ø)") = 0 Then
@@ -60,6 +48,7 @@ Partial Module Plan_funk
 End Module
 
 Public Module ExtensionMethods
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub DoubleBuffered(ByVal dgv As DataGridView, ByVal setting As Boolean)
 
         Try

@@ -91,7 +91,7 @@ Partial Public Class Plan_new
                 ID.Visible = False
                 DataGridView1.Enabled = False
                 ' end drop ini
-                SpaceForVagtLedig(VikarModul, DataGridView1, VagterTilSalg, dgv1_hittest.ColumnIndex, dgv1_hittest.RowIndex, "Remove space")
+                VikarHelper.SpaceForVagtLedig(VikarModul, DataGridView1, VagterTilSalg, dgv1_hittest.ColumnIndex, dgv1_hittest.RowIndex, "Remove space")
                 Dim org_dgv_cell_text As String = ""
                 Try
                     org_dgv_cell_text = DataGridView1.Rows(dgv1_hittest.RowIndex).Cells(dgv1_hittest.ColumnIndex).Value
@@ -128,8 +128,8 @@ Partial Public Class Plan_new
                     End If
                 End If
 
-                If FindIdForVagtsalgString(VagterTilSalg, dgv1_hittest.ColumnIndex, dgv1_hittest.RowIndex) <> "" Then
-                    SpaceForVagtLedig(VikarModul, DataGridView1, VagterTilSalg, dgv1_hittest.ColumnIndex, dgv1_hittest.RowIndex, "Insert space")
+                If VikarHelper.FindIdForVagtsalgString(VagterTilSalg, dgv1_hittest.ColumnIndex, dgv1_hittest.RowIndex) <> "" Then
+                    VikarHelper.SpaceForVagtLedig(VikarModul, DataGridView1, VagterTilSalg, dgv1_hittest.ColumnIndex, dgv1_hittest.RowIndex, "Insert space")
 
                 End If
                 Dim x As Integer = DataGridView1.GetCellDisplayRectangle(dgv1_hittest.ColumnIndex, dgv1_hittest.RowIndex, False).Left + DataGridView1.Left

@@ -2344,7 +2344,7 @@ Partial Public Class Plan_new
                 Hide_Function()
                 ' Cell changes count as edits again from here on.
                 Aendrefelt_gem_ej = False
-                UdfyldLedigeVagter(VikarModul, DataGridView1, dsVagterTilSalg, dsVagterTilSalgTilbudt, VagterTilSalg, "Insert space")
+                VikarHelper.UdfyldLedigeVagter(VikarModul, DataGridView1, dsVagterTilSalg, dsVagterTilSalgTilbudt, VagterTilSalg, "Insert space")
 
                 dsPlanen.Reset()
                 dssalg.Reset()

@@ -156,7 +156,7 @@ Partial Public Class Plan_new
                         ' Staff whose employment that day comes only from import ("Ja") keep their
                         ' codes.
                         If Ansat_denne_dag_Kun_Import(plannr, slet.PlanAnsat, datotodate(Fradato.AddDays(f))) <> "Ja" Then
-                            SaveCodeToUserCodeDBV2(plannr, br(db), datotodate(Fradato.AddDays(f)), "", Nothing, False, False, onlyFreeDays, False)
+                            CodeToFromDB.SaveCodeToUserCodeDBV2(plannr, br(db), datotodate(Fradato.AddDays(f)), "", Nothing, False, False, onlyFreeDays, False)
 
                             ' Matching is comma-wrapped so "12" does not match "123". Each id is
                             ' collected once, as in ",12,34,".

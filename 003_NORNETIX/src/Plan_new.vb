@@ -161,6 +161,42 @@ Partial Public Class Plan_new
     Private SharedPlanToOtherLicens As String
     Public Afbryd_indsattelse As Integer
     Public Shared Send_besked_til_bruger_ved_andring_dage_for As Integer
+    Public Shared allenavn(4000, 10, 1) As String
+    Public Shared Helligdage(6, 1) As String
+    Public Shared Hvem_er_ansat_denne_dag_ID(6) As String
+    Public Shared Hvem_Andret_Denne_Dag(6) As String
+    Public Shared Rest_tid_accepteret(6) As String
+    Public Shared Vikar_koder(6) As String
+    Public Shared Tilbage_I_dagvagt_som_ikke_er_fordelt(6) As String
+    Private NorneTix_Koder3uger(20) As String
+    Public Shared CheckInCodes As String = ""
+    Public Shared Symbol_text As New System.Windows.Forms.Label()
+    Public Shared exchange_ListBox As New myListBox1()
+    Public Shared ShowCodeAndPay As Boolean = False
+    Public Shared SortCellByTime As Boolean = False
+    Public Shared Kontrol_New As Boolean = False
+    Public Shared TaelSomAndenDag As String = ""
+    Public Shared OnskePlanActive As Boolean = False
+    Public Shared AutoPlan As Boolean = False
+    Public Shared DsUgeplanAdmin As DataSet = Nothing
+    Public Shared dsVagterTilSalg As DataSet = New DataSet
+    Public Shared dsVagterTilSalgTilbudt As DataSet = New DataSet
+    Dim dsWishPlanTekst As DataSet
+    Public CommentParameter As New List(Of String())
+    Public Shared MaxRowsDGV As Integer
+    Public Shared copy_dgv As DataGridView
+    Public Shared copy_datestart As DateTimePicker
+    Public Shared planDat As String
+    Public Shared AlleGrupper As ArrayList
+    Public Shared CheckEjKomp As Boolean
+    Public Shared FaaKompetencerFordelProcent As String = ""
+    Public Shared FlexParameter As String = ""
+    Public Shared Norm_Id1 As String
+    Public dgvData As New DataGridView
+    Public dgvdata_label_gem As New Label
+    Public Udfylder_dgvData As Boolean
+    Public contextMenuFor_dgvdata As New ContextMenu
+    Dim copy_Hvem_er_ikke_indsat_box_dgv As New DataGridView
 
     Public UpdateFromOversigt_True_False As Boolean
 

@@ -136,7 +136,7 @@ Partial Public Class Plan_new_OversigtLon
                                     SingleBruger.DSNormFromDBFoundIds &= InfoStruc.Id1 & ","
                                 Else
                                     If Resu.Length > 1 Then
-                                        DeleteNorm(InfoStruc.Id1, SingleBruger.Dat, SingleBruger.Dat, 0, InfoStruc.SingleUser.Tjnr, InfoStruc.SingleUser.AfsCode, True, False, False, False)
+                                        CodeToFromDB.DeleteNorm(InfoStruc.Id1, SingleBruger.Dat, SingleBruger.Dat, 0, InfoStruc.SingleUser.Tjnr, InfoStruc.SingleUser.AfsCode, True, False, False, False)
                                     End If
 
                                     UserWithNoData &= InfoStruc.Id1 & ","

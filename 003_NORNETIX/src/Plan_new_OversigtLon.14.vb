@@ -148,9 +148,6 @@ Partial Public Class Plan_new_OversigtLon
         End If
     End Sub
 
-    Private Sub MonthCalendar1__mouseleave(sender As Object, e As MouseEventArgs) Handles MonthCalendar1.MouseLeave, DataGridView1.MouseMove
-    End Sub
-
     Private Sub DataGridView1_RowHeadersWidthChanged(sender As Object, e As EventArgs) Handles DataGridView1.RowHeadersWidthChanged
         ' Widths within 3 pixels of each other are left alone. Only larger differences are copied
         ' to DataGridView2.
@@ -462,9 +459,6 @@ Partial Public Class Plan_new_OversigtLon
         End If
 
 
-    End Sub
-
-    Private Sub PictureBox7_Click(sender As Object, e As MouseEventArgs) Handles CheckBox1.MouseEnter, TypeListBox1.MouseEnter, Typebox.MouseClick
     End Sub
 
     Private Sub Tilpasskaermbredde_CheckedChanged(sender As Object, e As EventArgs) Handles Tilpasskaermbredde.CheckedChanged

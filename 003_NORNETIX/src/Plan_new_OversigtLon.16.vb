@@ -40,7 +40,7 @@ Partial Public Class Plan_new_OversigtLon
             NumericUpDownDaysForward.Value = 7
             ' A match returns at least seven "|"-separated fields, of which 0, 2, 3, 5 and 6 are
             ' used. A single field means no open absence exists, so the defaults stay.
-            Dim OpenAbcensSTR As String() = IsOpenAbsence(Plannr, DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Tag, DataGridView1.Columns(DataGridView1.CurrentCell.ColumnIndex).Tag, True).ToString.Split("|")
+            Dim OpenAbcensSTR As String() = OpenAbcens.IsOpenAbsence(Plannr, DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Tag, DataGridView1.Columns(DataGridView1.CurrentCell.ColumnIndex).Tag, True).ToString.Split("|")
             If OpenAbcensSTR.Length > 1 Then
                 DateTimePickerFrom.Value = datetodato(OpenAbcensSTR(2), "")
                 NumericUpDownDaysForward.Value = OpenAbcensSTR(3)
@@ -85,8 +85,8 @@ Partial Public Class Plan_new_OversigtLon
             MsgBox("Ingen kode angivet! Kan ikke omkode.")
             Exit Sub
         End If
-        SaveAbsence(Plannr, AabenstId1.Text, DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Tag, datotodate(DateTimePickerFrom.Value), CType(NumericUpDownDaysForward.Value, Integer), datotodate(DateTimePicker2.Value), TransCode, ShowCodeAndPay)
-        OpenAbcenseArray = GetOpenAbsence(Plannr)
+        OpenAbcens.SaveAbsence(Plannr, AabenstId1.Text, DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Tag, datotodate(DateTimePickerFrom.Value), CType(NumericUpDownDaysForward.Value, Integer), datotodate(DateTimePicker2.Value), TransCode, ShowCodeAndPay)
+        OpenAbcenseArray = OpenAbcens.GetOpenAbsence(Plannr)
 
         ' Growing and shrinking the row by one pixel leaves its height unchanged but makes the
         ' grid redraw it with the reloaded OpenAbcenseArray.
@@ -150,8 +150,8 @@ Partial Public Class Plan_new_OversigtLon
             Dim msg = "Vil du slette åbenstående fravær?"
             Dim title = "Vil du slette åbenstående fravær?"
             If MessageBox.Show(Me, msg, title, MessageBoxButtons.YesNo) = DialogResult.Yes Then
-                SaveAbsence(Plannr, AabenstId1.Text, DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Tag, datotodate(DateTimePickerFrom.Value), CType(NumericUpDownDaysForward.Value, Integer), datotodate(DateTimePicker2.Value), "Slet", ShowCodeAndPay)
-                OpenAbcenseArray = GetOpenAbsence(Plannr)
+                OpenAbcens.SaveAbsence(Plannr, AabenstId1.Text, DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Tag, datotodate(DateTimePickerFrom.Value), CType(NumericUpDownDaysForward.Value, Integer), datotodate(DateTimePicker2.Value), "Slet", ShowCodeAndPay)
+                OpenAbcenseArray = OpenAbcens.GetOpenAbsence(Plannr)
                 DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).Height += 1
                 DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).Height -= 1
             End If
@@ -228,7 +228,7 @@ Partial Public Class Plan_new_OversigtLon
 
                 ' When an absence on this day was converted, the plan is updated at once, before
                 ' the next day is processed.
-                If LookForAbcensAndConvert(Me, Plannr, DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Tag, DataGridView1.Columns(AddVto).Tag, DataGridView1.Columns(AddVto).Tag, CopyUp) Then
+                If OpenAbcens.LookForAbcensAndConvert(Me, Plannr, DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Tag, DataGridView1.Columns(AddVto).Tag, DataGridView1.Columns(AddVto).Tag, CopyUp) Then
                     UpdateKontrol = True
                     UpdateKontrolForces = True
                     TimerUpdateFromPlan_new_Tick()

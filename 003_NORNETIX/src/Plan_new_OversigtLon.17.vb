@@ -408,19 +408,19 @@ Partial Public Class Plan_new_OversigtLon
             ' again.
             Dim GetDateFromForDeleteNorm As Integer = DataGridView1.Columns(0).Tag
             MsgBox("Genberegner normperioden, hvor datoen " & datetodato(GetDateFromForDeleteNorm, "") & " indgår")
-            DeleteNorm(0, GetDateFromForDeleteNorm, GetDateFromForDeleteNorm, Plannr, "", "", True, False, False, False)
+            CodeToFromDB.DeleteNorm(0, GetDateFromForDeleteNorm, GetDateFromForDeleteNorm, Plannr, "", "", True, False, False, False)
             Normtimer(True, 0, "0", True)
         Else
             MsgBox("Kan ikke genberegne normtimer - Bruger er ikke planlægger!")
         End If
     End Sub
 
-    Private Sub Frem_Click(sender As Object, e As MouseEventArgs) Handles PictureBox2.MouseClick
+    Private Sub Frem_Click(sender As Object, Optional e As EventArgs = Nothing) Handles PictureBox2.MouseClick
     End Sub
-    Private Sub LeaveArrow(sender As Object, e As EventArgs) Handles PictureBox1.MouseLeave, PictureBox2.MouseLeave
+    Private Sub LeaveArrow(Optional sender As Object = Nothing, Optional e As EventArgs = Nothing) Handles PictureBox1.MouseLeave, PictureBox2.MouseLeave
 
     End Sub
-    Private Sub Tilbage_Click(sender As Object, e As MouseEventArgs) Handles PictureBox1.MouseClick
+    Private Sub Tilbage_Click(sender As Object, Optional e As EventArgs = Nothing) Handles PictureBox1.MouseClick
     End Sub
 
     Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click

@@ -61,6 +61,17 @@ Partial Public Class Plan_new_OversigtLon
     ''' </summary>
     Public Shared NormTimerAdminDS As DataSet
     Public Shared Send_besked_til_bruger_ved_andring_dage_for As Integer
+    Public Shared WTop As Integer = -1
+    Public Shared WLeft As Integer = -1
+    Public Shared WWidth As Integer = -1
+    Public Shared WHeight As Integer = -1
+    Public Shared DatoPaaEksternPlan As String = ""
+    Public Shared Forespoergsel As String = ""
+    Public Shared Norm_timer_aktive_paa_plan As Boolean = False
+    Public Shared SendMessageOnlyAccepted As Boolean = False
+    Public Shared AllowAnotherUserSameWeek As Boolean
+    Public Shared WishPlanPlanned(179) As Boolean
+    Public Shared dsandenplan As DataSet = New DataSet
     Public NormParameter As Norm.NormParameter
     Dim dsForesporgsel As DataSet
     Dim dsComment As DataSet

@@ -17,6 +17,8 @@ Partial Public Class Plan_wish
         Dim PakkeInsert As Boolean
 
     End Structure
+    Public Shared stackTable As New Stack(Of StakIndhold)
+    Public Shared stackTableForward As New Stack(Of StakIndhold)
 
     Private Sub DataGridView1_MouseClickOpenKonflikter(ByVal col As Integer, ByVal Koordinate As Integer)
         If col > -1 Then

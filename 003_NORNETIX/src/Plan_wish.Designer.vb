@@ -872,4 +872,10 @@ Partial Class Plan_wish
         Me.PerformLayout()
 
     End Sub
+
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents SHFSaldi As System.Windows.Forms.Button
+    Friend WithEvents Fe6Button As System.Windows.Forms.Button
+    Friend WithEvents FeButton As System.Windows.Forms.Button
+    Friend WithEvents AfspButton As System.Windows.Forms.Button
 End Class

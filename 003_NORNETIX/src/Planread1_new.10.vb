@@ -364,11 +364,5 @@ Partial Public Class Planread1_new
 
     End Sub
 
-    Private Sub DataGridView1_MouseUp(sender As Object, e As DataGridViewCellMouseEventArgs) Handles _
-DataGridView1.MouseUp,
-DataGridView2.MouseUp,
-DataGridView1.CellMouseUp,
-DataGridView2.CellMouseUp
-    End Sub
 
 End Class

@@ -331,5 +331,29 @@ Partial Public Class Planread1_new
         Me.Cursor = Cursors.Default
     End Sub
 
+    Private Sub BGWorkerHelligdage_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BGWorkerHelligdage.DoWork
+        For d As Integer = 0 To 6
+            Dim Dat As String = datotodate(Datestart.Value.AddDays(d))
+            Helligdage(d, 0) = ""
+            Helligdage(d, 1) = ""
+            For h As Integer = 0 To ParameterMttKoder_Helligdage.Helligdagemax - 1
+                If InStr("," & ParameterMttKoder_Helligdage.Helligdage(h, 1) & ",", "," & Dat & ",") > 0 Then
+                    Helligdage(d, 0) = ParameterMttKoder_Helligdage.Helligdage(h, 0) & vbCrLf
+                    Helligdage(d, 1) = ParameterMttKoder_Helligdage.Helligdage(h, 2)
+                End If
+            Next
+        Next
+    End Sub
 
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+        Log_Panel.Visible = False
+    End Sub
+
+    Private Sub LogToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LogToolStripMenuItem.Click
+        Log_Panel.Visible = Not Log_Panel.Visible
+    End Sub
+
+    Private Sub SeKoder_Knap_Click(sender As Object, e As EventArgs) Handles SeKoder_Knap.Click
+        Udfyld_Datagridview2_Koder()
+    End Sub
 End Class

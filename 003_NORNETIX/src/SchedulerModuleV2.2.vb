@@ -98,7 +98,7 @@ Partial Public Module SchedulerModuleV2
                     ' Pre-schedulerede dage springes over
                     If Not s.PreScheduledDates.Contains(dayIndex) Then
                         ' Find employment period for denne dato
-                        Dim period = s.EmploymentPeriods.FirstOrDefault(Function(p) dateInt >= p.StartDateInt AndAlso dateInt <= p.EndDateInt)
+                        Dim period = s.EmploymentPeriods.FirstOrDefault(Function(p) dateInt >= p.FromDate AndAlso dateInt <= p.ToDate)
 
                         If period IsNot Nothing Then
                             ' Timemål per dag = timer pr uge ÷ 7 dage

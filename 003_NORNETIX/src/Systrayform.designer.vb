@@ -696,4 +696,38 @@ Partial Class Systrayform
 
     End Sub
 
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents Kalender As System.Windows.Forms.RichTextBox
+    Friend WithEvents Valgtrum As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents LabelDato As System.Windows.Forms.Label
+    Friend WithEvents LabelFrem As System.Windows.Forms.Label
+    Friend WithEvents KnapTilbage As System.Windows.Forms.Label
+    Friend WithEvents BotKalender As System.Windows.Forms.Button
+    Friend WithEvents SogAlle As System.Windows.Forms.CheckBox
+    Friend WithEvents Dag As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Tid As System.Windows.Forms.Label
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents DokumenterToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FlereToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Arbdgv As System.Windows.Forms.DataGridView
+    Friend WithEvents WebBrowser1 As System.Windows.Forms.WebBrowser
+    Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
+    Friend WithEvents LokalGridView As System.Windows.Forms.DataGridView
+    Friend WithEvents TimerKnapper As System.Windows.Forms.Timer
+    Friend WithEvents TimerTlf As System.Windows.Forms.Timer
+    Friend WithEvents Nextdayfront As System.Windows.Forms.Label
+    Friend WithEvents Pridayfront As System.Windows.Forms.Label
+    Friend WithEvents SpringIdag As System.Windows.Forms.Label
+    Friend WithEvents ShowWork As System.Windows.Forms.Panel
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents WebBrowser2 As System.Windows.Forms.WebBrowser
+    Friend WithEvents TimerMødetider_to_kalender As System.Windows.Forms.Timer
+    Friend WithEvents TimerNewsPopup As System.Windows.Forms.Timer
+    Friend WithEvents PictureBox3 As System.Windows.Forms.PictureBox
+    Friend WithEvents PictureBox4 As System.Windows.Forms.PictureBox
+    Friend WithEvents PictureBox2 As System.Windows.Forms.PictureBox
 End Class

@@ -447,4 +447,42 @@ Partial Public Class Systrayform
     Dim contextMenuForColumn1 = New ContextMenu()
     Private Loadknapper_busy As Boolean = False
 
+    ''' <summary>
+    ''' True while ParameterGrouddata.loadGrundData runs.
+    ''' </summary>
+    Public Shared LoadingGrunddataBusy As Boolean = False
+    ''' <summary>
+    ''' Reset by Nyheder once its news have been shown.
+    ''' </summary>
+    Public Shared sysbakke_tooltip_show As Integer = 0
+
+    ''' <summary>
+    ''' Fills the list of the department's people (navne): short ID, name and local number. Runs on
+    ''' Load and again when the department changes.
+    ''' </summary>
+    Public Sub Systray_Load() Handles MyBase.Load
+        If NavnGridview.Columns.Count = 0 Then
+            For Each k As String In {"Id1", "ID", "Navn", "Lokal"}
+                NavnGridview.Columns.Add(k, k)
+            Next
+            NavnGridview.Columns("Id1").Visible = False
+        End If
+        NavnGridview.Rows.Clear()
+        For i As Integer = 0 To maxnavne - 1
+            NavnGridview.Rows.Add(navne(i, 0), navne(i, 1), navne(i, 2), navne(i, 10))
+        Next
+    End Sub
+
+    Private Sub NavnGridview_CurrentCellChanged(sender As Object, e As EventArgs) Handles NavnGridview.CurrentCellChanged
+        NavnGridview_Udfyld()
+        getExchange()
+    End Sub
+
+    ''' <summary>
+    ''' The front, opened from the tray icon, hides once the mouse has left it.
+    ''' </summary>
+    Private Sub Systrayform_Mouse(sender As Object, e As EventArgs) Handles Me.MouseHover, Me.MouseMove, Me.MouseLeave
+        If Not Bounds.Contains(Cursor.Position) Then Hide()
+    End Sub
+
 End Class

@@ -3,7 +3,7 @@ Imports System.Drawing.Drawing2D
 ''' <summary>
 ''' Shared palette. The ReadOnly fields are set once, when the module is first used.
 ''' </summary>
-Module VagtplanColors
+Partial Module VagtplanColors
     ' ── Header ─────────────────────────────────────────────────────────────────
     Public ReadOnly HeaderBg As Color = ColorTranslator.FromHtml("#1E3248")
     Public ReadOnly HeaderText As Color = Color.White

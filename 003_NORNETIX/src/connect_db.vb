@@ -223,10 +223,10 @@ Module connect_db
     End Function
 
     ''' <summary>
-    ''' Works like SQL_conV2, with three differences: SQLParm is optional, the offline flag is read
+    ''' Works like SQL_conV2, with three differences: Ref and SQLParm are optional, the offline flag is read
     ''' with a volatile read, and the first error messages go through the first open form.
     ''' </summary>
-    Function SQL_con(sqls As String, name As String, Ref As String, Optional SQLParm() As SqlParameter = Nothing, Optional Commandbuilder As Boolean = False, Optional StopAtError As Boolean = True, Optional anotherConn As String = "", Optional Inst As String = "") As Object
+    Function SQL_con(sqls As String, name As String, Optional Ref As String = "", Optional SQLParm() As SqlParameter = Nothing, Optional Commandbuilder As Boolean = False, Optional StopAtError As Boolean = True, Optional anotherConn As String = "", Optional Inst As String = "") As Object
         If Inst = "" Then Inst = ParameterGrouddata.Inst
         ' This exact query text is answered with Nothing and never reaches the database.
         If sqls <> "Select * from Ugeplan where Dato > 20201006 and Dato = 20251006 and Lnogle = 'TestKopi0001'" Then
@@ -354,7 +354,7 @@ Module connect_db
                                 If Application.OpenForms.Count > 0 Then
                                     ' Invoke runs these message boxes on the thread that owns the
                                     ' first open form and waits until they are closed.
-                                    Application.OpenForms(0).Invoke(New DE(Sub()
+                                    Application.OpenForms(0).Invoke(New VoidDelegate(Sub()
                                                                                MsgBox("Kan ikke kontakte database")
                                                                                If Plan_funk.Logon_user IsNot Nothing AndAlso Plan_funk.Logon_user.Navn.ToString.ToLower.IndexOf("admin") = 0 Then MsgBox(Brw)
                                                                            End Sub))
@@ -794,7 +794,7 @@ Module connect_db
     ''' Works like SQL_commandV2, with one difference in routing: " WeekNorm " (with spaces) also
     ''' goes to the user-code database, and INSERT INTO the plustime tables does not.
     ''' </summary>
-    Function SQL_command(sql As String, Ref As String, Optional SQLParm() As SqlParameter = Nothing, Optional StopAtError As Boolean = True, Optional anotherConn As String = "") As Object
+    Function SQL_command(sql As String, Optional Ref As String = "", Optional SQLParm() As SqlParameter = Nothing, Optional StopAtError As Boolean = True, Optional anotherConn As String = "") As Object
         Dim er As String = ""
         Dim Resultat As Integer = 0
         ' Work-rule statements are recognized by substring in any letter case. Any text containing

@@ -3,7 +3,6 @@ Imports NORNETIX.SchedulerModuleV2
 Partial Public Class opsatning
     Inherits System.Windows.Forms.Form
 
-    Public Property Plannr As Integer
 
     Public Sub LoadUgeplanKoder()
         Try

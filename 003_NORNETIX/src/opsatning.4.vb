@@ -1,7 +1,6 @@
 Partial Public Class opsatning
     Inherits System.Windows.Forms.Form
 
-    Public Property Plannr As Integer
 
     Private Sub SaveVagterToDatabase()
         Try
@@ -196,6 +195,71 @@ Partial Public Class opsatning
     Private Shared Function QuoteSqlText(value As String) As String
         If value Is Nothing Then Return ""
         Return value.Replace("'", "''")
+    End Function
+
+    ''' <summary>
+    ''' The list columns of Plan_Autoroaster_Vagter: values split by ",", day groups split by "|"
+    ''' (e.g. "0,1,2|5,6"), competency requirements as "CompetencyId:RequiredCount:Level" split by
+    ''' "|". Nothing is written as "" and read back as Nothing.
+    ''' </summary>
+    Private Shared Function StringArrayToString(arr As String()) As String
+        Return If(arr Is Nothing, "", String.Join(",", arr))
+    End Function
+
+    Private Shared Function IntArrayToString(arr As Integer()) As String
+        Return If(arr Is Nothing, "", String.Join(",", arr))
+    End Function
+
+    Private Shared Function DayGroupsToString(groups As Integer()()) As String
+        Return If(groups Is Nothing, "", String.Join("|", groups.Select(Function(g) String.Join(",", g))))
+    End Function
+
+    Private Shared Function CompetencyLevelRequirementsToString(reqs As List(Of SchedulerModuleV2.CompetencyLevelRequirement)) As String
+        Return If(reqs Is Nothing, "", String.Join("|", reqs.Select(Function(r) $"{r.CompetencyId}:{r.RequiredCount}:{r.Level}")))
+    End Function
+
+    Private Shared Function StringToIntArray(value As String) As Integer()
+        Return If(value = "", Nothing, value.Split(","c).Select(Function(x) CInt(x)).ToArray())
+    End Function
+
+    ''' <summary>
+    ''' Reads the plan's shifts back from Plan_Autoroaster_Vagter in SortOrder, the reverse of
+    ''' SaveVagterToDatabase. An empty list when the plan has none.
+    ''' </summary>
+    Friend Shared Function ReadVagterFromDatabase(plannr As Integer) As List(Of SchedulerModuleV2.FunctionSpec)
+        Dim result As New List(Of SchedulerModuleV2.FunctionSpec)
+        Dim parms() As SqlClient.SqlParameter = {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Aplan", plannr)}
+        Dim ds As DataSet = connect_db.SQL_conV2("SELECT * FROM Plan_Autoroaster_Vagter WHERE Lnogle = @Lnogle AND Aplan = @Aplan ORDER BY SortOrder", "Vagter", "Henter vagter", parms, False, True, "", "")
+        If ds Is Nothing Then Return result
+        For Each row As DataRow In ds.Tables("Vagter").Rows
+            result.Add(New SchedulerModuleV2.FunctionSpec With {
+                .ID = row("VagtID").ToString(), .Name = row("Name").ToString(),
+                .FunktionId = row("FunktionId").ToString(), .UgeplanKodeId = row("UgeplanKodeId").ToString(),
+                .SammeKodeAlleDage = CBool(row("SammeKodeAlleDage")),
+                .UgeplanKodeIds = If(row("UgeplanKodeIds").ToString() = "", Nothing, row("UgeplanKodeIds").ToString().Split(","c)),
+                .GetCountsperWeekFromUA = CBool(row("GetCountsperWeekFromUA")),
+                .Color = Color.FromArgb(CInt(row("ColorARGB"))), .Activ = CBool(row("Activ")),
+                .MinCountsPerWeekday = StringToIntArray(row("MinCountsPerWeekday").ToString()),
+                .MaxCountsPerWeekday = StringToIntArray(row("MaxCountsPerWeekday").ToString()),
+                .PairShift = CBool(row("PairShift")),
+                .StartTime = TimeSpan.Parse(row("StartTime").ToString()), .EndTime = TimeSpan.Parse(row("EndTime").ToString()),
+                .RequiresNextDayOff = CBool(row("RequiresNextDayOff")),
+                .RequireBFFriBefore = CBool(row("RequireBFFriBefore")), .RequireBFMonAfter = CBool(row("RequireBFMonAfter")),
+                .DayGroups = If(row("DayGroups").ToString() = "", Nothing, row("DayGroups").ToString().Split("|"c).Select(Function(g) StringToIntArray(g)).ToArray()),
+                .SortOrder = CInt(row("SortOrder")), .BalanceDay = CBool(row("BalanceDay")),
+                .CompetencyLevelRequirements = row("CompetencyLevelRequirements").ToString().Split({"|"c}, StringSplitOptions.RemoveEmptyEntries).
+                    Select(Function(r) r.Split(":"c)).Select(Function(x) New SchedulerModuleV2.CompetencyLevelRequirement(x(0), CInt(x(1)), CInt(x(2)))).ToList(),
+                .AllowCompetencyFallback = CBool(row("AllowCompetencyFallback")), .HeavyDuty = CBool(row("HeavyDuty"))})
+        Next
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' Loads the plan's saved shifts into Vagter; False when the plan has none saved yet.
+    ''' </summary>
+    Private Function LoadVagterFromDatabase() As Boolean
+        Vagter = ReadVagterFromDatabase(Plannr)
+        Return Vagter.Count > 0
     End Function
 
     Private Function LoadProfilerFromDatabase() As Boolean

@@ -3,7 +3,6 @@ Imports NORNETIX.SchedulerModuleV2
 Partial Public Class opsatning
     Inherits System.Windows.Forms.Form
 
-    Public Property Plannr As Integer
 
     Private Sub LoadKompetenceNiveauToListBox()
         If ListBox_Vagter.SelectedIndex >= 0 AndAlso ListBox_Vagter.SelectedItem IsNot Nothing Then

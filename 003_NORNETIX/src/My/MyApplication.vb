@@ -3,7 +3,11 @@ Namespace My
 
 
         Private Sub MyApplication_Startup(sender As Object, e As ApplicationServices.StartupEventArgs) Handles Me.Startup
-
+            ' Started by the browser with a Keycloak sign-in reply: it goes to the running program.
+            If e.CommandLine.Count > 0 AndAlso Keycloak.ProtocolHandler.IsCallbackUri(e.CommandLine(0)) Then
+                Keycloak.OAuthPipeClient.TrySendCallback(e.CommandLine(0))
+                e.Cancel = True
+            End If
         End Sub
 
         Private Sub MyApplication_StartupNextInstance(sender As Object, e As ApplicationServices.StartupNextInstanceEventArgs) Handles Me.StartupNextInstance
