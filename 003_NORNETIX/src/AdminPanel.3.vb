@@ -162,7 +162,7 @@ Partial Public Class AdminPanel
         End If
 
     End Sub
-    Private Sub GemProperty_Click(sender As Object, e As EventArgs)
+    Private Sub GemProperty_Click(sender As Object, e As EventArgs) Handles GemProperty.Click
         ' Double quotes are removed before the checks below, and the cleaned name is what gets
         ' saved.
         PropertyGrid1.SelectedObject.Navn = PropertyGrid1.SelectedObject.Navn.ToString.Replace("""", "")

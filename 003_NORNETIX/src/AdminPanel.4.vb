@@ -268,7 +268,7 @@ Partial Public Class AdminPanel
     ''' Adds the selected pick-list user to the supervisor grid unless their UserID is already
     ''' listed. x starts at 0 as an Integer default.
     ''' </summary>
-    Private Sub NybrugerAdgangknap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub NybrugerAdgangknap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NybrugerAdgangknap.Click
         If AlleAdgangDGV.CurrentRow Is Nothing Then
             Exit Sub
         End If
@@ -297,7 +297,7 @@ Partial Public Class AdminPanel
             End If
         Next
     End Sub
-    Private Sub Nybrugerlonknap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Nybrugerlonknap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Nybrugerlonknap.Click
         If AlleLonGodgend.CurrentRow Is Nothing Then
             Exit Sub
         End If
@@ -323,7 +323,7 @@ Partial Public Class AdminPanel
         Next
     End Sub
 
-    Private Sub NyInfoModulknap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub NyInfoModulknap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NyInfoModulknap.Click
         If DGVInfomodulAll.CurrentRow Is Nothing Then
             Exit Sub
         End If
@@ -353,7 +353,7 @@ Partial Public Class AdminPanel
     ''' This is a case-insensitive substring filter on "Navn (id)". InStr returns 1 for an empty
     ''' search text, so clearing the box shows every row again.
     ''' </summary>
-    Private Sub TextBox2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox2.TextChanged
         For i As Integer = 0 To AlleAdgangDGV.Rows.Count - 1
             If InStr(AlleAdgangDGV.Rows(i).Cells("Navn").Value.ToString.ToLower, TextBox2.Text.ToLower) > 0 Then
                 AlleAdgangDGV.Rows(i).Visible = True
@@ -363,7 +363,7 @@ Partial Public Class AdminPanel
         Next
     End Sub
 
-    Private Sub TextBox3_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox3_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
         For i As Integer = 0 To AlleLonGodgend.Rows.Count - 1
             If InStr(AlleLonGodgend.Rows(i).Cells("Navn").Value.ToString.ToLower, TextBox3.Text.ToLower) > 0 Then
                 AlleLonGodgend.Rows(i).Visible = True
@@ -373,7 +373,7 @@ Partial Public Class AdminPanel
         Next
     End Sub
 
-    Private Sub SogInfo_TextChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub SogInfo_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles SogInfo.TextChanged
         For i As Integer = 0 To DGVInfomodulAll.Rows.Count - 1
             If InStr(DGVInfomodulAll.Rows(i).Cells("Navn").Value.ToString.ToLower, SogInfo.Text.ToLower) > 0 Then
                 DGVInfomodulAll.Rows(i).Visible = True

@@ -5,7 +5,7 @@ Partial Public Class AdminPanel
     ''' Column 4 offers edit rights for each plan listed in DataGridView2. Column 5 offers the
     ''' single admin role.
     ''' </summary>
-    Private Sub AdgangDGV_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub AdgangDGV_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles AdgangDGV.CellMouseDown
 
         If e.Button = Windows.Forms.MouseButtons.Right AndAlso e.RowIndex > -1 AndAlso e.ColumnIndex = 4 Then
             ' Moving the current cell to the clicked row lets the code below read that row through
@@ -86,7 +86,7 @@ Partial Public Class AdminPanel
 
     End Sub
 
-    Private Sub LonGodkend_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub LonGodkend_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles LonGodkend.CellMouseDown
 
         If e.Button = Windows.Forms.MouseButtons.Right AndAlso e.RowIndex > -1 AndAlso e.ColumnIndex = 3 Then
             Longodkend.CurrentCell = Longodkend.Rows(e.RowIndex).Cells("Navn")
@@ -181,7 +181,7 @@ Partial Public Class AdminPanel
         End If
 
     End Sub
-    Private Sub DGVInfomodul_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub DGVInfomodul_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DGVInfomodul.CellMouseDown
 
         If e.Button = Windows.Forms.MouseButtons.Right AndAlso e.RowIndex > -1 AndAlso e.ColumnIndex = 3 Then
             DGVInfomodul.CurrentCell = DGVInfomodul.Rows(e.RowIndex).Cells("Navn")

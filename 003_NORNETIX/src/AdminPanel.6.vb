@@ -123,14 +123,14 @@ Partial Public Class AdminPanel
         InstBox.Text = Inst1
     End Sub
 
-    Private Sub TextBox4_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TextBox4_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles TextBox4.KeyDown
         ' Enter in the search box runs the same handler as Button5.
         If e.KeyValue = Keys.Enter Then
             Button5.PerformClick()
         End If
     End Sub
 
-    Private Sub Button6_Click(sender As Object, e As EventArgs)
+    Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
         ServicePointManager.SecurityProtocol = CType(3072, SecurityProtocolType)
 
         Dim client As WebClient = New WebClient()
@@ -203,7 +203,7 @@ Partial Public Class AdminPanel
 
     End Sub
 
-    Private Sub Button7_Click(sender As Object, e As EventArgs)
+    Private Sub Button7_Click(sender As Object, e As EventArgs) Handles Button7.Click
 
         ' The start must not be after the end, and must be no earlier than one month and two days
         ' before it. For example, an end of 15 March allows a start from 13 February.
@@ -263,7 +263,7 @@ Partial Public Class AdminPanel
 
     End Sub
 
-    Private Sub PerformanceButton_Click(sender As Object, e As EventArgs)
+    Private Sub PerformanceButton_Click(sender As Object, e As EventArgs) Handles PerformanceButton.Click
 
         ' This uses the same one-month-and-two-days limit as the report export.
         If PerformanceDateStart.Value <= PerformanceDateEnd.Value AndAlso PerformanceDateStart.Value >= PerformanceDateEnd.Value.AddMonths(-1).AddDays(-2) Then
@@ -309,7 +309,7 @@ Partial Public Class AdminPanel
     End Sub
 
 
-    Private Sub DataGridView5_CellContentClick(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub DataGridView5_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView5.CellContentClick
         If e.ColumnIndex = 7 Then
 
             Panel1.Visible = True
@@ -325,7 +325,7 @@ Partial Public Class AdminPanel
         End If
     End Sub
 
-    Private Sub Button9_Click(sender As Object, e As EventArgs)
+    Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click
 
         If DateTimePickerAnsatFra.Value > DateTimePickerAnsatTil.Value Then
             MsgBox("'Ansat fra' kan ikke være senere end 'Ansat til'")
@@ -439,7 +439,7 @@ Partial Public Class AdminPanel
     ''' <summary>
     ''' This releases the lock without saving.
     ''' </summary>
-    Private Sub Button10_Click(sender As Object, e As EventArgs)
+    Private Sub Button10_Click(sender As Object, e As EventArgs) Handles Button10.Click
         UnLockPersonupdate()
     End Sub
 End Class

@@ -337,7 +337,7 @@ Partial Public Class AutoStart
         Next specIdx
     End Sub
 
-    Private Sub AutoStart_Resize()
+    Private Sub AutoStart_Resize() Handles Me.Resize
         Dim neededHeight As Integer = 100
         If DGVOptal.Rows.Count > 0 Then
             ' Fits all needs rows without a vertical scrollbar. For example, 4 rows of 22 px, a 30
@@ -738,7 +738,7 @@ Partial Public Class AutoStart
         Next
     End Sub
 
-    Private Sub AutoStart_Load(sender As Object, e As EventArgs)
+    Private Sub AutoStart_Load(sender As Object, e As EventArgs) Handles Me.Load
         ' Runs again after StyleControls because _pillSavedSchedules is only created there, and
         ' the first pass had nothing to align.
         AutoStart_Resize()

@@ -187,7 +187,7 @@ Partial Public Class AutoStart
     End Sub
 
     ' Advar før lukning hvis planen har ikke-gemte ændringer
-    Private Sub AutoStart_FormClosing(sender As Object, e As FormClosingEventArgs)
+    Private Sub AutoStart_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Only a plan changed by a swap asks here. Answering No cancels the close; Yes closes and
         ' the current distribution is lost.
         If _planIsDirty AndAlso MessageBox.Show("Der er en plan som ikke er overført eller gemt." & vbCrLf & "Hvis du lukker vinduet, mister du den nuværende fordeling." & vbCrLf & vbCrLf & "Vil du lukke alligevel?",

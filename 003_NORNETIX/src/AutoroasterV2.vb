@@ -208,16 +208,16 @@ Public Class AutoroasterV2
         End If
 
         ' --- STEP 9: Schedule all vagter ---
-        WriteToLogFile("")
-        WriteToLogFile("╔══════════════════════════════════════════════════════════════╗")
-        WriteToLogFile("║  AutoroasterV2: FØR ScheduleAll kald                         ║")
-        WriteToLogFile("╚══════════════════════════════════════════════════════════════╝")
-        WriteToLogFile($"Staff: {staff.Count}, Specs: {specs.Count}, Weeks: {Weeks}, FromDate: {FromDate}")
+        SchedulerModuleV2.WriteToLogFile("")
+        SchedulerModuleV2.WriteToLogFile("╔══════════════════════════════════════════════════════════════╗")
+        SchedulerModuleV2.WriteToLogFile("║  AutoroasterV2: FØR ScheduleAll kald                         ║")
+        SchedulerModuleV2.WriteToLogFile("╚══════════════════════════════════════════════════════════════╝")
+        SchedulerModuleV2.WriteToLogFile($"Staff: {staff.Count}, Specs: {specs.Count}, Weeks: {Weeks}, FromDate: {FromDate}")
         ScheduleAll(staff, specs, rules, Weeks, FromDate)
-        WriteToLogFile("")
-        WriteToLogFile("╔══════════════════════════════════════════════════════════════╗")
-        WriteToLogFile("║  AutoroasterV2: EFTER ScheduleAll kald                       ║")
-        WriteToLogFile("╚══════════════════════════════════════════════════════════════╝")
+        SchedulerModuleV2.WriteToLogFile("")
+        SchedulerModuleV2.WriteToLogFile("╔══════════════════════════════════════════════════════════════╗")
+        SchedulerModuleV2.WriteToLogFile("║  AutoroasterV2: EFTER ScheduleAll kald                       ║")
+        SchedulerModuleV2.WriteToLogFile("╚══════════════════════════════════════════════════════════════╝")
 
         ' --- STEP 10: Display results ---
         AutoStart.currentStaff = staff
@@ -369,10 +369,10 @@ Public Class AutoroasterV2
 
             ' Byg Hashset med ID'er og tilføj alle sorterede ID'er
             Dim sortedRowIds As New HashSet(Of String)
-            For Each data In sortedRowsData
-                If Not data.isForsterOverskrift Then
-                    sortedRowIds.Add(data.displayText)
-                    Console.WriteLine($"[CUSTOM SORT DEBUG] Sorted ID added: '{data.displayText}'")
+            For Each rowData In sortedRowsData
+                If Not rowData.isForsterOverskrift Then
+                    sortedRowIds.Add(rowData.displayText)
+                    Console.WriteLine($"[CUSTOM SORT DEBUG] Sorted ID added: '{rowData.displayText}'")
                 End If
             Next
             ' Byg remainingIds: medarbejdere der IKKE fik sorterede rækkefølger

@@ -555,6 +555,57 @@ Public Class CodeToFromDB
 
     End Function
 
+    ''' <summary>
+    ''' The codes of the users in Id1s for NumberOfDays days from Dat. Per day, (d, 0) holds one
+    ''' "[Id1]|codes," entry for each user with codes after a leading comma, as Ugeplan.Koder_I_Nornetix
+    ''' does, (d, 1) the date and (d, 2) "[Id1]" for each user whose codes are sent to the wage system.
+    ''' An item of Id1s may hold one id or several, as "12", "[12]" or "[12][34]".
+    ''' </summary>
+    Public Shared Function GetUserCodeFromDB(NumberOfDays As Integer, Id1s() As String, Dat As Integer, Optional ReadFromClosedTable As Boolean = False, Optional WishPlan As Boolean = False) As String(,)
+        Return GetUserCodeFromDBV2(NumberOfDays, Id1s, Dat, ReadFromClosedTable, WishPlan, False)
+    End Function
+
+    ''' <summary>
+    ''' As GetUserCodeFromDB. With OnlyEmployed, a code on a day outside the user's employment under
+    ''' that service number is left out (new rule engine).
+    ''' </summary>
+    Public Shared Function GetUserCodeFromDBV2(NumberOfDays As Integer, Id1s() As String, Dat As Integer, ReadFromClosedTable As Boolean, WishPlan As Boolean, OnlyEmployed As Boolean) As String(,)
+        Dim returnarray(NumberOfDays - 1, 2) As String
+        For i1 = 0 To NumberOfDays - 1
+            returnarray(i1, 0) = ","
+            returnarray(i1, 1) = datotodate(datetodato(Dat).AddDays(i1))
+            returnarray(i1, 2) = ""
+        Next
+        Dim Suffix As String = If(WishPlan, "Wish", "")
+        For Each Id1 In String.Join("-", Id1s).Split({"["c, "]"c, "-"c, "|"c, ","c}, StringSplitOptions.RemoveEmptyEntries).Distinct().Where(Function(x) IsNumeric(x))
+            Dim One_user As New SingleUser
+            All_Users.GetSingelUserFromId1(One_user, Id1)
+            Dim Codes(NumberOfDays - 1, 2) As String
+            If One_user.CPRSTR <> "" AndAlso One_user.CPRSTR <> "b3a924cdc16c6859" Then
+                Codes = GetUserCodeFromDBFromTjnr(NumberOfDays, One_user.CPRSTR, One_user.Tjnr, Dat, ParameterGrouddata.TopInst, One_user.Inst, One_user.AfsCode, WishPlan, If(OnlyEmployed, One_user.PlanAnsatSDSameCPRSTR, ""))
+            Else
+                ' Without CPRSTR the codes are kept under UserID and Lnogle, as SaveCodeToUserCodeDBV2 writes them.
+                Dim Lnogle1 As String = ParameterGrouddata.Lokalnogle
+                If One_user.FromDepLnogle <> "" Then Lnogle1 = One_user.FromDepLnogle.Split("/")(0)
+                Dim ds As DataSet = connect_db.SQL_con("SELECT * FROM User_Codes" & Suffix & " where UserID = @UserID and Lnogle = @Lnogle and MondayDate >= @Fra and MondayDate < @Til and Del = '0'", "User_Codes", "GetUserCodeFromDB",
+                    {New SqlClient.SqlParameter("@UserID", CInt(Id1)), New SqlClient.SqlParameter("@Lnogle", Lnogle1), New SqlClient.SqlParameter("@Fra", CInt(datotodate(FindFirstDateInWeek(datetodato(Dat))))), New SqlClient.SqlParameter("@Til", CInt(datotodate(datetodato(Dat).AddDays(NumberOfDays))))})
+                For i1 = 0 To NumberOfDays - 1
+                    Dim ReadDat As Date = datetodato(Dat).AddDays(i1)
+                    Dim DayInWeek As Integer = If(ReadDat.DayOfWeek = DayOfWeek.Sunday, 7, ReadDat.DayOfWeek)
+                    For Each row1 As DataRow In ds.Tables(0).Select("MondayDate = " & datotodate(FindFirstDateInWeek(ReadDat)))
+                        Codes(i1, 0) = row1("Day" & DayInWeek & "Nornetix").ToString
+                        If Not WishPlan AndAlso row1("Day" & DayInWeek & "Lonsystem").ToString <> "" Then Codes(i1, 2) = "SentToLoen"
+                    Next
+                Next
+            End If
+            For i1 = 0 To NumberOfDays - 1
+                If Codes(i1, 0) <> "" AndAlso Codes(i1, 0) <> "," Then returnarray(i1, 0) &= "[" & Id1 & "]|" & Codes(i1, 0) & ","
+                If Codes(i1, 2) = "SentToLoen" Then returnarray(i1, 2) &= "[" & Id1 & "]"
+            Next
+        Next
+        Return returnarray
+    End Function
+
     Private Shared Function SendRequest(uri As Uri, jsonDataBytes As Byte(), contentType As String, method As String) As String
 
         System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12

@@ -143,6 +143,30 @@ Module MTTKoder_indsat_Funk
 
 
     ''' <summary>
+    ''' Fills Page.DGVkoder with the codes of the salary system that covers Dat: Kode, Forklaring and
+    ''' Til_Fra, which is "1" or "2" for a code that takes times (read by Tjek_Til_Fra_READONLY). The
+    ''' user, plan and Tegn are not used here.
+    ''' </summary>
+    Public Sub Opret_DGVKoder(Page As Object, UserId1 As Integer, Dat As Integer, Plannr As Integer, Optional Tegn As String = "")
+        Dim LoenSys As String = ""
+        For Each LoenDel In ParameterGrouddata.LoenSystem.Split(";"c).Select(Function(s) s.Split(","c)).Where(Function(d) d.Length > 2)
+            If Dat >= CDbl(LoenDel(1)) AndAlso Dat <= CDbl(LoenDel(2)) Then
+                LoenSys = LoenDel(0)
+                Exit For
+            End If
+        Next
+        Page.DGVkoder.Columns.Clear()
+        Page.DGVkoder.Rows.Clear()
+        For Each k As String In {"Kode", "Forklaring", "Til_Fra"}
+            Page.DGVkoder.Columns.Add(k, k)
+        Next
+        Page.DGVkoder.Columns("Til_Fra").Visible = False
+        For KodeNr = 0 To ParameterMttKoder_Helligdage.maxMTTKoder - 1
+            If ParameterMttKoder_Helligdage.MTTKoder(KodeNr, 10) = LoenSys Then Page.DGVkoder.Rows.Add(ParameterMttKoder_Helligdage.MTTKoder(KodeNr, 1), ParameterMttKoder_Helligdage.MTTKoder(KodeNr, 2), ParameterMttKoder_Helligdage.MTTKoder(KodeNr, 5))
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Shows Til and Fra of row Y1 white when row Y has Til_Fra "1" or "2", and light grey
     ''' otherwise. Y = -1 leaves the colours unchanged.
     ''' </summary>

@@ -29,7 +29,7 @@ Class MaxWorkHoursValidator
             ' Limits based on overenskomst
             Dim maxWorkHoursMinutes As Integer = context.Overenskomst.MAAT
             Dim maxWorkHoursMinutesEkstra As Double = context.Overenskomst.MAAT_Ekstra
-            Dim maxWorkHoursMinutesVidenekstra As Integer = context.Overenskomst.MAAT_EkstraV2
+            Dim maxWorkHoursMinutesVidenekstra As Integer = context.Overenskomst.MAAT_Ekstra
 
             ' The larger of MAAT and MAAT_Ekstra becomes the limit, in minutes.
             If maxWorkHoursMinutesEkstra > maxWorkHoursMinutes Then

@@ -14,7 +14,7 @@ Imports Independentsoft.Exchange
 Partial Public Class Nyheder
     Inherits Form
 
-    Private Sub ListViewFiler_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ListViewFiler_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListViewFiler.SelectedIndexChanged
         ' sender is late-bound, and this one handler serves two list views told apart by Name.
         If sender.name = "ListViewFiler" Then
             Dim Folder As New System.IO.DirectoryInfo(Encrypted_vedhaftninger_placering)
@@ -122,7 +122,7 @@ Partial Public Class Nyheder
             End Try
         End If
     End Sub
-    Private Sub DGVFiler_CellContentClick(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub DGVFiler_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DGVFiler.CellContentClick
         ' Parsed as (ColumnIndex = 3) = True. Column 3 is the delete column.
         If e.ColumnIndex = 3 = True Then
             If DGVFiler.Rows(e.RowIndex).Cells("Lokal").Value.ToString = "Ja" Then
@@ -174,7 +174,7 @@ Partial Public Class Nyheder
         End If
 
     End Sub
-    Private Sub Filtextbox_TextChanged(sender As Object, e As EventArgs)
+    Private Sub Filtextbox_TextChanged(sender As Object, e As EventArgs) Handles Filtextbox.TextChanged
         If Filtextbox.Text <> "" Then
             Uploadfil.BackColor = Color.LimeGreen
         Else
@@ -236,11 +236,11 @@ Partial Public Class Nyheder
             End If
         End Try
     End Sub
-    Private Sub ArbejdsplanerOversigtToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub ArbejdsplanerOversigtToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ArbejdsplanerOversigtToolStripMenuItem.Click
         Planer_flere.Show()
         Planer_flere.BringToFront()
     End Sub
-    Private Sub EmailTreeview_AfterSelect(sender As Object, e As TreeViewEventArgs)
+    Private Sub EmailTreeview_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles EmailTreeview.AfterSelect
         ' Selecting nodes during a drag must not reload the mail list.
         If dragDrop_aktive = False Then
             WebBrowser1.DocumentText = ""

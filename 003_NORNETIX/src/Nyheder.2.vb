@@ -10,7 +10,7 @@ Partial Public Class Nyheder
     ''' Builds every plan menu, the news plan list and the department phone buttons once after
     ''' login, then starts Timer1.
     ''' </summary>
-    Private Sub LoadTimer_Tick(sender As Object, e As EventArgs)
+    Private Sub LoadTimer_Tick(sender As Object, e As EventArgs) Handles LoadTimer.Tick
 
         If Logon_user Is Nothing Then Exit Sub
         ' A tick already queued after the timer was disabled must not build the menus a second

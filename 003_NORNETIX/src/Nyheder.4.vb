@@ -34,7 +34,7 @@ Partial Public Class Nyheder
     End Sub
     '// LasEmailKnap (Email) 
 
-    Private Sub UlastEmail_Click(sender As Object, e As EventArgs)
+    Private Sub UlastEmail_Click(sender As Object, e As EventArgs) Handles UlastEmail.Click
         EmailTreeview.Nodes.Clear()
         WebBrowser1.DocumentText = ""
         SvarbeskedPanel.Visible = False
@@ -73,7 +73,7 @@ Partial Public Class Nyheder
         End If
     End Sub
     '// LasEgenKnap (Lasteget)
-    Private Sub LasEgenKnap_Click(sender As Object, e As EventArgs)
+    Private Sub LasEgenKnap_Click(sender As Object, e As EventArgs) Handles LasEgenKnap.Click
         Back_Panel.Location = New Point(LasEgenKnap.Left - 2, LasEgenKnap.Top - 2)
         HentPanel.Visible = False
         Cursor = Cursors.WaitCursor
@@ -256,7 +256,7 @@ Partial Public Class Nyheder
         Cursor = Cursors.Default
     End Sub
 
-    Private Sub SeEgneIndlag_Click(sender As Object, e As EventArgs)
+    Private Sub SeEgneIndlag_Click(sender As Object, e As EventArgs) Handles SeEgneIndlag.Click
         Cursor = Cursors.WaitCursor
         EmailDGV.DataSource = Nothing
         Tab.Tag = ""

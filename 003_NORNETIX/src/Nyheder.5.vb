@@ -408,11 +408,11 @@ Partial Public Class Nyheder
 
     End Sub
 
-    Private Sub Logud_Click()
+    Private Sub Logud_Click() Handles Logud.Click
         Me.Close()
     End Sub
 
-    Private Sub Nyheder_FormClosing(sender As Object, e As FormClosingEventArgs)
+    Private Sub Nyheder_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         LoginMetodeAD = ""
         ' Both timers stop before EmailDGV is disposed, so no later tick reaches the disposed
         ' grid.

@@ -5,7 +5,7 @@ Partial Public Class Nyheder
 
     Public Shared Id1nyhed As Integer
 
-    Private Sub opdatere_Click(sender As Object, e As EventArgs)
+    Private Sub opdatere_Click(sender As Object, e As EventArgs) Handles opdatere.Click
 
         Dim Messbox As String
         ' The expiry counts as unset when it falls on today's date, so the earliest accepted
@@ -291,7 +291,7 @@ Partial Public Class Nyheder
     ''' <summary>
     ''' The category filter is hidden while searching all categories.
     ''' </summary>
-    Private Sub Sogalle_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub Sogalle_CheckedChanged(sender As Object, e As EventArgs) Handles Sogalle.CheckedChanged
         If Sogalle.Checked = True Then
             Me.Sogrum.Visible = False
         Else

@@ -9,7 +9,7 @@ Partial Public Class Nyheder
     ''' unticking gives "-12-" again. Appending only keeps the format if the stored value already
     ''' ends with "-".
     ''' </summary>
-    Private Sub Foretruknebox_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub Foretruknebox_CheckedChanged(sender As Object, e As EventArgs) Handles Foretruknebox.CheckedChanged
         ' Setting Checked raises this handler again, and this same test makes that second call
         ' exit as well.
         If EmailDGV.Rows.Count = 0 Or EmailDGV.CurrentRow Is Nothing Then
@@ -137,17 +137,17 @@ Partial Public Class Nyheder
         webbrowserbusy = 0
 
     End Sub
-    Private Sub Tlf_Click(sender As Object, e As EventArgs)
+    Private Sub Tlf_Click(sender As Object, e As EventArgs) Handles Tlf.Click
 
         ' An open window is closed first, so Show always opens it anew.
-        If Telefon.Created Then
-            Telefon.Close()
+        If Telefonreadonlytxt.Created Then
+            Telefonreadonlytxt.Close()
         End If
-        Telefon.Show()
+        Telefonreadonlytxt.Show()
 
     End Sub
 
-    Private Sub Printer_Click(sender As Object, e As EventArgs)
+    Private Sub Printer_Click(sender As Object, e As EventArgs) Handles Printer.Click
 
         ' Printing needs document text, and an empty page only shows a message.
         If Not WebBrowser1.DocumentText = "" Then
@@ -164,7 +164,7 @@ Partial Public Class Nyheder
 
     End Sub
 
-    Private Sub RumBox_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub RumBox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles RumBox.SelectedIndexChanged
 
         a1b1.Enabled = False
         a1b2.Enabled = False
@@ -251,7 +251,7 @@ Partial Public Class Nyheder
     ''' Every call sets all sixteen group boxes from their department boxes, so a group box ticked
     ''' by hand is overwritten by its department's state.
     ''' </summary>
-    Private Sub Afd1_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub Afd1_CheckedChanged(sender As Object, e As EventArgs) Handles Afd1.CheckedChanged
         Dim chk As Boolean
         If Afd1.Checked = True Then chk = True Else chk = False
         a1b1.Checked = chk
@@ -285,7 +285,7 @@ Partial Public Class Nyheder
     ''' combo indexes at 0, so Afd 3 selects index 2. An out-of-range value is dropped by the empty
     ''' Catch.
     ''' </summary>
-    Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         TextBox1.Text = Logon_user.Bet
         TextBox2.Text = Logon_user.Afd
         TextBox3.Text = "Ej læste"
@@ -313,7 +313,7 @@ Partial Public Class Nyheder
 
     End Sub
 
-    Private Sub EgneDataToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub EgneDataToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EgneDataToolStripMenuItem.Click
 
         Dim objForm As New egnedata
         objForm.ShowDialog(Me)
@@ -359,14 +359,14 @@ Partial Public Class Nyheder
 
     End Sub
 
-    Private Sub Undervisning_Click(sender As Object, e As EventArgs)
+    Private Sub Undervisning_Click(sender As Object, e As EventArgs) Handles Undervisning.Click
 
         If PlanPersonlig.Created Then PlanPersonlig.Close()
         PlanPersonlig.Show()
 
     End Sub
 
-    Private Sub LinksToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub LinksToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LinksToolStripMenuItem.Click
         If Link.Created Then
             If ParameterGrouddata.Dokument_Version = "1" Then
                 Dokumenter.Close()
@@ -386,7 +386,7 @@ Partial Public Class Nyheder
 
     End Sub
 
-    Private Sub VagtsedlerToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub VagtsedlerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles VagtsedlerToolStripMenuItem.Click
 
         ' Both deviation forms are closed and their tags cleared so that an earlier tag is not
         ' reused. Only AfvigerV2 is opened.
@@ -403,7 +403,7 @@ Partial Public Class Nyheder
 
     End Sub
 
-    Private Sub UndervisningToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub UndervisningToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles UndervisningToolStripMenuItem.Click
 
         If PlanPersonlig.Created Then PlanPersonlig.Close()
         PlanPersonlig.Show()
@@ -426,12 +426,12 @@ Partial Public Class Nyheder
     ''' Resets the idle count. Typing in the heading or text calls this through PerformClick, which
     ''' raises Click only while the button is visible and enabled.
     ''' </summary>
-    Private Sub Timeroutbutton_Click(sender As Object, e As EventArgs)
+    Private Sub Timeroutbutton_Click(sender As Object, e As EventArgs) Handles Timeroutbutton.Click
         tim = 0
 
     End Sub
 
-    Private Sub Overskrift_TextChanged(sender As Object, e As EventArgs)
+    Private Sub Overskrift_TextChanged(sender As Object, e As EventArgs) Handles Overskrift.TextChanged
         Timeroutbutton.PerformClick()
 
     End Sub
@@ -467,7 +467,7 @@ Partial Public Class Nyheder
 
     End Sub
 
-    Private Sub VagterTilSalgToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub VagterTilSalgToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles VagterTilSalgToolStripMenuItem.Click
 
         If Vagtsalg.Created Then Vagtsalg.Close()
         Vagtsalg.Tag = ""
@@ -480,7 +480,35 @@ Partial Public Class Nyheder
 
     End Sub
 
-    Private Sub Skrivalleknap_Click(sender As Object, e As EventArgs)
+    ''' <summary>
+    ''' Opens the wish plan planner for the plan whose id is in the menu item's Tag.
+    ''' </summary>
+    Private Sub OpenWishPlan(sender As Object, e As EventArgs)
+        If Plan_Wish_Planner.Created Then Plan_Wish_Planner.Close()
+        Plan_Wish_Planner.plannr = CInt(sender.tag)
+        Plan_Wish_Planner.Show()
+        Plan_Wish_Planner.BringToFront()
+    End Sub
+
+    ''' <summary>
+    ''' Opens the logged-on user's own wish plan for the plan whose id is in the menu item's Tag.
+    ''' </summary>
+    Private Sub OpenWishPlanOneUser(sender As Object, e As EventArgs)
+        Plan_wish.Close()
+        Plan_wish.Plannr = sender.tag.ToString
+        Plan_wish.Show()
+        Plan_wish.BringToFront()
+    End Sub
+
+    ''' <summary>
+    ''' Opens check in/out for the plan whose id is in the menu item's Tag.
+    ''' </summary>
+    Private Sub OpenCheckInOut(sender As Object, e As EventArgs)
+        Dim CheckInOut As New UserCheckInOut With {.Plannr = sender.tag.ToString}
+        CheckInOut.Show()
+    End Sub
+
+    Private Sub Skrivalleknap_Click(sender As Object, e As EventArgs) Handles Skrivalleknap.Click
 
         SkrivNyhederPanel.Visible = True
         Skrivalleknap.BackColor = Color.SkyBlue
@@ -489,7 +517,7 @@ Partial Public Class Nyheder
         DBModule.Udfyld_Rum()
     End Sub
 
-    Private Sub Skrivenknap_Click(sender As Object, e As EventArgs)
+    Private Sub Skrivenknap_Click(sender As Object, e As EventArgs) Handles Skrivenknap.Click
         'indsæt en nyhed og vælg hvem du vil sende den til. Denne nyhed må først kunne oprettes i retning
         SkrivNyhederPanel.Visible = False
         Skrivalleknap.BackColor = Color.WhiteSmoke

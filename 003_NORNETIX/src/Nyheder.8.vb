@@ -8,7 +8,7 @@ Imports Microsoft.IdentityModel.Tokens
 Partial Public Class Nyheder
     Inherits System.Windows.Forms.Form
 
-    Private Sub Skrivensend_Click(sender As Object, e As EventArgs)
+    Private Sub Skrivensend_Click(sender As Object, e As EventArgs) Handles Skrivensend.Click
 
 
         Dim fejl As String = "Fejl:"
@@ -146,7 +146,7 @@ Partial Public Class Nyheder
 
     End Sub
 
-    Private Sub skriventilfoj_Click(sender As Object, e As EventArgs)
+    Private Sub skriventilfoj_Click(sender As Object, e As EventArgs) Handles skriventilfoj.Click
 
 
         Dim i As Integer = 0
@@ -253,7 +253,7 @@ Partial Public Class Nyheder
 
     End Sub
 
-    Private Sub skrivenfjern_Click(sender As Object, e As EventArgs)
+    Private Sub skrivenfjern_Click(sender As Object, e As EventArgs) Handles skrivenfjern.Click
 
 
         If SkrivEnTil.Rows.Count > 0 Then

@@ -83,7 +83,7 @@ Partial Public Class Nyheder
             End If
         End If
     End Sub
-    Private Sub GroupPanelskriv_Enter(sender As Object, e As EventArgs)
+    Private Sub GroupPanelskriv_Enter(sender As Object, e As EventArgs) Handles GroupPanelskriv.Enter
         Try
             If GroupPanelskriv.Visible = True Then
                 ' While the panel is visible, entering it passes focus straight on to the next
@@ -95,12 +95,12 @@ Partial Public Class Nyheder
         End Try
     End Sub
 
-    Private Sub AdminToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub AdminToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AdminToolStripMenuItem.Click
         Admin.Show()
         Admin.BringToFront()
     End Sub
 
-    Private Sub News_Click(sender As Object, e As EventArgs)
+    Private Sub News_Click(sender As Object, e As EventArgs) Handles News.Click
         ' Any open instance is closed first so that Show gets a fresh default instance instead of
         ' bringing back the old one.
         If AfvigerSkema.Created = True Then
@@ -235,7 +235,7 @@ Partial Public Class Nyheder
 
     End Sub
 
-    Private Sub Afdkat1_Click(sender As Object, e As EventArgs)
+    Private Sub Afdkat1_Click(sender As Object, e As EventArgs) Handles Afdkat1.Click
         ' The sender's Tag holds the Id1 that meload_opretter_katastrofeplan copied from the row,
         ' and it goes into the query unquoted as a number.
         Dim query As String = "SELECT TOP 1 * FROM Afd where Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and Id1 = " & sender.tag
@@ -282,12 +282,12 @@ Partial Public Class Nyheder
         End If
     End Sub
 
-    Private Sub UdskrivPersonaleGrupperToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub UdskrivPersonaleGrupperToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles UdskrivPersonaleGrupperToolStripMenuItem.Click
         UdskrivPersonale.Show()
         UdskrivPersonale.BringToFront()
     End Sub
 
-    Private Sub UdskrivPersonligPlanToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub UdskrivPersonligPlanToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles UdskrivPersonligPlanToolStripMenuItem.Click
         Dim massen As String = ""
         Dim activeplans As String = FindActivePlans()
         Dim svar As String
@@ -336,16 +336,16 @@ Partial Public Class Nyheder
 
     End Sub
 
-    Private Sub GrupperToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub GrupperToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles GrupperToolStripMenuItem.Click
         Grupper.Show()
     End Sub
 
-    Private Sub Button1_Click_1(sender As Object, e As EventArgs)
+    Private Sub Button1_Click_1(sender As Object, e As EventArgs) Handles Button1.Click
         Dim tempform As New NyhederEjLast
         tempform.ShowDialog(Me)
     End Sub
 
-    Private Sub Uploadfil_Click(sender As Object, e As EventArgs)
+    Private Sub Uploadfil_Click(sender As Object, e As EventArgs) Handles Findfil.Click
         ' The attachment location is only checked for existence here, as a test that the file
         ' server can be reached before a file is picked.
         Dim tempinfo As New IO.DirectoryInfo(Encrypted_vedhaftninger_placering)
@@ -400,7 +400,7 @@ Partial Public Class Nyheder
     End Sub
 
 
-    Private Sub Uploadfil_Click_1(sender As Object, e As EventArgs)
+    Private Sub Uploadfil_Click_1(sender As Object, e As EventArgs) Handles Uploadfil.Click
         If Filtextbox.Text = "" Then
             MsgBox("Find filen først")
             Exit Sub

@@ -49,6 +49,7 @@ Partial Public Class Nyheder
     Public Shared ds_Nyheder As DataSet
 
     Private retteid1 As Integer
+    Private Rowid1 As Integer
     Private pprinter As String
     Private tim As Integer
 

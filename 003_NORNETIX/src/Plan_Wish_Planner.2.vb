@@ -363,7 +363,7 @@ Partial Public Class Plan_Wish_Planner
         End If
     End Function
 
-    Private Sub TrackBar1_Scroll(sender As Object, e As EventArgs)
+    Private Sub TrackBar1_Scroll(sender As Object, e As EventArgs) Handles TrackBar1.Scroll
         JusterColumn()
 
     End Sub
@@ -429,5 +429,12 @@ Partial Public Class Plan_Wish_Planner
             Plan_Wish_Planner_Overview.TrackBar1.Value = TrackBar1.Value
             Plan_Wish_Planner_Overview.JusterColumn("FromPlanner")
         End If
+    End Sub
+
+    Public Sub Plan_Wish_Planner_Resize() Handles Me.Resize
+        DataGridView1.Width = ClientSize.Width - 2 * DataGridView1.Left
+        DataGridView3.Width = DataGridView1.Width
+        DataGridView3.Top = ClientSize.Height - DataGridView3.Height - 10
+        DataGridView1.Height = DataGridView3.Top - DataGridView1.Top - 4
     End Sub
 End Class

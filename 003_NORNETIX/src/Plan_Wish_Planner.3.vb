@@ -21,7 +21,7 @@ Partial Public Class Plan_Wish_Planner
     ''' between the background and the content, in this order, so later drawing covers earlier
     ''' drawing.
     ''' </summary>
-    Private Sub DataGridView1_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs)
+    Private Sub DataGridView1_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs) Handles DataGridView1.CellPainting
         ' Handled stops the grid's own painting. Without PaintBackground here and PaintContent at
         ' the end, the cell would show only the overlays.
         e.Handled = True

@@ -3,7 +3,7 @@ Imports System.Runtime.InteropServices
 Partial Public Class Plan_Wish_Planner
     Inherits System.Windows.Forms.Form
 
-    Private Sub DataGridView3_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub DataGridView3_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView3.CellValueChanged
         ' Only edits typed through the editor are handled. Loading stops the mirrored write below
         ' from being handled again as a new edit.
         If Loading OrElse e.ColumnIndex = -1 OrElse e.RowIndex = -1 OrElse sender.EditingControl Is Nothing Then Exit Sub
@@ -35,11 +35,11 @@ Partial Public Class Plan_Wish_Planner
     ''' <summary>
     ''' Selection is cleared so that no highlight covers the norm colours painted in this grid.
     ''' </summary>
-    Private Sub DataGridView3_SelectionChanged(sender As Object, e As EventArgs)
+    Private Sub DataGridView3_SelectionChanged(sender As Object, e As EventArgs) Handles DataGridView3.SelectionChanged
         DataGridView3.ClearSelection()
     End Sub
 
-    Private Sub DataGridView3_CellPainting(ByVal sender As Object, ByVal e As DataGridViewCellPaintingEventArgs)
+    Private Sub DataGridView3_CellPainting(ByVal sender As Object, ByVal e As DataGridViewCellPaintingEventArgs) Handles DataGridView3.CellPainting
 
         ' Everything is drawn here, so the default cell painting is suppressed.
         e.Handled = True
@@ -172,7 +172,7 @@ Partial Public Class Plan_Wish_Planner
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub DataGridView1_MouseClick(sender As Object, e As MouseEventArgs)
+    Private Sub DataGridView1_MouseClick(sender As Object, e As MouseEventArgs) Handles DataGridView1.MouseClick
         Dim hti As DataGridView.HitTestInfo = DataGridView1.HitTest(e.X, e.Y)
         SelectedCol = hti.ColumnIndex
         SelectedRow = hti.RowIndex
@@ -181,7 +181,7 @@ Partial Public Class Plan_Wish_Planner
         If hti.ColumnIndex = -1 And hti.RowIndex >= 0 Then UdfyldKoder(hti.RowIndex)
     End Sub
 
-    Private Sub CheckKoder_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckKoder_CheckedChanged(sender As Object, e As EventArgs) Handles CheckKoder.CheckedChanged
         ' Showing the original wish always turns short names on as well.
         If sender.name = "VisOprindeligOnske" AndAlso VisOprindeligOnske.Checked AndAlso ShortnameCheckbox.Checked = False Then
             ShortnameCheckbox.Checked = True
@@ -277,7 +277,7 @@ Partial Public Class Plan_Wish_Planner
     End Sub
 
 
-    Private Sub DataGridView1_Scroll(sender As Object, e As ScrollEventArgs)
+    Private Sub DataGridView1_Scroll(sender As Object, e As ScrollEventArgs) Handles DataGridView1.Scroll
 
         ' ScrollControlPage acts as a lock between the two pages. While the overview drives
         ' scrolling, this handler does nothing, which prevents echoed scrolls.
@@ -358,7 +358,7 @@ Partial Public Class Plan_Wish_Planner
         Plan_Wish_Planner_Overview.CheckUsers("")
     End Sub
 
-    Private Sub Timer_Normtimer_begin_dowork_Tick()
+    Private Sub Timer_Normtimer_begin_dowork_Tick() Handles Timer_Normtimer_begin_dowork.Tick
 
         Timer_Normtimer_begin_dowork.Enabled = True
         BGWorker = New BackgroundWorker

@@ -193,7 +193,7 @@ Partial Public Class Plan_Wish_Planner
             HastighedsTest.SaveTest(Me)
         End If
     End Sub
-    Private Sub DataGridView1_CellMouseDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub DataGridView1_CellMouseDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView1.CellMouseDoubleClick
         ' Ctrl+double-click toggles Hide even while the plan is busy, because this runs before the
         ' WishPlanOptaget check.
         If My.Computer.Keyboard.CtrlKeyDown AndAlso e.RowIndex > -1 AndAlso e.ColumnIndex > -1 Then

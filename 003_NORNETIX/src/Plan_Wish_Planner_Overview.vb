@@ -104,5 +104,10 @@ Partial Public Class Plan_Wish_Planner_Overview
 
     End Sub
 
-
+    Public Sub Plan_wish_Resize() Handles Me.Resize
+        DataGridView1.Width = ClientSize.Width - 2 * DataGridView1.Left
+        DataGridView3.Width = DataGridView1.Width
+        DataGridView3.Top = ClientSize.Height - DataGridView3.Height - 10
+        DataGridView1.Height = DataGridView3.Top - DataGridView1.Top - 4
+    End Sub
 End Class

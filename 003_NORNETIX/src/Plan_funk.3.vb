@@ -6,7 +6,7 @@ Partial Module Plan_funk
     Public Sub Update_oversigt_hvis_andret_i_dag()
         Try
             Dim ds1 As New DataSet
-            Dim arrDs() = SQL_con("SELECT * FROM RumOversigt1 where Lnogle = '" & Replace(ParameterGrouddata.Lokalnogle, "'", "''") & "'", "Farver", "Update_oversigt_hvis_andret_i_dag", Nothing, True, False, "", "")
+            Dim arrDs() As Object = SQL_con("SELECT * FROM RumOversigt1 where Lnogle = '" & Replace(ParameterGrouddata.Lokalnogle, "'", "''") & "'", "Farver", "Update_oversigt_hvis_andret_i_dag", Nothing, True, False, "", "")
             ds1 = arrDs(0)
             Dim da1 As SqlDataAdapter = arrDs(1)
 

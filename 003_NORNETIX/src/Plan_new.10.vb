@@ -411,5 +411,80 @@ Partial Public Class Plan_new
         Button4.BackColor = Color.Red
     End Sub
 
+    Public Function Datomandag(dat As String)
+        Dim v2(7) As Integer
+        v2(0) = 6
+        v2(1) = 0
+        v2(2) = 1
+        v2(3) = 2
+        v2(4) = 3
+        v2(5) = 4
+        v2(6) = 5
+        Datestart.Value = MonthCalendar1.SelectionStart.Date.AddDays(-v2(MonthCalendar1.SelectionStart.DayOfWeek))
+        Me.Ugedato = Datestart.Value.Date.ToString.Substring(6, 4) & Datestart.Value.Date.ToString.Substring(3, 2) & Datestart.Value.Date.ToString.Substring(0, 2)
+        Me.Ugedato2 = Datestart.Value.AddDays(6).Date.ToString.Substring(6, 4) & Datestart.Value.AddDays(6).Date.ToString.Substring(3, 2) & Datestart.Value.AddDays(6).Date.ToString.Substring(0, 2)
+        Dateslut.Value = Datestart.Value.AddDays(6)
+        Return Ugedato
+    End Function
 
+    ''' <summary>
+    ''' Selects the week holding d, as Uge0_Click does; Datomandag moves Dateslut, which reloads the
+    ''' plan.
+    ''' </summary>
+    Private Sub VisUge(d As Date)
+        MonthCalendar1.SelectionStart = d
+        MonthCalendar1.SelectionEnd = d
+        nyplan = 0
+        Datotop.Text = "Uge: " & Date2Weeknumber(d.Date) & " - " & d.Date
+        Ugedato = Datomandag(d.Date)
+        If pillDato IsNot Nothing Then pillDato.CalendarDate = d
+    End Sub
+
+    Private Sub MonthCalendar1_DateChanged(sender As Object, e As DateRangeEventArgs) Handles MonthCalendar1.DateSelected
+        VisUge(MonthCalendar1.SelectionStart)
+    End Sub
+
+    Private Sub Datotop_Click(sender As Object, e As EventArgs) Handles Datotop.Click, MonthCalendar1.MouseHover
+        MonthCalendar1.Visible = True
+    End Sub
+
+    Private Sub MonthCalendar1_MouseLeave(sender As Object, e As EventArgs) Handles MonthCalendar1.MouseLeave
+        MonthCalendar1.Visible = False
+    End Sub
+
+    Private Sub PictureBox3_Click(sender As Object, e As EventArgs) Handles PictureBox3.Click
+        VisUge(Now)
+    End Sub
+
+    Private Sub Dateslut_ValueChanged(sender As Object, e As EventArgs) Handles Dateslut.ValueChanged
+        Plan_udfyld()
+    End Sub
+
+    Private Sub LukToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LukToolStripMenuItem.Click
+        Me.Close()
+    End Sub
+
+    Private Sub PillDato_NavigateBack(sender As Object, e As EventArgs)
+        VisUge(MonthCalendar1.SelectionStart.AddDays(-7))
+    End Sub
+
+    Private Sub PillDato_NavigateForward(sender As Object, e As EventArgs)
+        VisUge(MonthCalendar1.SelectionStart.AddDays(7))
+    End Sub
+
+    Private Sub PillDato_GoToToday(sender As Object, e As EventArgs)
+        VisUge(Now)
+    End Sub
+
+    Private Sub PillDato_CalendarDateSelected(sender As Object, e As DateRangeEventArgs)
+        VisUge(e.Start)
+    End Sub
+
+    Private Sub PillDato_CalendarOpening(sender As Object, e As EventArgs)
+        pillDato.CalendarDate = MonthCalendar1.SelectionStart
+    End Sub
+
+    Private Sub PillDato_WeekSelected(sender As Object, e As EventArgs)
+        VisUge(pillDato.SelectedWeekDate)
+    End Sub
 End Class

@@ -516,7 +516,7 @@ Partial Public Class Plan_new
     End Sub
 
 
-    Private Sub RapporterToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub RapporterToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RapporterToolStripMenuItem.Click
         Dim frm As New Rapporter
         frm.AfdCode = AfdCode
         frm.Plannr = plannr
@@ -532,7 +532,7 @@ Partial Public Class Plan_new
 
     End Sub
 
-    Private Sub AutoplanToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub AutoplanToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AutoplanToolStripMenuItem.Click
         AutoStart.Plannr = plannr
         AutoStart.Show()
     End Sub
@@ -546,7 +546,7 @@ Partial Public Class Plan_new
 
     End Sub
 
-    Private Sub NormperiodeOpgørelseToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub NormperiodeOpgørelseToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NormperiodeOpgørelseToolStripMenuItem.Click
 
         Dim NormframForm As New NormOversigt
         NormframForm.Ugedato = Ugedato
@@ -561,7 +561,7 @@ Partial Public Class Plan_new
     Private Sub DataGridView1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles DataGridView1.Paint
     End Sub
 
-    Private Sub ProjektNrAdminToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub ProjektNrAdminToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ProjektNrAdminToolStripMenuItem.Click
         Dim obj As New Projektnr
         obj.Plannr = plannr
         obj.ShowDialog(Me)

@@ -26,7 +26,7 @@ Partial Public Class Plan_new
         ' method carries on after the dialog closes, so the same click still toggles the row
         ' highlight below.
         If hti.ColumnIndex = 0 AndAlso hti.RowIndex > -1 AndAlso e.Button = System.Windows.Forms.MouseButtons.Left Then
-            If DGV1ST(hti.RowIndex).Fremmode_kategori() = "0" Then
+            If DGV1ST(hti.RowIndex).Fremmode_kategori = "0" Then
                 If My.Computer.Keyboard.CtrlKeyDown = True Then
                     Dim form As New Plan_new_ChangeWorkHour
                     form.Tag = DGV1ST(hti.RowIndex).Nr
@@ -71,7 +71,7 @@ Partial Public Class Plan_new
         If hti.RowIndex = -1 Then
             Exit Sub
         End If
-        If DGV1ST(hti.RowIndex).Fremmode_kategori() = "-3" Then
+        If DGV1ST(hti.RowIndex).Fremmode_kategori = "-3" Then
             Exit Sub
         End If
 
@@ -120,7 +120,7 @@ Partial Public Class Plan_new
 
         ' There is no button check here, so a left or right click on the name cell of a category
         ' "2" row calls SorterFravarCeller and ends.
-        If hti.RowIndex > -1 AndAlso hti.ColumnIndex = 0 AndAlso DGV1ST(hti.RowIndex).Fremmode_kategori() = "2" Then
+        If hti.RowIndex > -1 AndAlso hti.ColumnIndex = 0 AndAlso DGV1ST(hti.RowIndex).Fremmode_kategori = "2" Then
             SorterFravarCeller(hti.RowIndex, False)
             Exit Sub
         End If
@@ -141,7 +141,7 @@ Partial Public Class Plan_new
 
             Celletext = DataGridView1.Rows(hti.RowIndex).Cells(hti.ColumnIndex).Value
 
-            If DGV1ST(hti.RowIndex).Fremmode_kategori() = "4" Then
+            If DGV1ST(hti.RowIndex).Fremmode_kategori = "4" Then
                 Dim allerofferiPersonaleMenu As System.Windows.Forms.ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem("Indsæt timelønnet")
                 ' Hvem_er_vikar_denne_dag returns bracketed ids run together. "[12][34]" becomes
                 ' "[12],[34]" and splits into two entries. An empty result gives one "" entry,
@@ -277,7 +277,7 @@ Partial Public Class Plan_new
 
             If Id1_Over > 0 Then
                 ' Set as soon as the menu is built, before any item is clicked.
-                LogForm.FunktionNR = DGV1ST(hti.RowIndex).Nr() 'Dette er det mest unikke...
+                LogForm.FunktionNR = DGV1ST(hti.RowIndex).Nr 'Dette er det mest unikke...
                 contextMenuForColumn2.Items.Add("-")
                 Dim Flyt_tilstring As String = "Flyt '" & DatoHelper.Id1toID(Id1_Over, "") & "' til ->"
                 Dim Flyt_til_menu = New System.Windows.Forms.ToolStripMenuItem(Flyt_tilstring)
@@ -650,7 +650,7 @@ Partial Public Class Plan_new
 
 
         'Det sker kun for ikke søgetekster..
-        If e.Button = System.Windows.Forms.MouseButtons.Right AndAlso hti.RowIndex >= 0 AndAlso hti.ColumnIndex >= 1 AndAlso DGV1ST(hti.RowIndex).AndreListe = "-1" AndAlso DGV1ST(hti.RowIndex).Fremmode_kategori() = "4" Then
+        If e.Button = System.Windows.Forms.MouseButtons.Right AndAlso hti.RowIndex >= 0 AndAlso hti.ColumnIndex >= 1 AndAlso DGV1ST(hti.RowIndex).AndreListe = "-1" AndAlso DGV1ST(hti.RowIndex).Fremmode_kategori = "4" Then
             ' hti.ColumnX and RowY are grid coordinates, so adding the grid's Left and Top gives
             ' the cursor offset inside the cell.
             Dim x As Integer = mypoint.X - (hti.ColumnX + DataGridView1.Left)

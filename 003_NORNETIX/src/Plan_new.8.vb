@@ -271,7 +271,7 @@ Partial Public Class Plan_new
         AlleArbejdsKonflikter = ""
 
         For a = 0 To breaks.Count - 1
-            For id = 0 To Maxnavnid1 - 1
+            For id As Integer = 0 To Maxnavnid1 - 1
                 ' Result entries can be Nothing, so each is checked before its Id1 is read.
                 If breaks(a) IsNot Nothing Then
                     If breaks(a).Id1 = navn(id, 0, 0) Then
@@ -289,7 +289,7 @@ Partial Public Class Plan_new
 
         If Id1s <> "" Then
             'Tjek om der er arbejdsregel aendringer ud over den med Id1
-            For id = 0 To Maxnavnid1 - 1
+            For id As Integer = 0 To Maxnavnid1 - 1
                 ' For a single-id run, other people's earlier stored conflicts are added back
                 ' unless they are already in the total.
                 If Id1_Timer(id, 50) <> "" AndAlso navn(id, 0, 0) <> Id1s AndAlso InStr(AlleArbejdsKonflikter, Id1_Timer(id, 50)) = 0 Then

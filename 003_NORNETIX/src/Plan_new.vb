@@ -197,6 +197,22 @@ Partial Public Class Plan_new
     Public Udfylder_dgvData As Boolean
     Public contextMenuFor_dgvdata As New ContextMenu
     Dim copy_Hvem_er_ikke_indsat_box_dgv As New DataGridView
+    Public Shared AllSendSalary As String = ""
+    Public Shared CheckInCard As Boolean = False
+    Public Shared FaaKompetencerEjIndsaette As String = ""
+    Public IdWithSymbol As String = ""
+    Public Lukket_rum_farve As String = ""
+    Public Shared NoShowComponentsPlan As String = ""
+    Public Shared NonCodesWeekendsHolydays As String = ""
+    Public OpenRullePlan As Boolean
+    Public PlanAfdCode As String
+    Public PlanInst As String
+    Public RoomPlan As Boolean
+    Public Shared SendMessageOnlyAccepted As Boolean = False
+    Public Shared StregdagEfterVagt As String = ""
+    Public Shared VisAntalICelle As Boolean = False
+    Public Shared VisNonKompetence As Boolean = False
+    Public plandato As String = ""
 
     Public UpdateFromOversigt_True_False As Boolean
 

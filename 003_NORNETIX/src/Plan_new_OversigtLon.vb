@@ -72,6 +72,16 @@ Partial Public Class Plan_new_OversigtLon
     Public Shared AllowAnotherUserSameWeek As Boolean
     Public Shared WishPlanPlanned(179) As Boolean
     Public Shared dsandenplan As DataSet = New DataSet
+    Public Shared AllSendSalary As String = ""
+    Public Shared AutoPlan As Boolean = False
+    Public Shared CheckInCard As Boolean = False
+    Public Shared IkkeHelligdage As String = ""
+    Public Shared Kontrol_New As Boolean = False
+    Public Shared NoShowComponentsPlan As String = ""
+    Public PlanInst As String
+    Public Shared SortCellByTime As Boolean = False
+    Public Shared VisAntalICelle As Boolean = False
+    Public Shared VisNonKompetence As Boolean = False
     Public NormParameter As Norm.NormParameter
     Dim dsForesporgsel As DataSet
     Dim dsComment As DataSet

@@ -205,7 +205,7 @@ Partial Public Class Plan_wish
 
     End Sub
 
-    Private Sub AfspButton_Click(sender As Object, e As EventArgs)
+    Private Sub AfspButton_Click(sender As Object, e As EventArgs) Handles AfspButton.Click
         dgvSaldiBig.Tag = "Afsp"
         dgvSaldiBig.Visible = True
         dgvSaldiBig.Width = 460
@@ -223,7 +223,7 @@ Partial Public Class Plan_wish
 
     End Sub
 
-    Private Sub FeButton_Click(sender As Object, e As EventArgs)
+    Private Sub FeButton_Click(sender As Object, e As EventArgs) Handles FeButton.Click
         dgvSaldiBig.Tag = "Ferie"
         dgvSaldiBig.Visible = True
         dgvSaldiBig.Width = 630
@@ -239,7 +239,7 @@ Partial Public Class Plan_wish
     End Sub
 
 
-    Private Sub Fe6Button_Click(sender As Object, e As EventArgs)
+    Private Sub Fe6Button_Click(sender As Object, e As EventArgs) Handles Fe6Button.Click
         dgvSaldiBig.Tag = "6Ferie"
         dgvSaldiBig.Visible = True
         dgvSaldiBig.Width = 370
@@ -270,7 +270,7 @@ Partial Public Class Plan_wish
         dgvSaldiBig.Visible = True
     End Sub
 
-    Private Sub SHFButton_Click(sender As Object, e As EventArgs)
+    Private Sub SHFButton_Click(sender As Object, e As EventArgs) Handles SHFSaldi.Click
         dgvSaldiBig.Tag = "SHF"
         dgvSaldiBig.Visible = True
         dgvSaldiBig.Width = 354
@@ -286,5 +286,35 @@ Partial Public Class Plan_wish
 
     End Sub
 
+    Private Sub Tilbage_Click(sender As Object, e As EventArgs) Handles Tilbage.Click, UndoToolStripMenuItem.Click
+        FortrydGendan(stackTable, "Back")
+    End Sub
 
+    Private Sub Frem_Click(sender As Object, e As EventArgs) Handles Frem.Click, RedoToolStripMenuItem.Click
+        FortrydGendan(stackTableForward, "Forward")
+    End Sub
+
+    ''' <summary>
+    ''' Writes the popped code back through GemKoder, which puts the replaced code on the other
+    ''' stack. A package is undone as a whole.
+    ''' </summary>
+    Private Sub FortrydGendan(Stak As Stack(Of StakIndhold), Retning As String)
+        If Stak.Count = 0 Then Exit Sub
+        Dim s As StakIndhold = Stak.Pop
+        Dim Col As Integer = -1
+        For c As Integer = 0 To DataGridView1.Columns.Count - 1
+            If CStr(DataGridView1.Columns(c).HeaderCell.Tag) = s.Dateint Then Col = c
+        Next
+        If Col > -1 Then Plan_Wish_Module.GemKoder("User", s.OldCode, s.Dateint, s.Plannr, s.Id1, FunktionValue, Retning, s.PakkeInsert, Col)
+        If Stak.Count > 0 AndAlso s.PakkeInsert Then FortrydGendan(Stak, Retning) Else Henterkoder()
+    End Sub
+
+    Private Sub OpdaterToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OpdaterToolStripMenuItem.Click
+        Henterkoder()
+    End Sub
+
+    Private Sub PeriodeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PeriodeToolStripMenuItem.Click
+        ValgPeriodePanel.Visible = True
+        ValgPeriodePanel.BringToFront()
+    End Sub
 End Class

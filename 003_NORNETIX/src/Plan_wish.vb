@@ -291,7 +291,7 @@ Partial Public Class Plan_wish
 
     End Sub
 
-    Private Sub Plan_wish_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Plan_wish_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         DataGridView1.Width = Me.Width - 40
         DataGridView1.Height = Me.Height - DataGridView1.Top - 40
         GroupBox4.Width = Me.Width - GroupBox4.Left - 20

@@ -11,7 +11,7 @@ Module SaldiTest
             ' Page is used late-bound and must expose rows and columns with "Fra", "Til" and
             ' "Kode" cells.
             Records3 = MakeRecords(Page, Dat, Inst, Afscode, Tjnr, BeregningsRegel, "")
-            For tjek = 0 To Records3.Count - 1
+            For tjek As Integer = 0 To Records3.Count - 1
 
                 ' Only these six fields are carried over to the request records.
                 Dim R1 As New HelperClass.Record
@@ -26,7 +26,7 @@ Module SaldiTest
             Next
         Else
             Dim tjek2 As Integer = 0
-            For tjek = 0 To DGV2.Columns.Count - 1
+            For tjek As Integer = 0 To DGV2.Columns.Count - 1
                 tjek2 += 1
                 Dim DGV As New DataGridView
                 DGV.Columns.Clear()

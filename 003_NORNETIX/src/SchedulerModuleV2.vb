@@ -142,7 +142,7 @@ Partial Public Module SchedulerModuleV2
             ' Byg HashSet af unikke UgeplanKodeIds der bruges i specs
             Dim allUgeplanKodeIds As New HashSet(Of String)
             For Each spec In specs
-                For dow = 0 To 6
+                For dow As Integer = 0 To 6
                     Dim kodeId = spec.GetUgeplanKodeIdForDay(dow)
                     ' Only ids present in UgeplanKoderData are kept, because the loop below
                     ' indexes that dictionary directly and would throw on a missing key.

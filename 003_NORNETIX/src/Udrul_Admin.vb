@@ -361,7 +361,7 @@ Partial Public Class Udrul_Admin
 
     End Sub
 
-    Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
         GetNormForDay()
     End Sub
 

@@ -180,7 +180,7 @@ efteropdater:
     ''' integers. The current row moves by swapping its column 2 value with its neighbour's and then
     ''' re-sorting ascending on that column.
     ''' </summary>
-    Private Sub Printdgv_CellContentClick()
+    Private Sub Printdgv_CellContentClick() Handles Up1.Click, Down1.Click
         If Up1.Focused = True Then
             ' The top row cannot move up.
             If Printdgv.CurrentCellAddress.Y > 0 Then
