@@ -523,6 +523,7 @@ Public Class Form1
 
             Application.Exit()
             Me.Close()
+            Exit Sub
 
         End Try
 
