@@ -274,13 +274,6 @@ Partial Public Class FunktionWIZ
         End If
     End Sub
 
-    Private Sub gem_Click(sender As System.Object, e As System.EventArgs) Handles gem.Click, Gem1.Click
-    End Sub
-
-    Private Sub CheckBox10_CheckedChanged(sender As System.Object, e As System.EventArgs)
-
-    End Sub
-
     Private Sub Label93_MouseClick(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles Label93.MouseClick
         If e.Button = MouseButtons.Right Then
             ' A right click only reveals the panel; nothing here hides it again.
@@ -315,9 +308,6 @@ Partial Public Class FunktionWIZ
 
     Private Sub GB4_Enter(sender As System.Object, e As System.EventArgs) Handles GB4.Enter
 
-    End Sub
-
-    Private Sub SeeIfFunktionHide(sender As System.Object, e As System.EventArgs) Handles dag1.ValueChanged, dag2.ValueChanged, dag3.ValueChanged, dag4.ValueChanged, dag5.ValueChanged, dag6.ValueChanged, dag7.ValueChanged, Uge2Dag1.ValueChanged, Uge2Dag2.ValueChanged, Uge2Dag3.ValueChanged, Uge2Dag4.ValueChanged, Uge2Dag5.ValueChanged, Uge2Dag6.ValueChanged, Uge2Dag7.ValueChanged
     End Sub
 
     Private Sub DifAntal_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles DifAntal.CheckedChanged
@@ -370,13 +360,6 @@ Partial Public Class FunktionWIZ
             CheckedListCount.Visible = False
         End If
 
-    End Sub
-
-    Private Sub Printdgv_CellContentClick(sender As System.Object, e As System.EventArgs) Handles Up1.Click, Down1.Click, TimerInc.Tick, TimerDec.Tick, Printdgv1.CellClick
-
-    End Sub
-
-    Private Sub Tjek_error(sender As System.Object, e As System.EventArgs) Handles datefra.ValueChanged, datetil.ValueChanged, Navn.TextChanged, Tid1.Leave, Tid2.Leave, mtt.CheckedChanged, StartFra1.MouseClick, SlutFra1.MouseClick, StartTil1.MouseClick, SlutTil1.MouseClick, dgvCombo.TextChanged, dgvCombo.SelectedIndexChanged, Kodebox.Leave, RadioImportFunktion.CheckedChanged, RadioImportPerson.CheckedChanged
     End Sub
 
 

@@ -649,7 +649,7 @@ Partial Public Class FunktionWIZ
             ' A ShortName containing "-" is reduced to "G" plus its first token, for example
             ' "-7-12-" becomes "G7". After the outer dashes are trimmed it must still contain a
             ' "-", or IndexOf returns -1 and Substring throws.
-            items = Plan_funk.Get_grupper_as_ArrayList("efter kompetenceskema", AlleNavnPaaPlan, False, plannr, Ugedato, Ugedato2)
+            items = Plan_funk.Get_grupper_as_ArrayList("efter kompetenceskema", Plan_new.AlleNavnPaaPlan, False, plannr, Plan_new.Ugedato, Plan_new.Ugedato2)
             ' The loop walks backwards so RemoveAt does not shift entries that are still to be
             ' checked.
             For i = items.Count - 1 To 0 Step -1

@@ -4,7 +4,7 @@ Partial Public Class Norm
     ''' thousandths of hours, and Ballance is "999999" when no norm period was found. Any SQL for
     ''' the balances is returned in SQLInsertUpdateSaldi, not run here.
     ''' </summary>
-    Public Function GetNormForId3(ByVal Lokalnogle As String, ByVal SingleUser As SingleUser, ByVal DatStart As Integer, ByVal IkkeHelligdageFraPlan As String, ByVal LastViewDate As Integer, Optional ByVal WishPlanFrom As Integer = 0, Optional ByVal WishPlanTo As Integer = 0, Optional ByVal WorkSchedule_ As String(,) = Nothing, Optional ByVal FromRullePlan As Boolean = False, Optional ByVal CountSaldi As Boolean = False, Optional ByVal CountSHF As Boolean = True)
+    Public Function GetNormForId2(ByVal Lokalnogle As String, ByVal SingleUser As SingleUser, ByVal DatStart As Integer, ByVal IkkeHelligdageFraPlan As String, ByVal LastViewDate As Integer, Optional ByVal WishPlanFrom As Integer = 0, Optional ByVal WishPlanTo As Integer = 0, Optional ByVal WorkSchedule_ As String(,) = Nothing, Optional ByVal FromRullePlan As Boolean = False, Optional ByVal CountSaldi As Boolean = False, Optional ByVal CountSHF As Boolean = True)
         ' CountSaldi = false pr. 05-03-2025
 
         If SingleUser Is Nothing Then

@@ -508,6 +508,88 @@ Partial Public Class Nyheder
         CheckInOut.Show()
     End Sub
 
+    ''' <summary>
+    ''' New email, reply, reply to all and forward open Send_besked, whose Tag picks the mode
+    ''' ("Svar", "Svar_Alle", "Forward|attachments") for the mail shown in Email_Address.
+    ''' </summary>
+    Private Sub Ny_Email_Click(sender As Object, e As EventArgs) Handles Ny_Email.Click
+        OpenSendBesked("")
+    End Sub
+
+    Private Sub SvarEmail_Click(sender As Object, e As EventArgs) Handles SvarEmail.Click
+        OpenSendBesked("Svar")
+    End Sub
+
+    Private Sub SvarAlleEmail_Click(sender As Object, e As EventArgs) Handles SvarAlleEmail.Click
+        OpenSendBesked("Svar_Alle")
+    End Sub
+
+    Private Sub Forward_email_Click(sender As Object, e As EventArgs) Handles Forward_email.Click
+        OpenSendBesked("Forward|True")
+    End Sub
+
+    Private Sub OpenSendBesked(Mode As String)
+        If Send_besked.Created Then Send_besked.Close()
+        Send_besked.Tag = Mode
+        Send_besked.Show()
+        Send_besked.BringToFront()
+    End Sub
+
+    ''' <summary>
+    ''' Moves the mail shown in Email_Address to the deleted items folder.
+    ''' </summary>
+    Private Sub Slet_mail_Click(sender As Object, e As EventArgs) Handles Slet_mail.Click
+        If Email_Address.Text = "" Then Exit Sub
+        Module3.Move_email_to_deleteFolder_EWS(Email_Address.Text)
+    End Sub
+
+    ''' <summary>
+    ''' Messages dragged onto a folder are moved there (see the DragDrop handler).
+    ''' </summary>
+    Private Sub TreeView11_DragOver(sender As Object, e As DragEventArgs) Handles TreeView11.DragOver
+        e.Effect = DragDropEffects.Move
+    End Sub
+
+    ''' <summary>
+    ''' Typing in the text resets the idle count, as typing in the heading does.
+    ''' </summary>
+    Private Sub rtf1_TextChanged(sender As Object, e As EventArgs) Handles rtf1.TextChanged
+        Timeroutbutton.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' The toolbar shows the style of the text at the cursor.
+    ''' </summary>
+    Private Sub rtf1_SelectionChanged(sender As Object, e As EventArgs) Handles rtf1.SelectionChanged
+        If rtf1.SelectionFont Is Nothing Then Exit Sub
+        boldToolStripButton.Checked = rtf1.SelectionFont.Bold
+        italicToolStripButton.Checked = rtf1.SelectionFont.Italic
+        underlineToolStripButton.Checked = rtf1.SelectionFont.Underline
+        alignLeftToolStripButton.Checked = rtf1.SelectionAlignment = HorizontalAlignment.Left
+        alignCenterToolStripButton.Checked = rtf1.SelectionAlignment = HorizontalAlignment.Center
+        alignRightToolStripButton.Checked = rtf1.SelectionAlignment = HorizontalAlignment.Right
+        bulletsToolStripButton.Checked = rtf1.SelectionBullet
+    End Sub
+
+    Private Sub bulletsToolStripButton_Click(sender As Object, e As EventArgs) Handles bulletsToolStripButton.Click
+        rtf1.SelectionBullet = Not rtf1.SelectionBullet
+    End Sub
+
+    ''' <summary>
+    ''' Cut, copy and paste go to the focused control, so rtf1 must have focus.
+    ''' </summary>
+    Private Sub cutToolStripButton_Click(sender As Object, e As EventArgs) Handles cutToolStripButton.Click
+        SendKeys.Send("+{DEL}")
+    End Sub
+
+    Private Sub copyToolStripButton_Click(sender As Object, e As EventArgs) Handles copyToolStripButton.Click
+        SendKeys.Send("^{INSERT}")
+    End Sub
+
+    Private Sub pasteToolStripButton_Click(sender As Object, e As EventArgs) Handles pasteToolStripButton.Click
+        SendKeys.Send("+{INSERT}")
+    End Sub
+
     Private Sub Skrivalleknap_Click(sender As Object, e As EventArgs) Handles Skrivalleknap.Click
 
         SkrivNyhederPanel.Visible = True

@@ -81,7 +81,7 @@ Public Class Oversigt
         Dim index As Integer = 0
         Try
             ' A missing registry value makes ToString throw, which falls back to 2. An empty value
-            ' falls back to 4. When AdminPlanerNew is open, its selection wins over both.
+            ' falls back to 4. When AdminPlaner is open, its selection wins over both.
             oversigt_Afd = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\Sydabex", "Storskarmoversigt", Nothing).ToString
         Catch ex As Exception
             oversigt_Afd = 2
@@ -91,8 +91,8 @@ Public Class Oversigt
         End If
 
 
-        If AdminPlanerNew.Created Then
-            oversigt_Afd = AdminPlanerNew.OpstartCombo.SelectedValue.ToString
+        If AdminPlaner.Created Then
+            oversigt_Afd = AdminPlaner.OpstartCombo.SelectedValue.ToString
         End If
 
         Try

@@ -127,7 +127,7 @@ Partial Module Plan_funk
                                 Dim Vagtkode As String = z(e + 2).ToString
                                 Dim h As Integer = 0
                                 Dim art As Integer = 0
-                                Do Until h >= NORNETIX.maxMTTKoder
+                                Do Until h >= ParameterMttKoder_Helligdage.maxMTTKoder
                                     If MTTKoder(h, 1).ToLower = ConvertToNewCode(Vagtkode).ToLower Then
                                         art = MTTKoder(h, 4)
                                         Addd = Addd & art & "-"

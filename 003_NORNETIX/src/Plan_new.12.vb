@@ -580,4 +580,103 @@ Partial Public Class Plan_new
     Private Sub PictureBox7_MouseClicked(sender As Object, e As MouseEventArgs) Handles PictureBox7.MouseClick
         PictureBox7_Click()
     End Sub
+
+    Private Sub VagtkoderToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles VagtkoderToolStripMenuItem.Click
+        Dim frm As New Vagtkoder
+        frm.Plannr = plannr
+        frm.ShowDialog(Me)
+    End Sub
+
+    Private Sub OverføreNormtimerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OverføreNormtimerToolStripMenuItem.Click
+        Dim frm As New OverForeNorm
+        frm.Plannr = plannr
+        frm.Dato = Datestart.Value.Date
+        frm.NormParameter = NormParameter
+        frm.Ugedato = Ugedato
+        frm.Ugedato2 = Ugedato2
+        frm.ShowDialog(Me)
+    End Sub
+
+    Private Sub UdrulToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles UdrulToolStripMenuItem.Click
+        UdrulUserPlaner.Close()
+        Dim frm As New UdrulUserPlaner
+        UdrulUserPlaner.PlanType = "NorneTix"
+        UdrulUserPlaner.Plannr = plannr
+        frm.ShowDialog(Me)
+        OK.PerformClick()
+    End Sub
+
+    Private Sub RedigerRulleplanerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RedigerRulleplanerToolStripMenuItem.Click
+        Dim frm As New Udrul_Admin
+        Udrul_Admin.PlanType = "NorneTix"
+        Udrul_Admin.Plannr = plannr
+        Udrul_Admin.NonCodesWeekendsHolydays = NonCodesWeekendsHolydays
+        Udrul_Admin.StregdagEfterVagt = StregdagEfterVagt
+        Udrul_Admin.ShowCodeAndPay = ShowCodeAndPay
+        frm.ShowDialog(Me)
+    End Sub
+
+    Private Sub LukkeperioderToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LukkeperioderToolStripMenuItem.Click
+        Dim frm As New UdrulLukkePerioder
+        UdrulLukkePerioder.Plannr = plannr
+        frm.ShowDialog(Me)
+        OK.PerformClick()
+    End Sub
+
+    Private Sub PrintPersonligPlanToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PrintPersonligPlanToolStripMenuItem.Click
+        Dim frm As New Plan_Personlig
+        frm.Owner = Me
+        frm.Tag = plannr
+        frm.Show()
+    End Sub
+
+    Private Sub OnskePlanToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OnskePlanToolStripMenuItem.Click
+        Plan_Wish_Planner.plannr = plannr
+        Plan_Wish_Planner.Show()
+        Plan_Wish_Planner.BringToFront()
+    End Sub
+
+    Private Sub OversigtToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles OversigtToolStripMenuItem1.Click
+        Cursor = Cursors.WaitCursor
+        Plan_new_OversigtLon.Plannr = plannr
+        Plan_new_OversigtLon.Dat = CInt(Ugedato)
+        Plan_new_OversigtLon.DatoPaaEksternPlan = CInt(Ugedato)
+        Plan_new_OversigtLon.Show()
+        Cursor = Cursors.Default
+    End Sub
+
+    ''' <summary>
+    ''' Opens the saldo PDF stored on the plan (MTT_Saldo, MTT_Saldo2, Afsp_Saldo or NormSaldo),
+    ''' as the read-only plans do.
+    ''' </summary>
+    Private Sub SeSaldoToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SeFeriesaldoToolStripMenuItem.Click, SeFerieSaldo2ToolStripMenuItem.Click, SeAfspSaldoToolStripMenuItem.Click, SeNormTimeSaldoToolStripMenuItem.Click
+        Dim Felt As String = "NormSaldo"
+        If sender Is SeFeriesaldoToolStripMenuItem Then Felt = "MTT_Saldo"
+        If sender Is SeFerieSaldo2ToolStripMenuItem Then Felt = "MTT_Saldo2"
+        If sender Is SeAfspSaldoToolStripMenuItem Then Felt = "Afsp_Saldo"
+        Dim ds As DataSet = connect_db.SQL_con("SELECT TOP 1 " & Felt & " FROM [plan] where Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and id = " & Val(plannr), "Plan", "Plan_new SeSaldoToolStripMenuItem_Click", Nothing, False, True, "", "")
+        If ds.Tables("Plan").Rows(0).Item(Felt).ToString = "" Then
+            MsgBox("Der er ikke uploaded en saldo. Kontakt din planlægger.")
+            Exit Sub
+        End If
+        Dim data() As Byte = ds.Tables("Plan").Rows(0).Item(Felt)
+        Dim Fil As String = DrevC("n") & "\Nornetix\HOStemp\" & Felt & ".pdf"
+        System.IO.Directory.CreateDirectory(DrevC("n") & "\Nornetix\HOStemp")
+        Try
+            If System.IO.File.Exists(Fil) Then System.IO.File.Delete(Fil)
+        Catch ex As Exception
+            MsgBox("Fil af samme navn er åben")
+            Exit Sub
+        End Try
+        System.IO.File.WriteAllBytes(Fil, data)
+        Process.Start(Fil)
+    End Sub
+
+    Private Sub PictureBox7_Click()
+        TypePanel.Visible = True
+        TypePanel.Height = 156
+        TypePanel.Top = PictureBox7.Top
+        TypePanel.Left = PictureBox7.Left
+        TypePanel.BringToFront()
+    End Sub
 End Class

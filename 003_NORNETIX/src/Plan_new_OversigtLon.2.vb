@@ -460,4 +460,29 @@ Partial Class Plan_new_OversigtLon
         End If
     End Sub
 
+    Private Sub Idag_Click(sender As Object, e As EventArgs) Handles PictureBox3.Click
+        MonthCalendar1.SetDate(Now)
+        MonthCalendar1_DateChanged(MonthCalendar1, New DateRangeEventArgs(Now, Now))
+    End Sub
+
+    Private Sub PillDato_CalendarDateSelected(sender As Object, e As DateRangeEventArgs)
+        MonthCalendar1.SetDate(e.Start)
+        MonthCalendar1_DateChanged(MonthCalendar1, e)
+    End Sub
+
+    Private Sub PillDato_CalendarOpening(sender As Object, e As EventArgs)
+        pillDato.CalendarDate = MonthCalendar1.SelectionStart
+    End Sub
+
+    Private Sub PillDato_WeekSelected(sender As Object, e As EventArgs)
+        PillDato_CalendarDateSelected(sender, New DateRangeEventArgs(pillDato.SelectedWeekDate, pillDato.SelectedWeekDate))
+    End Sub
+
+    Private Sub PillGrupper_SelectedIndexChanged(sender As Object, e As EventArgs)
+        ComboBoxGrupper.Text = pillGrupper.SelectedText
+    End Sub
+
+    Private Sub Datotop_Click(sender As Object, e As EventArgs) Handles Datotop.Click, MonthCalendar1.MouseHover
+        MonthCalendar1.Visible = True
+    End Sub
 End Class

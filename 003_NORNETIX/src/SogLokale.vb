@@ -365,7 +365,7 @@ Public Class SogLokale
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Print.Click
 
-        Print_DataGridView(LokaleDGV)
+        PrintDGV_new.Print_DataGridView(LokaleDGV)
 
     End Sub
 

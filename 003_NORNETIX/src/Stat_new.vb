@@ -24,7 +24,7 @@ Module Stat_new
         navn_index = 0
 
 
-        maxListeStat = Maxbruger
+        maxListeStat = Planfordel_new.Maxbruger
         If dat > -1 Then
             navn_index = dat
             maxListeStat = dat + 1
@@ -33,8 +33,8 @@ Module Stat_new
 
         While navn_index < maxListeStat
 
-            If idnavn(navn_index, 10) <> Nothing Then
-                If Ansat_I_Fremtid(Plan_new.plannr, idnavn(navn_index, 10), "", 0) = "Ja" Then
+            If Planfordel_new.idnavn(navn_index, 10) <> Nothing Then
+                If Ansat_I_Fremtid(Plan_new.plannr, Planfordel_new.idnavn(navn_index, 10), "", 0) = "Ja" Then
 
                     Dim Navnrutetaltemp As Integer = 0
                     Dim stat_søgning As String = "/"
@@ -42,19 +42,19 @@ Module Stat_new
 
                     ' The dashes minus one give the number of units in a "-a-b-c-" list. Example:
                     ' "-3-7-" has 3 dashes, giving 2. A result below 2 becomes 1.
-                    Navnrutetaltemp = idnavn(navn_index, 2).Length - idnavn(navn_index, 2).Replace("-", "").Length - 1
+                    Navnrutetaltemp = Planfordel_new.idnavn(navn_index, 2).Length - Planfordel_new.idnavn(navn_index, 2).Replace("-", "").Length - 1
                     If Navnrutetaltemp < 2 Then
                         Navnrutetaltemp = 1
                     End If
                     ' The brackets keep [12] from matching inside [123] in schedule cells.
-                    Navn = "[" & idnavn(navn_index, 0) & "]"
+                    Navn = "[" & Planfordel_new.idnavn(navn_index, 0) & "]"
 
-                    While navn_index_rum < Max
+                    While navn_index_rum < Planfordel_new.Max
 
                         ' And binds tighter than Or, so there are three cases: the named unit is
                         ' in the employee's list, the named unit with Regel set, or any unit in
                         ' the list when rum is -1. The dashes stop unit 1 from matching -12-.
-                        If rum = rumnr(navn_index_rum) And InStr(idnavn(navn_index, 2), "-" & rumnr(navn_index_rum) & "-") > 0 Or rum = rumnr(navn_index_rum) And Regel = True Or rum = -1 And InStr(idnavn(navn_index, 2), "-" & rumnr(navn_index_rum) & "-") > 0 Then
+                        If rum = Planfordel_new.rumnr(navn_index_rum) And InStr(Planfordel_new.idnavn(navn_index, 2), "-" & Planfordel_new.rumnr(navn_index_rum) & "-") > 0 Or rum = Planfordel_new.rumnr(navn_index_rum) And Regel = True Or rum = -1 And InStr(Planfordel_new.idnavn(navn_index, 2), "-" & Planfordel_new.rumnr(navn_index_rum) & "-") > 0 Then
                             Dim mandag As Integer
 
                             ' These defaults cover every date at 100 percent when the lookup does
@@ -63,9 +63,9 @@ Module Stat_new
                             Dim LodretPlejeperiodeTil As Integer = 30000000
                             Dim LodretPlejeperiodeMed As Integer = 100
 
-                            Dim Kursusbruger As String = idnavn(navn_index, 11)
+                            Dim Kursusbruger As String = Planfordel_new.idnavn(navn_index, 11)
                             Dim Kursusplan As String = Plan_new.plannr
-                            Dim Kursusrum As String = rumnr(navn_index_rum)
+                            Dim Kursusrum As String = Planfordel_new.rumnr(navn_index_rum)
                             Dim Startdate As Integer = datotodate(Plan_new.Datestart.Value)
                             Dim enddate As Integer = datotodate(Plan_new.Datestart.Value.AddDays(6))
                             Dim src = KompetenceModule.GetUserKompProcentAndDates(Kursusbruger, Kursusplan, Kursusrum, CInt(Startdate), CInt(enddate)).ToString
@@ -92,19 +92,19 @@ Module Stat_new
 
                                 ' The per-unit day limits only narrow the period around the week.
                                 ' They never widen it.
-                                If rum_StatRegnFraAntalDageInden(navn_index_rum).ToString <> "" Then
+                                If Planfordel_new.rum_StatRegnFraAntalDageInden(navn_index_rum).ToString <> "" Then
                                     Dim datotemp As Date = Plan_new.Datestart.Value
                                     datotemp = datotemp.Date
 
-                                    Dim tempdatofra_sql As Integer = datotodate(datotemp.AddDays(-CInt(rum_StatRegnFraAntalDageInden(navn_index_rum))))
+                                    Dim tempdatofra_sql As Integer = datotodate(datotemp.AddDays(-CInt(Planfordel_new.rum_StatRegnFraAntalDageInden(navn_index_rum))))
 
                                     If LodretPlejeperiodeFra < tempdatofra_sql Then LodretPlejeperiodeFra = tempdatofra_sql
 
                                 End If
-                                If rum_StatRegnTilAntalDageEfter(navn_index_rum).ToString <> "" Then
+                                If Planfordel_new.rum_StatRegnTilAntalDageEfter(navn_index_rum).ToString <> "" Then
                                     Dim datotemp As Date = Plan_new.Datestart.Value
                                     datotemp = datotemp.Date
-                                    Dim tempdatotil_sql As Integer = datotodate(datotemp.AddDays(6 + CInt(rum_StatRegnTilAntalDageEfter(navn_index_rum))))
+                                    Dim tempdatotil_sql As Integer = datotodate(datotemp.AddDays(6 + CInt(Planfordel_new.rum_StatRegnTilAntalDageEfter(navn_index_rum))))
                                     If LodretPlejeperiodeTil > tempdatotil_sql Then LodretPlejeperiodeTil = tempdatotil_sql
                                 End If
 
@@ -112,20 +112,20 @@ Module Stat_new
 
                                 ' The first pass sums assignments inside the period and up to
                                 ' Ugedato2, and records the date of the first assignment.
-                                While mandag < dsplan2.Tables("Plan").Rows.Count
+                                While mandag < Planfordel_new.dsplan2.Tables("Plan").Rows.Count
 
-                                    If dsplan2.Tables("Plan").Rows(mandag)("Dato") <= Plan_new.Ugedato2 Then
+                                    If Planfordel_new.dsplan2.Tables("Plan").Rows(mandag)("Dato") <= Plan_new.Ugedato2 Then
 
                                         ' This sets the shared datomandag to the row index for
                                         ' dato.
-                                        If dsplan2.Tables("Plan").Rows(mandag)("Dato") = datotodate(dato) Then
-                                            datomandag = mandag
+                                        If Planfordel_new.dsplan2.Tables("Plan").Rows(mandag)("Dato") = datotodate(Planfordel_new.dato) Then
+                                            Planfordel_new.datomandag = mandag
                                         End If
 
-                                        If dsplan2.Tables("Plan").Rows(mandag)("Dato") >= LodretPlejeperiodeFra AndAlso dsplan2.Tables("Plan").Rows(mandag)("Dato") <= LodretPlejeperiodeTil Then   ' Splitpoint 2021-03-14
+                                        If Planfordel_new.dsplan2.Tables("Plan").Rows(mandag)("Dato") >= LodretPlejeperiodeFra AndAlso Planfordel_new.dsplan2.Tables("Plan").Rows(mandag)("Dato") <= LodretPlejeperiodeTil Then   ' Splitpoint 2021-03-14
 
                                             Dim tempAntal As Integer = 0
-                                            If InStr(dsplan2.Tables("Plan").Rows(mandag)("r" & rumnr(navn_index_rum)).ToString, Navn) > 0 Then
+                                            If InStr(Planfordel_new.dsplan2.Tables("Plan").Rows(mandag)("r" & Planfordel_new.rumnr(navn_index_rum)).ToString, Navn) > 0 Then
                                                 tempAntal += 1
                                             End If
 
@@ -143,13 +143,13 @@ Module Stat_new
 
                                                 FerieTil = datotodate(temperdatotil.AddDays(6 + Ferietilextra))
                                                 Dim TempRumListe As String = "-28-29-30-10-13-"
-                                                If InStr(TempRumListe, "-" & rumnr(navn_index_rum) & "-") > 0 Then
+                                                If InStr(TempRumListe, "-" & Planfordel_new.rumnr(navn_index_rum) & "-") > 0 Then
 
                                                     Dim arrayRum() As String = TempRumListe.Trim(New Char() {"-"}).Split("-")
                                                     For i As Integer = 0 To arrayRum.Length - 1
-                                                        Dim IndSatsTemp As String = dsplan2.Tables("Plan").Rows(mandag)("r" & arrayRum(i)).ToString
+                                                        Dim IndSatsTemp As String = Planfordel_new.dsplan2.Tables("Plan").Rows(mandag)("r" & arrayRum(i)).ToString
                                                         If InStr(IndSatsTemp, Navn) > 0 Then
-                                                            If dsplan2.Tables("Plan").Rows(mandag)("Dato") >= FerieFra AndAlso dsplan2.Tables("Plan").Rows(mandag)("Dato") <= FerieTil Then
+                                                            If Planfordel_new.dsplan2.Tables("Plan").Rows(mandag)("Dato") >= FerieFra AndAlso Planfordel_new.dsplan2.Tables("Plan").Rows(mandag)("Dato") <= FerieTil Then
                                                                 ' Inside this window, which runs from 28 days before
                                                                 ' the week start to the end of the week, each
                                                                 ' matching unit cell adds 900 instead of 1.
@@ -168,7 +168,7 @@ Module Stat_new
                                             If tempAntal > 0 Then
 
                                                 If antaltempmandag = 0 Then
-                                                    mandagtemp = dsplan2.Tables("Plan").Rows(mandag)("Dato")
+                                                    mandagtemp = Planfordel_new.dsplan2.Tables("Plan").Rows(mandag)("Dato")
                                                 End If
                                                 antaltempmandag += tempAntal
                                             End If
@@ -196,21 +196,21 @@ Module Stat_new
                                 ' The second pass counts competence days from the first assignment
                                 ' up to Ugedato2. Any day counts when FordelLigeligtDage is
                                 ' "True".
-                                While mandag < dsplan2.Tables("Plan").Rows.Count
-                                    If dsplan2.Tables("Plan").Rows(mandag)("Dato") >= mandagtemp AndAlso dsplan2.Tables("Plan").Rows(mandag)("Dato") <= Plan_new.Ugedato2 Then
+                                While mandag < Planfordel_new.dsplan2.Tables("Plan").Rows.Count
+                                    If Planfordel_new.dsplan2.Tables("Plan").Rows(mandag)("Dato") >= mandagtemp AndAlso Planfordel_new.dsplan2.Tables("Plan").Rows(mandag)("Dato") <= Plan_new.Ugedato2 Then
 
                                         ' InStr is 1-based. Subtracting 1 gives a 0-based index
                                         ' for Substring, and -1 means the name is absent.
-                                        Dim positionprogramstatretur As Integer = InStr(dsplan2.Tables("Plan").Rows(mandag)("Koder_I_Nornetix").ToString, Navn) - 1
+                                        Dim positionprogramstatretur As Integer = InStr(Planfordel_new.dsplan2.Tables("Plan").Rows(mandag)("Koder_I_Nornetix").ToString, Navn) - 1
 
-                                        If FordelLigeligtDage(navn_index_rum).ToString <> "True" Then
+                                        If Planfordel_new.FordelLigeligtDage(navn_index_rum).ToString <> "True" Then
                                             If positionprogramstatretur > -1 Then
                                                 ' The code is the text from the name token up to the
                                                 ' next comma. The entry must be followed by a comma,
                                                 ' or the Substring length is negative.
-                                                Dim startpo As Integer = InStr(positionprogramstatretur + 1, dsplan2.Tables("Plan").Rows(mandag)("Koder_I_Nornetix").ToString, ",")
-                                                Kompetence = dsplan2.Tables("Plan").Rows(mandag)("Koder_I_Nornetix").ToString.Substring(positionprogramstatretur, (startpo - positionprogramstatretur) - 1)
-                                                Dim splittet() As String = Differencer_Koder(Kompetence, Plan_new.plannr, dsplan2.Tables("Plan").Rows(mandag)("Dato")).ToString.Split("|")
+                                                Dim startpo As Integer = InStr(positionprogramstatretur + 1, Planfordel_new.dsplan2.Tables("Plan").Rows(mandag)("Koder_I_Nornetix").ToString, ",")
+                                                Kompetence = Planfordel_new.dsplan2.Tables("Plan").Rows(mandag)("Koder_I_Nornetix").ToString.Substring(positionprogramstatretur, (startpo - positionprogramstatretur) - 1)
+                                                Dim splittet() As String = Differencer_Koder(Kompetence, Plan_new.plannr, Planfordel_new.dsplan2.Tables("Plan").Rows(mandag)("Dato")).ToString.Split("|")
                                                 For t = 2 To splittet.Count - 1 Step 3
 
                                                     ' One qualifying code among 100, 110, 200 and 300
@@ -236,20 +236,20 @@ Module Stat_new
 
                                     ' A zero divisor is raised to 1. Column 12 is also stored back
                                     ' as at least 1.
-                                    Dim samboflagtemp As Integer = rumstat(navn_index_rum)
+                                    Dim samboflagtemp As Integer = Planfordel_new.rumstat(navn_index_rum)
                                     If samboflagtemp = 0 Then
                                         samboflagtemp = 1
                                     End If
 
-                                    If idnavn(navn_index, 12) = 0 Then
-                                        idnavn(navn_index, 12) = 1
+                                    If Planfordel_new.idnavn(navn_index, 12) = 0 Then
+                                        Planfordel_new.idnavn(navn_index, 12) = 1
                                     End If
 
-                                    If rum_DoNotCountNumbersOfKompetencesInStat(navn_index_rum).ToString <> "True" Then
+                                    If Planfordel_new.rum_DoNotCountNumbersOfKompetencesInStat(navn_index_rum).ToString <> "True" Then
                                         ' Example: 6 assignments at 50 percent over 12 competence
                                         ' days, with rumstat 2 and column 12 equal to 1, gives 6 /
                                         ' 0.5 / 12 / 2 = 0.5.
-                                        willemax = CDec((((antaltempmandag) / (LodretPlejeperiodeMed / 100)) / antal) / (samboflagtemp / idnavn(navn_index, 12)))
+                                        willemax = CDec((((antaltempmandag) / (LodretPlejeperiodeMed / 100)) / antal) / (samboflagtemp / Planfordel_new.idnavn(navn_index, 12)))
 
                                     Else
                                         willemax = CDec((((antaltempmandag) / (LodretPlejeperiodeMed / 100)) / antal))
@@ -260,8 +260,8 @@ Module Stat_new
                                     willemax = 0
 
                                 End If
-                                stat_søgning = stat_søgning & rumnr(navn_index_rum) & "=" & willemax & "/"
-                                stat_søgning2 = stat_søgning2 & rumnr(navn_index_rum) & "=" & willemax & "/"
+                                stat_søgning = stat_søgning & Planfordel_new.rumnr(navn_index_rum) & "=" & willemax & "/"
+                                stat_søgning2 = stat_søgning2 & Planfordel_new.rumnr(navn_index_rum) & "=" & willemax & "/"
 
                                 ' These counters are module or function level, so they must be
                                 ' reset before the next unit.
@@ -281,10 +281,10 @@ Module Stat_new
 
 
                     If Save_stat = True Then
-                        idnavn(navn_index, 1) = "/" & stat_søgning
-                        idnavn(navn_index, 6) = antal
-                        idnavn(navn_index, 7) = Navnrutetaltemp
-                        idnavn(navn_index, 13) = "/" & stat_søgning2
+                        Planfordel_new.idnavn(navn_index, 1) = "/" & stat_søgning
+                        Planfordel_new.idnavn(navn_index, 6) = antal
+                        Planfordel_new.idnavn(navn_index, 7) = Navnrutetaltemp
+                        Planfordel_new.idnavn(navn_index, 13) = "/" & stat_søgning2
 
                     End If
 

@@ -57,7 +57,7 @@ Public Class ModernTabBar
     Private Sub RecalcWidths()
         _tabWidths.Clear()
         Using g = CreateGraphics()
-            For Each tab In _tabs
+            For Each tab As String In _tabs
                 ' Widths are measured with the bold font even for inactive tabs, so tabs keep
                 ' the same widths whichever one is active. The extra 28 px is 14 px padding on
                 ' each side.

@@ -418,10 +418,6 @@ Public Class WishAdmin_Perioder
         Next
     End Sub
 
-    Private Sub Cancel_Click(sender As Object, e As EventArgs) Handles Cancel.Click
-
-    End Sub
-
     ''' <summary>
     ''' Deleting needs "slet" somewhere in Tekst (any case) plus a Yes confirmation.
     ''' </summary>

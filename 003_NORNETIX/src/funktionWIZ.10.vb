@@ -210,10 +210,6 @@ Partial Public Class FunktionWIZ
 
     End Sub
 
-    Private Sub Printdgv_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles Printdgv1.CellClick, Up1.Click, Down1.Click, TimerInc.Tick, TimerDec.Tick
-
-    End Sub
-
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         ' Switches the form to choosing among existing functions. The tab groups stay locked and
@@ -238,16 +234,6 @@ Partial Public Class FunktionWIZ
         GB10.Enabled = Enable
         GB11.Enabled = Enable
         GB14.Enabled = Enable
-
-    End Sub
-
-    Private Sub dgvCombo_SelectedIndexChanged(sender As Object, e As EventArgs) Handles dgvCombo.TextChanged
-
-
-    End Sub
-
-    Private Sub Tjek_error(sender As Object, e As MouseEventArgs) Handles datetil.ValueChanged, datefra.ValueChanged, Navn.TextChanged, mtt.CheckedChanged, Kodebox.Leave, Tid1.Leave, Tid2.Leave, dgvCombo.SelectedIndexChanged, dgvCombo.TextChanged, SlutTil1.MouseClick, SlutFra1.MouseClick, StartTil1.MouseClick, StartFra1.MouseClick, RadioImportPerson.CheckedChanged, RadioImportFunktion.CheckedChanged
-
 
     End Sub
 
