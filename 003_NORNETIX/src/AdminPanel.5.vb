@@ -345,5 +345,61 @@ Partial Public Class AdminPanel
         Udfyld_LonGodkend()
     End Sub
 
+    ''' <summary>
+    ''' Gives or takes the admin role ("-1-" in the user's SuperUser list), then logs, saves and
+    ''' reloads the grid. The tag is kind|row|1 as set in AdgangDGV_CellMouseDown.
+    ''' </summary>
+    Private Sub AddRemovePersonFromAdmin(sender As Object, e As EventArgs)
+        Dim Ar As String() = sender.tag.ToString.Split("|")
+        Dim Strong As String = AdgangDGV.Rows(Ar(1)).Cells("SuperUser").Value.ToString
+        If Ar(0) = "F" Then
+            FullLog("Adminpanel", AdgangDGV.Rows(Ar(1)).Cells("Id1").Value.ToString, "Fjernet admin rettighed", "", Lnogle)
+            Strong = Strong.Replace("-" & Ar(2) & "-", "-")
+            If Strong = "-" Then Strong = ""
+        Else
+            If Strong = "" Then Strong = "-"
+            FullLog("Adminpanel", AdgangDGV.Rows(Ar(1)).Cells("Id1").Value.ToString, "Tilføjet admin rettighed", "", Lnogle)
+            Strong = Strong & Ar(2) & "-"
+        End If
+        Using conn As New SqlClient.SqlConnection(Conn2), sqlComm As New SqlClient.SqlCommand("Update Bruger_planer set SuperUser = @SuperUser where UserID = @UserID and Lnogle = @Lnogle", conn)
+            sqlComm.Parameters.AddWithValue("@SuperUser", Strong)
+            sqlComm.Parameters.AddWithValue("@UserID", AdgangDGV.Rows(Ar(1)).Cells("Id1").Value.ToString)
+            sqlComm.Parameters.AddWithValue("@Lnogle", If(Lnogle, ""))
+            conn.Open()
+            sqlComm.ExecuteNonQuery()
+        End Using
+        Udfyld_SuperUsers()
+    End Sub
+
+    ''' <summary>
+    ''' Adds or removes one department code, or all of them, in the user's InfoModulApprove list
+    ''' (codes split by "|", shown in DGVInfomodul's SallaryApprove column), then logs, saves and
+    ''' reloads the grid.
+    ''' </summary>
+    Private Sub AddRemovePersonFromInfo(sender As Object, e As EventArgs)
+        Dim Ar As String() = sender.tag.ToString.Split("|")
+        Dim Strong As String = DGVInfomodul.Rows(Ar(1)).Cells("SallaryApprove").Value.ToString
+        If Ar(0) = "F" Then
+            If Ar(2) <> "All" Then
+                FullLog("Adminpanel", DGVInfomodul.Rows(Ar(1)).Cells("Id1").Value.ToString, "Fjernet info rettigheder på:" & Ar(2), "", Lnogle)
+                Strong = ("|" & Strong & "|").Replace("|" & Ar(2) & "|", "|").Replace("||", "|")
+            Else
+                FullLog("Adminpanel", DGVInfomodul.Rows(Ar(1)).Cells("Id1").Value.ToString, "Fjernet alle info rettigheder", "", Lnogle)
+                Strong = ""
+            End If
+        Else
+            FullLog("Adminpanel", DGVInfomodul.Rows(Ar(1)).Cells("Id1").Value.ToString, "Tilføjet info rettigheder på:" & Ar(2), "", Lnogle)
+            Strong = Strong & "|" & Ar(2)
+        End If
+        Using conn As New SqlClient.SqlConnection(Conn2), sqlComm As New SqlClient.SqlCommand("Update Bruger_planer set InfoModulApprove = @InfoModulApprove where UserID = @UserID and Lnogle = @Lnogle", conn)
+            sqlComm.Parameters.AddWithValue("@InfoModulApprove", Strong.Trim("|"))
+            sqlComm.Parameters.AddWithValue("@UserID", DGVInfomodul.Rows(Ar(1)).Cells("Id1").Value.ToString)
+            sqlComm.Parameters.AddWithValue("@Lnogle", If(Lnogle, ""))
+            conn.Open()
+            sqlComm.ExecuteNonQuery()
+        End Using
+        Udfyld_InfoModul()
+    End Sub
+
 
 End Class

@@ -3,7 +3,7 @@
 ''' rows. It takes the old engine's arguments and gives its result in the old text form too, so
 ''' RuleEngineComparer and Get_Broken_Rules can use either engine.
 ''' </summary>
-Friend Class ArbejdsTidsReglerV2
+Public Class ArbejdsTidsReglerV2
     ''' <summary>
     ''' The violations of the last check, for the violation cache.
     ''' </summary>

@@ -46,9 +46,9 @@ Partial Public Class AutoStart
                     If Not String.IsNullOrEmpty(vid) Then
                         ' A VagtId picks a selectable spec first. The shift name is used only when
                         ' the ID is empty or has no selectable match.
-                        spec = specs.FirstOrDefault(Function(s) s.VagtId = vid AndAlso s.IsSelectable)
+                        spec = specs.FirstOrDefault(Function(s) s.ID = vid AndAlso s.Activ)
                     End If
-                    If spec Is Nothing Then spec = specs.FirstOrDefault(Function(s) s.Funktionsnavn = shiftName)
+                    If spec Is Nothing Then spec = specs.FirstOrDefault(Function(s) s.Name = shiftName)
                     If spec IsNot Nothing Then
                         ' Calculate hours using GetNormHoursForEmployee (contract-specific)
                         Dim dow As Integer = dayIdx Mod 7
@@ -245,10 +245,10 @@ Partial Public Class AutoStart
         ' resolve different specs for the same day.
         Dim spec As FunctionSpec = Nothing
         If Not String.IsNullOrEmpty(vid) Then
-            spec = specs.FirstOrDefault(Function(s) s.VagtId = vid AndAlso s.IsSelectable)
+            spec = specs.FirstOrDefault(Function(s) s.ID = vid AndAlso s.Activ)
         Else
             Dim shiftName As String = NormalizeShiftName(emp.Schedule(dayIdx))
-            spec = specs.FirstOrDefault(Function(s) s.Funktionsnavn = shiftName)
+            spec = specs.FirstOrDefault(Function(s) s.Name = shiftName)
         End If
         Return spec
     End Function

@@ -43,7 +43,7 @@ Partial Public Class AutoStart
             ' Comment and request rows carry "C|"/"F|" tags, not employee ids, so they are
             ' skipped.
             If rowTag.StartsWith("C|") OrElse rowTag.StartsWith("F|") Then Continue For
-            Dim emp = currentStaff.FirstOrDefault(Function(e) e.EmployeeId = rowTag)
+            Dim emp = currentStaff.FirstOrDefault(Function(e) e.ID = rowTag)
             If emp Is Nothing OrElse emp.ScheduleTooltip.Count = 0 Then Continue For
             For Each entry In emp.ScheduleTooltip
                 Dim colIdx = entry.Key

@@ -571,7 +571,7 @@ ValidateAndPaste:
                 If Not String.IsNullOrEmpty(sourceVagtId) Then
                     ' If specs is Nothing or has no matching FunctionId, the cell keeps whatever
                     ' back colour it already had.
-                    Dim sourceFuncSpec = specs?.FirstOrDefault(Function(s) s.FunctionId = sourceVagtId)
+                    Dim sourceFuncSpec = specs?.FirstOrDefault(Function(s) s.ID = sourceVagtId)
                     If sourceFuncSpec IsNot Nothing Then
                         DGV.Rows(action.SourceRowIndex).Cells(colIdx).Style.BackColor = sourceFuncSpec.Color
                     End If
@@ -582,7 +582,7 @@ ValidateAndPaste:
                 If Not isSelfAction Then
                     Dim targetVagtId As String = If(targetEmp.ScheduleVagtID.ContainsKey(colIdx), targetEmp.ScheduleVagtID(colIdx), "")
                     If Not String.IsNullOrEmpty(targetVagtId) Then
-                        Dim targetFuncSpec = specs?.FirstOrDefault(Function(s) s.FunctionId = targetVagtId)
+                        Dim targetFuncSpec = specs?.FirstOrDefault(Function(s) s.ID = targetVagtId)
                         If targetFuncSpec IsNot Nothing Then
                             DGV.Rows(action.TargetRowIndex).Cells(colIdx).Style.BackColor = targetFuncSpec.Color
                         End If

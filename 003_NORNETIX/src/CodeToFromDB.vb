@@ -584,7 +584,8 @@ Public Class CodeToFromDB
             If One_user.CPRSTR <> "" AndAlso One_user.CPRSTR <> "b3a924cdc16c6859" Then
                 Codes = GetUserCodeFromDBFromTjnr(NumberOfDays, One_user.CPRSTR, One_user.Tjnr, Dat, ParameterGrouddata.TopInst, One_user.Inst, One_user.AfsCode, WishPlan, If(OnlyEmployed, One_user.PlanAnsatSDSameCPRSTR, ""))
             Else
-                ' Without CPRSTR the codes are kept under UserID and Lnogle, as SaveCodeToUserCodeDBV2 writes them.
+                ' Without CPRSTR the codes are kept under UserID and Lnogle, as SaveCodeToUserCodeDBV2 writes
+                ' them, and are not sent to the wage system.
                 Dim Lnogle1 As String = ParameterGrouddata.Lokalnogle
                 If One_user.FromDepLnogle <> "" Then Lnogle1 = One_user.FromDepLnogle.Split("/")(0)
                 Dim ds As DataSet = connect_db.SQL_con("SELECT * FROM User_Codes" & Suffix & " where UserID = @UserID and Lnogle = @Lnogle and MondayDate >= @Fra and MondayDate < @Til and Del = '0'", "User_Codes", "GetUserCodeFromDB",
@@ -594,7 +595,6 @@ Public Class CodeToFromDB
                     Dim DayInWeek As Integer = If(ReadDat.DayOfWeek = DayOfWeek.Sunday, 7, ReadDat.DayOfWeek)
                     For Each row1 As DataRow In ds.Tables(0).Select("MondayDate = " & datotodate(FindFirstDateInWeek(ReadDat)))
                         Codes(i1, 0) = row1("Day" & DayInWeek & "Nornetix").ToString
-                        If Not WishPlan AndAlso row1("Day" & DayInWeek & "Lonsystem").ToString <> "" Then Codes(i1, 2) = "SentToLoen"
                     Next
                 Next
             End If

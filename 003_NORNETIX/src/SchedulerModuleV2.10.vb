@@ -234,6 +234,80 @@ Partial Public Module SchedulerModuleV2
         Public Property AssignmentBlocks As List(Of AssignmentConstraint)
         Public Property WeeklyLoadHistory As List(Of Double)
         Public Property WeekendTypeCount As Dictionary(Of String, Integer)  ' Historik over weekend-typer (f.eks. "FT"->5, "ET"->2)
+
+        Public Function IsAssignedToFunctionOnDay(dayIdx As Integer, specID As String) As Boolean
+            Return ScheduleVagtID IsNot Nothing AndAlso ScheduleVagtID.ContainsKey(dayIdx) AndAlso ScheduleVagtID(dayIdx) = specID
+        End Function
+
+        Public Function HasBlockOnDate(dayIdx As Integer, specID As String) As Boolean
+            Return IsAssignedToFunctionOnDay(dayIdx, specID)
+        End Function
+
+        ''' <summary>
+        ''' The shift name on the day, without the "*" that marks a pre-scheduled shift.
+        ''' </summary>
+        Public Function GetShiftOnDay(dayIdx As Integer) As String
+            If Schedule Is Nothing OrElse dayIdx < 0 OrElse dayIdx >= Schedule.Length Then Return ""
+            Return Schedule(dayIdx).TrimStart("*"c)
+        End Function
+
+        Public Function CanDoFunction(spec As FunctionSpec) As Boolean
+            Return Competency(spec.Name) > 0
+        End Function
+
+        ''' <summary>
+        ''' True when the best level the employee holds on the day is the level, or, where the spec
+        ''' allows fallback, a more preferred one.
+        ''' </summary>
+        Public Function HasCompetencyAtLevelWithFallback(spec As FunctionSpec, dayIdx As Integer, level As Integer) As Boolean
+            Dim best As Integer = GetBestCompetencyLevelMatch(Me, spec, dayIdx)
+            Return best = level OrElse (spec.AllowCompetencyFallback AndAlso best >= 0 AndAlso best < level)
+        End Function
+
+        ''' <summary>
+        ''' Employed on at least one day of the schedule.
+        ''' </summary>
+        Public ReadOnly Property IsEmployed As Boolean
+            Get
+                Return Enumerable.Range(0, Schedule.Length).Any(Function(d) IsEmployedOnDay(Me, d))
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Hours still missing against the target, as the candidate score weighs them.
+        ''' </summary>
+        Public ReadOnly Property FullTimeScore As Decimal
+            Get
+                Return HoursBalance
+            End Get
+        End Property
     End Class
+
+    Public Function HasFunctionOnDay(emp As EmployeeInfo, specID As String, dayIdx As Integer) As Boolean
+        Return emp.IsAssignedToFunctionOnDay(dayIdx, specID)
+    End Function
+
+    Public Function CanWorkFunctionByCompetency(emp As EmployeeInfo, spec As FunctionSpec) As Boolean
+        Return emp.ShouldSchedule AndAlso emp.CanDoFunction(spec)
+    End Function
+
+    ''' <summary>
+    ''' Staff to schedule, with competence for the function and an hour target above 0.
+    ''' </summary>
+    Public Function CanWorkThisFunction(emp As EmployeeInfo, spec As FunctionSpec) As Boolean
+        Return CanWorkFunctionByCompetency(emp, spec) AndAlso emp.TargetHoursTotal > 0
+    End Function
+
+    ''' <summary>
+    ''' True when the employee holds the competency of requirement levelIdx in some period, or in
+    ''' CompetencyPercent. A level outside the list or a blank competency asks for nothing.
+    ''' </summary>
+    Public Function CanWorkCompetencyLevel(emp As EmployeeInfo, spec As FunctionSpec, levelIdx As Integer) As Boolean
+        If levelIdx < 0 OrElse spec.CompetencyLevelRequirements Is Nothing OrElse levelIdx >= spec.CompetencyLevelRequirements.Count Then Return True
+        Dim id As String = spec.CompetencyLevelRequirements(levelIdx).CompetencyId
+        If String.IsNullOrWhiteSpace(id) Then Return True
+        If emp.CompetencyPeriods IsNot Nothing AndAlso emp.CompetencyPeriods.Any(Function(p) p.FunktionId = id AndAlso p.Percent > 0) Then Return True
+        Return emp.CompetencyPercent IsNot Nothing AndAlso emp.CompetencyPercent.ContainsKey(id) AndAlso emp.CompetencyPercent(id) > 0
+    End Function
 
 End Module

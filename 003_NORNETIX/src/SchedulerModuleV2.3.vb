@@ -1033,7 +1033,7 @@ Partial Public Module SchedulerModuleV2
                         End If
 
                         ' Vis statistik for denne spec
-                        Dim assignedTotal = eligibleStaff.Sum(Function(e) e.ScheduleVagtID.Count(Function(kvp) kvp.Value = currentSpec.ID))
+                        Dim assignedTotal = eligibleStaff.Sum(Function(e) e.ScheduleVagtID.Where(Function(kvp) kvp.Value = currentSpec.ID).Count())
                         ' The figure counts every day holding this ID over the whole period among
                         ' eligible staff, pre-scheduled and earlier-round days included, not only
                         ' this pass.
@@ -1158,7 +1158,7 @@ Partial Public Module SchedulerModuleV2
                                         totalDeficit = totalDeficit - (heavyCount * 0.5D)
                                     End If
 
-                                    Dim withdrawnScheduledCount As Integer = eligibleStaff.Count(Function(s) s.FunctionAssigned.ContainsKey(currentSpec.ID) AndAlso s.FunctionAssigned(currentSpec.ID) > 0)
+                                    Dim withdrawnScheduledCount As Integer = eligibleStaff.Where(Function(s) s.FunctionAssigned.ContainsKey(currentSpec.ID) AndAlso s.FunctionAssigned(currentSpec.ID) > 0).Count()
                                     totalDeficit = totalDeficit - (withdrawnScheduledCount * 0.2D)
 
                                     bestStaffByDay.Add((emp, totalDeficit))
@@ -1217,7 +1217,7 @@ Partial Public Module SchedulerModuleV2
 
                 ' Counts every day with this ID among eligible staff, not only the days placed in
                 ' this pass.
-                Dim individualAssigned = eligibleStaff.Sum(Function(e) e.ScheduleVagtID.Count(Function(kvp) kvp.Value = currentSpec.ID))
+                Dim individualAssigned = eligibleStaff.Sum(Function(e) e.ScheduleVagtID.Where(Function(kvp) kvp.Value = currentSpec.ID).Count())
                 Console.WriteLine($"[INFO]   {currentSpec.Name}: Fordelt {individualAssigned} individuelle weekend-vagter")
             Next
 
@@ -1654,7 +1654,7 @@ Partial Public Module SchedulerModuleV2
                                             totalDeficit = totalDeficit - (heavyCount * 0.5D)
                                         End If
 
-                                        Dim withdrawnScheduledCount As Integer = eligibleStaff.Count(Function(s) s.FunctionAssigned.ContainsKey(currentSpec.ID) AndAlso s.FunctionAssigned(currentSpec.ID) > 0)
+                                        Dim withdrawnScheduledCount As Integer = eligibleStaff.Where(Function(s) s.FunctionAssigned.ContainsKey(currentSpec.ID) AndAlso s.FunctionAssigned(currentSpec.ID) > 0).Count()
                                         totalDeficit = totalDeficit - (withdrawnScheduledCount * 0.2D)
                                         bestStaffByDay.Add((emp, totalDeficit))
                                     End If

@@ -161,9 +161,9 @@ Partial Public Module SchedulerModuleV2
             For Each pref In emp.BlockWeekDayPreferences
                 ' Constraint-generated preferences (SourceConfigID >= 0) are skipped within their holiday periods
                 If pref.SourceConfigID >= 0 AndAlso
-                   HolidayPeriods.Any(Function(hp) hp.ConfigID = pref.SourceConfigID AndAlso
-                                                   shiftDate >= hp.StartDate AndAlso
-                                                   shiftDate <= hp.EndDate) Then
+                   SchedulerModuleV3.HolidayPeriods.Any(Function(hp) hp.SuspendedConfigIDs.Contains(pref.SourceConfigID) AndAlso
+                                                   shiftDate >= hp.FromDate AndAlso
+                                                   shiftDate <= hp.ToDate) Then
                     If logDetails AndAlso EnableDebugLogging Then
                         Console.WriteLine($"[DEBUG]         {emp.Name}: Spring over blokering '{pref.SourceConfigName}' (ConfigID={pref.SourceConfigID}) - ferieperiode")
                     End If

@@ -143,7 +143,7 @@ Partial Public Module SchedulerModuleV2
             Try
                 ' KRITISK: Brug GetUserCodeFromDB i stedet for manuel SQL parsing
                 ' Dette sikrer korrekt håndtering af Vagt|Kode format og sammensatte primære koder
-                ugeplanKoder = GetUserCodeFromDB(totalDaysForCodes, employeeIds, fromDate, False, False)
+                ugeplanKoder = CodeToFromDB.GetUserCodeFromDB(totalDaysForCodes, employeeIds, fromDate, False, False)
                 If EnableDebugLogging Then Console.WriteLine($"[PRESCHED] Hentet arbejdstidskoder for {employeeIds.Length} medarbejdere, {totalDaysForCodes} dage")
             Catch ex As Exception
                 If EnableDebugLogging Then Console.WriteLine($"[WARNING] Kunne ikke hente arbejdstidskoder: {ex.Message}")
@@ -162,7 +162,7 @@ Partial Public Module SchedulerModuleV2
                 Dim dateValue As DateTime = IntToDate(dayValue)
                 Dim weekDay As Integer = CInt(dateValue.DayOfWeek)
                 ' Remaps .NET DayOfWeek to a Monday-first index. Sunday (0) becomes 6 and Monday
-                ' (1) becomes 0, which is the numbering passed to WorksOnWeekday.
+                ' (1) becomes 0, which is the numbering passed to IsSpecActiveOnDay.
                 weekDay = If(weekDay = 0, 6, weekDay - 1)  ' Konverter Søndag=0 til 6, ellers træk 1
 
                 ' Tjek ALLE FunktionId'er for denne ugedag
@@ -212,7 +212,7 @@ Partial Public Module SchedulerModuleV2
                         isValid = True
                     Else
                         ' Flere specs med samme FunktionId - find den korrekte baseret på ugedag
-                        spec = matchingSpecs.FirstOrDefault(Function(s) WorksOnWeekday(s, weekDay))
+                        spec = matchingSpecs.FirstOrDefault(Function(s) IsSpecActiveOnDay(s, weekDay))
 
                         If spec Is Nothing Then
                             ' Ingen spec matcher ugedag - brug den første (med advarsel)

@@ -327,7 +327,7 @@ Partial Public Module SchedulerModuleV2
                         Dim ber As String = empRow("EmployeeID").ToString()
 
                         ' Only the first employee with this Ber receives the blocks.
-                        Dim foundEmp = employees.FirstOrDefault(Function(e) e.Ber = ber)
+                        Dim foundEmp = employees.FirstOrDefault(Function(e) e.ID = ber)
                         If foundEmp IsNot Nothing Then
                             ' Create one BlockWeekDayPreference for each day in the cycle
                             For Each dayInt In blockDays

@@ -516,13 +516,7 @@ Partial Public Module SchedulerModuleV3
                         ' Tjek hvert krav: har vi nok kvalificerede?
                         For reqIdx As Integer = 0 To sp.CompetencyLevelRequirements.Count - 1
                             Dim requiredCount = sp.CompetencyLevelRequirements(reqIdx).RequiredCount
-                            Dim qualified = assignedToShift.Where(Function(e)
-                                Dim req = sp.CompetencyLevelRequirements(reqIdx)
-                                ' An unknown skill name gives -1, so nobody qualifies for that
-                                ' requirement.
-                                Dim idx = _dayplanSkillNameToIndex.GetValueOrDefault(req.SkillName, -1)
-                                Return idx >= 0 AndAlso idx < e.CompetencyLevels.Length AndAlso e.CompetencyLevels(idx) >= req.MinLevel
-                            End Function).ToList()
+                            Dim qualified = assignedToShift.Where(Function(e) e.HasCompetencyAtLevelWithFallback(sp, cDay, reqIdx)).ToList()
                             ' Brugte medarbejdere fjernes fra poolen
                             Dim used = Math.Min(requiredCount, qualified.Count)
                             For ui = 0 To used - 1

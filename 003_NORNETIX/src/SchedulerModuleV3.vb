@@ -481,6 +481,63 @@ Partial Public Module SchedulerModuleV3
     Private Function GetShiftNormHours(emp As SchedulerModuleV2.EmployeeInfo, spec As SchedulerModuleV2.FunctionSpec, dayOfWeek As Integer, dayIdx As Integer) As Decimal
         Return SchedulerModuleV2.GetNormHoursForEmployee(emp, spec, dayOfWeek, dayIdx)
     End Function
+
+    ''' <summary>
+    ''' Below the target plus the slack in hours.
+    ''' </summary>
+    Private Function CanReceiveMoreShifts(emp As SchedulerModuleV2.EmployeeInfo) As Boolean
+        Return emp.ShouldSchedule AndAlso emp.TotalAssignedHours < emp.TargetHoursTotal + emp.HourSlackTotal
+    End Function
+
+    ''' <summary>
+    ''' Round 2 aligns hours: anyone to schedule with a target; the hour cap is checked per
+    ''' candidate.
+    ''' </summary>
+    Private Function CanReceiveMoreShiftsForAlignment(emp As SchedulerModuleV2.EmployeeInfo) As Boolean
+        Return emp.ShouldSchedule AndAlso emp.TargetHoursTotal > 0
+    End Function
+
+    Private Function GetPriorityScore(emp As SchedulerModuleV2.EmployeeInfo, spec As SchedulerModuleV2.FunctionSpec) As Decimal
+        Return emp.HoursBalance
+    End Function
+
+    ''' <summary>
+    ''' Hours already assigned in the day's week, so that the hours spread over the weeks.
+    ''' </summary>
+    Private Function GetTotalReductionHours(emp As SchedulerModuleV2.EmployeeInfo, dayIndex As Integer) As Decimal
+        Dim w As Integer = dayIndex \ 7
+        If emp.WeeklyAssignedHours Is Nothing OrElse w >= emp.WeeklyAssignedHours.Length Then Return 0D
+        Return emp.WeeklyAssignedHours(w)
+    End Function
+
+    ''' <summary>
+    ''' Competence for the function and, when checkQuota is set, quota left in the master plan.
+    ''' </summary>
+    Private Function CanHaveShift(emp As SchedulerModuleV2.EmployeeInfo, spec As SchedulerModuleV2.FunctionSpec, masterPlan As MasterAllocationPlan, checkQuota As Boolean) As Boolean
+        Return emp.CanDoFunction(spec) AndAlso (Not checkQuota OrElse GetRemainingQuota(emp, spec, masterPlan) > 0)
+    End Function
+
+    Private Function HasAllowedDay(emp As SchedulerModuleV2.EmployeeInfo, dayIndex As Integer) As Boolean
+        Return IsEmployedOnDay(emp, dayIndex) AndAlso Not IsImportUnavailableOnDay(emp, dayIndex)
+    End Function
+
+    ''' <summary>
+    ''' Competence for the function and hours left below the week's target.
+    ''' </summary>
+    Private Function HasPositiveTargetThisWeek(emp As SchedulerModuleV2.EmployeeInfo, spec As SchedulerModuleV2.FunctionSpec, dayIndex As Integer, masterPlan As MasterAllocationPlan) As Boolean
+        Return emp.CanDoFunction(spec) AndAlso GetTargetHoursPerWeekForDay(emp, dayIndex) > GetTotalReductionHours(emp, dayIndex)
+    End Function
+
+    ''' <summary>
+    ''' True when the shift named on the day is the spec itself or one of the same FunktionId, so
+    ''' one person covers a function once a day.
+    ''' </summary>
+    Private Function HasSameFunction(shiftName As String, specID As String) As Boolean
+        Dim a = SchedulerModuleV2.specs.FirstOrDefault(Function(s) s.Name = shiftName.TrimStart("*"c))
+        Dim b = SchedulerModuleV2.specs.FirstOrDefault(Function(s) s.ID = specID)
+        If a Is Nothing OrElse b Is Nothing Then Return False
+        Return a.ID = b.ID OrElse (Not String.IsNullOrEmpty(b.FunktionId) AndAlso a.FunktionId = b.FunktionId)
+    End Function
 #End Region
 
 End Module

@@ -11,7 +11,7 @@ Imports ICSharpCode.SharpZipLib.Zip
 Public Class LauncherTests
 
     Private Shared Function Run(job As String, ParamArray args() As Object) As String()
-        Dim bin = AppDomain.CurrentDomain.BaseDirectory
+        Dim bin = Path.GetDirectoryName(GetType(LauncherTests).Assembly.Location)
         Dim d = AppDomain.CreateDomain("launcher", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTixLauncher.exe.config")})
         Try
             Dim jobs = d.CreateInstanceAndUnwrap(GetType(LauncherJobs).Assembly.FullName, GetType(LauncherJobs).FullName)
@@ -35,7 +35,7 @@ Public Class LauncherTests
     ''' <summary>Without the SOAP stand-in the launcher would fall back to the directory servers its code names.</summary>
     Private Shared Function Login(user As String, password As String, withEnter As Boolean) As String()
         Assert.True(Listening(8090), "the SOAP stand-in is not running on 127.0.0.1:8090")
-        Dim slapd = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "ldap", "slapd.sh")
+        Dim slapd = Path.Combine(Path.GetDirectoryName(GetType(LauncherTests).Assembly.Location), "..", "..", "..", "..", "stubs", "ldap", "slapd.sh")
         Process.Start("bash", """" & slapd & """").WaitForExit()
         Return Run("Login", user, password, withEnter)
     End Function

@@ -67,6 +67,8 @@ CREATE TABLE [Afd] (
   [ID] int NULL,
   [Inaktiv] int NULL,
   [Katastrofe_link] nvarchar(max) NULL,
+  [Katastrofedoc] nvarchar(max) NULL,
+  [Katastrofeplan] nvarchar(max) NULL,
   [Lnogle] nvarchar(max) NULL)
 
 CREATE TABLE [Agreement] (
@@ -90,7 +92,10 @@ CREATE TABLE [Bet] (
 CREATE TABLE [Bruger_a] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [Adr] nvarchar(max) NULL,
+  [Afd] nvarchar(max) NULL,
   [Afsender] nvarchar(max) NULL,
+  [Aktiveret_log] nvarchar(max) NULL,
+  [Bet] nvarchar(max) NULL,
   [Bruger] nvarchar(max) NULL,
   [CardId] nvarchar(max) NULL,
   [Computer] nvarchar(max) NULL,
@@ -99,6 +104,7 @@ CREATE TABLE [Bruger_a] (
   [CPRSTR] nvarchar(max) NULL,
   [Egen_exchange_server] nvarchar(max) NULL,
   [Exchange_Email] nvarchar(max) NULL,
+  [FiktivAfdCode] nvarchar(max) NULL,
   [Fnr] nvarchar(max) NULL,
   [Hent_email] nvarchar(max) NULL,
   [Hent_PM] nvarchar(max) NULL,
@@ -109,6 +115,7 @@ CREATE TABLE [Bruger_a] (
   [Navn] nvarchar(max) NULL,
   [Oprettet] int NULL,
   [Oprettet_af] int NULL,
+  [PaaroerText] nvarchar(max) NULL,
   [Pass] nvarchar(max) NULL,
   [Pic] nvarchar(max) NULL,
   [Postby] nvarchar(max) NULL,
@@ -118,12 +125,14 @@ CREATE TABLE [Bruger_a] (
   [Titel] int NULL,
   [Tlf] nvarchar(max) NULL,
   [Tlfmob] nvarchar(max) NULL,
-  [Transport] nvarchar(max) NULL)
+  [transport] nvarchar(max) NULL)
 
 CREATE TABLE [Bruger_a_Fiktive] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [Brugernavn] nvarchar(max) NULL,
-  [Lnogle] nvarchar(max) NULL)
+  [Dato] int NULL,
+  [Lnogle] nvarchar(max) NULL,
+  [Parametre] nvarchar(max) NULL)
 
 CREATE TABLE [Bruger_planer] (
   [Bruger_planerID] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
@@ -132,11 +141,16 @@ CREATE TABLE [Bruger_planer] (
   [AfdKode] nvarchar(max) NULL,
   [AfspLocal] nvarchar(max) NULL,
   [Aktive] int NULL,
+  [Aktiveret] nvarchar(max) NULL,
+  [Aktiveret_log] nvarchar(max) NULL,
   [beredskabsplan] nvarchar(max) NULL,
   [Bet] nvarchar(max) NULL,
+  [Brugernavn] nvarchar(max) NULL,
   [CountInRoomsSet] nvarchar(max) NULL,
+  [Dato] int NULL,
   [DiffHours] nvarchar(max) NULL,
   [FatherID] int NULL,
+  [FiktivAfdCode] nvarchar(max) NULL,
   [FromDepNormP] nvarchar(max) NULL,
   [Funktioner] nvarchar(max) NULL,
   [id] nvarchar(max) NULL,
@@ -150,7 +164,10 @@ CREATE TABLE [Bruger_planer] (
   [Lnogle] nvarchar(max) NULL,
   [LocalSingleRules] nvarchar(max) NULL,
   [Lokal] nvarchar(max) NULL,
+  [Mail] nvarchar(max) NULL,
   [OverviewPermission] nvarchar(max) NULL,
+  [Parametre] nvarchar(max) NULL,
+  [Pass] nvarchar(max) NULL,
   [Plan_Ansat] nvarchar(max) NULL,
   [SallaryApprove] nvarchar(max) NULL,
   [ShowSingleSignOn] nvarchar(max) NULL,
@@ -158,15 +175,19 @@ CREATE TABLE [Bruger_planer] (
   [Super] nvarchar(max) NULL,
   [SuperUser] nvarchar(max) NULL,
   [Tjnummer] nvarchar(max) NULL,
+  [Tlf] nvarchar(max) NULL,
+  [ToDepLnogle] nvarchar(max) NULL,
   [UserID] int NULL)
 
 CREATE TABLE [Bruger_Planer_Data_SD] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [AfdCode] nvarchar(max) NULL,
   [CPR] nvarchar(max) NULL,
+  [Data] nvarchar(max) NULL,
   [InstCode] nvarchar(max) NULL,
   [Processed] int NULL,
   [StartDate] nvarchar(max) NULL,
+  [Tjnr] nvarchar(max) NULL,
   [Updated] nvarchar(max) NULL)
 
 CREATE TABLE [Bruger_Planer_Data_SD_Production] (
@@ -185,6 +206,7 @@ CREATE TABLE [Bruger_Planer_Data_SD_Production] (
   [M_T_Lonnet] nvarchar(max) NULL,
   [Outdate] nvarchar(max) NULL,
   [Processed] nvarchar(max) NULL,
+  [sendToRuleEngine] nvarchar(max) NULL,
   [StartDate] nvarchar(max) NULL,
   [Tjnr] nvarchar(max) NULL,
   [Updated] nvarchar(max) NULL)
@@ -208,7 +230,9 @@ CREATE TABLE [Bruger_Planer_Data_SD_Production_Change] (
 CREATE TABLE [Brugernote] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [Bruger] nvarchar(max) NULL,
-  [Nr] int NULL)
+  [Nr] int NULL,
+  [Overskrift] nvarchar(max) NULL,
+  [Tekst] nvarchar(max) NULL)
 
 CREATE TABLE [CheckInOutFlex] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
@@ -224,8 +248,17 @@ CREATE TABLE [CheckInOutFlex] (
 
 CREATE TABLE [Dokumenter] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+  [Filtype] nvarchar(max) NULL,
   [Lnogle] nvarchar(max) NULL,
-  [Placering] nvarchar(max) NULL)
+  [Maa_rette] nvarchar(max) NULL,
+  [Maa_rette_grupper] nvarchar(max) NULL,
+  [Navn] nvarchar(max) NULL,
+  [Oprettet_af] nvarchar(max) NULL,
+  [Oprettet_dato] nvarchar(max) NULL,
+  [Placering] nvarchar(max) NULL,
+  [Rettet_af] nvarchar(max) NULL,
+  [Rettet_dato] nvarchar(max) NULL,
+  [Tekst] nvarchar(max) NULL)
 
 CREATE TABLE [FullLog] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
@@ -262,7 +295,11 @@ CREATE TABLE [HastigshedsTest] (
 CREATE TABLE [InsideHtmlpic] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [Dato] int NULL,
-  [Lnogle] nvarchar(max) NULL)
+  [Id11] int NULL,
+  [Imagename] nvarchar(max) NULL,
+  [Lnogle] nvarchar(max) NULL,
+  [Pic] nvarchar(max) NULL,
+  [Type] nvarchar(max) NULL)
 
 CREATE TABLE [Kompetence] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
@@ -280,18 +317,28 @@ CREATE TABLE [Kompetence] (
 
 CREATE TABLE [Mail] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+  [Afd] nvarchar(max) NULL,
   [Afsender] nvarchar(max) NULL,
+  [Andretdato] nvarchar(max) NULL,
+  [Bet] nvarchar(max) NULL,
   [Dato] int NULL,
   [Hoj_prioitet] nvarchar(max) NULL,
   [Last] nvarchar(max) NULL,
+  [MailAfsenderSlet] nvarchar(max) NULL,
+  [Navn] nvarchar(max) NULL,
   [Nyheder] nvarchar(max) NULL,
   [Nyheder_bin] nvarchar(max) NULL,
-  [oprettet] nvarchar(max) NULL,
+  [Oprettet] nvarchar(max) NULL,
   [Overskrift] nvarchar(max) NULL,
   [Overskrift_bin] nvarchar(max) NULL,
+  [Rumnr] nvarchar(max) NULL,
+  [Set1] nvarchar(max) NULL,
   [Setgem] nvarchar(max) NULL,
   [Tid] nvarchar(max) NULL,
-  [Til] nvarchar(max) NULL)
+  [Til] nvarchar(max) NULL,
+  [Tilfoj] nvarchar(max) NULL,
+  [Udlober] nvarchar(max) NULL,
+  [Vis] nvarchar(max) NULL)
 
 CREATE TABLE [MailTreeExtra] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
@@ -322,24 +369,40 @@ CREATE TABLE [Nyheder] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [Afd] nvarchar(max) NULL,
   [Afsender] nvarchar(max) NULL,
+  [Andretdato] nvarchar(max) NULL,
   [Bet] nvarchar(max) NULL,
   [Dato] int NULL,
+  [GivBesked] nvarchar(max) NULL,
   [Hoj_prioitet] nvarchar(max) NULL,
   [Lnogle] nvarchar(max) NULL,
+  [Navn] nvarchar(max) NULL,
   [Nyheder] nvarchar(max) NULL,
   [Oprettet] int NULL,
   [Overskrift] nvarchar(max) NULL,
   [Rumnr] nvarchar(max) NULL,
   [Set1] nvarchar(max) NULL,
   [Setgem] nvarchar(max) NULL,
+  [ShowAsPopup] nvarchar(max) NULL,
+  [ShowAsPopupLogComputer] nvarchar(max) NULL,
   [Tid] nvarchar(max) NULL,
   [Tilfoj] nvarchar(max) NULL,
   [Udlober] nvarchar(max) NULL,
   [Vis] nvarchar(max) NULL)
 
+CREATE TABLE [Org] (
+  [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+  [AfdCode] nvarchar(max) NULL,
+  [Inst] nvarchar(max) NULL,
+  [TopInst] nvarchar(max) NULL)
+
 CREATE TABLE [Outgoing_SMS] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
-  [Tlf] nvarchar(max) NULL)
+  [Handling] nvarchar(max) NULL,
+  [Ln_Lnogle] nvarchar(max) NULL,
+  [Message] varbinary(max) NULL,
+  [Oprettet] datetime NULL,
+  [Phone] nvarchar(max) NULL,
+  [Sent_by] nvarchar(max) NULL)
 
 CREATE TABLE [OverenskomstArbejdstidsRegler] (
   [Id] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
@@ -370,6 +433,7 @@ CREATE TABLE [PDFplaner] (
   [Id11] int NULL,
   [IndsatTj] nvarchar(max) NULL,
   [Lnogle] nvarchar(max) NULL,
+  [PDFtext] nvarchar(max) NULL,
   [Plan] int NULL)
 
 CREATE TABLE [Plan] (
@@ -378,6 +442,7 @@ CREATE TABLE [Plan] (
   [Afsp_Saldo] nvarchar(max) NULL,
   [AllowAnotherPlanMemberToSee] nvarchar(max) NULL,
   [AllowAnotherUserSameWeek] nvarchar(max) NULL,
+  [AllowCodeUserChange] nvarchar(max) NULL,
   [AllowCodeUserChangeNorm] nvarchar(max) NULL,
   [AutoPlan] nvarchar(max) NULL,
   [Besked_antal_dage] nvarchar(max) NULL,
@@ -402,10 +467,17 @@ CREATE TABLE [Plan] (
   [ForespoergselCantWishWeeksFromNow] nvarchar(max) NULL,
   [FrihedAnsogning] nvarchar(max) NULL,
   [Front] nvarchar(max) NULL,
+  [Funktions_regel] nvarchar(max) NULL,
+  [Funktions_Slut] int NULL,
+  [Funktions_Start] int NULL,
+  [Hent1] nvarchar(max) NULL,
   [id] int NULL,
   [IkkeHelligdage] nvarchar(max) NULL,
   [Indsaet_ved_blank_dag] nvarchar(max) NULL,
+  [Indsat_Ved_Indlasning] int NULL,
   [Inst] nvarchar(max) NULL,
+  [Kalender] nvarchar(max) NULL,
+  [Kalender_opdt_sidst] nvarchar(max) NULL,
   [KonteringOrder] nvarchar(max) NULL,
   [Kontrol_New] nvarchar(max) NULL,
   [LastCheckDateOpenAbcens] int NULL,
@@ -418,6 +490,7 @@ CREATE TABLE [Plan] (
   [NormOnOff] nvarchar(max) NULL,
   [NormSaldo] nvarchar(max) NULL,
   [NoShowComponentsPlan] nvarchar(max) NULL,
+  [Nr] int NULL,
   [OptimaDep] nvarchar(max) NULL,
   [Overenskomst] nvarchar(max) NULL,
   [OversigtSort] nvarchar(max) NULL,
@@ -438,6 +511,7 @@ CREATE TABLE [Plan] (
   [Symbol] nvarchar(max) NULL,
   [TaelSomAndenDag] nvarchar(max) NULL,
   [TimerPrUgeNorm] nvarchar(max) NULL,
+  [UserID] int NULL,
   [VisAntalICelle] nvarchar(max) NULL,
   [VisAntalICelleBruger] nvarchar(max) NULL,
   [WeekendCountFromTo] nvarchar(max) NULL,
@@ -472,9 +546,30 @@ CREATE TABLE [Plan_Autoroaster_V3Config] (
 
 CREATE TABLE [Plan_Autoroaster_Vagter] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+  [Activ] bit NULL,
+  [AllowCompetencyFallback] bit NULL,
   [Aplan] int NULL,
+  [BalanceDay] bit NULL,
+  [ColorARGB] int NULL,
+  [CompetencyLevelRequirements] nvarchar(max) NULL,
+  [DayGroups] nvarchar(max) NULL,
+  [EndTime] nvarchar(max) NULL,
   [FunktionId] nvarchar(max) NULL,
+  [GetCountsperWeekFromUA] bit NULL,
+  [HeavyDuty] bit NULL,
   [Lnogle] nvarchar(max) NULL,
+  [MaxCountsPerWeekday] nvarchar(max) NULL,
+  [MinCountsPerWeekday] nvarchar(max) NULL,
+  [Name] nvarchar(max) NULL,
+  [PairShift] bit NULL,
+  [RequireBFFriBefore] bit NULL,
+  [RequireBFMonAfter] bit NULL,
+  [RequiresNextDayOff] bit NULL,
+  [SammeKodeAlleDage] bit NULL,
+  [SortOrder] int NULL,
+  [StartTime] nvarchar(max) NULL,
+  [UgeplanKodeId] nvarchar(max) NULL,
+  [UgeplanKodeIds] nvarchar(max) NULL,
   [VagtID] nvarchar(max) NULL)
 
 CREATE TABLE [Plan_ExchangeApp] (
@@ -531,7 +626,10 @@ CREATE TABLE [PlanOversigtCount] (
 CREATE TABLE [PlanOversigtCountDiff] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [Aplan] int NULL,
+  [DateFrom] int NULL,
+  [DateTo] int NULL,
   [Lnogle] nvarchar(max) NULL,
+  [Name] nvarchar(max) NULL,
   [Year] int NULL)
 
 CREATE TABLE [PlanRelease] (
@@ -616,12 +714,35 @@ CREATE TABLE [RumBookNr] (
 
 CREATE TABLE [RumOversigt1] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
-  [Lnogle] nvarchar(max) NULL)
+  [Afd] nvarchar(max) NULL,
+  [Baggrund] nvarchar(max) NULL,
+  [BaggrundBillede] nvarchar(max) NULL,
+  [BaggrundFill] nvarchar(max) NULL,
+  [Farve_tal_tidslinie] nvarchar(max) NULL,
+  [Funktion_fra_Planadmin] nvarchar(max) NULL,
+  [Funktioner] nvarchar(max) NULL,
+  [Funktionfarve] nvarchar(max) NULL,
+  [Funktiontekst] nvarchar(max) NULL,
+  [Lnogle] nvarchar(max) NULL,
+  [LokaleFarve] nvarchar(max) NULL,
+  [Lokaler_der_skal_vises] nvarchar(max) NULL,
+  [LokaleTekst] nvarchar(max) NULL,
+  [Lokalnummer] nvarchar(max) NULL,
+  [Navn_uden_pic_color] nvarchar(max) NULL,
+  [Navn_uden_pic_tekst] nvarchar(max) NULL,
+  [Navnfarve] nvarchar(max) NULL,
+  [Navntekst] nvarchar(max) NULL,
+  [opdater] nvarchar(max) NULL,
+  [Pic_correction_procent] nvarchar(max) NULL,
+  [Tidslinie_booket] nvarchar(max) NULL)
 
 CREATE TABLE [Rumplanoprettet] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+  [Fravarende] nvarchar(max) NULL,
+  [Kommentar] nvarchar(max) NULL,
   [Lnogle] nvarchar(max) NULL,
   [Lokaler] nvarchar(max) NULL,
+  [Lokalettilhorer] nvarchar(max) NULL,
   [RumNavn] nvarchar(max) NULL)
 
 CREATE TABLE [Salarysort] (
@@ -653,7 +774,7 @@ CREATE TABLE [SendToSallaryFromDate] (
 
 CREATE TABLE [SHFDays] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
-  [AfdCode] nvarchar(max) NULL,
+  [Afdcode] nvarchar(max) NULL,
   [Inst] nvarchar(max) NULL,
   [Lnogle] nvarchar(max) NULL,
   [OrgDate] int NULL,
@@ -670,8 +791,15 @@ CREATE TABLE [ShowLayoutAdmin] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [Active] nvarchar(max) NULL,
   [Aplan] int NULL,
+  [ClosedUgeplan] nvarchar(max) NULL,
+  [FrihedAnsogning] nvarchar(max) NULL,
+  [id] int NULL,
   [Lnogle] nvarchar(max) NULL,
-  [PlanName] nvarchar(max) NULL)
+  [Navn] nvarchar(max) NULL,
+  [NoShowComponentsPlan] nvarchar(max) NULL,
+  [Overenskomst] nvarchar(max) NULL,
+  [PlanName] nvarchar(max) NULL,
+  [WishPlanActive] nvarchar(max) NULL)
 
 CREATE TABLE [Skole_Lukkeperioder] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
@@ -689,7 +817,11 @@ CREATE TABLE [Skole_Lukkeperioder] (
 CREATE TABLE [Tlf] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [Lnogle] nvarchar(max) NULL,
-  [Navn] nvarchar(max) NULL)
+  [Navn] nvarchar(max) NULL,
+  [Sogeord] nvarchar(max) NULL,
+  [Tlf] nvarchar(max) NULL,
+  [Tlfmob] nvarchar(max) NULL,
+  [Transport] nvarchar(max) NULL)
 
 CREATE TABLE [Ugeplan] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
@@ -701,15 +833,29 @@ CREATE TABLE [Ugeplan] (
   [Bruger_navn] nvarchar(max) NULL,
   [CheckIn] nvarchar(max) NULL,
   [Dato] int NULL,
+  [Fremmode_kategori] nvarchar(max) NULL,
+  [Funktions_Slut] int NULL,
+  [Funktions_Start] int NULL,
   [Godkendt] nvarchar(max) NULL,
+  [id] int NULL,
+  [Indsat_fra_Skabelon] nvarchar(max) NULL,
+  [Kalender] nvarchar(max) NULL,
   [Koder_I_MTT] nvarchar(max) NULL,
   [Koder_I_Nornetix] nvarchar(max) NULL,
   [Lnogle] nvarchar(max) NULL,
   [log] nvarchar(max) NULL,
   [Log_Function] nvarchar(max) NULL,
+  [Navn] nvarchar(max) NULL,
+  [Nr] int NULL,
   [OverfortNormSaldo] nvarchar(max) NULL,
+  [PDFplan] nvarchar(max) NULL,
   [Rest_tid_accepteret] nvarchar(max) NULL,
-  [Ugeplantxt] nvarchar(max) NULL)
+  [ShowCodeAndPay] nvarchar(max) NULL,
+  [ShowOnlyAcceptPlans] nvarchar(max) NULL,
+  [Ugeplan_sendt_til_web] nvarchar(max) NULL,
+  [UgeplanKoder] nvarchar(max) NULL,
+  [Ugeplantxt] nvarchar(max) NULL,
+  [UserID] int NULL)
 
 CREATE TABLE [Ugeplan_Comment] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
@@ -726,6 +872,9 @@ CREATE TABLE [Ugeplan_Fejl_Accept] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [Aplan] int NULL,
   [Dato] int NULL,
+  [Dato_for_Accept] nvarchar(max) NULL,
+  [Fejl] nvarchar(max) NULL,
+  [Id11] int NULL,
   [Lnogle] nvarchar(max) NULL)
 
 CREATE TABLE [Ugeplan_Forspoergsel] (
@@ -734,6 +883,9 @@ CREATE TABLE [Ugeplan_Forspoergsel] (
   [Art] nvarchar(max) NULL,
   [Dato] int NULL,
   [Days] int NULL,
+  [FromConn] nvarchar(max) NULL,
+  [FromId1] nvarchar(max) NULL,
+  [Fromplan] nvarchar(max) NULL,
   [Id11] int NULL,
   [Lnogle] nvarchar(max) NULL,
   [Set_Udfoert] nvarchar(max) NULL,
@@ -741,16 +893,23 @@ CREATE TABLE [Ugeplan_Forspoergsel] (
 
 CREATE TABLE [Ugeplan_FunktionAutofordeling] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+  [Antal] nvarchar(max) NULL,
   [Aplan] int NULL,
+  [Dage] nvarchar(max) NULL,
   [FunktionNr] int NULL,
   [Lnogle] nvarchar(max) NULL,
-  [Rakkefolge] nvarchar(max) NULL)
+  [Rakkefolge] nvarchar(max) NULL,
+  [Regel] nvarchar(max) NULL,
+  [RegelType] nvarchar(max) NULL)
 
 CREATE TABLE [Ugeplan_Funktions_regler] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [Aplan] int NULL,
   [Id11] int NULL,
   [Lnogle] nvarchar(max) NULL,
+  [Maks_antal] nvarchar(max) NULL,
+  [Maks_antal_efter] nvarchar(max) NULL,
+  [Min_fri] nvarchar(max) NULL,
   [Navn] nvarchar(max) NULL)
 
 CREATE TABLE [Ugeplan_Koder] (
@@ -766,6 +925,7 @@ CREATE TABLE [Ugeplan_Koder] (
   [Lnogle] nvarchar(max) NULL,
   [LonSystem] nvarchar(max) NULL,
   [OrderVagtkoder] int NULL,
+  [SortOrder] nvarchar(max) NULL,
   [Tekst] nvarchar(max) NULL,
   [Ugeplan] nvarchar(max) NULL)
 
@@ -773,8 +933,11 @@ CREATE TABLE [Ugeplan_MTT_andringer_Tekst] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [Aplan] int NULL,
   [Dato] int NULL,
+  [Highlight] nvarchar(max) NULL,
   [Id11] int NULL,
-  [Lnogle] nvarchar(max) NULL)
+  [Lnogle] nvarchar(max) NULL,
+  [Rettet] nvarchar(max) NULL,
+  [Tekst] nvarchar(max) NULL)
 
 CREATE TABLE [Ugeplan_Typer] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
@@ -787,30 +950,68 @@ CREATE TABLE [Ugeplan_Typer] (
 CREATE TABLE [Ugeplan_web] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [Dato] int NULL,
-  [Ln_Lnogle] nvarchar(max) NULL)
+  [Ln_Lnogle] nvarchar(max) NULL,
+  [Planid] nvarchar(max) NULL,
+  [Plannavn] nvarchar(max) NULL,
+  [Tekst] nvarchar(max) NULL,
+  [Tekst_Koder] nvarchar(max) NULL)
 
 CREATE TABLE [Ugeplan_web_new] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [Dato] int NULL,
-  [Ln_Lnogle] nvarchar(max) NULL)
+  [ID_0] nvarchar(max) NULL,
+  [ID_1] nvarchar(max) NULL,
+  [ID_2] nvarchar(max) NULL,
+  [ID_3] nvarchar(max) NULL,
+  [ID_4] nvarchar(max) NULL,
+  [ID_5] nvarchar(max) NULL,
+  [ID_6] nvarchar(max) NULL,
+  [KoderDag0] nvarchar(max) NULL,
+  [KoderDag1] nvarchar(max) NULL,
+  [KoderDag2] nvarchar(max) NULL,
+  [KoderDag3] nvarchar(max) NULL,
+  [KoderDag4] nvarchar(max) NULL,
+  [KoderDag5] nvarchar(max) NULL,
+  [KoderDag6] nvarchar(max) NULL,
+  [Ln_Lnogle] nvarchar(max) NULL,
+  [Planid] nvarchar(max) NULL,
+  [Plannavn] nvarchar(max) NULL,
+  [Tekst] nvarchar(max) NULL)
 
 CREATE TABLE [Ugeplanadmin] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [adminId1] int NULL,
+  [Adskild] nvarchar(max) NULL,
+  [Alle_rette] nvarchar(max) NULL,
+  [AlsoInsertInFunction] nvarchar(max) NULL,
   [AndreListe] nvarchar(max) NULL,
   [Aplan] int NULL,
+  [AutoImportPerson] nvarchar(max) NULL,
+  [AutoInsertDates] nvarchar(max) NULL,
   [Bemanding1] nvarchar(max) NULL,
-  [Bemanding1max] nvarchar(max) NULL,
+  [Bemanding1Max] nvarchar(max) NULL,
   [Bemanding2] nvarchar(max) NULL,
   [Bemanding2max] nvarchar(max) NULL,
   [BeregnBemanding] int NULL,
   [Beskrivelse] nvarchar(max) NULL,
   [Beskrivelse_link] nvarchar(max) NULL,
+  [Bold] nvarchar(max) NULL,
+  [Color_1_md] nvarchar(max) NULL,
+  [ConvertImportCode] nvarchar(max) NULL,
+  [CountFromFunctions] nvarchar(max) NULL,
+  [DoNotAutoFordel] nvarchar(max) NULL,
+  [DoNotCountNumbersOfKompetencesInStat] nvarchar(max) NULL,
+  [EjFjern] nvarchar(max) NULL,
+  [EnsUger] nvarchar(max) NULL,
   [Farve_baggrund_funktion] nvarchar(max) NULL,
-  [fordel] nvarchar(max) NULL,
+  [Fordel] nvarchar(max) NULL,
+  [FordelLigeligtDage] nvarchar(max) NULL,
+  [Foretrukne] nvarchar(max) NULL,
   [fra] nvarchar(max) NULL,
   [Fremmode_kategori] int NULL,
   [funktioner] nvarchar(max) NULL,
+  [FunktionList] nvarchar(max) NULL,
+  [Funktions_regel] nvarchar(max) NULL,
   [Funktions_Slut] int NULL,
   [Funktions_Start] int NULL,
   [Gruppenr] nvarchar(max) NULL,
@@ -818,21 +1019,40 @@ CREATE TABLE [Ugeplanadmin] (
   [Hent] nvarchar(max) NULL,
   [Hent1] nvarchar(max) NULL,
   [Hent_Fra_Anden_Plan] nvarchar(max) NULL,
+  [HentImportTlf] nvarchar(max) NULL,
+  [Hentnavn] nvarchar(max) NULL,
+  [HideFunction] nvarchar(max) NULL,
+  [id] int NULL,
+  [Import_min_antal] nvarchar(max) NULL,
+  [Import_vikar] nvarchar(max) NULL,
   [Indsat_Ved_Indlasning] int NULL,
   [InsertTime] int NULL,
   [Kalender] nvarchar(max) NULL,
   [Kalender_opdt_sidst] nvarchar(max) NULL,
-  [Kl] nvarchar(max) NULL,
+  [kl] nvarchar(max) NULL,
+  [KompNavn] nvarchar(max) NULL,
+  [Kontrol] nvarchar(max) NULL,
+  [Kontrol_New_OK_TOBE] nvarchar(max) NULL,
   [KunPlanlagger] nvarchar(max) NULL,
   [Lnogle] nvarchar(max) NULL,
   [LookBackDays] nvarchar(max) NULL,
+  [MaxFarve] nvarchar(max) NULL,
+  [MedPaaDagoversigten] nvarchar(max) NULL,
+  [MinFarve] nvarchar(max) NULL,
   [Modetid_avanceret] nvarchar(max) NULL,
   [Navn] nvarchar(max) NULL,
   [Nr] int NULL,
+  [Oversigtnavn] nvarchar(max) NULL,
   [Overskrift] int NULL,
+  [PressentAtNameplan] nvarchar(max) NULL,
+  [Print] nvarchar(max) NULL,
   [ProductNumber] nvarchar(max) NULL,
   [Rum] nvarchar(max) NULL,
+  [rum_StatRegnFraAntalDageInden] nvarchar(max) NULL,
+  [rum_StatRegnTilAntalDageEfter] nvarchar(max) NULL,
+  [Rumstat] nvarchar(max) NULL,
   [ShowAsGroup] nvarchar(max) NULL,
+  [ShowCommentFieldNews] nvarchar(max) NULL,
   [Skabelon] nvarchar(max) NULL,
   [Slut] nvarchar(max) NULL,
   [Slut_interval] nvarchar(max) NULL,
@@ -840,6 +1060,7 @@ CREATE TABLE [Ugeplanadmin] (
   [Start_interval] nvarchar(max) NULL,
   [Tilhorende_koder] nvarchar(max) NULL,
   [Tlf] nvarchar(max) NULL,
+  [ToInformation] nvarchar(max) NULL,
   [Type] nvarchar(max) NULL,
   [Ugedag_Beskrivelse] nvarchar(max) NULL,
   [UserID] int NULL)
@@ -900,21 +1121,33 @@ CREATE TABLE [User_CodesWish] (
 
 CREATE TABLE [Vagtersalg] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+  [Antal] nvarchar(max) NULL,
   [Dato] int NULL,
+  [Datoudlob] nvarchar(max) NULL,
+  [Farve_baggrund_funktion] nvarchar(max) NULL,
   [Id11] int NULL,
   [IndsatDato] int NULL,
   [Lnogle] nvarchar(max) NULL,
+  [LogDatoTid] nvarchar(max) NULL,
   [Plan] int NULL,
   [Rum] int NULL,
+  [Rumtype] nvarchar(max) NULL,
+  [Tekst] nvarchar(max) NULL,
   [VagtID] int NULL)
 
 CREATE TABLE [VagtersalgIkkeInt] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+  [Antal] nvarchar(max) NULL,
   [Dato] int NULL,
+  [Datoudlob] nvarchar(max) NULL,
+  [Farve_baggrund_funktion] nvarchar(max) NULL,
   [Id11] int NULL,
   [Lnogle] nvarchar(max) NULL,
+  [LogDatoTid] nvarchar(max) NULL,
   [Plan] int NULL,
   [Rum] int NULL,
+  [Rumtype] nvarchar(max) NULL,
+  [Tekst] nvarchar(max) NULL,
   [VagtID] int NULL)
 
 CREATE TABLE [Vagtersalgtilbyd] (
@@ -923,12 +1156,17 @@ CREATE TABLE [Vagtersalgtilbyd] (
   [Codning] nvarchar(max) NULL,
   [Dato] int NULL,
   [Datoudlob] nvarchar(max) NULL,
+  [FirstUserGetFunktion] nvarchar(max) NULL,
   [GroupMember] nvarchar(max) NULL,
+  [Kompetence] nvarchar(max) NULL,
   [Lnogle] nvarchar(max) NULL,
+  [LogDatoTid] nvarchar(max) NULL,
   [OnlyUsers] nvarchar(max) NULL,
+  [Overenskomst] nvarchar(max) NULL,
   [Plan] int NULL,
   [Rum] int NULL,
   [Rumtype] nvarchar(max) NULL,
+  [SendNoteToUser] nvarchar(max) NULL,
   [Tekst] nvarchar(max) NULL)
 
 CREATE TABLE [Vagtsedler] (
@@ -944,6 +1182,8 @@ CREATE TABLE [Vagtsedler] (
   [OrgCode] nvarchar(max) NULL,
   [Plan] int NULL,
   [Tekst] nvarchar(max) NULL,
+  [Tidialtmin] nvarchar(max) NULL,
+  [Tidialttimer] nvarchar(max) NULL,
   [Tidslutmin] nvarchar(max) NULL,
   [Tidsluttimer] nvarchar(max) NULL,
   [Tidstartmin] nvarchar(max) NULL,
@@ -1002,7 +1242,6 @@ CREATE TABLE [WishPlan] (
 CREATE TABLE [WishPlanAdmin] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [Aplan] int NULL,
-  [Dato] int NULL,
   [Koder] nvarchar(max) NULL,
   [Lnogle] nvarchar(max) NULL,
   [Lock] nvarchar(max) NULL,
@@ -1029,6 +1268,7 @@ CREATE TABLE [WishPlanOpsaetning] (
   [CountFromFunctions] nvarchar(max) NULL,
   [ForcePakke] nvarchar(max) NULL,
   [FreeCode] nvarchar(max) NULL,
+  [FrezeOptael] nvarchar(max) NULL,
   [FromSkabelon] nvarchar(max) NULL,
   [Funktions_Slut] int NULL,
   [Funktions_Start] int NULL,
@@ -1041,6 +1281,7 @@ CREATE TABLE [WishPlanOpsaetning] (
   [OnlyKompetence] nvarchar(max) NULL,
   [OnlyOverenskomst] nvarchar(max) NULL,
   [OverBookAllow] nvarchar(max) NULL,
+  [ShortNametext] nvarchar(max) NULL,
   [Sorter] nvarchar(max) NULL,
   [Type] nvarchar(max) NULL,
   [WishKoder] nvarchar(max) NULL,
@@ -1054,7 +1295,8 @@ CREATE TABLE [WishPlanTekst] (
   [Hide] nvarchar(max) NULL,
   [Id11] int NULL,
   [Lnogle] nvarchar(max) NULL,
-  [Tekst] nvarchar(max) NULL)
+  [Tekst] nvarchar(max) NULL,
+  [UserLog] nvarchar(max) NULL)
 
 CREATE TABLE [WishRullePlan] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,

@@ -38,7 +38,7 @@ Public Class SoapClientTests
     End Class
 
     Private Shared Function InProgramDomain(Of T)(work As Func(Of Probe, T)) As T
-        Dim dir = AppDomain.CurrentDomain.BaseDirectory
+        Dim dir = Path.GetDirectoryName(GetType(SoapClientTests).Assembly.Location)
         Dim dom = AppDomain.CreateDomain("soap", Nothing, New AppDomainSetup With {.ApplicationBase = dir, .ConfigurationFile = Path.Combine(dir, "NorneTix.exe.config")})
         Try
             Return work(CType(dom.CreateInstanceAndUnwrap(GetType(Probe).Assembly.FullName, GetType(Probe).FullName), Probe))

@@ -1,0 +1,44 @@
+Imports System.Data.SqlClient
+Imports NORNETIX
+
+''' <summary>
+''' The users' work codes as the plans read them from User_Codes, and the new work time rule engine.
+''' </summary>
+Public Class RemainingTests
+
+    <Fact>
+    Public Sub UserCodes_ComeAsEachDaysPlanText()
+        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
+        ParameterGrouddata.Databasenavn = "RemainingTests"
+        ParameterGrouddata.Username = "nornetix"
+        ParameterGrouddata.Password = "nornetix"
+        ParameterGrouddata.Lokalnogle = "Rest"
+        Using con As New SqlConnection(DatoHelper.conn("")), cmd As New SqlCommand("DELETE FROM User_Codes; INSERT INTO User_Codes (UserID, Lnogle, MondayDate, Del, Day2Nornetix, Day3Nornetix) " &
+                                                                                  "VALUES (5, 'Rest', 20240506, 0, 'A|0800|1600|100', ''), (7, 'Andet', 20240506, 0, 'A|0700|1500|100', '')", con)
+            con.Open()
+            cmd.ExecuteNonQuery()
+        End Using
+        ' Tuesday and Wednesday for the ids of a plan cell and one more; only user 5 has codes here.
+        Dim koder = CodeToFromDB.GetUserCodeFromDB(2, {"[5][7]", "9"}, 20240507)
+        Assert.Equal({",[5]|A|0800|1600|100,", "20240507", ""}, {koder(0, 0), koder(0, 1), koder(0, 2)})
+        Assert.Equal({",", "20240508"}, {koder(1, 0), koder(1, 1)})
+    End Sub
+
+    <Fact>
+    Public Sub NewRuleEngine_FindsOverlappingShifts()
+        Dim plan As New DataSet
+        Dim t = plan.Tables.Add("Plan")
+        t.Columns.Add("Id1") : t.Columns.Add("Dato", GetType(Integer)) : t.Columns.Add("Koder_I_Nornetix") : t.Columns.Add("Aplan")
+        t.Rows.Add(1, 20240507, ",[5]|A|0800|1600|100|1500|2000|100,[6]|A|0600|1400|100,", 1)
+        Dim koder(350, 14) As String
+        koder(0, 1) = "100" : koder(0, 2) = "Dagvagt" : koder(0, 4) = "0" : koder(0, 7) = "1"
+        Dim konflikter As String = "", regelText As String = ""
+        Dim v2 As New ArbejdsTidsReglerV2
+        v2.TjekForArbejdsReglerV2("Rest", New SingleUser With {.ID = "AB"}, 5, "", "", konflikter, regelText, plan, New DataSet, New DataSet, "1", 20240506, 20240512, 20240506, 20240512,
+                                  New DataSet, koder, OverenskomstModule.Overenskomst, OverenskomstModule.OverenskomstRegler)
+        Dim v = Assert.Single(v2.LastViolations)
+        Assert.Equal({"Overlap", "20240507"}, {v.RuleType, v.ViolationDate.ToString})
+        Assert.Equal("5|20240507|19|AB* - Der er overlap af arbejdstid" & Chr(255), konflikter)
+    End Sub
+End Class

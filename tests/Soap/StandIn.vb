@@ -1,0 +1,53 @@
+Imports System.Net.Sockets
+Imports System.Xml
+
+''' <summary>
+''' Starts a stand-in server of stubs/ (built beside the tests' checkout) when nothing listens on its port yet,
+''' and ends the ones it started when the test run ends. The SOAP stand-in files what calls hand in under
+''' the temp folder's NorneTixSoap, its default.
+''' </summary>
+Public Module StandIn
+    Public ReadOnly Top As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(StandIn).Assembly.Location), "..", "..", "..", ".."))
+    Public ReadOnly SoapOut As String = Path.Combine(Path.GetTempPath(), "NorneTixSoap")
+    Public ReadOnly SoapServer As String = Path.Combine(Top, "stubs", "SoapServer", "bin", "Debug", "net48", "SoapServer.exe")
+
+    Private Function Listening(port As Integer) As Boolean
+        Try
+            Using c As New TcpClient("127.0.0.1", port)
+                Return True
+            End Using
+        Catch ex As SocketException
+            Return False
+        End Try
+    End Function
+
+    Public Sub Ensure(port As Integer, exe As String)
+        SyncLock Top
+            If Listening(port) Then Return
+            Dim p = Process.Start(New ProcessStartInfo("mono", """" & exe & """ --port " & port) With {.UseShellExecute = False})
+            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() If Not p.HasExited Then p.Kill()
+            For i = 1 To 100
+                If Listening(port) Then Return
+                Threading.Thread.Sleep(100)
+            Next
+            Throw New Exception(exe & " does not listen on " & port)
+        End SyncLock
+    End Sub
+
+    Public Function Soap() As String
+        Ensure(8090, SoapServer)
+        Return "http://127.0.0.1:8090/"
+    End Function
+
+    ''' <summary>A setting of the SOAP stand-in's config file.</summary>
+    Public Function SoapSetting(key As String) As String
+        Dim doc As New XmlDocument
+        doc.Load(SoapServer & ".config")
+        Return doc.SelectSingleNode("//appSettings/add[@key='" & key & "']/@value").Value
+    End Function
+
+    ''' <summary>The text of the file the stand-in filed under out/folder that holds the marker.</summary>
+    Public Function Filed(folder As String, marker As String) As String
+        Return Directory.GetFiles(Path.Combine(SoapOut, folder)).Select(Function(f) File.ReadAllText(f)).Single(Function(t) t.Contains(marker))
+    End Function
+End Module
