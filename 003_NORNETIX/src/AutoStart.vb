@@ -359,4 +359,45 @@ Partial Public Class AutoStart
 
 #End Region
 
+#Region "Toolbar and grid sync"
+
+    ''' <summary>Opens the autoroster settings for this plan, then reloads shifts and profiles.</summary>
+    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
+        Using settings As New opsatning() With {.Plannr = Plannr}
+            settings.ShowDialog(Me)
+        End Using
+        LoadVagterFromDatabase()
+        LoadProfiler()
+    End Sub
+
+    Private Sub ButtonPrint_Click(sender As Object, e As EventArgs) Handles ButtonPrint.Click
+        PrintAutoRoster.PrintBothGrids(DGV, DGVOptal)
+    End Sub
+
+    ''' <summary>
+    ''' DGV and the needs grid DGVOptal below it share their day columns, so scrolling, column
+    ''' widths and row header widths follow each other.
+    ''' </summary>
+    Private Sub DGV_Scroll(sender As Object, e As ScrollEventArgs) Handles DGV.Scroll, DGVOptal.Scroll
+        If e.ScrollOrientation <> ScrollOrientation.HorizontalScroll Then Return
+        Dim other As DataGridView = If(sender Is DGV, DGVOptal, DGV)
+        other.HorizontalScrollingOffset = DirectCast(sender, DataGridView).HorizontalScrollingOffset
+    End Sub
+
+    Private Sub DGV_ColumnWidthChanged(sender As Object, e As DataGridViewColumnEventArgs) Handles DGV.ColumnWidthChanged, DGVOptal.ColumnWidthChanged
+        Dim other As DataGridView = If(sender Is DGV, DGVOptal, DGV)
+        If e.Column.Index < other.Columns.Count AndAlso other.Columns(e.Column.Index).Width <> e.Column.Width Then
+            other.Columns(e.Column.Index).Width = e.Column.Width
+        End If
+    End Sub
+
+    Private Sub DGV_RowHeadersWidthChanged(sender As Object, e As EventArgs) Handles DGV.RowHeadersWidthChanged, DGVOptal.RowHeadersWidthChanged
+        Dim other As DataGridView = If(sender Is DGV, DGVOptal, DGV)
+        If other.RowHeadersWidth <> DirectCast(sender, DataGridView).RowHeadersWidth Then
+            other.RowHeadersWidth = DirectCast(sender, DataGridView).RowHeadersWidth
+        End If
+    End Sub
+
+#End Region
+
 End Class

@@ -42,7 +42,7 @@ Partial Public Class Plan_wish
                                     End If
                                     ' Sorting only happens on this path. FreeCode entries are
                                     ' appended unsorted.
-                                    DataGridView1.Rows(0).Cells(col).Value = Plan_Wish_Planner.SorterCodes(DataGridView1.Rows(0).Cells(col).Value & KodeTmp)
+                                    DataGridView1.Rows(0).Cells(col).Value = Plan_funk.SorterCodes(DataGridView1.Rows(0).Cells(col).Value & KodeTmp)
                                     ' This keeps the part after the first "|", so "12|D" becomes
                                     ' "D". Without a "|", IndexOf is -1 and the whole code is
                                     ' kept.

@@ -431,7 +431,7 @@ Partial Public Class Plan_Wish_Planner
             End Try
 
             If dgvSaldiBig.Visible Then
-                GetSaldiBackGround(dgvSaldiBig.Tag, DateForCountNorm, 0, UpdateSaldiId1s.Trim(","), Me)
+                GetSaldi.GetSaldiBackGround(dgvSaldiBig.Tag, DateForCountNorm, 0, UpdateSaldiId1s.Trim(","), Me)
             End If
         End If
         Timer_Norm_Working.Enabled = False

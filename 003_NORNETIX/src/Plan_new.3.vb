@@ -215,6 +215,7 @@ Partial Public Class Plan_new
 
 
         '' Få styr på hvem der er ansat denne dag......
+        HentBrugere()
 
         Dim StopArray2 As New Stopwatch
         ' allenavn covers every user row. Slots 2..8 hold per-day values from Ansat_Vikar_7_dage,

@@ -4,6 +4,12 @@ Option Explicit On
 Partial Public Class Plan_new
 	Inherits System.Windows.Forms.Form
 
+    ''' <summary>
+    ''' The check results of Tjek_DGV_med_traad per grid row and column.
+    ''' </summary>
+    Private Sogtext(,) As String
+    Public Ugeplan_Fejl_Accept As DataSet
+
 	''' <summary>
 	''' Norm, CountPeople and TjekTraad each switch one follow-up step, and those steps run only
 	''' when day codes changed.
@@ -400,5 +406,246 @@ Partial Public Class Plan_new
 		End If
 		Aendrefelt_gem_ej = False
 	End Sub
+
+    ''' <summary>
+    ''' The hidden column's form of a raw cell for day dag: times in brackets out, [id] of people
+    ''' on neither list that day out, and no line breaks.
+    ''' </summary>
+    Public Function nr2(dat As String, dag As Integer) As String
+        Return nr2onload(dat, dag, 0, Datestart.Value.AddDays(dag), "", "", "", "0").Replace(vbCr, "").Replace(Chr(255), "")
+    End Function
+
+    ''' <summary>
+    ''' Prepares a raw cell on load, as PlanerHtml_new does, with this plan's users and the day's
+    ''' codes.
+    ''' </summary>
+    Public Function nr2onload(dat As String, dag As Integer, InsertTime As Integer, Date_ As Date, Av_Modetider As String, startint As String, slutint As String, Fremmode_kategori As String) As String
+        Return PlanerHtml_new.nr2onload(dat, dag, InsertTime, Date_, Av_Modetider, startint, slutint, Nornetix_MTTKoder(dag), Allemaxnavnid1, allenavn, plannr, Fremmode_kategori, ShowCodeAndPay)
+    End Function
+
+    ''' <summary>
+    ''' The shown text of a cell for day dag: [id] of people employed or substitute that day
+    ''' becomes their initials, other [id] go (in category 2 with their whole entry), and entries
+    ''' go on separate lines unless the category is "-1".
+    ''' </summary>
+    Public Function nr2bruger(dat As String, dag As Integer, Optional Fremmode_kategori As String = "0", Optional Fed As Boolean = False) As String
+        If dat Is Nothing Then dat = ""
+        Dim i As Integer = 0
+        Do While i < Maxnavnid1 AndAlso InStr(dat, "[") > 0
+            If InStr(Hvem_er_ansat_denne_dag(dag), "[" & navn(i, 0, 0) & "]") > 0 OrElse InStr(Hvem_er_vikar_denne_dag(dag), "[" & navn(i, 0, 0) & "]") > 0 Then
+                dat = dat.Replace("[" & navn(i, 0, 0) & "]", navn(i, 1, 0))
+            ElseIf Fremmode_kategori <> "2" Then
+                dat = dat.Replace("[" & navn(i, 0, 0) & "]", "")
+            Else
+                dat = dat.Replace("[" & navn(i, 0, 0) & "]", "[]")
+            End If
+            i += 1
+        Loop
+        If Fremmode_kategori = "2" Then dat = String.Join(",", dat.Split(","c).Where(Function(w) InStr(w, "[") = 0))
+        If Fremmode_kategori <> "-1" Then dat = dat.Replace(",", vbCrLf)
+        If ShowCodeAndPay AndAlso dat.IndexOf("¤") > -1 Then dat = FormatTextWithAlignment(dat, DataGridView1, 1, Fed)
+        Return dat
+    End Function
+
+    ''' <summary>
+    ''' Back from shown text to the hidden form: a line that starts with the initials of someone on
+    ''' the day of shown column col gets that person's [id] instead; lines are joined by ",".
+    ''' </summary>
+    Private Function bruger2nr(Tekst As String, col As Integer) As String
+        Dim dag As Integer = (col + 1) \ 2 - 1
+        Dim Linjer() As String = Tekst.Replace(vbCr, "").Split(vbLf)
+        For l As Integer = 0 To Linjer.Length - 1
+            Dim Ord As String = Linjer(l).Trim.Split(" "c)(0)
+            For i As Integer = 0 To Maxnavnid1 - 1
+                If Ord <> "" AndAlso navn(i, 1, 0) = Ord AndAlso (InStr(Hvem_er_ansat_denne_dag(dag), "[" & navn(i, 0, 0) & "]") > 0 OrElse InStr(Hvem_er_vikar_denne_dag(dag), "[" & navn(i, 0, 0) & "]") > 0) Then
+                    Linjer(l) = "[" & navn(i, 0, 0) & "]" & Linjer(l).Trim.Substring(Ord.Length)
+                    Exit For
+                End If
+            Next
+        Next
+        Return String.Join(",", Linjer)
+    End Function
+
+    ''' <summary>
+    ''' Puts each "¤"-separated code of a line on its own line, indented with spaces to start under
+    ''' the line's first "(" in the grid's font (bold when Fed), plus Mellemrum spaces.
+    ''' </summary>
+    Public Shared Function FormatTextWithAlignment(Tekst As String, Dgv As DataGridView, Mellemrum As Integer, Fed As Boolean) As String
+        Dim f As Font = Dgv.DefaultCellStyle.Font
+        If f Is Nothing Then f = Dgv.Font
+        If Fed Then f = New Font(f, FontStyle.Bold)
+        Dim Mellemrumsbredde As Integer = Math.Max(1, TextRenderer.MeasureText("a a", f).Width - TextRenderer.MeasureText("aa", f).Width)
+        Dim Linjer As New List(Of String)
+        For Each Linje As String In Tekst.Replace(vbCr, "").Split(vbLf)
+            Dim Dele() As String = Linje.Split("¤"c)
+            Linjer.Add(Dele(0))
+            If Dele.Length > 1 Then
+                Dim Forstaaende As String = Dele(0).Substring(0, Math.Max(Dele(0).IndexOf("("), 0))
+                Dim Indryk As String = Space(CInt(Math.Ceiling(TextRenderer.MeasureText(Forstaaende, f).Width / Mellemrumsbredde)) + Mellemrum)
+                For i As Integer = 1 To Dele.Length - 1
+                    Linjer.Add(Indryk & Dele(i).Trim)
+                Next
+            End If
+        Next
+        Return String.Join(vbCrLf, Linjer)
+    End Function
+
+    Public Function nr2brugerandenplan(dat As String) As String
+        For i As Integer = 0 To Allemaxnavnid1 - 1
+            If InStr(dat, "[") = 0 Then Exit For
+            dat = dat.Replace("[" & allenavn(i, 0, 0) & "]", allenavn(i, 1, 0))
+        Next
+        Return dat.Replace(",", Environment.NewLine)
+    End Function
+
+    ''' <summary>
+    ''' A cell fetched from plan Plan_nr for day Dag: insert times applied, [id] of people employed
+    ''' or substitute on that plan that day become initials, the rest are removed.
+    ''' </summary>
+    Public Function nr2brugerandenplanOnload(dat As String, Dag As Integer, Plan_nr As String, Koder_I_Nornetix As String, InsertTime As Integer, Date_ As Date, Av_Modetider As String, startint As String, slutint As String, Fremmode_kategori As String) As String
+        If InsertTime > 0 Then dat = Plan_funk.TjekForInsertTimeValues(0, dat, InsertTime, Koder_I_Nornetix, Date_, Av_Modetider, startint, slutint, Plan_nr, Fremmode_kategori, False, ShowCodeAndPay)
+        For i As Integer = 0 To Allemaxnavnid1 - 1
+            If InStr(dat, "[") = 0 Then Exit For
+            If InStr(dat, "[" & allenavn(i, 0, 0) & "]") > 0 Then
+                Dim su As Object = New SingleUser
+                All_Users.GetSingelUserFromId1(su, allenavn(i, 0, 0))
+                Dim d() As String = Plan_funk.Ansat_Vikar_7_dage(Datestart.Value, allenavn(i, 10, 0), Plan_nr, su).ToString.Split(",")(Dag).Split("|")
+                dat = dat.Replace("[" & allenavn(i, 0, 0) & "]", If(d(0) = "0" AndAlso d(1) = "0", "", allenavn(i, 1, 0)))
+            End If
+        Next
+        Return dat.Replace(",", Environment.NewLine)
+    End Function
+
+    ''' <summary>
+    ''' "True" or "False", Chr(255), then a message. A week is busy when one of its days was opened
+    ''' by another user (Bruger) within the last LogoutTime minutes (Bruger_Logtid, hhmm today).
+    ''' </summary>
+    Public Shared Function IsWeekFree(ds As DataSet, Id1 As Integer, LogoutTime As Integer) As String
+        Dim Nu As Integer = Now.Hour * 60 + Now.Minute
+        For Each r As DataRow In ds.Tables("Ugeplan").Rows
+            Dim Tid As Integer = Val(r("Bruger_Logtid").ToString)
+            Dim Minutter As Integer = Nu - ((Tid \ 100) * 60 + Tid Mod 100)
+            If r("Bruger").ToString <> "" AndAlso r("Bruger").ToString <> Id1.ToString AndAlso Tid > 0 AndAlso Minutter >= 0 AndAlso Minutter < LogoutTime Then
+                Return "False" & Chr(255) & "Ugen er optaget af " & r("Bruger_navn").ToString & " (siden kl. " & Format(Tid, "00:00") & ")"
+            End If
+        Next
+        Return "True" & Chr(255) & ""
+    End Function
+
+    ''' <summary>
+    ''' Marks the week's days as opened by the logged-on user now, or only refreshes the time of
+    ''' days already held by the user when Alle is False.
+    ''' </summary>
+    Private Sub BrugerAfUgen(Optional Alle As Boolean = True)
+        SQL_command("UPDATE Ugeplan SET Bruger = @Id1, Bruger_navn = @Navn, Bruger_Logtid = @Tid WHERE Lnogle = @Lnogle AND Aplan = @Aplan AND Dato >= @Fra AND Dato <= @Til" & If(Alle, "", " AND Bruger = @Id1"), "BrugerAfUgen",
+            {New SqlClient.SqlParameter("@Id1", Logon_user.Id1.ToString), New SqlClient.SqlParameter("@Navn", Logon_user.Navn), New SqlClient.SqlParameter("@Tid", Now.Hour * 100 + Now.Minute),
+             New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Aplan", plannr), New SqlClient.SqlParameter("@Fra", Ugedato), New SqlClient.SqlParameter("@Til", Ugedato2)}, False)
+    End Sub
+
+    ''' <summary>
+    ''' Releases the week's days held by the logged-on user.
+    ''' </summary>
+    Private Sub BrugerAfUgenfjern()
+        SQL_command("UPDATE Ugeplan SET Bruger = '', Bruger_navn = '', Bruger_Logtid = 0 WHERE Lnogle = @Lnogle AND Aplan = @Aplan AND Dato >= @Fra AND Dato <= @Til AND Bruger = @Id1", "BrugerAfUgenfjern",
+            {New SqlClient.SqlParameter("@Id1", Logon_user.Id1.ToString), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Aplan", plannr),
+             New SqlClient.SqlParameter("@Fra", Ugedato), New SqlClient.SqlParameter("@Til", Ugedato2)}, False)
+    End Sub
+
+    ''' <summary>
+    ''' A week opened by another user is shown but not edited.
+    ''' </summary>
+    Private Sub MakePlanReadonly()
+        DataGridView1.ReadOnly = True
+        Fordelknap.Enabled = False
+        For Each r As DataGridViewRow In dgvData.Rows
+            r.ReadOnly = True
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Reads the department's users (dsbrugerallenavn) and this plan's (dsbrugernavn) and sizes the
+    ''' name arrays that Plan_udfyld fills.
+    ''' </summary>
+    Private Sub HentBrugere()
+        Dim Felter As String = "SELECT Id1, UserID, id, Plan_Ansat, Kompetence, Kompetence_alle, Funktioner, LocalSingleRules, AfspLocal, FatherID FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = UserID where Lnogle = @Lnogle"
+        dsbrugerallenavn = SQL_conV2(Felter & " order by id", "Bruger", "Plan_new HentBrugere", {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle)})
+        dsbrugernavn = SQL_conV2(Felter & " and Plan_Ansat like @Plan order by id", "Bruger", "Plan_new HentBrugere", {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Plan", "%," & plannr & "|%")})
+        Allemaxnavnid1 = dsbrugerallenavn.Tables("Bruger").Rows.Count
+        ReDim allenavn(Allemaxnavnid1, 14, 1)
+        ReDim navn(dsbrugernavn.Tables("Bruger").Rows.Count, 14, 2)
+        ReDim SingleUser(dsbrugernavn.Tables("Bruger").Rows.Count)
+    End Sub
+
+    ''' <summary>
+    ''' The plan's functions (Ugeplanadmin, table "Plan") in group order.
+    ''' </summary>
+    Public Sub LoadFunkNamesData()
+        dsUgeplanadmin = SQL_conV2("SELECT * FROM Ugeplanadmin where Aplan = @Aplan and Lnogle = @Lnogle order by Gruppenr", "Plan", "Plan_new LoadFunkNamesData", {New SqlClient.SqlParameter("@Aplan", plannr), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle)})
+    End Sub
+
+    ''' <summary>
+    ''' The department's competences (Kompetence, table "Komp").
+    ''' </summary>
+    Public Sub LoadKompData()
+        ds3Kompetencer = SQL_conV2("SELECT * FROM Kompetence where Lnogle = @Lnogle order by Nr", "Komp", "Plan_new LoadKompData", {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle)})
+    End Sub
+
+    ''' <summary>
+    ''' Accepted conflicts of the shown week.
+    ''' </summary>
+    Private Sub Get_Ugeplan_Fejl_Accept()
+        Ugeplan_Fejl_Accept = SQL_conV2("SELECT * FROM Ugeplan_Fejl_Accept where Lnogle = @Lnogle and Aplan = @Aplan and Dato >= @Fra and Dato <= @Til", "Fejl_Accept", "Plan_new Get_Ugeplan_Fejl_Accept",
+            {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Aplan", plannr), New SqlClient.SqlParameter("@Fra", Ugedato), New SqlClient.SqlParameter("@Til", Ugedato2)})
+    End Sub
+
+    ''' <summary>
+    ''' Checks every shown day cell, or only row/col when given, and keeps per cell in Sogtext the
+    ''' records "row þ col þ initials þ kind" (Chr(254) fields, Chr(255) after each): Ikke_korrekt_indsat
+    ''' for someone neither employed nor substitute that day, NoKompetence for someone without the
+    ''' function's competence that day, and Fejl for someone in two work functions the same day,
+    ''' which is also listed in Fejl22 unless accepted in Ugeplan_Fejl_Accept.
+    ''' </summary>
+    Public Sub Tjek_DGV_med_traad(row As Integer, col As Integer)
+        If Sogtext Is Nothing OrElse Sogtext.GetLength(0) <> DataGridView1.Rows.Count + 1 OrElse Sogtext.GetLength(1) <> DataGridView1.Columns.Count + 1 Then ReDim Sogtext(DataGridView1.Rows.Count, DataGridView1.Columns.Count)
+        If row = -1 AndAlso col = -1 Then Fejl22.Items.Clear()
+        For c As Integer = 1 To 13 Step 2
+            Dim dag As Integer = (c + 1) \ 2 - 1
+            For r As Integer = 0 To DataGridView1.Rows.Count - 1
+                If (row = -1 OrElse row = r) AndAlso (col = -1 OrElse col = c) Then Sogtext(r, c) = ""
+            Next
+            For r As Integer = 0 To DataGridView1.Rows.Count - 1
+                If (row > -1 AndAlso row <> r) OrElse (col > -1 AndAlso col <> c) OrElse DGV1ST(r).Fremmode_kategori = "4" OrElse DGV1ST(r).Fremmode_kategori = "-3" Then Continue For
+                For Each Id1 As String In All_Users.GetAllId1_fromCell(If(DataGridView1.Rows(r).Cells(c + 1).Value, "").ToString)
+                    If Id1 = "" Then Continue For
+                    Dim Ini As String = DatoHelper.Id1toID(Id1, "")
+                    Dim Tag As String = "[" & Id1 & "]"
+                    If InStr(Hvem_er_ansat_denne_dag(dag), Tag) = 0 AndAlso InStr(Hvem_er_vikar_denne_dag(dag), Tag) = 0 Then
+                        Sogtext(r, c) &= r & Chr(254) & c & Chr(254) & Ini & Chr(254) & "Ikke_korrekt_indsat" & Chr(255)
+                        Continue For
+                    End If
+                    Dim Krav() As String = DGV1ST(r).KompetenceForThisFunctionWeek.Split("-")
+                    If Krav.Length = 7 AndAlso Krav(dag).Trim("|") <> "" Then
+                        For k As Integer = 0 To Maxnavnid1 - 1
+                            If navn(k, 0, 0) = Id1 AndAlso Not KompetenceModule.HasUserKompThisDayNew(Id1, navn(k, 11, 0), plannr, DGV1ST(r).KompetenceForThisFunctionWeek, DataGridView1.Columns(c).HeaderCell.Tag) AndAlso Not KompetenceModule.HasUserKompThisDayNew(Id1, navn(k, 10, 0), plannr, DGV1ST(r).KompetenceForThisFunctionWeek, DataGridView1.Columns(c).HeaderCell.Tag) Then
+                                Sogtext(r, c) &= r & Chr(254) & c & Chr(254) & Ini & Chr(254) & "NoKompetence" & Chr(255)
+                            End If
+                        Next
+                    End If
+                    If DGV1ST(r).Fremmode_kategori = "0" Then
+                        For r2 As Integer = r + 1 To DataGridView1.Rows.Count - 1
+                            If DGV1ST(r2).Fremmode_kategori = "0" AndAlso InStr(If(DataGridView1.Rows(r2).Cells(c + 1).Value, "").ToString, Tag) > 0 Then
+                                Dim Fejl As String = DatoHelper.Dagiugen(Datestart.Value.AddDays(dag).DayOfWeek, True) & ": " & Ini & " kan ikke både være i rum: " & DGV1ST(r).Rum.Replace(vbCrLf, " ") & " og " & DGV1ST(r2).Rum.Replace(vbCrLf, " ")
+                                If Ugeplan_Fejl_Accept IsNot Nothing AndAlso Ugeplan_Fejl_Accept.Tables(0).Select("Fejl = '" & Fejl.Replace("'", "''") & "'").Length > 0 Then Continue For
+                                Sogtext(r, c) &= r & Chr(254) & c & Chr(254) & Ini & Chr(254) & "Fejl" & Chr(255)
+                                Sogtext(r2, c) &= r2 & Chr(254) & c & Chr(254) & Ini & Chr(254) & "Fejl" & Chr(255)
+                                If Not Fejl22.Items.Contains(Fejl) Then Fejl22.Items.Add(Fejl)
+                            End If
+                        Next
+                    End If
+                Next
+            Next
+        Next
+        DataGridView1.Refresh()
+    End Sub
 
 End Class

@@ -300,7 +300,7 @@ ExitSub:
             End If
         Next
 
-        value = SorterCodesCompare(Plan_Wish_Planner.SorterCodes(nycode), value)
+        value = SorterCodesCompare(Plan_funk.SorterCodes(nycode), value)
 
         Return value
 

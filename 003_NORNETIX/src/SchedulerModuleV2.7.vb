@@ -143,7 +143,7 @@ Partial Public Module SchedulerModuleV2
             Try
                 ' KRITISK: Brug GetUserCodeFromDB i stedet for manuel SQL parsing
                 ' Dette sikrer korrekt håndtering af Vagt|Kode format og sammensatte primære koder
-                ugeplanKoder = CodeToFromDB.GetUserCodeFromDB(totalDaysForCodes, employeeIds, fromDate, False, False)
+                ugeplanKoder = GetUserCodeFromDB(totalDaysForCodes, employeeIds, fromDate, False, False)
                 If EnableDebugLogging Then Console.WriteLine($"[PRESCHED] Hentet arbejdstidskoder for {employeeIds.Length} medarbejdere, {totalDaysForCodes} dage")
             Catch ex As Exception
                 If EnableDebugLogging Then Console.WriteLine($"[WARNING] Kunne ikke hente arbejdstidskoder: {ex.Message}")

@@ -3,6 +3,12 @@ Imports System.Drawing.Printing
 Partial Public Class Udrul_Admin
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>The grid (bya) and the title text (byb) that ij prints.</summary>
+    Friend NotInheritable Class ii
+        Public bya As DataGridView
+        Public byb As String
+    End Class
+
     Partial Friend NotInheritable Class ij
 
         Public bym As Integer

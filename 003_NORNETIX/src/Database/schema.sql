@@ -92,10 +92,8 @@ CREATE TABLE [Bet] (
 CREATE TABLE [Bruger_a] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [Adr] nvarchar(max) NULL,
-  [Afd] nvarchar(max) NULL,
   [Afsender] nvarchar(max) NULL,
   [Aktiveret_log] nvarchar(max) NULL,
-  [Bet] nvarchar(max) NULL,
   [Bruger] nvarchar(max) NULL,
   [CardId] nvarchar(max) NULL,
   [Computer] nvarchar(max) NULL,
@@ -164,7 +162,6 @@ CREATE TABLE [Bruger_planer] (
   [Lnogle] nvarchar(max) NULL,
   [LocalSingleRules] nvarchar(max) NULL,
   [Lokal] nvarchar(max) NULL,
-  [Mail] nvarchar(max) NULL,
   [OverviewPermission] nvarchar(max) NULL,
   [Parametre] nvarchar(max) NULL,
   [Pass] nvarchar(max) NULL,
@@ -175,7 +172,6 @@ CREATE TABLE [Bruger_planer] (
   [Super] nvarchar(max) NULL,
   [SuperUser] nvarchar(max) NULL,
   [Tjnummer] nvarchar(max) NULL,
-  [Tlf] nvarchar(max) NULL,
   [ToDepLnogle] nvarchar(max) NULL,
   [UserID] int NULL)
 
