@@ -545,4 +545,13 @@ Module DBModule
 
     End Sub
 
+    ''' <summary>
+    ''' "Ja" for a shared room (Afd 0, Bet 0), from which news can go to every department, else
+    ''' "Nej".
+    ''' </summary>
+    Function Rumtextalle(Rum As String) As String
+        Dim ds As DataSet = SQL_con("select top 1 Id1 from Rum where Lnogle = @Lnogle and Rum = @Rum and Afd = 0 and Bet = 0", "Rum", "Rumtextalle", {New SqlParameter("@Lnogle", "" & Lokalnogle), New SqlParameter("@Rum", Rum)})
+        Return If(ds.Tables("Rum").Rows.Count > 0, "Ja", "Nej")
+    End Function
+
 End Module

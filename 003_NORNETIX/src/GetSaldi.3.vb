@@ -3,6 +3,57 @@ Imports System.Data.SqlClient
 
 Partial Module GetSaldi
 
+    ''' <summary>
+    ''' The columns of dgvSaldiBig after Id1 for each kind, in the order BackgroundWorker1_DoWork
+    ''' adds the values.
+    ''' </summary>
+    Private ReadOnly SaldiKolonner As New Dictionary(Of String, String()) From {
+        {"SHF", {"Periode", "SHF", "Planlagt", "Udbetalt", "Ikke planlagt", "Snart frist"}},
+        {"OmsorgSenior", {"Opgjort", "Seniortimer", "Planlagt", "År slut", "År", "Oms Opg.", "Omsorgsdage", "Oms. planlagt", "Oms. år slut"}},
+        {"6Ferie", {"År slut", "Med løn", "Planlagt", "Uden løn", "Med løn opgjort", "Uden løn reg.", "Kompensation", "År", "Opgjort"}},
+        {"Ferie", {"Saldo", "Overført", "Optjent", "Rest", "Planlagt", "Udbetalt", "Udgang md", "År slut", "Betalt ferie", "Ikke betalt", "5. uge", "6. uge", "Ferieår", "Opgjort"}},
+        {"Afsp", {"Opgjort", "Saldo", "Måned", "Måned slut", "Kritisk", "Optjent", "Forbrugt", "Flex", "Aftn. 337"}}}
+
+    ''' <summary>
+    ''' Shows balance kind Type on Dat in the form's dgvSaldiBig, row by row beside its
+    ''' DataGridView1: a person's Id1 stands in the row of their codes (in the wish plans, their
+    ''' row; in the own wish plan, the first row for the logged-on user), and one worker per
+    ''' person fills it through BackgroundWorker1_Completed. Id1 "0" counts everyone shown anew,
+    ''' else only the comma-separated Id1s. Mode is not used here.
+    ''' </summary>
+    Public Sub GetSaldiBackGround(Type As String, Dat As Integer, Mode As Integer, Id1 As String, f As Object)
+        If Not SaldiKolonner.ContainsKey(CStr(Type)) Then Exit Sub
+        Dim g As DataGridView = f.dgvSaldiBig
+        Dim Kolonner As String() = SaldiKolonner(Type)
+        If g.Columns.Count <> Kolonner.Length + 1 OrElse g.Columns(1).HeaderText <> Kolonner(0) Then
+            g.Columns.Clear()
+            g.Columns.Add("Id1", "Id1")
+            g.Columns("Id1").Visible = False
+            For Each k As String In Kolonner
+                g.Columns.Add(k, k)
+            Next
+        End If
+        If Id1 = "0" Then g.Rows.Clear()
+        Dim Grid As DataGridView = f.DataGridView1
+        Dim Egen As Boolean = f.Name = "Plan_wish"
+        Dim Personer As New List(Of String)
+        For r As Integer = 0 To Grid.Rows.Count - 1
+            If g.Rows.Count <= r Then g.Rows.Add()
+            Dim Person As String = If(Egen, If(r = 0 AndAlso Logon_user IsNot Nothing, CStr(Logon_user.Id1), ""), CStr(Grid.Rows(r).HeaderCell.Tag))
+            If Not IsNumeric(Person) OrElse (f.Name = "Plan_new_OversigtLon" AndAlso CStr(Grid.Rows(r).HeaderCell.Value) <> Chr(255)) Then Continue For
+            g.Rows(r).Cells("Id1").Value = Person
+            If (Id1 = "0" OrElse Array.IndexOf(Id1.Split(","c), Person) >= 0) AndAlso Not Personer.Contains(Person) Then Personer.Add(Person)
+        Next
+        For Each Person As String In Personer
+            Dim u As New SingleUser
+            All_Users.GetSingelUserFromId1(u, Person)
+            Dim w As New BackgroundWorker
+            AddHandler w.DoWork, AddressOf BackgroundWorker1_DoWork
+            AddHandler w.RunWorkerCompleted, AddressOf BackgroundWorker1_Completed
+            w.RunWorkerAsync(New ArgumentType With {.Type = Type, .Id1 = Person, .TopInst = u.TopInst, .Inst = u.Inst, .AfdCode = u.AfsCode, .EmployeeId = u.Tjnr, .Dat = Dat, .DGV = g, .Sender = f})
+        Next
+    End Sub
+
 
     ''' <summary>
     ''' Copies row 0 of the finished result grid into each matching row of the form's dgvSaldiBig.

@@ -5,7 +5,7 @@ Module Loginform_SUB
     ''' Writes one FullLog row per call. Any argument left out is stored as an empty string, and
     ''' errors are not caught here, so they reach the caller.
     ''' </summary>
-    Public Sub FullLog(Optional Pages As String = "", Optional SogtID As String = "", Optional Handling As String = "", Optional DateOnPlan As String = "")
+    Public Sub FullLog(Optional Pages As String = "", Optional SogtID As String = "", Optional Handling As String = "", Optional DateOnPlan As String = "", Optional Lnogle As String = Nothing)
         ' Truncation happens before the character cleanup, so a 600-character SogtID is stored
         ' with at most 498 characters.
         If SogtID.Length > 498 Then SogtID = SogtID.Substring(0, 498)
@@ -21,7 +21,7 @@ Module Loginform_SUB
         Using XConn As New SqlConnection(conn(0))
             Using Cmd As New SqlCommand("INSERT INTO FullLog (Lnogle, ComputerNavn,LogInComputer,LogInNorneTix,TimeHourForLog,TimeDateForLog,Pages,SogtID,Handling,DateOnPlan) VALUES(@Lnogle,@ComputerNavn,@LogInComputer,@LogInNorneTix,@TimeHourForLog,@TimeDateForLog,@Pages,@SogtID,@Handling,@DateOnPlan)", XConn)
                 ' A Nothing key is sent as an empty string rather than NULL.
-                Cmd.Parameters.AddWithValue("@Lnogle", If(Lokalnogle, ""))
+                Cmd.Parameters.AddWithValue("@Lnogle", If(Lnogle, If(Lokalnogle, "")))
                 ' Commas and double quotes are removed, and apostrophes become ´. This is done in
                 ' addition to using parameters.
                 Cmd.Parameters.AddWithValue("@ComputerNavn", Computername.Replace(",", "").Replace(Chr(34), "").Replace("'", "´"))

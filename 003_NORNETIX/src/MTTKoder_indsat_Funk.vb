@@ -137,7 +137,7 @@ Module MTTKoder_indsat_Funk
 
         ' Only strong, font and div tags are stripped, case-insensitively. Rows(0) requires the
         ' read-back above to have found the saved row.
-        SendNotification1(Id1, AfdKode, System.Text.RegularExpressions.Regex.Replace(Overskrift, "</?(strong|font|div)[^>]*>", String.Empty, System.Text.RegularExpressions.RegexOptions.IgnoreCase), System.Text.RegularExpressions.Regex.Replace(Text, "</?(strong|font|div)[^>]*>", String.Empty, System.Text.RegularExpressions.RegexOptions.IgnoreCase), "Message", datotodate(Date.Now), ds.Tables("GetId").Rows(0)("Id1"))
+        NotificationCenter.SendNotification1(Id1, AfdKode, System.Text.RegularExpressions.Regex.Replace(Overskrift, "</?(strong|font|div)[^>]*>", String.Empty, System.Text.RegularExpressions.RegexOptions.IgnoreCase), System.Text.RegularExpressions.Regex.Replace(Text, "</?(strong|font|div)[^>]*>", String.Empty, System.Text.RegularExpressions.RegexOptions.IgnoreCase), "Message", datotodate(Date.Now), ds.Tables("GetId").Rows(0)("Id1"))
 
     End Sub
 

@@ -1529,6 +1529,12 @@ sprunghop:
         Nyheder.Cursor = Cursors.Default
 
     End Sub
+    ''' <summary>
+    ''' Lists the items of the mail folder whose id is sti, read and unread.
+    ''' </summary>
+    Public Sub viewfolder_EWS(sti As String, start As Integer, slut As Integer)
+        Look_for_unread_message_EWS(True, sti, start, slut)
+    End Sub
     Public Sub search_for_message_EWS(mappe As String)
 
         If Nyheder.UlastEmail.Enabled = True Then

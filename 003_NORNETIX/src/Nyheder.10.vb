@@ -473,4 +473,86 @@ Partial Public Class Nyheder
         tap_navne1 = "|"
         EmailDGV.Refresh()
     End Sub
+
+    ''' <summary>
+    ''' The file icons of the attachment lists; Module2 and Module3 fill it for EmailListView.
+    ''' </summary>
+    Public Shared imageListSmall As New ImageList
+
+    ''' <summary>
+    ''' Shows the list's row in the reading pane by its Type: news, message, mail, contact, note,
+    ''' task or calendar item. An empty list leaves the pane empty.
+    ''' </summary>
+    Public Sub webbrowserudfyld(Optional row As Integer = 0)
+        If row < 0 OrElse row >= EmailDGV.Rows.Count Then
+            WebBrowser1.DocumentText = ""
+            Exit Sub
+        End If
+        Select Case EmailDGV.Rows(row).Cells("Type").Value.ToString
+            Case "Besked" : webbrowserudfyld_Besked(row)
+            Case "Email", "Arkiv" : webbrowserudfyld_Email(row)
+            Case "Kontakt" : webbrowserudfyld_Kontakt(row)
+            Case "Note" : webbrowserudfyld_Note(row)
+            Case "Opgave" : webbrowserudfyld_Opgave(row)
+            Case "Kalender" : webbrowserudfyld_Kalender(row)
+            Case Else : webbrowserudfyld_Nyheder(row)
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Fits the list to the form's height, as the search view does without its search panel, and
+    ''' then the reading pane.
+    ''' </summary>
+    Public Sub formsize()
+        Emailcontainer.Height = Me.Size.Height - Emailcontainer.Top - 50
+        EmailDGV.Height = Emailcontainer.Height - 45
+        Email_nyhed_resize()
+    End Sub
+
+    ''' <summary>
+    ''' The browser starts below the mail header (EmailTop) when it shows, else in its place, and
+    ''' reaches the bottom of the form.
+    ''' </summary>
+    Public Sub Email_nyhed_resize()
+        WebBrowser1.Top = If(EmailTop.Visible, EmailTop.Bottom, EmailTop.Top)
+        WebBrowser1.Height = Math.Max(WebBrowser1.MinimumSize.Height, Me.ClientSize.Height - WebBrowser1.Top - 10)
+    End Sub
+
+    ''' <summary>
+    ''' The last column of the list takes the grid's width, as when the list is filled.
+    ''' </summary>
+    Public Sub Resize_EmailDGV()
+        If EmailDGV.Columns.Count > 0 Then EmailDGV.Columns(EmailDGV.Columns.Count - 1).Width = EmailDGV.Width - 20
+        EmailDGV.Refresh()
+    End Sub
+
+    ''' <summary>
+    ''' Opens the stored attachment of that name from the shown post's list, whose Tag is its
+    ''' Vedhaft Id1: the file is decrypted into the temporary Upload folder and opened there.
+    ''' </summary>
+    Private Sub Aben_vedhaftet_fil(Navn As String)
+        Dim Item As ListViewItem = ListViewFiler.FocusedItem
+        If Item Is Nothing OrElse Item.Text <> Navn Then Exit Sub
+        Dim Fil As String = DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\" & Path.GetFileName(Navn)
+        frmMain.Encrypt_File_and_save(Path.Combine(Encrypted_vedhaftninger_placering, Item.Tag.ToString & ".encrypt"), 1, Fil)
+        Process.Start(Fil)
+    End Sub
+
+    ''' <summary>
+    ''' A comment function shown in the news (Tag "plan id|function Nr") is written in its plan's
+    ''' week plan, which this opens.
+    ''' </summary>
+    Private Sub OpenCommentForPlan(sender As Object, e As EventArgs)
+        PlejegruppenToolStripMenuItem_Click(New ToolStripMenuItem With {.Tag = sender.Tag.ToString.Split("|"c)(0)}, e)
+    End Sub
+
+    ''' <summary>
+    ''' Opens the employee's requests to the planner for the plan in the menu item's Tag.
+    ''' </summary>
+    Private Sub ForespørgselOmFrihedToolStripMenuItem_Click(sender As Object, e As EventArgs)
+        If Plan_forespoergsel_Bruger.Created Then Plan_forespoergsel_Bruger.Close()
+        Plan_forespoergsel_Bruger.Tag = sender.Tag
+        Plan_forespoergsel_Bruger.Show()
+        Plan_forespoergsel_Bruger.BringToFront()
+    End Sub
 End Class

@@ -292,4 +292,65 @@ Partial Public Class Plan_wish
         Return ansat
     End Function
 
+    ''' <summary>
+    ''' Takes function row's entry out of the day's codes in row 0 and logs it; the counterpart of
+    ''' InsertInCell.
+    ''' </summary>
+    Public Sub RemoveFromCell(row As Integer, col As Integer, Id1 As String)
+        If DataGridView1.Rows(0).Cells(col).Value Is Nothing Then Exit Sub
+        Dim Alle As String = Chr(254) & DataGridView1.Rows(0).Cells(col).Value.ToString() & Chr(254)
+        Dim fun As Integer = InStr(Alle, Chr(254) & FunktionValue(row, 0) & "|")
+        If fun = 0 Then Exit Sub
+        Dim ind As Integer = Alle.IndexOf(Chr(254), fun)
+        Dim Kode As String = Alle.Substring(fun, ind - fun)
+        DataGridView1.Rows(0).Cells(col).Value = Alle.Remove(fun - 1, ind - fun + 1).Trim(Chr(254))
+        DataGridView1.Rows(2).Cells(col).Value = Plan_Wish_Module.PresentCode(DataGridView1.Rows(0).Cells(col).Value.ToString(), NormSats(col, 0), DataGridView1.Columns(col).HeaderCell.Tag, False)
+        DataGridView1.AutoResizeRow(2)
+        FunktinAntal(row) -= 1
+        Plan_log.Ugeplan_log_Function(Id1, "-", FunktionValue(row, 0), DataGridView1.Columns(col).HeaderCell.Tag, Plannr, Logon_user.Id1, Kode.Substring(Kode.IndexOf("|") + 1), "WishPlan", "")
+    End Sub
+
+    ''' <summary>
+    ''' Adds up the hours of the chosen codes in row 0 over the period and shows them in Normtid.
+    ''' </summary>
+    Private Sub NormtidUdregn()
+        Dim Minutter As Integer = 0
+        For c As Integer = 0 To DataGridView1.ColumnCount - 1
+            For Each Funk As String In If(DataGridView1.Rows(0).Cells(c).Value, "").ToString.Split(Chr(254))
+                Dim d() As String = Funk.Split("|"c)
+                For i As Integer = 3 To d.Length - 1 Step 3
+                    Dim Fra As String = d(i - 2).Replace(":", ""), Til As String = d(i - 1)
+                    If InStr(Til, "T") > 0 Then Til = If(Ttime(Fra, Til, NormSats(c, 0)), "")
+                    Til = Til.Replace(":", "")
+                    If Fra.Length = 4 AndAlso Til.Length = 4 AndAlso IsNumeric(Fra) AndAlso IsNumeric(Til) Then
+                        Dim m As Integer = (CInt(Til.Substring(0, 2)) * 60 + CInt(Til.Substring(2))) - (CInt(Fra.Substring(0, 2)) * 60 + CInt(Fra.Substring(2)))
+                        Minutter += If(m < 0, m + 1440, m)
+                    End If
+                Next
+            Next
+        Next
+        Normtid.Text = "Normtid: " & Minutter \ 60 & ":" & Format(Minutter Mod 60, "00")
+    End Sub
+
+    ''' <summary>
+    ''' Puts the copied days (Copy: per day "function|code,1" entries joined by "þ", days by
+    ''' Chr(255)) into the selected days of the current row, in turn, and saves each day.
+    ''' </summary>
+    Private Sub PasteCeller()
+        If Copy = "" OrElse DataGridView1.CurrentCell Is Nothing Then Exit Sub
+        Dim Dage() As String = Copy.Split(Chr(255))
+        Dim n As Integer = 0
+        For c As Integer = 0 To DataGridView1.ColumnCount - 1
+            If Not DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).Cells(c).Selected Then Continue For
+            For Each Post As String In Dage(n Mod Dage.Length).Split("þ"c)
+                Dim f() As String = Post.Split(","c)(0).Split("|"c)
+                For r As Integer = StartRowFunktioner To DataGridView1.Rows.Count - 1
+                    If f(0) <> "" AndAlso FunktionValue(r, 0) = f(0) Then InsertInCell(r, c, Logon_user.Id1, If(FunktionValue(r, 8) = "FreeCode", String.Join("|", f.Skip(1)), ""))
+                Next
+            Next
+            GemKoder("User", Logon_user.Id1 & Chr(255) & GetKoderFromDGV(c), CInt(DataGridView1.Columns(c).HeaderCell.Tag), CInt(Plannr), Logon_user.Id1, FunktionValue)
+            TaelIHverFunktion(c)
+            n += 1
+        Next
+    End Sub
 End Class

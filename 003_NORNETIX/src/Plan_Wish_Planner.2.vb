@@ -437,4 +437,149 @@ Partial Public Class Plan_Wish_Planner
         DataGridView3.Top = ClientSize.Height - DataGridView3.Height - 10
         DataGridView1.Height = DataGridView3.Top - DataGridView1.Top - 4
     End Sub
+
+    ''' <summary>
+    ''' Reads the days of the columns in colstring ("0-3-") again from WishPlan: each person's codes
+    ''' into the cell Tag, the day's text, lock and stamp. Returns the Id1s whose codes changed,
+    ''' each followed by "-".
+    ''' </summary>
+    Private Function HenterkoderUpdateSingleDays(colstring As String) As String
+        Dim Aendret As String = ""
+        For Each Kol As String In colstring.Split("-"c)
+            If Not IsNumeric(Kol) Then Continue For
+            Dim col As Integer = CInt(Kol)
+            Dim ds As DataSet = SQL_conV2("SELECT TOP 1 * FROM WishPlan where Dato = @Dato and Lnogle = @Lnogle and Aplan = @Aplan", "Plan", "Plan_Wish_Planner HenterkoderUpdateSingleDays",
+                {New SqlClient.SqlParameter("@Dato", CInt(DataGridView1.Columns(col).HeaderCell.Tag)), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Aplan", plannr)})
+            If ds.Tables("Plan").Rows.Count = 0 Then Continue For
+            Dim d As DataRow = ds.Tables("Plan").Rows(0)
+            Updated(col) = d("Updated").ToString
+            UpdatedDiff(col) = False
+            TheDaysText(col) = d("Text").ToString
+            Lock(col) = d("Lock").ToString
+            For r As Integer = 0 To DataGridView1.Rows.Count - 1
+                Dim Ny As String = GetShortKode(d("Koder").ToString, RowValue(r, 0))
+                If Ny = "" Then Ny = Nothing
+                If If(DataGridView1.Rows(r).Cells(col).Tag, "").ToString <> If(Ny, "") Then Aendret &= RowValue(r, 0) & "-"
+                DataGridView1.Rows(r).Cells(col).Tag = Ny
+                CellValue(r, col, 0) = Ny
+            Next
+        Next
+        Return Aendret
+    End Function
+
+    ''' <summary>
+    ''' Marks the days that another user changed since they were read (their Updated stamp in
+    ''' WishPlan differs), so UpdateOneOrMoreDays reads them again.
+    ''' </summary>
+    Private Sub TimerUpdates_Tick() Handles TimerUpdates.Tick
+        If DataGridView1.Columns.Count = 0 Then Exit Sub
+        Dim ds As DataSet = SQL_conV2("SELECT Dato, Updated FROM WishPlan where Dato >= @Fra and Dato <= @Til and Lnogle = @Lnogle and Aplan = @Aplan", "Plan", "Plan_Wish_Planner TimerUpdates_Tick",
+            {New SqlClient.SqlParameter("@Fra", CInt(DataGridView1.Columns(0).HeaderCell.Tag)), New SqlClient.SqlParameter("@Til", CInt(DataGridView1.Columns(DataGridView1.Columns.Count - 1).HeaderCell.Tag)),
+             New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Aplan", plannr)})
+        For Each d As DataRow In ds.Tables("Plan").Rows
+            For col As Integer = 0 To DataGridView1.Columns.Count - 1
+                If d("Dato").ToString = DataGridView1.Columns(col).HeaderCell.Tag.ToString AndAlso d("Updated").ToString <> Updated(col) Then UpdatedDiff(col) = True
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Looks up each day's holiday (ParameterMttKoder_Helligdage) into Helligdage and puts its
+    ''' name in front of the column header: gold when field 2 is set, light green otherwise.
+    ''' </summary>
+    Private Sub FindHelligdage()
+        For i As Integer = 0 To DataGridView1.Columns.Count - 1
+            Dim Dato As Integer = datotodate(Start.AddDays(i))
+            For f As Integer = 0 To 10
+                Helligdage(i, f) = ""
+            Next
+            For rowHel As Integer = 0 To ParameterMttKoder_Helligdage.Helligdagemax
+                If ParameterMttKoder_Helligdage.Helligdage(rowHel, 0) <> "" AndAlso InStr("," & ParameterMttKoder_Helligdage.Helligdage(rowHel, 1) & ",", "," & Dato & ",") > 0 Then
+                    Helligdage(i, 0) = ParameterMttKoder_Helligdage.Helligdage(rowHel, 0) & vbCrLf
+                    For f As Integer = 1 To 10
+                        Helligdage(i, f) = ParameterMttKoder_Helligdage.Helligdage(rowHel, f)
+                    Next
+                    Exit For
+                End If
+            Next
+            If Helligdage(i, 0) <> "" Then
+                DataGridView1.Columns(i).HeaderCell.Value = Helligdage(i, 0) & DataGridView1.Columns(i).HeaderCell.Value
+                DataGridView1.Columns(i).HeaderCell.ToolTipText = DataGridView1.Columns(i).HeaderCell.Value
+                DataGridView1.Columns(i).HeaderCell.Style.BackColor = If(Helligdage(i, 2) <> "", Color.Gold, Color.LightGreen)
+            End If
+            DataGridView1.Columns(i).Tag = Helligdage(i, 2)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Reads the plan's wish periods (WishPlanAdmin) into PeriodeDGV and loads the current one,
+    ''' or the last: one column per day, the functions of the period, the days' codes, locks and
+    ''' texts (WishPlan) and the staff, then the overview.
+    ''' </summary>
+    Public Sub Plan_Wish_Planner_Load() Handles Me.Load
+        Loading = True
+        KeyPreview = True
+        Dim P As Func(Of SqlClient.SqlParameter()) = Function() {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Aplan", plannr)}
+        Dim dsP As DataSet = SQL_conV2("SELECT PeriodeStart, PeriodeSlut FROM WishPlanAdmin where Lnogle = @Lnogle and Aplan = @Aplan order by PeriodeStart", "Periode", "Plan_Wish_Planner_Load", P())
+        PeriodeDGV.Rows.Clear()
+        If PeriodeDGV.Columns.Count = 0 Then
+            PeriodeDGV.Columns.Add("Start", "Start")
+            PeriodeDGV.Columns.Add("Slut", "Slut")
+        End If
+        Dim Valgt As Integer = -1
+        For Each r As DataRow In dsP.Tables("Periode").Rows
+            Dim Fra As Date = datetodato(r("PeriodeStart"), ""), Til As Date = datetodato(r("PeriodeSlut"), "")
+            PeriodeDGV.Rows.Add(Fra.ToShortDateString, Til.ToShortDateString)
+            If Valgt = -1 AndAlso Til >= Today Then Valgt = PeriodeDGV.Rows.Count - 1
+        Next
+        If Valgt = -1 Then Valgt = PeriodeDGV.Rows.Count - 1
+        If Valgt = -1 Then
+            Loading = False
+            Exit Sub
+        End If
+        Start = CDate(PeriodeDGV.Rows(Valgt).Cells("Start").Value)
+        Slut = CDate(PeriodeDGV.Rows(Valgt).Cells("Slut").Value)
+        AntalDage = (Slut - Start).Days
+        Periode.Text = Start.ToShortDateString & " - " & Slut.ToShortDateString
+        FunktionValue = GetFunktionInVariable(plannr, datotodate(Start), datotodate(Slut))
+        AntalFunktioner = FunktionValue.GetLength(0)
+
+        DataGridView1.Rows.Clear()
+        DataGridView1.Columns.Clear()
+        DataGridView3.Columns.Clear()
+        For i As Integer = 0 To AntalDage
+            DataGridView1.Columns.Add("D" & i, Dagiugen(Start.AddDays(i).DayOfWeek, False) & " Uge:" & Date2Weeknumber(Start.AddDays(i)) & vbCrLf & Start.AddDays(i).Day & "/" & Start.AddDays(i).Month)
+            DataGridView1.Columns(i).HeaderCell.Tag = CInt(datotodate(Start.AddDays(i)))
+            DataGridView1.Columns(i).SortMode = DataGridViewColumnSortMode.NotSortable
+            DataGridView3.Columns.Add("D" & i, "")
+        Next
+        Dim dsW As DataSet = SQL_conV2("SELECT * FROM WishPlan where Lnogle = @Lnogle and Aplan = @Aplan and Dato >= @Fra and Dato <= @Til order by Dato", "Plan", "Plan_Wish_Planner_Load",
+            P().Concat({New SqlClient.SqlParameter("@Fra", CInt(datotodate(Start))), New SqlClient.SqlParameter("@Til", CInt(datotodate(Slut)))}).ToArray)
+        Udfyld_Users()
+        For Each d As DataRow In dsW.Tables("Plan").Rows
+            Dim col As Integer = (datetodato(d("Dato"), "") - Start).Days
+            If col < 0 OrElse col > AntalDage Then Continue For
+            Lock(col) = d("Lock").ToString
+            Updated(col) = d("Updated").ToString
+            UpdatedDiff(col) = False
+            TheDaysText(col) = d("Text").ToString
+            For r As Integer = 0 To DataGridView1.Rows.Count - 1
+                Dim Kode As String = GetShortKode(d("Koder").ToString, RowValue(r, 0))
+                DataGridView1.Rows(r).Cells(col).Tag = If(Kode = "", Nothing, Kode)
+                CellValue(r, col, 0) = DataGridView1.Rows(r).Cells(col).Tag
+            Next
+        Next
+        DataGridView3.Rows.Clear()
+        For f As Integer = 0 To AntalFunktioner - 1
+            If FunktionValue(f, 22) = "True" Then
+                DataGridView3.Rows.Add()
+                DataGridView3.Rows(DataGridView3.Rows.Count - 1).HeaderCell.Value = FunktionValue(f, 3)
+                DataGridView3.Rows(DataGridView3.Rows.Count - 1).Tag = FunktionValue(f, 0)
+            End If
+        Next
+        UdfyldKoder()
+        JusterColumn("FromOverview")
+        Loading = False
+        If Plan_Wish_Planner_Overview.Visible Then Plan_Wish_Planner_Overview.Plan_Wish_Planner_Overview_Load() Else Plan_Wish_Planner_Overview.Show()
+    End Sub
 End Class

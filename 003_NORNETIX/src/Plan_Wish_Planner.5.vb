@@ -329,5 +329,17 @@ Partial Public Class Plan_Wish_Planner
         Plan_Count_People.CountPeople("Onskeplan", -1, -1, False)
     End Sub
 
+    ''' <summary>
+    ''' Ctrl+Z undoes the last change of the wish plan.
+    ''' </summary>
+    Private Sub Plan_Wish_Planner_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+        If e.Control AndAlso e.KeyCode = Keys.Z Then Back_Click()
+    End Sub
 
+    ''' <summary>
+    ''' The overview belongs to the planner and closes with it.
+    ''' </summary>
+    Private Sub Plan_Wish_Planner_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        If Plan_Wish_Planner_Overview.Created Then Plan_Wish_Planner_Overview.Close()
+    End Sub
 End Class

@@ -55,4 +55,58 @@ Partial Public Class Plan_Wish_Planner_Overview
             End If
         Next
     End Sub
+
+    ''' <summary>
+    ''' Puts Id1 (with FreeCode after the initials) into overview cell row, col: Tag holds the Id1s
+    ''' separated by Chr(255), Value one line each. Opdater checks the day for double bookings.
+    ''' </summary>
+    Public Sub InsertInCell(row As Integer, col As Integer, Id1 As String, Opdater As Boolean, FreeCode As String)
+        Dim c As DataGridViewCell = DataGridView1.Rows(row).Cells(col)
+        If c.Tag Is Nothing Then c.Tag = ""
+        If Id1 <> "" AndAlso InStr(Chr(255) & c.Tag.ToString & Chr(255), Chr(255) & Id1 & Chr(255)) = 0 Then
+            c.Tag = If(c.Tag.ToString = "", "", c.Tag.ToString & Chr(255)) & Id1
+            Dim Linje As String = (DatoHelper.Id1toID(Id1, "") & If(FreeCode <> "", " " & FreeCode, "")).Replace(" ", Chr(160))
+            c.Value = If(c.Value Is Nothing OrElse c.Value.ToString = "", Linje, c.Value.ToString & vbNewLine & Linje)
+            c.ToolTipText = c.Value
+        End If
+        If Opdater Then CheckUsers(CStr(col))
+    End Sub
+
+    ''' <summary>
+    ''' Takes Id1 and its line out of overview cell row, col.
+    ''' </summary>
+    Public Sub RemoveFromCell(row As Integer, col As Integer, Id1 As String, Opdater As Boolean)
+        Dim c As DataGridViewCell = DataGridView1.Rows(row).Cells(col)
+        If c.Tag Is Nothing OrElse InStr(Chr(255) & c.Tag.ToString & Chr(255), Chr(255) & Id1 & Chr(255)) = 0 Then Exit Sub
+        c.Tag = (Chr(255) & c.Tag.ToString & Chr(255)).Replace(Chr(255) & Id1 & Chr(255), Chr(255)).Trim(Chr(255))
+        Dim Navn As String = DatoHelper.Id1toID(Id1, "").Replace(" ", Chr(160))
+        If c.Value IsNot Nothing Then c.Value = String.Join(vbNewLine, c.Value.ToString.Replace(vbCr, "").Split(vbLf).Where(Function(l) l <> Navn AndAlso Not l.StartsWith(Navn & Chr(160)) AndAlso Not l.StartsWith(Navn & "*")))
+        c.ToolTipText = c.Value
+        If Opdater Then CheckUsers(CStr(col))
+    End Sub
+
+    ''' <summary>
+    ''' One column per day of the wish planner and one row per function (the last is "Ikke på
+    ''' planen"), filled from the planner's cells.
+    ''' </summary>
+    Public Sub Plan_Wish_Planner_Overview_Load() Handles Me.Load
+        DataGridView1.Rows.Clear()
+        DataGridView1.Columns.Clear()
+        DataGridView3.Rows.Clear()
+        DataGridView3.Columns.Clear()
+        For i As Integer = 0 To Plan_Wish_Planner.DataGridView1.Columns.Count - 1
+            DataGridView1.Columns.Add("D" & i, Plan_Wish_Planner.DataGridView1.Columns(i).HeaderText)
+            DataGridView1.Columns(i).HeaderCell.Tag = Plan_Wish_Planner.DataGridView1.Columns(i).HeaderCell.Tag
+            DataGridView1.Columns(i).SortMode = DataGridViewColumnSortMode.NotSortable
+            DataGridView3.Columns.Add("D" & i, "")
+        Next
+        For f As Integer = 0 To Plan_Wish_Planner.AntalFunktioner - 1
+            DataGridView1.Rows.Add()
+            DataGridView1.Rows(f).HeaderCell.Value = Plan_Wish_Planner.FunktionValue(f, 3)
+            DataGridView1.Rows(f).DefaultCellStyle.WrapMode = DataGridViewTriState.True
+        Next
+        ReDim FunktionCellValue(DataGridView1.Columns.Count, DataGridView1.Rows.Count, 2)
+        UdfyldDGV()
+        JusterColumn("FromPlanner")
+    End Sub
 End Class

@@ -657,5 +657,16 @@ Partial Module Plan_funk
         Return ReturnVal
     End Function
 
-
+    ''' <summary>
+    ''' True when one SD employment record ("from|to|..." entries, "," between) covers dateFrom to
+    ''' DateTo, or when there is no SD data.
+    ''' </summary>
+    Function AnsatSDTjek(ByVal dateFrom As Integer, ByVal DateTo As Integer, ByVal AnsatSD As String) As Boolean
+        If AnsatSD Is Nothing OrElse AnsatSD.Trim(",") = "" Then Return True
+        For Each Linje As String In AnsatSD.Trim(",").Split(",")
+            Dim l() As String = Linje.Split("|")
+            If l.Length > 1 AndAlso Val(l(0)) <= dateFrom AndAlso Val(l(1)) >= DateTo Then Return True
+        Next
+        Return False
+    End Function
 End Module

@@ -190,4 +190,11 @@ Partial Module Plan_funk
         Return tmp2
     End Function
 
+    ''' <summary>
+    ''' Every [Id1] left in the text, for people without codes that day, becomes the person's
+    ''' initials.
+    ''' </summary>
+    Function Ukendte_Koder_til_Id1(ByVal Tekst As String) As String
+        Return System.Text.RegularExpressions.Regex.Replace(Tekst, "\[(\d+)\]", Function(m) Id1toID(m.Groups(1).Value, ""))
+    End Function
 End Module

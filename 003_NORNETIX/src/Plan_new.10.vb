@@ -5,7 +5,7 @@ Imports System.Security.Cryptography
 Partial Public Class Plan_new
     Inherits System.Windows.Forms.Form
 
-    Public Shared Id1_med_resttimer_text() As String
+    Public Shared Id1_med_resttimer_text(6) As String
     Public Shared nyplan As Integer
 
     Private Sub Ugedagrest_Mousedown(sender As Object, e As MouseEventArgs) Handles Mandagrest.MouseUp, Onsdagrest.MouseUp, Torsdagrest.MouseUp, Fredagrest.MouseUp, Lordagrest.MouseUp, Sondagrest.MouseUp, Tirsdagrest.MouseUp

@@ -35,7 +35,7 @@ Partial Public Class Plan_new
                 End If
 
             Next
-            For i = 1 To Plan_AntalGangeIFunktion.Values.Length / ((Allemaxnavnid1 + 1)) / 3 - 1
+            For i As Integer = 1 To Plan_AntalGangeIFunktion.Values.Length / ((Allemaxnavnid1 + 1)) / 3 - 1
                 If Plan_AntalGangeIFunktion.Values(i, 0, 0) Is Nothing Then Exit For
                 For t = 0 To Allemaxnavnid1
                     Dim Slet = Plan_AntalGangeIFunktion.Values(i, t, 1)
@@ -91,7 +91,7 @@ Partial Public Class Plan_new
                 End If
 
             Next
-            For i = 1 To Plan_AntalGangeIFunktion.Values.Length / Plan_AntalGangeIFunktion.DsSkabelon.Tables("UgeplanAdmin").Rows.Count / 3 - 1
+            For i As Integer = 1 To Plan_AntalGangeIFunktion.Values.Length / Plan_AntalGangeIFunktion.DsSkabelon.Tables("UgeplanAdmin").Rows.Count / 3 - 1
                 If Plan_AntalGangeIFunktion.Values(i, 0, 0) Is Nothing Then Exit For
                 For t = 0 To Plan_AntalGangeIFunktion.DsSkabelon.Tables("UgeplanAdmin").Rows.Count - 1
                     Dim Slet = Plan_AntalGangeIFunktion.Values(i, t, 1)
@@ -678,5 +678,244 @@ Partial Public Class Plan_new
         TypePanel.Top = PictureBox7.Top
         TypePanel.Left = PictureBox7.Left
         TypePanel.BringToFront()
+    End Sub
+
+    Private Sub drag_clear()
+        Drag_and_drop = False
+        Ini_over = ""
+        ID.Visible = False
+        Indsat_Streg.Visible = False
+        Indsat_Streg.Height = 0
+        TextMouseOver.Visible = False
+        Me.Cursor = Cursors.Default
+    End Sub
+
+    ''' <summary>
+    ''' The line of TextMouseOver, which holds the cell text, under the point X, Y of the cell.
+    ''' </summary>
+    Private Function GetlineNumberUnderCursor(X As Integer, Y As Integer) As Integer
+        Return TextMouseOver.GetLineFromCharIndex(TextMouseOver.GetCharIndexFromPosition(New Point(X, Y)))
+    End Function
+
+    ''' <summary>
+    ''' Lays out the grids to the form's size; the count grid DataGridView3 sits under the plan.
+    ''' </summary>
+    Private Sub me_risize() Handles Me.Resize
+        DataGridView1.Width = Math.Max(100, ClientSize.Width - DataGridView1.Left - 5)
+        DataGridView2.Width = DataGridView1.Width
+        DataGridView3.Width = DataGridView1.Width
+        Dim Bund As Integer = ClientSize.Height - 5
+        If DataGridView3.Visible Then
+            DataGridView3.Top = Bund - DataGridView3.Height
+            Bund = DataGridView3.Top - 2
+        End If
+        DataGridView1.Height = Math.Max(50, Bund - DataGridView1.Top)
+        DataGridView2.Height = DataGridView1.Height
+    End Sub
+
+    ''' <summary>
+    ''' The week's shifts for sale (table "Vagt") and the requests for them (table "VagtTilbudt").
+    ''' </summary>
+    Private Sub GetVagterTilsalg()
+        Dim p As Func(Of SqlClient.SqlParameter()) = Function() {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Plan", plannr), New SqlClient.SqlParameter("@Fra", Ugedato), New SqlClient.SqlParameter("@Til", Ugedato2)}
+        dsVagterTilSalg = SQL_conV2("SELECT * FROM Vagtersalgtilbyd where Lnogle = @Lnogle and [Plan] = @Plan and Dato >= @Fra and Dato <= @Til", "Vagt", "Plan_new GetVagterTilsalg", p())
+        dsVagterTilSalgTilbudt = SQL_conV2("SELECT * FROM Vagtersalg where Lnogle = @Lnogle and [Plan] = @Plan and Dato >= @Fra and Dato <= @Til", "VagtTilbudt", "Plan_new GetVagterTilsalg", p())
+    End Sub
+
+    ''' <summary>
+    ''' The saved "date:value;" pairs of counter Id1: column Diff of its rows (CountId1) in
+    ''' PlanOversigtCountDiff.
+    ''' </summary>
+    Private Function GetValuesFromDiff(ds As DataSet, Id1 As String) As String
+        If ds Is Nothing OrElse ds.Tables("Count") Is Nothing OrElse Not ds.Tables("Count").Columns.Contains("CountId1") Then Return ""
+        Return String.Concat(ds.Tables("Count").Select("CountId1 = '" & Id1.Replace("'", "''") & "'").Select(Function(r) r("Diff").ToString))
+    End Function
+
+    ''' <summary>
+    ''' Names in the hourly-paid (category 4) cells that are no user yet ([id] missing) are listed
+    ''' in the cell's tooltip, to be created through the cell's menu.
+    ''' </summary>
+    Private Sub TjekAlleBrugerITimelønnetFelterErOprettet()
+        For r As Integer = 0 To DataGridView1.Rows.Count - 1
+            If DGV1ST(r).Fremmode_kategori <> "4" Then Continue For
+            For c As Integer = 1 To 13 Step 2
+                Dim Mangler = If(DataGridView1.Rows(r).Cells(c + 1).Value, "").ToString.Replace(vbCr, "").Replace(vbLf, ",").Split(","c).Where(Function(t) t.Trim <> "" AndAlso InStr(t, "[") = 0)
+                DataGridView1.Rows(r).Cells(c).ToolTipText = If(Mangler.Any, "Ikke oprettet: " & String.Join(", ", Mangler), "")
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The single-data view lists the plan's staff of the week starting Fra, one row each.
+    ''' </summary>
+    Private Sub Udfyld_rows(Fra As Date)
+        dgvData.Rows.Clear()
+        If dgvData.Columns.Count = 0 Then dgvData.Columns.Add("Navn", "Navn")
+        For i As Integer = 0 To Maxnavnid1 - 1
+            dgvData.Rows.Add(DatoHelper.Id1toNavn(navn(i, 0, 0)))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Shows the person's hours and norm from the last norm count in Normtimer_enkeltperson.
+    ''' </summary>
+    Private Sub Norm_timer_vis_id1_paa_label(Id1 As String)
+        For i As Integer = 0 To Maxnavnid1 - 1
+            If Id1_Timer(i, 0) = Id1 Then
+                Norm_Id1_data = DatoHelper.Id1toNavn(Id1) & ": " & Id1_Timer(i, 1) & " / " & Id1_Timer(i, 3)
+                Normtimer_enkelt.Enabled = True
+                Exit For
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Shows the plan's newest comment in Kommentar_label.
+    ''' </summary>
+    Private Sub Tjek_for_last_kommentar()
+        Dim ds As DataSet = SQL_conV2("SELECT TOP 1 Id11, Dato, Text FROM Ugeplan_Comment where Lnogle = @Lnogle and Aplan = @Aplan order by Id1 desc", "Comment", "Plan_new Tjek_for_last_kommentar", {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Aplan", plannr)})
+        If ds.Tables("Comment").Rows.Count = 0 Then Kommentar_label.Text = "" : Exit Sub
+        Dim r As DataRow = ds.Tables("Comment").Rows(0)
+        Kommentar_label.Text = DatoHelper.Id1toID(r("Id11"), "") & " " & DatoHelper.datetodato(r("Dato"), "").ToShortDateString & ": " & r("Text").ToString
+    End Sub
+
+    ''' <summary>
+    ''' Counts the empty day cells of the current function into Blaamangler; with Vis "j" the count
+    ''' is shown in the status text.
+    ''' </summary>
+    Private Sub Blaamangl(Vis As String)
+        If DataGridView1.CurrentRow Is Nothing Then Exit Sub
+        Blaamangler = 0
+        For c As Integer = 1 To 13 Step 2
+            If If(DataGridView1.CurrentRow.Cells(c + 1).Value, "").ToString.Trim = "" Then Blaamangler += 1
+        Next
+        If Vis = "j" Then Indlas.Text = Blaamangler & " tomme dage i " & DataGridView1.CurrentRow.Cells(0).Value
+    End Sub
+
+    Public Sub Udfyldtyper()
+        Dim ds As DataSet = SQL_conV2("select * from Ugeplan_Typer where Aplan = @Aplan and Lnogle = @Lnogle and Del <> 'True' order by Type", "Koder", "Plan_new Udfyldtyper", {New SqlClient.SqlParameter("@Aplan", plannr), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle)})
+        With TypeListBox1
+            .DataSource = ds.Tables("Koder")
+            .DisplayMember = "Type"
+            .ValueMember = "Id11"
+        End With
+        If pillTyper IsNot Nothing Then pillTyper.Visible = TypeListBox1.Items.Count > 0
+    End Sub
+
+    Private Sub TypeListBox1_SelectedIndexChanged() Handles TypeListBox1.MouseUp
+        Dim HideFunctioniTypeOverview As Boolean = False
+        TypeListBox1.Visible = False
+        For y As Integer = 0 To DataGridView1.Rows.Count - 1
+            Dim ShowFunction As Boolean = False
+            For i As Integer = 0 To TypeListBox1.Items.Count - 1
+                If TypeListBox1.GetItemCheckState(i) = CheckState.Checked Then
+                    TypeListBox1.SelectedIndex = i
+                    ' The Type cell holds pipe-delimited values such as "|2|5|".
+                    If InStr(DataGridView1.Rows(y).Cells("Type").Value.ToString, "|" & TypeListBox1.SelectedValue & "|") > 0 Then
+                        ShowFunction = True
+                        Exit For
+                    End If
+                End If
+            Next
+            DataGridView1.Rows(y).Visible = ShowFunction
+            If Not ShowFunction Then HideFunctioniTypeOverview = True
+        Next
+        TypeListBox1.Visible = True
+        If HideFunctioniTypeOverview Then
+            DataGridView1.Columns("Rum").HeaderText = "Funktioner (Skjulte funktioner)"
+            HideFunctionDatagridview1 = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Rows are only ever shown here; with HideFunctionDatagridview1 set they keep their visibility.
+    ''' </summary>
+    Private Sub Hide_Function()
+        DataGridView1.Columns("Rum").HeaderText = "Funktioner"
+        For y As Integer = 0 To DataGridView1.Rows.Count - 1
+            If HideFunctionDatagridview1 = False Then
+                DataGridView1.Rows(y).Visible = True
+                CheckBox1.Checked = True
+                For i As Integer = 0 To TypeListBox1.Items.Count - 1
+                    If TypeListBox1.GetItemCheckState(i) = CheckState.Checked Then
+                        TypeListBox1.SelectedIndex = i
+                        TypeListBox1.SetItemChecked(i, False)
+                    End If
+                Next
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A plain GET (or another method) of uri, returning the answer text.
+    ''' </summary>
+    Public Shared Function SendRequest1(uri As Uri, Optional contentType As String = "text/plain", Optional method As String = "GET") As String
+        System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
+        Using w As New System.Net.WebClient
+            w.Headers(System.Net.HttpRequestHeader.ContentType) = contentType
+            w.Encoding = System.Text.Encoding.UTF8
+            Return If(method = "GET", w.DownloadString(uri), w.UploadString(uri, method, ""))
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Posts the Base64 text of the CSV as a JSON string to the conversion service and returns
+    ''' the converted plan text.
+    ''' </summary>
+    Private Function SendRequest2(uri As Uri, contentType As String, method As String, Base64 As String, Bytes As Byte(), Fil As String) As String
+        Return Helper.SendRequest(uri, System.Text.Encoding.UTF8.GetBytes(Newtonsoft.Json.JsonConvert.SerializeObject(Base64)), contentType, method)
+    End Function
+
+    ''' <summary>
+    ''' Posts the plan's Optima department as a JSON string and returns the shifts as text.
+    ''' </summary>
+    Private Function SendRequestPostOptima(uri As Uri, contentType As String, method As String, OptimaDep As String) As String
+        Return Helper.SendRequest(uri, System.Text.Encoding.UTF8.GetBytes(Newtonsoft.Json.JsonConvert.SerializeObject(OptimaDep)), contentType, method)
+    End Function
+
+    ''' <summary>
+    ''' Converts the PDF plan to text with the PDF service and imports it.
+    ''' </summary>
+    Private Sub uploadfileplan(filenavn As String)
+        Dim Bytes() As Byte = IO.File.ReadAllBytes(filenavn)
+        Dim Tekst As String
+        Try
+            Dim service As New PDF_convert_V21.pdf_V2SoapClient
+            Tekst = service.pdf_2_txt(Bytes, Ln & "_" & Lokalnogle, Plannavn, False)
+        Catch ex As Exception
+            MsgBox("Webservice ikke tilgængelig - timeout -  Prøv igen")
+            Exit Sub
+        End Try
+        If Tekst.Split("|")(0) = "Fejl" Then
+            MsgBox("Der er opstået en fejl på webservicen - afbryder")
+            Exit Sub
+        End If
+        Insertdfileplan(Tekst, filenavn)
+    End Sub
+
+    ''' <summary>
+    ''' Keeps the plan text (weeks headed "uge N, YYYY") on the plan (Plantxt) and lets
+    ''' Insertplan_New put its weeks into the plan.
+    ''' </summary>
+    Private Sub Insertdfileplan(Tekst As String, Optional filenavn As String = "")
+        SQL_command("UPDATE [plan] SET Plantxt = @Tekst, Plandato = @Dato WHERE Lnogle = @Lnogle AND id = @id", "Plan_new Insertdfileplan",
+            {New SqlClient.SqlParameter("@Tekst", Tekst.Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)), New SqlClient.SqlParameter("@Dato", DatoHelper.datotodate(Today)), New SqlClient.SqlParameter("@Lnogle", Lokalnogle), New SqlClient.SqlParameter("@id", plannr)}, False)
+        Dim f As New Insertplan_New
+        f.ShowDialog(Me)
+        OK.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' Koder holds entries "¨kind~date~[id]~text" saved in the overview; when one of their dates
+    ''' is in the shown week, the week's day codes and grid are read again.
+    ''' </summary>
+    Public Sub UpdateFromOversigt(Koder As String)
+        For Each Del As String In Koder.Split("¨"c)
+            Dim f() As String = Del.Split("~"c)
+            If f.Length > 1 AndAlso IsNumeric(f(1)) AndAlso CInt(f(1)) >= Ugedato AndAlso CInt(f(1)) <= Ugedato2 Then
+                RefreshPlan()
+                Exit Sub
+            End If
+        Next
     End Sub
 End Class

@@ -1,7 +1,7 @@
 Partial Class Plan_new
     Inherits System.Windows.Forms.Form
 
-    Private Sub Plan_Load(sender As Object, e As EventArgs)
+    Private Sub Plan_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         ' The load stops here, before any control, menu or grid is built, when the start value
         ' equals this sentinel.

@@ -675,4 +675,437 @@ Partial Public Class Plan_new
         End If
     End Sub
 
+    ''' <summary>
+    ''' Writes the hidden text of a day cell (shown column col or its hidden column) to the
+    ''' function's column of the day's Ugeplan row.
+    ''' </summary>
+    Private Sub GemCelle(row As Integer, col As Integer)
+        Dim c As Integer = If(col Mod 2 = 1, col, col - 1)
+        SQL_command("UPDATE Ugeplan SET [r" & CInt(DGV1ST(row).Nr) & "] = @Tekst, andret = @Andret, andret_af = @Af WHERE Lnogle = @Lnogle AND Aplan = @Aplan AND Dato = @Dato", "Plan_new GemCelle",
+            {New SqlParameter("@Tekst", If(DataGridView1.Rows(row).Cells(c + 1).Value, "").ToString), New SqlParameter("@Andret", Date.Now.ToString.Replace("/", "-").Replace(".", ":")),
+             New SqlParameter("@Af", Logon_user.Navn), New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlParameter("@Aplan", plannr), New SqlParameter("@Dato", CInt(DataGridView1.Columns(c).HeaderCell.Tag))}, False)
+    End Sub
+
+    ''' <summary>
+    ''' Puts [Id1] into the day cell (shown column col) of row, saves and logs it.
+    ''' </summary>
+    Private Sub IndsaetICelle(row As Integer, col As Integer, Id1 As String)
+        Dim Raa As String = If(DataGridView1.Rows(row).Cells(col + 1).Value, "").ToString
+        If InStr(Raa, "[" & Id1 & "]") > 0 Then Exit Sub
+        Aendrefelt_gem_ej = True
+        DataGridView1.Rows(row).Cells(col + 1).Value = If(Raa.Trim = "", "", Raa & ",") & "[" & Id1 & "]"
+        DataGridView1.Rows(row).Cells(col).Value = nr2bruger(DataGridView1.Rows(row).Cells(col + 1).Value, (col + 1) \ 2 - 1, DGV1ST(row).Fremmode_kategori)
+        Aendrefelt_gem_ej = False
+        GemCelle(row, col)
+        Plan_log.Ugeplan_log_Function(Id1, "+", DGV1ST(row).Nr, DataGridView1.Columns(col).HeaderCell.Tag, plannr, Logon_user.Id1, "", "Ugeplan", "")
+    End Sub
+
+    Private Function TagDel(sender As Object, i As Integer, Optional Skille As String = "|") As String
+        Return sender.Tag.ToString.Split(Skille)(i)
+    End Function
+
+    ''' <summary>
+    ''' Fills the day cells of the function in the current row (all work functions when Cballe is
+    ''' checked, and only shown column Kolonne when given) with staff employed that day who are in
+    ''' no function yet and have the function's competence, taking the functions in turn.
+    ''' </summary>
+    Private Sub Fordel(Optional Kolonne As Integer = -1)
+        If DataGridView1.CurrentRow Is Nothing Then Exit Sub
+        Dim Raekker As New List(Of Integer)
+        For r As Integer = 0 To DataGridView1.Rows.Count - 1
+            If DGV1ST(r).Fremmode_kategori = "0" AndAlso (Cballe.Checked OrElse r = DataGridView1.CurrentRow.Index) Then Raekker.Add(r)
+        Next
+        If Raekker.Count = 0 Then Exit Sub
+        For c As Integer = 1 To 13 Step 2
+            If Kolonne > -1 AndAlso c <> Kolonne Then Continue For
+            Dim dag As Integer = (c + 1) \ 2 - 1
+            Dim Ledige As New List(Of String)
+            For Each Id1 As String In All_Users.GetAllId1_fromCell(Hvem_er_ansat_denne_dag(dag))
+                Dim Indsat As Boolean = False
+                For r As Integer = 0 To DataGridView1.Rows.Count - 1
+                    If DGV1ST(r).Fremmode_kategori <> "4" AndAlso InStr(If(DataGridView1.Rows(r).Cells(c + 1).Value, "").ToString, "[" & Id1 & "]") > 0 Then Indsat = True
+                Next
+                If Not Indsat Then Ledige.Add(Id1)
+            Next
+            Dim n As Integer = 0
+            For Each Id1 As String In Ledige
+                Dim k As Integer = Array.FindIndex(Enumerable.Range(0, Maxnavnid1).ToArray, Function(i) navn(i, 0, 0) = Id1)
+                For f As Integer = 0 To Raekker.Count - 1
+                    Dim r As Integer = Raekker((n + f) Mod Raekker.Count)
+                    Dim Krav() As String = DGV1ST(r).KompetenceForThisFunctionWeek.Split("-")
+                    If Krav.Length <> 7 OrElse Krav(dag).Trim("|") = "" OrElse (k > -1 AndAlso (KompetenceModule.HasUserKompThisDayNew(Id1, navn(k, 11, 0), plannr, DGV1ST(r).KompetenceForThisFunctionWeek, DataGridView1.Columns(c).HeaderCell.Tag) OrElse KompetenceModule.HasUserKompThisDayNew(Id1, navn(k, 10, 0), plannr, DGV1ST(r).KompetenceForThisFunctionWeek, DataGridView1.Columns(c).HeaderCell.Tag))) Then
+                        IndsaetICelle(r, c, Id1)
+                        n += f + 1
+                        Exit For
+                    End If
+                Next
+            Next
+        Next
+        Tjek_DGV_med_traad(-1, -1)
+    End Sub
+
+    Private Sub Button2i_Click(sender As Object, e As EventArgs) Handles Fordelknap.Click
+        Cursor = Cursors.WaitCursor
+        Fordel()
+        Cursor = Cursors.Default
+        If modernProgress IsNot Nothing Then modernProgress.Visible = False
+    End Sub
+
+    Private Sub FordelPlanOneDay(sender As Object, e As EventArgs)
+        Cursor = Cursors.WaitCursor
+        Dim c As Integer = CInt(TagDel(sender, 1))
+        Fordel(If(c Mod 2 = 1, c, c - 1))
+        Cursor = Cursors.Default
+    End Sub
+
+    Private Sub DeletePlanOnlyFunktions(sender As Object, e As EventArgs)
+        Dim c As Integer = CInt(TagDel(sender, 1))
+        If c Mod 2 = 0 Then c -= 1
+        If MsgBox("Vil du slette planen for " & DatoHelper.datetodato(DataGridView1.Columns(c).HeaderCell.Tag, "").ToShortDateString & "?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+            DeletePlan(False, (c + 1) \ 2 - 1, DataGridView1.Columns(c).HeaderCell.Tag)
+            OK.PerformClick()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Tag "initials|column|row": the hourly-paid person with those initials goes into the cell.
+    ''' </summary>
+    Private Sub Indsat_vikar(sender As Object, e As EventArgs)
+        Dim dag As Integer = (CInt(TagDel(sender, 1)) + 1) \ 2 - 1
+        For Each Id1 As String In All_Users.GetAllId1_fromCell(Hvem_er_vikar_denne_dag(dag))
+            If DatoHelper.Id1toID(Id1, "") = TagDel(sender, 0) Then
+                IndsaetICelle(CInt(TagDel(sender, 2)), CInt(TagDel(sender, 1)), Id1)
+                Exit For
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Tag "column|row": offers the function on that day for sale (Vagtersalgtilbyd), or changes
+    ''' the number and text of the offer already there.
+    ''' </summary>
+    Private Sub vagtsalgopret(sender As Object, e As EventArgs)
+        Dim c As Integer = CInt(TagDel(sender, 0)), r As Integer = CInt(TagDel(sender, 1))
+        Dim Antal As String = InputBox("Antal vagter til salg", "Vagt til salg - " & DGV1ST(r).Rum, "1")
+        If Not IsNumeric(Antal) Then Exit Sub
+        Dim Tekst As String = InputBox("Tekst til vagten", "Vagt til salg - " & DGV1ST(r).Rum, "")
+        Dim Id As Integer = 0
+        Dim Fundet As String = If(VikarHelper.FindIdForVagtsalgString(VagterTilSalg, c, r), "").ToString
+        If Fundet <> "" Then Id = VagterTilSalg(CInt(Fundet.Split("-")(0))).Id1
+        VikarHelper.SaveFreeFunction(Id, plannr, CInt(DGV1ST(r).Nr), DGV1ST(r).Rum, CInt(Antal), CInt(DataGridView1.Columns(c).HeaderCell.Tag), Tekst, "", "", "", "", "", False, 0, "")
+        OK.PerformClick()
+    End Sub
+
+    Private Sub hentpersonale(sender As Object, e As EventArgs)
+        Dim f As New Vagtervalg_new
+        f.ShowDialog(Me)
+        OK.PerformClick()
+    End Sub
+
+    Private Sub SendNotification(sender As Object, e As EventArgs)
+        Dim r As Integer = CInt(TagDel(sender, 0)), c As Integer = CInt(TagDel(sender, 1))
+        Dim Fundet As String = If(VikarHelper.FindIdForVagtsalgString(VagterTilSalg, c, r), "").ToString
+        VikarHelper.SendNotificationVikar(CInt(DataGridView1.Columns(c).HeaderCell.Tag), CInt(DGV1ST(r).Nr), If(Fundet = "", 0, VagterTilSalg(CInt(Fundet.Split("-")(0))).Id1))
+    End Sub
+
+    Private Sub ValgMuligPersonal(sender As Object, e As EventArgs)
+        ValgMuligPersonale_new.Rowx = CInt(TagDel(sender, 0))
+        ValgMuligPersonale_new.Rowy = CInt(TagDel(sender, 1))
+        ValgMuligPersonale_new.Close()
+        ValgMuligPersonale_new.Show(Me)
+    End Sub
+
+    ''' <summary>
+    ''' Tag "person|date|column|row"; person -1 shows the function's log, otherwise the plan's.
+    ''' </summary>
+    Private Sub ShowLogForPerson(sender As Object, e As EventArgs)
+        LogForm.Plannr = plannr
+        LogForm.TypePlan = "Ugeplan"
+        LogForm.OnskePlanActive = False
+        LogForm.FunktionNR = If(TagDel(sender, 0) = "-1", DGV1ST(CInt(TagDel(sender, 3))).Nr, "")
+        Dim f As New LogForm
+        f.Show(Me)
+    End Sub
+
+    ''' <summary>
+    ''' Tag "column, target row, person, source row" (Chr(255) between): moves the person on that
+    ''' day from the source row to the target row.
+    ''' </summary>
+    Private Sub IndsatI(sender As Object, e As EventArgs)
+        Dim c As Integer = CInt(TagDel(sender, 0, Chr(255))), Til As Integer = CInt(TagDel(sender, 1, Chr(255))), Fra As Integer = CInt(TagDel(sender, 3, Chr(255)))
+        Dim Id1 As String = TagDel(sender, 2, Chr(255))
+        Dim h As Integer = If(c Mod 2 = 1, c + 1, c)
+        Dim Raa As String = If(DataGridView1.Rows(Fra).Cells(h).Value, "").ToString
+        Aendrefelt_gem_ej = True
+        DataGridView1.Rows(Fra).Cells(h).Value = Raa.Replace("[" & Id1 & "]" & DatoHelper.Get_text_after_userId1(Raa, Id1, False), "").Replace(",,", ",").Trim(","c)
+        DataGridView1.Rows(Fra).Cells(h - 1).Value = nr2bruger(DataGridView1.Rows(Fra).Cells(h).Value, h \ 2 - 1, DGV1ST(Fra).Fremmode_kategori)
+        Aendrefelt_gem_ej = False
+        GemCelle(Fra, h - 1)
+        Plan_log.Ugeplan_log_Function(Id1, "-", DGV1ST(Fra).Nr, DataGridView1.Columns(h - 1).HeaderCell.Tag, plannr, Logon_user.Id1, "", "Ugeplan", "")
+        IndsaetICelle(Til, h - 1, Id1)
+    End Sub
+
+    Private Sub RedigerPersonale(sender As Object, e As EventArgs)
+        Dim f As New RedigerData
+        f.Tag = sender.Tag
+        f.Plannr = plannr
+        f.ShowDialog(Me)
+        OK.PerformClick()
+    End Sub
+
+    Private Sub RedigerKompetence(sender As Object, e As EventArgs)
+        Dim f As New Kompetence
+        f.Tag = sender.Tag
+        f.ShowDialog(Me)
+        LoadKompData()
+        OK.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' Tag "person|date": a new comment for the person on that day.
+    ''' </summary>
+    Public Sub CreateComment(sender As Object, e As EventArgs)
+        Dim Tekst As String = InputBox("Kommentar til " & DatoHelper.Id1toNavn(TagDel(sender, 0)), "Opret kommentar")
+        If Tekst = "" Then Exit Sub
+        SQL_command("INSERT INTO Ugeplan_Comment (Aplan, Color, CreateId11, Dato, EndDato, Id11, Lnogle, Text) VALUES (@Aplan, '', @Af, @Dato, @Dato, @Id11, @Lnogle, @Tekst)", "Plan_new CreateComment",
+            {New SqlParameter("@Aplan", plannr), New SqlParameter("@Af", Logon_user.Id1.ToString), New SqlParameter("@Dato", CInt(TagDel(sender, 1))), New SqlParameter("@Id11", TagDel(sender, 0)),
+             New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlParameter("@Tekst", Tekst)}, False)
+        OK.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' Tag is the comment's CommentParameter entry; an empty text deletes the comment.
+    ''' </summary>
+    Public Sub EditComment(sender As Object, e As EventArgs)
+        Dim k() As String = sender.Tag
+        Dim Tekst As String = InputBox("Kommentar til " & DatoHelper.Id1toNavn(k(1)) & " (tom sletter)", "Rediger kommentar", k(3))
+        Dim p() As SqlParameter = {New SqlParameter("@Id1", CInt(k(4))), New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlParameter("@Tekst", Tekst)}
+        SQL_command(If(Tekst = "", "DELETE FROM Ugeplan_Comment", "UPDATE Ugeplan_Comment SET Text = @Tekst") & " WHERE Id1 = @Id1 AND Lnogle = @Lnogle", "Plan_new EditComment", p, False)
+        OK.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' Tag "recipients Chr(255) subject": one Id1, or Id1s separated by "-".
+    ''' </summary>
+    Private Sub SendMail(sender As Object, e As EventArgs)
+        Dim Tekst As String = InputBox(TagDel(sender, 1, Chr(255)), "Send besked")
+        If Tekst = "" Then Exit Sub
+        For Each Id1 As String In TagDel(sender, 0, Chr(255)).Split("-"c)
+            If IsNumeric(Id1) Then SendBesked.SendEmailTilMotagere(Id1, TagDel(sender, 1, Chr(255)), Tekst)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Tag "plan|person|date": the person's plan around that week.
+    ''' </summary>
+    Private Sub ShowPlanForPerson(sender As Object, e As EventArgs)
+        Dim f As New ShowPlanForUser
+        f.Tag = sender.Tag
+        f.Show(Me)
+    End Sub
+
+    ''' <summary>
+    ''' Tag "plan, date, conflict text, person" (Chr(23) between): the conflict is accepted in
+    ''' Ugeplan_Fejl_Accept and no longer reported.
+    ''' </summary>
+    Private Sub AcceptereKonflikt(sender As Object, e As EventArgs)
+        Dim d() As String = sender.Tag.ToString.Split(Chr(23))
+        SQL_command("INSERT INTO Ugeplan_Fejl_Accept (Aplan, Dato, Dato_for_Accept, Fejl, Id11, Lnogle) VALUES (@Aplan, @Dato, @Idag, @Fejl, @Id11, @Lnogle)", "Plan_new AcceptereKonflikt",
+            {New SqlParameter("@Aplan", CInt(d(0))), New SqlParameter("@Dato", CInt(d(1))), New SqlParameter("@Idag", DatoHelper.datotodate(Today)), New SqlParameter("@Fejl", d(2)),
+             New SqlParameter("@Id11", Logon_user.Id1), New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle)}, False)
+        Get_Ugeplan_Fejl_Accept()
+        Tjek_DGV_med_traad(-1, -1)
+    End Sub
+
+    Private Sub Rette_felt_alle_logShow(sender As Object, e As EventArgs)
+        Dim f As New Rette_felt_alle_log
+        f.Show(Me)
+    End Sub
+
+    ''' <summary>
+    ''' "line text|line number|line text" of the line under y in the text of an import cell.
+    ''' </summary>
+    Private Function GetWordUnderCursorImportFunktion(x As Integer, y As Integer, col As Integer, Tekst As Object) As String
+        Dim Linjer() As String = If(Tekst, "").ToString.Replace(vbCr, "").Replace(",", vbLf).Split(vbLf)
+        Dim Linje As Integer = Math.Max(0, y - 2) \ Math.Max(1, DataGridView1.Font.Height)
+        If Linje >= Linjer.Length Then Return "||"
+        Return Linjer(Linje).Trim & "|" & Linje & "|" & Linjer(Linje).Trim
+    End Function
+
+    ''' <summary>
+    ''' Tag "import text|function Nr|date": creates the imported person as hourly paid on the plan.
+    ''' </summary>
+    Private Sub OpretSomVikar(sender As Object, e As EventArgs)
+        opret_ny_person.tilknyt_Id1 = 0
+        Dim f As New opret_ny_person
+        f.Tag = sender.Tag
+        f.ShowDialog(Me)
+        OK.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' Flips the order of the entries in the day cells of Row between text and initials; with
+    ''' AlleRaekker every category 2 row is sorted.
+    ''' </summary>
+    Private Sub SorterFravarCeller(Row As Integer, AlleRaekker As Boolean)
+        If SortI_Fravaer = "Text" Then SortI_Fravaer = "ID" Else SortI_Fravaer = "Text"
+        Aendrefelt_gem_ej = True
+        For r As Integer = 0 To DataGridView1.Rows.Count - 1
+            If r = Row OrElse (AlleRaekker AndAlso DGV1ST(r).Fremmode_kategori = "2") Then
+                For i As Integer = 1 To 13 Step 2
+                    DataGridView1.Rows(r).Cells(i).Value = SorterCelle(If(DataGridView1.Rows(r).Cells(i).Value, "").ToString, SortI_Fravaer, "")
+                Next
+            End If
+        Next
+        Aendrefelt_gem_ej = False
+    End Sub
+
+    Private Sub OK_Click(sender As Object, e As EventArgs) Handles OK.Click
+        Plan_udfyld("")
+    End Sub
+
+    Private Sub TjekTraad_Click(sender As Object, e As EventArgs) Handles TjekTraad.Click
+        Tjek_DGV_med_traad(-1, -1)
+    End Sub
+
+    Private Sub Cballe_CheckedChanged(sender As Object, e As EventArgs) Handles Cballe.CheckedChanged
+        If Cballe.Checked Then
+            Fordelknap.Text = "I alle rum"
+        ElseIf DataGridView1.CurrentRow IsNot Nothing Then
+            Fordelknap.Text = DataGridView1.CurrentRow.Cells(0).Value
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' A shown day cell edited by hand: its initials become [Id1] in the hidden column, which is
+    ''' saved and logged.
+    ''' </summary>
+    Private Sub DataGridView1_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellValueChanged
+        If Aendrefelt_gem_ej OrElse e.RowIndex < 0 OrElse e.ColumnIndex < 1 OrElse e.ColumnIndex > 13 OrElse e.ColumnIndex Mod 2 = 0 Then Exit Sub
+        Aendrefelt_gem_ej = True
+        DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex + 1).Value = bruger2nr(If(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex).Value, "").ToString, e.ColumnIndex)
+        Aendrefelt_gem_ej = False
+        GemCelle(e.RowIndex, e.ColumnIndex)
+        Plan_log.Ugeplan_log_Function(Logon_user.Id1, "Rettet", DGV1ST(e.RowIndex).Nr, DataGridView1.Columns(e.ColumnIndex).HeaderCell.Tag, plannr, Logon_user.Id1, "", "Ugeplan", "")
+        Tjek_DGV_med_traad(-1, -1)
+    End Sub
+
+    ''' <summary>
+    ''' Id1_Over is the person on the line under the mouse in a shown day cell, 0 elsewhere.
+    ''' </summary>
+    Private Sub DataGridView1_CellMouseMove(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView1.CellMouseMove
+        Id1_Over = 0
+        If e.RowIndex < 0 OrElse e.ColumnIndex < 1 OrElse e.ColumnIndex > 13 OrElse e.ColumnIndex Mod 2 = 0 Then Exit Sub
+        Dim Linjer() As String = If(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex).Value, "").ToString.Replace(vbCr, "").Split(vbLf)
+        Dim l As Integer = Math.Max(0, e.Y - 2) \ Math.Max(1, DataGridView1.Font.Height)
+        If l >= Linjer.Length Then Exit Sub
+        Dim Id1 As String = All_Users.GetAllId1_fromCell(bruger2nr(Linjer(l), e.ColumnIndex)).FirstOrDefault
+        If Id1 IsNot Nothing AndAlso IsNumeric(Id1) Then
+            Id1_Over = CInt(Id1)
+            Id1_Over_X = e.X
+            Id1_Over_Y = e.Y
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' After a load, works out per day who is not yet placed (Plan_funk).
+    ''' </summary>
+    Private Sub TimerFordelt_vagter_Tick(sender As Object, e As EventArgs) Handles TimerFordelt_vagter.Tick
+        TimerFordelt_vagter.Enabled = False
+        copy_dgv = DataGridView1
+        copy_datestart = Datestart
+        Plan_funk.Se_efter_Personale_der_ikke_er_fordelt_new()
+    End Sub
+
+    ''' <summary>
+    ''' Repaints the plan when today's check-ins (CheckIn in Ugeplan) changed.
+    ''' </summary>
+    Private Sub TimerCheckIn_Tick(sender As Object, e As EventArgs) Handles TimerCheckIn.Tick
+        If Not CheckBoxFremmodte.Checked Then Exit Sub
+        Dim ds As DataSet = SQL_conV2("SELECT TOP 1 CheckIn FROM Ugeplan where Dato = @Dato and Lnogle = @Lnogle and Aplan = @Aplan", "Ugeplan", "Plan_new TimerCheckIn",
+            {New SqlParameter("@Dato", CInt(datotodate(Today))), New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlParameter("@Aplan", plannr)}, False, False)
+        If ds IsNot Nothing AndAlso ds.Tables("Ugeplan").Rows.Count = 1 AndAlso CheckInCodes <> ds.Tables("Ugeplan").Rows(0)("CheckIn").ToString Then
+            CheckInCodes = ds.Tables("Ugeplan").Rows(0)("CheckIn").ToString
+            DataGridView1.Refresh()
+        End If
+    End Sub
+
+    Private SidstAndret As String = ""
+
+    ''' <summary>
+    ''' Reads the week again when another user saved in it (the days' andret changed).
+    ''' </summary>
+    Private Sub TimerForUpdates_Tick(sender As Object, e As EventArgs) Handles TimerForUpdates.Tick
+        If DataGridView1.IsCurrentCellInEditMode OrElse I_gang_med_indsættelse Then Exit Sub
+        Dim ds As DataSet = SQL_conV2("SELECT andret FROM Ugeplan where Dato >= @Fra and Dato <= @Til and Lnogle = @Lnogle and Aplan = @Aplan order by Dato", "Ugeplan", "Plan_new TimerForUpdates",
+            {New SqlParameter("@Fra", Ugedato), New SqlParameter("@Til", Ugedato2), New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlParameter("@Aplan", plannr)}, False, False)
+        If ds Is Nothing Then Exit Sub
+        Dim Nu As String = String.Join("|", ds.Tables("Ugeplan").Rows.Cast(Of DataRow).Select(Function(r) r("andret").ToString))
+        If SidstAndret <> "" AndAlso Nu <> SidstAndret Then RefreshPlan()
+        SidstAndret = Nu
+    End Sub
+
+    ''' <summary>
+    ''' Marks the day cells whose shown text holds the search text.
+    ''' </summary>
+    Private Sub Sog_TextChanged(sender As Object, e As EventArgs) Handles Sog.TextChanged
+        For Each r As DataGridViewRow In DataGridView1.Rows
+            For c As Integer = 1 To Math.Min(13, DataGridView1.Columns.Count - 1) Step 2
+                Dim Fundet As Boolean = Sog.Text.Trim <> "" AndAlso If(r.Cells(c).Value, "").ToString.ToUpper.Contains(Sog.Text.Trim.ToUpper)
+                r.Cells(c).Style.BackColor = If(Fundet, If(ErrorColorSearch = Color.Empty, Color.Yellow, ErrorColorSearch), Color.Empty)
+            Next
+        Next
+    End Sub
+
+    Private Sub PrintDenneUgeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PrintDenneUgeToolStripMenuItem.Click
+        PrintDenneUgeTESTToolStripMenuItem_Click(sender, e)
+    End Sub
+
+    Private Sub SletAlleFelterToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SletAlleFelterToolStripMenuItem.Click
+        If MsgBox("Vil du slette hele ugens plan?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+            DeletePlan(True)
+            OK.PerformClick()
+        End If
+    End Sub
+
+    Private Sub SletAccepteredeKonflikterToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SletAccepteredeKonflikterToolStripMenuItem.Click
+        If MsgBox("Vil du slette ugens accepterede konflikter?", MsgBoxStyle.YesNo) <> MsgBoxResult.Yes Then Exit Sub
+        SQL_command("DELETE FROM Ugeplan_Fejl_Accept WHERE Lnogle = @Lnogle AND Aplan = @Aplan AND Dato >= @Fra AND Dato <= @Til", "Plan_new SletAccepteredeKonflikter",
+            {New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlParameter("@Aplan", plannr), New SqlParameter("@Fra", Ugedato), New SqlParameter("@Til", Ugedato2)}, False)
+        Get_Ugeplan_Fejl_Accept()
+        Tjek_DGV_med_traad(-1, -1)
+    End Sub
+
+    Private Sub SeTidligerePlanerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SeTidligerePlanerToolStripMenuItem.Click
+        Login_Offline.Planbackup = Plannavn
+        Planreadbackup.Close()
+        Planreadbackup.Show()
+    End Sub
+
+    Private Sub VerifyToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles VerifyToolStripMenuItem.Click
+        Dim f As New VeryfiDataFromLoen
+        f.Show(Me)
+    End Sub
+
+    Private Sub CheckPersonaleIndToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CheckPersonaleIndToolStripMenuItem.Click
+        Dim f As New CheckIn
+        f.Owner = Me
+        f.Show()
+    End Sub
+
+    ''' <summary>
+    ''' Stores a saldo PDF on the plan (MTT_Saldo, MTT_Saldo2, Afsp_Saldo or NormSaldo), which the
+    ''' "Se ..." items show.
+    ''' </summary>
+    Private Sub IndsaetSaldoToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles IndsætNyFeriesaldoToolStripMenuItem.Click, IndsætNyFerieSaldo2ToolStripMenuItem.Click, IndsætNyAfspSaldoToolStripMenuItem.Click, IndsætNyNormTimeSaldoToolStripMenuItem.Click
+        Dim Felt As String = "NormSaldo"
+        If sender Is IndsætNyFeriesaldoToolStripMenuItem Then Felt = "MTT_Saldo"
+        If sender Is IndsætNyFerieSaldo2ToolStripMenuItem Then Felt = "MTT_Saldo2"
+        If sender Is IndsætNyAfspSaldoToolStripMenuItem Then Felt = "Afsp_Saldo"
+        Using d As New OpenFileDialog With {.Filter = "PDF Files|*.pdf"}
+            If d.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            SQL_command("UPDATE [plan] SET " & Felt & " = @Data WHERE Lnogle = @Lnogle AND id = @id", "Plan_new IndsaetSaldo",
+                {New SqlParameter("@Data", IO.File.ReadAllBytes(d.FileName)), New SqlParameter("@Lnogle", Lokalnogle), New SqlParameter("@id", plannr)}, False)
+        End Using
+    End Sub
 End Class

@@ -4,8 +4,8 @@ Imports System.Resources
 Partial Public Class Plan_new
     Inherits System.Windows.Forms.Form
 
-    Public Shared Nornetix_MTTKoder() As String
-    Public Shared DGV1ST() As Datagridview1Structure
+    Public Shared Nornetix_MTTKoder(6) As String
+    Public Shared DGV1ST(400) As Datagridview1Structure
     ''' <summary>
     ''' Rebuilds DataGridView10 from the week before Datestart for the same plan and Lokalnogle.
     ''' Ugeplantxt is a ";"-separated text: a first field, a status field, then eight fields per row

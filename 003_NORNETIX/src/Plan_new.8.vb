@@ -8,12 +8,12 @@ Partial Public Class Plan_new
     Public Shared navn(,,) As String
     Public Shared SingleUser() As SingleUser
 
-    Public Shared Hvem_er_ansat_denne_dag() As String
-    Public Shared Hvem_er_vikar_denne_dag() As String
+    Public Shared Hvem_er_ansat_denne_dag(6) As String
+    Public Shared Hvem_er_vikar_denne_dag(6) As String
     Public Shared Norm_timer_aktive_paa_plan As Boolean
     Public Shared ShowWorkRules As Boolean
     Public Shared Overenskomst As String
-    Public Shared WishPlanPlanned() As String
+    Public Shared WishPlanPlanned(13) As String
 
     ''' <summary>
     ''' Clears the week's plan (or one day when both DayOfWeek and Dat are given) for plan plannr

@@ -54,7 +54,7 @@ Partial Public Class Plan_new
     Public Shared plannr As Integer
     Private constring As String
     Public Shared Allemaxnavnid1 As Integer
-    Private navne As String()
+    Private navne(6) As String
     Public Shared Maxnavnid1 As Integer
     Private timertickvalue As Integer
     Public Forespoergsel As String
@@ -86,17 +86,16 @@ Partial Public Class Plan_new
     ''' </summary>
     Private myDate As DateTime
     ''' <summary>
-    ''' Arrays declared without a size are Nothing until assigned. UBound or any indexing on
-    ''' them before assignment throws.
+    ''' One entry per weekday; AllePaaPlan(7) collects every name on the plan.
     ''' </summary>
-    Private arbtilbage() As String
-    Private arbtilbageid() As String
-    Private arb() As String
-    Private paArb() As String
-    Private paArbid() As String
-    Private Vikar() As String
-    Private AllePaaPlan() As String
-    Private AlleLedige() As String
+    Private arbtilbage(6) As String
+    Private arbtilbageid(6) As String
+    Private arb(6) As String
+    Private paArb(6) As String
+    Private paArbid(6) As String
+    Private Vikar(6) As String
+    Private AllePaaPlan(7) As String
+    Private AlleLedige(6) As String
     Public Shared Rest_tid__registrere_over_antal_minutter As Integer
     Public Shared LogoutTime As Integer
     Public NormParameter As Norm.NormParameter
@@ -288,7 +287,7 @@ Partial Public Class Plan_new
     ''' Nothing until allocated; both dimensions must be sized before any element is read or
     ''' written.
     ''' </summary>
-    Private Id1_Timer(,) As String
+    Private Id1_Timer(900, 51) As String
     Private tick As Integer
 
 

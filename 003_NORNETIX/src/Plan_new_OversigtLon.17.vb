@@ -471,7 +471,7 @@ Partial Public Class Plan_new_OversigtLon
         MTTKoderRetteDGV.Rows(MTTKoderRetteDGV.CurrentRow.Index).Cells(6).Value = DataGridViewProject.Rows(hti.RowIndex).Cells("Product").Value.ToString
     End Sub
 
-    Protected Overloads Overrides Function ProcessCmdKey(ByRef msg As Message, keyData As Keys) As Boolean
+    Protected Overloads Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, keyData As Keys) As Boolean
         ' Ctrl+C and Ctrl+V go to the menu items only while the menu strip is hidden. Returning
         ' True stops further handling of the key.
         If Not MenuStrip1.Visible Then

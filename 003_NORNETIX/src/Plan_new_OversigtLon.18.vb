@@ -330,4 +330,378 @@ Partial Public Class Plan_new_OversigtLon
         Plan_Personlig3.Show()
     End Sub
 
+    Private Sub UpdateStatus(text As String)
+        statusLabel.Text = text
+    End Sub
+
+    ''' <summary>
+    ''' The plan's functions in group order, table "Plan1", with " Kl: kl" after names that have a
+    ''' time.
+    ''' </summary>
+    Public Shared Function HentFunktioner(Plan As String) As DataSet
+        Dim ds As DataSet = SQL_conV2("SELECT * FROM Ugeplanadmin where Aplan = @Aplan and Lnogle = @Lnogle order by Gruppenr", "Plan1", "Plan_new_OversigtLon HentFunktioner", {New SqlClient.SqlParameter("@Aplan", Val(Plan)), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle)})
+        For Each r As DataRow In ds.Tables("Plan1").Rows
+            If r("kl").ToString.Trim <> "" Then r("Navn") = r("Navn").ToString & " Kl: " & r("kl").ToString.Trim
+        Next
+        Return ds
+    End Function
+
+    ''' <summary>
+    ''' One column per day from Dat: one day in day view, the months in NumericUpDown1 in month
+    ''' mode (MD), otherwise the weeks in it. Column Tag and header Tag hold the date.
+    ''' </summary>
+    Private Sub OpretCol(Antal As Integer)
+        Dim Fra As Date = If(IsNumeric(Dat) AndAlso Dat <> "", datetodato(Dat, ""), DatoHelper.FindFirstDateInWeek(Today))
+        Dim Dage As Integer = If(VisEnDag.Checked, 1, If(MD.Checked, (Fra.AddMonths(Math.Max(1, Antal)) - Fra).Days, Math.Max(1, Antal) * 7))
+        DataGridView1.Columns.Clear()
+        DataGridView2.Columns.Clear()
+        For i As Integer = 0 To Dage - 1
+            Dim d As Date = Fra.AddDays(i)
+            Dim c As Integer = DataGridView1.Columns.Add(datotodate(d), Dagiugen(d.DayOfWeek, False).Substring(0, 2) & vbCrLf & d.Day & "/" & d.Month)
+            DataGridView1.Columns(c).Tag = datotodate(d)
+            DataGridView1.Columns(c).HeaderCell.Tag = datotodate(d)
+            DataGridView1.Columns(c).SortMode = DataGridViewColumnSortMode.NotSortable
+            DataGridView1.Columns(c).Width = TrackBar1.Value
+            DataGridView2.Columns.Add(datotodate(d), "")
+            DataGridView2.Columns(c).Tag = datotodate(d)
+            DataGridView2.Columns(c).Width = TrackBar1.Value
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Three rows per employee of the plan in the shown days, sorted by initials: the function
+    ''' line, the code line (header Chr(255)) and the request line; their header Tag is the Id1.
+    ''' AnsatParameter(row, column, 0) is 1 on days the employee is employed on the plan.
+    ''' </summary>
+    Public Sub Update_DGV(Plan As String)
+        If DataGridView1.Columns.Count = 0 Then Exit Sub
+        Dim Fra As Integer = DataGridView1.Columns(0).Tag, Til As Integer = DataGridView1.Columns(DataGridView1.Columns.Count - 1).Tag
+        Dim Brugere = All_Users.GetAllFromPlanEmployedBetweenDatesSingleUsers(CInt(Plan), Fra, Til).OrderBy(Function(u) u.ID).ToList
+        DataGridView1.Rows.Clear()
+        ReDim AnsatParameter(Brugere.Count * 3, DataGridView1.Columns.Count, 1)
+        ReDim CellTagValue(Brugere.Count * 3, DataGridView1.Columns.Count)
+        ReDim CellWhisText(Brugere.Count * 3, DataGridView1.Columns.Count)
+        ReDim CommentParameter(Brugere.Count * 3, DataGridView1.Columns.Count, 20, 7)
+        For Each u As SingleUser In Brugere
+            Dim p As Integer = DataGridView1.Rows.Add(3) - 1
+            DataGridView1.Rows(p - 1).HeaderCell.Value = u.ID & " " & u.Navn
+            DataGridView1.Rows(p).HeaderCell.Value = Chr(255)
+            Dim Person As Norm.ReturnStruct = Nothing
+            Person.SingleUser = u
+            Person.Id1 = u.Id1
+            DataGridView1.Rows(p).DefaultCellStyle.Tag = Person
+            For r As Integer = p - 1 To p + 1
+                DataGridView1.Rows(r).HeaderCell.Tag = u.Id1
+                DataGridView1.Rows(r).Tag = u.Id1
+                For c As Integer = 0 To DataGridView1.Columns.Count - 1
+                    AnsatParameter(r, c, 0) = If(Plan_funk.Ansat_denne_dag(Plan, u.PlanAnsat, DataGridView1.Columns(c).Tag, u.PlanAnsatSD) = "Ja", "1", "0")
+                    AnsatParameter(r, c, 1) = "0"
+                Next
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Builds the employee view for the shown days: functions, columns, rows and their data.
+    ''' </summary>
+    Public Sub Plan_new_Oversigt_Load(Genindlaes As Boolean, Dage As Integer, KortNavn As Boolean, BringToFront As Boolean)
+        If Plannr = "" OrElse LoadPage Then Exit Sub
+        LoadPage = True
+        Me.Cursor = Cursors.WaitCursor
+        Try
+            DsUgeplanAdmin = HentFunktioner(Plannr)
+            OpretCol(NumericUpDown1.Value)
+            ReDim Godkendt(DataGridView1.Columns.Count + 7)
+            ReDim LastUpdate(DataGridView1.Columns.Count)
+            ReDim ChangeSinceLastUpdate(DataGridView1.Columns.Count)
+            OpenAbcenseArray = OpenAbcens.GetOpenAbsence(Plannr)
+            Update_DGV(Plannr)
+            GetSharedEmployees1()
+            If DataGridView1.Rows.Count > 0 Then UdfyldData(DataGridView1.Columns(0).Tag, DataGridView1.Columns.Count - 1, KortNavn, True, BringToFront)
+            Plan_new_Oversigt_Resize()
+        Finally
+            LoadPage = False
+            Me.Cursor = Cursors.Default
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' First load when the window opens: the plan's name and settings, the week count and date,
+    ''' then the view.
+    ''' </summary>
+    Private Sub Plan_new_Oversigt_Load_first() Handles MyBase.Load
+        If Plannr = "" Then Exit Sub
+        Dim ds As DataSet = SQL_conV2("SELECT TOP 1 * FROM [plan] where Lnogle = @Lnogle and id = @id", "Plan", "Plan_new_OversigtLon Load", {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@id", Val(Plannr))})
+        If ds.Tables("Plan").Rows.Count > 0 Then
+            PlanNavn = ds.Tables("Plan").Rows(0)("Navn").ToString
+            ShowCodeAndPay = ds.Tables("Plan").Rows(0)("ShowCodeAndPay").ToString = "True"
+            Me.Text = "Oversigt " & PlanNavn
+        End If
+        If Not IsNumeric(Dat) OrElse Dat = "" Then Dat = datotodate(DatoHelper.FindFirstDateInWeek(Today))
+        MonthCalendar1.SelectionStart = datetodato(Dat, "")
+        If FunktionCheckBox.Checked Then FunktionCheckBox_CheckedChanged() Else Plan_new_Oversigt_Load(True, 0, False, True)
+    End Sub
+
+    Private Sub Plan_new_Oversigt_Resize() Handles Me.Resize
+        DataGridView1.Width = Math.Max(100, ClientSize.Width - DataGridView1.Left - 5)
+        DataGridView2.Width = DataGridView1.Width
+        Dim Bund As Integer = ClientSize.Height - 5 - If(statusStrip IsNot Nothing, statusStrip.Height, 0)
+        If DataGridView2.Visible Then
+            DataGridView2.Top = Bund - DataGridView2.Height
+            Bund = DataGridView2.Top - 2
+        End If
+        DataGridView1.Height = Math.Max(50, Bund - DataGridView1.Top)
+    End Sub
+
+    ''' <summary>
+    ''' With FunktionCheckBox checked the rows are the shift codes or projects of the days
+    ''' (Vagtkoder_Kontering_Load), otherwise the employees.
+    ''' </summary>
+    Private Sub FunktionCheckBox_CheckedChanged() Handles FunktionCheckBox.CheckedChanged
+        If FunktionCheckBox.Checked Then
+            Vagtkoder_Kontering_Load(If(RadioButtonKont.Checked, "Kontering", "Vagtkoder"))
+        Else
+            Plan_new_Oversigt_Load(True, 0, False, True)
+        End If
+    End Sub
+
+    Private Sub TrackBar1_Scroll() Handles TrackBar1.Scroll
+        For Each c As DataGridViewColumn In DataGridView1.Columns
+            c.Width = TrackBar1.Value
+        Next
+        For Each c As DataGridViewColumn In DataGridView2.Columns
+            c.Width = TrackBar1.Value
+        Next
+        If FunktionCheckBox.Checked Then DataGridView1_ColumnWidthChanged(-1)
+    End Sub
+
+    ''' <summary>
+    ''' Cuts each line of the cells in column Colupdate (-1 all) to the column width; the full text
+    ''' stays in the tooltip.
+    ''' </summary>
+    Private Sub DataGridView1_ColumnWidthChanged(Optional Colupdate As Integer = -1)
+        Dim f As Font = DataGridView1.DefaultCellStyle.Font
+        For j As Integer = 0 To DataGridView1.ColumnCount - 1
+            If Colupdate <> -1 AndAlso j <> Colupdate Then Continue For
+            For Each r As DataGridViewRow In DataGridView1.Rows
+                Dim c As DataGridViewCell = r.Cells(j)
+                If c.Value Is Nothing Then Continue For
+                If c.ToolTipText = "" Then c.ToolTipText = c.Value.ToString
+                Dim Linjer() As String = c.ToolTipText.Replace(vbCr, "").Split(vbLf)
+                For h As Integer = 0 To Linjer.Length - 1
+                    While Linjer(h).Length > 1 AndAlso TextRenderer.MeasureText(Linjer(h), f).Width > DataGridView1.Columns(j).Width - 6
+                        Linjer(h) = Linjer(h).Substring(0, Linjer(h).Length - 1)
+                    End While
+                Next
+                c.Value = String.Join(vbCrLf, Linjer)
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The Monday of ISO week Uge in Aar.
+    ''' </summary>
+    Private Function GetWeekStartDate(Uge As Integer, Aar As Integer) As Date
+        Dim Jan4 As New Date(Aar, 1, 4)
+        Return DatoHelper.FindFirstDateInWeek(Jan4).AddDays((Uge - 1) * 7)
+    End Function
+
+    ''' <summary>
+    ''' The shift text of a cell Tag ("x|start|end|code|..."): one line per code, "start - end
+    ''' code", with the project when ShowCodeAndPay and the code's short text when VisVagtkode;
+    ''' Kort puts the codes on one line.
+    ''' </summary>
+    Public Shared Function PresentCodev2(sender As Object, Code As String, MedTomme As Boolean, ShowCodeAndPay As Boolean, VisVagtkode As Boolean, DGVProject As DataGridView, Kort As Boolean) As String
+        Dim d() As String = If(Code, "").ToString.Split("|"c)
+        Dim Linjer As New List(Of String)
+        For i As Integer = 3 To d.Length - 1 Step 3
+            Dim Kode As String = Plan_funk.SplitCode1(d(i), "Code").ToString
+            If Kode = "" AndAlso d(i - 2) = "" AndAlso Not MedTomme Then Continue For
+            Dim Linje As String = If(d(i - 2) <> "" AndAlso d(i - 1) <> "", FormaterTid(d(i - 2)) & " - " & FormaterTid(d(i - 1)) & " ", "") & If(VisVagtkode AndAlso MTTKode2KortForklaring(Kode) <> "", MTTKode2KortForklaring(Kode), Kode)
+            If ShowCodeAndPay AndAlso Plan_funk.SplitCode1(d(i), "Afd").ToString <> "" Then Linje &= " " & ProjectNumber.GetProjectNameByNumber(Plan_funk.SplitCode1(d(i), "Afd")).ToLower
+            Linjer.Add(Linje.Trim)
+        Next
+        Return String.Join(If(Kort, " ", vbCrLf), Linjer)
+    End Function
+
+    ''' <summary>
+    ''' Saves an employee's codes (cell Tag form) for one day. Returns 1 when saved, 0 when the date
+    ''' is before the user code table and "Error" when the save is refused.
+    ''' </summary>
+    Private Function GemKoder(Plan As String, Medarbejder As String, Gammel As String, Ny As String, Dato As Object, Indsat As Boolean, BackForwardReturn As String, Kommentar As String, RemoveWithoutAsk As Boolean, Type As String) As Object
+        Dim Id1 As String = Medarbejder.Replace("[", "").Replace("]", "")
+        Dim Svar As Object = CodeToFromDB.SaveCodeToUserCodeDBV2(CInt(Plan), CInt(Id1), CInt(Dato), Ny, Kommentar)
+        If Svar IsNot Nothing AndAlso Svar.ToString = "Error" Then Return "Error"
+        If Svar IsNot Nothing Then Return 0
+        Plan_log.Ugeplan_log_Function(Id1, "Kode", "", Dato, Plan, Logon_user.Id1, Ny, "Ugeplan", "")
+        If stackTableBackward Is Nothing Then stackTableBackward = New Stack(Of StakIndhold)
+        If BackForwardReturn = "" Then stackTableBackward.Push(New StakIndhold With {.OldCode = Gammel, .Type = "Kode", .Dateint = Dato, .Plannr = Plan, .Id1 = Id1})
+        Return 1
+    End Function
+
+    ''' <summary>
+    ''' Puts the employee into the functions listed in Ny ("Nr|text" entries, Chr(255) between) and
+    ''' takes him out of those only in Gammel, on the day Dato. Returns 1.
+    ''' </summary>
+    Private Function GemFunktioner(Medarbejder As String, Gammel As String, Ny As String, Dato As Object, Indsat As Boolean, BackForwardReturn As String, RemoveWithoutAsk As Boolean) As Object
+        Dim Id1 As String = Medarbejder.Replace("[", "").Replace("]", "")
+        Dim Nye = If(Ny, "").Split(Chr(255)).Where(Function(f) f.Split("|"c)(0) <> "").ToList
+        For Each f As String In If(Gammel, "").Split(Chr(255))
+            Dim Nr As String = f.Split("|"c)(0)
+            If Nr <> "" AndAlso Not Nye.Any(Function(n) n.Split("|"c)(0) = Nr) Then Plan_funk.RemoveFromFunction(CInt(Plannr), CInt(Id1), CInt(Dato), Nr, ShowCodeAndPay)
+        Next
+        For Each f As String In Nye
+            Dim Nr As String = f.Split("|"c)(0), Tekst As String = If(f.Contains("|"), f.Substring(f.IndexOf("|") + 1), "")
+            Dim ds As DataSet = SQL_conV2("SELECT TOP 1 [r" & CInt(Nr) & "] AS Celle FROM Ugeplan where Dato = @Dato and Lnogle = @Lnogle and Aplan = @Aplan", "Plan", "Plan_new_OversigtLon GemFunktioner", {New SqlClient.SqlParameter("@Dato", CInt(Dato)), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Aplan", Val(Plannr))})
+            If ds.Tables("Plan").Rows.Count = 0 Then Continue For
+            Dim Celle As String = ds.Tables("Plan").Rows(0)("Celle").ToString
+            If InStr(Celle, "[" & Id1 & "]") > 0 Then Continue For
+            SQL_command("UPDATE Ugeplan SET [r" & CInt(Nr) & "] = @Celle WHERE Dato = @Dato and Lnogle = @Lnogle and Aplan = @Aplan", "Plan_new_OversigtLon GemFunktioner",
+                {New SqlClient.SqlParameter("@Celle", If(Celle = "", "", Celle & ",") & "[" & Id1 & "]" & Tekst), New SqlClient.SqlParameter("@Dato", CInt(Dato)), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Aplan", Val(Plannr))}, False)
+            Plan_log.Ugeplan_log_Function(Id1, "+", Nr, Dato, Plannr, Logon_user.Id1, "", "Ugeplan", "")
+            AddUpdateRemoveDataInFunction(Plannr, Id1, Dato, Nr, Tekst, "")
+        Next
+        Return 1
+    End Function
+
+    ''' <summary>
+    ''' Shows the employee's functions of the day in his function line: entries "Nr|text" (Chr(255)
+    ''' between) in CellTagValue and the names in the cell. From the grid fill (FunkRow set) the
+    ''' function is added; otherwise the day's Ugeplan row tells whether he is in it.
+    ''' </summary>
+    Public Sub AddUpdateRemoveDataInFunction(Plan As String, Id1 As Object, Dat As Object, Nr As String, Tekst As String, Kategori As String, Optional FunkRow As Integer = -1, Optional Row As Integer = -1, Optional Col As Integer = -1, Optional Fjern As Boolean = False, Optional KortNavn As Boolean = False)
+        If Not Me.Created OrElse Plan.ToString <> Plannr OrElse DsUgeplanAdmin Is Nothing Then Exit Sub
+        If Row = -1 Then
+            For r As Integer = 1 To DataGridView1.Rows.Count - 1 Step 3
+                If DataGridView1.Rows(r).HeaderCell.Tag.ToString = Id1.ToString Then Row = r - 1
+            Next
+        End If
+        If Col = -1 Then
+            For c As Integer = 0 To DataGridView1.Columns.Count - 1
+                If DataGridView1.Columns(c).Tag.ToString = Dat.ToString Then Col = c
+            Next
+        End If
+        If Row = -1 OrElse Col = -1 Then Exit Sub
+        Dim Med As Boolean = Not Fjern
+        If FunkRow = -1 Then
+            Dim ds As DataSet = SQL_conV2("SELECT TOP 1 [r" & CInt(Nr) & "] AS Celle FROM Ugeplan where Dato = @Dato and Lnogle = @Lnogle and Aplan = @Aplan", "Plan", "AddUpdateRemoveDataInFunction", {New SqlClient.SqlParameter("@Dato", CInt(Dat)), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Aplan", Val(Plan))})
+            Med = ds.Tables("Plan").Rows.Count > 0 AndAlso InStr(ds.Tables("Plan").Rows(0)("Celle").ToString, "[" & Id1 & "]") > 0
+            If Med Then Tekst = DatoHelper.Get_text_after_userId1(ds.Tables("Plan").Rows(0)("Celle").ToString, Id1, False)
+        End If
+        Dim Poster = If(CellTagValue(Row, Col), "").Split(Chr(255)).Where(Function(f) f <> "" AndAlso f.Split("|"c)(0) <> Nr).ToList
+        If Med Then Poster.Add(Nr & "|" & Tekst.Trim)
+        CellTagValue(Row, Col) = String.Join(Chr(255), Poster)
+        DataGridView1.Rows(Row).Cells(Col).Tag = CellTagValue(Row, Col)
+        DataGridView1.Rows(Row).Cells(Col).Value = String.Join(vbCrLf, Poster.Select(Function(f) (DsUgeplanAdmin.Tables("Plan1").Select("Nr = " & CInt(f.Split("|"c)(0))).Select(Function(r) r("Navn").ToString).FirstOrDefault() & " " & f.Substring(f.IndexOf("|") + 1)).Trim))
+    End Sub
+
+    ''' <summary>
+    ''' Marks the days Fra to Til as being edited by the logged-on user (Ugeplan Bruger and
+    ''' Bruger_Logtid); "Fejl" when another user holds one of them.
+    ''' </summary>
+    Private Function BlockDates(Fra As Object, Til As Object) As String
+        Dim P As Func(Of SqlClient.SqlParameter()) = Function() {New SqlClient.SqlParameter("@Fra", CInt(Fra)), New SqlClient.SqlParameter("@Til", CInt(Til)), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Aplan", Val(Plannr)), New SqlClient.SqlParameter("@Id1", Logon_user.Id1.ToString), New SqlClient.SqlParameter("@Navn", Logon_user.Navn), New SqlClient.SqlParameter("@Tid", Now.Hour * 100 + Now.Minute)}
+        Dim ds As DataSet = SQL_conV2("SELECT Bruger, Bruger_Logtid FROM Ugeplan where Dato >= @Fra and Dato <= @Til and Lnogle = @Lnogle and Aplan = @Aplan", "Ugeplan", "BlockDates", P())
+        For Each r As DataRow In ds.Tables("Ugeplan").Rows
+            If r("Bruger").ToString <> "" AndAlso r("Bruger").ToString <> Logon_user.Id1.ToString AndAlso Plan_new_Oversigt_Funk.UgedagOptaget(r("Bruger_Logtid").ToString) Then Return "Fejl"
+        Next
+        SQL_command("UPDATE Ugeplan SET Bruger = @Id1, Bruger_navn = @Navn, Bruger_Logtid = @Tid WHERE Dato >= @Fra and Dato <= @Til and Lnogle = @Lnogle and Aplan = @Aplan", "BlockDates", P(), False)
+        Return ""
+    End Function
+
+    ''' <summary>
+    ''' Releases the days Fra to Til held by the logged-on user.
+    ''' </summary>
+    Private Sub ReleaseDates(Fra As Object, Til As Object, Alle As Boolean)
+        SQL_command("UPDATE Ugeplan SET Bruger = '', Bruger_navn = '', Bruger_Logtid = 0 WHERE Dato >= @Fra and Dato <= @Til and Lnogle = @Lnogle and Aplan = @Aplan" & If(Alle, "", " and Bruger = @Id1"), "ReleaseDates",
+            {New SqlClient.SqlParameter("@Fra", CInt(Fra)), New SqlClient.SqlParameter("@Til", CInt(Til)), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Aplan", Val(Plannr)), New SqlClient.SqlParameter("@Id1", Logon_user.Id1.ToString)}, False)
+    End Sub
+
+    ''' <summary>
+    ''' The week of plan Plan starting Ugedato was changed in the week plan: an open overview of
+    ''' that plan moves to it.
+    ''' </summary>
+    Public Sub UpdateDateFromExternPlan(Plan As Object, Ugedato As Object)
+        If Not Me.Created OrElse Plan.ToString <> Plannr Then Exit Sub
+        Dat = Ugedato.ToString
+        Plan_new_Oversigt_Load(True, 0, False, False)
+    End Sub
+
+    ''' <summary>
+    ''' The codes that can be recoded to, from the code table (MTTKoder): the absence codes only
+    ''' when Fravaer.
+    ''' </summary>
+    Private Sub LoadListTransCode(Fravaer As Boolean)
+        ListViewTransCode.Items.Clear()
+        For i As Integer = 0 To ParameterMttKoder_Helligdage.maxMTTKoder - 1
+            If ParameterMttKoder_Helligdage.MTTKoder(i, 1) <> "" AndAlso (Not Fravaer OrElse ParameterMttKoder_Helligdage.MTTKoder(i, 4) = "2") Then ListViewTransCode.Items.Add(ParameterMttKoder_Helligdage.MTTKoder(i, 1) & " " & ParameterMttKoder_Helligdage.MTTKoder(i, 2))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Opens the request for time off for this plan.
+    ''' </summary>
+    Private Sub OpretPanelFOF()
+        Plan_forespoergsel_Bruger.Tag = Plannr
+        Plan_forespoergsel_Bruger.Show()
+    End Sub
+
+    Private Sub KopierToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles KopierToolStripMenuItem.Click
+        KopierCeller()
+    End Sub
+
+    ''' <summary>
+    ''' Pastes the copied cells (CopyUp: kind, separator, then the columns joined by Chr(253)) from
+    ''' the first selected column of the current row; kind 3 takes the function and code rows.
+    ''' </summary>
+    Private Sub PasteToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PasteToolStripMenuItem.Click
+        If CopyUp Is Nothing OrElse CopyUp.Length < 2 OrElse DataGridView1.CurrentCell Is Nothing OrElse Not LoginCheck(True) Then Exit Sub
+        Dim r As Integer = DataGridView1.CurrentCell.RowIndex
+        Dim Kode As Boolean = DataGridView1.Rows(r).HeaderCell.Value IsNot Nothing AndAlso DataGridView1.Rows(r).HeaderCell.Value.ToString = Chr(255)
+        Dim Art As String = CopyUp.Substring(0, 1)
+        If (Art = "2" AndAlso Not Kode) OrElse (Art = "1" AndAlso Kode) Then
+            MsgBox(If(Kode, "Du kan ikke indsætte en funktion i koder", "Du kan ikke indsætte arbejdstidskoder i en funktion"))
+            Exit Sub
+        End If
+        Dim Forste As Integer = r, Sidste As Integer = r
+        If Art = "3" Then
+            If Kode Then Forste = r - 1 Else Sidste = r + 1
+        End If
+        Dim Fra As Integer = -1
+        For x As Integer = 0 To DataGridView1.ColumnCount - 1
+            If DataGridView1.Rows(r).Cells(x).Selected Then Fra = x : Exit For
+        Next
+        If Fra = -1 Then
+            MsgBox("Vælg celler og indsæt igen")
+            Exit Sub
+        End If
+        Dim Til As Integer = Math.Min(DataGridView1.ColumnCount, Fra + CopyUp.Substring(2).Split(Chr(253)).Length) - 1
+        If Not TjekPermission(DataGridView1.Columns(Fra).Tag, If(Art = "2", "ChangeCodes", "ChangeFunction"), DataGridView1.Rows(r).HeaderCell.Tag, Logon_user, Plannr, OverviewAllPermission, Fra) Then Exit Sub
+        PasteCeller(CopyUp, Fra, Til, Forste, Sidste, False, "", False, "", -1, 0, False)
+        DataGridView1.ClearSelection()
+        Normtimer(True, 0, "0")
+    End Sub
+
+    Private Sub DataGridView1_KeyDown(sender As Object, e As KeyEventArgs) Handles DataGridView1.KeyDown
+        If e.Control AndAlso e.KeyCode = Keys.C Then KopierToolStripMenuItem_Click(sender, e)
+        If e.Control AndAlso e.KeyCode = Keys.V Then PasteToolStripMenuItem_Click(sender, e)
+    End Sub
+
+    Private Sub VisSaldi_Click(sender As Object, e As EventArgs) Handles VisSaldi.Click
+        ShowSaldiDGV()
+    End Sub
+
+    Private Sub VisOptalling_Click(sender As Object, e As EventArgs) Handles VisOptalling.Click
+        VisOptaelling.Checked = Not VisOptaelling.Checked
+    End Sub
+
+    Private Sub SorterChecked_CheckedChanged(sender As Object, e As EventArgs) Handles SorterChecked.CheckedChanged, VisKomp.CheckedChanged
+        If DataGridView1.ColumnCount > 0 Then Plan_new_Oversigt_Load(True, 0, False, True)
+    End Sub
+
+    Private Sub SorterRækkefølgeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SorterRækkefølgeToolStripMenuItem.Click
+        Dim f As New Plan_new_Oversigt_sort With {.Plannr = Plannr}
+        f.ShowDialog(Me)
+        Plan_new_Oversigt_Load(True, 0, False, True)
+    End Sub
 End Class

@@ -712,4 +712,38 @@ Module Plan_new_Oversigt_Funk
         Return ConnString
     End Function
 
+    ''' <summary>
+    ''' The functions a shared employee has in the other departments named in FromDep and ToDep
+    ''' ("key/x/remote UserID" entries, "|" between), read through their connections in depKeys
+    ''' (key, connection). Entry n holds (n,0,0) the date, (n,0,1) the function, (n,0,2) the plan
+    ''' and (n,0,3) the department key.
+    ''' </summary>
+    Public Function GetFunktionForSharedEmployees(depKeys(,) As Object, FromDep As String, ToDep As String, FraDato As Integer, TilDato As Integer, Fra(,) As Object, Til(,) As Object, ShowCodeAndPay As Boolean) As Object(,,)
+        Dim Fund As New List(Of Object())
+        For Each Del As String In (FromDep & "|" & ToDep).Split("|"c)
+            Dim d() As String = Del.Split("/"c)
+            If d.Length < 3 Then Continue For
+            Dim Forbindelse As String = Nothing
+            For k As Integer = 0 To depKeys.GetLength(0) - 1
+                If depKeys(k, 0) IsNot Nothing AndAlso depKeys(k, 0).ToString = d(0) Then Forbindelse = depKeys(k, 1).ToString
+            Next
+            If Forbindelse Is Nothing Then Continue For
+            Dim Funktioner As DataSet = SQL_conV2("SELECT Aplan, Nr, Navn FROM Ugeplanadmin WHERE Lnogle = @Lnogle", "Funk", "GetFunktionForSharedEmployees", {New SqlParameter("@Lnogle", d(0))}, False, False, Forbindelse)
+            Dim Uger As DataSet = SQL_conV2("SELECT * FROM Ugeplan WHERE Lnogle = @Lnogle AND Dato >= @Fra AND Dato <= @Til", "Uge", "GetFunktionForSharedEmployees", {New SqlParameter("@Lnogle", d(0)), New SqlParameter("@Fra", FraDato), New SqlParameter("@Til", TilDato)}, False, False, Forbindelse)
+            If Funktioner Is Nothing OrElse Uger Is Nothing Then Continue For
+            For Each u As DataRow In Uger.Tables("Uge").Rows
+                For Each f As DataRow In Funktioner.Tables("Funk").Select("Aplan = " & CInt(u("Aplan")))
+                    Dim Kol As String = "r" & f("Nr").ToString
+                    If Uger.Tables("Uge").Columns.Contains(Kol) AndAlso InStr(u(Kol).ToString, "[" & d(2) & "]") > 0 Then Fund.Add({u("Dato").ToString, f("Navn").ToString, "Plan " & u("Aplan").ToString, d(0)})
+                Next
+            Next
+        Next
+        Dim Res(Math.Max(Fund.Count, 1) - 1, 0, 3) As Object
+        For i As Integer = 0 To Fund.Count - 1
+            For j As Integer = 0 To 3
+                Res(i, 0, j) = Fund(i)(j)
+            Next
+        Next
+        Return Res
+    End Function
 End Module

@@ -1079,7 +1079,7 @@ End_no_By_Time:
 
                         If ds.Tables("Plan").Rows(alle_x).Item("Hent").ToString = "-1" Then
 
-                            Dim DGV1 As Planread1ST = DGV1ST(alle_x_fall + Ekstrarow)
+                            Dim DGV1 As Plan_new.Datagridview1Structure = DGV1ST(alle_x_fall + Ekstrarow)
 
                             DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("Mandag").ToolTipText = Hentvagtekstraksom(0)
                             DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("Tirsdag").ToolTipText = Hentvagtekstraksom(1)

@@ -642,4 +642,36 @@ Partial Public Class Planread1_new
     Private Sub DataGridView1_CellValueNeeded(sender As Object, e As DataGridViewCellValueEventArgs) Handles DataGridView1.CellValueNeeded
 
     End Sub
+
+    ''' <summary>
+    ''' Right-click on a day cell of a plan that lets staff change it themselves (LoginButton
+    ''' shown): the logged-on user can put himself in or out of the function that day, or change
+    ''' his text there (Planread1_funk).
+    ''' </summary>
+    Private Sub DataGridView1_MouseClick(sender As Object, e As MouseEventArgs) Handles DataGridView1.MouseClick
+        If e.Button <> MouseButtons.Right OrElse Logon_user Is Nothing OrElse Not LoginButton.Visible Then Exit Sub
+        Dim h As DataGridView.HitTestInfo = DataGridView1.HitTest(e.X, e.Y)
+        If h.RowIndex < 0 OrElse h.ColumnIndex < 1 OrElse h.ColumnIndex > 14 Then Exit Sub
+        Dim c As Integer = If(h.ColumnIndex Mod 2 = 1, h.ColumnIndex, h.ColumnIndex - 1)
+        Dim Nr As String = DGV1ST(h.RowIndex).Nr
+        Dim Dato As String = DataGridView1.Columns(c).HeaderCell.Tag.ToString
+        Dim Med As Boolean = InStr(If(DataGridView1.Rows(h.RowIndex).Cells(c + 1).Value, "").ToString, "[" & Logon_user.Id1 & "]") > 0
+        contextMenuForColumn1.MenuItems.Clear()
+        contextMenuForColumn1.MenuItems.Add(New MenuItem(If(Med, "Fjern mig", "Indsæt mig"), AddressOf Planread1_funk.InsertMe) With {.Tag = (Not Med).ToString & "#" & plannr & "#" & Logon_user.Id1 & "#" & Nr & "#" & Dato & "#False#" & Nr})
+        If Med Then contextMenuForColumn1.MenuItems.Add(New MenuItem("Tekst...", AddressOf Planread1_funk.InsertMeTextAfter) With {.Tag = plannr & "|" & Logon_user.Id1 & "|" & Nr & "|" & Dato})
+        contextMenuForColumn1.Show(Me, PointToClient(Control.MousePosition))
+    End Sub
+
+    ''' <summary>A click in a grid closes the open function description and room panel.</summary>
+    Private Sub DataGridView1_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView1.CellMouseClick
+        If e.Button = MouseButtons.Left AndAlso e.ColumnIndex > 0 Then Beskrivelse_panel.Visible = False : Vis_Rum_Bookinger.Visible = False
+    End Sub
+
+    Private Sub DataGridView2_MouseClick(sender As Object, e As MouseEventArgs) Handles DataGridView2.MouseClick
+        If e.Button = MouseButtons.Left AndAlso DataGridView2.HitTest(e.X, e.Y).ColumnIndex <> 0 Then Beskrivelse_panel.Visible = False : Vis_Rum_Bookinger.Visible = False
+    End Sub
+
+    Private Sub RumDGV_MouseClick(sender As Object, e As MouseEventArgs) Handles RumDGV.MouseClick
+        Vis_Rum_Bookinger.Visible = False
+    End Sub
 End Class

@@ -81,11 +81,11 @@ Public Class Planreadbackup
             ' The name is the folder, then Planbackup with æ, ø and å folded to a, o and a, then
             ' "_", the Monday as a short date in the current culture, and ".txt". A different
             ' culture date format gives a different name.
-            If File.Exists(Newest_Folder & Planbackup.Replace("æ", "a").Replace("ø", "o").Replace("å", "a") & "_" & Datestart.Value.ToShortDateString & ".txt") Then
-                thisbackup = Newest_Folder & Planbackup.Replace("æ", "a").Replace("ø", "o").Replace("å", "a") & "_" & Datestart.Value.ToShortDateString & ".txt"
+            If File.Exists(Login_Offline.Newest_Folder() & Login_Offline.Planbackup.Replace("æ", "a").Replace("ø", "o").Replace("å", "a") & "_" & Datestart.Value.ToShortDateString & ".txt") Then
+                thisbackup = Login_Offline.Newest_Folder() & Login_Offline.Planbackup.Replace("æ", "a").Replace("ø", "o").Replace("å", "a") & "_" & Datestart.Value.ToShortDateString & ".txt"
                 ' A folder path without "@Planertxt" is reported as the local PC. Any other path
                 ' is reported as the shared drive.
-                If InStr(Newest_Folder,"@Planertxt")=0 Then
+                If InStr(Login_Offline.Newest_Folder(),"@Planertxt")=0 Then
                     sending = "lokal PC"
                 End If
             End If

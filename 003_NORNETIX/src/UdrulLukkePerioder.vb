@@ -448,8 +448,8 @@ Public Class UdrulLukkePerioder
         cmbFravaer.Items.Add("(Vælg fravær)")
 
         Try
-            For i = 0 To ConvertRule.Length - 1
-                Dim s As ParameterTitler.ShiftTypes = ConvertRule(i)
+            For i = 0 To ParameterTitler.ConvertRule.Length - 1
+                Dim s As ParameterTitler.ShiftTypes = ParameterTitler.ConvertRule(i)
                 If s.SALARYSORT IsNot Nothing Then
                     ' Keeps only shift types with a non-"0" unavailability degree, plus salary
                     ' sort 140. Entries without a salary sort are skipped.

@@ -243,6 +243,13 @@ Partial Public Class Udrul_Admin
     End Sub
 
     ''' <summary>
+    ''' Enter in a cell being edited saves the codes, as Enter on the grid does.
+    ''' </summary>
+    Private Sub MTTKoderRetteDGV_KeyUp(sender As Object, e As KeyEventArgs)
+        If e.KeyCode = Keys.Enter Then GemKoder.PerformClick()
+    End Sub
+
+    ''' <summary>
     ''' This runs on CellEndEdit. Time columns 1 and 2 are normalised with FormaterTid.
     ''' </summary>
     Private Sub MTTKoderRetteDGV_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles MTTKoderRetteDGV.CellEndEdit

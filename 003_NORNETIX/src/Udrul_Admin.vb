@@ -8,6 +8,8 @@ Partial Public Class Udrul_Admin
     Dim CellValue(,,) As String
     Public Shared Plannr As String
     Public Shared PlanType As String
+    Public Shared NonCodesWeekendsHolydays, StregdagEfterVagt As String
+    Public Shared ShowCodeAndPay As Boolean
     Dim UdfylderMTTDGV As Boolean
     Dim KoderFromDate As Integer
     Public Shared dsVagtkoder, dsUgeplanadmin As DataSet
@@ -185,7 +187,7 @@ Partial Public Class Udrul_Admin
         Next
         ' Every row appends Chr(254), so the last separator is trimmed here.
         Farve = Farve.Trim(Chr(254))
-        Farve = Plan_Wish_Module.SorterCodesCompare(Plan_Wish_Planner.SorterCodes(Kodning), Farve)
+        Farve = Plan_Wish_Module.SorterCodesCompare(Plan_funk.SorterCodes(Kodning), Farve)
         DataGridView2.Enabled = True
         KodePanel.Visible = False
 

@@ -10,6 +10,72 @@ Module Webbrowserview
         Return WebUtility.HtmlEncode(tekst)
     End Function
 
+    ''' <summary>
+    ''' The stored attachments (Vedhaft) of the news item or message Id1 in the list's row: a
+    ''' message's are "Privat", a news item's "Nyhed" under the local key.
+    ''' </summary>
+    Private Function Vedhaftninger(Id1 As String, row As Integer) As DataTable
+        Dim Privat As Boolean = Nyheder.EmailDGV.Rows(row).Cells("Type").Value.ToString = "Besked"
+        Return SQL_con("SELECT Id1, Navn FROM Vedhaft WHERE Id11 = @Id11 AND Nyhed = @Nyhed" & If(Privat, "", " AND Lnogle = @Lnogle") & " ORDER BY Id1", "Vedhaft", "Vedhaftninger",
+                       {New SqlParameter("@Id11", CInt(Id1)), New SqlParameter("@Nyhed", If(Privat, "Privat", "Nyhed")), New SqlParameter("@Lnogle", "" & Lokalnogle)}).Tables("Vedhaft")
+    End Function
+
+    ''' <summary>
+    ''' The names of the attachments as a line under the text, or "" when there are none.
+    ''' </summary>
+    Public Function Vedhaftninger_Til_webbrowser(Id1 As String, row As Integer) As String
+        Dim Navne = Vedhaftninger(Id1, row).Rows.Cast(Of DataRow).Select(Function(r) Htmlkode(r("Navn").ToString))
+        If Not Navne.Any Then Return ""
+        Return "<br><br><font size='1' face='Verdana'>Vedhæftet: " & String.Join(", ", Navne) & "</font>"
+    End Function
+
+    ''' <summary>
+    ''' Lists the attachments in Nyheder's file list, each item tagged with its Vedhaft Id1 for
+    ''' opening.
+    ''' </summary>
+    Public Sub Find_vedhaftedefiler(Id1 As Integer, row As Integer)
+        Nyheder.ListViewFiler.Items.Clear()
+        For Each r As DataRow In Vedhaftninger(CStr(Id1), row).Rows
+            Nyheder.ListViewFiler.Items.Add(r("Navn").ToString).Tag = r("Id1").ToString
+        Next
+        Nyheder.Vedhaft_Panel_View.Visible = Nyheder.ListViewFiler.Items.Count > 0
+    End Sub
+
+    ''' <summary>
+    ''' The readers of a news item, one per line, from its Vis: "P" and a plan id gives the plan's
+    ''' name, two digits department and section give the text of that check box (a1b2 for "12").
+    ''' </summary>
+    Public Function Sendt(Vis As String) As String
+        Dim Navne As New List(Of String)
+        For Each k As String In Vis.Split("-"c)
+            If k.StartsWith("P") Then
+                For Each r As DataRowView In Nyheder.CheckedListBoxAfdelinger.Items
+                    If r("id").ToString = k.Substring(1) Then Navne.Add(r("Navn").ToString)
+                Next
+            ElseIf k.Length = 2 Then
+                Dim c() As Control = Nyheder.Controls.Find("a" & k(0) & "b" & k(1), True)
+                If c.Length > 0 Then Navne.Add(c(0).Text)
+            End If
+        Next
+        Return String.Join(vbCrLf, Navne)
+    End Function
+
+    ''' <summary>
+    ''' The page of a thread: news item Id1 and the posts added to it (Tilfoj = Id1) in order, the
+    ''' shown post (Nyheder.Id1nyhed) marked with the anchor "Anker".
+    ''' </summary>
+    Public Function Flerenyheder(Id1 As Object) As String
+        Dim Side As New Text.StringBuilder("<Html><Head><title>NorneTix</title></head><Body bgcolor='#FAFAEE'>")
+        Dim ds As DataSet = SQL_con("SELECT Id1, Navn, Dato, Tid, Overskrift, Nyheder FROM Nyheder WHERE Lnogle = @Lnogle AND (Id1 = @Id1 OR Tilfoj = @Tilfoj) ORDER BY Id1", "Nyheder", "Flerenyheder",
+                                    {New SqlParameter("@Lnogle", "" & Lokalnogle), New SqlParameter("@Id1", CInt(Id1)), New SqlParameter("@Tilfoj", CStr(Id1))})
+        For Each r As DataRow In ds.Tables("Nyheder").Rows
+            If r("Id1").ToString = CStr(Nyheder.Id1nyhed) Then Side.Append("<a name='Anker'></a>")
+            Side.Append("<table bgcolor='FFFFC0' border='0' width='100%'><tr><td><font size='1' face='Verdana'>" & Htmlkode(r("Navn").ToString) & " Dato: " & Datatodato(r("Dato").ToString) & " Kl. " & Htmlkode(r("Tid").ToString) & "</td></tr><tr><td><strong><font size='2' face='Verdana'>" & Htmlkode(r("Overskrift").ToString) & "</font></strong></td></tr></table>")
+            Side.Append("<font size='2' face='Verdana'>" & Htmlkode(r("Nyheder").ToString).Replace(vbLf, "<br>") & "</font><br><br>")
+        Next
+        Return Side.Append("</Body></Html>").ToString
+    End Function
+
     Public Sub webbrowserudfyld_Besked(datagridview1currentrow As Integer)
         Nyheder.EmailTop.Visible = False
         Nyheder.Skrivtilfoj.Visible = False

@@ -25,11 +25,15 @@ CREATE TABLE [Admin_afd] (
   [MTT_Koder_Version] nvarchar(max) NULL,
   [NoShowComponent] nvarchar(max) NULL,
   [OversigtPlan] nvarchar(max) NULL,
+  [SafeVersionCitrix] nvarchar(max) NULL,
   [SaveNormDB] nvarchar(max) NULL,
   [Tlfbinary] nvarchar(max) NULL,
   [TlfbinaryDato] nvarchar(max) NULL,
   [TopInst] nvarchar(max) NULL,
+  [Update_Version3] nvarchar(max) NULL,
+  [UpdateVersion] nvarchar(max) NULL,
   [UserCodeDBFromDate] nvarchar(max) NULL,
+  [Version] nvarchar(max) NULL,
   [Webkode] nvarchar(max) NULL)
 
 CREATE TABLE [Admin_server] (
@@ -52,12 +56,8 @@ CREATE TABLE [Admin_server] (
   [MTTKoder] nvarchar(max) NULL,
   [NeskrivOverenskomst1til081] nvarchar(max) NULL,
   [Opdaterings_Folder] nvarchar(max) NULL,
-  [SafeVersionCitrix] nvarchar(max) NULL,
   [Sasha] nvarchar(max) NULL,
-  [Titel] nvarchar(max) NULL,
-  [Update_Version3] nvarchar(max) NULL,
-  [UpdateVersion] nvarchar(max) NULL,
-  [Version] nvarchar(max) NULL)
+  [Titel] nvarchar(max) NULL)
 
 CREATE TABLE [Afd] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
