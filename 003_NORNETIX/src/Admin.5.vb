@@ -9,6 +9,43 @@ Partial Public Class Admin
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
+    ''' Builds the plan sharing grid from the front plans in TypeListBox1: a row per plan and a
+    ''' tick column per plan, ticked where the row's plan lets that plan's members see it
+    ''' (AllowAnotherPlanMemberToSee, "-id-id-").
+    ''' </summary>
+    Private Sub OpretUdstilDGV()
+        Dim Planer As DataTable = CType(TypeListBox1.DataSource, DataTable)
+        UdstilDGV.Rows.Clear()
+        UdstilDGV.Columns.Clear()
+        UdstilDGV.Columns.Add("Navn", "Plan")
+        UdstilDGV.Columns("Navn").ReadOnly = True
+        For Each p As DataRow In Planer.Rows
+            UdstilDGV.Columns.Add(New DataGridViewCheckBoxColumn With {.Name = p("id").ToString, .HeaderText = p("Navn").ToString})
+        Next
+        For Each p As DataRow In Planer.Rows
+            Dim r As Integer = UdstilDGV.Rows.Add(p("Navn"))
+            UdstilDGV.Rows(r).Tag = p("id").ToString
+            For Each a As DataRow In Planer.Rows
+                UdstilDGV.Rows(r).Cells(a("id").ToString).Value = InStr(p("AllowAnotherPlanMemberToSee").ToString, "-" & a("id").ToString & "-") > 0
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Saves the ticks of the sharing grid back as each plan's AllowAnotherPlanMemberToSee.
+    ''' </summary>
+    Private Sub UdgiveGemButton_Click(sender As Object, e As EventArgs) Handles UdgiveGemButton.Click
+        UdstilDGV.EndEdit()
+        For Each r As DataGridViewRow In UdstilDGV.Rows
+            Dim Tilladt As String = "-"
+            For c As Integer = 1 To UdstilDGV.Columns.Count - 1
+                If CBool(r.Cells(c).Value) Then Tilladt &= UdstilDGV.Columns(c).Name & "-"
+            Next
+            connect_db.SQL_command("UPDATE [Plan] SET AllowAnotherPlanMemberToSee = @Tilladt WHERE Lnogle = @Lnogle AND id = @id", "UdgiveGemButton_Click", {New SqlParameter("@Tilladt", Tilladt), New SqlParameter("@Lnogle", "" & ParameterGrouddata.Lokalnogle), New SqlParameter("@id", CInt(r.Tag))})
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Cancelling the grid's data error stops Windows Forms from showing its default error dialog
     ''' for a cell value it cannot format or parse.
     ''' </summary>

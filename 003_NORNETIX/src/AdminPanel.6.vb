@@ -442,4 +442,106 @@ Partial Public Class AdminPanel
     Private Sub Button10_Click(sender As Object, e As EventArgs) Handles Button10.Click
         UnLockPersonupdate()
     End Sub
+
+    ''' <summary>
+    ''' One employment period of an employee as the rules engine's employees/add call takes it.
+    ''' </summary>
+    Private Class Data
+        Public startDate, endDate, employmentFraction, calculationRule, salaryType As String
+    End Class
+
+    ''' <summary>
+    ''' While a period is open in Panel1 the search and the list are locked, so the row being
+    ''' edited stays the current one.
+    ''' </summary>
+    Private Sub LockPersonupdate()
+        DataGridView5.Enabled = False
+        TextBox4.Enabled = False
+        Button5.Enabled = False
+    End Sub
+
+    ''' <summary>
+    ''' Closes Panel1 and unlocks the search and the list.
+    ''' </summary>
+    Private Sub UnLockPersonupdate()
+        Panel1.Visible = False
+        DataGridView5.Enabled = True
+        TextBox4.Enabled = True
+        Button5.Enabled = True
+    End Sub
+
+    ''' <summary>
+    ''' Sends the employee's periods of institution Inst (Bruger_Planer_Data_SD_Production) to the
+    ''' rules engine, one call per department, and marks them sent (sendToRuleEngine).
+    ''' </summary>
+    Private Sub SendToRuleEngine(Inst As String, Tjnr As String, CPR As String, Deleted As Boolean)
+        Dim ds As DataSet = connect_db.SQL_con("SELECT AfdCode, StartDate, EndDate, Ansat_decimal, Beregningsregel, M_T_Lonnet FROM Bruger_Planer_Data_SD_Production WHERE InstCode = @Inst AND Tjnr = @Tjnr AND CPRSTR = @CPR ORDER BY StartDate", "Perioder", "SendToRuleEngine",
+                                               {New SqlParameter("@Inst", Inst), New SqlParameter("@Tjnr", Tjnr), New SqlParameter("@CPR", CPR)}, False, True, "", InstBox.Text)
+        For Each Afsnit As String In ds.Tables("Perioder").Rows.Cast(Of DataRow).Select(Function(r) r("AfdCode").ToString).Distinct
+            Dim Records As New List(Of Data)
+            For Each r As DataRow In ds.Tables("Perioder").Select("AfdCode = '" & Afsnit.Replace("'", "''") & "'")
+                Records.Add(New Data With {.startDate = Helper.ConvertDatToRuleEngineDat(r("StartDate")), .endDate = Helper.ConvertDatToRuleEngineDat(r("EndDate")), .employmentFraction = r("Ansat_decimal").ToString, .calculationRule = r("Beregningsregel").ToString, .salaryType = r("M_T_Lonnet").ToString})
+            Next
+            Employee(ParameterGrouddata.TopInst, Inst, Afsnit, Tjnr, Records)
+        Next
+        connect_db.SQL_command("UPDATE Bruger_Planer_Data_SD_Production SET sendToRuleEngine = 'True' WHERE InstCode = @Inst AND Tjnr = @Tjnr", "SendToRuleEngine", {New SqlParameter("@Inst", Inst), New SqlParameter("@Tjnr", Tjnr)}, True, "")
+    End Sub
+
+    ''' <summary>
+    ''' Lists the plans of licence Licensnogle in DataGridView2, read under that key (Lnogle) and
+    ''' connection (Conn2) as Datagridview3_Fill reads them.
+    ''' </summary>
+    Private Sub UdfyldDGV2(Licensnogle As String)
+        Lnogle = Licensnogle
+        Dim ds As New DataSet
+        Using da As New SqlDataAdapter("Select id, Navn from [Plan] where Lnogle = @Lnogle order by id", If(String.IsNullOrEmpty(Conn2), DatoHelper.conn(0), Conn2))
+            da.SelectCommand.Parameters.AddWithValue("@Lnogle", "" & Licensnogle)
+            da.Fill(ds, "Plans")
+        End Using
+        DataGridView2.DataSource = ds.Tables("Plans")
+    End Sub
+
+    ''' <summary>
+    ''' Whether the logged-on user may create plans: an administrator (SuperUser "admin"). It is
+    ''' worked out once per window.
+    ''' </summary>
+    Private Function HasCreatePlansPermission() As Boolean
+        If Not _createPlansChecked Then
+            _canCreatePlans = Logon_user IsNot Nothing AndAlso InStr(Logon_user.SuperUser.ToLower, "admin") > 0
+            _createPlansChecked = True
+        End If
+        Return _canCreatePlans
+    End Function
+
+    ''' <summary>
+    ''' Whether the licence has functions with a template (Ugeplanadmin.Skabelon) to build from.
+    ''' </summary>
+    Private Function HasTemplatePlans() As Boolean
+        Dim ds As DataSet = connect_db.SQL_con("SELECT TOP 1 Id1 FROM Ugeplanadmin WHERE Lnogle = @Lnogle AND Skabelon <> ''", "Skabelon", "HasTemplatePlans", {New SqlParameter("@Lnogle", "" & Lnogle)})
+        Return ds.Tables("Skabelon").Rows.Count > 0
+    End Function
+
+    ''' <summary>
+    ''' The organisation tree (table Org) in TreeView2: each row is a path of codes Kode2 to Kode8.
+    ''' Empty levels are closed up first (MoveTree), then each code becomes a node under the one
+    ''' before it, shown with its description (Kode2's is Beskriv1).
+    ''' </summary>
+    Private Sub LoadOrgFromDB()
+        Dim dsOrg As DataSet = connect_db.SQL_con("SELECT * FROM Org", "Org", "LoadOrgFromDB")
+        TreeView2.Nodes.Clear()
+        For r As Integer = 0 To dsOrg.Tables("Org").Rows.Count - 1
+            For n As Integer = 1 To 6
+                For k As Integer = 2 To 7
+                    MoveTree(dsOrg, r, "Kode" & k)
+                Next
+            Next
+            Dim Noder As TreeNodeCollection = TreeView2.Nodes
+            For k As Integer = 2 To 8
+                Dim Kode As String = dsOrg.Tables("Org").Rows(r)("Kode" & k).ToString.Trim
+                If Kode = "" Then Exit For
+                If Not Noder.ContainsKey(Kode) Then Noder.Add(Kode, Kode & " " & dsOrg.Tables("Org").Rows(r)("Beskriv" & If(k = 2, 1, k)).ToString)
+                Noder = Noder(Kode).Nodes
+            Next
+        Next
+    End Sub
 End Class

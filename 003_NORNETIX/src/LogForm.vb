@@ -13,6 +13,10 @@ Public Class LogForm
     Public Shared Plannr As String = ""
     Public Shared OnskePlanActive As Boolean = False
     Protected Aplan As String, Nr As String, Tabel As String
+    ''' <summary>
+    ''' When set, only changes made from this time on are shown.
+    ''' </summary>
+    Protected Siden As Date = Date.MinValue
     Protected ReadOnly Fra As New DateTimePicker With {.Left = 10, .Top = 10, .Width = 120, .Format = DateTimePickerFormat.Short, .Value = Today.AddDays(-28)}
     Protected ReadOnly Til As New DateTimePicker With {.Left = 140, .Top = 10, .Width = 120, .Format = DateTimePickerFormat.Short, .Value = Today.AddDays(28)}
     Private WithEvents Vis As New Button With {.Left = 270, .Top = 8, .Text = "Vis"}
@@ -34,7 +38,7 @@ Public Class LogForm
         Vis.PerformClick()
     End Sub
 
-    Private Sub Vis_Click(sender As Object, e As EventArgs) Handles Vis.Click
+    Protected Sub Vis_Click(sender As Object, e As EventArgs) Handles Vis.Click
         Grid.Rows.Clear()
         Dim p() As SqlParameter = {New SqlParameter("@Aplan", CInt(Aplan)), New SqlParameter("@Lnogle", Lokalnogle), New SqlParameter("@Fra", CInt(datotodate(Fra.Value))), New SqlParameter("@Til", CInt(datotodate(Til.Value)))}
         Dim Funk As DataTable = connect_db.SQL_con("SELECT Nr, Navn FROM Ugeplanadmin WHERE Aplan = @Aplan AND Lnogle = @Lnogle", "Funk", "LogForm", p).Tables("Funk")
@@ -42,7 +46,8 @@ Public Class LogForm
         For Each d As DataRow In Dage.Rows
             For Each Linje As String In d("Log_Function").ToString.Trim(Chr(255)).Split(Chr(255))
                 Dim f() As String = Linje.Split(Chr(254))
-                If f.Length < 5 OrElse (Nr <> "" AndAlso f(4) <> Nr) Then Continue For
+                Dim Tid As Date
+                If f.Length < 5 OrElse (Nr <> "" AndAlso f(4) <> Nr) OrElse Siden > Date.MinValue AndAlso (Not Date.TryParse(f(1), Tid) OrElse Tid < Siden) Then Continue For
                 Dim Navn() As DataRow = Funk.Select("Nr = '" & f(4).Replace("'", "") & "'")
                 Grid.Rows.Add(Datatodato(d("Dato")), f(1), If(Navn.Length > 0, Navn(0)("Navn").ToString, f(4)), Id1toID(f(0)) & If(f.Length > 5 AndAlso f(5).Trim <> "", " (" & f(5).Trim & ")", ""), f(2), Id1toNavn(f(3)))
             Next

@@ -36,6 +36,26 @@ Public Class OverForeNorm
     End Sub
 
     ''' <summary>
+    ''' Fills Overfoert (row, column of the overview DGV: employee in the row header's Tag, date in
+    ''' the column's Tag) with the hours carried over to that day. Fra is not needed.
+    ''' </summary>
+    Public Shared Sub UdfyldNormOverførsel(DGV As DataGridView, ByRef Overfoert(,) As String, Plannr As Object, Fra As Integer)
+        ReDim Overfoert(DGV.Rows.Count, DGV.Columns.Count)
+        Dim Datoer = Enumerable.Range(0, DGV.Columns.Count).Where(Function(c) IsNumeric(DGV.Columns(c).Tag)).ToList
+        If Datoer.Count = 0 Then Return
+        Dim t As DataTable = connect_db.SQL_con("SELECT Dato, OverfortNormSaldo FROM Ugeplan WHERE Aplan = @Aplan AND Lnogle = @Lnogle AND Dato >= @Fra AND Dato <= @Til AND OverfortNormSaldo <> ''", "Plan", "UdfyldNormOverførsel",
+            {New SqlParameter("@Aplan", CInt(Plannr)), New SqlParameter("@Lnogle", Lokalnogle), New SqlParameter("@Fra", Datoer.Min(Function(c) CInt(DGV.Columns(c).Tag))), New SqlParameter("@Til", Datoer.Max(Function(c) CInt(DGV.Columns(c).Tag)))}).Tables("Plan")
+        For Each d As DataRow In t.Rows
+            For Each c In Datoer.Where(Function(k) CInt(DGV.Columns(k).Tag) = CInt(d("Dato")))
+                For r As Integer = 0 To DGV.Rows.Count - 1
+                    Dim m = System.Text.RegularExpressions.Regex.Match(";" & d("OverfortNormSaldo").ToString, ";\[" & CStr(DGV.Rows(r).HeaderCell.Tag) & "\]:(-?\d+)")
+                    If IsNumeric(DGV.Rows(r).HeaderCell.Tag) AndAlso m.Success Then Overfoert(r, c) = FormatNumber(CLng(m.Groups(1).Value) / 1000, 2)
+                Next
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
     ''' "[Id1]:value;" text Saldi with Id1's value set to Vaerdi.
     ''' </summary>
     Public Shared Function SaetSaldo(Saldi As String, Id1 As Integer, Vaerdi As Long) As String

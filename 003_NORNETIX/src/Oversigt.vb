@@ -48,6 +48,14 @@ Public Class Oversigt
         Me.Show()
     End Sub
 
+    ''' <summary>
+    ''' The day's plans are read room by room by Oversigt_Load; the people named in them are looked
+    ''' up in the ground data (navne), which is loaded here when the big screen starts before it.
+    ''' </summary>
+    Private Sub hente_dagens_planer(Dato As Integer)
+        If maxnavne = 0 Then ParameterGrouddata.loadGrundData()
+    End Sub
+
     Public Sub Oversigt_Load() Handles MyBase.Load
 
         Try

@@ -10,7 +10,7 @@ Imports System.Data.SqlClient
 ''' kept in the cell's Tag, which the grids paint; the cell's value is the number the planner
 ''' wants, stored per row in PlanOversigtCountDiff as "yyyymmdd:value;" pairs.
 ''' </summary>
-Module Plan_Count_People
+Public Module Plan_Count_People
     ''' <summary>
     ''' The department's groups (Id1, Medlemmer), read once; Nothing reads them again.
     ''' </summary>

@@ -3,7 +3,7 @@
 ''' Plan_Wish_Planner.TheDaysText) holds entries "^function Chr(255) text"; an entry whose text
 ''' has Chr(254) is an employee's text ("id Chr(254) text") and is left alone here.
 ''' </summary>
-Module Plan_Wish_FreeText
+Public Module Plan_Wish_FreeText
     Public Function GetSingleText(Col As Integer, Row As Integer) As String
         Return CStr(Plan_Wish_Module.GetTextForFunktion(Plan_Wish_Planner.TheDaysText(Col), Plan_Wish_Planner.FunktionValue(Row, 0), 0))
     End Function

@@ -354,7 +354,7 @@ Partial Public Class Plan_Wish_Planner
             For a = 0 To DataGridView1.ColumnCount - 1
                 ' The dashes on both sides keep column 1 from matching inside 11.
                 If InStr("-" & colstring & "-", "-" & a & "-") > 0 Then
-                    Plan_Count_People.CountPeople("Onskeplan", a)
+                    Plan_Count_People.CountPeople("Onskeplan", a, -1, False)
                 End If
             Next
             ' "Updated" is returned only when a single requested day was reloaded. Otherwise the

@@ -393,8 +393,9 @@ Partial Public Class Plan_new
     End Sub
 
     Private Sub Ugetilbage_click(sender As Object, e As EventArgs) Handles PictureBox1.Click
-
-
+        ' One week back; TimerChangeWeek loads it, so several clicks load once.
+        MonthCalendar1.SetDate(MonthCalendar1.SelectionStart.AddDays(-7))
+        TimerChangeWeek.Stop() : TimerChangeWeek.Start()
     End Sub
     Private Sub PictureBox7_Click(sender As Object, e As MouseEventArgs) Handles Skraldespand.MouseUp, CheckBox1.MouseEnter, TypeListBox1.MouseEnter, PictureBox7.MouseClick, PictureBox7.Click
     End Sub

@@ -538,8 +538,8 @@ Partial Public Class Plan_new
     End Sub
 
     Private Sub Ugefrem_Click(sender As Object, e As MouseEventArgs) Handles PictureBox2.MouseClick
-
-
+        MonthCalendar1.SetDate(MonthCalendar1.SelectionStart.AddDays(7))
+        TimerChangeWeek.Stop() : TimerChangeWeek.Start()
     End Sub
 
     Private Sub LeaveArrow(sender As Object, e As EventArgs) Handles PictureBox1.MouseLeave, PictureBox2.MouseLeave
@@ -917,5 +917,454 @@ Partial Public Class Plan_new
                 Exit Sub
             End If
         Next
+    End Sub
+
+#Region "Drag and drop of people, editing of day cells"
+    ' The cell a person is dragged from inside the plan.
+    Private DragFraRow As Integer = -1, DragFraCol As Integer = -1
+
+    ''' <summary>
+    ''' The initials under point p of a rest label ("Mandag (n) AB,CD,..."), found by laying the
+    ''' text out in a text box of the label's size and font.
+    ''' </summary>
+    Private Function IniUnderMus(lbl As Label, p As Point) As String
+        Using tb As New TextBox With {.Multiline = True, .WordWrap = True, .BorderStyle = BorderStyle.None, .Font = lbl.Font, .Size = lbl.ClientSize, .Text = lbl.Text}
+            tb.CreateControl()
+            Dim i As Integer = tb.GetCharIndexFromPosition(p)
+            Dim Skille() As Char = {","c, " "c, ControlChars.Cr, ControlChars.Lf, "("c, ")"c}
+            If i < 0 OrElse i >= lbl.Text.Length OrElse Skille.Contains(lbl.Text(i)) Then Return ""
+            Dim s As Integer = lbl.Text.LastIndexOfAny(Skille, i) + 1
+            Dim t As Integer = lbl.Text.IndexOfAny(Skille, i)
+            If t = -1 Then t = lbl.Text.Length
+            Return lbl.Text.Substring(s, t - s).Trim
+        End Using
+    End Function
+
+    ''' <summary>The Id1 of the plan's employee with initials Ini, 0 when none.</summary>
+    Private Function IniTilId1(Ini As String) As Integer
+        If Ini = "" OrElse dsbrugernavn Is Nothing Then Return 0
+        Dim r() As DataRow = dsbrugernavn.Tables("Bruger").Select("id = '" & Ini.Replace("'", "''") & "'")
+        Return If(r.Length = 0, 0, CInt(r(0)("Id1")))
+    End Function
+
+    ''' <summary>
+    ''' Shows the dragged initials (ID) at the mouse and the insert line of the cell under it.
+    ''' </summary>
+    Private Sub VisDrag()
+        Dim pos As Point = PointToClient(MousePosition)
+        ID.Text = Ini_over
+        ID.Left = pos.X + 8
+        ID.Top = pos.Y + 8
+        ID.Visible = True
+        ID.BringToFront()
+        Dim h As DataGridView.HitTestInfo = DataGridView1.HitTest(pos.X - DataGridView1.Left, pos.Y - DataGridView1.Top)
+        If h.RowIndex < 0 OrElse h.ColumnIndex < 1 OrElse h.ColumnIndex Mod 2 = 0 Then
+            Indsat_Streg.Visible = False
+            Exit Sub
+        End If
+        TextMouseOver.Font = DataGridView1.Font
+        TextMouseOver.Width = DataGridView1.Columns(h.ColumnIndex).Width
+        TextMouseOver.Text = If(DataGridView1.Rows(h.RowIndex).Cells(h.ColumnIndex).Value, "").ToString
+        Indsat_streg_i_datagridview1(pos.X, pos.Y, h.ColumnIndex)
+        Indsat_Streg.BringToFront()
+    End Sub
+
+    ''' <summary>
+    ''' Pressing on a name in a rest label and moving starts dragging that person; the drop is
+    ''' Ugedagrest_Mousedown (MouseUp).
+    ''' </summary>
+    Private Sub Ugedagrest_MouseMove(sender As Object, e As MouseEventArgs) Handles Mandagrest.MouseMove, Tirsdagrest.MouseMove, Onsdagrest.MouseMove, Torsdagrest.MouseMove, Fredagrest.MouseMove, Lordagrest.MouseMove, Sondagrest.MouseMove
+        If e.Button <> MouseButtons.Left Then Exit Sub
+        If Not Drag_and_drop Then
+            Dim Ini As String = IniUnderMus(CType(sender, Label), e.Location)
+            Dim Id1 As Integer = IniTilId1(Ini)
+            If Id1 = 0 Then Exit Sub
+            Ini_over = Ini
+            Id1_Over = Id1
+            Tekst_Efter_Ini = ""
+            Indsat_Ini_efter_CharIndex = -1
+            Drag_and_drop = True
+            Me.Cursor = Cursors.Hand
+        End If
+        VisDrag()
+    End Sub
+
+    ''' <summary>A click on a name in a rest label shows the person's unused time of the day.</summary>
+    Private Sub Ugedagrest_MouseClick(sender As Object, e As MouseEventArgs) Handles Mandagrest.MouseClick, Tirsdagrest.MouseClick, Onsdagrest.MouseClick, Torsdagrest.MouseClick, Fredagrest.MouseClick, Lordagrest.MouseClick, Sondagrest.MouseClick
+        Dim lbl As Label = CType(sender, Label)
+        Dim Dag As Integer = Array.IndexOf({Mandagrest, Tirsdagrest, Onsdagrest, Torsdagrest, Fredagrest, Lordagrest, Sondagrest}, lbl)
+        Dim Ini As String = IniUnderMus(lbl, e.Location), Id1 As Integer = IniTilId1(Ini)
+        If Id1 = 0 OrElse Dag < 0 Then Exit Sub
+        For Each l As String In If(Id1_med_resttimer_text(Dag), "").Split(Chr(254))
+            Dim f() As String = l.Split(Chr(255))
+            If f.Length > 1 AndAlso f(0) = "[" & Id1 & "]" Then ToolTip1.Show(Ini & ": " & f(1), lbl, e.X + 10, e.Y + 10, 5000) : Exit Sub
+        Next
+        ToolTip1.Show(Ini, lbl, e.X + 10, e.Y + 10, 3000)
+    End Sub
+
+    ''' <summary>Pressing on a person in a day cell may start a drag to another function.</summary>
+    Private Sub DataGridView1_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView1.CellMouseDown
+        Data_mousedown = e.Button = MouseButtons.Left AndAlso e.RowIndex >= 0 AndAlso e.ColumnIndex > 0 AndAlso e.ColumnIndex Mod 2 = 1 AndAlso Id1_Over > 0
+        If Not Data_mousedown Then Exit Sub
+        DragFraRow = e.RowIndex : DragFraCol = e.ColumnIndex
+        Start_move_mouse_x = MousePosition.X : Start_move_mouse_y = MousePosition.Y
+        Ini_over = DatoHelper.Id1toID(Id1_Over, "")
+    End Sub
+
+    Private Sub DataGridView1_MouseMove(sender As Object, e As MouseEventArgs) Handles DataGridView1.MouseMove
+        If Not Data_mousedown OrElse e.Button <> MouseButtons.Left Then Exit Sub
+        If Not Drag_and_drop AndAlso Math.Abs(MousePosition.X - Start_move_mouse_x) + Math.Abs(MousePosition.Y - Start_move_mouse_y) < 8 Then Exit Sub
+        Drag_and_drop = True
+        Me.Cursor = Cursors.Hand
+        VisDrag()
+    End Sub
+
+    ''' <summary>
+    ''' Dropping a dragged person on another function the same day moves him there (IndsatI).
+    ''' </summary>
+    Private Sub DataGridView1_CellMouseUp(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView1.CellMouseUp
+        If Not (Data_mousedown AndAlso Drag_and_drop) Then Exit Sub
+        Dim pos As Point = PointToClient(MousePosition)
+        Dim h As DataGridView.HitTestInfo = DataGridView1.HitTest(pos.X - DataGridView1.Left, pos.Y - DataGridView1.Top)
+        Dim Id1 As Integer = IniTilId1(Ini_over)
+        Dim Fra As Integer = DragFraRow, Col As Integer = DragFraCol
+        Data_mousedown = False
+        drag_clear()
+        Indsat_Streg.Visible = False
+        If Id1 = 0 OrElse h.RowIndex < 0 OrElse h.RowIndex = Fra OrElse h.ColumnIndex <> Col Then Exit Sub
+        If DGV1ST(h.RowIndex).AndreListe = "-1" OrElse InStr(If(DataGridView1.Rows(h.RowIndex).Cells(Col + 1).Value, "").ToString, "[" & Id1 & "]") > 0 Then Exit Sub
+        IndsatI(New Label With {.Tag = Col & Chr(255) & h.RowIndex & Chr(255) & Id1 & Chr(255) & Fra}, EventArgs.Empty)
+        Tjek_DGV_med_traad(-1, -1)
+    End Sub
+
+    Private Sub DataGridView1_MouseUp(sender As Object, e As MouseEventArgs) Handles DataGridView1.MouseUp
+        If Data_mousedown AndAlso Drag_and_drop Then drag_clear() : Indsat_Streg.Visible = False
+        Data_mousedown = False
+    End Sub
+
+    Private Sub DataGridView1_CellMouseLeave(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellMouseLeave
+        If Not Drag_and_drop Then Id1_Over = 0
+    End Sub
+
+    ''' <summary>
+    ''' Typing in a day cell: not in the data columns nor in rows shown from another plan; the cell's
+    ''' people before the edit are kept for CellEndEdit.
+    ''' </summary>
+    Private Sub DataGridView1_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles DataGridView1.CellBeginEdit
+        If e.ColumnIndex < 1 OrElse e.ColumnIndex Mod 2 = 0 OrElse DGV1ST(e.RowIndex).AndreListe = "-1" Then
+            e.Cancel = True
+            Exit Sub
+        End If
+        Cell_before_change = bruger2nr(If(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex).Value, "").ToString, e.ColumnIndex)
+        Cell_before_change_NR = DGV1ST(e.RowIndex).Nr
+    End Sub
+
+    ''' <summary>
+    ''' After typing, people new in the cell get their codes of the day set (MTTKoder_indsat,
+    ''' through Er_der_tilføjelser_i_cellen), as a drop from a rest label does.
+    ''' </summary>
+    Private Sub DataGridView1_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellEndEdit
+        If e.ColumnIndex < 1 OrElse e.ColumnIndex Mod 2 = 0 OrElse Cell_before_change = "-" Then Exit Sub
+        Cell_after_change = bruger2nr(If(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex).Value, "").ToString, e.ColumnIndex)
+        Dim r As Rectangle = DataGridView1.GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, False)
+        Dim Dag As Integer = (e.ColumnIndex - 1) \ 2
+        Plan_funk.Er_der_tilføjelser_i_cellen(Cell_before_change, Cell_after_change, DGV1ST(e.RowIndex).Nr, plannr, datotodate(Datestart.Value.AddDays(Dag)), e.RowIndex, e.ColumnIndex, r.Left + DataGridView1.Left, r.Bottom + DataGridView1.Top)
+        Cell_before_change = "-"
+        Cell_after_change = ""
+        Cell_before_change_NR = ""
+    End Sub
+
+    ''' <summary>Double click on a person in a day cell: his codes of the day (MTTKoder_indsat).</summary>
+    Private Sub DataGridView1_CellMouseDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView1.CellMouseDoubleClick
+        If e.RowIndex < 0 OrElse e.ColumnIndex < 1 OrElse e.ColumnIndex Mod 2 = 0 OrElse Id1_Over < 1 Then Exit Sub
+        Dim r As Rectangle = DataGridView1.GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, False)
+        MTTKoder_indsat.X = r.Left + DataGridView1.Left
+        MTTKoder_indsat.Y = r.Bottom + DataGridView1.Top
+        MTTKoder_indsat.Col_der_rettes = e.ColumnIndex
+        MTTKoder_indsat.Row_der_rettes = e.RowIndex
+        MTTKoder_indsat.Id1 = Id1_Over.ToString
+        Using f As New MTTKoder_indsat
+            If f.ShowDialog(Me) = DialogResult.OK Then DataGridView1.Refresh()
+        End Using
+    End Sub
+
+    Private Sub DataGridView1_Scroll(sender As Object, e As ScrollEventArgs) Handles DataGridView1.Scroll
+        ' The insert line is placed by cell position; the grid is repainted once scrolling stops.
+        Indsat_Streg.Visible = False
+        TimerScroll.Stop()
+        TimerScroll.Start()
+    End Sub
+
+    Private Sub TimerScroll_Tick(sender As Object, e As EventArgs) Handles TimerScroll.Tick
+        TimerScroll.Enabled = False
+        DataGridView1.Refresh()
+    End Sub
+#End Region
+
+#Region "Week, holidays, side panels"
+    ''' <summary>Started by the week arrows so several clicks load once.</summary>
+    Private Sub TimerChangeWeek_Tick(sender As Object, e As EventArgs) Handles TimerChangeWeek.Tick
+        TimerChangeWeek.Enabled = False
+        VisUge(MonthCalendar1.SelectionStart)
+    End Sub
+
+    ''' <summary>
+    ''' The holidays of the shown week (ParameterMttKoder_Helligdage): per day the name with a
+    ''' line break, and "Hel" for a whole holiday.
+    ''' </summary>
+    Private Sub BGWorkerHelligdage_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BGWorkerHelligdage.DoWork
+        Dim Mandag As Date = datetodato(Ugedato, "")
+        For d As Integer = 0 To 6
+            Dim Dato As String = datotodate(Mandag.AddDays(d))
+            Helligdage(d, 0) = "" : Helligdage(d, 1) = ""
+            For h As Integer = 0 To ParameterMttKoder_Helligdage.Helligdagemax
+                If InStr("," & ParameterMttKoder_Helligdage.Helligdage(h, 1) & ",", "," & Dato & ",") > 0 Then
+                    Helligdage(d, 0) = ParameterMttKoder_Helligdage.Helligdage(h, 0) & vbCrLf
+                    Helligdage(d, 1) = ParameterMttKoder_Helligdage.Helligdage(h, 2)
+                    Exit For
+                End If
+            Next
+        Next
+    End Sub
+
+    Private Sub CheckBoxFremmodte_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxFremmodte.CheckedChanged
+        TimerCheckIn.Enabled = CheckBoxFremmodte.Checked
+        DataGridView1.Refresh()
+    End Sub
+
+    ''' <summary>The function-type panel slides out from the left edge and back.</summary>
+    Private Sub TypePanel_MouseClick(sender As Object, e As MouseEventArgs) Handles TypePanel.MouseClick
+        If TypePanel.Left < 0 Then
+            TypePanel.Left = 0 : TypePanel.Height = 300 : TypePanel.BringToFront()
+        Else
+            TypePanel.Left = -TypePanel.Width + 13 : TypePanel.Height = 100
+        End If
+        TypeListBox1.Height = TypePanel.Height - TypeListBox1.Top - 5
+    End Sub
+
+    ''' <summary>"Vis alle" shows every function; unticked the chosen types filter again.</summary>
+    Private Sub CheckBox1_MouseUp(sender As Object, e As MouseEventArgs) Handles CheckBox1.MouseUp
+        If CheckBox1.Checked Then
+            HideFunctionDatagridview1 = False
+            Hide_Function()
+        Else
+            TypeListBox1_SelectedIndexChanged()
+        End If
+    End Sub
+
+    ''' <summary>The count panel slides out from the left edge and back.</summary>
+    Private Sub OptaelLabel_Click(sender As Object, e As EventArgs) Handles OptaelLabel.Click
+        If PanelAntalIFunktion.Left < 0 Then
+            PanelAntalIFunktion.Left = 0 : PanelAntalIFunktion.Height = 574 : PanelAntalIFunktion.BringToFront()
+        Else
+            PanelAntalIFunktion.Left = -PanelAntalIFunktion.Width + 13 : PanelAntalIFunktion.Height = 100
+        End If
+    End Sub
+
+    Private Sub PanelAntalIFunktion_Click(sender As Object, e As EventArgs) Handles PanelAntalIFunktion.Click, PanelAntalIFunktion.MouseClick
+        If PanelAntalIFunktion.Left < 0 Then OptaelLabel_Click(sender, e)
+    End Sub
+
+    ''' <summary>The count panel's title bar (Panel22) moves the panel.</summary>
+    Private Sub Panel22_MouseDown(sender As Object, e As MouseEventArgs) Handles Panel22.MouseDown
+        _mousedown = e.Button = MouseButtons.Left
+        _mousepos = e.Location
+    End Sub
+
+    Private Sub Panel22_MouseMove(sender As Object, e As MouseEventArgs) Handles Panel22.MouseMove
+        If Not _mousedown Then Exit Sub
+        PanelAntalIFunktion.Left += e.X - _mousepos.X
+        PanelAntalIFunktion.Top += e.Y - _mousepos.Y
+    End Sub
+
+    Private Sub Panel22_MouseUp(sender As Object, e As MouseEventArgs) Handles Panel22.MouseUp
+        _mousedown = False
+    End Sub
+
+    ''' <summary>Saved count settings (Plan_AntalGangeIFunktion): show, save, delete, standard, choose.</summary>
+    Private Sub GetSaveWindowCount_Click(sender As Object, e As EventArgs) Handles GetSaveWindowCount.Click
+        Plan_AntalGangeIFunktion.GetSettings()
+        PanelGetSave.Visible = True
+        PanelGetSave.BringToFront()
+    End Sub
+
+    Private Sub ClosePanel_Click(sender As Object, e As EventArgs) Handles ClosePanel.Click
+        PanelGetSave.Visible = False
+    End Sub
+
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        Plan_AntalGangeIFunktion.SaveSettings()
+    End Sub
+
+    Private Sub SletSettings_Click(sender As Object, e As EventArgs) Handles SletSettings.Click
+        Plan_AntalGangeIFunktion.SletSettings()
+    End Sub
+
+    Private Sub Standard_Click(sender As Object, e As EventArgs) Handles Standard.Click
+        Plan_AntalGangeIFunktion.SetStd()
+    End Sub
+
+    Private Sub LaesSavedListView_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles LaesSavedListView.MouseDoubleClick
+        Plan_AntalGangeIFunktion.ValgSettings()
+        PanelGetSave.Visible = False
+    End Sub
+
+    ''' <summary>Count per function (the ticked functions) or per person (the chosen person).</summary>
+    Private Sub Funktion_CheckedChanged(sender As Object, e As EventArgs) Handles Funktion.CheckedChanged, Person.CheckedChanged
+        If Not CType(sender, RadioButton).Checked Then Exit Sub
+        Plan_AntalGangeIFunktion.Type = If(Person.Checked, "Person", "Fuktion")
+        Plan_AntalGangeIFunktion.UdfyldPersonFunktion(Plan_AntalGangeIFunktion.Type)
+        ComboboxPersonFunktion.Visible = Person.Checked
+        CheckedListBox1.Visible = Funktion.Checked
+        Update_AntalFunktionPerson_traad()
+    End Sub
+
+    ''' <summary>Any change of the count's choices keeps the values for saving and marks the count for update.</summary>
+    Private Sub OptaelValg_Changed(sender As Object, e As EventArgs) Handles CheckBoxFolgUgeIAntalFunktion.MouseClick, CheckBoxGrupperOptael.CheckedChanged, ComboBoxGrupperOptael.SelectedIndexChanged, CheckBoxVisKompIAntalIFunktion.CheckedChanged, ComboboxPersonFunktion.SelectedIndexChanged, CheckedListBox1.MouseClick, DateTimePickerTaelFunktionStart.CloseUp, DateTimePickerTaelFunktionStart.ValueChanged, DateTimePickerTaelFunktionSlut.CloseUp, DateTimePickerTaelFunktionSlut.ValueChanged, NumericUpDownVisAntal.ValueChanged, OptaelMedregUgedage.SelectedIndexChanged, TaelTimerFra.Leave, TaelTimerTil.Leave
+        If IsNumeric(ComboboxPersonFunktion.SelectedValue) Then Plan_AntalGangeIFunktion.ComboboxPersonFunktionSelectedValue = CInt(ComboboxPersonFunktion.SelectedValue)
+        Plan_AntalGangeIFunktion.ComboboxGrupperSelectedtext = If(CheckBoxGrupperOptael.Checked, ComboBoxGrupperOptael.Text, "")
+        Plan_AntalGangeIFunktion.OptaelMedregUgedageSelectedValue = OptaelMedregUgedage.Text
+        Plan_AntalGangeIFunktion.OptaelTimerFra = TaelTimerFra.Text
+        Plan_AntalGangeIFunktion.OptaelTimerTil = TaelTimerTil.Text
+        If CheckBoxFolgUgeIAntalFunktion.Checked Then
+            IforholdStartUge = (DateTimePickerTaelFunktionStart.Value.Date - Datestart.Value.Date).Days
+            IforholdSlutUge = (DateTimePickerTaelFunktionSlut.Value.Date - Dateslut.Value.Date).Days
+        End If
+        Update_AntalFunktionPerson_traad()
+    End Sub
+
+    Private Sub TaelTimer_KeyDown(sender As Object, e As KeyEventArgs) Handles TaelTimerFra.KeyDown, TaelTimerTil.KeyDown
+        If e.KeyCode = Keys.Enter Then OptaelValg_Changed(sender, e)
+    End Sub
+
+    ''' <summary>The planner's view of the employees' requests.</summary>
+    Private Sub ForespoergselLabel_Click(sender As Object, e As EventArgs) Handles ForespoergselLabel.Click, ForespoergselPanel.Click, ForespoergselPanel.MouseClick
+        TimerForespoergelBlink.Enabled = False
+        ForespoergselPanel.BackColor = Color.Gainsboro
+        Plan_Forespoerg_planlaegger.PlanId = CInt(plannr)
+        Plan_Forespoerg_planlaegger.Load_Forespoergelser("", "")
+        Plan_Forespoerg_planlaegger.Show()
+        Plan_Forespoerg_planlaegger.BringToFront()
+    End Sub
+
+    ''' <summary>Requests not yet done make the request strip blink.</summary>
+    Private Sub Timer_updateForespoergselDGV_Tick(sender As Object, e As EventArgs) Handles Timer_updateForespoergselDGV.Tick
+        Dim ds As DataSet = SQL_conV2("SELECT COUNT(*) AS Antal FROM Ugeplan_Forspoergsel where Aplan = @Aplan and Lnogle = @Lnogle and ISNULL(Set_Udfoert, '') NOT LIKE '%U%'", "Antal", "Plan_new Timer_updateForespoergselDGV",
+            {New SqlClient.SqlParameter("@Aplan", plannr), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle)}, False, False)
+        Dim Antal As Integer = If(ds Is Nothing OrElse ds.Tables("Antal").Rows.Count = 0, 0, CInt(ds.Tables("Antal").Rows(0)("Antal")))
+        TimerForespoergelBlink.Enabled = Antal > 0
+        If Antal = 0 Then ForespoergselPanel.BackColor = Color.Gainsboro
+        ToolTip1.SetToolTip(ForespoergselLabel, Antal & " forespørgsler ikke udført")
+    End Sub
+
+    Private Sub TimerForespoergelBlink_Tick(sender As Object, e As EventArgs) Handles TimerForespoergelBlink.Tick
+        ForespoergselPanel.BackColor = If(ForespoergselPanel.BackColor = Color.Orange, Color.Gainsboro, Color.Orange)
+    End Sub
+#End Region
+
+#Region "Conflicts, search, file drop, menus"
+    ''' <summary>Ticking a conflict in Fejl22 accepts it for its day (AcceptereKonflikt).</summary>
+    Private Sub Fejl22_ItemCheck(sender As Object, e As ItemCheckEventArgs) Handles Fejl22.ItemCheck
+        If e.NewValue <> CheckState.Checked Then Exit Sub
+        Dim Fejl As String = Fejl22.Items(e.Index).ToString
+        For d As Integer = 0 To 6
+            If Fejl.StartsWith(DatoHelper.Dagiugen(Datestart.Value.AddDays(d).DayOfWeek, True) & ":") Then
+                Dim Tag As String = plannr & Chr(23) & datotodate(Datestart.Value.AddDays(d)) & Chr(23) & Fejl & Chr(23) & Logon_user.Id1
+                BeginInvoke(Sub() AcceptereKonflikt(New Label With {.Tag = Tag}, EventArgs.Empty))
+                Exit For
+            End If
+        Next
+    End Sub
+
+    Private Sub Fejl22_MouseMove(sender As Object, e As MouseEventArgs) Handles Fejl22.MouseMove
+        Dim i As Integer = Fejl22.IndexFromPoint(e.Location)
+        Dim Tekst As String = If(i < 0, "", Fejl22.Items(i).ToString)
+        If ToolTip1.GetToolTip(Fejl22) <> Tekst Then ToolTip1.SetToolTip(Fejl22, Tekst)
+    End Sub
+
+    ''' <summary>A click on a person not placed marks his initials in the plan (Sog).</summary>
+    Private Sub Hvem_er_ikke_indsat_box_new_Click(sender As Object, e As EventArgs) Handles Hvem_er_ikke_indsat_box_new.Click, Hvem_er_ikke_indsat_box_new.MouseClick
+        If Hvem_er_ikke_indsat_box_new.CurrentCell Is Nothing Then Exit Sub
+        Sog.Text = If(Hvem_er_ikke_indsat_box_new.CurrentCell.Value, "").ToString.Split(" "c)(0).Trim
+    End Sub
+
+    ''' <summary>Enter shows the first marked cell; Escape clears the search.</summary>
+    Private Sub Sog_KeyUp(sender As Object, e As KeyEventArgs) Handles Sog.KeyUp
+        If e.KeyCode = Keys.Escape Then Sog.Text = ""
+        If e.KeyCode <> Keys.Enter OrElse Sog.Text.Trim = "" Then Exit Sub
+        For Each r As DataGridViewRow In DataGridView1.Rows
+            For c As Integer = 1 To Math.Min(13, DataGridView1.Columns.Count - 1) Step 2
+                If r.Visible AndAlso If(r.Cells(c).Value, "").ToString.ToUpper.Contains(Sog.Text.Trim.ToUpper) Then
+                    DataGridView1.CurrentCell = r.Cells(c)
+                    Exit Sub
+                End If
+            Next
+        Next
+    End Sub
+
+    ''' <summary>A PDF plan dropped on the field is read into the plan (uploadfileplan).</summary>
+    Private Sub Dragdroptext_DragEnter(sender As Object, e As DragEventArgs) Handles Dragdroptext.DragEnter
+        e.Effect = If(e.Data.GetDataPresent(DataFormats.FileDrop), DragDropEffects.Copy, DragDropEffects.None)
+    End Sub
+
+    Private Sub Dragdroptext_DragDrop(sender As Object, e As DragEventArgs) Handles Dragdroptext.DragDrop
+        For Each Fil As String In CType(e.Data.GetData(DataFormats.FileDrop), String())
+            Dragdroptext.Text = IO.Path.GetFileName(Fil)
+            uploadfileplan(Fil)
+        Next
+    End Sub
+
+    Private Sub Fordelknap_MouseHover(sender As Object, e As EventArgs) Handles Fordelknap.MouseHover
+        ToolTip1.SetToolTip(Fordelknap, "Fordel personalet på ugens funktioner")
+    End Sub
+
+    Private Sub IDRumToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles IDRumToolStripMenuItem.Click
+        RedigerPersonale(New Label With {.Tag = ""}, EventArgs.Empty)
+    End Sub
+
+    Private Sub RumToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RumToolStripMenuItem.Click
+        Dim f As New FunktionWIZ
+        f.ShowDialog(Me)
+        LoadFunkNamesData()
+        OK.PerformClick()
+    End Sub
+
+    Private Sub LønIndberetningToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LønIndberetningToolStripMenuItem.Click
+        LonV1.Plannr = plannr
+        LonV1.AfdCode = AfdCode
+        Dim f As New LonV1
+        f.Show()
+    End Sub
+
+    Private Sub SeLogForFordelingToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SeLogForFordelingToolStripMenuItem.Click
+        ShowLogForPerson(sender, e)
+    End Sub
+
+    ''' <summary>"Arbejdstidsplan": the PDF plan stored on the plan (Planpdf), as the read-only plans open it.</summary>
+    Private Sub ToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem1.Click
+        Dim ds As DataSet = SQL_conV2("SELECT TOP 1 Planpdf FROM [plan] where Lnogle = @Lnogle and id = @id", "Plan", "Plan_new ToolStripMenuItem1_Click", {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@id", Val(plannr))})
+        If ds.Tables("Plan").Rows.Count = 0 OrElse IsDBNull(ds.Tables("Plan").Rows(0)("Planpdf")) Then
+            MsgBox("Der er ikke uploaded en arbejdstidsplan.")
+            Exit Sub
+        End If
+        Dim Fil As String = DrevC("n") & "\Nornetix\HOStemp\Arbejdstidsplan.pdf"
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(Fil))
+        IO.File.WriteAllBytes(Fil, CType(ds.Tables("Plan").Rows(0)("Planpdf"), Byte()))
+        Process.Start(Fil)
+    End Sub
+#End Region
+
+    Private Sub SeRettelserSidenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SeRettelserSidenToolStripMenuItem.Click
+        Plan_Rettelser_Siden.Show()
+        Plan_Rettelser_Siden.BringToFront()
+        Plan_Rettelser_Siden.Plan_Rettelser_Siden_Load()
+    End Sub
+
+    ''' <summary>The work hours of the current function, as Ctrl+click on its name opens them.</summary>
+    Private Sub ÆndreArbejdstiderToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ÆndreArbejdstiderToolStripMenuItem.Click
+        If DataGridView1.CurrentCell Is Nothing Then Exit Sub
+        Dim form As New Plan_new_ChangeWorkHour
+        form.Tag = DGV1ST(DataGridView1.CurrentCell.RowIndex).Nr
+        form.ShowDialog(Me)
     End Sub
 End Class

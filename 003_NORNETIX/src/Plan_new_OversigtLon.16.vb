@@ -390,6 +390,6 @@ Partial Public Class Plan_new_OversigtLon
 
     Public Shared Helligdage As String(,)
     Public Shared TaelSomAndenDag As String
-    Public Shared contextMenuForColumn1 As Object
+    Public Shared contextMenuForColumn1 As Object = New ContextMenuStrip()
 
 End Class

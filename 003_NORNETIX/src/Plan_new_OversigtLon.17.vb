@@ -416,14 +416,34 @@ Partial Public Class Plan_new_OversigtLon
     End Sub
 
     Private Sub Frem_Click(sender As Object, Optional e As EventArgs = Nothing) Handles PictureBox2.MouseClick
+        ' One week on (one day when a single day is shown); TimerWeekChange loads it.
+        MonthCalendar1.SetDate(MonthCalendar1.SelectionStart.AddDays(If(VisEnDag.Checked, 1, 7)))
+        TimerWeekChange.Stop() : TimerWeekChange.Start()
     End Sub
     Private Sub LeaveArrow(Optional sender As Object = Nothing, Optional e As EventArgs = Nothing) Handles PictureBox1.MouseLeave, PictureBox2.MouseLeave
 
     End Sub
     Private Sub Tilbage_Click(sender As Object, Optional e As EventArgs = Nothing) Handles PictureBox1.MouseClick
+        MonthCalendar1.SetDate(MonthCalendar1.SelectionStart.AddDays(If(VisEnDag.Checked, -1, -7)))
+        TimerWeekChange.Stop() : TimerWeekChange.Start()
     End Sub
 
     Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
+        ' "Gem" saves the open absence; "Omkod" recodes the days From..To of the current line to
+        ' the chosen code (its number, before the explanation).
+        If Button5.Text = "Gem" Then
+            GemAabenstaaende_Click()
+        ElseIf ListViewTransCode.SelectedItems.Count > 0 Then
+            Dim Fra As Integer = -1, Til As Integer = -1
+            For c As Integer = 0 To DataGridView1.Columns.Count - 1
+                Dim d As Date = datetodato(DataGridView1.Columns(c).Tag, "")
+                If Fra = -1 AndAlso d >= DateTimePickerFrom.Value.Date Then Fra = c
+                If d <= DateTimePicker2.Value.Date Then Til = c
+            Next
+            ChangeCodeV2(ListViewTransCode.SelectedItems(0).Text.Split(" "c)(0), Fra, Til)
+            Normtimer(True, 0, "0", True)
+        End If
+        TransCodePanel.Visible = False
     End Sub
 
 

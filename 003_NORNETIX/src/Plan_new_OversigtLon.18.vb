@@ -411,6 +411,7 @@ Partial Public Class Plan_new_OversigtLon
         Try
             DsUgeplanAdmin = HentFunktioner(Plannr)
             OpretCol(NumericUpDown1.Value)
+            ReDim Helligdage(Math.Max(DataGridView1.Columns.Count, 7), 12)
             ReDim Godkendt(DataGridView1.Columns.Count + 7)
             ReDim LastUpdate(DataGridView1.Columns.Count)
             ReDim ChangeSinceLastUpdate(DataGridView1.Columns.Count)
@@ -695,7 +696,7 @@ Partial Public Class Plan_new_OversigtLon
         VisOptaelling.Checked = Not VisOptaelling.Checked
     End Sub
 
-    Private Sub SorterChecked_CheckedChanged(sender As Object, e As EventArgs) Handles SorterChecked.CheckedChanged, VisKomp.CheckedChanged
+    Private Sub SorterChecked_CheckedChanged(sender As Object, e As EventArgs) Handles SorterChecked.CheckedChanged
         If DataGridView1.ColumnCount > 0 Then Plan_new_Oversigt_Load(True, 0, False, True)
     End Sub
 
@@ -703,5 +704,385 @@ Partial Public Class Plan_new_OversigtLon
         Dim f As New Plan_new_Oversigt_sort With {.Plannr = Plannr}
         f.ShowDialog(Me)
         Plan_new_Oversigt_Load(True, 0, False, True)
+    End Sub
+
+#Region "Cell editing (Panel1: functions, Panel2: codes, TransCodePanel: recode)"
+    ' The cell being edited in Panel1/Panel2, and the part before the first "|" of its codes.
+    Private RetRow As Integer = -1, RetCol As Integer = -1, RetEkstra As String = ""
+    ' The functions of the day in Panel1, checked for those the employee is in.
+    Private WithEvents FunkListe As New CheckedListBox With {.Left = 5, .Top = 50, .Width = 330, .Height = 200, .CheckOnClick = True}
+
+    ''' <summary>
+    ''' Right click on a day: the function menu of Plan_new_Oversigt_Funk.ShowMenu on a function
+    ''' line, and edit/recode/copy/paste and the person's plan on every line.
+    ''' </summary>
+    Private Sub DataGridView1_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView1.CellMouseClick
+        If e.Button <> MouseButtons.Right OrElse e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse Logon_user Is Nothing Then Exit Sub
+        If InStr(Logon_user.Super, "-" & Plannr & "-") = 0 OrElse DataGridView1.Rows(e.RowIndex).HeaderCell.Tag Is Nothing Then Exit Sub
+        Dim Id1 As String = DataGridView1.Rows(e.RowIndex).HeaderCell.Tag.ToString
+        Dim FunkLinje As Boolean = e.RowIndex Mod 3 = 0
+        Plan_new_Oversigt_Funk.ShowMenu(Me, CInt(Id1), e.ColumnIndex, e.RowIndex, FunkLinje)
+        Dim Menu As ContextMenuStrip = contextMenuForColumn1
+        If FunkLinje AndAlso Menu.Items.Count > 0 Then
+            For Each f As ToolStripMenuItem In CType(Menu.Items(0), ToolStripMenuItem).DropDownItems
+                Dim Tag As String = f.Tag.ToString
+                AddHandler f.Click, Sub() IndsaetFunktion(Tag, "")
+                For Each k As ToolStripItem In f.DropDownItems
+                    Dim Kode As String = If(k.Text = "Behold arbejdstid", "", k.Text)
+                    AddHandler k.Click, Sub() IndsaetFunktion(Tag, Kode)
+                Next
+            Next
+        End If
+        Menu.Items.Add("Rediger...", Nothing, Sub() DataGridView1_CellMouseDoubleClick(DataGridView1, e))
+        If Not FunkLinje Then
+            Menu.Items.Add("Omkod...", Nothing, Sub() VisTransCodePanel())
+            For Each Kode As String In If(CStr(GetTransCode()), "").Split("-"c).Where(Function(k) k <> "")
+                Dim Fjern As New ToolStripMenuItem("Fjern " & Kode) With {.Tag = Kode}
+                AddHandler Fjern.Click, AddressOf RemoveTransCode
+                Menu.Items.Add(Fjern)
+            Next
+            DataGridView1.CurrentCell = DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex)
+        End If
+        Menu.Items.Add("-")
+        Menu.Items.Add(KopierToolStripMenuItem.Text, Nothing, Sub() KopierToolStripMenuItem.PerformClick())
+        Menu.Items.Add(PasteToolStripMenuItem.Text, Nothing, Sub() PasteToolStripMenuItem.PerformClick())
+        Dim Plan As New ToolStripMenuItem("Vis plan for " & Id1toID(Id1, "")) With {.Tag = Id1}
+        AddHandler Plan.Click, AddressOf ShowPlanForPerson
+        Menu.Items.Add(Plan)
+        Menu.Show(Me, PointToClient(MousePosition))
+    End Sub
+
+    ''' <summary>
+    ''' Puts the employee of the current cell into function DsUgeplanAdmin "Plan1" row Tag ("x" or
+    ''' "x|Tilføj" to keep his other functions) that day; a favourite code name (Ugeplan_Koder)
+    ''' also sets his codes.
+    ''' </summary>
+    Private Sub IndsaetFunktion(Tag As String, KoderNavn As String)
+        Dim r As Integer = DataGridView1.CurrentCell.RowIndex, c As Integer = DataGridView1.CurrentCell.ColumnIndex
+        Dim Id1 As String = DataGridView1.Rows(r).HeaderCell.Tag.ToString, Dato As Object = DataGridView1.Columns(c).Tag
+        Dim Nr As String = DsUgeplanAdmin.Tables("Plan1").Rows(CInt(Tag.Split("|"c)(0)))("Nr").ToString
+        Dim Gammel As String = If(CellTagValue(r, c), "")
+        Dim Ny As String = If(Tag.EndsWith("|Tilføj") AndAlso Gammel <> "", Gammel & Chr(255), "") & Nr & "|"
+        For Each f As String In Gammel.Split(Chr(255)).Where(Function(x) x <> "" AndAlso Not (Chr(255) & Ny).Contains(Chr(255) & x.Split("|"c)(0) & "|"))
+            AddUpdateRemoveDataInFunction(Plannr, Id1, Dato, f.Split("|"c)(0), "", "", -1, r, c, True)
+        Next
+        GemFunktioner(Id1, Gammel, Ny, Dato, True, "", False)
+        If KoderNavn <> "" Then
+            Dim ds As DataSet = SQL_conV2("SELECT TOP 1 Koder FROM Ugeplan_Koder where Aplan = @Aplan and Lnogle = @Lnogle and KoderNavn = @Navn", "Koder", "Plan_new_OversigtLon IndsaetFunktion",
+                {New SqlClient.SqlParameter("@Aplan", Val(Plannr)), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Navn", KoderNavn)})
+            If ds.Tables("Koder").Rows.Count > 0 Then GemKoder(Plannr, Id1, If(DataGridView1.Rows(r + 1).Cells(c).Tag, "").ToString, ds.Tables("Koder").Rows(0)("Koder").ToString, Dato, True, "", "", False, "")
+        End If
+        UdfyldData(CInt(Dato), 1)
+        Normtimer(True, CInt(Dato), "," & Id1 & ",", True)
+    End Sub
+
+    ''' <summary>Double click on a day: Panel1 on a function line, Panel2 on a code line.</summary>
+    Private Sub DataGridView1_CellMouseDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView1.CellMouseDoubleClick
+        If e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse Logon_user Is Nothing OrElse DataGridView1.Rows(e.RowIndex).HeaderCell.Tag Is Nothing Then Exit Sub
+        If InStr(Logon_user.Super, "-" & Plannr & "-") = 0 Then Exit Sub
+        Select Case e.RowIndex Mod 3
+            Case 0 : AabnFunktioner(e.RowIndex, e.ColumnIndex)
+            Case 1 : AabnKoder(e.RowIndex, e.ColumnIndex)
+        End Select
+    End Sub
+
+    Private Sub AabnFunktioner(Row As Integer, Col As Integer)
+        RetRow = Row : RetCol = Col
+        DataGridView1.CurrentCell = DataGridView1.Rows(Row).Cells(Col)
+        If Not Panel1.Controls.Contains(FunkListe) Then Panel1.Controls.Add(FunkListe)
+        LabelFunk.Text = Id1toNavn(DataGridView1.Rows(Row).HeaderCell.Tag) & " - " & datetodato(DataGridView1.Columns(Col).Tag, "").ToShortDateString
+        TextBox1.Text = ""
+        UdfyldFunkListe()
+        Panel1.Visible = True
+        Panel1.BringToFront()
+    End Sub
+
+    ''' <summary>
+    ''' The functions active on the day, as "Nr Navn"; with VisKomp only those the employee has
+    ''' the competence for (as ShowMenu checks it).
+    ''' </summary>
+    Private Sub UdfyldFunkListe()
+        If RetRow < 0 OrElse DsUgeplanAdmin Is Nothing Then Exit Sub
+        Dim Dato As Integer = CInt(DataGridView1.Columns(RetCol).Tag)
+        Dim u As New SingleUser
+        All_Users.GetSingelUserFromId1(u, DataGridView1.Rows(RetRow).HeaderCell.Tag)
+        Dim Med As String = Chr(255) & If(CellTagValue(RetRow, RetCol), "")
+        FunkListe.Items.Clear()
+        For Each f As DataRow In DsUgeplanAdmin.Tables("Plan1").Rows
+            If Dato < CInt(f("Funktions_Start")) OrElse Dato > CInt(f("Funktions_Slut")) Then Continue For
+            Dim Nr As String = f("Nr").ToString
+            If VisKomp.Checked AndAlso Not Plan_new_Oversigt_Funk.HasKompForFunkThatDate(Plannr, Nr, "-" & u.Kompetence_alle & "-", Dato) AndAlso Not Plan_new_Oversigt_Funk.HasKompForFunkThatDate(Plannr, Nr, "-" & u.Kompetence & "-", Dato) Then Continue For
+            FunkListe.Items.Add(Nr & " " & f("Navn").ToString, InStr(Med, Chr(255) & Nr & "|") > 0)
+        Next
+    End Sub
+
+    Private Sub VisKomp_CheckedChanged(sender As Object, e As EventArgs) Handles VisKomp.CheckedChanged
+        UdfyldFunkListe()
+    End Sub
+
+    ''' <summary>
+    ''' Saves the checked functions of Panel1 (a new one gets TextBox1 as its text) and shows them.
+    ''' </summary>
+    Private Sub Gem_Click(sender As Object, e As EventArgs) Handles Gem.Click
+        Dim Id1 As String = DataGridView1.Rows(RetRow).HeaderCell.Tag.ToString, Dato As Object = DataGridView1.Columns(RetCol).Tag
+        Dim Gammel As String = If(CellTagValue(RetRow, RetCol), "")
+        Dim Poster = Gammel.Split(Chr(255)).Where(Function(x) x <> "").ToList
+        Dim Ny As New List(Of String)
+        For Each Item As String In FunkListe.CheckedItems
+            Dim Nr As String = Item.Split(" "c)(0)
+            Ny.Add(If(Poster.FirstOrDefault(Function(x) x.Split("|"c)(0) = Nr), Nr & "|" & TextBox1.Text.Trim))
+        Next
+        For Each f As String In Poster.Where(Function(x) Not Ny.Any(Function(n) n.Split("|"c)(0) = x.Split("|"c)(0)))
+            AddUpdateRemoveDataInFunction(Plannr, Id1, Dato, f.Split("|"c)(0), "", "", -1, RetRow, RetCol, True)
+        Next
+        GemFunktioner(Id1, Gammel, String.Join(Chr(255), Ny), Dato, True, "", False)
+        Panel1.Visible = False
+        Normtimer(True, CInt(Dato), "," & Id1 & ",", True)
+    End Sub
+
+    Private Sub Cancel_Click(sender As Object, e As EventArgs) Handles Cancel.Click
+        Panel1.Visible = False
+    End Sub
+
+    Private Sub GaaTilKodeButton_Click(sender As Object, e As EventArgs) Handles GaaTilKodeButton.Click
+        Panel1.Visible = False
+        AabnKoder(RetRow + 1, RetCol)
+    End Sub
+
+    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
+        Dim Row As Integer = RetRow, Col As Integer = RetCol
+        Gem_Click(sender, e)
+        AabnKoder(Row + 1, Col)
+    End Sub
+
+    ''' <summary>
+    ''' Panel2 with the employee's codes of the day, one line a code ("x|fra|til|kode\tj\afd|..." in
+    ''' the cell Tag, as MTTKoder_indsat shows them), and the codes of the salary system in DGVkoder.
+    ''' </summary>
+    Private Sub AabnKoder(Row As Integer, Col As Integer)
+        RetRow = Row : RetCol = Col
+        DataGridView1.CurrentCell = DataGridView1.Rows(Row).Cells(Col)
+        Dim Id1 As String = DataGridView1.Rows(Row).HeaderCell.Tag.ToString
+        Navn_der_rettes.Text = Id1toNavn(Id1)
+        Dag.Text = datetodato(DataGridView1.Columns(Col).Tag, "").ToLongDateString
+        AddingNewLine = True
+        MTTKoderRetteDGV.Rows.Clear()
+        If MTTKoderRetteDGV.Columns.Count = 0 Then
+            MakeSDDGV(MTTKoderRetteDGV)
+            MTTKoderRetteDGV.Columns("ID").Visible = False
+            MTTKoderRetteDGV.Columns("Forklaring").Visible = False
+        End If
+        MTTKoderRetteDGV.Columns("Afd").Visible = AfvigendeBetaler.Checked
+        MTTKoder_indsat_Funk.Opret_DGVKoder(Me, CInt(Id1), CInt(DataGridView1.Columns(Col).Tag), CInt(Plannr))
+        Dim k() As String = If(DataGridView1.Rows(Row).Cells(Col).Tag, "").ToString.Split("|"c)
+        RetEkstra = k(0)
+        For i As Integer = 1 To k.Length - 3 Step 3
+            If k(i) & k(i + 1) & k(i + 2) = "" Then Continue For
+            Dim r As Integer = MTTKoderRetteDGV.Rows.Add(Id1, FormaterTid(k(i)), FormaterTid(k(i + 1)), Plan_funk.SplitCode1(k(i + 2), "Code"))
+            MTTKoderRetteDGV.Rows(r).Cells(5).Value = Plan_funk.SplitCode1(k(i + 2), "Tj.kode")
+            MTTKoderRetteDGV.Rows(r).Cells("Afd").Value = Plan_funk.SplitCode1(k(i + 2), "Afd")
+        Next
+        AddingNewLine = False
+        TextBox_andringer.Text = ""
+        Log_textbox.Visible = False
+        Panel2.Visible = True
+        Panel2.BringToFront()
+    End Sub
+
+    ''' <summary>
+    ''' Checks the lines of Panel2 (Tjek_DGVKoder) and saves them as the employee's codes of the
+    ''' day; True when saved.
+    ''' </summary>
+    Private Function GemKoderPanel() As Boolean
+        MTTKoderRetteDGV.EndEdit()
+        Dim Id1 As String = DataGridView1.Rows(RetRow).HeaderCell.Tag.ToString, Dato As Object = DataGridView1.Columns(RetCol).Tag
+        MTTKoder_indsat_Funk.Tjek_DGVKoder(CInt(Plannr), CInt(Id1), MTTKoderRetteDGV, CInt(Dato), True)
+        If MTTKoder_indsat_Funk.Koder_OK <> "Ja" Then Return False
+        Dim Ny As String = RetEkstra
+        For Each r As DataGridViewRow In MTTKoderRetteDGV.Rows
+            Dim Kode As String = If(r.Cells("Kode").Value, "").ToString.Trim
+            Dim Tj As String = If(r.Cells(5).Value, "").ToString.Trim, Afd As String = If(r.Cells("Afd").Value, "").ToString.Trim
+            If Tj & Afd <> "" Then Kode &= "\" & Tj & "\" & Afd
+            Ny &= "|" & If(r.Cells("Fra").Value, "").ToString.Replace(":", "") & "|" & If(r.Cells("Til").Value, "").ToString.Replace(":", "") & "|" & Kode
+        Next
+        If CStr(GemKoder(Plannr, Id1, If(DataGridView1.Rows(RetRow).Cells(RetCol).Tag, "").ToString, Ny, Dato, True, "", TextBox_andringer.Text, False, "")) = "Error" Then Return False
+        If Send_kode_til_bruger.Checked Then MTTKoder_indsat_Funk.Send_mail_til_bruger(CInt(Id1), "Dine koder " & Dag.Text & ": " & Ny.Trim("|"c), TextBox_andringer.Text, "Ændring i din plan")
+        UdfyldData(CInt(Dato), 1)
+        Normtimer(True, CInt(Dato), "," & Id1 & ",", True)
+        Return True
+    End Function
+
+    Private Sub GemKoder1_Click(sender As Object, e As EventArgs) Handles GemKoder1.Click
+        If GemKoderPanel() Then Panel2.Visible = False
+    End Sub
+
+    Private Sub CancelKoder_Click(sender As Object, e As EventArgs) Handles CancelKoder.Click
+        Panel2.Visible = False
+    End Sub
+
+    Private Sub GaaTilFunkButton_Click(sender As Object, e As EventArgs) Handles GaaTilFunkButton.Click
+        Panel2.Visible = False
+        AabnFunktioner(RetRow - 1, RetCol)
+    End Sub
+
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+        Dim Row As Integer = RetRow, Col As Integer = RetCol
+        If Not GemKoderPanel() Then Exit Sub
+        Panel2.Visible = False
+        AabnFunktioner(Row - 1, Col)
+    End Sub
+
+    Private Sub ADDrow_Click(sender As Object, e As EventArgs) Handles ADDrow.Click
+        AddingNewLine = True
+        Dim r As Integer = MTTKoderRetteDGV.Rows.Add(DataGridView1.Rows(RetRow).HeaderCell.Tag, "", "", "")
+        AddingNewLine = False
+        MTTKoderRetteDGV.CurrentCell = MTTKoderRetteDGV.Rows(r).Cells("Fra")
+    End Sub
+
+    Private Sub AddRowBefore_Click(sender As Object, e As EventArgs) Handles AddRowBefore.Click
+        Dim r As Integer = If(MTTKoderRetteDGV.CurrentRow Is Nothing, 0, MTTKoderRetteDGV.CurrentRow.Index)
+        AddingNewLine = True
+        MTTKoderRetteDGV.Rows.Insert(r, DataGridView1.Rows(RetRow).HeaderCell.Tag, "", "", "")
+        AddingNewLine = False
+        MTTKoderRetteDGV.CurrentCell = MTTKoderRetteDGV.Rows(r).Cells("Fra")
+    End Sub
+
+    ''' <summary>A paying department other than the employee's own is typed in the Afd column.</summary>
+    Private Sub AfvigendeBetaler_CheckedChanged(sender As Object, e As EventArgs) Handles AfvigendeBetaler.CheckedChanged
+        If MTTKoderRetteDGV.Columns.Contains("Afd") Then MTTKoderRetteDGV.Columns("Afd").Visible = AfvigendeBetaler.Checked
+    End Sub
+
+    ''' <summary>The code log (Ugeplan.Log) of the employee on the day.</summary>
+    Private Sub Log_se_Click(sender As Object, e As EventArgs) Handles Log_se.Click
+        Dim Id1 As String = DataGridView1.Rows(RetRow).HeaderCell.Tag.ToString
+        Dim ds As DataSet = SQL_conV2("SELECT TOP 1 Log FROM Ugeplan where Dato = @Dato and Lnogle = @Lnogle and Aplan = @Aplan", "Log", "Plan_new_OversigtLon Log_se",
+            {New SqlClient.SqlParameter("@Dato", CInt(DataGridView1.Columns(RetCol).Tag)), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Aplan", Val(Plannr))})
+        Log_textbox.Text = ""
+        If ds.Tables("Log").Rows.Count > 0 Then
+            For Each l As String In ds.Tables("Log").Rows(0)("Log").ToString.Split(Chr(255))
+                Dim f() As String = l.Split(Chr(254))
+                If f.Length > 4 AndAlso f(0) = Id1 Then Log_textbox.Text &= f(3) & " " & Id1toID(f(4), "") & ": " & f(1) & " (" & f(2) & ")" & vbCrLf
+            Next
+        End If
+        If Log_textbox.Text = "" Then Log_textbox.Text = "Ingen ændringer"
+        Log_textbox.Visible = True
+        Log_textbox.BringToFront()
+    End Sub
+
+    Private Sub Log_textbox_Click(sender As Object, e As EventArgs) Handles Log_textbox.Click
+        Log_textbox.Visible = False
+    End Sub
+
+    ''' <summary>The code clicked in DGVkoder goes into the current line (a new one if none).</summary>
+    Private Sub DGVkoder_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DGVkoder.CellClick, DGVkoder.CellContentClick
+        If e.RowIndex < 0 Then Exit Sub
+        If MTTKoderRetteDGV.CurrentRow Is Nothing Then ADDrow.PerformClick()
+        MTTKoderRetteDGV.CurrentRow.Cells("Kode").Value = DGVkoder.Rows(e.RowIndex).Cells("Kode").Value
+        MTTKoder_indsat_Funk.Tjek_Til_Fra_READONLY(Me, e.RowIndex, MTTKoderRetteDGV.CurrentRow.Index)
+    End Sub
+
+    ''' <summary>Fra and Til are not typed for a code that takes no times (grey).</summary>
+    Private Sub MTTKoderRetteDGV_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles MTTKoderRetteDGV.CellBeginEdit
+        Dim n As String = MTTKoderRetteDGV.Columns(e.ColumnIndex).Name
+        If (n = "Fra" OrElse n = "Til") AndAlso MTTKoderRetteDGV.Rows(e.RowIndex).Cells(e.ColumnIndex).Style.BackColor = Color.LightGray Then e.Cancel = True
+    End Sub
+
+    Private Sub MTTKoderRetteDGV_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles MTTKoderRetteDGV.CellContentClick
+        If e.RowIndex >= 0 AndAlso MTTKoderRetteDGV.Columns(e.ColumnIndex).Name = "Slet" Then MTTKoderRetteDGV.Rows.RemoveAt(e.RowIndex)
+    End Sub
+
+    Private Sub MTTKoderRetteDGV_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles MTTKoderRetteDGV.CellEndEdit
+        Dim n As String = MTTKoderRetteDGV.Columns(e.ColumnIndex).Name
+        If n = "Fra" OrElse n = "Til" Then MTTKoderRetteDGV.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = FormaterTid(If(MTTKoderRetteDGV.Rows(e.RowIndex).Cells(e.ColumnIndex).Value, "").ToString)
+    End Sub
+
+    ''' <summary>Entering a line's code shows that code in DGVkoder.</summary>
+    Private Sub MTTKoderRetteDGV_CellEnter(sender As Object, e As DataGridViewCellEventArgs) Handles MTTKoderRetteDGV.CellEnter
+        If MTTKoderRetteDGV.Columns(e.ColumnIndex).Name <> "Kode" OrElse Not DGVkoder.Columns.Contains("Kode") Then Exit Sub
+        Dim Kode As String = If(MTTKoderRetteDGV.Rows(e.RowIndex).Cells(e.ColumnIndex).Value, "").ToString
+        For Each r As DataGridViewRow In DGVkoder.Rows
+            If If(r.Cells("Kode").Value, "").ToString = Kode AndAlso Kode <> "" Then
+                DGVkoder.ClearSelection()
+                r.Selected = True
+                DGVkoder.FirstDisplayedScrollingRowIndex = r.Index
+                Exit For
+            End If
+        Next
+    End Sub
+
+    ''' <summary>The delete column shows an "X" instead of an empty image.</summary>
+    Private Sub MTTKoderRetteDGV_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs) Handles MTTKoderRetteDGV.CellPainting
+        If e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse MTTKoderRetteDGV.Columns(e.ColumnIndex).Name <> "Slet" Then Exit Sub
+        e.PaintBackground(e.CellBounds, True)
+        TextRenderer.DrawText(e.Graphics, "X", MTTKoderRetteDGV.Font, e.CellBounds, Color.Red, TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
+        e.Handled = True
+    End Sub
+
+    Private Sub MTTKoderRetteDGV_EditingControlShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles MTTKoderRetteDGV.EditingControlShowing
+        RemoveHandler e.Control.KeyPress, AddressOf Plan_funk.MTTKoderRetteDGV_txtTelNo_KeyPress
+        AddHandler e.Control.KeyPress, AddressOf Plan_funk.MTTKoderRetteDGV_txtTelNo_KeyPress
+    End Sub
+
+    Private Sub MTTKoderRetteDGV_KeyPress(sender As Object, e As KeyPressEventArgs) Handles MTTKoderRetteDGV.KeyPress
+        ' Enter saves the codes, as the GemKoder button.
+        If e.KeyChar = ChrW(13) Then GemKoder1.PerformClick()
+    End Sub
+
+    ''' <summary>Recode panel for the selected days of the current code line.</summary>
+    Private Sub VisTransCodePanel()
+        CheckBoxOpenAbcens.Checked = False
+        DateTimePickerFrom.MinDate = datetodato(DataGridView1.Columns(0).Tag, "")
+        DateTimePicker2.MaxDate = datetodato(DataGridView1.Columns(DataGridView1.Columns.Count - 1).Tag, "")
+        DateTimePickerFrom.Value = datetodato(DataGridView1.Columns(DataGridView1.CurrentCell.ColumnIndex).Tag, "")
+        DateTimePicker2.Value = DateTimePickerFrom.Value
+        LoadListTransCode(False)
+        ListViewTransCodeSetCode("790")
+        Button5.Text = "Omkod"
+        TextBoxTransCode.Text = ""
+        TransCodePanel.Visible = True
+        TransCodePanel.BringToFront()
+        TextBoxTransCode.Focus()
+    End Sub
+
+    Private Sub TextBoxTransCode_TextChanged(sender As Object, e As EventArgs) Handles TextBoxTransCode.TextChanged
+        ListViewTransCode.SelectedItems.Clear()
+        If TextBoxTransCode.Text.Trim <> "" Then ListViewTransCodeSetCode(TextBoxTransCode.Text.Trim)
+        TextBoxTransCode.Focus()
+    End Sub
+
+    Private Sub TextBoxTransCode_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBoxTransCode.KeyDown, ListViewTransCode.KeyDown
+        If e.KeyCode = Keys.Enter Then Button5.PerformClick() : e.Handled = True
+        If e.KeyCode = Keys.Escape Then TransCodePanel.Visible = False
+        If e.KeyCode = Keys.Down AndAlso sender Is TextBoxTransCode Then ListViewTransCode.Focus()
+    End Sub
+
+    Private Sub ListViewTransCode_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles ListViewTransCode.MouseDoubleClick
+        Button5.PerformClick()
+    End Sub
+
+    ''' <summary>The whole view as tab-separated text with headers on the clipboard.</summary>
+    Private Sub TilUdklipsholderToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TilUdklipsholderToolStripMenuItem.Click
+        DataGridView1.ClipboardCopyMode = DataGridViewClipboardCopyMode.EnableAlwaysIncludeHeaderText
+        DataGridView1.SelectAll()
+        Dim Data As DataObject = DataGridView1.GetClipboardContent()
+        If Data IsNot Nothing Then Clipboard.SetDataObject(Data)
+        DataGridView1.ClearSelection()
+    End Sub
+
+    ''' <summary>
+    ''' Started by the week arrows so several clicks load once: loads the week of the calendar
+    ''' date.
+    ''' </summary>
+    Private Sub TimerWeekChange_Tick(sender As Object, e As EventArgs) Handles TimerWeekChange.Tick
+        TimerWeekChange.Enabled = False
+        MonthCalendar1_DateChanged(MonthCalendar1, New DateRangeEventArgs(MonthCalendar1.SelectionStart, MonthCalendar1.SelectionStart))
+    End Sub
+#End Region
+
+    ''' <summary>The saldi rows line up with the view's rows (see DataGridView1_Scroll): a click goes to the employee's line.</summary>
+    Private Sub dgvSaldiBig_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dgvSaldiBig.CellMouseClick
+        If e.RowIndex < 0 OrElse e.RowIndex >= DataGridView1.Rows.Count OrElse Not DataGridView1.Rows(e.RowIndex).Visible Then Exit Sub
+        Dim c As Integer = If(DataGridView1.CurrentCell Is Nothing, 0, DataGridView1.CurrentCell.ColumnIndex)
+        DataGridView1.CurrentCell = DataGridView1.Rows(e.RowIndex).Cells(c)
     End Sub
 End Class

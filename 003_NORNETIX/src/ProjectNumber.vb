@@ -4,7 +4,7 @@ Imports System.Data.SqlClient
 ''' The department's project numbers (table ProjectNumbers, edited in Projektnr). A code's Afd part
 ''' holds the project number that pays for the hours; lists show the project's name instead.
 ''' </summary>
-Module ProjectNumber
+Public Module ProjectNumber
     Private Projekter As DataTable
     Private ProjekterLnogle As String
 

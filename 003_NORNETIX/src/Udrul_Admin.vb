@@ -363,6 +363,91 @@ Partial Public Class Udrul_Admin
 
     End Sub
 
+    Private Rulleplaner As DataTable
+
+    Private Function P() As SqlParameter()
+        Return {New SqlParameter("@Lnogle", Lokalnogle), New SqlParameter("@Aplan", CInt(Plannr)), New SqlParameter("@PlanType", PlanType)}
+    End Function
+
+    ''' <summary>
+    ''' Reads the plan's codes and functions and lists its rolling plans of this PlanType
+    ''' (WishRullePlan) by their start.
+    ''' </summary>
+    Private Sub Udrul_Admin_Load() Handles MyBase.Load
+        _ToolTip = New ToolTip
+        dsVagtkoder = SQL_con("SELECT * FROM Ugeplan_Koder WHERE Lnogle = @Lnogle AND Aplan = @Aplan", "Koder", "Udrul_Admin_Load", P())
+        dsUgeplanadmin = SQL_con("SELECT * FROM Ugeplanadmin WHERE Lnogle = @Lnogle AND Aplan = @Aplan ORDER BY Gruppenr", "Ugeplanadmin", "Udrul_Admin_Load", P())
+        Rulleplaner = SQL_con("SELECT * FROM WishRullePlan WHERE Lnogle = @Lnogle AND Aplan = @Aplan AND PlanType = @PlanType ORDER BY Id1", "Admin", "Udrul_Admin_Load", P()).Tables("Admin")
+        DataGridViewOversigt.Rows.Clear()
+        DataGridViewOversigt.Columns.Clear()
+        DataGridViewOversigt.Columns.Add("Id1", "Id1")
+        DataGridViewOversigt.Columns.Add("Navn", "Navn")
+        DataGridViewOversigt.Columns("Id1").Visible = False
+        DataGridViewOversigt.Columns("Navn").AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
+        For Each r As DataRow In Rulleplaner.Rows
+            DataGridViewOversigt.Rows.Add(r("Id1"), "Rulleplan fra " & Datatodato(r("StartFromDate")))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Opens the chosen rolling plan: a row per track (its name, and the employees on it today in
+    ''' the row header's Tag) and a column per day of its weeks, each day's entry (r1..rN) shown as
+    ''' its functions, its codes and colour kept in CellValue.
+    ''' </summary>
+    Private Sub DataGridViewOversigt_CellContentClick() Handles DataGridViewOversigt.MouseClick
+        If DataGridViewOversigt.CurrentRow Is Nothing Then Exit Sub
+        Dim ds As New DataSet
+        Dim t As DataTable = Rulleplaner.Clone
+        t.ImportRow(Rulleplaner.Select("Id1 = " & CInt(DataGridViewOversigt.CurrentRow.Cells("Id1").Value))(0))
+        ds.Tables.Add(t)
+        Dim Rul As DataRow = t.Rows(0)
+        Dim Spor As Integer = Math.Max(1, CInt(Val(Rul("NumberOfPersons").ToString)))
+        Dim Dage As Integer = Rul("r1").ToString.Split(","c).Length
+        TextBox1.Tag = Rul("StartFromDate").ToString
+        AntalRul.Value = Math.Min(AntalRul.Maximum, Spor)
+        AntalUger.Value = Math.Max(AntalUger.Minimum, Math.Min(AntalUger.Maximum, Dage \ 7))
+        ReDim CellValue(Spor - 1, Dage - 1, 3)
+        DataGridView1.Rows.Clear()
+        DataGridView1.Columns.Clear()
+        DataGridView1.Columns.Add("Navn", "Navn")
+        DataGridView1.Columns.Add("Afsp.", "Afsp.")
+        DataGridView2.Rows.Clear()
+        DataGridView2.Columns.Clear()
+        For d As Integer = 0 To Dage - 1
+            DataGridView2.Columns.Add("d" & d, WeekdayName((d Mod 7) + 1, True, FirstDayOfWeek.Monday))
+            DataGridView2.Columns(d).Tag = (d Mod 7) + 1
+        Next
+        For s As Integer = 1 To Spor
+            Dim Personer As String = FindPersonFunktion(CInt(datotodate(Date.Now)), s, ds).Split("¤"c)(0).Replace(";", ",")
+            Dim r As Integer = DataGridView2.Rows.Add()
+            DataGridView2.Rows(r).HeaderCell.Value = FindNameOfSpor(s, ds).Split(":"c)(0)
+            DataGridView2.Rows(r).HeaderCell.Tag = Personer
+            DataGridView1.Rows.Add(String.Join(", ", Personer.Split(","c).Where(Function(x) x <> "").Select(Function(x) Id1toNavn(x))), "")
+            Dim Dagene() As String = Rul("r" & s).ToString.Split(","c)
+            For d As Integer = 0 To Math.Min(Dage, Dagene.Length) - 1
+                CellValue(r, d, 1) = Dagene(d)
+                CellValue(r, d, 0) = ConvertToPresentFunction(Dagene(d), PlanType, dsVagtkoder, dsUgeplanadmin)
+                CellValue(r, d, 2) = ConvertToNorneTixKoder3(Dagene(d), DataGridView2.Columns(d).Tag, PlanType, FunktionCheckedListBox, KoderFromDate, dsVagtkoder, "", Plannr, False, 0)
+                CellValue(r, d, 3) = ConvertToNorneTixKoder3Color(Dagene(d), DataGridView2.Columns(d).Tag, PlanType, FunktionCheckedListBox, KoderFromDate, dsVagtkoder, dsUgeplanadmin, "", Plannr, False)
+                DataGridView2.Rows(r).Cells(d).Value = CellValue(r, d, 0)
+            Next
+            UdregnNorm(r)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Counts in the background the balance ("Afsp.") the track's employees would get from the
+    ''' week of DateTimePicker3 on.
+    ''' </summary>
+    Private Sub UdregnNorm(Row As Integer)
+        Dim Id1 As String = CStr(DataGridView2.Rows(Row).HeaderCell.Tag).Replace("[", "").Replace("]", "").Trim(","c)
+        If Id1 = "" Then Exit Sub
+        Dim w As New System.ComponentModel.BackgroundWorker
+        AddHandler w.DoWork, AddressOf BackgroundWorker1_DoWork
+        AddHandler w.RunWorkerCompleted, AddressOf BackgroundWorker1_Completed
+        w.RunWorkerAsync(New ArgumentTypeUserCode With {.Id1 = Id1, .DatStart = CInt(datotodate(FindFirstDateInWeek(DateTimePicker3.Value))), .Row = Row, .DGV2 = DataGridView2, .CellValue = CellValue})
+    End Sub
+
     Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
         GetNormForDay()
     End Sub

@@ -5,7 +5,7 @@ Imports System.Data.SqlClient
 ''' Navn, Tekst = the file's text for searching, Nyhed = "Nyhed" or "Privat"). Each file is kept
 ''' encrypted as Encrypted_vedhaftninger_placering\Id1.encrypt.
 ''' </summary>
-Module Vedhaft_filer
+Public Module Vedhaft_filer
     ''' <summary>
     ''' Stores the new local files in Nyheder's file list for news item or message Id11; the rows
     ''' then point at the stored files.

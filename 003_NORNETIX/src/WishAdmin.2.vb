@@ -251,6 +251,77 @@ efteropdater:
 
         End Try
     End Sub
+    ''' <summary>
+    ''' The editor's tabs are open only while a wish function is being edited.
+    ''' </summary>
+    Private Sub TabControl1Enable(Enable As Boolean)
+        Tabpage.Enabled = Enable
+    End Sub
+
+    ''' <summary>
+    ''' Lists the wish plan's functions (WishPlanOpsaetning) in their order; expired ones only when
+    ''' UdgaaetFunktioner is ticked.
+    ''' </summary>
+    Private Sub udfyldDatagridview1()
+        Dim ds As DataSet = SQL_con("SELECT Id1, WishNavn AS Navn, Funktions_Start, Funktions_Slut FROM WishPlanOpsaetning WHERE Lnogle = @Lnogle AND Aplan = @Aplan" & If(UdgaaetFunktioner.Checked, "", " AND Funktions_Slut >= @Idag") & " ORDER BY Sorter", "Funktioner", "udfyldDatagridview1",
+                                    {New SqlClient.SqlParameter("@Lnogle", Lokalnogle), New SqlClient.SqlParameter("@Aplan", CInt(Plan_Wish_Planner.plannr)), New SqlClient.SqlParameter("@Idag", CInt(datotodate(Date.Now)))})
+        DataGridView1.DataSource = ds.Tables("Funktioner")
+        DataGridView1.Columns("Id1").Visible = False
+    End Sub
+
+    ''' <summary>
+    ''' Opens the chosen wish function in the editor: name, period and the weekly staffing.
+    ''' </summary>
+    Private Sub DataGridView1_CellContentClick()
+        If DataGridView1.CurrentRow Is Nothing Then Exit Sub
+        AdminId1 = CInt(DataGridView1.CurrentRow.Cells("Id1").Value)
+        CurrentId1 = AdminId1
+        Dim r As DataRow = SQL_con("SELECT * FROM WishPlanOpsaetning WHERE Id1 = @Id1", "Funktion", "DataGridView1_CellContentClick", {New SqlClient.SqlParameter("@Id1", AdminId1)}).Tables("Funktion").Rows(0)
+        Navn.Text = r("WishNavn").ToString
+        If r("Funktions_Start").ToString <> "" Then datefra.Value = datetodato(r("Funktions_Start"), "")
+        If r("Funktions_Slut").ToString <> "" Then datetil.Value = datetodato(r("Funktions_Slut"), "")
+        Dim Uge1() As String = r("Bemanding1").ToString.Trim("-"c).Split("-"c)
+        Dim Uge2() As String = r("Bemanding2").ToString.Trim("-"c).Split("-"c)
+        For d As Integer = 1 To 7
+            If Uge1.Length >= d AndAlso IsNumeric(Uge1(d - 1)) Then CType(Controls.Find("dag" & d, True)(0), NumericUpDown).Value = CDec(Uge1(d - 1))
+            If Uge2.Length >= d AndAlso IsNumeric(Uge2(d - 1)) Then CType(Controls.Find("Uge2Dag" & d, True)(0), NumericUpDown).Value = CDec(Uge2(d - 1))
+        Next
+        ToUger.Checked = r("Bemanding2").ToString <> "" AndAlso r("Bemanding2").ToString <> r("Bemanding1").ToString
+        If r("Color").ToString <> "" Then MF.BackColor = ColorTranslator.FromHtml(r("Color").ToString)
+        DataGridView1.Enabled = False
+        Opretny.Enabled = False
+        TabControl1Enable(True)
+        Gem1.Enabled = True
+        Gem2.Text = "Gem og luk"
+        Gem2.Tag = ""
+    End Sub
+
+    ''' <summary>
+    ''' Saves the editor into the wish function being edited; the second week's staffing equals the
+    ''' first unless ToUger is chosen.
+    ''' </summary>
+    Private Sub gem_Click()
+        If AdminId1 = 0 Then Exit Sub
+        Dim Uge1 As String = "-"
+        Dim Uge2 As String = "-"
+        For d As Integer = 1 To 7
+            Uge1 &= CType(Controls.Find("dag" & d, True)(0), NumericUpDown).Value & "-"
+            Uge2 &= CType(Controls.Find(If(ToUger.Checked, "Uge2Dag", "dag") & d, True)(0), NumericUpDown).Value & "-"
+        Next
+        SQL_command("UPDATE WishPlanOpsaetning SET WishNavn = @Navn, Funktions_Start = @Start, Funktions_Slut = @Slut, Bemanding1 = @B1, Bemanding2 = @B2, Color = @Color WHERE Id1 = @Id1", "gem_Click",
+                    {New SqlClient.SqlParameter("@Navn", Navn.Text), New SqlClient.SqlParameter("@Start", CInt(datotodate(datefra.Value))), New SqlClient.SqlParameter("@Slut", CInt(datotodate(datetil.Value))), New SqlClient.SqlParameter("@B1", Uge1), New SqlClient.SqlParameter("@B2", Uge2), New SqlClient.SqlParameter("@Color", ColorTranslator.ToHtml(MF.BackColor)), New SqlClient.SqlParameter("@Id1", AdminId1)})
+        Cancel_Click()
+    End Sub
+
+    ''' <summary>
+    ''' After NorneTix function funktionsid (Ugeplanadmin) of plan plannr is saved, the wish
+    ''' functions that follow it (same Nr) take over its staffing and colour.
+    ''' </summary>
+    Public Shared Sub UpdateWishFunctions(plannr As Object, funktionsid As Object)
+        SQL_command("UPDATE WishPlanOpsaetning SET Bemanding1 = (SELECT Bemanding1 FROM Ugeplanadmin WHERE Id1 = @Id1), Bemanding2 = (SELECT Bemanding2 FROM Ugeplanadmin WHERE Id1 = @Id1), Color = (SELECT Farve_baggrund_funktion FROM Ugeplanadmin WHERE Id1 = @Id1) WHERE Aplan = @Aplan AND Lnogle = @Lnogle AND Nr = (SELECT Nr FROM Ugeplanadmin WHERE Id1 = @Id1)", "UpdateWishFunctions",
+                    {New SqlClient.SqlParameter("@Id1", CInt(funktionsid)), New SqlClient.SqlParameter("@Aplan", CInt(plannr)), New SqlClient.SqlParameter("@Lnogle", Lokalnogle)})
+    End Sub
+
     Private Sub Gem3()
         ' "Luk" means there is nothing pending, so the form closes directly. Otherwise gem_Click
         ' saves first.
