@@ -21,20 +21,9 @@ Public Class LauncherTests
         End Try
     End Function
 
-    Private Shared Function Listening(port As Integer) As Boolean
-        Using c As New TcpClient
-            Try
-                c.Connect("127.0.0.1", port)
-                Return True
-            Catch ex As SocketException
-                Return False
-            End Try
-        End Using
-    End Function
-
     ''' <summary>Without the SOAP stand-in the launcher would fall back to the directory servers its code names.</summary>
     Private Shared Function Login(user As String, password As String, withEnter As Boolean) As String()
-        Assert.True(Listening(8090), "the SOAP stand-in is not running on 127.0.0.1:8090")
+        StandIn.Ensure(8090, StandIn.SoapServer)
         Dim slapd = Path.Combine(Path.GetDirectoryName(GetType(LauncherTests).Assembly.Location), "..", "..", "..", "..", "stubs", "ldap", "slapd.sh")
         Process.Start("bash", """" & slapd & """").WaitForExit()
         Return Run("Login", user, password, withEnter)
@@ -66,7 +55,7 @@ Public Class LauncherTests
 
     <Fact>
     Public Sub A_typed_key_is_refused_by_the_licence_service_and_the_database()
-        If Not Listening(14330) Then Return ' no SQL Server stand-in running: StartApp's look-ups would only retry
+        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
         Dim shown = Run("Licence", "NO-SUCH-KEY")
         Assert.Equal("Indtast licensnøgle", shown(0))
         Assert.StartsWith("Fejl på webservices - timeout - prøv igen - ", shown(1))
