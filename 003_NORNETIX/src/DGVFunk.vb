@@ -8,7 +8,7 @@ Module DGVFunk
     ''' (Afd) and a delete picture.
     ''' </summary>
     Public Sub MakeSDDGV(dgv As DataGridView)
-        For Each k As String In {"ID", "Fra", "Til", "Kode", "Forklaring", "Tjkode", "Afd"}
+        For Each k As String In {"ID", "Fra", "Til", "Kode", "Forklaring", "Tj.kode", "Afd"}
             dgv.Columns.Add(k, k)
         Next
         dgv.Columns.Add(New DataGridViewImageColumn With {.Name = "Slet", .HeaderText = ""})

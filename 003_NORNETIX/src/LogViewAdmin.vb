@@ -470,6 +470,16 @@ Public Class LogViewAdmin
         ' which reloads the function list.
         Me.Enabled = False
     End Sub
+    ''' <summary>
+    ''' After the person picker (NyPerson) closes, the watchers and persons are read anew and the
+    ''' window is enabled again, which reloads the functions.
+    ''' </summary>
+    Public Sub PersonFunctionRefresh()
+        If Not Created Then Exit Sub
+        Udfyld()
+        Load_allepersoner()
+        Me.Enabled = True
+    End Sub
     Private Sub LogView_EnabledChanged(sender As Object, e As EventArgs) Handles Me.EnabledChanged
         If Me.Enabled Then
             UpdateFunktions()

@@ -14,7 +14,7 @@ Public Class NyPerson
     ''' </summary>
     Dim ListboxOptaget As Integer = 0
     Private Sub NyPerson_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
-        LogView.PersonFunctionRefresh()
+        LogViewAdmin.PersonFunctionRefresh()
     End Sub
 
     Private Sub NyPerson_Load(sender As Object, e As EventArgs) Handles MyBase.Load

@@ -547,6 +547,17 @@ Partial Public Class Nyheder
     End Sub
 
     ''' <summary>
+    ''' The arrows under the mail list (Frem "&gt;", Label9 "&lt;") turn the folder's page, shown
+    ''' from Startmail, by the number of items chosen in ComboBox3.
+    ''' </summary>
+    Private Sub Frem_Click(sender As Object, e As EventArgs) Handles Frem.Click, Label9.Click
+        If EmailTreeview.SelectedNode Is Nothing Then Exit Sub
+        Dim Antal As Integer = Math.Max(1, CInt(Val(ComboBox3.Text)))
+        Dim Start As Integer = Math.Max(0, CInt(Val(Startmail.Text)) + If(sender Is Frem, Antal, -Antal))
+        viewfolder(EmailTreeview.SelectedNode.Tag, Start, Start + Antal)
+    End Sub
+
+    ''' <summary>
     ''' Opens the employee's requests to the planner for the plan in the menu item's Tag.
     ''' </summary>
     Private Sub ForespørgselOmFrihedToolStripMenuItem_Click(sender As Object, e As EventArgs)

@@ -315,7 +315,7 @@ Partial Public Class Nyheder
 
     Private Sub EgneDataToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EgneDataToolStripMenuItem.Click
 
-        Dim objForm As New egnedata
+        Dim objForm As New RedigerData With {.Tag = Logon_user.Id1}
         objForm.ShowDialog(Me)
 
 

@@ -509,6 +509,17 @@ Partial Public Class RedigerData
         Dim x As New Slet_Fra_Plan_class
         x.ShowDialog(Me)
     End Sub
+    ''' <summary>
+    ''' The person's Plan_Ansat with the periods listed in Ansat_Oversigt in place of the ones it
+    ''' held for the same plans; each item's Tag is one period ("plan|start|end|..."). Without
+    ''' listed periods it stays as it was.
+    ''' </summary>
+    Private Function Gem_periode(PlanAnsat As String) As String
+        Dim Perioder As List(Of String) = Ansat_Oversigt.Items.Cast(Of ListViewItem).Where(Function(x) x.Tag IsNot Nothing).Select(Function(x) x.Tag.ToString).ToList
+        Dim Planer As List(Of String) = Perioder.Select(Function(x) x.Split("|"c)(0)).ToList
+        Return String.Join(",", PlanAnsat.Trim(","c).Split(","c).Where(Function(x) x <> "" AndAlso Not Planer.Contains(x.Split("|"c)(0))).Concat(Perioder))
+    End Function
+
     Private Sub Planer_SelectedIndexChanged_1(sender As Object, e As EventArgs)
 
     End Sub

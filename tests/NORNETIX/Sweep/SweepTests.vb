@@ -1,0 +1,35 @@
+Imports System.Windows.Forms
+Imports NORNETIX
+
+' The SD holiday rule that the norm count and the rota rollout read, and the key filter of the
+' time fields.
+Public Class SweepTests
+
+    Private Shared Function Run(method As String, ParamArray args As Object()) As Object
+        Return GetType(ParameterGrouddata).Assembly.GetType("NORNETIX.Plan_funk").GetMethod(method).Invoke(Nothing, args)
+    End Function
+
+    <Fact>
+    Public Sub SHRule_FollowsTheCalculationRuleOfThePeriodInForce()
+        Dim SD As String = ",20240101|20240630|1|10000|33305|M|01,20240701|20241231|1|10000|32204|M|01,20250101|20251231|1|10000|12345|M|01,"
+        Assert.Equal(1, Run("AnsatSDRegel_SH_timer", SD, 20240315))
+        Assert.Equal(2, Run("AnsatSDRegel_SH_timer", SD, 20240701))
+        Assert.Equal(3, Run("AnsatSDRegel_SH_timer", SD, 20250601))
+        Assert.Equal(0, Run("AnsatSDRegel_SH_timer", SD, 20260101))
+        Assert.Equal(0, Run("AnsatSDRegel_SH_timer", Nothing, 20240315))
+    End Sub
+
+    <Fact>
+    Public Sub TimeField_TakesDigitsColonAndEditingKeysOnly()
+        Dim Tast = Function(c As Char)
+                       Dim e As New KeyPressEventArgs(c)
+                       Run("MTTKoderRetteDGV_txtTelNo_KeyPress", New TextBox, e)
+                       Return e.Handled
+                   End Function
+        Assert.False(Tast("7"c))
+        Assert.False(Tast(":"c))
+        Assert.False(Tast(ChrW(8)))
+        Assert.True(Tast("a"c))
+        Assert.True(Tast("-"c))
+    End Sub
+End Class
