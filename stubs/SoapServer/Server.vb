@@ -55,6 +55,14 @@ Module Server
         listener.Prefixes.Add("http://127.0.0.1:" & Setting("port") & "/")
         listener.Start()
         Console.WriteLine("SOAP stand-in listening on http://127.0.0.1:" & Setting("port") & "/, writing to " & Setting("out"))
+        ' Under Mono the listener's first request from a WCF client can go unanswered until it times out; a first
+        ' request of its own takes that turn.
+        ThreadPool.QueueUserWorkItem(Sub()
+                                         Try
+                                             Call New WebClient().DownloadString("http://127.0.0.1:" & Setting("port") & "/")
+                                         Catch ex As WebException
+                                         End Try
+                                     End Sub)
         Do
             Dim ctx = listener.GetContext()
             ThreadPool.QueueUserWorkItem(Sub() Answer(ctx))
