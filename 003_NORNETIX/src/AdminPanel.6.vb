@@ -544,4 +544,12 @@ Partial Public Class AdminPanel
             Next
         Next
     End Sub
+
+    ''' <summary>
+    ''' "AI" (shown where the server has Sasha set): the AI planning assistant is an outside service
+    ''' that this installation has no address for, so the user is told so.
+    ''' </summary>
+    Public Sub AI_Click() Handles AI.Click
+        MsgBox("AI-assistenten er ikke tilgængelig i denne installation.", MsgBoxStyle.Information)
+    End Sub
 End Class

@@ -56,4 +56,29 @@ Public Class Helper
     Public Shared Function ConvertDatToRuleEngineDat(Dat As Object) As String
         Return DatoHelper.datetodato(Dat).ToString("yyyy-MM-dd")
     End Function
+
+    ''' <summary>
+    ''' The day number (1 Monday .. 7 Sunday of Dat's week, 8 the Monday after) of the shift whose
+    ''' start stands at Pos in Linje ("|start|end|code|start|end|code.."). The shifts of a day are
+    ''' listed in time order from Dagnr, the day number of the shift before: a shift that starts
+    ''' earlier on the clock than the shift before it (WeekStart, minutes from Monday) lies after
+    ''' midnight, on the next day, as a call-in after a late shift. A shift without times stays on
+    ''' Dagnr; past day 8 the shift is left out (-1).
+    ''' </summary>
+    Public Shared Function TilkaldDayAfterDag8(SalarySort As DataRow(), Linje As String, Pos As Integer, Dat As String, ByRef FoersteGang As Boolean, ByRef WeekStart As Integer, ByRef WeekSlut As Integer, ByRef fpartstart As Integer, Dagnr As Integer) As Integer
+        Dim f() As String = Linje.Split("|"c)
+        If Pos + 1 >= f.Length OrElse Not IsNumeric(f(Pos)) OrElse Not IsNumeric(f(Pos + 1)) Then Return Dagnr
+        Dim Fra As Integer = (CInt(f(Pos)) \ 100) * 60 + CInt(f(Pos)) Mod 100
+        Dim Til As Integer = (CInt(f(Pos + 1)) \ 100) * 60 + CInt(f(Pos + 1)) Mod 100
+        Dim Start As Integer = (Dagnr - 1) * 1440 + Fra
+        If FoersteGang AndAlso Start < WeekStart Then
+            Dagnr += 1
+            Start += 1440
+        End If
+        If Not FoersteGang Then fpartstart = Start
+        FoersteGang = True
+        WeekStart = Start
+        WeekSlut = Start + Til - Fra + If(Til <= Fra, 1440, 0)
+        Return If(Dagnr > 8, -1, Dagnr)
+    End Function
 End Class

@@ -536,4 +536,75 @@ Module Plan_AntalGangeIFunktion
             MsgBox("Der er ikke valgt en opsætning. Ingen standard sat")
         End If
     End Sub
+
+    ''' <summary>
+    ''' Counts, from Fra to Til on the week days in Ugedage ("-0-" Monday .. "-6-" Sunday), the days
+    ''' each person of the site employed on the plan stands in one of the functions ticked in
+    ''' Funktioner ([Type] "Fuktion"), or the days the person Person stands in each function that
+    ''' covers the period ([Type] "Person"). With OptaelTimer the hours of his codes that day
+    ''' (OptaelKode, TaelTimerFra-TaelTimerTil, CountHours) are counted instead, and without
+    ''' Funktioner all his hours of the day. The week from Planstart is read from Plan_newDGV, so
+    ''' changes not yet saved count. Values keeps the count a day for
+    ''' the detail view (Plan_new's Button3); the grid returned has a row a person (Tag Id1) or
+    ''' function (Tag Nr) with "Navn" and "Antal".
+    ''' </summary>
+    Public Function SogPersonFuktion(NormParameter As Norm.NormParameter, [Type] As String, Funktioner As CheckedListBox, Person As String, Fra As Date, Til As Date, Genindlaes As Boolean, VisKomp As Boolean, Planstart As Date, Plan_newDGV As DataGridView, Ugedage As String, VisAntal As Integer, OptaelKode As String, OptaelTimer As Boolean, TaelTimerFra As String, TaelTimerTil As String, Count_Days_as_FSH As Boolean, CountNumberOfTimes As String, Gruppe As String) As DataGridView
+        Dim Plannr As String = CStr(Plan_new.plannr)
+        Dim DatFra As Integer = CInt(datotodate(Fra)), DatTil As Integer = CInt(datotodate(Til))
+        Dim P As Func(Of SqlParameter()) = Function() {New SqlParameter("@Lnogle", Lokalnogle), New SqlParameter("@Aplan", CInt(Plannr)), New SqlParameter("@Fra", DatFra), New SqlParameter("@Til", DatTil)}
+        If Genindlaes OrElse ds1.Tables("Ugeplan") Is Nothing OrElse LoadPlannr <> Plannr OrElse LoadLokalnogle <> Lokalnogle OrElse LoadDatoFra <> DatFra OrElse LoadDatoTil <> DatTil Then
+            ds1 = SQL_conV2("SELECT * FROM Ugeplan where Lnogle = @Lnogle and Aplan = @Aplan and Dato >= @Fra and Dato <= @Til order by Dato", "Ugeplan", "Plan_AntalGangeIFunktion SogPersonFuktion", P())
+            LoadPlannr = Plannr : LoadLokalnogle = Lokalnogle : LoadDatoFra = DatFra : LoadDatoTil = DatTil
+        End If
+        LoadType = [Type] : LoadSogFunkPerson = Person
+        FillDSFromDGV1(Planstart, Plan_newDGV)
+        Dim Dage As List(Of DataRow) = ds1.Tables("Ugeplan").Rows.Cast(Of DataRow).Where(Function(d) InStr(Ugedage, "-" & DagNrIugen(d("Dato")) & "-") > 0).ToList
+        Dim Funk As List(Of DataRow)
+        Dim Raekker As New List(Of String()) ' {name, id} a row, Nothing for a row not counted
+        If [Type] = "Person" Then
+            DsSkabelon = SQL_conV2("select Navn, Funktions_Start, Funktions_Slut, Nr, Skabelon from Ugeplanadmin where Aplan = @Aplan and Lnogle = @Lnogle and Funktions_Start <= @Fra and Funktions_Slut >= @Til and Hent_Fra_Anden_Plan <> 'True' and Fremmode_kategori >= 0 order by Gruppenr", "UgeplanAdmin", "Plan_AntalGangeIFunktion SogPersonFuktion", P())
+            Funk = DsSkabelon.Tables("UgeplanAdmin").Rows.Cast(Of DataRow).ToList
+            Raekker.AddRange(Funk.Select(Function(f) {f("Navn").ToString, f("Nr").ToString}))
+        Else
+            Dim Valgt = If(Funktioner Is Nothing, New List(Of String), Funktioner.CheckedItems.Cast(Of DataRowView).Select(Function(v) v("Nr").ToString).ToList)
+            Funk = SQL_conV2("select Navn, Nr from Ugeplanadmin where Aplan = @Aplan and Lnogle = @Lnogle", "UgeplanAdmin", "Plan_AntalGangeIFunktion SogPersonFuktion", P()).Tables("UgeplanAdmin").Rows.Cast(Of DataRow).Where(Function(f) Valgt.Contains(f("Nr").ToString)).ToList
+            ' The site's users in the order of Plan_new's name list (Allemaxnavnid1 of them).
+            For Each u As DataRow In SQL_conV2("SELECT Id1, Navn, Plan_Ansat FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = UserID where Lnogle = @Lnogle order by id", "Bruger", "Plan_AntalGangeIFunktion SogPersonFuktion", P()).Tables("Bruger").Rows
+                Raekker.Add(If(Ansat_I_En_Del_Af_Perioden(Plannr, u("Plan_Ansat").ToString, DatFra, DatTil) = "Ja", {u("Navn").ToString, u("Id1").ToString}, Nothing))
+            Next
+        End If
+        Dim Beregner As Norm = If(OptaelTimer, New Norm(Lokalnogle, Fra, MTTKoder, NormParameter, Nothing, True, "", 0, "", 0, 0, ""), Nothing)
+        ReDim Values(Dage.Count, Raekker.Count, 2)
+        For i As Integer = 1 To Dage.Count
+            Values(i, 0, 0) = datetodato(Dage(i - 1)("Dato")).ToShortDateString
+        Next
+        Dim Resultat As New DataGridView With {.AllowUserToAddRows = False}
+        Resultat.Columns.Add("Navn", "Navn")
+        Resultat.Columns.Add("Antal", "Antal")
+        For r As Integer = 0 To Raekker.Count - 1
+            If Raekker(r) Is Nothing Then Continue For
+            Dim Id1 As String = If([Type] = "Person", Person, Raekker(r)(1))
+            Dim Total As Double = 0
+            For i As Integer = 1 To Dage.Count
+                Dim Dag As DataRow = Dage(i - 1), Antal As Double = 0
+                Dim Koder As String = Hent_Brugers_koder_i_dag(Id1, Dag("Koder_I_Nornetix").ToString).ToString
+                ' Without a function list the person's hours of the day are counted in no function.
+                If Funktioner Is Nothing AndAlso OptaelTimer Then Antal = CDbl(CountHours("", Beregner, CInt(Id1), "", Koder, Plan_newDGV, 0, CInt(Dag("Dato")), datetodato(Dag("Dato")), DagNrIugen(Dag("Dato")), OptaelKode, TaelTimerFra, TaelTimerTil, CountNumberOfTimes, ""))
+                For Each f As DataRow In Funk
+                    If [Type] = "Person" AndAlso f("Nr").ToString <> Raekker(r)(1) Then Continue For
+                    If Not Dag.Table.Columns.Contains("r" & f("Nr").ToString) Then Continue For
+                    Dim Celle As String = Dag("r" & f("Nr").ToString).ToString
+                    If InStr(Celle, "[" & Id1 & "]") = 0 Then Continue For
+                    Antal += If(OptaelTimer, CDbl(CountHours(Celle, Beregner, CInt(Id1), "", Koder, Plan_newDGV, CInt(f("Nr")), CInt(Dag("Dato")), datetodato(Dag("Dato")), DagNrIugen(Dag("Dato")), OptaelKode, TaelTimerFra, TaelTimerTil, CountNumberOfTimes, "")), 1)
+                Next
+                If Antal <> 0 Then Values(i, r, 2) = CStr(Antal)
+                Total += Antal
+            Next
+            Values(0, r, 1) = Raekker(r)(0)
+            Values(0, r, 2) = CStr(Total)
+            Resultat.Rows.Add(Raekker(r)(0), Total)
+            Resultat.Rows(Resultat.Rows.Count - 1).Tag = Raekker(r)(1)
+        Next
+        Return Resultat
+    End Function
 End Module

@@ -511,8 +511,18 @@ Partial Public Class Plan_Wish_Planner
         Next
     End Sub
 
+    ' The period chosen in PeriodeDGV; before a choice the current period is loaded.
+    Private ValgtPeriode As Date = Date.MinValue
+
+    ''' <summary>Loads the period of the selected row of PeriodeDGV.</summary>
+    Public Sub PeriodeDGV_CellContentClick() Handles PeriodeDGV.CellContentClick
+        If PeriodeDGV.SelectedCells.Count = 0 Then Exit Sub
+        ValgtPeriode = CDate(PeriodeDGV.Rows(PeriodeDGV.SelectedCells(0).RowIndex).Cells("Start").Value)
+        Plan_Wish_Planner_Load()
+    End Sub
+
     ''' <summary>
-    ''' Reads the plan's wish periods (WishPlanAdmin) into PeriodeDGV and loads the current one,
+    ''' Reads the plan's wish periods (WishPlanAdmin) into PeriodeDGV and loads the one chosen there, else the current one,
     ''' or the last: one column per day, the functions of the period, the days' codes, locks and
     ''' texts (WishPlan) and the staff, then the overview.
     ''' </summary>
@@ -530,7 +540,7 @@ Partial Public Class Plan_Wish_Planner
         For Each r As DataRow In dsP.Tables("Periode").Rows
             Dim Fra As Date = datetodato(r("PeriodeStart"), ""), Til As Date = datetodato(r("PeriodeSlut"), "")
             PeriodeDGV.Rows.Add(Fra.ToShortDateString, Til.ToShortDateString)
-            If Valgt = -1 AndAlso Til >= Today Then Valgt = PeriodeDGV.Rows.Count - 1
+            If Valgt = -1 AndAlso If(ValgtPeriode = Date.MinValue, Til >= Today, Fra = ValgtPeriode) Then Valgt = PeriodeDGV.Rows.Count - 1
         Next
         If Valgt = -1 Then Valgt = PeriodeDGV.Rows.Count - 1
         If Valgt = -1 Then

@@ -900,6 +900,7 @@ Partial Public Class Plan_new
     Private Sub Insertdfileplan(Tekst As String, Optional filenavn As String = "")
         SQL_command("UPDATE [plan] SET Plantxt = @Tekst, Plandato = @Dato WHERE Lnogle = @Lnogle AND id = @id", "Plan_new Insertdfileplan",
             {New SqlClient.SqlParameter("@Tekst", Tekst.Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)), New SqlClient.SqlParameter("@Dato", DatoHelper.datotodate(Today)), New SqlClient.SqlParameter("@Lnogle", Lokalnogle), New SqlClient.SqlParameter("@id", plannr)}, False)
+        Afbryd_indsattelse = 0
         Dim f As New Insertplan_New
         f.ShowDialog(Me)
         OK.PerformClick()
@@ -1366,5 +1367,75 @@ Partial Public Class Plan_new
         Dim form As New Plan_new_ChangeWorkHour
         form.Tag = DGV1ST(DataGridView1.CurrentCell.RowIndex).Nr
         form.ShowDialog(Me)
+    End Sub
+
+    ''' <summary>The Exchange check's result per person (Module2) as the Exchange icon's tooltip.</summary>
+    Public Sub settooltip(Tekst As String)
+        ToolTip1.SetToolTip(ExchangePIX, Tekst)
+    End Sub
+
+    ''' <summary>
+    ''' The plan file import was stopped (Indsatplanenkelt_new's Afbryd): the plan is shown again as
+    ''' it stands. Afbryd_indsattelse stays set until the next import starts.
+    ''' </summary>
+    Public Sub Indsatplan_Abort()
+        Enabled = True
+        OK.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' Puts the person into the plan's course/holiday/off function (Fremmode_kategori 2) on the day
+    ''' when Koder ("[id]|..|start|end|code..") hold a code of category 2, and takes him out of it
+    ''' otherwise.
+    ''' </summary>
+    Public Sub IndsatFjern_I_Kursus_ferie_fri(Plannr_ As String, Id1 As String, Dat As Integer, Koder As String)
+        Dim Fremmode_nr As Integer = 0
+        For r As Integer = 0 To DataGridView1.Rows.Count - 1
+            If DGV1ST(r).Fremmode_kategori = "2" Then
+                Fremmode_nr = CInt(DGV1ST(r).Nr)
+                Exit For
+            End If
+        Next
+        Dim SplitStr() As String = Plan_funk.Differencer_Koder(Koder, CInt(Plannr_), Dat).ToString.Split("|"c)
+        Dim Kategorier As String = ","
+        For i As Integer = 2 To SplitStr.Count - 3 Step 3
+            For NrKode As Integer = 0 To maxMTTKoder - 1
+                If MTTKoder(NrKode, 1).ToLower = Plan_funk.ConvertToNewCode(SplitStr(i + 2)).ToLower Then Kategorier &= MTTKoder(NrKode, 4) & ","
+            Next
+        Next
+        If InStr(Kategorier, ",2,") = 0 Then
+            If Fremmode_nr > 0 Then Plan_funk.RemoveFromFunction(CInt(Plannr_), Id1.Trim("["c).Trim("]"c), Dat, Fremmode_nr, False, False, False, False)
+        ElseIf Fremmode_nr > 0 Then
+            Plan_funk.Fordel_efter_koder(Plannr_, Dat, Dat, Fremmode_nr, Id1, "", False, False, False, False, False, "", "", False)
+            Plan_funk.RemoveIfCodeNotFit(Me, Kategorier, Dat, Id1, CInt(Plannr_), "", False, True)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' "Søg" of the count panel (and its timer): the ticked functions or the chosen person counted in
+    ''' the chosen period (Plan_AntalGangeIFunktion.SogPersonFuktion); "Kopier" (Button3) then copies
+    ''' the count a day.
+    ''' </summary>
+    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click, Timer_update_AntalIFunktion.Tick
+        Timer_update_AntalIFunktion.Enabled = False
+        Cursor = Cursors.WaitCursor
+        Dim Res As DataGridView = Plan_AntalGangeIFunktion.SogPersonFuktion(NormParameter, If(Person.Checked, "Person", "Fuktion"), CheckedListBox1, CStr(If(ComboboxPersonFunktion.SelectedValue, "")), DateTimePickerTaelFunktionStart.Value.Date, DateTimePickerTaelFunktionSlut.Value.Date, True, CheckBoxVisKompIAntalIFunktion.Checked,
+            Datestart.Value.Date, DataGridView1, CStr(If(OptaelMedregUgedage.SelectedValue, "-0-1-2-3-4-5-6-")), CInt(NumericUpDownVisAntal.Value), OptaelKode.Text, OptaelTimer.Checked, TaelTimerFra.Text, TaelTimerTil.Text, False, "-1", Plan_AntalGangeIFunktion.ComboboxGrupperSelectedtext)
+        DataGridViewAntalIFunktion.Rows.Clear()
+        If DataGridViewAntalIFunktion.Columns.Count = 0 Then
+            DataGridViewAntalIFunktion.Columns.Add("Navn", "Navn")
+            DataGridViewAntalIFunktion.Columns.Add("Antal", "Antal")
+        End If
+        For Each r As DataGridViewRow In Res.Rows
+            DataGridViewAntalIFunktion.Rows.Add(r.Cells("Navn").Value, r.Cells("Antal").Value)
+        Next
+        Button3.Enabled = True
+        Button4.BackColor = SystemColors.Control
+        Cursor = Cursors.Default
+    End Sub
+
+    ''' <summary>Enter in the search: the first cell holding Sog's text is selected (e may be Nothing).</summary>
+    Public Sub Sog_KeyPress(sender As Object, e As KeyPressEventArgs)
+        Sog_KeyUp(sender, New KeyEventArgs(Keys.Enter))
     End Sub
 End Class

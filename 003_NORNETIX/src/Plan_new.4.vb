@@ -7,7 +7,7 @@ Partial Public Class Plan_new
     ''' <summary>
     ''' The check results of Tjek_DGV_med_traad per grid row and column.
     ''' </summary>
-    Private Sogtext(,) As String
+    Friend Sogtext(,) As String
     Public Ugeplan_Fejl_Accept As DataSet
 
 	''' <summary>

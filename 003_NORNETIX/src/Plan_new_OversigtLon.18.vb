@@ -529,7 +529,7 @@ Partial Public Class Plan_new_OversigtLon
     ''' Saves an employee's codes (cell Tag form) for one day. Returns 1 when saved, 0 when the date
     ''' is before the user code table and "Error" when the save is refused.
     ''' </summary>
-    Private Function GemKoder(Plan As String, Medarbejder As String, Gammel As String, Ny As String, Dato As Object, Indsat As Boolean, BackForwardReturn As String, Kommentar As String, RemoveWithoutAsk As Boolean, Type As String) As Object
+    Friend Function GemKoder(Plan As String, Medarbejder As String, Gammel As String, Ny As String, Dato As Object, Indsat As Boolean, BackForwardReturn As String, Kommentar As String, RemoveWithoutAsk As Boolean, Type As String) As Object
         Dim Id1 As String = Medarbejder.Replace("[", "").Replace("]", "")
         Dim Svar As Object = CodeToFromDB.SaveCodeToUserCodeDBV2(CInt(Plan), CInt(Id1), CInt(Dato), Ny, Kommentar)
         If Svar IsNot Nothing AndAlso Svar.ToString = "Error" Then Return "Error"
