@@ -1,8 +1,9 @@
 ' SQL Server stand-in: splits a T-SQL batch into statements (IF / ELSE, BEGIN ... END blocks) and
 ' translates each statement into SQLite's dialect, by the patterns the NorneTix programs send:
-' TOP n, dbo. names, N'..', + between strings, ISNULL, GETDATE(), SCOPE_IDENTITY() / @@IDENTITY,
+' TOP n, dbo. names, N'..', + beside a string or ISNULL(x, '..'), ISNULL, GETDATE(), SCOPE_IDENTITY() / @@IDENTITY,
 ' col_length / OBJECT_ID / sysobjects / sys.columns / INFORMATION_SCHEMA look-ups, DELETE TOP (n),
-' DELETE without FROM (or DELETE T FROM T), UPDATE .. FROM the same table, and CREATE / ALTER TABLE with SQL Server types.
+' DELETE without FROM (or DELETE T FROM T), UPDATE .. FROM the same table, T.col items of a SELECT list named col,
+' and CREATE / ALTER TABLE with SQL Server types.
 Imports System.Text.RegularExpressions
 
 Class Stmt
@@ -108,6 +109,20 @@ Module TSql
     ''' <summary>Translates one statement (or an IF condition, given as an expression) into SQLite statements.</summary>
     Function Translate(src As List(Of String), rowCount As Long) As List(Of String)
         Dim t As New List(Of String)
+        ' A + beside ISNULL(x, '...') joins strings, as one beside a string literal does.
+        Dim joins As New HashSet(Of Integer)
+        For k = 0 To src.Count - 2
+            If Upper(src(k)) <> "ISNULL" OrElse src(k + 1) <> "(" Then Continue For
+            Dim e = 0, d = 0
+            For e = k + 1 To src.Count - 1
+                If src(e) = "(" Then d += 1
+                If src(e) = ")" Then d -= 1
+                If d = 0 Then Exit For
+            Next
+            If e >= src.Count OrElse Not src(e - 1).StartsWith("'") Then Continue For
+            If e + 1 < src.Count AndAlso src(e + 1) = "+" Then joins.Add(e + 1)
+            If k > 0 AndAlso src(k - 1) = "+" Then joins.Add(k - 1)
+        Next
         Dim i = 0
         While i < src.Count
             Dim u = Upper(src(i))
@@ -132,7 +147,7 @@ Module TSql
                 i += 6 : Continue While
             ElseIf (u = "SYS" OrElse u = "INFORMATION_SCHEMA") AndAlso nxt = "." Then
                 t.Add(u.ToLowerInvariant() & "_" & src(i + 2).ToLowerInvariant()) : i += 3 : Continue While
-            ElseIf u = "+" AndAlso ((i > 0 AndAlso src(i - 1).StartsWith("'")) OrElse nxt.StartsWith("'")) Then
+            ElseIf u = "+" AndAlso (joins.Contains(i) OrElse (i > 0 AndAlso src(i - 1).StartsWith("'")) OrElse nxt.StartsWith("'")) Then
                 t.Add("||")
             Else
                 t.Add(src(i))
@@ -159,7 +174,27 @@ Module TSql
                 Dim f = t.FindIndex(Function(x) Upper(x) = "FROM")
                 If f > 0 AndAlso f + 1 < t.Count AndAlso Unbracket(t(f + 1)).Equals(Unbracket(t(1)), StringComparison.OrdinalIgnoreCase) AndAlso (f + 2 = t.Count OrElse Upper(t(f + 2)) = "WHERE") Then t.RemoveRange(f, 2)
         End Select
-        Return New List(Of String) From {Join(Top(t))}
+        Return New List(Of String) From {Join(Top(Named(t)))}
+    End Function
+
+    ''' <summary>Names each T.col item of a SELECT list col, so that ORDER BY col finds the output column as in SQL Server.</summary>
+    Function Named(t As List(Of String)) As List(Of String)
+        If Upper(t(0)) <> "SELECT" Then Return t
+        Dim r As New List(Of String), d = 0, item = 1, i = 0
+        If item < t.Count AndAlso Upper(t(item)) = "DISTINCT" Then item += 1
+        If item + 1 < t.Count AndAlso Upper(t(item)) = "TOP" Then item += If(t(item + 1) = "(", 4, 2)
+        While i < t.Count
+            Dim u = Upper(t(i))
+            If u = "(" Then d += 1
+            If u = ")" Then d -= 1
+            If d = 0 AndAlso (u = "," OrElse u = "FROM") Then
+                If i - item = 3 AndAlso t(item + 1) = "." AndAlso t(item + 2) <> "*" Then r.AddRange({"AS", t(item + 2)})
+                If u = "FROM" Then r.AddRange(t.Skip(i)) : Return r
+                item = i + 1
+            End If
+            r.Add(t(i)) : i += 1
+        End While
+        Return r
     End Function
 
     ''' <summary>Moves each SELECT TOP n / TOP (n) to a LIMIT n at the end of its own query.</summary>

@@ -2,6 +2,7 @@
 -- and types their statements and readers use. Dates the programs compare as numbers are int yyyymmdd.
 -- The Plan_Autoroaster_ tables BlockConfigurations, BlockConfigurationEmployees, BlockConfigPeriods,
 -- PatternRules, Profiler and Settings are created by the program itself when they are missing.
+-- Ugeplan's column r<Nr> of each function is added by the program when the function is made.
 
 CREATE TABLE [Admin_afd] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
@@ -279,14 +280,22 @@ CREATE TABLE [Grupper] (
 
 CREATE TABLE [HastigshedsTest] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+  [AfdInst] nvarchar(max) NULL,
+  [Antal] int NULL,
+  [Aplan] int NULL,
   [Citrix] nvarchar(max) NULL,
   [Dat] int NULL,
   [Form] nvarchar(max) NULL,
-  [LoadAvCount] float NULL,
-  [LoadForm] float NULL,
-  [LoadNorm] float NULL,
-  [LoadWorkRules] float NULL,
-  [Time] nvarchar(max) NULL)
+  [Inst] nvarchar(max) NULL,
+  [Lnogle] nvarchar(max) NULL,
+  [LoadAvCount] nvarchar(max) NULL,
+  [LoadForm] nvarchar(max) NULL,
+  [LoadNorm] nvarchar(max) NULL,
+  [LoadWorkRules] nvarchar(max) NULL,
+  [PlanDato] int NULL,
+  [Time] int NULL,
+  [TopInst] nvarchar(max) NULL,
+  [UserID] int NULL)
 
 CREATE TABLE [InsideHtmlpic] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
@@ -357,6 +366,7 @@ CREATE TABLE [normTimer] (
   [Dat] int NULL,
   [endPeriode] int NULL,
   [Lnogle] nvarchar(max) NULL,
+  [Result] nvarchar(max) NULL,
   [startPeriode] int NULL,
   [Tjnr] nvarchar(max) NULL,
   [UserID] int NULL)
@@ -381,6 +391,7 @@ CREATE TABLE [Nyheder] (
   [ShowAsPopup] nvarchar(max) NULL,
   [ShowAsPopupLogComputer] nvarchar(max) NULL,
   [Tid] nvarchar(max) NULL,
+  [Til] nvarchar(max) NULL,
   [Tilfoj] nvarchar(max) NULL,
   [Udlober] nvarchar(max) NULL,
   [Vis] nvarchar(max) NULL)
@@ -474,6 +485,7 @@ CREATE TABLE [Plan] (
   [Fjernalle] nvarchar(max) NULL,
   [Fjernforste] nvarchar(max) NULL,
   [Fjernsidste] nvarchar(max) NULL,
+  [FlexParameter] nvarchar(max) NULL,
   [ForespoergselCantWishWeeksFromNow] nvarchar(max) NULL,
   [FrihedAnsogning] nvarchar(max) NULL,
   [Front] nvarchar(max) NULL,
@@ -501,6 +513,7 @@ CREATE TABLE [Plan] (
   [NormSaldo] nvarchar(max) NULL,
   [NoShowComponentsPlan] nvarchar(max) NULL,
   [Nr] int NULL,
+  [OpenRullePlan] nvarchar(max) NULL,
   [OptimaDep] nvarchar(max) NULL,
   [Overenskomst] nvarchar(max) NULL,
   [OversigtSort] nvarchar(max) NULL,
@@ -509,6 +522,7 @@ CREATE TABLE [Plan] (
   [Planpdf] nvarchar(max) NULL,
   [Plantxt] nvarchar(max) NULL,
   [Rest_timer_vises] nvarchar(max) NULL,
+  [RoomPlan] nvarchar(max) NULL,
   [SeeOtherChoise] nvarchar(max) NULL,
   [SendMessageOnlyAccepted] nvarchar(max) NULL,
   [ShowCodeAndPay] nvarchar(max) NULL,
@@ -522,6 +536,7 @@ CREATE TABLE [Plan] (
   [TaelSomAndenDag] nvarchar(max) NULL,
   [TimerPrUgeNorm] nvarchar(max) NULL,
   [UserID] int NULL,
+  [Vikar] nvarchar(max) NULL,
   [VisAntalICelle] nvarchar(max) NULL,
   [VisAntalICelleBruger] nvarchar(max) NULL,
   [WeekendCountFromTo] nvarchar(max) NULL,
@@ -542,6 +557,19 @@ CREATE TABLE [Plan_Autoroaster_HolidayPeriods] (
   [Navn] nvarchar(max) NULL,
   [Plannr] int NULL,
   [ToDate] datetime NULL)
+
+CREATE TABLE [Plan_Autoroaster_SavedSchedules] (
+  [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+  [Aplan] int NULL,
+  [FromDate] int NULL,
+  [Gemt] datetime NULL,
+  [GemtAf] nvarchar(max) NULL,
+  [LockedWeeks] bigint NULL,
+  [Lnogle] nvarchar(max) NULL,
+  [Navn] nvarchar(max) NULL,
+  [Profil] nvarchar(max) NULL,
+  [Staff] nvarchar(max) NULL,
+  [Weeks] int NULL)
 
 CREATE TABLE [Plan_Autoroaster_V3Config] (
   [Id] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
@@ -629,17 +657,21 @@ CREATE TABLE [Plan_OpenAbsence_Removed] (
 CREATE TABLE [PlanOversigtCount] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [Aplan] int NULL,
+  [DateFrom] int NULL,
+  [DateTo] int NULL,
+  [Functions] nvarchar(max) NULL,
+  [Groups] nvarchar(max) NULL,
   [Lnogle] nvarchar(max) NULL,
+  [Name] nvarchar(max) NULL,
   [OrderBy] nvarchar(max) NULL,
   [Pages] nvarchar(max) NULL)
 
 CREATE TABLE [PlanOversigtCountDiff] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [Aplan] int NULL,
-  [DateFrom] int NULL,
-  [DateTo] int NULL,
+  [CountId] nvarchar(max) NULL,
   [Lnogle] nvarchar(max) NULL,
-  [Name] nvarchar(max) NULL,
+  [Vals] nvarchar(max) NULL,
   [Year] int NULL)
 
 CREATE TABLE [PlanRelease] (
@@ -780,6 +812,7 @@ CREATE TABLE [SendToSallaryFromDate] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [AfdCode] nvarchar(max) NULL,
   [Inst] nvarchar(max) NULL,
+  [SendMonth] nvarchar(max) NULL,
   [TopInst] nvarchar(max) NULL)
 
 CREATE TABLE [SHFDays] (
@@ -801,15 +834,9 @@ CREATE TABLE [ShowLayoutAdmin] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [Active] nvarchar(max) NULL,
   [Aplan] int NULL,
-  [ClosedUgeplan] nvarchar(max) NULL,
-  [FrihedAnsogning] nvarchar(max) NULL,
-  [id] int NULL,
+  [Funktioner] nvarchar(max) NULL,
   [Lnogle] nvarchar(max) NULL,
-  [Navn] nvarchar(max) NULL,
-  [NoShowComponentsPlan] nvarchar(max) NULL,
-  [Overenskomst] nvarchar(max) NULL,
-  [PlanName] nvarchar(max) NULL,
-  [WishPlanActive] nvarchar(max) NULL)
+  [PlanName] nvarchar(max) NULL)
 
 CREATE TABLE [Skole_Lukkeperioder] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
@@ -838,6 +865,7 @@ CREATE TABLE [Ugeplan] (
   [andret] nvarchar(max) NULL,
   [andret_af] nvarchar(max) NULL,
   [Aplan] int NULL,
+  [arb] nvarchar(max) NULL,
   [Bruger] nvarchar(max) NULL,
   [Bruger_Logtid] int NULL,
   [Bruger_navn] nvarchar(max) NULL,
@@ -935,6 +963,7 @@ CREATE TABLE [Ugeplan_Koder] (
   [Lnogle] nvarchar(max) NULL,
   [LonSystem] nvarchar(max) NULL,
   [OrderVagtkoder] int NULL,
+  [Overenskomst] nvarchar(max) NULL,
   [SortOrder] nvarchar(max) NULL,
   [Tekst] nvarchar(max) NULL,
   [Ugeplan] nvarchar(max) NULL)
@@ -995,6 +1024,7 @@ CREATE TABLE [Ugeplanadmin] (
   [Alle_rette] nvarchar(max) NULL,
   [AlsoInsertInFunction] nvarchar(max) NULL,
   [AndreListe] nvarchar(max) NULL,
+  [Antal_gange_Fordeling] int NULL,
   [Aplan] int NULL,
   [AutoImportPerson] nvarchar(max) NULL,
   [AutoInsertDates] nvarchar(max) NULL,
@@ -1006,14 +1036,17 @@ CREATE TABLE [Ugeplanadmin] (
   [Beskrivelse] nvarchar(max) NULL,
   [Beskrivelse_link] nvarchar(max) NULL,
   [Bold] nvarchar(max) NULL,
+  [Brug_Paa_Arbejdsplan] int NULL,
   [Color_1_md] nvarchar(max) NULL,
   [ConvertImportCode] nvarchar(max) NULL,
   [CountFromFunctions] nvarchar(max) NULL,
+  [DagBemanding] int NULL,
   [DoNotAutoFordel] nvarchar(max) NULL,
   [DoNotCountNumbersOfKompetencesInStat] nvarchar(max) NULL,
   [EjFjern] nvarchar(max) NULL,
   [EnsUger] nvarchar(max) NULL,
   [Farve_baggrund_funktion] nvarchar(max) NULL,
+  [ForceAllDayInARow] nvarchar(max) NULL,
   [Fordel] nvarchar(max) NULL,
   [FordelLigeligtDage] nvarchar(max) NULL,
   [Foretrukne] nvarchar(max) NULL,
@@ -1033,6 +1066,7 @@ CREATE TABLE [Ugeplanadmin] (
   [Hentnavn] nvarchar(max) NULL,
   [HideFunction] nvarchar(max) NULL,
   [id] int NULL,
+  [Import_Baggrunds_farve] nvarchar(max) NULL,
   [Import_min_antal] nvarchar(max) NULL,
   [Import_vikar] nvarchar(max) NULL,
   [Indsat_Ved_Indlasning] int NULL,
@@ -1040,7 +1074,10 @@ CREATE TABLE [Ugeplanadmin] (
   [Kalender] nvarchar(max) NULL,
   [Kalender_opdt_sidst] nvarchar(max) NULL,
   [kl] nvarchar(max) NULL,
+  [klslut] nvarchar(max) NULL,
+  [KompFunkPlusExstra] nvarchar(max) NULL,
   [KompNavn] nvarchar(max) NULL,
+  [Konf] int NULL,
   [Kontrol] nvarchar(max) NULL,
   [Kontrol_New_OK_TOBE] nvarchar(max) NULL,
   [KunPlanlagger] nvarchar(max) NULL,
@@ -1066,6 +1103,9 @@ CREATE TABLE [Ugeplanadmin] (
   [Skabelon] nvarchar(max) NULL,
   [Slut] nvarchar(max) NULL,
   [Slut_interval] nvarchar(max) NULL,
+  [SpcKomEnsAlleDage] nvarchar(max) NULL,
+  [SpcKomEnsUger] nvarchar(max) NULL,
+  [SpecialKompetencer] nvarchar(max) NULL,
   [Start] nvarchar(max) NULL,
   [Start_interval] nvarchar(max) NULL,
   [Tilhorende_koder] nvarchar(max) NULL,
@@ -1081,6 +1121,55 @@ CREATE TABLE [Undervisning] (
   [Lnogle] nvarchar(max) NULL)
 
 CREATE TABLE [User_Codes] (
+  [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+  [AfdCode] nvarchar(max) NULL,
+  [Aplan] int NULL,
+  [CPRSTR] nvarchar(max) NULL,
+  [Day1Lonsystem] nvarchar(max) NULL,
+  [Day1Nornetix] nvarchar(max) NULL,
+  [Day1NornetixComment] nvarchar(max) NULL,
+  [Day1Sent] nvarchar(max) NULL,
+  [Day1SentToRuleEngine] nvarchar(max) NULL,
+  [Day2Lonsystem] nvarchar(max) NULL,
+  [Day2Nornetix] nvarchar(max) NULL,
+  [Day2NornetixComment] nvarchar(max) NULL,
+  [Day2Sent] nvarchar(max) NULL,
+  [Day2SentToRuleEngine] nvarchar(max) NULL,
+  [Day3Lonsystem] nvarchar(max) NULL,
+  [Day3Nornetix] nvarchar(max) NULL,
+  [Day3NornetixComment] nvarchar(max) NULL,
+  [Day3Sent] nvarchar(max) NULL,
+  [Day3SentToRuleEngine] nvarchar(max) NULL,
+  [Day4Lonsystem] nvarchar(max) NULL,
+  [Day4Nornetix] nvarchar(max) NULL,
+  [Day4NornetixComment] nvarchar(max) NULL,
+  [Day4Sent] nvarchar(max) NULL,
+  [Day4SentToRuleEngine] nvarchar(max) NULL,
+  [Day5Lonsystem] nvarchar(max) NULL,
+  [Day5Nornetix] nvarchar(max) NULL,
+  [Day5NornetixComment] nvarchar(max) NULL,
+  [Day5Sent] nvarchar(max) NULL,
+  [Day5SentToRuleEngine] nvarchar(max) NULL,
+  [Day6Lonsystem] nvarchar(max) NULL,
+  [Day6Nornetix] nvarchar(max) NULL,
+  [Day6NornetixComment] nvarchar(max) NULL,
+  [Day6Sent] nvarchar(max) NULL,
+  [Day6SentToRuleEngine] nvarchar(max) NULL,
+  [Day7Lonsystem] nvarchar(max) NULL,
+  [Day7Nornetix] nvarchar(max) NULL,
+  [Day7NornetixComment] nvarchar(max) NULL,
+  [Day7Sent] nvarchar(max) NULL,
+  [Day7SentToRuleEngine] nvarchar(max) NULL,
+  [Del] int NULL,
+  [Inst] nvarchar(max) NULL,
+  [Lnogle] nvarchar(max) NULL,
+  [MondayDate] int NULL,
+  [Tjnr] nvarchar(max) NULL,
+  [UserID] int NULL,
+  [Week] int NULL,
+  [Year] int NULL)
+
+CREATE TABLE [User_CodesWish] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [AfdCode] nvarchar(max) NULL,
   [Aplan] int NULL,
@@ -1117,17 +1206,10 @@ CREATE TABLE [User_Codes] (
   [Inst] nvarchar(max) NULL,
   [Lnogle] nvarchar(max) NULL,
   [MondayDate] int NULL,
-  [Tjnr] int NULL,
+  [Tjnr] nvarchar(max) NULL,
   [UserID] int NULL,
   [Week] int NULL,
   [Year] int NULL)
-
-CREATE TABLE [User_CodesWish] (
-  [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
-  [Aplan] int NULL,
-  [Del] int NULL,
-  [Lnogle] nvarchar(max) NULL,
-  [MondayDate] int NULL)
 
 CREATE TABLE [Vagtersalg] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
@@ -1234,6 +1316,8 @@ CREATE TABLE [WeekNorm] (
   [CPRSTR] nvarchar(max) NULL,
   [Inst] nvarchar(max) NULL,
   [Lnogle] nvarchar(max) NULL,
+  [MondayDate] int NULL,
+  [Norm] int NULL,
   [Tjnr] nvarchar(max) NULL,
   [UserID] int NULL)
 

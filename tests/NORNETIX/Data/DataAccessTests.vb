@@ -1,0 +1,75 @@
+Imports System.Data.SqlClient
+Imports NORNETIX
+
+''' <summary>
+''' The program's own data access, connect_db on the connection string DatoHelper.conn builds from the
+''' licence file's fields, against the SQL Server stand-in (started here when it is not running). Each job
+''' runs in an AppDomain of its own, so its connection fields are not shared with other tests.
+''' </summary>
+Public Class DataAccessTests
+
+    Private Shared Function Run(job As String) As String()
+        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        Dim bin = Path.GetDirectoryName(GetType(DataAccessTests).Assembly.Location)
+        Dim d = AppDomain.CreateDomain("data", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
+        Try
+            Dim jobs = d.CreateInstanceAndUnwrap(GetType(DataAccessJobs).Assembly.FullName, GetType(DataAccessJobs).FullName)
+            Return CType(CallByName(jobs, job, CallType.Method, "T" & Guid.NewGuid.ToString("N")), String())
+        Finally
+            AppDomain.Unload(d)
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub SQL_conV2_reads_an_insert_saves_through_its_command_builder_and_reports_a_failing_statement()
+        Assert.Equal({"1", "Anne|12345678", "True", "Anne Berg|12345678;Bo|87654321", "False"}, Run("RoundTrip"))
+    End Sub
+
+    ' The day log appends each entry to the column's text (ISNULL(Log_Function, '') + @Linje).
+    <Fact>
+    Public Sub The_day_log_appends_its_entries()
+        Assert.Equal({"7", "Sat ind", "1", "8", "Taget ud", "1"}, Run("DayLog"))
+    End Sub
+End Class
+
+''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
+Public Class DataAccessJobs
+    Inherits MarshalByRefObject
+
+    Private Shared Function P(key As String) As SqlParameter()
+        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
+        ParameterGrouddata.Databasenavn = "NorneTixData"
+        ParameterGrouddata.Username = "nornetix"
+        ParameterGrouddata.Password = "nornetix"
+        ParameterGrouddata.Lokalnogle = key
+        Return {New SqlParameter("@Lnogle", key)}
+    End Function
+
+    Private Shared Function Rows(t As DataTable) As String
+        Return String.Join(";", t.Rows.Cast(Of DataRow).Select(Function(x) x("Navn") & "|" & x("Tlf")))
+    End Function
+
+    Public Function RoundTrip(key As String) As String()
+        Dim r As New List(Of String)
+        r.Add(connect_db.SQL_command("INSERT INTO Tlf (Lnogle, Navn, Tlf) VALUES (@Lnogle, 'Anne', '12345678')", "DataAccessTests", P(key), False).ToString)
+        r.Add(Rows(CType(connect_db.SQL_conV2("SELECT Navn, Tlf FROM Tlf WHERE Lnogle = @Lnogle", "Tlf", "DataAccessTests", P(key), False, False), DataSet).Tables("Tlf")))
+        ' The command builder asks the stand-in for the key columns of the parameterised SELECT (SET FMTONLY).
+        Dim o = CType(connect_db.SQL_conV2("SELECT * FROM Tlf WHERE Lnogle = @Lnogle", "Tlf", "DataAccessTests", P(key), True, False), Object())
+        Dim ds = CType(o(0), DataSet)
+        ds.Tables("Tlf").Rows(0)("Navn") = "Anne Berg"
+        ds.Tables("Tlf").Rows.Add(Nothing, key, "Bo", Nothing, "87654321")
+        r.Add((connect_db.SQL_SaveDatasetV2(ds, CType(o(1), SqlDataAdapter), "Tlf", "DataAccessTests", P(key), False) Is Nothing).ToString)
+        r.Add(Rows(CType(connect_db.SQL_conV2("SELECT Navn, Tlf FROM Tlf WHERE Lnogle = @Lnogle ORDER BY Id1", "Tlf", "DataAccessTests", P(key), False, False), DataSet).Tables("Tlf")))
+        ' With StopAtError off a failing statement hands back the DataSet without the table, at once.
+        r.Add(CType(connect_db.SQL_conV2("SELECT * FROM NoSuchTable WHERE Lnogle = @Lnogle", "Tlf", "DataAccessTests", P(key), False, False), DataSet).Tables.Contains("Tlf").ToString)
+        Return r.ToArray
+    End Function
+
+    Public Function DayLog(key As String) As String()
+        connect_db.SQL_command("INSERT INTO Ugeplan (Dato, Aplan, Lnogle) VALUES (20240506, 1, @Lnogle)", "DataAccessTests", P(key), False)
+        Plan_log.Ugeplan_log_Function(7, "Sat ind", 1, 20240506, 1, 3)
+        Plan_log.Ugeplan_log_Function(8, "Taget ud", 1, 20240506, 1, 3)
+        Dim t = CType(connect_db.SQL_conV2("SELECT Log_Function FROM Ugeplan WHERE Lnogle = @Lnogle", "Log", "DataAccessTests", P(key), False, False), DataSet).Tables("Log")
+        Return t.Rows(0)(0).ToString.Trim(Chr(255)).Split(Chr(255)).SelectMany(Function(l) l.Split(Chr(254)).Where(Function(f, i) i = 0 OrElse i = 2 OrElse i = 4)).ToArray
+    End Function
+End Class
