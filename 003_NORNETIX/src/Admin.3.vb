@@ -80,6 +80,9 @@ Partial Public Class Admin
             d(0).Visible = True
             ' The Tag holds the department's Id1, which ties the box back to its row.
             d(0).Tag = ds.Tables("Afd").Rows(count).Item("Id1").ToString
+            ' Brand and Hjertestop fill the boxes that Bhupdate saves back.
+            Me.Controls.Find("b" & (count + 1), True)(0).Text = ds.Tables("Afd").Rows(count).Item("Brand").ToString
+            Me.Controls.Find("h" & (count + 1), True)(0).Text = ds.Tables("Afd").Rows(count).Item("Hjertestop").ToString
 
             ' A non-empty link wins over a stored file. A null link gives "" through ToString, so
             ' that row falls into file mode.
@@ -121,6 +124,98 @@ Partial Public Class Admin
         LoadRobot()
 
         BringToFront()
+    End Sub
+
+    ''' <summary>
+    ''' The number in a numbered control's name, e.g. "7" for Kat7 or AfdplanOK7, "" for none.
+    ''' </summary>
+    Private Shared Function Nummer(sender As Object) As String
+        Return System.Text.RegularExpressions.Regex.Match(sender.Name, "\d+").Value
+    End Function
+
+    ''' <summary>
+    ''' New parameters from name/value pairs, with @Lnogle the site's key. Nothing is sent as NULL.
+    ''' </summary>
+    Private Shared Function SqlPar(ParamArray nv() As Object) As SqlParameter()
+        Dim p As New List(Of SqlParameter) From {New SqlParameter("@Lnogle", "" & Lokalnogle)}
+        For i As Integer = 0 To nv.Length - 2 Step 2
+            p.Add(New SqlParameter(CStr(nv(i)), If(nv(i + 1), DBNull.Value)))
+        Next
+        Return p.ToArray
+    End Function
+
+    ''' <summary>
+    ''' Doc or Link chosen for a department's plan: a link is typed and uploaded as it is, a
+    ''' document is picked with "..." before it can be uploaded.
+    ''' </summary>
+    Private Sub AfdDocLink_CheckedChanged(sender As Object, e As EventArgs) Handles Afd1doc.CheckedChanged, Afd2doc.CheckedChanged, Afd3doc.CheckedChanged, Afd4doc.CheckedChanged, Afd5doc.CheckedChanged, Afd6doc.CheckedChanged, Afd7doc.CheckedChanged, Afd8doc.CheckedChanged, Afd9doc.CheckedChanged, Afd10doc.CheckedChanged,
+        Afd1link.CheckedChanged, Afd2link.CheckedChanged, Afd3link.CheckedChanged, Afd4link.CheckedChanged, Afd5link.CheckedChanged, Afd6link.CheckedChanged, Afd7link.CheckedChanged, Afd8link.CheckedChanged, Afd9link.CheckedChanged, Afd10link.CheckedChanged
+        Dim n As String = Nummer(sender)
+        Dim link As Boolean = DirectCast(Me.Controls.Find("Afd" & n & "link", True)(0), RadioButton).Checked
+        DirectCast(Me.Controls.Find("Afd" & n & "text", True)(0), TextBox).ReadOnly = Not link
+        Me.Controls.Find("Afd" & n & "fil", True)(0).Enabled = Not link
+        Me.Controls.Find("Kat" & n, True)(0).Enabled = link
+    End Sub
+
+    Private Sub Afdfil_Click(sender As Object, e As EventArgs) Handles Afd1fil.Click, Afd2fil.Click, Afd3fil.Click, Afd4fil.Click, Afd5fil.Click, Afd6fil.Click, Afd7fil.Click, Afd8fil.Click, Afd9fil.Click, Afd10fil.Click, Afd12fil.Click
+        If OpenFileDialog1.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+        Me.Controls.Find("Afd" & Nummer(sender) & "text", True)(0).Text = OpenFileDialog1.FileName
+        Me.Controls.Find("Kat" & Nummer(sender), True)(0).Enabled = True
+    End Sub
+
+    ''' <summary>
+    ''' Uploads a department's plan to its Afd row (the box's Tag): the typed link, or the chosen
+    ''' file's bytes and name, each clearing the other.
+    ''' </summary>
+    Private Sub Kat_Click(sender As Object, e As EventArgs) Handles Kat1.Click, Kat2.Click, Kat3.Click, Kat4.Click, Kat5.Click, Kat6.Click, Kat7.Click, Kat8.Click, Kat9.Click, Kat10.Click, Kat11.Click, Kat12.Click
+        Dim n As String = Nummer(sender)
+        Dim tekst As String = Me.Controls.Find("Afd" & n & "text", True)(0).Text.Trim
+        If tekst = "" Then Exit Sub
+        Dim Id1 As Integer = CInt(Me.Controls.Find("Afdbox" & n, True)(0).Tag)
+        If DirectCast(Me.Controls.Find("Afd" & n & "link", True)(0), RadioButton).Checked Then
+            connect_db.SQL_command("UPDATE Afd SET Katastrofe_link = @Link, Katastrofeplan = '', Katastrofedoc = NULL WHERE Id1 = @Id1 AND Lnogle = @Lnogle", "Kat_Click", SqlPar("@Link", tekst, "@Id1", Id1))
+        Else
+            connect_db.SQL_command("UPDATE Afd SET Katastrofe_link = '', Katastrofeplan = @Plan, Katastrofedoc = @Doc WHERE Id1 = @Id1 AND Lnogle = @Lnogle", "Kat_Click", SqlPar("@Plan", IO.Path.GetFileName(tekst), "@Doc", IO.File.ReadAllBytes(tekst), "@Id1", Id1))
+            Me.Controls.Find("AfdplanOK" & n, True)(0).Text = "Fil ok"
+            CType(sender, Control).Enabled = False
+        End If
+        Me.Controls.Find("slet" & n, True)(0).Visible = True
+    End Sub
+
+    ''' <summary>
+    ''' Opens a department's plan as Nyheder's plan menu does: its link, or its document written to
+    ''' the Doc folder.
+    ''' </summary>
+    Private Sub AfdplanOK_Click(sender As Object, e As EventArgs) Handles AfdplanOK1.Click, AfdplanOK2.Click, AfdplanOK3.Click, AfdplanOK4.Click, AfdplanOK5.Click, AfdplanOK6.Click, AfdplanOK7.Click, AfdplanOK8.Click, AfdplanOK9.Click, AfdplanOK10.Click
+        Dim r As DataRow = CType(connect_db.SQL_con("SELECT Katastrofe_link, Katastrofeplan, Katastrofedoc FROM Afd WHERE Id1 = @Id1 AND Lnogle = @Lnogle", "Afd", "AfdplanOK_Click", SqlPar("@Id1", CInt(Me.Controls.Find("Afdbox" & Nummer(sender), True)(0).Tag))), DataSet).Tables("Afd").Rows(0)
+        If r("Katastrofe_link").ToString <> "" Then
+            Process.Start(r("Katastrofe_link").ToString)
+        ElseIf TypeOf r("Katastrofedoc") Is Byte() Then
+            Dim sti As String = DrevC("n") & "\Nornetix\HOStemp\Doc\"
+            IO.Directory.CreateDirectory(sti)
+            sti &= IO.Path.GetFileName(r("Katastrofeplan").ToString)
+            IO.File.WriteAllBytes(sti, CType(r("Katastrofedoc"), Byte()))
+            Process.Start(sti)
+        Else
+            MsgBox("Der er ikke uploaded et dokument")
+        End If
+    End Sub
+
+    Private Sub SletPlan_Click(sender As Object, e As EventArgs) Handles slet1.Click, slet2.Click, slet3.Click, slet4.Click, slet5.Click, slet6.Click, slet7.Click, slet8.Click, slet9.Click, slet10.Click, slet11.Click, slet12.Click
+        If MessageBox.Show(Me, "Er du sikker på at du vil slette?", "Slette?", MessageBoxButtons.YesNo) <> DialogResult.Yes Then Exit Sub
+        Dim n As String = Nummer(sender)
+        connect_db.SQL_command("UPDATE Afd SET Katastrofe_link = '', Katastrofeplan = '', Katastrofedoc = NULL WHERE Id1 = @Id1 AND Lnogle = @Lnogle", "SletPlan_Click", SqlPar("@Id1", CInt(Me.Controls.Find("Afdbox" & n, True)(0).Tag)))
+        Me.Controls.Find("AfdplanOK" & n, True)(0).Text = "Ingen plan"
+        Me.Controls.Find("Afd" & n & "text", True)(0).Text = ""
+        CType(sender, Control).Visible = False
+    End Sub
+
+    ''' <summary>
+    ''' Saves a department's Brand and Hjertestop numbers.
+    ''' </summary>
+    Private Sub Bhupdate_Click(sender As Object, e As EventArgs) Handles Bhupdate1.Click, Bhupdate2.Click, Bhupdate3.Click, Bhupdate4.Click, Bhupdate5.Click, Bhupdate6.Click, Bhupdate7.Click, Bhupdate8.Click, Bhupdate9.Click, Bhupdate10.Click, Bhupdate12.Click
+        Dim n As String = Nummer(sender)
+        connect_db.SQL_command("UPDATE Afd SET Brand = @Brand, Hjertestop = @Hjertestop WHERE Id1 = @Id1 AND Lnogle = @Lnogle", "Bhupdate_Click", SqlPar("@Brand", Me.Controls.Find("b" & n, True)(0).Text, "@Hjertestop", Me.Controls.Find("h" & n, True)(0).Text, "@Id1", CInt(Me.Controls.Find("Afdbox" & n, True)(0).Tag)))
     End Sub
 
 End Class

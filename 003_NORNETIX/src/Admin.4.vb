@@ -245,6 +245,10 @@ Partial Public Class Admin
 
 
         OpretUdstilDGV()
+        UdfyldAdgang()
+        LoadPage = True
+        LockCrossPlans.Checked = ParameterGrouddata.LockCrossPlans
+        LoadPage = False
 
     End Sub
 
@@ -576,6 +580,24 @@ Partial Public Class Admin
 
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' One handler serves all seventeen insert buttons: the text becomes a room of the button's
+    ''' list, Indsat1-16 with Afd and Bet as the lists load them and IndsatFalles the shared rooms.
+    ''' </summary>
+    Private Sub Indsat_Click(sender As Object, e As EventArgs) Handles IndsatFalles.Click, Indsat1.Click, Indsat2.Click, Indsat3.Click, Indsat4.Click, Indsat5.Click, Indsat6.Click, Indsat7.Click, Indsat8.Click, Indsat9.Click, Indsat10.Click, Indsat11.Click, Indsat12.Click, Indsat13.Click, Indsat14.Click, Indsat15.Click, Indsat16.Click
+        If TexttoListbox.Text.Trim = "" Then Exit Sub
+        Dim n As Integer = Val(Nummer(sender))
+        Dim stafd As Integer = If(n = 0, 0, (n - 1) \ 4 + 1)
+        Dim stbet As Integer = If(n = 0, 0, (n - 1) Mod 4 + 1)
+        connect_db.SQL_command("INSERT INTO Rum (Lnogle, Afd, Bet, Rum) VALUES (@Lnogle, @Afd, @Bet, @Rum)", "Indsat_Click", SqlPar("@Afd", stafd, "@Bet", stbet, "@Rum", TexttoListbox.Text.Trim))
+        With CType(Me.Controls.Find("ListBox" & If(n = 0, 17, n), True)(0), ListBox)
+            .DataSource = CType(connect_db.SQL_con("SELECT * FROM Rum where Lnogle = @Lnogle and Afd = @Afd and Bet = @Bet Order by Rum", "Data", "Indsat_Click", SqlPar("@Afd", stafd, "@Bet", stbet)), DataSet).Tables("Data")
+            .DisplayMember = "Rum"
+            .ValueMember = "Id1"
+        End With
+        TexttoListbox.Text = ""
     End Sub
 
 End Class

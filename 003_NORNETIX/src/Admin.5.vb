@@ -29,6 +29,7 @@ Partial Public Class Admin
                 UdstilDGV.Rows(r).Cells(a("id").ToString).Value = InStr(p("AllowAnotherPlanMemberToSee").ToString, "-" & a("id").ToString & "-") > 0
             Next
         Next
+        UdgiveGemButton.Enabled = False
     End Sub
 
     ''' <summary>
@@ -43,6 +44,18 @@ Partial Public Class Admin
             Next
             connect_db.SQL_command("UPDATE [Plan] SET AllowAnotherPlanMemberToSee = @Tilladt WHERE Lnogle = @Lnogle AND id = @id", "UdgiveGemButton_Click", {New SqlParameter("@Tilladt", Tilladt), New SqlParameter("@Lnogle", "" & ParameterGrouddata.Lokalnogle), New SqlParameter("@id", CInt(r.Tag))})
         Next
+        UdgiveGemButton.Enabled = False
+    End Sub
+
+    ''' <summary>
+    ''' A tick is committed at once, so that it counts as a change and Gem is offered.
+    ''' </summary>
+    Private Sub UdstilDGV_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles UdstilDGV.CellContentClick
+        UdstilDGV.CommitEdit(DataGridViewDataErrorContexts.Commit)
+    End Sub
+
+    Private Sub UdstilDGV_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles UdstilDGV.CellValueChanged
+        UdgiveGemButton.Enabled = True
     End Sub
 
     ''' <summary>
@@ -551,4 +564,275 @@ Partial Public Class Admin
         Public FullName As String
         Public ShortName As String
     End Structure
+
+    ''' <summary>
+    ''' The password boxes hold this while a user's stored password is left as it is.
+    ''' </summary>
+    Const UaendretKode As String = "0#0#0#0#0#"
+
+    ''' <summary>
+    ''' Fills the user list: Id1 (hidden), name, initials, last login (yyyymmdd) and how many of the
+    ''' site's news items the user has not read (FatherID missing from the item's Set1, "-id-id-").
+    ''' a1 shows the employed (Aktive 1), a3 those not employed (Aktive 3), alle everyone.
+    ''' </summary>
+    Private Sub Ulastdgvknap_Click(sender As Object, e As EventArgs) Handles Ulastdgvknap.Click, alle.CheckedChanged, a1.CheckedChanged, a3.CheckedChanged
+        If TypeOf sender Is RadioButton AndAlso Not CType(sender, RadioButton).Checked Then Exit Sub
+        UlastDGV.Rows.Clear()
+        If UlastDGV.Columns.Count = 0 Then
+            For Each c As String In {"Id1", "Navn", "ID", "Log", "Ulast"}
+                UlastDGV.Columns.Add(c, c)
+            Next
+            UlastDGV.Columns("Id1").Visible = False
+            UlastDGV.Columns("Log").HeaderText = "Login"
+            UlastDGV.Columns("Ulast").HeaderText = "Ulæst"
+        End If
+        Dim Aktive As String = If(a1.Checked, " AND Aktive = 1", If(a3.Checked, " AND Aktive = 3", ""))
+        Dim Brugerliste As DataTable = CType(connect_db.SQL_con("SELECT Id1, FatherID, Navn, id, Log FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = UserID WHERE Lnogle = @Lnogle" & Aktive & " ORDER BY Navn", "Bruger", "Ulastdgvknap_Click", SqlPar()), DataSet).Tables("Bruger")
+        Dim Laest As List(Of String) = CType(connect_db.SQL_con("SELECT Set1 FROM Nyheder WHERE Lnogle = @Lnogle", "Nyheder", "Ulastdgvknap_Click", SqlPar()), DataSet).Tables("Nyheder").Rows.Cast(Of DataRow).Select(Function(x) x("Set1").ToString).ToList
+        For Each r As DataRow In Brugerliste.Rows
+            Dim Laeser As String = "-" & r("FatherID").ToString & "-"
+            UlastDGV.Rows.Add(r("Id1"), r("Navn"), r("id"), CInt(Val(r("Log").ToString)), Laest.Where(Function(x) InStr(x, Laeser) = 0).Count)
+        Next
+        SogBox_TextChanged(SogBox, EventArgs.Empty)
+    End Sub
+
+    Private Sub SogBox_TextChanged(sender As Object, e As EventArgs) Handles SogBox.TextChanged
+        For Each r As DataGridViewRow In UlastDGV.Rows
+            r.Visible = InStr(r.Cells("Navn").Value & " " & r.Cells("ID").Value, SogBox.Text, CompareMethod.Text) > 0
+        Next
+    End Sub
+
+    Private Sub Sortlogin_Click(sender As Object, e As EventArgs) Handles Sortlogin.Click, Sortulast.Click
+        If UlastDGV.Columns.Count = 0 Then Exit Sub
+        UlastDGV.Sort(UlastDGV.Columns(If(sender Is Sortlogin, "Log", "Ulast")), System.ComponentModel.ListSortDirection.Descending)
+    End Sub
+
+    Private Sub UlastDGV_CellEnter(sender As Object, e As DataGridViewCellEventArgs) Handles UlastDGV.CellEnter
+        Dim Id1 As String = "" & UlastDGV.Rows(e.RowIndex).Cells("Id1").Value
+        If Not Gem.Enabled AndAlso Id1 <> "" Then VisPerson(Id1)
+    End Sub
+
+    ''' <summary>
+    ''' Shows a user of the site in the edit box; Redigerebox.Tag keeps the user's Bruger_a Id1, ""
+    ''' for a new user. Afd and Bet are the Id1s of their rows, transport hours and two-digit minutes
+    ''' ("105" is 1 h 5 min).
+    ''' </summary>
+    Private Sub VisPerson(Id1 As String)
+        If Afdcombo.Items.Count = 0 Then
+            Afdcombo.DisplayMember = "FullName"
+            Betcombo.DisplayMember = "FullName"
+            For Each r As DataRow In CType(connect_db.SQL_con("SELECT Id1, Afd FROM Afd WHERE Lnogle = @Lnogle AND ISNULL(Inaktiv, 0) = 0 ORDER BY Id1", "Afd", "VisPerson", SqlPar()), DataSet).Tables("Afd").Rows
+                Afdcombo.Items.Add(New class8(r("Afd").ToString, r("Id1").ToString))
+            Next
+            For Each r As DataRow In CType(connect_db.SQL_con("SELECT Id1, Bet FROM Bet WHERE Lnogle = @Lnogle ORDER BY Id1", "Bet", "VisPerson", SqlPar()), DataSet).Tables("Bet").Rows
+                Betcombo.Items.Add(New class8(r("Bet").ToString, r("Id1").ToString))
+            Next
+        End If
+        Dim t As DataTable = CType(connect_db.SQL_con("SELECT Bruger, Navn, Adr, Postby, Tlf, Tlfmob, Fnr, Mail, Afsender, Log_Ud_Tid, id, Lokal, Afd, Bet, Ledelsen, beredskabsplan, Bruger_planer.transport, Aktive FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = UserID WHERE Id1 = @Id1 AND Lnogle = @Lnogle", "Bruger", "VisPerson", SqlPar("@Id1", CInt(Val(Id1)))), DataSet).Tables("Bruger")
+        Dim p As DataRow = If(t.Rows.Count > 0, t.Rows(0), t.NewRow)
+        Redigerebox.Tag = Id1
+        Pass.Text = If(Id1 = "", "", UaendretKode)
+        Pass2.Text = Pass.Text
+        ID.Text = p("id").ToString
+        Bruger.Text = p("Bruger").ToString
+        Navn.Text = p("Navn").ToString
+        Adr.Text = p("Adr").ToString
+        Post.Text = p("Postby").ToString
+        Tlf.Text = p("Tlf").ToString
+        Tlfmob.Text = p("Tlfmob").ToString
+        Fastnr.Checked = p("Fnr").ToString = "F"
+        Mobnr.Checked = Not Fastnr.Checked
+        Email.Text = p("Mail").ToString
+        SendSom.Text = p("Afsender").ToString
+        LogUd.Text = p("Log_Ud_Tid").ToString
+        Lokal.Text = p("Lokal").ToString
+        Afdcombo.SelectedItem = Afdcombo.Items.Cast(Of class8).FirstOrDefault(Function(x) x.ShortName = p("Afd").ToString)
+        Betcombo.SelectedItem = Betcombo.Items.Cast(Of class8).FirstOrDefault(Function(x) x.ShortName = p("Bet").ToString)
+        Lja.Checked = p("Ledelsen").ToString = "Ja"
+        Lnej.Checked = Not Lja.Checked
+        Bja.Checked = p("beredskabsplan").ToString.ToLower = "ja"
+        bnej.Checked = Not Bja.Checked
+        Dim transport As String = p("transport").ToString.PadLeft(3, "0"c)
+        timer.Value = Val(transport.Substring(0, transport.Length - 2))
+        min.Value = Val(transport.Substring(transport.Length - 2))
+        R3.Checked = p("Aktive").ToString = "3"
+        R1.Checked = Not R3.Checked
+    End Sub
+
+    ''' <summary>
+    ''' Opens or closes the edit box. While it is open the list is locked and Gem is enabled, which
+    ''' FormClosing takes as an unsaved edit.
+    ''' </summary>
+    Private Sub Redigering(Aaben As Boolean)
+        Redigerebox.Enabled = Aaben
+        AnsatBox.Enabled = Aaben
+        Gem.Enabled = Aaben
+        Anullere.Enabled = Aaben
+        Nyperson.Enabled = Not Aaben
+        Redigereknap.Enabled = Not Aaben
+        UlastDGV.Enabled = Not Aaben
+    End Sub
+
+    Private Sub Nyperson_Click(sender As Object, e As EventArgs) Handles Nyperson.Click
+        VisPerson("")
+        Redigering(True)
+    End Sub
+
+    Private Sub Redigereknap_Click(sender As Object, e As EventArgs) Handles Redigereknap.Click
+        If "" & Redigerebox.Tag = "" Then
+            MsgBox("Vælg en person")
+            Exit Sub
+        End If
+        Redigering(True)
+    End Sub
+
+    Private Sub Anullere_Click(sender As Object, e As EventArgs) Handles Anullere.Click
+        Redigering(False)
+        VisPerson("" & Redigerebox.Tag)
+    End Sub
+
+    ''' <summary>
+    ''' Saves the edit box to the user's Bruger_a and Bruger_planer rows, first making both for a new
+    ''' user (Bruger_planer's UserID and FatherID the new Id1, as the login joins them). The user name
+    ''' must be free among the site's users in Brugere, which the load fills.
+    ''' </summary>
+    Private Sub Gem_Click(sender As Object, e As EventArgs) Handles Gem.Click
+        Dim Id1 As String = "" & Redigerebox.Tag
+        Dim fejl As String = ""
+        If Navn.Text.Trim = "" Then fejl &= "Der er ingen Navn" & vbNewLine
+        If ID.Text.Trim = "" Then fejl &= "Der er ingen Initialer" & vbNewLine
+        If Bruger.Text.Trim = "" Then fejl &= "Der er ingen brugernavn" & vbNewLine
+        If Pass.Text <> Pass2.Text Then fejl &= "Password er indtastet forkert" & vbNewLine
+        If Afdcombo.SelectedItem Is Nothing OrElse Betcombo.SelectedItem Is Nothing Then fejl &= "Der er ingen Afdeling eller Bet valgt" & vbNewLine
+        For i As Integer = 0 To Brugere.GetUpperBound(0)
+            If Brugere(i, 0) <> Id1 AndAlso LCase(Brugere(i, 1)) = Bruger.Text.Trim.ToLower Then fejl &= "Brugernavn eksisterer allerede" & vbNewLine
+        Next
+        If fejl <> "" Then
+            MsgBox(fejl)
+            Exit Sub
+        End If
+        If Id1 = "" Then
+            Id1 = CType(connect_db.SQL_con("INSERT INTO Bruger_a (Bruger, Oprettet, Log_Ud_Tid, Titel) VALUES (@Bruger, @Oprettet, 20, 0); SELECT SCOPE_IDENTITY() AS Id1", "Id1", "Gem_Click", SqlPar("@Bruger", Bruger.Text.Trim, "@Oprettet", CInt(datotodate(Date.Now)))), DataSet).Tables("Id1").Rows(0)("Id1").ToString
+            connect_db.SQL_command("INSERT INTO Bruger_planer (UserID, FatherID, Lnogle, Plan_Ansat, Super, SuperUser) VALUES (@Id1, @Id1, @Lnogle, '', '', '')", "Gem_Click", SqlPar("@Id1", CInt(Id1)))
+        End If
+        connect_db.SQL_command("UPDATE Bruger_a SET Bruger = @Bruger, Navn = @Navn, Adr = @Adr, Postby = @Postby, Tlf = @Tlf, Tlfmob = @Tlfmob, Fnr = @Fnr, Mail = @Mail, Afsender = @Afsender" & If(Pass.Text = UaendretKode, "", ", Pass = @Pass") & " WHERE Id1 = @Id1", "Gem_Click",
+            SqlPar("@Bruger", Bruger.Text.Trim, "@Navn", Navn.Text.Trim, "@Adr", Adr.Text, "@Postby", Post.Text, "@Tlf", Tlf.Text, "@Tlfmob", Tlfmob.Text, "@Fnr", If(Fastnr.Checked, "F", "M"), "@Mail", Email.Text, "@Afsender", SendSom.Text,
+                   "@Pass", If(Pass.Text = UaendretKode, "", KodeTilDb(Pass.Text)), "@Id1", CInt(Id1)))
+        connect_db.SQL_command("UPDATE Bruger_planer SET id = @ID, Lokal = @Lokal, Afd = @Afd, Bet = @Bet, Ledelsen = @Ledelsen, beredskabsplan = @Beredskab, transport = @Transport, Aktive = @Aktive WHERE UserID = @Id1 AND Lnogle = @Lnogle", "Gem_Click",
+            SqlPar("@ID", ID.Text.Trim.ToUpper, "@Lokal", Lokal.Text, "@Afd", CType(Afdcombo.SelectedItem, class8).ShortName, "@Bet", CType(Betcombo.SelectedItem, class8).ShortName, "@Ledelsen", If(Lja.Checked, "Ja", "Nej"), "@Beredskab", If(Bja.Checked, "ja", "nej"),
+                   "@Transport", CStr(timer.Value) & CInt(min.Value).ToString("00"), "@Aktive", If(R3.Checked, 3, 1), "@Id1", CInt(Id1)))
+        Dim b As Integer = Enumerable.Range(0, Brugere.GetLength(0)).First(Function(x) Brugere(x, 0) Is Nothing OrElse Brugere(x, 0) = Id1)
+        Brugere(b, 0) = Id1
+        Brugere(b, 1) = Bruger.Text.Trim
+        Redigerebox.Tag = Id1
+        Redigering(False)
+        Ulastdgvknap_Click(Ulastdgvknap, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>
+    ''' A password as Pass stores it for the login's method: the Hash service's hash, else Encoder's text.
+    ''' </summary>
+    Private Shared Function KodeTilDb(Kode As String) As String
+        If LCase(LoginMetode) <> "hash" Then Return Encoder.Encodetext(Kode)
+        System.Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls12
+        Return New Hash.HashSoapClient().NewHash(New Hash.AuthenticationHeader With {.UserName = WsAuthUsername, .Password = WsAuthPassword}, TripleDES.Encrypt(Kode))
+    End Function
+
+    ''' <summary>
+    ''' Fills the access tab: the site's active users (admin accounts aside) in AlleAdgangDGV, and
+    ''' those holding plan rights (Super, "-id-id-") or a SuperUser value in AdgangDGV with their plans
+    ''' by name. ComboBox3 offers the front plans.
+    ''' </summary>
+    Private Sub UdfyldAdgang()
+        ComboBox3.DataSource = CType(TypeListBox1.DataSource, DataTable).Copy
+        ComboBox3.DisplayMember = "Navn"
+        ComboBox3.ValueMember = "id"
+        AdgangDGV.Rows.Clear()
+        AdgangDGV.Columns.Clear()
+        AlleAdgangDGV.Rows.Clear()
+        AlleAdgangDGV.Columns.Clear()
+        For Each c As String In {"Id1", "Navn", "Super", "SuperUser", "Planer"}
+            AdgangDGV.Columns.Add(c, c)
+            AdgangDGV.Columns(c).Visible = c = "Navn" OrElse c = "Planer"
+        Next
+        AlleAdgangDGV.Columns.Add("Id1", "Id1")
+        AlleAdgangDGV.Columns.Add("Navn", "Navn")
+        AlleAdgangDGV.Columns("Id1").Visible = False
+        For Each r As DataRow In CType(connect_db.SQL_con("SELECT UserID, Navn, id, Super, SuperUser FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = FatherID WHERE Lnogle = @Lnogle AND Aktive = 1 AND LOWER(Bruger) NOT LIKE 'admin%' AND ISNULL(SuperUser, '') NOT LIKE '%-ADMIN-%' ORDER BY Navn", "Bruger", "UdfyldAdgang", SqlPar()), DataSet).Tables("Bruger").Rows
+            AlleAdgangDGV.Rows.Add(r("UserID"), r("Navn") & " (" & r("id").ToString & ")")
+            If r("Super").ToString <> "" OrElse r("SuperUser").ToString.Trim("-"c) <> "" Then AdgangDGV.Rows.Add(r("UserID"), r("Navn") & " (" & r("id").ToString & ")", r("Super").ToString, r("SuperUser").ToString, PlanNavne(r("Super").ToString))
+        Next
+    End Sub
+
+    Private Function PlanNavne(Super As String) As String
+        Return String.Join(vbNewLine, CType(TypeListBox1.DataSource, DataTable).Rows.Cast(Of DataRow).Where(Function(p) InStr(Super, "-" & p("id").ToString & "-") > 0).Select(Function(p) p("Navn").ToString))
+    End Function
+
+    Private Sub NybrugerAdgangknap_Click(sender As Object, e As EventArgs) Handles NybrugerAdgangknap.Click
+        If AlleAdgangDGV.CurrentRow Is Nothing Then Exit Sub
+        Dim Id1 As String = AlleAdgangDGV.CurrentRow.Cells("Id1").Value.ToString
+        Dim r As DataGridViewRow = AdgangDGV.Rows.Cast(Of DataGridViewRow).FirstOrDefault(Function(x) x.Cells("Id1").Value.ToString = Id1)
+        If r Is Nothing Then r = AdgangDGV.Rows(AdgangDGV.Rows.Add(Id1, AlleAdgangDGV.CurrentRow.Cells("Navn").Value, "", "", ""))
+        AdgangDGV.CurrentCell = r.Cells("Planer")
+    End Sub
+
+    ''' <summary>
+    ''' Entering a user shows the admin right ("-1-" in SuperUser) in Adminadgang; the plan column
+    ''' opens Panel1 to add or take away a plan.
+    ''' </summary>
+    Private Sub AdgangDGV_CellEnter(sender As Object, e As DataGridViewCellEventArgs) Handles AdgangDGV.CellEnter
+        Adminadgang.Checked = InStr("" & AdgangDGV.Rows(e.RowIndex).Cells("SuperUser").Value, "-1-") > 0
+        Adminadgang.Enabled = True
+        Gemsuperknap.Enabled = True
+        Panel1.Visible = AdgangDGV.Columns(e.ColumnIndex).Name = "Planer"
+    End Sub
+
+    ''' <summary>
+    ''' Gives the current user the plan chosen in ComboBox3, or takes it away when held.
+    ''' </summary>
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        If AdgangDGV.CurrentRow Is Nothing OrElse ComboBox3.SelectedValue Is Nothing Then Exit Sub
+        Dim Super As String = AdgangDGV.CurrentRow.Cells("Super").Value.ToString
+        Dim Plan As String = "-" & ComboBox3.SelectedValue.ToString & "-"
+        Super = If(InStr(Super, Plan) > 0, Super.Replace(Plan, "-"), If(Super = "", "-", Super) & Plan.Substring(1))
+        If Super = "-" Then Super = ""
+        AdgangDGV.CurrentRow.Cells("Super").Value = Super
+        AdgangDGV.CurrentRow.Cells("Planer").Value = PlanNavne(Super)
+        Panel1.Visible = False
+    End Sub
+
+    ''' <summary>
+    ''' Saves the listed users' plan rights, with the current user's admin right from Adminadgang.
+    ''' </summary>
+    Private Sub Gemsuperknap_Click(sender As Object, e As EventArgs) Handles Gemsuperknap.Click
+        If AdgangDGV.CurrentRow IsNot Nothing Then
+            Dim SU As String = AdgangDGV.CurrentRow.Cells("SuperUser").Value.ToString.Replace("-1-", "-")
+            If SU = "-" Then SU = ""
+            If Adminadgang.Checked Then SU = If(SU = "", "-", SU) & "1-"
+            AdgangDGV.CurrentRow.Cells("SuperUser").Value = SU
+        End If
+        For Each r As DataGridViewRow In AdgangDGV.Rows
+            connect_db.SQL_command("UPDATE Bruger_planer SET Super = @Super, SuperUser = @SuperUser WHERE UserID = @UserID AND Lnogle = @Lnogle", "Gemsuperknap_Click", SqlPar("@Super", r.Cells("Super").Value.ToString, "@SuperUser", r.Cells("SuperUser").Value.ToString, "@UserID", CInt(r.Cells("Id1").Value)))
+        Next
+        Gemsuperknap.Enabled = False
+        Adminadgang.Enabled = False
+        UdfyldAdgang()
+    End Sub
+
+    ''' <summary>
+    ''' Saves the site's LockCrossPlans. Panel2, the kiosk PCs let through the lock, shows only under it.
+    ''' </summary>
+    Private Sub LockCrossPlans_CheckedChanged(sender As Object, e As EventArgs) Handles LockCrossPlans.CheckedChanged
+        Panel2.Visible = LockCrossPlans.Checked
+        If LoadPage Then Exit Sub
+        ParameterGrouddata.LockCrossPlans = LockCrossPlans.Checked
+        connect_db.SQL_command("UPDATE Admin_afd SET LockCrossPlans = @Lock WHERE Lnogle = @Lnogle", "LockCrossPlans_CheckedChanged", SqlPar("@Lock", LockCrossPlans.Checked.ToString))
+    End Sub
+
+    ''' <summary>
+    ''' The licences in use: the site's users with Aktive 1 or 2, as the load reads them.
+    ''' </summary>
+    Private Sub Licenser_Click(sender As Object, e As EventArgs) Handles Licenser.Click
+        MsgBox("Brugte licenser: " & CType(connect_db.SQL_con("SELECT COUNT(*) AS Antal FROM Bruger_planer WHERE Lnogle = @Lnogle AND (Aktive = 1 OR Aktive = 2)", "Antal", "Licenser_Click", SqlPar()), DataSet).Tables("Antal").Rows(0)("Antal").ToString)
+    End Sub
 End Class

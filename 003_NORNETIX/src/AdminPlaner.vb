@@ -190,4 +190,15 @@ Partial Public Class AdminPlaner
         InitializeComponent()
     End Sub
 
+    ''' <summary>
+    ''' Lists the big-screen views of RumOversigt1, whose Id1 Oversigt opens as OpstartCombo's value.
+    ''' </summary>
+    Private Sub AdminPlaner_Load(sender As Object, e As EventArgs) Handles Me.Load
+        Dim ds As DataSet = SQL_conV2("SELECT Id1, Afd FROM RumOversigt1 where Lnogle = @Lnogle", "Oversigt", "AdminPlaner Load", {New SqlClient.SqlParameter("@Lnogle", If(ParameterGrouddata.Lokalnogle, ""))})
+        If ds Is Nothing Then Exit Sub
+        OpstartCombo.DisplayMember = "Afd"
+        OpstartCombo.ValueMember = "Id1"
+        OpstartCombo.DataSource = ds.Tables("Oversigt")
+    End Sub
+
 End Class

@@ -215,7 +215,7 @@ Partial Public Class AutoStart
 
     ' Projekt preferences: Ctrl+Click og Shift+Click kun på samme række, gem i _selectedCells
     ' _selectedCells indeholder Point(X,Y) hvor X = kolonne-index, Y = række-index
-    Private _selectedCells As List(Of Point)
+    Private _selectedCells As New List(Of Point)
     Private _selectionStartCell As Point       ' For Shift+Click range selection (X=kolonne, Y=række)
 
     ' Drag state tracking
@@ -230,8 +230,8 @@ Partial Public Class AutoStart
     ' ========== UNDO/REDO INFRASTRUCTURE ==========
 
     ' Swap history for undo/redo
-    Private _undoStack As Stack(Of SwapAction)
-    Private _redoStack As Stack(Of SwapAction)
+    Private _undoStack As New Stack(Of SwapAction)
+    Private _redoStack As New Stack(Of SwapAction)
 
     ' Dirty flag for unsaved changes warning
 

@@ -5,15 +5,15 @@ Partial Public Class AutoStart
 
 
     ' ── DGV interaction ──
-    Private _cellWarnings As Dictionary(Of String, List(Of String))
+    Private _cellWarnings As New Dictionary(Of String, List(Of String))
 
     ' ── Extra rows data ──
-    Private _commentData As Dictionary(Of String, List(Of CommentRecord))
+    Private _commentData As New Dictionary(Of String, List(Of CommentRecord))
     Private _dgvStartDate As DateTime
     Private _highlightedEmpId As String
 
     ' ── Foresporgsel extra rows data ──
-    Private _foresporgselData As Dictionary(Of String, List(Of ForesporgselRecord))
+    Private _foresporgselData As New Dictionary(Of String, List(Of ForesporgselRecord))
 
 #End Region
 

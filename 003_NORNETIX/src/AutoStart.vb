@@ -359,6 +359,102 @@ Partial Public Class AutoStart
 
 #End Region
 
+#Region "Creating a plan"
+
+    ''' <summary>"Generere": the plan made by the V2 scheduler (AutoroasterV2), which fills DGV itself.</summary>
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        Dim startDate As Integer = ForberedPlan()
+        AutoroasterV2.Empl(Medarbejdertabel(), CInt(Weeks.Value), startDate, AutoroasterV2.StaffSortOrder.ArrayOrder, TryCast(ComboBox_Profil.SelectedItem, SchedulerModuleV2.VagtProfil), OversigtSort(), CheckBoxCustomSort.Checked)
+        VisNyPlan()
+    End Sub
+
+    ''' <summary>"Opret plan": the plan made by the V3 scheduler from the shifts of the chosen profile.</summary>
+    Private Sub ButtonV3_Click(sender As Object, e As EventArgs) Handles ButtonV3.Click
+        Dim startDate As Integer = ForberedPlan()
+        FilterSpecsByProfil()
+        SchedulerModuleV2.LoadPatternRulesFromDatabase(Plannr)
+        SchedulerModuleV3.FairnessHistoryWeeks = CInt(NumericUpDown_FairnessHistoryWeeks.Value)
+        SchedulerModuleV3.WeekendBlockBeforeAfter = SchedulerModuleV2.CurrentSettings.WeekendBlockBeforeAfter
+        SchedulerModuleV3.FreeFromHeavyShift = SchedulerModuleV2.CurrentSettings.FreeFromHeavyShift
+        SchedulerModuleV3.LockedWeeksBitmap = _lockedWeeksBitmap
+        ShowProgress(100, "Opretter plan...")
+        Dim res = SchedulerModuleV3.ScheduleAllV3(Medarbejdertabel(), CInt(Weeks.Value), startDate, TryCast(ComboBox_Profil.SelectedItem, SchedulerModuleV2.VagtProfil), OversigtSort())
+        HideProgress()
+        If Not res.Success Then
+            MessageBox.Show(res.ErrorMessage, "Opret plan", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
+        VisNyPlan()
+    End Sub
+
+    ''' <summary>
+    ''' Empties the grids and gives them a column a day from the start in DateTimePicker1 over
+    ''' Weeks, with the plan's shifts read afresh. Returns the start as yyyyMMdd.
+    ''' </summary>
+    Private Function ForberedPlan() As Integer
+        Dim startDate As Integer = CInt(DateTimePicker1.Value.ToString("yyyyMMdd"))
+        ResetDragDropState()
+        LoadVagterFromDatabase()
+        If SchedulerModuleV2.UgeplanKoderData.Count = 0 Then
+            Using configInstance As New opsatning() With {.Plannr = Plannr}
+                configInstance.LoadUgeplanKoder()
+            End Using
+        End If
+        PopulateDGVFromSavedStaff(New List(Of SchedulerModuleV2.EmployeeInfo), CInt(Weeks.Value), startDate)
+        Return startDate
+    End Function
+
+    ''' <summary>
+    ''' The plan's active staff as the schedulers read them, a row each and a blank row last: 0
+    ''' Id1, 1 hours a week, 2 the plan's periods of Plan_Ansat as "from-to,hours;" (rate times
+    ''' 37, 0 when paid by the hour), 3 name, 4 Kompetence, 5 "I" for staff imported to the plan.
+    ''' </summary>
+    Private Function Medarbejdertabel() As String(,)
+        Dim ds As DataSet = SQL_conV2("SELECT UserId FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = FatherId where Lnogle = @Lnogle and ID <> '' and Plan_Ansat like @PlanAnsat and Aktive = 1 order by id", "Employees", "AutoStart Medarbejdertabel",
+                                      {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@PlanAnsat", "%," & Plannr & "|%")})
+        Dim tabel(If(ds Is Nothing, 0, ds.Tables("Employees").Rows.Count), 5) As String
+        If ds Is Nothing Then Return tabel
+        Dim n As Integer = 0
+        For Each row As DataRow In ds.Tables("Employees").Rows
+            Dim user As New SingleUser()
+            All_Users.GetSingelUserFromId1(user, row("UserId"))
+            If Plan_funk.Ansat_I_Fremtid(CStr(Plannr), user.PlanAnsat, "", 0) <> "Ja" Then Continue For
+            Dim timer As Decimal = 0D
+            For Each p In user.PlanAnsat.Split(","c).Select(Function(x) x.Split("|"c)).Where(Function(x) x.Length > 5 AndAlso x(0) = CStr(Plannr))
+                timer = If(p(3) = "1", 0D, CDec(Val(p(5).Replace(",", "."))) * 37D)
+                tabel(n, 2) &= p(1) & "-" & p(2) & "," & timer.ToString(Globalization.CultureInfo.InvariantCulture) & ";"
+                If p.Length > 9 AndAlso p(9) = "I" Then tabel(n, 5) = "I"
+            Next
+            tabel(n, 0) = CStr(user.Id1) : tabel(n, 1) = CStr(CInt(timer)) : tabel(n, 3) = user.Navn : tabel(n, 4) = user.Kompetence
+            n += 1
+        Next
+        Return tabel
+    End Function
+
+    ''' <summary>The plan's own row order (OversigtSort of [Plan]) when "Brug plan sortering" is checked.</summary>
+    Private Function OversigtSort() As String
+        If Not CheckBoxCustomSort.Checked Then Return ""
+        Dim ds As DataSet = SQL_conV2("SELECT OversigtSort FROM [Plan] WHERE id = @id", "Plan", "AutoStart OversigtSort", {New SqlClient.SqlParameter("@id", Plannr)})
+        If ds Is Nothing OrElse ds.Tables("Plan").Rows.Count = 0 Then Return ""
+        Return ds.Tables("Plan").Rows(0)("OversigtSort").ToString()
+    End Function
+
+    ''' <summary>After a run: locks, tooltips, extra rows and norms of the new plan, which is neither saved nor transferred.</summary>
+    Private Sub VisNyPlan()
+        _schedulingStartDate = _dgvStartDate
+        _schedulingEndDate = _dgvStartDate.AddDays(CInt(Weeks.Value) * 7 - 1)
+        UpdateLockedWeekHeaders()
+        ApplyScheduleTooltips()
+        LoadForesporgsler()
+        LoadComments()
+        AdjustRowHeightsForComments()
+        AutoStart_Resize()
+        StartNormCalculation()
+        _planIsDirty = True
+    End Sub
+
+#End Region
+
 #Region "Toolbar and grid sync"
 
     ''' <summary>Opens the autoroster settings for this plan, then reloads shifts and profiles.</summary>

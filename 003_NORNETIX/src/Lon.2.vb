@@ -12,8 +12,8 @@ Partial Public Class Lon
     Dim Lock_pic As Image = Image.FromFile(Application.StartupPath & "\Resources\lock.png")
     Public NormParameter As New Norm.NormParameter
 
-    Dim stackTableBackward As New Stack(Of Plan_new_OversigtLon.StakIndhold)
-    Dim stackTableForward As New Stack(Of Plan_new_OversigtLon.StakIndhold)
+    Dim stackTableBackward As New Stack(Of StakIndhold)
+    Dim stackTableForward As New Stack(Of StakIndhold)
 
     Dim CopyUp As String = "" ' Special tabel for nedk opieret værdier pga. multible tab 
     Dim CellTagValue(1, 2) As String
@@ -48,7 +48,7 @@ Partial Public Class Lon
     Dim TimerBringMeToFrontTick As Integer = 0
     Dim ShowTextIconFromWishplan As Boolean = False
     Dim dsWishPlanTekst As New DataSet
-    Public AfdCode As String = ""
+    Dim AfdCode As String = ""
     Dim Pasting As Boolean = False
     ''' <summary>
     ''' Starts above LastDayToSave, so the save range holds no day until both bounds have been set.

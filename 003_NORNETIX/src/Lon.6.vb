@@ -2,8 +2,9 @@ Imports System.Data.SqlClient
 Imports Renci.SshNet
 Imports System.Drawing.Printing
 
-Partial Public Class Lon
+Partial Public Class Plan_new_OversigtLon
     Inherits System.Windows.Forms.Form
+    Public Shared HighligtForesporgsel As String = ""
 
     ''' <summary>
     ''' Custom painting for every cell of both DataGridView1 and PrintDGV. Cell data is always read
@@ -11,7 +12,7 @@ Partial Public Class Lon
     ''' therefore have the same rows and columns in the same order, or it prints another cell's
     ''' data.
     ''' </summary>
-    Private Sub DataGridView1_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs)
+    Private Sub DataGridView1_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs) Handles DataGridView1.CellPainting, PrintDGV.CellPainting
         ' When the left button is held, more than one cell is selected and the cursor is over a
         ' data row, the handler returns before e.Handled is set. The grid then paints those cells
         ' its default way, with none of the overlays below.

@@ -120,7 +120,7 @@ Partial Public Class Lon
                 Dim mdmax As Integer = DatoHelper.datetodato(values(1), "").Month - DatoHelper.datetodato(afholdt_dato_liste(afholdt_dato_liste.Length - 1), "").Month
                 Dim mdolds As Integer = 12 * (DatoHelper.datetodato(values(1), "").Year - DatoHelper.datetodato(afholdt_dato_liste(afholdt_dato_liste.Length - 1), "").Year)
                 Dim mdolda As Integer = Math.Abs(mdmax + mdolds)
-                Dim saldi_ovs() As Plan_new_OversigtLon.SaldiOversigt
+                Dim saldi_ovs() As SaldiOversigt
                 If afholdt_dato_liste(afholdt_dato_liste.Length - 1) <> "" Then
                     ' The buckets start four months before the settlement date: bucket u holds
                     ' settlement month + (u - 4). With a span of 10 there are 15 buckets.

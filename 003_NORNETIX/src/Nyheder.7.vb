@@ -528,6 +528,49 @@ Partial Public Class Nyheder
         OpenSendBesked("Forward|True")
     End Sub
 
+    ''' <summary>
+    ''' Reply (SvarKnap2) and reply to all (SvarAlleKnap2) to the message shown: the panel for
+    ''' writing to named people opens under "SV: " with its sender, and for all also the other
+    ''' people of its Til list ("d-12-(1)-7-(0)-"), oneself left out.
+    ''' </summary>
+    Private Sub SvarKnap2_Click(sender As Object, e As EventArgs) Handles SvarKnap2.Click, SvarAlleKnap2.Click
+        If EmailDGV.CurrentRow Is Nothing Then Exit Sub
+        Dim mail As DataRow = SQL_conV2("SELECT TOP 1 Oprettet, Til FROM Mail WHERE Id1 = @Id1", "Mail", "Nyheder Svar", {New SqlParameter("@Id1", EmailDGV.CurrentRow.Cells("Id1").Value)}).Tables("Mail").Rows(0)
+        Dim personer As New List(Of String) From {mail("Oprettet").ToString}
+        If sender Is SvarAlleKnap2 Then personer.AddRange(From m As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(mail("Til").ToString, "-(\d+)-\(") Select m.Groups(1).Value)
+        SkrivBesked("SV: " & EmailDGV.CurrentRow.Cells("Overskrift").Value.ToString)
+        For Each fatherId In personer.Distinct().Where(Function(p) p <> CStr(Logon_user.FatherID))
+            Dim r As DataRowCollection = SQL_conV2("SELECT TOP 1 Navn, UserID FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = FatherId WHERE Lnogle = @Lnogle AND FatherId = @FatherId", "Bruger", "Nyheder Svar",
+                                                   {New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlParameter("@FatherId", fatherId)}).Tables("Bruger").Rows
+            If r.Count > 0 Then SkrivEnTil.Rows.Add(r(0)("Navn"), r(0)("UserID"))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Forward (Vidersend_besked, Vidersend_besked1): the panel for writing to named people
+    ''' opens under "VS: " with the message shown, its sender and date as its text.
+    ''' </summary>
+    Private Sub Vidersend_besked_Click(sender As Object, e As EventArgs) Handles Vidersend_besked.Click, Vidersend_besked1.Click
+        If EmailDGV.CurrentRow Is Nothing Then Exit Sub
+        Dim r As DataGridViewRow = EmailDGV.CurrentRow
+        SkrivBesked("VS: " & r.Cells("Overskrift").Value.ToString)
+        rtf1.Text = vbCrLf & vbCrLf & "----- " & r.Cells("Navn").Value.ToString & " " & Datatodato(r.Cells("Dato").Value.ToString) & " -----" & vbCrLf & r.Cells("Nyheder").Value.ToString
+    End Sub
+
+    Private Sub SkrivBesked(emne As String)
+        synligskriv_Click(Nothing, EventArgs.Empty)
+        Skrivenknap.PerformClick()
+        Overskrift.Text = emne
+    End Sub
+
+    ''' <summary>
+    ''' The mail reader marks a mail with attachments by a new file "id.AttachFile" in the watched
+    ''' folder; the list is drawn again.
+    ''' </summary>
+    Private Sub FileSystemWatcher1_Created(sender As Object, e As IO.FileSystemEventArgs) Handles FileSystemWatcher1.Created
+        Make_bmp_nyheder(-1)
+    End Sub
+
     Private Sub OpenSendBesked(Mode As String)
         If Send_besked.Created Then Send_besked.Close()
         Send_besked.Tag = Mode

@@ -723,15 +723,6 @@ Partial Public Class Plan_new
     End Sub
 
     ''' <summary>
-    ''' The saved "date:value;" pairs of counter Id1: column Diff of its rows (CountId1) in
-    ''' PlanOversigtCountDiff.
-    ''' </summary>
-    Private Function GetValuesFromDiff(ds As DataSet, Id1 As String) As String
-        If ds Is Nothing OrElse ds.Tables("Count") Is Nothing OrElse Not ds.Tables("Count").Columns.Contains("CountId1") Then Return ""
-        Return String.Concat(ds.Tables("Count").Select("CountId1 = '" & Id1.Replace("'", "''") & "'").Select(Function(r) r("Diff").ToString))
-    End Function
-
-    ''' <summary>
     ''' Names in the hourly-paid (category 4) cells that are no user yet ([id] missing) are listed
     ''' in the cell's tooltip, to be created through the cell's menu.
     ''' </summary>
@@ -1438,4 +1429,105 @@ Partial Public Class Plan_new
     Public Sub Sog_KeyPress(sender As Object, e As KeyPressEventArgs)
         Sog_KeyUp(sender, New KeyEventArgs(Keys.Enter))
     End Sub
+
+#Region "Side lists, comment tab, offers, manual"
+    ''' <summary>The functions to count (CheckedListBox1) open to their full length under the mouse.</summary>
+    Private Sub CheckedListBox1_MouseHover(sender As Object, e As EventArgs) Handles CheckedListBox1.MouseHover
+        CheckedListBox1.Height = Math.Min(CheckedListBox1.Items.Count * CheckedListBox1.ItemHeight + 6, PanelAntalIFunktion.Height - CheckedListBox1.Top)
+        CheckedListBox1.BringToFront()
+    End Sub
+
+    Private Sub CheckedListBox1_MouseLeave(sender As Object, e As EventArgs) Handles CheckedListBox1.MouseLeave
+        CheckedListBox1.Height = 4
+    End Sub
+
+    ''' <summary>The conflicts (Fejl22) open when the list gets focus, and close on a click in the plan.</summary>
+    Private Sub Fejl22_GotFocus(sender As Object, e As EventArgs) Handles Fejl22.GotFocus
+        Fejl22.Height = Math.Min(Fejl22.Items.Count * Fejl22.ItemHeight + 6, DataGridView1.Height)
+        Fejl22.BringToFront()
+    End Sub
+
+    Private Sub DataGridView1_MouseDown(sender As Object, e As MouseEventArgs) Handles DataGridView1.MouseDown
+        Fejl22.Height = 4
+    End Sub
+
+    ''' <summary>
+    ''' Group headings of the saved order (items without a person in Tag) are drawn across the whole
+    ''' line in their colour; the people are drawn as usual.
+    ''' </summary>
+    Private Sub ListViewFiler_DrawItem(sender As Object, e As DrawListViewItemEventArgs) Handles ListViewFiler.DrawItem
+        If e.Item.Tag IsNot Nothing Then
+            e.DrawDefault = True
+            Exit Sub
+        End If
+        Using b As New SolidBrush(e.Item.SubItems(0).BackColor)
+            e.Graphics.FillRectangle(b, e.Bounds)
+        End Using
+        TextRenderer.DrawText(e.Graphics, e.Item.Text, ListViewFiler.Font, e.Bounds, Color.Black, TextFormatFlags.Left Or TextFormatFlags.VerticalCenter)
+    End Sub
+
+    ''' <summary>A click on the red list of people below their norm puts it away.</summary>
+    Private Sub ListViewNormMinus_Click(sender As Object, e As EventArgs) Handles ListViewNormMinus.Click
+        ListViewNormMinus.Visible = False
+    End Sub
+
+    ''' <summary>The magnifier searches as Enter in the search box does.</summary>
+    Private Sub PictureBox10_Click(sender As Object, e As EventArgs) Handles PictureBox10.Click
+        Sog_KeyUp(Sog, New KeyEventArgs(Keys.Enter))
+    End Sub
+
+    ''' <summary>
+    ''' The comment tab (Panel3, "K") opens with the plan's comments of the week in Kommentar_plan,
+    ''' and closes again on the next click.
+    ''' </summary>
+    Private Sub Panel3_MouseClick(sender As Object, e As MouseEventArgs) Handles Panel3.MouseClick, Kommentar_label.MouseClick
+        Dim Bredde As Integer = If(Panel3.Width > 22, 22, Kommentar_plan.Right + 4)
+        Panel3.Left += Panel3.Width - Bredde
+        Panel3.Width = Bredde
+        If Bredde = 22 Then Exit Sub
+        Panel3.BringToFront()
+        Dim ds As DataSet = SQL_conV2("SELECT Id11, Dato, Text FROM Ugeplan_Comment where Lnogle = @Lnogle and Aplan = @Aplan and Dato <= @Til and EndDato >= @Fra order by Dato", "Comment", "Plan_new Kommentar",
+            {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Aplan", plannr), New SqlClient.SqlParameter("@Fra", CInt(Ugedato)), New SqlClient.SqlParameter("@Til", CInt(Ugedato2))})
+        Kommentar_plan.Text = String.Join(vbCrLf, ds.Tables("Comment").Rows.Cast(Of DataRow).Select(Function(r) DatoHelper.Id1toID(r("Id11"), "") & " " & DatoHelper.datetodato(r("Dato"), "").ToShortDateString & ": " & r("Text").ToString))
+    End Sub
+
+    ''' <summary>
+    ''' "Opret automatisk Vagter til salg": a shown function with fewer people on a day of the week
+    ''' than its staffing (Aben, as NumberInRoomSettings reads it) is offered for sale with the
+    ''' number missing, unless it is already for sale that day.
+    ''' </summary>
+    Private Sub IndsaetAutmatiskVagterTilSalgToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles IndsaetAutmatiskVagterTilSalgToolStripMenuItem.Click
+        For r As Integer = 0 To DataGridView1.Rows.Count - 1
+            If Not DataGridView1.Rows(r).Visible OrElse DGV1ST(r).AndreListe = "-1" OrElse Not IsNumeric(DGV1ST(r).Nr) OrElse String.IsNullOrEmpty(DGV1ST(r).Aben) Then Continue For
+            For d As Integer = 0 To Math.Min(6, (DataGridView1.Columns.Count - 2) \ 2)
+                Dim c As Integer = d * 2 + 1
+                Dim Dato As Integer = CInt(DataGridView1.Columns(c).HeaderCell.Tag)
+                Dim Behov() As String = NumberInRoomSettings(DGV1ST(r).Aben, Dato, Helligdage, TaelSomAndenDag)
+                Dim Mangler As Integer = If(d < Behov.Length, CInt(Val(Behov(d))), 0) - CInt(AntalIrumDenneDag(If(DataGridView1.Rows(r).Cells(c).Value, "").ToString, Hvem_er_ansat_denne_dag(d) & Hvem_er_vikar_denne_dag(d), plannr, Dato))
+                If Mangler > 0 AndAlso If(VikarHelper.FindIdForVagtsalgString(VagterTilSalg, c, r), "").ToString = "" Then
+                    VikarHelper.SaveFreeFunction(0, plannr, CInt(DGV1ST(r).Nr), DGV1ST(r).Rum, Mangler, Dato, "", "", "", "", "", "", False, 0, "")
+                End If
+            Next
+        Next
+        OK.PerformClick()
+    End Sub
+
+    Private Sub ManualArbejdsplanerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ManualArbejdsplanerToolStripMenuItem.Click
+        Plan_new_OversigtLon.OpenManualHelpFile(Me, False)
+    End Sub
+
+    ''' <summary>
+    ''' Once the plan is drawn (AllowCellPainting), the function row picked by a click on its name
+    ''' (HighlightFunktionRow) is marked by a line above and below.
+    ''' </summary>
+    Private Sub DataGridView1_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs) Handles DataGridView1.CellPainting
+        If Not AllowCellPainting OrElse e.RowIndex < 0 OrElse e.RowIndex <> HighlightFunktionRow Then Exit Sub
+        e.Paint(e.CellBounds, DataGridViewPaintParts.All)
+        Using p As New Pen(Color.DodgerBlue, 2)
+            e.Graphics.DrawLine(p, e.CellBounds.Left, e.CellBounds.Top + 1, e.CellBounds.Right, e.CellBounds.Top + 1)
+            e.Graphics.DrawLine(p, e.CellBounds.Left, e.CellBounds.Bottom - 2, e.CellBounds.Right, e.CellBounds.Bottom - 2)
+        End Using
+        e.Handled = True
+    End Sub
+#End Region
 End Class

@@ -408,7 +408,7 @@ Partial Public Class Plan_new
         End If
     End Sub
 
-    Private Sub ListViewFiler_click(sender As Object, e As MouseEventArgs) Handles NormPanel.Click, NormLabel.MouseClick, NormLabelStor.MouseClick
+    Private Sub ListViewFiler_click(sender As Object, e As MouseEventArgs) Handles ListViewFiler.MouseClick, NormPanel.Click, NormLabel.MouseClick, NormLabelStor.MouseClick
         ' AndAlso binds tighter than OrElse, so an open panel collapses on any click, except that
         ' the large label on the 345-pixel view widens it to 473 instead.
         If NormPanel.Width > 150 AndAlso sender.name <> "NormLabelStor" OrElse NormPanel.Width > 345 Then

@@ -41,7 +41,7 @@ Partial Public Class Plan_new
     Private modernTextBox4Label As Label
     Private pillUpload As PillIconButton
     Private Sorter As String
-    Private HighlightFunktionRow As Integer
+    Private HighlightFunktionRow As Integer = -1
     Private ShowIcon As Boolean
 
 

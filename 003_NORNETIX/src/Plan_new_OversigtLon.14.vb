@@ -539,4 +539,12 @@ Partial Public Class Plan_new_OversigtLon
             Timer_WorkinRules_begin_dowork.Tag = ""
         End If
     End Sub
+
+    ''' <summary>
+    ''' Marking ends: the cells that DataGridView1_CellPainting drew plainly while several were
+    ''' marked with the button held get their overlays again.
+    ''' </summary>
+    Private Sub DataGridView1_MouseUp(sender As Object, e As MouseEventArgs) Handles DataGridView1.MouseUp
+        DataGridView1.Invalidate()
+    End Sub
 End Class

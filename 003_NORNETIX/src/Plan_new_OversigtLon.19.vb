@@ -185,7 +185,7 @@ Partial Public Class Plan_new_OversigtLon
 
             ' Manual
             Dim burgerManual As New ToolStripMenuItem("Manual")
-            AddHandler burgerManual.Click, Sub(s, e) OpenManualHelpFile()
+            AddHandler burgerManual.Click, Sub(s, e) OpenManualHelpFile(Me, ClosedUgeplan)
             menu.Items.Add(burgerManual)
 
             ' Build compact "Admin..." submenu from self-gated original items
@@ -321,11 +321,15 @@ Partial Public Class Plan_new_OversigtLon
         Return clone
     End Function
 
-    Private Sub OpenManualHelpFile()
+    ''' <summary>
+    ''' The program's manual for its version, from the update service, opened as Help.chm; Side
+    ''' shows the wait cursor, Lukket picks the manual for closed week plans.
+    ''' </summary>
+    Friend Shared Sub OpenManualHelpFile(Side As Form, Lukket As Boolean)
         Dim fvi As FileVersionInfo
         Dim dir_path As [String]
         Try
-            Me.Cursor = Cursors.WaitCursor
+            Side.Cursor = Cursors.WaitCursor
             ' The running assembly's file version is sent to the service, which returns the manual
             ' for that version.
             fvi = FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().Location)
@@ -336,7 +340,7 @@ Partial Public Class Plan_new_OversigtLon
             Dim Arg1 As String = version
             Dim DS As DataSet
             ' Closed week-plan installations get their own manual from a separate service method.
-            If ClosedUgeplan = False Then
+            If Lukket = False Then
                 DS = NorneTixWs.GetManualNorneTix(Arg1, "<service-key>")
             Else
                 DS = NorneTixWs.GetManualNorneTixClosedUgeplan(Arg1, "<service-key>")
@@ -362,7 +366,7 @@ Partial Public Class Plan_new_OversigtLon
                     Try
                         File.Delete((DrevC("n") & "\Nornetix\HOStemp\Help.chm"))
                     Catch ex As System.Exception
-                        Me.Cursor = Cursors.Default
+                        Side.Cursor = Cursors.Default
                         MsgBox("Hjælp er åben")
                         Exit Sub
                     End Try
@@ -380,11 +384,11 @@ Partial Public Class Plan_new_OversigtLon
             End If
             ' The wait cursor is reset on every exit path: success, no manual, file in use, and
             ' exception.
-            Me.Cursor = Cursors.Default
+            Side.Cursor = Cursors.Default
             DS.Reset()
         Catch ex As System.Exception
             MsgBox(ex.ToString)
-            Me.Cursor = Cursors.Default
+            Side.Cursor = Cursors.Default
         End Try
     End Sub
 

@@ -510,14 +510,12 @@ Partial Public Class RedigerData
         x.ShowDialog(Me)
     End Sub
     ''' <summary>
-    ''' The person's Plan_Ansat with the periods listed in Ansat_Oversigt in place of the ones it
-    ''' held for the same plans; each item's Tag is one period ("plan|start|end|..."). Without
-    ''' listed periods it stays as it was.
+    ''' The person's Plan_Ansat as Ansat_Oversigt lists it, one period ("plan|start|end|...") in
+    ''' each item's Tag. Hent_person filled the list from the stored PlanAnsat, so a period taken
+    ''' out of the list goes out of Plan_Ansat too.
     ''' </summary>
     Private Function Gem_periode(PlanAnsat As String) As String
-        Dim Perioder As List(Of String) = Ansat_Oversigt.Items.Cast(Of ListViewItem).Where(Function(x) x.Tag IsNot Nothing).Select(Function(x) x.Tag.ToString).ToList
-        Dim Planer As List(Of String) = Perioder.Select(Function(x) x.Split("|"c)(0)).ToList
-        Return String.Join(",", PlanAnsat.Trim(","c).Split(","c).Where(Function(x) x <> "" AndAlso Not Planer.Contains(x.Split("|"c)(0))).Concat(Perioder))
+        Return String.Join(",", Ansat_Oversigt.Items.Cast(Of ListViewItem).Select(Function(x) x.Tag.ToString))
     End Function
 
     Private Sub Planer_SelectedIndexChanged_1(sender As Object, e As EventArgs)
@@ -529,9 +527,8 @@ Partial Public Class RedigerData
         Dim pp(0) As SqlParameter
 
         Dim userid As Object = New SingleUser
-        ' The photo goes to the row selected in the grid, keyed by its FatherID, not to
-        ' UserID_tjek.
-        All_Users.GetSingelUserFromId1(userid, Personale.Rows(Personale.CurrentCellAddress.Y).Cells("Id1").Value.ToString)
+        ' The photo goes to the person being edited, keyed by the FatherID.
+        All_Users.GetSingelUserFromId1(userid, UserID_tjek.Text)
         pp(0) = New SqlParameter("@Id1", userid.FatherID)
 
         Dim DsBruger As New DataSet
@@ -634,4 +631,365 @@ Partial Public Class RedigerData
         Slet_periode.Visible = False
         Tjenestenummer.Text = ""
     End Sub
+
+#Region "Hent og vis personer"
+
+    ''' <summary>
+    ''' The persons of the department (Bruger_a with their Bruger_planer row), read by Load for the
+    ''' list and the ID check.
+    ''' </summary>
+    Private Alle As DataTable
+
+    ''' <summary>
+    ''' The list of persons (hidden when no plan is given, as for one's own data), the period and
+    ''' symbol lists, and the person in Tag (a user id) ready to edit.
+    ''' </summary>
+    Private Sub RedigerData_Load(sender As Object, e As EventArgs) Handles Me.Load
+        Personale.Columns.Add("Id1", "Id1")
+        Personale.Columns.Add("ID", "Initial")
+        Personale.Columns.Add("Navn", "Navn")
+        Personale.Columns.Add("Log", "Login")
+        Personale.Columns("Id1").Visible = False
+        For Each k As String In {"Plan", "Fra", "Til", "Tj.nr.", "Brøk", "Timeløn"}
+            Ansat_Oversigt.Columns.Add(k, 120)
+        Next
+        SymbolDGV.Columns.Add(New DataGridViewImageColumn With {.Name = "Symbol", .FillWeight = 20})
+        SymbolDGV.Columns.Add("Tekst", "Tekst")
+        SymbolDGV.Columns.Add(New DataGridViewImageColumn With {.Name = "Slet", .FillWeight = 15, .Image = ImageList1.Images("minus.jpg")})
+        ComboBox1.DropDownStyle = ComboBoxStyle.DropDownList
+        ComboBox1.DrawMode = DrawMode.OwnerDrawFixed
+        ComboBox1.Items.AddRange(ImageList1.Images.Keys.Cast(Of Object).ToArray)
+        SymbolListBox.DisplayMember = "FullName"
+        OverenskomstCombo.DisplayMember = "FullName"
+        For Each r As DataRow In connect_db.SQL_con("SELECT Id, Name FROM Overenskomster ORDER BY Name", "Overenskomster", "RedigerData Load").Tables("Overenskomster").Rows
+            OverenskomstCombo.Items.Add(New class8(r("Name").ToString, r("Id").ToString))
+        Next
+        Alle = connect_db.SQL_con("SELECT UserID, id, Navn, Log, Plan_Ansat, Aktive FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = FatherID WHERE Lnogle = @Lnogle ORDER BY Navn", "Alle", "RedigerData Load", {New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle)}).Tables("Alle")
+        Personale.Visible = Plannr <> ""
+        GroupBox6.Visible = Personale.Visible
+        GroupBox5.Enabled = Personale.Visible
+        Fyld_personale(sender, e)
+        If Tag IsNot Nothing Then Hent_person(CInt(Tag))
+    End Sub
+
+    ''' <summary>
+    ''' Lists the persons that pass the filter: on this plan now or later (Seegen), employed
+    ''' (Seaktive, Aktive 1) or not (Se3, Aktive 3); hourly paid on the plan or not (Timeloenned,
+    ''' Fast); with Filternavn in the name. CheckBox1 shows the last login.
+    ''' </summary>
+    Private Sub Fyld_personale(sender As Object, e As EventArgs) Handles Filternavn.TextChanged, Seegen.CheckedChanged, Seaktive.CheckedChanged, Se3.CheckedChanged, Fast.CheckedChanged, Timeloenned.CheckedChanged, CheckBox1.CheckedChanged
+        If Alle Is Nothing Then Exit Sub
+        Personale.Rows.Clear()
+        Personale.Columns("Log").Visible = CheckBox1.Checked
+        For Each r As DataRow In Alle.Rows
+            Dim PlanAnsat As String = r("Plan_Ansat").ToString
+            Dim Vis As Boolean = If(Seegen.Checked, Plan_funk.Ansat_I_Fremtid(Plannr, PlanAnsat) = "Ja", r("Aktive").ToString = If(Se3.Checked, "3", "1"))
+            Dim Timeloen As Boolean = Plan_funk.Ansat_I_Fremtid_Som_Timelønned(Plannr, PlanAnsat) = "Ja"
+            If Vis AndAlso If(Timeloen, Timeloenned.Checked, Fast.Checked) AndAlso r("Navn").ToString.ToLower.Contains(Filternavn.Text.ToLower) Then
+                Personale.Rows.Add(r("UserID"), r("id"), r("Navn"), r("Log"))
+            End If
+        Next
+    End Sub
+
+    Private Sub Personale_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles Personale.CellClick
+        If e.RowIndex < 0 Then Exit Sub
+        If andring = True Then
+            MsgBox("Du skal 'Gem' eller 'Annuller', inden du vælger en anden")
+            Exit Sub
+        End If
+        Hent_person(Personale.Rows(e.RowIndex).Cells("Id1").Value)
+    End Sub
+
+    ''' <summary>
+    ''' Fills the fields with the person whose user id is UserID, as Button1 saves them: Bruger_a
+    ''' by FatherID, Bruger_planer by UserID. The password shows as the text that Button1 takes
+    ''' for "unchanged", and transport "105" as 1 h 5 min. Bruger gets the other persons' initials.
+    ''' </summary>
+    Private Sub Hent_person(UserID As Integer)
+        Ved_at_udfulde = True
+        Dim r As DataRow = connect_db.SQL_con("SELECT * FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = FatherID WHERE Lnogle = @Lnogle AND UserID = @UserID", "Bruger", "RedigerData Hent_person", {New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlParameter("@UserID", UserID)}).Tables("Bruger").Rows(0)
+        Id1 = UserID
+        FatherID = CInt(r("FatherID"))
+        UserID_tjek.Text = Id1
+        FatherID_tjek.Text = FatherID
+        ID_tjek.Text = r("id").ToString
+        Ini.Text = r("id").ToString
+        Navn.Text = r("Navn").ToString
+        Adresse.Text = r("Adr").ToString
+        PostBy.Text = r("Postby").ToString
+        Tlffast.Text = r("Tlf").ToString
+        Tlfmob.Text = r("Tlfmob").ToString
+        Lokal.Text = r("Lokal").ToString
+        Email.Text = r("Mail").ToString
+        Emailexch.Text = r("Exchange_Email").ToString
+        Brugernavn.Text = r("Bruger").ToString
+        Titel.Text = r("LDAPTitle").ToString
+        Password.Text = "0#0#0#0#0#"
+        Password1.Text = Password.Text
+        Fastnr.Checked = r("Fnr").ToString = "F"
+        Mobnr.Checked = Not Fastnr.Checked
+        Lja.Checked = r("Ledelsen").ToString = "Ja"
+        Lnej.Checked = Not Lja.Checked
+        Bja.Checked = r("beredskabsplan").ToString = "ja"
+        bnej.Checked = Not Bja.Checked
+        Dim Transport As String = r("transport").ToString.PadLeft(3, "0"c)
+        timer.Value = Val(Transport.Substring(0, Transport.Length - 2))
+        min.Value = Val(Transport.Substring(Transport.Length - 2))
+        Ansat3.Checked = r("Aktive").ToString = "3"
+        Ansat1.Checked = Not Ansat3.Checked
+        Fyld_combo(Pro, ParameterGrouddata.Bet, MaxBet, r("Bet").ToString)
+        Fyld_combo(Afd, ParameterGrouddata.Afd, MaxAfd, r("Afd").ToString)
+        Image = If(TypeOf r("Pic") Is Byte() AndAlso CType(r("Pic"), Byte()).Length > 0, New Bitmap(New MemoryStream(CType(r("Pic"), Byte()))), Nothing)
+        PictureBox1.Image = Image
+        PictureBox1.SizeMode = PictureBoxSizeMode.Zoom
+        PerioderSD.Visible = r("Tjnummer").ToString <> ""
+        Ansat_Oversigt.Items.Clear()
+        For Each p As String In r("Plan_Ansat").ToString.Split(","c)
+            If p.Split("|"c).Length > 2 Then Vis_periode(p)
+        Next
+        Maxrowalle = 0
+        For Each a As DataRow In Alle.Rows
+            If a("UserID").ToString <> UserID_tjek.Text Then
+                Bruger(Maxrowalle) = a("id").ToString
+                Maxrowalle += 1
+            End If
+        Next
+        Vis_symboler()
+        Panel3.Enabled = True
+        Button1.Enabled = True
+        Ved_at_udfulde = False
+        Tjek_ID(Nothing, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' "Vælg" and the names of liste (rows of Id1 and name), with the one whose Id1 is Id1 chosen.
+    ''' </summary>
+    Private Sub Fyld_combo(Combo As ComboBox, liste(,) As String, Antal As Integer, Id1 As String)
+        Combo.Items.Clear()
+        Combo.Items.Add("Vælg")
+        Combo.SelectedIndex = 0
+        For i As Integer = 0 To Antal - 1
+            Combo.Items.Add(liste(i, 1))
+            If CStr(liste(i, 0)) = Id1 Then Combo.SelectedIndex = Combo.Items.Count - 1
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Adds one period of Plan_Ansat ("plan|from|to|hourly|Tj: nr|fraction|...") to
+    ''' Ansat_Oversigt, the period itself in the item's Tag.
+    ''' </summary>
+    Private Sub Vis_periode(Periode As String)
+        Dim f() As String = (Periode & "|||||").Split("|"c)
+        Ansat_Oversigt.Items.Add(New ListViewItem({DatoHelper.Id2Plan(f(0)), Datatodato(f(1)), Datatodato(f(2)), f(4).Replace("Tj: ", ""), f(5), If(f(3) = "1", "Ja", "Nej")}) With {.Tag = Periode})
+    End Sub
+
+    ''' <summary>
+    ''' A changed field must be saved (Button1) or cancelled before the form closes.
+    ''' </summary>
+    Private Sub Aendret(sender As Object, e As EventArgs) Handles Navn.TextChanged, Adresse.TextChanged, PostBy.TextChanged, Email.TextChanged, Tlffast.TextChanged, Tlfmob.TextChanged, Lokal.TextChanged, Ini.TextChanged, Brugernavn.TextChanged, Password.TextChanged, Password1.TextChanged, Afd.TextChanged, Pro.TextChanged, timer.TextChanged, min.TextChanged, Lja.CheckedChanged, Ansat1.CheckedChanged, Ansat3.CheckedChanged
+        If Ved_at_udfulde Then Exit Sub
+        andring = True
+        GemOgLuk.Text = "Gem og luk"
+    End Sub
+
+    ''' <summary>
+    ''' Shows in ID_Fejl the other persons with the initial in Ini. One of them on this plan now or
+    ''' later makes the initial taken here (Konflikt_ID_denne_plan), which Button1 refuses.
+    ''' </summary>
+    Private Sub Tjek_ID(sender As Object, e As EventArgs) Handles Ini.TextChanged, Ini.GotFocus
+        If Alle Is Nothing OrElse Ved_at_udfulde Then Exit Sub
+        Dim Andre As String = ""
+        Konflikt_ID_denne_plan = "Nej"
+        For Each r As DataRow In Alle.Rows
+            If r("UserID").ToString <> UserID_tjek.Text AndAlso Ini.Text.Trim <> "" AndAlso r("id").ToString.Trim.ToUpper = Ini.Text.Trim.ToUpper Then
+                Andre &= r("Navn").ToString & vbNewLine
+                If Plan_funk.Ansat_I_Fremtid(Plannr, r("Plan_Ansat").ToString) = "Ja" Then Konflikt_ID_denne_plan = "Ja"
+            End If
+        Next
+        ID_Fejl.Text = "Initialet bruges også af:" & vbNewLine & Andre
+        ID_Fejl.Visible = Andre <> ""
+    End Sub
+
+    Private Sub ID_Fejl_MouseClick(sender As Object, e As EventArgs) Handles ID_Fejl.MouseClick, Ini.Leave
+        ID_Fejl.Visible = False
+    End Sub
+
+    Private Sub paaroerendelabel_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles paaroerendelabel.LinkClicked
+        ShowPaaRoerene.Id1 = FatherID
+        Dim x As New ShowPaaRoerene
+        x.ShowDialog(Me)
+    End Sub
+
+#End Region
+
+#Region "Perioder"
+
+    ''' <summary>
+    ''' Opens the period under the mouse in the period panel to be changed (OK) or deleted
+    ''' (Slet_periode); the fields are those of Vis_periode and Opret_Ny_Periode_OK.
+    ''' </summary>
+    Private Sub Ansat_Oversigt_Click(sender As Object, e As EventArgs) Handles Ansat_Oversigt.Click, Ansat_Oversigt.DoubleClick
+        If Ansat_Oversigt.SelectedItems.Count = 0 Then Exit Sub
+        Dim Periode As ListViewItem = Ansat_Oversigt.SelectedItems(0)
+        Dim f() As String = (Periode.Tag.ToString & "|||||||||").Split("|"c)
+        Opret_Ny_Periode_Click(sender, e)
+        Slet_periode.Tag = Periode
+        Slet_periode.Visible = True
+        Opret_periode.Text = "Ret periode"
+        Ansat_Oversigt.Enabled = False
+        DateTimePicker1.Value = DatoHelper.datetodato(f(1))
+        DateTimePicker2.Value = DatoHelper.datetodato(f(2))
+        Vikar_new.Checked = f(3) = "1"
+        Tjenestenummer.Text = f(4).Replace("Tj: ", "")
+        Normtimer_antal.Text = f(5)
+        TextBox1.Text = FormatNumber(37 * Val(f(5)), 2)
+        NedskrivSHCheckbox.Checked = f(6) = "1"
+        NormtidComboBox.SelectedIndex = NormtidComboBox.FindStringExact(f(7))
+        OverenskomstCombo.SelectedItem = OverenskomstCombo.Items.Cast(Of class8).FirstOrDefault(Function(x) x.ShortName = f(8))
+        CheckboxImport.Checked = f(9) = "I"
+    End Sub
+
+    ''' <summary>
+    ''' Puts the period of the panel in Ansat_Oversigt, in place of the one opened: "plan|from|to|
+    ''' hourly (1/0)|Tj: nr|fraction|holidays written down (1/0)|norm period|agreement|M, or I for
+    ''' import only". A new period is on this plan. Button1 saves the list into Plan_Ansat.
+    ''' </summary>
+    Private Sub Opret_Ny_Periode_OK_Click(sender As Object, e As EventArgs) Handles Opret_Ny_Periode_OK.Click
+        Dim Rettet As ListViewItem = If(Slet_periode.Visible, CType(Slet_periode.Tag, ListViewItem), Nothing)
+        Dim f() As String = (If(Rettet Is Nothing, Plannr & "||||||||3", Rettet.Tag.ToString) & "|||||||||").Split("|"c)
+        Dim Brok As Double = If(Normtimer_antal.Text.Trim = "", 1, Val(Normtimer_antal.Text.Replace(",", ".")))
+        Dim Ovk As String = If(OverenskomstCombo.SelectedItem Is Nothing, f(8), CType(OverenskomstCombo.SelectedItem, class8).ShortName)
+        Dim Periode As String = String.Join("|", {f(0), DatoHelper.datotodate(DateTimePicker1.Value), DatoHelper.datotodate(DateTimePicker2.Value), If(Vikar_new.Checked, "1", "0"), "Tj: " & Tjenestenummer.Text.Trim, Brok.ToString("0.0000", Globalization.CultureInfo.InvariantCulture), If(NedskrivSHCheckbox.Checked, "1", "0"), If(NormtidComboBox.Text = "", "0", NormtidComboBox.Text), Ovk, If(CheckboxImport.Checked, "I", "M")})
+        If Rettet IsNot Nothing Then Rettet.Remove()
+        Vis_periode(Periode)
+        Aendret(sender, e)
+        Button4_Click(sender, e)
+    End Sub
+
+    Private Sub Slet_periode_Click(sender As Object, e As EventArgs) Handles Slet_periode.Click
+        CType(Slet_periode.Tag, ListViewItem).Remove()
+        Aendret(sender, e)
+        Button4_Click(sender, e)
+    End Sub
+
+    Private Sub DateTimePicker1_ValueChanged(sender As Object, e As EventArgs) Handles DateTimePicker1.ValueChanged
+        If DateTimePicker2.Value < DateTimePicker1.Value Then DateTimePicker2.Value = DateTimePicker1.Value
+    End Sub
+
+    ''' <summary>
+    ''' The fraction of employment and its hours a week (37 at 1.0000) follow each other as either is typed.
+    ''' </summary>
+    Private Sub Normtimer_antal_TextChanged(sender As Object, e As EventArgs) Handles Normtimer_antal.TextChanged
+        If Normtimer_antal.Focused Then TextBox1.Text = FormatNumber(37 * Val(Normtimer_antal.Text.Replace(",", ".")), 2)
+    End Sub
+
+    Private Sub TextBox1_TextChanged(sender As Object, e As EventArgs) Handles TextBox1.TextChanged
+        If TextBox1.Focused Then Normtimer_antal.Text = (Val(TextBox1.Text.Replace(",", ".")) / 37).ToString("0.0000", Globalization.CultureInfo.InvariantCulture)
+    End Sub
+
+    Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button8.Click
+        Dim x As New HelligdageTest With {.UserID = Id1, .Plannr = CInt(Plannr), .Normnr = CInt(Val(NormtidComboBox.Text))}
+        x.ShowDialog(Me)
+    End Sub
+
+    Private Sub PerioderSD_Click(sender As Object, e As EventArgs) Handles PerioderSD.Click
+        Dim x As New PerioderFromSD With {.UserID = Id1}
+        x.ShowDialog(Me)
+    End Sub
+
+    Private Sub btnPlustid_Click(sender As Object, e As EventArgs) Handles btnPlustid.Click
+        Dim u As New SingleUser
+        All_Users.GetSingelUserFromId1(u, Id1)
+        Dim x As New PlustidForm With {.EmployeeTjnr = u.Tjnr, .EmployeeName = Navn.Text, .EmployeeTopInst = u.TopInst, .EmployeeInst = u.Inst, .EmployeeAfsCode = u.AfsCode, .EmployeeUserID2 = CStr(Id1)}
+        x.ShowDialog(Me)
+    End Sub
+
+#End Region
+
+#Region "Symboler"
+
+    ''' <summary>
+    ''' The plan's symbols (Plan.Symbol): entries ended by Chr(255), each "functions" ("-0-" for all,
+    ''' else "-nr-nr-"), "[user id]", "Symbol|image" and the text, with Chr(254) between.
+    ''' </summary>
+    Private Function Plan_symboler() As String
+        Return connect_db.SQL_con("SELECT Symbol FROM [Plan] WHERE id = @Plan AND Lnogle = @Lnogle", "Plan", "RedigerData Plan_symboler", {New SqlParameter("@Plan", Plannr), New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle)}).Tables("Plan").Rows(0)("Symbol").ToString
+    End Function
+
+    ''' <summary>
+    ''' The plan's symbols without the entry Symbol, or with it put in place of Rettet.
+    ''' </summary>
+    Private Sub Gem_symbol(Rettet As String, Symbol As String)
+        Dim Symboler As String = Plan_symboler()
+        If Rettet <> "" Then Symboler = (Chr(255) & Symboler).Replace(Chr(255) & Rettet & Chr(255), Chr(255)).Substring(1)
+        connect_db.SQL_command("UPDATE [Plan] SET Symbol = @Symbol WHERE id = @Plan AND Lnogle = @Lnogle", "RedigerData Gem_symbol", {New SqlParameter("@Symbol", Symboler & Symbol), New SqlParameter("@Plan", Plannr), New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle)})
+        Vis_symboler()
+    End Sub
+
+    Private Sub Vis_symboler()
+        SymbolDGV.Rows.Clear()
+        If Plannr = "" Then Exit Sub
+        For Each s As String In Plan_symboler().Split(Chr(255))
+            Dim f() As String = (s & Chr(254) & Chr(254) & Chr(254)).Split(Chr(254))
+            If f(1) = "[" & Id1 & "]" Then SymbolDGV.Rows(SymbolDGV.Rows.Add(ImageList1.Images(f(2).Replace("Symbol|", "")), f(3))).Tag = s
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Opens the symbol panel for a new symbol, with the plan's functions to choose among.
+    ''' </summary>
+    Private Sub AddSymbol_Click(sender As Object, e As EventArgs) Handles AddSymbol.Click
+        SymbolListBox.Items.Clear()
+        For Each r As DataRow In connect_db.SQL_con("SELECT Nr, Navn FROM Ugeplanadmin WHERE Aplan = @Plan AND Lnogle = @Lnogle ORDER BY Nr", "Funktioner", "RedigerData AddSymbol", {New SqlParameter("@Plan", Plannr), New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle)}).Tables("Funktioner").Rows
+            SymbolListBox.Items.Add(New class8(r("Navn").ToString, r("Nr").ToString))
+        Next
+        RetteSymbolString.Text = ""
+        SymbolText.Text = ""
+        ComboBox1.SelectedIndex = 0
+        SymbolAlleFunktionerCheckbox.Checked = True
+        SymbolPanel.Visible = True
+    End Sub
+
+    Private Sub SymbolDGV_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles SymbolDGV.CellDoubleClick
+        If e.RowIndex < 0 Then Exit Sub
+        Dim f() As String = SymbolDGV.Rows(e.RowIndex).Tag.ToString.Split(Chr(254))
+        AddSymbol_Click(sender, e)
+        RetteSymbolString.Text = SymbolDGV.Rows(e.RowIndex).Tag.ToString
+        ComboBox1.SelectedItem = f(2).Replace("Symbol|", "")
+        SymbolText.Text = f(3)
+        SymbolAlleFunktionerCheckbox.Checked = f(0) = "-0-"
+        For i As Integer = 0 To SymbolListBox.Items.Count - 1
+            SymbolListBox.SetItemChecked(i, InStr(f(0), "-" & CType(SymbolListBox.Items(i), class8).ShortName & "-") > 0)
+        Next
+    End Sub
+
+    Private Sub SymbolDGV_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles SymbolDGV.CellClick
+        If e.RowIndex < 0 OrElse SymbolDGV.Columns(e.ColumnIndex).Name <> "Slet" Then Exit Sub
+        If MessageBox.Show(Me, "Er du sikker på at du vil slette?", "Slette?", MessageBoxButtons.YesNo) <> DialogResult.Yes Then Exit Sub
+        Gem_symbol(SymbolDGV.Rows(e.RowIndex).Tag.ToString, "")
+    End Sub
+
+    Private Sub Symbol_OK_Click(sender As Object, e As EventArgs) Handles Button2.Click
+        Dim Funktioner As String = If(SymbolAlleFunktionerCheckbox.Checked, "-0-", "-" & String.Join("-", SymbolListBox.CheckedItems.Cast(Of class8).Select(Function(x) x.ShortName)) & "-")
+        Gem_symbol(RetteSymbolString.Text, Funktioner & Chr(254) & "[" & Id1 & "]" & Chr(254) & "Symbol|" & ComboBox1.Text & Chr(254) & SymbolText.Text & Chr(255))
+        SymbolPanel.Visible = False
+    End Sub
+
+    Private Sub Symbol_Annuller_Click(sender As Object, e As EventArgs) Handles Button3.Click
+        SymbolPanel.Visible = False
+    End Sub
+
+    Private Sub SymbolAlleFunktionerCheckbox_CheckedChanged(sender As Object, e As EventArgs) Handles SymbolAlleFunktionerCheckbox.CheckedChanged, SymbolAlleFunktionerCheckbox.MouseClick
+        SymbolListBox.Enabled = Not SymbolAlleFunktionerCheckbox.Checked
+    End Sub
+
+    ''' <summary>
+    ''' The symbols are the images of ImageList1, listed by their names.
+    ''' </summary>
+    Private Sub ComboBox1_DrawItem(sender As Object, e As DrawItemEventArgs) Handles ComboBox1.DrawItem
+        e.DrawBackground()
+        If e.Index >= 0 Then e.Graphics.DrawImage(ImageList1.Images(e.Index), e.Bounds.X + 2, e.Bounds.Y + 2)
+    End Sub
+
+#End Region
 End Class

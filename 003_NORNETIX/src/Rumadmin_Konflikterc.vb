@@ -42,7 +42,7 @@ Module Rumadmin_Konflikterc
 
             Adminrum.KonfliktDGV.Columns.Add(New DataGridViewCheckBoxColumn(False))
 
-            Adminrum.KonfliktDGV.Columns(i + 1).HeaderCell.Value = ds.Tables("Plan").Rows(i)("Navn")
+            Adminrum.KonfliktDGV.Columns(i + 2).HeaderCell.Value = ds.Tables("Plan").Rows(i)("Navn")
             i = i + 1
         Loop
         i = 0

@@ -227,6 +227,7 @@ Partial Public Class Udrul_Admin
         DataGridView2.AutoResizeRow(DataGridView2.CurrentCellAddress.Y)
         DataGridView1.Rows(DataGridView2.CurrentCellAddress.Y).Height = DataGridView2.Rows(DataGridView2.CurrentCellAddress.Y).Height
 
+        GemSpor(DataGridView2.CurrentCellAddress.Y)
         UdregnNorm(DataGridView2.CurrentCellAddress.Y)
     End Sub
 
@@ -389,23 +390,45 @@ Partial Public Class Udrul_Admin
         Next
     End Sub
 
+    Private AktivRul As Integer
+    Private Indlaeser As Boolean
+    Private Udklip(,) As String
+
+    ''' <summary>Clicking or moving to a rolling plan in the list opens it.</summary>
+    Private Sub DataGridViewOversigt_CellContentClick() Handles DataGridViewOversigt.MouseClick, DataGridViewOversigt.CellEnter
+        If DataGridViewOversigt.CurrentRow Is Nothing OrElse CInt(DataGridViewOversigt.CurrentRow.Cells("Id1").Value) = AktivRul Then Exit Sub
+        AktivRul = CInt(DataGridViewOversigt.CurrentRow.Cells("Id1").Value)
+        VisRul()
+    End Sub
+
     ''' <summary>
-    ''' Opens the chosen rolling plan: a row per track (its name, and the employees on it today in
-    ''' the row header's Tag) and a column per day of its weeks, each day's entry (r1..rN) shown as
-    ''' its functions, its codes and colour kept in CellValue.
+    ''' Shows the open rolling plan (AktivRul), read again: a row per track (its name, and the
+    ''' employees on it today in the row header's Tag) and a column per day of its weeks, each day's
+    ''' entry (r1..rN) shown as its functions, its codes and colour kept in CellValue; the persons of
+    ''' the tracks in PersonDGV and the track names in DataGridView4.
     ''' </summary>
-    Private Sub DataGridViewOversigt_CellContentClick() Handles DataGridViewOversigt.MouseClick
-        If DataGridViewOversigt.CurrentRow Is Nothing Then Exit Sub
+    Private Sub VisRul()
+        Rulleplaner = SQL_con("SELECT * FROM WishRullePlan WHERE Lnogle = @Lnogle AND Aplan = @Aplan AND PlanType = @PlanType ORDER BY Id1", "Admin", "Udrul_Admin VisRul", P()).Tables("Admin")
+        Dim Fundet() As DataRow = Rulleplaner.Select("Id1 = " & AktivRul)
+        If Fundet.Length = 0 Then Exit Sub
+        Indlaeser = True
         Dim ds As New DataSet
         Dim t As DataTable = Rulleplaner.Clone
-        t.ImportRow(Rulleplaner.Select("Id1 = " & CInt(DataGridViewOversigt.CurrentRow.Cells("Id1").Value))(0))
+        t.ImportRow(Fundet(0))
         ds.Tables.Add(t)
         Dim Rul As DataRow = t.Rows(0)
         Dim Spor As Integer = Math.Max(1, CInt(Val(Rul("NumberOfPersons").ToString)))
-        Dim Dage As Integer = Rul("r1").ToString.Split(","c).Length
+        Dim Dage As Integer = Math.Max(7, Rul("r1").ToString.Split(","c).Length)
         TextBox1.Tag = Rul("StartFromDate").ToString
+        TextBox1.Text = If(IsNumeric(Rul("StartFromDate").ToString), Datatodato(Rul("StartFromDate")), "")
+        Me.Rul.Checked = Rul("Role").ToString = "True"
+        RulIkke.Checked = Not Me.Rul.Checked
         AntalRul.Value = Math.Min(AntalRul.Maximum, Spor)
         AntalUger.Value = Math.Max(AntalUger.Minimum, Math.Min(AntalUger.Maximum, Dage \ 7))
+        LR.Text = (Spor * (Dage \ 7)) & " uger"
+        For Each c As Control In {Rulleplan, TextBox1, TextBox2, AntalRul, AntalUger}
+            c.Enabled = True
+        Next
         ReDim CellValue(Spor - 1, Dage - 1, 3)
         DataGridView1.Rows.Clear()
         DataGridView1.Columns.Clear()
@@ -416,23 +439,57 @@ Partial Public Class Udrul_Admin
         For d As Integer = 0 To Dage - 1
             DataGridView2.Columns.Add("d" & d, WeekdayName((d Mod 7) + 1, True, FirstDayOfWeek.Monday))
             DataGridView2.Columns(d).Tag = (d Mod 7) + 1
+            DataGridView2.Columns(d).Width = 40 + TrackBar1.Value * 10
         Next
+        DataGridView4.Rows.Clear()
+        DataGridView4.Columns.Clear()
+        DataGridView4.Columns.Add("Spor", "Spor")
+        DataGridView4.Columns.Add("Navn", "Navn")
+        DataGridView4.Columns("Spor").ReadOnly = True
         For s As Integer = 1 To Spor
             Dim Personer As String = FindPersonFunktion(CInt(datotodate(Date.Now)), s, ds).Split("¤"c)(0).Replace(";", ",")
             Dim r As Integer = DataGridView2.Rows.Add()
             DataGridView2.Rows(r).HeaderCell.Value = FindNameOfSpor(s, ds).Split(":"c)(0)
             DataGridView2.Rows(r).HeaderCell.Tag = Personer
+            DataGridView4.Rows.Add(s, DataGridView2.Rows(r).HeaderCell.Value)
             DataGridView1.Rows.Add(String.Join(", ", Personer.Split(","c).Where(Function(x) x <> "").Select(Function(x) Id1toNavn(x))), "")
-            Dim Dagene() As String = Rul("r" & s).ToString.Split(","c)
+            Dim Dagene() As String = If(t.Columns.Contains("r" & s), Rul("r" & s).ToString, "").Split(","c)
             For d As Integer = 0 To Math.Min(Dage, Dagene.Length) - 1
-                CellValue(r, d, 1) = Dagene(d)
-                CellValue(r, d, 0) = ConvertToPresentFunction(Dagene(d), PlanType, dsVagtkoder, dsUgeplanadmin)
-                CellValue(r, d, 2) = ConvertToNorneTixKoder3(Dagene(d), DataGridView2.Columns(d).Tag, PlanType, FunktionCheckedListBox, KoderFromDate, dsVagtkoder, "", Plannr, False, 0)
-                CellValue(r, d, 3) = ConvertToNorneTixKoder3Color(Dagene(d), DataGridView2.Columns(d).Tag, PlanType, FunktionCheckedListBox, KoderFromDate, dsVagtkoder, dsUgeplanadmin, "", Plannr, False)
-                DataGridView2.Rows(r).Cells(d).Value = CellValue(r, d, 0)
+                SaetCelle(r, d, Dagene(d))
             Next
             UdregnNorm(r)
         Next
+        PersonDGV.Rows.Clear()
+        PersonDGV.Columns.Clear()
+        For Each k As String In {"Spor", "Navn", "DatoStart", "DatoSlut", "Id1"}
+            PersonDGV.Columns.Add(k, k)
+        Next
+        PersonDGV.Columns("Id1").Visible = False
+        For Each Del As String() In Rul("Persons").ToString.Split(";"c).Select(Function(x) x.Split(":"c)).Where(Function(x) x.Length > 3)
+            PersonDGV.Rows.Add(CInt(Del(0)), Id1toNavn(Del(1)), datetodato(Del(2)), datetodato(Del(3)), Del(1))
+        Next
+        GroupBoxPerson.Visible = False
+        Indlaeser = False
+    End Sub
+
+    ''' <summary>Puts entry Vaerdi in day d of track row r: its shown functions, codes and colour.</summary>
+    Private Sub SaetCelle(r As Integer, d As Integer, Vaerdi As String)
+        CellValue(r, d, 1) = Vaerdi
+        CellValue(r, d, 0) = ConvertToPresentFunction(Vaerdi, PlanType, dsVagtkoder, dsUgeplanadmin)
+        CellValue(r, d, 2) = ConvertToNorneTixKoder3(Vaerdi, DataGridView2.Columns(d).Tag, PlanType, FunktionCheckedListBox, KoderFromDate, dsVagtkoder, "", Plannr, False, 0)
+        CellValue(r, d, 3) = ConvertToNorneTixKoder3Color(Vaerdi, DataGridView2.Columns(d).Tag, PlanType, FunktionCheckedListBox, KoderFromDate, dsVagtkoder, dsUgeplanadmin, "", Plannr, False)
+        DataGridView2.Rows(r).Cells(d).Value = CellValue(r, d, 0)
+    End Sub
+
+    ''' <summary>Writes one column of the open rolling plan; Kolonne is always a name of this code.</summary>
+    Private Sub GemFelt(Kolonne As String, Vaerdi As Object)
+        SQL_command("UPDATE WishRullePlan SET [" & Kolonne & "] = @Vaerdi WHERE Id1 = @Id1 AND Lnogle = @Lnogle AND Aplan = @Aplan", "Udrul_Admin GemFelt",
+            P().Concat({New SqlParameter("@Vaerdi", Vaerdi), New SqlParameter("@Id1", AktivRul)}).ToArray)
+    End Sub
+
+    ''' <summary>Saves the days of track row r (r1..rN, entries separated by commas).</summary>
+    Private Sub GemSpor(r As Integer)
+        GemFelt("r" & (r + 1), String.Join(",", Enumerable.Range(0, DataGridView2.Columns.Count).Select(Function(d) If(CellValue(r, d, 1), ""))))
     End Sub
 
     ''' <summary>
@@ -512,4 +569,261 @@ Partial Public Class Udrul_Admin
             BackgroundWorker2.RunWorkerAsync(Arguments)
         End If
     End Sub
+
+#Region "Rolling plan settings, persons, copying"
+    ''' <summary>The number of tracks: tracks added get empty days, tracks removed are no longer shown.</summary>
+    Private Sub AntalRul_ValueChanged(sender As Object, e As EventArgs) Handles AntalRul.ValueChanged
+        If Indlaeser OrElse AktivRul = 0 Then Exit Sub
+        GemFelt("NumberOfPersons", CInt(AntalRul.Value))
+        VisRul()
+    End Sub
+
+    ''' <summary>The weeks of each track: its days are cut or filled with empty days.</summary>
+    Private Sub AntalUger_ValueChanged(sender As Object, e As EventArgs) Handles AntalUger.ValueChanged
+        If Indlaeser OrElse AktivRul = 0 Then Exit Sub
+        Dim Dage As Integer = CInt(AntalUger.Value) * 7
+        For r As Integer = 0 To DataGridView2.Rows.Count - 1
+            GemFelt("r" & (r + 1), String.Join(",", Enumerable.Range(0, Dage).Select(Function(d) If(d < DataGridView2.Columns.Count, If(CellValue(r, d, 1), ""), ""))))
+        Next
+        VisRul()
+    End Sub
+
+    Private Sub Rul_CheckedChanged(sender As Object, e As EventArgs) Handles Rul.CheckedChanged
+        If Not Indlaeser AndAlso AktivRul <> 0 Then GemFelt("Role", Rul.Checked.ToString)
+    End Sub
+
+    ''' <summary>The start date is picked in MonthCalendar1, shown as TextBox1 is hovered.</summary>
+    Private Sub TextBox1_MouseHover(sender As Object, e As EventArgs) Handles TextBox1.MouseHover
+        MonthCalendar1.Visible = True
+        MonthCalendar1.BringToFront()
+    End Sub
+
+    Private Sub MonthCalendar1_DateSelected(sender As Object, e As DateRangeEventArgs) Handles MonthCalendar1.DateSelected
+        MonthCalendar1.Visible = False
+        TextBox1.Tag = datotodate(e.Start)
+        TextBox1.Text = e.Start.ToShortDateString
+    End Sub
+
+    Private Sub TextBox1_TextChanged(sender As Object, e As EventArgs) Handles TextBox1.TextChanged
+        If Not Indlaeser AndAlso AktivRul <> 0 AndAlso IsNumeric(TextBox1.Tag) Then GemFelt("StartFromDate", CInt(TextBox1.Tag))
+    End Sub
+
+    ''' <summary>Track names (RuleName "track:name:kind;") are edited in DataGridView4.</summary>
+    Private Sub DataGridView4_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView4.CellValueChanged
+        If Indlaeser OrElse e.RowIndex < 0 Then Exit Sub
+        GemFelt("RuleName", String.Join("", DataGridView4.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("Spor").Value & ":" & If(r.Cells("Navn").Value, "").ToString.Replace(":", "").Replace(";", "") & ":2;")))
+        DataGridView2.Rows(e.RowIndex).HeaderCell.Value = DataGridView4.Rows(e.RowIndex).Cells("Navn").Value
+    End Sub
+
+    ''' <summary>The grid's own column widths follow TrackBar1.</summary>
+    Private Sub TrackBar1_MouseUp(sender As Object, e As MouseEventArgs) Handles TrackBar1.MouseUp
+        For Each c As DataGridViewColumn In DataGridView2.Columns
+            c.Width = 40 + TrackBar1.Value * 10
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A click in a day sets DataGridView1's current row to the track, which the code panel and
+    ''' the norm of the day read.
+    ''' </summary>
+    Private Sub DataGridView2_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView2.CellClick
+        If e.RowIndex >= 0 AndAlso e.RowIndex < DataGridView1.Rows.Count Then DataGridView1.CurrentCell = DataGridView1.Rows(e.RowIndex).Cells(0)
+    End Sub
+
+    ''' <summary>The names and balances (DataGridView1) keep to the rows of the days.</summary>
+    Private Sub DataGridView2_Scroll(sender As Object, e As ScrollEventArgs) Handles DataGridView2.Scroll, DataGridView1.Scroll
+        If e.ScrollOrientation <> ScrollOrientation.VerticalScroll Then Exit Sub
+        Dim Anden As DataGridView = If(sender Is DataGridView2, DataGridView1, DataGridView2)
+        Dim Foerste As Integer = CType(sender, DataGridView).FirstDisplayedScrollingRowIndex
+        If Foerste >= 0 AndAlso Foerste < Anden.Rows.Count AndAlso Anden.FirstDisplayedScrollingRowIndex <> Foerste Then Anden.FirstDisplayedScrollingRowIndex = Foerste
+    End Sub
+
+    Private Sub DataGridView2_RowHeightChanged(sender As Object, e As DataGridViewRowEventArgs) Handles DataGridView2.RowHeightChanged
+        If e.Row.Index < DataGridView1.Rows.Count Then DataGridView1.Rows(e.Row.Index).Height = e.Row.Height
+    End Sub
+
+    Private Sub DataGridView2_RowHeadersWidthChanged(sender As Object, e As EventArgs) Handles DataGridView2.RowHeadersWidthChanged
+        DataGridView3.RowHeadersWidth = DataGridView2.RowHeadersWidth
+    End Sub
+
+    ''' <summary>A day is drawn in the colour of its function (CellValue layer 3).</summary>
+    Private Sub DataGridView2_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs) Handles DataGridView2.CellPainting
+        If e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse CellValue Is Nothing OrElse e.RowIndex > CellValue.GetUpperBound(0) OrElse e.ColumnIndex > CellValue.GetUpperBound(1) Then Exit Sub
+        Dim Farve As String = If(CellValue(e.RowIndex, e.ColumnIndex, 3), "").Trim
+        If Farve = "" OrElse Farve = "White" Then Exit Sub
+        Try
+            e.CellStyle.BackColor = ColorTranslator.FromHtml(Farve)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>Delete empties the marked days; Ctrl+C and Ctrl+V copy and paste them.</summary>
+    Private Sub DataGridView2_KeyDown(sender As Object, e As KeyEventArgs) Handles DataGridView2.KeyDown
+        If e.KeyCode = Keys.Delete Then
+            For Each c As DataGridViewCell In DataGridView2.SelectedCells
+                SaetCelle(c.RowIndex, c.ColumnIndex, "")
+            Next
+            GemMarkeredeSpor()
+        ElseIf e.Control AndAlso e.KeyCode = Keys.C Then
+            KopiereCellerToolStripMenuItem.PerformClick()
+        ElseIf e.Control AndAlso e.KeyCode = Keys.V Then
+            PasteToolStripMenuItem.PerformClick()
+        End If
+    End Sub
+
+    ''' <summary>"Kopier": the current day.</summary>
+    Private Sub KopierToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles KopierToolStripMenuItem.Click
+        If DataGridView2.CurrentCell Is Nothing Then Exit Sub
+        Udklip = {{If(CellValue(DataGridView2.CurrentCell.RowIndex, DataGridView2.CurrentCell.ColumnIndex, 1), "")}}
+    End Sub
+
+    ''' <summary>"Kopiere Celler": the block of the marked days.</summary>
+    Private Sub KopiereCellerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles KopiereCellerToolStripMenuItem.Click
+        Dim Celler = DataGridView2.SelectedCells.Cast(Of DataGridViewCell).ToList
+        If Celler.Count = 0 Then Exit Sub
+        Dim r0 As Integer = Celler.Min(Function(c) c.RowIndex), d0 As Integer = Celler.Min(Function(c) c.ColumnIndex)
+        ReDim Udklip(Celler.Max(Function(c) c.RowIndex) - r0, Celler.Max(Function(c) c.ColumnIndex) - d0)
+        For Each c In Celler
+            Udklip(c.RowIndex - r0, c.ColumnIndex - d0) = If(CellValue(c.RowIndex, c.ColumnIndex, 1), "")
+        Next
+    End Sub
+
+    ''' <summary>"Indsæt": one copied day goes into every marked day, a block from the current day on.</summary>
+    Private Sub PasteToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PasteToolStripMenuItem.Click
+        If Udklip Is Nothing OrElse DataGridView2.CurrentCell Is Nothing Then Exit Sub
+        If Udklip.Length = 1 Then
+            For Each c As DataGridViewCell In DataGridView2.SelectedCells
+                SaetCelle(c.RowIndex, c.ColumnIndex, Udklip(0, 0))
+            Next
+        Else
+            For r As Integer = 0 To Udklip.GetUpperBound(0)
+                For d As Integer = 0 To Udklip.GetUpperBound(1)
+                    Dim rr As Integer = DataGridView2.CurrentCell.RowIndex + r, dd As Integer = DataGridView2.CurrentCell.ColumnIndex + d
+                    If rr < DataGridView2.Rows.Count AndAlso dd < DataGridView2.Columns.Count AndAlso Udklip(r, d) IsNot Nothing Then
+                        SaetCelle(rr, dd, Udklip(r, d))
+                        DataGridView2.Rows(rr).Cells(dd).Selected = True
+                    End If
+                Next
+            Next
+        End If
+        GemMarkeredeSpor()
+    End Sub
+
+    Private Sub GemMarkeredeSpor()
+        For Each r As Integer In DataGridView2.SelectedCells.Cast(Of DataGridViewCell).Select(Function(c) c.RowIndex).Distinct.ToList
+            GemSpor(r)
+            UdregnNorm(r)
+        Next
+    End Sub
+
+    ''' <summary>The minus in the last column takes the function out of the day.</summary>
+    Private Sub FunktionDGV_MouseClick(sender As Object, e As MouseEventArgs) Handles FunktionDGV.MouseClick
+        Dim h As DataGridView.HitTestInfo = FunktionDGV.HitTest(e.X, e.Y)
+        If h.RowIndex < 0 OrElse h.ColumnIndex <> FunktionDGV.Columns.Count - 1 Then Exit Sub
+        FunktionDGV.Rows.RemoveAt(h.RowIndex)
+        MTTKoderRetteDGV.Rows.Clear()
+        VisAlleKoder()
+    End Sub
+
+    ''' <summary>"Tilføj" and "Rediger" open the person editor for a new or the marked person of a track.</summary>
+    Private Sub TilFojPerson_Click(sender As Object, e As EventArgs) Handles TilFojPerson.Click, RedigerPersonale.Click
+        If AktivRul = 0 OrElse (sender Is RedigerPersonale AndAlso PersonDGV.CurrentRow Is Nothing) Then Exit Sub
+        ComboBoxRul.DataSource = Enumerable.Range(1, DataGridView2.Rows.Count).ToList
+        ComboBoxMedarbejder.DisplayMember = "FullName"
+        ComboBoxMedarbejder.ValueMember = "ShortName"
+        ComboBoxMedarbejder.DataSource = All_Users.GetAllFromPlanEmployedBetweenDatesSingleUsers(CInt(Plannr), CInt(datotodate(Today)), 30000101).OrderBy(Function(u) u.Navn).Select(Function(u) New class8(u.Navn, CStr(u.Id1))).ToList
+        If sender Is RedigerPersonale Then
+            Dim r As DataGridViewRow = PersonDGV.CurrentRow
+            Id1.Text = CStr(r.Index)
+            ComboBoxRul.SelectedItem = CInt(r.Cells("Spor").Value)
+            ComboBoxMedarbejder.SelectedValue = r.Cells("Id1").Value.ToString
+            DateTimePicker1.Value = CDate(r.Cells("DatoStart").Value)
+            DateTimePicker2.Value = CDate(r.Cells("DatoSlut").Value)
+        Else
+            Id1.Text = ""
+            DateTimePicker1.Value = Today
+            DateTimePicker2.Value = Today.AddYears(1)
+        End If
+        GroupBoxPerson.Visible = True
+    End Sub
+
+    ''' <summary>The person's track and period are kept in Persons ("track:person:from:to;").</summary>
+    Private Sub GemPerson_Click(sender As Object, e As EventArgs) Handles GemPerson.Click, Slet.Click
+        If sender Is Slet Then
+            If Id1.Text <> "" Then PersonDGV.Rows.RemoveAt(CInt(Id1.Text))
+        ElseIf ComboBoxMedarbejder.SelectedValue IsNot Nothing Then
+            Dim r As Integer = If(Id1.Text = "", PersonDGV.Rows.Add(), CInt(Id1.Text))
+            PersonDGV.Rows(r).SetValues(ComboBoxRul.SelectedItem, ComboBoxMedarbejder.Text, DateTimePicker1.Value.Date, DateTimePicker2.Value.Date, ComboBoxMedarbejder.SelectedValue)
+        End If
+        GemFelt("Persons", String.Join(";", PersonDGV.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("Spor").Value & ":" & r.Cells("Id1").Value & ":" & datotodate(r.Cells("DatoStart").Value) & ":" & datotodate(r.Cells("DatoSlut").Value))))
+        VisRul()
+    End Sub
+
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+        GroupBoxPerson.Visible = False
+    End Sub
+
+    ''' <summary>"Opret nyt rul...": the panel for a new rolling plan, with the plan's staff to take from the plan.</summary>
+    Private Sub OpretNytRulToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OpretNytRulToolStripMenuItem.Click
+        CheckedListBoxOpretrul.Items.Clear()
+        CheckedListBoxOpretrul.DisplayMember = "FullName"
+        For Each u In All_Users.GetAllFromPlanEmployedBetweenDatesSingleUsers(CInt(Plannr), CInt(datotodate(Today)), 30000101).OrderBy(Function(x) x.Navn)
+            CheckedListBoxOpretrul.Items.Add(New class8(u.Navn, CStr(u.Id1)))
+        Next
+        TextBoxOpretrul.Text = ""
+        DateTimePickerOpretrul.Value = FindFirstDateInWeek(Today)
+        PanelOpretrul.Visible = True
+        PanelOpretrul.BringToFront()
+    End Sub
+
+    Private Sub DateTimePickerOpretrul_ValueChanged(sender As Object, e As EventArgs) Handles DateTimePickerOpretrul.ValueChanged
+        If DateTimePickerOpretrul.Value.Date <> FindFirstDateInWeek(DateTimePickerOpretrul.Value) Then DateTimePickerOpretrul.Value = FindFirstDateInWeek(DateTimePickerOpretrul.Value)
+    End Sub
+
+    ''' <summary>
+    ''' "Opret rulleplan": a new rolling plan from the week of DateTimePickerOpretrul, a track for
+    ''' each person ticked (one empty track if none), named after the rolling plan, with the person's
+    ''' functions of the plan in the weeks imported ({Rnr}) and the person on the track from then on.
+    ''' </summary>
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        Dim Fra As Date = DateTimePickerOpretrul.Value.Date
+        Dim Dage As Integer = CInt(Math.Max(1, NumericUpDownOpretrul.Value)) * 7
+        Dim Personer As List(Of class8) = CheckedListBoxOpretrul.CheckedItems.Cast(Of class8).Take(20).ToList
+        Dim Spor As Integer = Math.Max(1, Personer.Count)
+        Dim Plan As DataTable = SQL_con("SELECT * FROM Ugeplan WHERE Lnogle = @Lnogle AND Aplan = @Aplan AND Dato >= @Fra AND Dato < @Til", "Ugeplan", "Udrul_Admin Opret",
+            P().Concat({New SqlParameter("@Fra", CInt(datotodate(Fra))), New SqlParameter("@Til", CInt(datotodate(Fra.AddDays(Dage))))}).ToArray).Tables("Ugeplan")
+        Dim Kol As String = "Aplan, Lnogle, PlanType, NumberOfPersons, Persons, RuleName, Role, StartFromDate"
+        Dim Par As New List(Of SqlParameter)(P())
+        Par.AddRange({New SqlParameter("@Antal", Spor), New SqlParameter("@Persons", String.Join(";", Personer.Select(Function(p, i) (i + 1) & ":" & p.ShortName & ":" & datotodate(Fra) & ":30000101"))),
+                      New SqlParameter("@RuleName", String.Join("", Enumerable.Range(1, Spor).Select(Function(s) s & ":" & TextBoxOpretrul.Text.Replace(":", "").Replace(";", "") & If(Spor > 1, " " & s, "") & ":2;"))),
+                      New SqlParameter("@Role", "False"), New SqlParameter("@Start", CInt(datotodate(Fra)))})
+        For s As Integer = 1 To Spor
+            Dim Id As String = If(Personer.Count = 0, "", Personer(s - 1).ShortName)
+            Dim Dagene As New List(Of String)
+            For d As Integer = 0 To Dage - 1
+                Dim Dag() As DataRow = Plan.Select("Dato = " & datotodate(Fra.AddDays(d)))
+                Dagene.Add(If(Id = "" OrElse Dag.Length = 0, "", String.Join(Chr(254), dsUgeplanadmin.Tables("Ugeplanadmin").Rows.Cast(Of DataRow).Where(Function(f) Plan.Columns.Contains("r" & f("Nr").ToString) AndAlso InStr(Dag(0)("r" & f("Nr").ToString).ToString, "[" & Id & "]") > 0).Select(Function(f) "{R" & f("Nr").ToString & "}"))))
+            Next
+            Kol &= ", r" & s
+            Par.Add(New SqlParameter("@r" & s, String.Join(",", Dagene)))
+        Next
+        AktivRul = CInt(SQL_con("INSERT INTO WishRullePlan (" & Kol & ") VALUES (@Aplan, @Lnogle, @PlanType, @Antal, @Persons, @RuleName, @Role, @Start" & String.Concat(Enumerable.Range(1, Spor).Select(Function(s) ", @r" & s)) & "); SELECT SCOPE_IDENTITY() AS Id1", "Ny", "Udrul_Admin Opret", Par.ToArray).Tables("Ny").Rows(0)(0))
+        PanelOpretrul.Visible = False
+        Console.Error.WriteLine("DBGB " & AktivRul)
+        Udrul_Admin_Load()
+        For Each r As DataGridViewRow In DataGridViewOversigt.Rows
+            If CInt(r.Cells("Id1").Value) = AktivRul Then DataGridViewOversigt.CurrentCell = r.Cells("Navn")
+        Next
+        VisRul()
+    End Sub
+
+    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
+        PanelOpretrul.Visible = False
+        Console.Error.WriteLine("DBGB " & AktivRul)
+    End Sub
+
+    Private Sub LukToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LukToolStripMenuItem.Click
+        Close()
+    End Sub
+#End Region
 End Class

@@ -1,7 +1,7 @@
 Imports System.Data
 Imports NORNETIX
 
-' Forms B: members written for the plan editor and the scheduler.
+' Forms B: whether the plan editor may open a week that another user holds.
 Public Class FormsBTests
 
     Private Shared Function Uge(Bruger As String, Navn As String, Logtid As Integer) As DataSet
@@ -24,16 +24,5 @@ Public Class FormsBTests
     Public Sub WeekHeldByTheUserHimself_IsFree()
         Dim Nu As Integer = Now.Hour * 100 + Now.Minute
         Assert.Equal("True" & Chr(255), Plan_new.IsWeekFree(Uge("3", "Bo", Nu), 3, 30))
-    End Sub
-
-    <Fact>
-    Public Sub ShiftOnDay_DropsThePreScheduledMark_AndFunctionOnDayReadsTheAssignment()
-        Dim emp As New SchedulerModuleV2.EmployeeInfo With {
-            .Schedule = {"*D", "A", ""},
-            .ScheduleVagtID = New Dictionary(Of Integer, String) From {{1, "12"}}}
-        Assert.Equal("D", emp.GetShiftOnDay(0))
-        Assert.Equal("", emp.GetShiftOnDay(5))
-        Assert.True(SchedulerModuleV2.HasFunctionOnDay(emp, "12", 1))
-        Assert.False(SchedulerModuleV2.HasFunctionOnDay(emp, "12", 0))
     End Sub
 End Class

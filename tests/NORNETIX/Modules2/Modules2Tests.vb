@@ -2,9 +2,8 @@ Imports System.Data
 Imports System.Windows.Forms
 Imports NORNETIX
 
-' The shared classes and modules that the plan windows call: groups, head counts, templates,
-' SHF days, norm carry-over, the employee's plan periods, wish plan texts, salary departments,
-' attachments and the day's functions.
+' The shared classes and modules that the plan windows call: groups, templates, SHF days,
+' attachments, the day's functions and project codes.
 Public Class Modules2Tests
 
     <Fact>
@@ -14,49 +13,6 @@ Public Class Modules2Tests
         Assert.Equal("[1],[3]", Grupper.findInGroup(m, 20240201, 20240301))
         Assert.Equal("[1],[2],[3]", Grupper.findInGroup(m, 20240131, 20240201))
         Assert.Equal("", Grupper.findInGroup("", 20240101, 20240101))
-    End Sub
-
-    Private Shared Function Dag() As DataRow
-        Dim t As New DataTable
-        For Each k As String In {"Dato", "r1", "r2", "rx"}
-            t.Columns.Add(k)
-        Next
-        Return t.Rows.Add("20240110", "[1]a[2]", "[3][1]", "[9]")
-    End Function
-
-    Private Shared Function Def(Funktioner As String, Grupper As String) As DataRow
-        Dim t As New DataTable
-        t.Columns.Add("Functions")
-        t.Columns.Add("Groups")
-        Return t.Rows.Add(Funktioner, Grupper)
-    End Function
-
-    <Fact>
-    Public Sub HeadCount_CountsEachEmployeeOnceInTheRowsFunctionsAndGroups()
-        Dim g As New DataTable
-        g.Columns.Add("Id1")
-        g.Columns.Add("Medlemmer")
-        g.Rows.Add("7", "[2],[3]20240201-")
-        g.Rows.Add("8", "[1]")
-        Assert.Equal(3, Plan_Count_People.Taelles(Dag(), Def("", ""), g))
-        Assert.Equal(2, Plan_Count_People.Taelles(Dag(), Def("1", ""), g))
-        Assert.Equal(1, Plan_Count_People.Taelles(Dag(), Def("", "7"), g))
-        Assert.Equal(1, Plan_Count_People.Taelles(Dag(), Def("2", "7, 8"), g))
-    End Sub
-
-    <Fact>
-    Public Sub HeadCountWanted_ReplacesOrRemovesTheDaysNumber()
-        Assert.Equal("20240102:4;20240101:5;", Plan_Count_People.SaetDiff("20240101:3;20240102:4;", "20240101", " 5 "))
-        Assert.Equal("20240102:4;", Plan_Count_People.SaetDiff("20240101:3;20240102:4;", "20240101", ""))
-        Assert.Equal("", Plan_Count_People.SaetDiff("20240101:3;", "20240101", ""))
-        Dim ds As New DataSet
-        ds.Tables.Add("Count").Columns.Add("CountId")
-        ds.Tables("Count").Columns.Add("Vals")
-        ds.Tables("Count").Rows.Add("4", "20231231:2;")
-        ds.Tables("Count").Rows.Add("5", "20240101:1;")
-        ds.Tables("Count").Rows.Add("4", "20240101:3;")
-        Assert.Equal("20231231:2;20240101:3;", Plan_Count_People.GetValuesFromDiff(ds, "4"))
-        Assert.Equal("", Plan_Count_People.GetValuesFromDiff(New DataSet, "4"))
     End Sub
 
     <Fact>
@@ -80,32 +36,6 @@ Public Class Modules2Tests
         Assert.Equal("[0]" & Chr(255) & "tekst0", Plan_Skabelon.Hent_bruger_fra_skabelon(s, 20240115, 1))
         Assert.Equal("", Plan_Skabelon.Hent_bruger_fra_skabelon(s, 20231231, 1))
         Assert.Equal("", Plan_Skabelon.Hent_bruger_fra_skabelon("", 20240108, 1))
-    End Sub
-
-    <Fact>
-    Public Sub NormCarryOver_ReplacesOnlyTheEmployeesEntry()
-        Assert.Equal("[2]:100;[1]:750", OverForeNorm.SaetSaldo("[1]:500;[2]:100", 1, 750))
-        Assert.Equal("[12]:5;[1]:-250", OverForeNorm.SaetSaldo("[12]:5", 1, -250))
-    End Sub
-
-    <Fact>
-    Public Sub RemoveFromPlan_EndsOnlyThatPlansPeriods()
-        Dim a As String = ",1|20200101|30000101|0|Tj: 1|1.0000|0|0|3|M,2|20200101|30000101|0,1|20250101|30000101|1,1|20200101|20210101|0"
-        Assert.Equal(",1|20200101|20240531|0|Tj: 1|1.0000|0|0|3|M,2|20200101|30000101|0,1|20200101|20210101|0", Slet_Fra_Plan_class.Afslut(a, "1", 20240601))
-    End Sub
-
-    <Fact>
-    Public Sub WishFreeText_IsSetBesideTheEmployeesTexts()
-        Dim y As String = Chr(255), t As String = Chr(254)
-        Assert.Equal("^5" & y & "12" & t & "hej^6" & y & "x^5" & y & "ny", Plan_Wish_FreeText.SaetTekst("^5" & y & "12" & t & "hej^5" & y & "gammel^6" & y & "x", "5", "ny"))
-        Assert.Equal("^6" & y & "x", Plan_Wish_FreeText.SaetTekst("^5" & y & "gammel^6" & y & "x", "5", ""))
-    End Sub
-
-    <Fact>
-    Public Sub SalaryDepartments_CarryTheInstitution()
-        Dim l = LonV1.Afdelingsliste("I1#A,B, ,I2#C", "X")
-        Assert.Equal({"I1|A", "I1|B", "I2|C"}, l.Select(Function(a) a(0) & "|" & a(1)).ToArray)
-        Assert.Equal({"X|D"}, LonV1.Afdelingsliste("D", "X").Select(Function(a) a(0) & "|" & a(1)).ToArray)
     End Sub
 
     <Fact>

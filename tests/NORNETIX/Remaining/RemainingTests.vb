@@ -2,18 +2,24 @@ Imports System.Data.SqlClient
 Imports NORNETIX
 
 ''' <summary>
-''' The users' work codes as the plans read them from User_Codes, and the new work time rule engine.
+''' The users' work codes as the plans read them from User_Codes, the wanted head counts of the plan's
+''' count rows, and the new work time rule engine. The tests that use the SQL stand-in share this class,
+''' as they set the program's shared connection fields.
 ''' </summary>
 Public Class RemainingTests
 
-    <Fact>
-    Public Sub UserCodes_ComeAsEachDaysPlanText()
+    Private Shared Sub Database()
         StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
         ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
         ParameterGrouddata.Databasenavn = "RemainingTests"
         ParameterGrouddata.Username = "nornetix"
         ParameterGrouddata.Password = "nornetix"
         ParameterGrouddata.Lokalnogle = "Rest"
+    End Sub
+
+    <Fact>
+    Public Sub UserCodes_ComeAsEachDaysPlanText()
+        Database()
         Using con As New SqlConnection(DatoHelper.conn("")), cmd As New SqlCommand("DELETE FROM User_Codes; INSERT INTO User_Codes (UserID, Lnogle, MondayDate, Del, Day2Nornetix, Day3Nornetix) " &
                                                                                   "VALUES (5, 'Rest', 20240506, 0, 'A|0800|1600|100', ''), (7, 'Andet', 20240506, 0, 'A|0700|1500|100', '')", con)
             con.Open()
@@ -23,6 +29,23 @@ Public Class RemainingTests
         Dim koder = CodeToFromDB.GetUserCodeFromDB(2, {"[5][7]", "9"}, 20240507)
         Assert.Equal({",[5]|A|0800|1600|100,", "20240507", ""}, {koder(0, 0), koder(0, 1), koder(0, 2)})
         Assert.Equal({",", "20240508"}, {koder(1, 0), koder(1, 1)})
+    End Sub
+
+    ' Set in the plan's count rows (a number replaces the day's, an empty one removes it), read by the week view.
+    <Fact>
+    Public Sub HeadCountWanted_IsStoredAndReadBackByTheWeekView()
+        Database()
+        connect_db.SQL_command("DELETE FROM PlanOversigtCountDiff", "RemainingTests")
+        Dim t As New DataTable
+        t.Columns.Add("Id1")
+        Dim Row = t.Rows.Add("4")
+        Plan_Count_People.UpdateDiffCount(Row, 1, "20240101", "3")
+        Plan_Count_People.UpdateDiffCount(Row, 1, "20240102", "4")
+        Plan_Count_People.UpdateDiffCount(Row, 1, "20240101", " 5 ")
+        Plan_Count_People.UpdateDiffCount(Row, 1, "20240102", "")
+        Dim ds As DataSet = connect_db.SQL_con("Select * from PlanOversigtCountDiff where Lnogle = 'Rest' and Aplan = 1 and Year = 2024", "Count")
+        Assert.Equal("20240101:5;", Plan_Count_People.GetValuesFromDiff(ds, "4"))
+        Assert.Equal("", Plan_Count_People.GetValuesFromDiff(ds, "5"))
     End Sub
 
     <Fact>

@@ -54,8 +54,13 @@ Public Class SoapClientTests
         free.Stop()
         Dim listener As New HttpListener : listener.Prefixes.Add(address) : listener.Start()
         Try
+            ' Mono's listener can leave its first request from a WCF client unanswered, so a request of its own goes first.
+            Dim first = listener.GetContextAsync()
+            Call New WebClient().DownloadStringTaskAsync(address)
+            If first.Wait(10000) Then first.Result.Response.Close()
             Dim pending = listener.GetContextAsync()
             Dim run = Threading.Tasks.Task.Run(Function() call_(address & "x.asmx"))
+            If Not pending.Wait(30000) Then Throw New TimeoutException(run.Exception?.ToString)
             Dim ctx = pending.Result
             Dim doc As New XmlDocument : doc.Load(ctx.Request.InputStream)
             Dim bytes = Text.Encoding.UTF8.GetBytes("<s:Envelope xmlns:s=""http://schemas.xmlsoap.org/soap/envelope/"" xmlns:xsi=""http://www.w3.org/2001/XMLSchema-instance"" xmlns:xsd=""http://www.w3.org/2001/XMLSchema""><s:Body>" & reply & "</s:Body></s:Envelope>")

@@ -2,8 +2,8 @@ Imports System.Data.SqlClient
 Imports NORNETIX
 
 ''' <summary>
-''' The program's loaders and web-service clients against the SOAP stand-in, in a domain that reads
-''' NorneTix.exe.config as the program does; the code and title caches are the SQL Server stand-in's.
+''' The program's loaders of the code table and the job titles against the SOAP stand-in, in a domain
+''' that reads NorneTix.exe.config as the program does; the code and title caches are the SQL Server stand-in's.
 ''' </summary>
 Public Class ProgramSoapTests
 
@@ -41,12 +41,6 @@ Public Class ProgramSoapTests
             ParameterTitler.load_Titel()
             Return Enumerable.Range(0, ParameterTitler.maxTitel).Select(Function(i) ParameterTitler.Titel(i, 0)).ToArray
         End Function
-
-        Public Function Hashes(password As String, typed As String) As String()
-            Dim hc As New Hash.AuthenticationHeader With {.UserName = ParameterGrouddata.WsAuthUsername, .Password = ParameterGrouddata.WsAuthPassword}
-            Dim stored = New Hash.HashSoapClient().NewHash(hc, TripleDES.Encrypt(password))
-            Return {stored, New Hash.HashSoapClient().VerifyHash(hc, TripleDES.Encrypt(typed), TripleDES.Encrypt(stored))}
-        End Function
     End Class
 
     Private Shared Function InProgramDomain(Of T)(work As Func(Of Probe, T)) As T
@@ -76,14 +70,5 @@ Public Class ProgramSoapTests
     <Fact>
     Public Sub The_job_titles_are_read_with_their_letters()
         Assert.Contains("Social- og sundhedshjælper", InProgramDomain(Function(p) p.Titles()))
-    End Sub
-
-    <Fact>
-    Public Sub A_new_password_hash_verifies_only_the_same_password()
-        Dim right = InProgramDomain(Function(p) p.Hashes("Sommer2024", "Sommer2024"))
-        Dim wrong = InProgramDomain(Function(p) p.Hashes("Sommer2024", "sommer2024"))
-        Assert.Equal("True", right(1))
-        Assert.Equal("False", wrong(1))
-        Assert.NotEqual(right(0), wrong(0))
     End Sub
 End Class

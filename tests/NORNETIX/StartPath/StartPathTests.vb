@@ -1,7 +1,7 @@
 Imports NORNETIX
 
-' The shared helpers of the start path: yyyymmdd dates, times, the licence file's encryption and
-' the plan cells' ids.
+' The program's start, and the shared helpers of the start path: yyyymmdd dates, times, the licence
+' file's encryption and the plan cells' ids.
 Public Class StartPathTests
 
     <Fact>
@@ -39,12 +39,47 @@ Public Class StartPathTests
         Assert.Equal(t, TripleDES.DecryptAES(TripleDES.EncryptAES(t)))
     End Sub
 
+    ''' <summary>The viewable top-level windows of the X client that made the window titled Title.</summary>
+    Private Shared Function WindowsBeside(Title As String) As String()
+        Dim Vinduer = Run("xwininfo", "-root -children").Split({vbLf}, StringSplitOptions.None).Select(Function(l) Text.RegularExpressions.Regex.Match(l, "^\s+(0x[0-9a-f]+) ")).Where(Function(m) m.Success) _
+            .Select(Function(m) Run("xwininfo", "-id " & m.Groups(1).Value)).Where(Function(v) v.Contains("IsViewable")) _
+            .Select(Function(v) Text.RegularExpressions.Regex.Match(v, "Window id: 0x([0-9a-f]+) ""?(.*?)""?\n")).ToList
+        Dim Klient = Vinduer.Where(Function(m) m.Groups(2).Value = Title).Select(Function(m) Convert.ToInt64(m.Groups(1).Value, 16) >> 21).FirstOrDefault
+        Return Vinduer.Where(Function(m) Convert.ToInt64(m.Groups(1).Value, 16) >> 21 = Klient).Select(Function(m) m.Groups(2).Value).ToArray
+    End Function
+
+    Private Shared Function Run(exe As String, args As String) As String
+        Using p = Process.Start(New ProcessStartInfo(exe, args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim o = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return o
+        End Using
+    End Function
+
+    ' The README's start, with HOME in an empty folder: no licence file, so only the licence window opens.
     <Fact>
-    Public Sub WithoutLicenceFile_NoLicenceIsRead()
-        Assert.False(File.Exists(DatoHelper.DrevC("n") & "\Nornetix\Sydabex\Nornetix\Ln.cr"))
-        ParameterGrouddata.Ln = "x"
-        licensHent.lasfil()
-        Assert.Equal("", ParameterGrouddata.Ln)
+    Public Sub WithoutLicenceFile_TheStartStopsAtTheLicenceWindow()
+        Dim Hjem = Path.Combine(Path.GetTempPath(), "nornetix-home-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(Hjem)
+        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(StandIn.Top, "003_NORNETIX", "src", "bin", "Debug", "net48", "NorneTix.exe") & """") With {.UseShellExecute = False}
+        psi.EnvironmentVariables("HOME") = Hjem
+        psi.EnvironmentVariables.Remove("XDG_CONFIG_HOME")
+        psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        Dim p = Process.Start(psi)
+        Try
+            For i = 1 To 120
+                Threading.Thread.Sleep(500)
+                If WindowsBeside("NorneTix VL").Length > 0 OrElse p.HasExited Then Exit For
+            Next
+            Threading.Thread.Sleep(1500)
+            Assert.Equal({"NorneTix VL"}, WindowsBeside("NorneTix VL"))
+            Assert.False(p.HasExited)
+            Assert.Empty(Directory.GetFiles(Hjem, "Ln.cr", SearchOption.AllDirectories))
+        Finally
+            If Not p.HasExited Then p.Kill()
+            p.WaitForExit(10000)
+            Directory.Delete(Hjem, True)
+        End Try
     End Sub
 
     <Fact>

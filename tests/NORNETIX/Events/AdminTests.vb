@@ -1,0 +1,148 @@
+Imports System.Data.SqlClient
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports NORNETIX
+
+''' <summary>
+''' Admin, the site's administration window, on a site of its own in the SQL Server stand-in. Each job
+''' runs in an AppDomain of its own, so the site key and the program's shared fields are its own.
+''' </summary>
+Public Class AdminTests
+
+    Private Shared Function Run(job As String) As String()
+        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        Dim bin = Path.GetDirectoryName(GetType(AdminTests).Assembly.Location)
+        Dim d = AppDomain.CreateDomain("admin", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
+        Try
+            Dim jobs = d.CreateInstanceAndUnwrap(GetType(AdminJobs).Assembly.FullName, GetType(AdminJobs).FullName)
+            Return CType(CallByName(jobs, job, CallType.Method, "T" & Guid.NewGuid.ToString("N")), String())
+        Finally
+            AppDomain.Unload(d)
+        End Try
+    End Function
+
+    ' The list shows the site's employed with their unread news; a new person saved from the edit box
+    ' gets the Bruger_a and Bruger_planer rows the login joins (FatherID), with the password as the login
+    ' checks it, and shows again when entered in the list.
+    <Fact>
+    Public Sub A_new_person_is_saved_for_the_login_and_shown_again()
+        Assert.Equal({"Anne Berg|20240101|1", "True|BO|1|Ja|ja|105|F", "Bo Ek|bo|1|5|Medicin"}, Run("Person"))
+    End Sub
+
+    ' A department's plan uploaded as a file holds its bytes and name, a link takes its place, and the
+    ' Brand and Hjertestop numbers saved show again when the window opens anew.
+    <Fact>
+    Public Sub A_departments_plan_and_numbers_are_saved_on_its_row()
+        Assert.Equal({"Fil ok|plan.txt|beredskab", "http://intra/plan||True", "112|2222"}, Run("Beredskab"))
+    End Sub
+
+    ' Rooms go to the list of their button's Afd and Bet; plan rights and the admin right are saved as
+    ' the plan screens read them ("-id-" in Super, "-1-" in SuperUser).
+    <Fact>
+    Public Sub Rooms_and_plan_rights_are_saved_where_the_program_reads_them()
+        Assert.Equal({"Stue 2|2|2", "Plan 2", "-2-|-1-"}, Run("RumOgAdgang"))
+    End Sub
+End Class
+
+''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
+Public Class AdminJobs
+    Inherits MarshalByRefObject
+
+    Private Key As String
+
+    Private Function Sql(q As String) As DataTable
+        Return CType(connect_db.SQL_con(q, "T", "AdminTests", {New SqlParameter("@Lnogle", Key)}), DataSet).Tables("T")
+    End Function
+
+    Private Function Felt(q As String) As String
+        Return String.Join("|", Sql(q).Rows(0).ItemArray)
+    End Function
+
+    ''' <summary>A site with a department, a profession, two front plans, Anne (employed) and an unread news item.</summary>
+    Private Function Aaben(k As String) As Admin
+        Key = k
+        ParameterGrouddata.Serverstreng = "127.0.0.1,14331"
+        ParameterGrouddata.Databasenavn = "AdminTests"
+        ParameterGrouddata.Username = "nornetix"
+        ParameterGrouddata.Password = "nornetix"
+        ParameterGrouddata.Lokalnogle = k
+        ParameterGrouddata.LoginMetode = ""
+        Sql("INSERT INTO Bet (Bet, Lnogle) VALUES ('Sygeplejerske', @Lnogle)")
+        Sql("INSERT INTO Afd (Afd, Inaktiv, Lnogle) VALUES ('Medicin', 0, @Lnogle)")
+        Sql("INSERT INTO [Plan] (id, Navn, Front, Lnogle) VALUES (1, 'Plan 1', 'ja', @Lnogle); INSERT INTO [Plan] (id, Navn, Front, Lnogle) VALUES (2, 'Plan 2', 'ja', @Lnogle)")
+        Sql("INSERT INTO Nyheder (Lnogle, Set1) VALUES (@Lnogle, '-')")
+        Dim Id1 = Sql("INSERT INTO Bruger_a (Navn, Bruger, Log) VALUES ('Anne Berg', 'anne', '20240101'); SELECT SCOPE_IDENTITY() AS Id1").Rows(0)(0)
+        Sql("INSERT INTO Bruger_planer (Lnogle, UserID, FatherID, id, Aktive, Super, SuperUser) VALUES (@Lnogle, " & Id1 & ", " & Id1 & ", 'AB', 1, '', '')")
+        Return Vis()
+    End Function
+
+    Private Shared Function Vis() As Admin
+        Dim f As New Admin
+        f.Show()
+        Return f
+    End Function
+
+    Private Shared Sub Kald(f As Admin, Navn As String, sender As Object)
+        GetType(Admin).GetMethod(Navn, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {sender, EventArgs.Empty})
+    End Sub
+
+    Public Function Person(k As String) As String()
+        Dim f = Aaben(k)
+        f.a1.Checked = True
+        Dim r As New List(Of String) From {String.Join("|", f.UlastDGV.Rows(0).Cells("Navn").Value, f.UlastDGV.Rows(0).Cells("Log").Value, f.UlastDGV.Rows(0).Cells("Ulast").Value)}
+        f.Nyperson.PerformClick()
+        f.ID.Text = "bo" : f.Bruger.Text = "bo" : f.Navn.Text = "Bo Ek" : f.Pass.Text = "hemmelig" : f.Pass2.Text = "hemmelig"
+        f.Afdcombo.SelectedIndex = 0 : f.Betcombo.SelectedIndex = 0
+        f.Lja.Checked = True : f.Bja.Checked = True : f.Fastnr.Checked = True : f.timer.Value = 1 : f.min.Value = 5
+        f.Gem.PerformClick()
+        Dim Kode As String = GetType(Admin).Assembly.GetType("NORNETIX.Encoder").GetMethod("Encodetext").Invoke(Nothing, {"hemmelig"})
+        Dim p = Sql("SELECT Pass, id, Aktive, Ledelsen, beredskabsplan, Bruger_planer.transport, Fnr, UserID, FatherID FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = FatherID WHERE Lnogle = @Lnogle AND Bruger = 'bo'").Rows(0)
+        r.Add(String.Join("|", p("Pass").ToString = Kode AndAlso p("UserID").ToString = p("FatherID").ToString, p("id"), p("Aktive"), p("Ledelsen"), p("beredskabsplan"), p("transport"), p("Fnr")))
+        f.Navn.Text = "" : f.Bruger.Text = ""
+        Dim Bo = f.UlastDGV.Rows.Cast(Of DataGridViewRow).First(Function(x) x.Cells("ID").Value.ToString = "BO")
+        f.UlastDGV.CurrentCell = Bo.Cells("Navn")
+        r.Add(String.Join("|", f.Navn.Text, f.Bruger.Text, f.timer.Value, f.min.Value, f.Afdcombo.Text))
+        f.Dispose()
+        Return r.ToArray
+    End Function
+
+    Public Function Beredskab(k As String) As String()
+        Dim f = Aaben(k)
+        Dim fil = Path.Combine(Path.GetTempPath(), k & ".d", "plan.txt")
+        Directory.CreateDirectory(Path.GetDirectoryName(fil))
+        File.WriteAllText(fil, "beredskab")
+        f.Afd1text.Text = fil
+        Kald(f, "Kat_Click", f.Kat1)
+        Dim p = Sql("SELECT Katastrofeplan, Katastrofedoc FROM Afd WHERE Lnogle = @Lnogle").Rows(0)
+        Dim r As New List(Of String) From {f.AfdplanOK1.Text & "|" & p(0).ToString & "|" & Text.Encoding.UTF8.GetString(CType(p(1), Byte()))}
+        f.Afd1link.Checked = True
+        f.Afd1text.Text = "http://intra/plan"
+        Kald(f, "Kat_Click", f.Kat1)
+        r.Add(Felt("SELECT Katastrofe_link, Katastrofeplan, CASE WHEN Katastrofedoc IS NULL THEN 'True' ELSE 'False' END FROM Afd WHERE Lnogle = @Lnogle"))
+        f.b1.Text = "112" : f.h1.Text = "2222"
+        Kald(f, "Bhupdate_Click", f.Bhupdate1)
+        f.Dispose()
+        f = Vis()
+        r.Add(f.b1.Text & "|" & f.h1.Text)
+        f.Dispose()
+        Return r.ToArray
+    End Function
+
+    Public Function RumOgAdgang(k As String) As String()
+        Dim f = Aaben(k)
+        f.TexttoListbox.Text = "Stue 2"
+        Kald(f, "Indsat_Click", f.Indsat6)
+        Dim r As New List(Of String) From {Felt("SELECT Rum, Afd, Bet FROM Rum WHERE Lnogle = @Lnogle") & If(f.ListBox6.Items.Count = 1, "", "!")}
+        f.TabControl1.SelectedTab = f.Adgangtab
+        f.AlleAdgangDGV.CurrentCell = f.AlleAdgangDGV.Rows(0).Cells("Navn")
+        Kald(f, "NybrugerAdgangknap_Click", f.NybrugerAdgangknap)
+        f.ComboBox3.SelectedValue = 2
+        Kald(f, "Button1_Click", f.Button1)
+        r.Add(f.AdgangDGV.CurrentRow.Cells("Planer").Value.ToString)
+        f.Adminadgang.Checked = True
+        Kald(f, "Gemsuperknap_Click", f.Gemsuperknap)
+        r.Add(Felt("SELECT Super, SuperUser FROM Bruger_planer WHERE Lnogle = @Lnogle"))
+        f.Dispose()
+        Return r.ToArray
+    End Function
+End Class

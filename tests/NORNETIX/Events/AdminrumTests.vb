@@ -1,0 +1,155 @@
+Imports System.Data.SqlClient
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports NORNETIX
+
+''' <summary>
+''' Adminrum, the plan's settings window, on a plan of its own in the SQL Server stand-in. Each job runs
+''' in an AppDomain of its own, so the plan number, key and the form's default instance are its own.
+''' </summary>
+Public Class AdminrumTests
+
+    Private Shared Function Run(job As String) As String()
+        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        Dim bin = Path.GetDirectoryName(GetType(AdminrumTests).Assembly.Location)
+        Dim d = AppDomain.CreateDomain("adminrum", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
+        Try
+            Dim jobs = d.CreateInstanceAndUnwrap(GetType(AdminrumJobs).Assembly.FullName, GetType(AdminrumJobs).FullName)
+            Return CType(CallByName(jobs, job, CallType.Method, "T" & Guid.NewGuid.ToString("N")), String())
+        Finally
+            AppDomain.Unload(d)
+        End Try
+    End Function
+
+    ' Nothing is saved before Update has loaded the plan; after it, each change writes the settings to
+    ' the [Plan] columns the plan screens read, an empty colour as its standard colour.
+    <Fact>
+    Public Sub Settings_load_from_the_plan_row_and_save_back_to_it()
+        Assert.Equal({"", "True", "True", "False", "10", "True|-2-6-|20|Yellow|Red"}, Run("Settings"))
+    End Sub
+
+    <Fact>
+    Public Sub Moving_a_function_down_renumbers_the_print_order()
+        Assert.Equal({"Kontor,Stue", "Stue,Kontor"}, Run("Order"))
+    End Sub
+
+    ' A tick between two functions is stored on both, and taking it away removes it from both.
+    <Fact>
+    Public Sub A_conflict_tick_is_saved_on_both_functions_and_removed_again()
+        Assert.Equal({"Stue|Kontor", "-2-,-1-", "-,-"}, Run("Conflicts"))
+    End Sub
+
+    <Fact>
+    Public Sub A_new_limit_gets_the_plans_next_id_and_an_edit_keeps_it()
+        Assert.Equal({"4|Weekend|2|1|1", "4|Weekend|3|2|1"}, Run("Limits"))
+    End Sub
+End Class
+
+''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
+Public Class AdminrumJobs
+    Inherits MarshalByRefObject
+
+    Private Key As String
+
+    Private Function Parm() As SqlParameter()
+        Return {New SqlParameter("@Lnogle", Key)}
+    End Function
+
+    ''' <summary>A plan (id 5) with two functions, Stue (1) and Kontor (2), and Adminrum's default instance.</summary>
+    Private Function Plan(k As String) As Object
+        Key = k
+        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
+        ParameterGrouddata.Databasenavn = "NorneTixData"
+        ParameterGrouddata.Username = "nornetix"
+        ParameterGrouddata.Password = "nornetix"
+        ParameterGrouddata.Lokalnogle = k
+        Plan_new.plannr = 5
+        connect_db.SQL_command("INSERT INTO [Plan] (Lnogle, id, WorkRules, StregdagEfterVagt, ErrorColorUnknow) VALUES (@Lnogle, 5, 'True', '-2-', 'Red')", "AdminrumTests", Parm, False)
+        connect_db.SQL_command("INSERT INTO Ugeplanadmin (Lnogle, Aplan, Nr, Navn, Gruppenr, Gruppenr1, Kontrol) VALUES (@Lnogle, 5, 1, 'Stue', '1', '2', '-')", "AdminrumTests", Parm, False)
+        connect_db.SQL_command("INSERT INTO Ugeplanadmin (Lnogle, Aplan, Nr, Navn, Gruppenr, Gruppenr1, Kontrol) VALUES (@Lnogle, 5, 2, 'Kontor', '2', '1', '-')", "AdminrumTests", Parm, False)
+        Dim Forms = GetType(Plan_new).Assembly.GetType("NORNETIX.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        Return Forms.GetType.GetProperty("Adminrum").GetValue(Forms)
+    End Function
+
+    ''' <summary>A control of the form (its WithEvents fields are Friend).</summary>
+    Private Shared Function Ctl(f As Object, Navn As String) As Object
+        Return f.GetType.GetProperty(Navn, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+    End Function
+
+    Private Shared Sub Kald(f As Object, Navn As String, ParamArray Args() As Object)
+        f.GetType.GetMethod(Navn, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, If(Args.Length = 0, Nothing, Args))
+    End Sub
+
+    ''' <summary>The rows of a SELECT on the test's key: rows joined by ",", fields by "|".</summary>
+    Private Function Liste(sql As String, Optional Orden As String = "") As String
+        Dim t = CType(connect_db.SQL_conV2(sql & " WHERE Lnogle = @Lnogle" & Orden, "T", "AdminrumTests", Parm, False, False), DataSet).Tables("T")
+        Return String.Join(",", t.Rows.Cast(Of DataRow).Select(Function(x) String.Join("|", x.ItemArray)))
+    End Function
+
+    Public Function Settings(k As String) As String()
+        Dim f = Plan(k)
+        Ctl(f, "LogoutTime").Value = 25
+        Dim r As New List(Of String) From {Liste("SELECT LogoutTime FROM [Plan]")}
+        Kald(f, "opdate_Click")
+        r.AddRange({Ctl(f, "ArbejdstidsreglerChecked").Checked.ToString, Ctl(f, "StregWednesday").Checked.ToString, Ctl(f, "StregSunday").Checked.ToString, Ctl(f, "LogoutTime").Value.ToString})
+        Ctl(f, "StregSunday").Checked = True
+        Ctl(f, "LogoutTime").Value = 20
+        r.Add(Liste("SELECT WorkRules, StregdagEfterVagt, LogoutTime, ErrorColorConflikt, ErrorColorUnknow FROM [Plan]"))
+        Return r.ToArray
+    End Function
+
+    Public Function Order(k As String) As String()
+        Dim f = Plan(k)
+        Kald(f, "opdate_Click")
+        Dim g As DataGridView = Ctl(f, "Printdgv")
+        Dim r As New List(Of String) From {String.Join(",", g.Rows.Cast(Of DataGridViewRow).Select(Function(x) x.Cells(1).Value))}
+        g.CurrentCell = g(1, 0)
+        Kald(f, "Flyt", Ctl(f, "Down1"), EventArgs.Empty)
+        r.Add(Liste("SELECT Navn FROM Ugeplanadmin", " ORDER BY Gruppenr1"))
+        Return r.ToArray
+    End Function
+
+    Public Function Conflicts(k As String) As String()
+        Dim f = Plan(k)
+        Kald(f, "TabPage4_Enter")
+        f.Show()
+        Kald(f, "opdate_Click")
+        Dim tc As TabControl = Ctl(f, "AdminTab")
+        For i = 0 To tc.TabCount - 1
+            Try
+                tc.SelectedIndex = i
+                Application.DoEvents()
+                Console.Error.WriteLine("DBG " & Now.ToString("HH:mm:ss") & " tab " & i & " count " & tc.TabCount & " " & CType(f, Form).IsDisposed)
+            Catch ex As Exception
+                Console.Error.WriteLine("DBG tab " & i & ": " & ex.ToString)
+            End Try
+        Next
+        Kald(f, "TabPage4_Enter")
+        Dim g As DataGridView = Ctl(f, "KonfliktDGV")
+        Console.Error.WriteLine("DBG cols=" & g.Columns.Count & " rows=" & g.Rows.Count & " tabs=" & Ctl(f, "AdminTab").TabPages.Count)
+        Dim r As New List(Of String) From {g.Columns(2).HeaderText & "|" & g.Columns(3).HeaderText}
+        g(3, 0).Value = True
+        r.Add(Liste("SELECT Kontrol FROM Ugeplanadmin", " ORDER BY Nr"))
+        g(3, 0).Value = False
+        r.Add(Liste("SELECT Kontrol FROM Ugeplanadmin", " ORDER BY Nr"))
+        Return r.ToArray
+    End Function
+
+    Public Function Limits(k As String) As String()
+        Dim f = Plan(k)
+        connect_db.SQL_command("INSERT INTO Ugeplan_Funktions_regler (Lnogle, Aplan, Id11, Navn, Maks_antal, Maks_antal_efter, Min_fri) VALUES (@Lnogle, 5, 3, 'Hverdag', '5', '5', '1')", "AdminrumTests", Parm, False)
+        Kald(f, "Funktionspage_Enter")
+        Kald(f, "Opret_ny_Fregel_Click")
+        Ctl(f, "Funktion_regler").Text = "Weekend"
+        Ctl(f, "Nm_Max_antal").Value = 2
+        Kald(f, "Gem_funktionregler_Click")
+        Dim Ny As String = "SELECT Id11, Navn, Maks_antal, Maks_antal_efter, Min_fri FROM Ugeplan_Funktions_regler"
+        Dim r As New List(Of String) From {Liste(Ny, " ORDER BY Id11").Split(",")(1)}
+        Kald(f, "dgv_Funktions_regler_CellDoubleClick", Ctl(f, "dgv_Funktions_regler"), New DataGridViewCellEventArgs(0, 1))
+        Ctl(f, "Nm_Max_antal").Value = 3
+        Ctl(f, "Nm_Max_antal_efter").Value = 2
+        Kald(f, "Gem_funktionregler_Click")
+        r.Add(Liste(Ny, " ORDER BY Id11").Split(",")(1))
+        Return r.ToArray
+    End Function
+End Class

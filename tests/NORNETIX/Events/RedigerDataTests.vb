@@ -1,0 +1,81 @@
+Imports System.Data.SqlClient
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports NORNETIX
+
+''' <summary>
+''' RedigerData, the staff-data editor, on a department of its own in the SQL Server stand-in (and the
+''' SOAP stand-in its save reports to). The job runs in an AppDomain of its own with the program's config.
+''' </summary>
+Public Class RedigerDataTests
+
+    ' Opened on a person by user id, one field and the person's period changed, saved by "Gem", read back
+    ' from Bruger_a and Bruger_planer and shown again when the person is opened anew.
+    <Fact>
+    Public Sub A_person_opened_changed_and_saved_reads_back()
+        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        StandIn.Soap()
+        Dim bin = Path.GetDirectoryName(GetType(RedigerDataTests).Assembly.Location)
+        Dim d = AppDomain.CreateDomain("redigerdata", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
+        Try
+            Dim job = CType(d.CreateInstanceAndUnwrap(GetType(RedigerDataJob).Assembly.FullName, GetType(RedigerDataJob).FullName), RedigerDataJob)
+            Assert.Equal({"Anne Berg|AB|1|5|Sygeplejerske|Medicin|Plan 1|7", "22334455|,1|20240101|30000101|0|Tj: 8|1.0000|0|0|3|M|105", "22334455|8"},
+                         job.Run("T" & Guid.NewGuid.ToString("N")))
+        Finally
+            AppDomain.Unload(d)
+        End Try
+    End Sub
+End Class
+
+''' <summary>The job, run inside its own AppDomain.</summary>
+Public Class RedigerDataJob
+    Inherits MarshalByRefObject
+
+    Private Key As String
+
+    Private Function Sql(q As String, Optional Navn As String = "", Optional Vaerdi As Object = Nothing) As DataTable
+        Dim p As New List(Of SqlParameter) From {New SqlParameter("@Lnogle", Key)}
+        If Navn <> "" Then p.Add(New SqlParameter(Navn, Vaerdi))
+        Return CType(connect_db.SQL_con(q, "T", "RedigerDataTests", p.ToArray), DataSet).Tables("T")
+    End Function
+
+    Private Shared Function Aaben(UserID As Integer) As RedigerData
+        Dim f As New RedigerData With {.Tag = UserID, .Plannr = "1"}
+        f.Show()
+        Return f
+    End Function
+
+    Public Function Run(k As String) As String()
+        Key = k
+        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
+        ParameterGrouddata.Databasenavn = "RedigerDataTests"
+        ParameterGrouddata.Username = "nornetix"
+        ParameterGrouddata.Password = "nornetix"
+        ParameterGrouddata.Lokalnogle = k
+        Dim Bet = Sql("INSERT INTO Bet (Bet, Lnogle) VALUES ('Sygeplejerske', @Lnogle); SELECT SCOPE_IDENTITY() AS Id1").Rows(0)(0)
+        Dim Afd = Sql("INSERT INTO Afd (Afd, Inaktiv, Lnogle) VALUES ('Medicin', 0, @Lnogle); SELECT SCOPE_IDENTITY() AS Id1").Rows(0)(0)
+        Sql("INSERT INTO [Plan] (id, Navn, Front, Lnogle) VALUES (1, 'Plan 1', 'ja', @Lnogle)")
+        Dim Id1 = CInt(Sql("INSERT INTO Bruger_a (Navn, Bruger, Tlfmob, Fnr) VALUES ('Anne Berg', @Lnogle, '11111111', 'M'); SELECT SCOPE_IDENTITY() AS Id1").Rows(0)(0))
+        Sql("INSERT INTO Bruger_planer (Lnogle, UserID, FatherID, id, Aktive, Afd, Bet, Ledelsen, beredskabsplan, transport, Plan_Ansat) VALUES (@Lnogle, @Id1, @Id1, 'AB', 1, " & Afd & ", " & Bet & ", 'Nej', 'ja', '105', ',1|20240101|30000101|0|Tj: 7|1.0000|0|0|3|M')", "@Id1", Id1)
+        ParameterGrouddata.loadGrundData()
+        Dim r As New List(Of String)
+
+        Dim f = Aaben(Id1)
+        Dim Periode = f.Ansat_Oversigt.Items(0)
+        r.Add(String.Join("|", f.Navn.Text, f.Ini.Text, f.timer.Value, f.min.Value, f.Pro.Text, f.Afd.Text, Periode.Text, Periode.SubItems(3).Text))
+        f.Tlfmob.Text = "22334455"
+        Periode.Selected = True
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.Ansat_Oversigt, {EventArgs.Empty})
+        f.Tjenestenummer.Text = "8"
+        f.Opret_Ny_Periode_OK.PerformClick()
+        f.Button1.PerformClick()
+        f.Dispose()
+        Dim t = Sql("SELECT Tlfmob, Plan_Ansat, transport FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = FatherID WHERE Lnogle = @Lnogle")
+        r.Add(String.Join("|", t.Rows(0).ItemArray))
+
+        f = Aaben(Id1)
+        r.Add(f.Tlfmob.Text & "|" & f.Ansat_Oversigt.Items(0).SubItems(3).Text)
+        f.Dispose()
+        Return r.ToArray
+    End Function
+End Class

@@ -1,0 +1,81 @@
+Imports System.Data.SqlClient
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports NORNETIX
+
+''' <summary>
+''' The rota editor (Udrul_Admin) on a plan of its own in the SQL Server stand-in, in an AppDomain of its
+''' own, so the plan number, key and the form's shared fields are its own.
+''' </summary>
+Public Class Udrul_AdminTests
+
+    Friend Shared Function Run(jobs As Type, job As String) As String()
+        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        Dim bin = Path.GetDirectoryName(GetType(Udrul_AdminTests).Assembly.Location)
+        Dim d = AppDomain.CreateDomain(job, Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
+        Try
+            Return CType(CallByName(d.CreateInstanceAndUnwrap(jobs.Assembly.FullName, jobs.FullName), job, CallType.Method, "T" & Guid.NewGuid.ToString("N")), String())
+        Finally
+            AppDomain.Unload(d)
+        End Try
+    End Function
+
+    ' "Opret rulleplan" gives the ticked person a track from the chosen Monday on, and his functions in the
+    ' plan's weeks as {Rnr} entries, which the opened rota shows by the function's name; a pasted day is saved.
+    <Fact>
+    Public Sub A_new_rota_takes_the_ticked_persons_functions_from_the_plan()
+        Assert.Equal({"1|1:id:20240101:30000101|1:Nat:2;|False|20240101|{R1},,,,,,", "Stue", "{R1},{R1},,,,,"}, Run(GetType(Udrul_AdminJobs), "Opret"))
+    End Sub
+End Class
+
+''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
+Public Class Udrul_AdminJobs
+    Inherits MarshalByRefObject
+
+    Friend Shared Function Sql(k As String, s As String) As DataTable
+        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
+        ParameterGrouddata.Databasenavn = "NorneTixData"
+        ParameterGrouddata.Username = "nornetix"
+        ParameterGrouddata.Password = "nornetix"
+        ParameterGrouddata.Lokalnogle = k
+        Return CType(connect_db.SQL_conV2(s, "T", "Tests", {New SqlParameter("@Lnogle", k)}, False, False), DataSet).Tables("T")
+    End Function
+
+    Friend Shared Function Ctl(f As Object, Navn As String) As Object
+        Return f.GetType.GetProperty(Navn, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f)
+    End Function
+
+    Friend Shared Function Kald(f As Object, Navn As String, ParamArray Args() As Object) As Object
+        Return f.GetType.GetMethod(Navn, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, If(Args.Length = 0, Nothing, Args))
+    End Function
+
+    Public Function Opret(k As String) As String()
+        Dim Id1 = CInt(Sql(k, "INSERT INTO Bruger_a (Navn, Bruger) VALUES ('Anne Berg', @Lnogle); SELECT SCOPE_IDENTITY() AS Id1").Rows(0)(0))
+        Sql(k, "INSERT INTO Bruger_planer (Lnogle, UserID, FatherID, id, Aktive, Plan_Ansat) VALUES (@Lnogle, " & Id1 & ", " & Id1 & ", 'AB', 1, ',5|20240101|30000101|0|Tj: 7|1.0000|0|0|3|M')")
+        Sql(k, "INSERT INTO Ugeplanadmin (Lnogle, Aplan, Nr, Navn, Gruppenr) VALUES (@Lnogle, 5, 1, 'Stue', '1')")
+        Sql(k, "If col_length('Ugeplan','r1') is null ALTER TABLE Ugeplan ADD r1 nvarchar(4000)")
+        Sql(k, "INSERT INTO Ugeplan (Lnogle, Aplan, Dato, r1) VALUES (@Lnogle, 5, 20240101, '[" & Id1 & "]')")
+        Udrul_Admin.Plannr = "5"
+        Udrul_Admin.PlanType = "NorneTix"
+        Dim f As New Udrul_Admin
+        f.Show()
+        Kald(f, "OpretNytRulToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+        Ctl(f, "TextBoxOpretrul").Text = "Nat"
+        Ctl(f, "DateTimePickerOpretrul").Value = New Date(2024, 1, 3)
+        Ctl(f, "NumericUpDownOpretrul").Value = 1
+        Ctl(f, "CheckedListBoxOpretrul").SetItemChecked(0, True)
+        Kald(f, "Button1_Click", Nothing, EventArgs.Empty)
+        Console.Error.WriteLine("DBG1 akt=" & f.GetType.GetField("AktivRul", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+        Dim Rul = Sql(k, "SELECT NumberOfPersons, Persons, RuleName, Role, StartFromDate, r1 FROM WishRullePlan WHERE Lnogle = @Lnogle").Rows(0)
+        Dim r As New List(Of String) From {String.Join("|", Rul.ItemArray).Replace(":" & Id1 & ":", ":id:")}
+        Dim g As DataGridView = Ctl(f, "DataGridView2")
+        Dim o As DataGridView = Ctl(f, "DataGridViewOversigt")
+        Console.Error.WriteLine("DBG akt=" & f.GetType.GetField("AktivRul", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f) & " rows=" & g.Rows.Count & " ov=" & o.Rows.Count & " cur=" & If(o.CurrentRow Is Nothing, "-", CStr(o.CurrentRow.Cells(0).Value)))
+        r.Add(g(0, 0).Value.ToString)
+        Kald(f, "KopierToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+        g.CurrentCell = g(1, 0)
+        Kald(f, "PasteToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+        r.Add(Sql(k, "SELECT r1 FROM WishRullePlan WHERE Lnogle = @Lnogle").Rows(0)(0).ToString)
+        Return r.ToArray
+    End Function
+End Class
