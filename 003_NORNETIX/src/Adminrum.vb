@@ -299,11 +299,14 @@ Partial Public Class Adminrum
     ''' <summary>
     ''' Konflikter: a row and a column per function. A tick means the two cannot be staffed by the
     ''' same person at once (Kontrol), or, on plans with Kontrol_New, that they can
-    ''' (Kontrol_New_OK_TOBE); both list the other functions as "-Nr-Nr-".
+    ''' (Kontrol_New_OK_TOBE); both list the other functions as "-Nr-Nr-". Filling the grid can
+    ''' enter the page again, which then does nothing.
     ''' </summary>
     Private Sub TabPage4_Enter() Handles TabPage4.Enter
+        If konflikterDGV_load = "Ja" Then Exit Sub
         konflikterDGV_load = "Ja"
-        KonfliktDGV.Rows.Clear()
+        KonfliktDGV.Enabled = False
+        KonfliktDGV.CurrentCell = Nothing
         KonfliktDGV.Columns.Clear()
         Udfyld_konfliktDGVv()
         KontrolLabel.Visible = Not Plan_new.Kontrol_New
@@ -317,6 +320,7 @@ Partial Public Class Adminrum
                 Next
             Next
         Next
+        KonfliktDGV.Enabled = True
         konflikterDGV_load = ""
     End Sub
 

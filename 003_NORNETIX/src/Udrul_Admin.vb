@@ -396,7 +396,7 @@ Partial Public Class Udrul_Admin
 
     ''' <summary>Clicking or moving to a rolling plan in the list opens it.</summary>
     Private Sub DataGridViewOversigt_CellContentClick() Handles DataGridViewOversigt.MouseClick, DataGridViewOversigt.CellEnter
-        If DataGridViewOversigt.CurrentRow Is Nothing OrElse CInt(DataGridViewOversigt.CurrentRow.Cells("Id1").Value) = AktivRul Then Exit Sub
+        If DataGridViewOversigt.CurrentRow Is Nothing OrElse Not IsNumeric(DataGridViewOversigt.CurrentRow.Cells("Id1").Value) OrElse CInt(DataGridViewOversigt.CurrentRow.Cells("Id1").Value) = AktivRul Then Exit Sub
         AktivRul = CInt(DataGridViewOversigt.CurrentRow.Cells("Id1").Value)
         VisRul()
     End Sub
@@ -809,7 +809,6 @@ Partial Public Class Udrul_Admin
         Next
         AktivRul = CInt(SQL_con("INSERT INTO WishRullePlan (" & Kol & ") VALUES (@Aplan, @Lnogle, @PlanType, @Antal, @Persons, @RuleName, @Role, @Start" & String.Concat(Enumerable.Range(1, Spor).Select(Function(s) ", @r" & s)) & "); SELECT SCOPE_IDENTITY() AS Id1", "Ny", "Udrul_Admin Opret", Par.ToArray).Tables("Ny").Rows(0)(0))
         PanelOpretrul.Visible = False
-        Console.Error.WriteLine("DBGB " & AktivRul)
         Udrul_Admin_Load()
         For Each r As DataGridViewRow In DataGridViewOversigt.Rows
             If CInt(r.Cells("Id1").Value) = AktivRul Then DataGridViewOversigt.CurrentCell = r.Cells("Navn")
@@ -819,7 +818,6 @@ Partial Public Class Udrul_Admin
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
         PanelOpretrul.Visible = False
-        Console.Error.WriteLine("DBGB " & AktivRul)
     End Sub
 
     Private Sub LukToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LukToolStripMenuItem.Click

@@ -96,7 +96,7 @@ Public Class AdminJobs
         f.Lja.Checked = True : f.Bja.Checked = True : f.Fastnr.Checked = True : f.timer.Value = 1 : f.min.Value = 5
         f.Gem.PerformClick()
         Dim Kode As String = GetType(Admin).Assembly.GetType("NORNETIX.Encoder").GetMethod("Encodetext").Invoke(Nothing, {"hemmelig"})
-        Dim p = Sql("SELECT Pass, id, Aktive, Ledelsen, beredskabsplan, Bruger_planer.transport, Fnr, UserID, FatherID FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = FatherID WHERE Lnogle = @Lnogle AND Bruger = 'bo'").Rows(0)
+        Dim p = Sql("SELECT Bruger_a.Pass, id, Aktive, Ledelsen, beredskabsplan, Bruger_planer.transport, Fnr, UserID, FatherID FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = FatherID WHERE Lnogle = @Lnogle AND Bruger = 'bo'").Rows(0)
         r.Add(String.Join("|", p("Pass").ToString = Kode AndAlso p("UserID").ToString = p("FatherID").ToString, p("id"), p("Aktive"), p("Ledelsen"), p("beredskabsplan"), p("transport"), p("Fnr")))
         f.Navn.Text = "" : f.Bruger.Text = ""
         Dim Bo = f.UlastDGV.Rows.Cast(Of DataGridViewRow).First(Function(x) x.Cells("ID").Value.ToString = "BO")

@@ -112,9 +112,24 @@ Public Class AdminrumJobs
     Public Function Conflicts(k As String) As String()
         Dim f = Plan(k)
         Kald(f, "TabPage4_Enter")
+        AddHandler Application.ThreadException, Sub(o, ev) Console.Error.WriteLine("DBG TE " & ev.Exception.ToString)
+        Application.SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException)
         f.Show()
+        Console.Error.WriteLine("DBG a " & Now.ToString("HH:mm:ss"))
         Kald(f, "opdate_Click")
+        Console.Error.WriteLine("DBG b " & Now.ToString("HH:mm:ss"))
+        Kald(f, "TabPage4_Enter")
+        Console.Error.WriteLine("DBG c " & Now.ToString("HH:mm:ss"))
+        Application.DoEvents()
+        Kald(f, "TabPage4_Enter")
+        Console.Error.WriteLine("DBG d " & Now.ToString("HH:mm:ss"))
         Dim tc As TabControl = Ctl(f, "AdminTab")
+        AddHandler tc.TabPages(1).Enter, Sub()
+                                             Console.Error.WriteLine("DBG e1 " & Now.ToString("HH:mm:ss") & " " & Threading.SynchronizationContext.Current?.GetType.Name)
+                                             Dim cc As New SqlConnection(DatoHelper.conn(0))
+                                             cc.Open() : cc.Close()
+                                             Console.Error.WriteLine("DBG e2 " & Now.ToString("HH:mm:ss"))
+                                         End Sub
         For i = 0 To tc.TabCount - 1
             Try
                 tc.SelectedIndex = i

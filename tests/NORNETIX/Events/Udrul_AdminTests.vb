@@ -65,12 +65,9 @@ Public Class Udrul_AdminJobs
         Ctl(f, "NumericUpDownOpretrul").Value = 1
         Ctl(f, "CheckedListBoxOpretrul").SetItemChecked(0, True)
         Kald(f, "Button1_Click", Nothing, EventArgs.Empty)
-        Console.Error.WriteLine("DBG1 akt=" & f.GetType.GetField("AktivRul", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
         Dim Rul = Sql(k, "SELECT NumberOfPersons, Persons, RuleName, Role, StartFromDate, r1 FROM WishRullePlan WHERE Lnogle = @Lnogle").Rows(0)
         Dim r As New List(Of String) From {String.Join("|", Rul.ItemArray).Replace(":" & Id1 & ":", ":id:")}
         Dim g As DataGridView = Ctl(f, "DataGridView2")
-        Dim o As DataGridView = Ctl(f, "DataGridViewOversigt")
-        Console.Error.WriteLine("DBG akt=" & f.GetType.GetField("AktivRul", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f) & " rows=" & g.Rows.Count & " ov=" & o.Rows.Count & " cur=" & If(o.CurrentRow Is Nothing, "-", CStr(o.CurrentRow.Cells(0).Value)))
         r.Add(g(0, 0).Value.ToString)
         Kald(f, "KopierToolStripMenuItem_Click", Nothing, EventArgs.Empty)
         g.CurrentCell = g(1, 0)
