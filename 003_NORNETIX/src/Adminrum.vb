@@ -305,6 +305,7 @@ Partial Public Class Adminrum
     Private Sub TabPage4_Enter() Handles TabPage4.Enter
         If konflikterDGV_load = "Ja" Then Exit Sub
         konflikterDGV_load = "Ja"
+        ' Disabled and without a current cell, the grid does not pick a cell of the rows it clears.
         KonfliktDGV.Enabled = False
         KonfliktDGV.CurrentCell = Nothing
         KonfliktDGV.Columns.Clear()

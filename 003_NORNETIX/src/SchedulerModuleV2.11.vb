@@ -239,6 +239,9 @@ Partial Public Module SchedulerModuleV2
             InitializeFairnessTracking(weeks)
             ShouldSchedule = True
             PreScheduledShifts = New Dictionary(Of Integer, String)()
+            ScheduleVagtID = New Dictionary(Of Integer, String)()
+            ScheduleUgeplanKodeId = New Dictionary(Of Integer, String)()
+            ScheduleTooltip = New Dictionary(Of Integer, String)()
             PreScheduledDates = New HashSet(Of Integer)()
             PrePeriodSchedule = New Dictionary(Of Integer, String)()
             ' An upper bound of 6 gives seven slots, Monday to Sunday, as listed at the field.

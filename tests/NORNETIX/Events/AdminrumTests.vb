@@ -109,44 +109,22 @@ Public Class AdminrumJobs
         Return r.ToArray
     End Function
 
+    ' The page fills its grid each time it is entered, shown and with the tabs clicked through.
     Public Function Conflicts(k As String) As String()
-        Dim f = Plan(k)
-        Kald(f, "TabPage4_Enter")
-        AddHandler Application.ThreadException, Sub(o, ev) Console.Error.WriteLine("DBG TE " & ev.Exception.ToString)
-        Application.SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException)
+        Dim f As Form = Plan(k)
         f.Show()
-        Console.Error.WriteLine("DBG a " & Now.ToString("HH:mm:ss"))
-        Kald(f, "opdate_Click")
-        Console.Error.WriteLine("DBG b " & Now.ToString("HH:mm:ss"))
-        Kald(f, "TabPage4_Enter")
-        Console.Error.WriteLine("DBG c " & Now.ToString("HH:mm:ss"))
-        Application.DoEvents()
-        Kald(f, "TabPage4_Enter")
-        Console.Error.WriteLine("DBG d " & Now.ToString("HH:mm:ss"))
         Dim tc As TabControl = Ctl(f, "AdminTab")
-        AddHandler tc.TabPages(1).Enter, Sub()
-                                             Console.Error.WriteLine("DBG e1 " & Now.ToString("HH:mm:ss") & " " & Threading.SynchronizationContext.Current?.GetType.Name)
-                                             Dim cc As New SqlConnection(DatoHelper.conn(0))
-                                             cc.Open() : cc.Close()
-                                             Console.Error.WriteLine("DBG e2 " & Now.ToString("HH:mm:ss"))
-                                         End Sub
-        For i = 0 To tc.TabCount - 1
-            Try
-                tc.SelectedIndex = i
-                Application.DoEvents()
-                Console.Error.WriteLine("DBG " & Now.ToString("HH:mm:ss") & " tab " & i & " count " & tc.TabCount & " " & CType(f, Form).IsDisposed)
-            Catch ex As Exception
-                Console.Error.WriteLine("DBG tab " & i & ": " & ex.ToString)
-            End Try
+        For Each i In {4, 0, 4}
+            tc.SelectedIndex = i
+            Application.DoEvents()
         Next
-        Kald(f, "TabPage4_Enter")
         Dim g As DataGridView = Ctl(f, "KonfliktDGV")
-        Console.Error.WriteLine("DBG cols=" & g.Columns.Count & " rows=" & g.Rows.Count & " tabs=" & Ctl(f, "AdminTab").TabPages.Count)
         Dim r As New List(Of String) From {g.Columns(2).HeaderText & "|" & g.Columns(3).HeaderText}
         g(3, 0).Value = True
         r.Add(Liste("SELECT Kontrol FROM Ugeplanadmin", " ORDER BY Nr"))
         g(3, 0).Value = False
         r.Add(Liste("SELECT Kontrol FROM Ugeplanadmin", " ORDER BY Nr"))
+        f.Dispose()
         Return r.ToArray
     End Function
 
