@@ -668,6 +668,8 @@ Partial Public Class RedigerData
         Personale.Visible = Plannr <> ""
         GroupBox6.Visible = Personale.Visible
         GroupBox5.Enabled = Personale.Visible
+        Panel3.Enabled = False
+        Button1.Enabled = False
         Fyld_personale(sender, e)
         If Tag IsNot Nothing Then Hent_person(CInt(Tag))
     End Sub

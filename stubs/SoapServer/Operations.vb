@@ -21,6 +21,8 @@ Module Operations
         {"VerifyHash", AddressOf VerifyHash},
         {"Fejl_log", Function(r) Record("Fejl_log", "Licens: " & r("Licens") & vbLf & "Tjek: " & r("Tjek") & vbLf & "Fejl: " & r("Fejltekst") & vbLf & vbLf & r("body"))},
         {"Send_sms_to_server", AddressOf Sms},
+        {"Upload_grundata", Function(r) Record("Nyheder_webservices", r("Data"), r("Licens") & "_grundata.json")},
+        {"Upload_nyhed", Function(r) Record("Nyheder_webservices", r("Overskrift") & vbLf & r("Dato") & vbLf & r("AfdBet") & vbLf & vbLf & r("Nyhed"), r("Licens") & "_nyhed_" & r("Id11") & ".txt")},
         {"SendNotificaton", Function(r) Record("NotificationService", "Til: " & r("UserId") & vbLf & "Afd: " & r("Dep") & vbLf & "Side: " & r("Page") & vbLf & "Dato: " & r("Dat") & vbLf & "Id: " & r("Id") & vbLf & r("Headtext") & vbLf & vbLf & r("Message"))},
         {"Gem_arbjdsplanerWithIdNew3", AddressOf Publish}, {"Gem_arbjdsplanerWithId", AddressOf Publish}, {"Gem_arbjdsplaner", AddressOf Publish},
         {"Calendar", Function(r) r("Id1") & "@" & Record("Calendar", r("Text"), r("Folder") & "_" & r("Brugernavn") & ".ics")},

@@ -123,8 +123,7 @@ CREATE TABLE [Bruger_a] (
   [SMS] nvarchar(max) NULL,
   [Titel] int NULL,
   [Tlf] nvarchar(max) NULL,
-  [Tlfmob] nvarchar(max) NULL,
-  [transport] nvarchar(max) NULL)
+  [Tlfmob] nvarchar(max) NULL)
 
 CREATE TABLE [Bruger_a_Fiktive] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
@@ -174,6 +173,7 @@ CREATE TABLE [Bruger_planer] (
   [SuperUser] nvarchar(max) NULL,
   [Tjnummer] nvarchar(max) NULL,
   [ToDepLnogle] nvarchar(max) NULL,
+  [transport] nvarchar(max) NULL,
   [UserID] int NULL)
 
 CREATE TABLE [Bruger_Planer_Data_SD] (

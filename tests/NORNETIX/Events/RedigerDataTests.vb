@@ -27,16 +27,14 @@ Public Class RedigerDataTests
     End Sub
 End Class
 
-''' <summary>The job, run inside its own AppDomain.</summary>
+''' <summary>The job, run inside its own AppDomain; its own statements fail without a message box.</summary>
 Public Class RedigerDataJob
     Inherits MarshalByRefObject
 
     Private Key As String
 
-    Private Function Sql(q As String, Optional Navn As String = "", Optional Vaerdi As Object = Nothing) As DataTable
-        Dim p As New List(Of SqlParameter) From {New SqlParameter("@Lnogle", Key)}
-        If Navn <> "" Then p.Add(New SqlParameter(Navn, Vaerdi))
-        Return CType(connect_db.SQL_con(q, "T", "RedigerDataTests", p.ToArray), DataSet).Tables("T")
+    Private Function Sql(q As String) As DataTable
+        Return CType(connect_db.SQL_con(q, "T", "RedigerDataTests", {New SqlParameter("@Lnogle", Key)}, False, False), DataSet).Tables("T")
     End Function
 
     Private Shared Function Aaben(UserID As Integer) As RedigerData
@@ -54,9 +52,10 @@ Public Class RedigerDataJob
         ParameterGrouddata.Lokalnogle = k
         Dim Bet = Sql("INSERT INTO Bet (Bet, Lnogle) VALUES ('Sygeplejerske', @Lnogle); SELECT SCOPE_IDENTITY() AS Id1").Rows(0)(0)
         Dim Afd = Sql("INSERT INTO Afd (Afd, Inaktiv, Lnogle) VALUES ('Medicin', 0, @Lnogle); SELECT SCOPE_IDENTITY() AS Id1").Rows(0)(0)
-        Sql("INSERT INTO [Plan] (id, Navn, Front, Lnogle) VALUES (1, 'Plan 1', 'ja', @Lnogle)")
+        connect_db.SQL_command("INSERT INTO [Plan] (id, Navn, Front, Lnogle) VALUES (1, 'Plan 1', 'ja', @Lnogle)", "RedigerDataTests", {New SqlParameter("@Lnogle", Key)}, False)
         Dim Id1 = CInt(Sql("INSERT INTO Bruger_a (Navn, Bruger, Tlfmob, Fnr) VALUES ('Anne Berg', @Lnogle, '11111111', 'M'); SELECT SCOPE_IDENTITY() AS Id1").Rows(0)(0))
-        Sql("INSERT INTO Bruger_planer (Lnogle, UserID, FatherID, id, Aktive, Afd, Bet, Ledelsen, beredskabsplan, transport, Plan_Ansat) VALUES (@Lnogle, @Id1, @Id1, 'AB', 1, " & Afd & ", " & Bet & ", 'Nej', 'ja', '105', ',1|20240101|30000101|0|Tj: 7|1.0000|0|0|3|M')", "@Id1", Id1)
+        connect_db.SQL_command("INSERT INTO Bruger_planer (Lnogle, UserID, FatherID, id, Aktive, Afd, Bet, Ledelsen, beredskabsplan, transport, Plan_Ansat) VALUES (@Lnogle, @Id1, @Id1, 'AB', 1, @Afd, @Bet, 'Nej', 'ja', '105', ',1|20240101|30000101|0|Tj: 7|1.0000|0|0|3|M')", "RedigerDataTests",
+                               {New SqlParameter("@Lnogle", Key), New SqlParameter("@Id1", Id1), New SqlParameter("@Afd", Afd), New SqlParameter("@Bet", Bet)}, False)
         ParameterGrouddata.loadGrundData()
         Dim r As New List(Of String)
 
