@@ -61,7 +61,7 @@ Public Class AdminJobs
     ''' <summary>A site with a department, a profession, two front plans, Anne (employed) and an unread news item.</summary>
     Private Function Aaben(k As String) As Admin
         Key = k
-        ParameterGrouddata.Serverstreng = "127.0.0.1,14331"
+        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
         ParameterGrouddata.Databasenavn = "AdminTests"
         ParameterGrouddata.Username = "nornetix"
         ParameterGrouddata.Password = "nornetix"
@@ -88,7 +88,8 @@ Public Class AdminJobs
 
     Public Function Person(k As String) As String()
         Dim f = Aaben(k)
-        f.a1.Checked = True
+        ' Without the column the save would stop at the program's database message box.
+        If CType(connect_db.SQL_con("SELECT transport FROM Bruger_planer WHERE 1 = 0", "T", "AdminTests", Nothing, False, False), DataSet).Tables.Count = 0 Then Throw New Exception("Bruger_planer.transport is missing")
         Dim r As New List(Of String) From {String.Join("|", f.UlastDGV.Rows(0).Cells("Navn").Value, f.UlastDGV.Rows(0).Cells("Log").Value, f.UlastDGV.Rows(0).Cells("Ulast").Value)}
         f.Nyperson.PerformClick()
         f.ID.Text = "bo" : f.Bruger.Text = "bo" : f.Navn.Text = "Bo Ek" : f.Pass.Text = "hemmelig" : f.Pass2.Text = "hemmelig"
