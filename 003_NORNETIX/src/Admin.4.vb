@@ -246,6 +246,7 @@ Partial Public Class Admin
 
         OpretUdstilDGV()
         UdfyldAdgang()
+        a1.Checked = True
         LoadPage = True
         LockCrossPlans.Checked = ParameterGrouddata.LockCrossPlans
         LoadPage = False

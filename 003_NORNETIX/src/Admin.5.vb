@@ -594,6 +594,8 @@ Partial Public Class Admin
             UlastDGV.Rows.Add(r("Id1"), r("Navn"), r("id"), CInt(Val(r("Log").ToString)), Laest.Where(Function(x) InStr(x, Laeser) = 0).Count)
         Next
         SogBox_TextChanged(SogBox, EventArgs.Empty)
+        ' Mono enters the first row before its values are set, so it is entered again here.
+        If UlastDGV.CurrentCell IsNot Nothing Then UlastDGV_CellEnter(UlastDGV, New DataGridViewCellEventArgs(UlastDGV.CurrentCell.ColumnIndex, UlastDGV.CurrentCell.RowIndex))
     End Sub
 
     Private Sub SogBox_TextChanged(sender As Object, e As EventArgs) Handles SogBox.TextChanged
@@ -762,6 +764,7 @@ Partial Public Class Admin
             AlleAdgangDGV.Rows.Add(r("UserID"), r("Navn") & " (" & r("id").ToString & ")")
             If r("Super").ToString <> "" OrElse r("SuperUser").ToString.Trim("-"c) <> "" Then AdgangDGV.Rows.Add(r("UserID"), r("Navn") & " (" & r("id").ToString & ")", r("Super").ToString, r("SuperUser").ToString, PlanNavne(r("Super").ToString))
         Next
+        If AdgangDGV.CurrentCell IsNot Nothing Then AdgangDGV_CellEnter(AdgangDGV, New DataGridViewCellEventArgs(AdgangDGV.CurrentCell.ColumnIndex, AdgangDGV.CurrentCell.RowIndex))
     End Sub
 
     Private Function PlanNavne(Super As String) As String

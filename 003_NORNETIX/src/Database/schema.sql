@@ -68,7 +68,7 @@ CREATE TABLE [Afd] (
   [ID] int NULL,
   [Inaktiv] int NULL,
   [Katastrofe_link] nvarchar(max) NULL,
-  [Katastrofedoc] nvarchar(max) NULL,
+  [Katastrofedoc] varbinary(max) NULL,
   [Katastrofeplan] nvarchar(max) NULL,
   [Lnogle] nvarchar(max) NULL)
 
@@ -921,9 +921,6 @@ CREATE TABLE [Ugeplan_Forspoergsel] (
   [Art] nvarchar(max) NULL,
   [Dato] int NULL,
   [Days] int NULL,
-  [FromConn] nvarchar(max) NULL,
-  [FromId1] nvarchar(max) NULL,
-  [Fromplan] nvarchar(max) NULL,
   [Id11] int NULL,
   [Lnogle] nvarchar(max) NULL,
   [Set_Udfoert] nvarchar(max) NULL,

@@ -88,8 +88,6 @@ Public Class AdminJobs
 
     Public Function Person(k As String) As String()
         Dim f = Aaben(k)
-        ' Without the column the save would stop at the program's database message box.
-        If CType(connect_db.SQL_con("SELECT transport FROM Bruger_planer WHERE 1 = 0", "T", "AdminTests", Nothing, False, False), DataSet).Tables.Count = 0 Then Throw New Exception("Bruger_planer.transport is missing")
         Dim r As New List(Of String) From {String.Join("|", f.UlastDGV.Rows(0).Cells("Navn").Value, f.UlastDGV.Rows(0).Cells("Log").Value, f.UlastDGV.Rows(0).Cells("Ulast").Value)}
         f.Nyperson.PerformClick()
         f.ID.Text = "bo" : f.Bruger.Text = "bo" : f.Navn.Text = "Bo Ek" : f.Pass.Text = "hemmelig" : f.Pass2.Text = "hemmelig"
