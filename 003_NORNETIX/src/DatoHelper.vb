@@ -111,6 +111,8 @@ Public Module DatoHelper
             r.GetResponse().Close()
             WebservicesConnection = True
         Catch ex As Net.WebException When ex.Response IsNot Nothing
+            ' An error answer also shows the server is up; closing it frees the connection.
+            ex.Response.Close()
             WebservicesConnection = True
         Catch ex As Exception
             WebservicesConnection = False

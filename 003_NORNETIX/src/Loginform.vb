@@ -30,7 +30,16 @@ Public Class Loginform
         End If
         ' Closed without a choice, the list is still there and its first key is used.
         Lokalnogle = Loginform_valg_Lnogle.svar.Split(Chr(254))(0)
-        Afsnit = Write_to_file_txt.Get_value_from_txt("Afsnit")
+        Afdeling_Load()
+    End Sub
+
+    ''' <summary>
+    ''' Loads the chosen department (Lokalnogle): its settings and login method, codes, users and
+    ''' grouped data.
+    ''' </summary>
+    Public Sub Afdeling_Load()
+        ' A user who never chose a section has none stored: "0", which load_systraydata reads as 1.
+        Afsnit = Val(Write_to_file_txt.Get_value_from_txt("Afsnit")).ToString
         load_systraydata()
         ParameterMttKoder_Helligdage.load_mttkoder(MTT_Koder_Version)
         loadGrundData()
@@ -84,6 +93,8 @@ Public Class Loginform
         OutlookLoginUsername = Bruger
         LoginMetodeAD = If(UdenKodeord, "WindowsAuthentication", "")
         FullLog("", "", "Login OK", "")
+        ' Nyheder builds its menus and news list on LoadTimer's first tick.
+        Nyheder.LoadTimer.Enabled = True
         Nyheder.Show()
         Close()
         Return True

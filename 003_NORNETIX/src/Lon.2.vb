@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 
-Partial Public Class Lon
+Partial Public Class Plan_new_OversigtLon
     Inherits System.Windows.Forms.Form
 
     'Required by the Windows Form Designer
@@ -9,7 +9,7 @@ Partial Public Class Lon
     ''' Image.FromFile keeps the file locked while the image lives, and throws during construction
     ''' if the file is missing.
     ''' </summary>
-    Dim Lock_pic As Image = Image.FromFile(Application.StartupPath & "\Resources\lock.png")
+    Dim Lock_pic As Image = Image.FromFile(My.Application.Info.DirectoryPath & "/Resources/lock.png")
     Public NormParameter As New Norm.NormParameter
 
     Dim stackTableBackward As New Stack(Of StakIndhold)

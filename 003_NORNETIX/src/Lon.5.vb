@@ -1,11 +1,11 @@
-Partial Public Class Lon
+Partial Public Class Plan_new_OversigtLon
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Skipped while LoadPage is set, so filling the combo box during loading does not filter a
     ''' half-built grid.
     ''' </summary>
-    Private Sub ComboBoxGrupper_SelectedIndexChanged()
+    Private Sub ComboBoxGrupper_SelectedIndexChanged() Handles ComboBoxGrupper.SelectedIndexChanged
         If Not LoadPage Then
         Dim i As Integer
 
@@ -45,9 +45,9 @@ Partial Public Class Lon
 
 
 
-    Private Function HentFunktioner(ByVal Plan As String)
+    Public Shared Function HentFunktioner(ByVal Plan As String)
         Dim TxtSQLQuery As String
-        DatoHelper.datetodato(Dat, "")
+        If Dat <> "" Then DatoHelper.datetodato(Dat, "")
 
         TxtSQLQuery = "SELECT * FROM Ugeplanadmin where Aplan = " & Plan & " and Lnogle = '" & Replace(ParameterGrouddata.Lokalnogle, "'", "''") & "' " & " order by Gruppenr"
         Dim PlanLog1 As New DataSet

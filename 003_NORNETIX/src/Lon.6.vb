@@ -1209,7 +1209,7 @@ Partial Public Class Plan_new_OversigtLon
 
         ' The next 4 px are blue for the seven days from DatoPaaEksternPlan, with both ends
         ' included.
-        If e.RowIndex = -1 AndAlso e.ColumnIndex > -1 AndAlso CDate(datetodato(DataGridView1.Columns(e.ColumnIndex).Tag, "")) >= CDate(datetodato(DatoPaaEksternPlan, "")) AndAlso CDate(datetodato(DataGridView1.Columns(e.ColumnIndex).Tag, "")) <= CDate(datetodato(DatoPaaEksternPlan, "")).AddDays(6) Then
+        If e.RowIndex = -1 AndAlso e.ColumnIndex > -1 AndAlso DatoPaaEksternPlan <> "" AndAlso CDate(datetodato(DataGridView1.Columns(e.ColumnIndex).Tag, "")) >= CDate(datetodato(DatoPaaEksternPlan, "")) AndAlso CDate(datetodato(DataGridView1.Columns(e.ColumnIndex).Tag, "")) <= CDate(datetodato(DatoPaaEksternPlan, "")).AddDays(6) Then
             Dim BackgroundRowGarantiplan As New Rectangle
             BackgroundRowGarantiplan.Y = e.CellBounds.Y + 4
             BackgroundRowGarantiplan.Height = 4

@@ -475,6 +475,30 @@ Partial Public Class Nyheder
     End Sub
 
     ''' <summary>
+    ''' Draws each row of the list in its one visible column, bmp: the sender, date and time above
+    ''' the heading.
+    ''' </summary>
+    Private Sub EmailDGV_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs) Handles EmailDGV.CellPainting
+        If e.RowIndex < 0 OrElse EmailDGV.Columns(e.ColumnIndex).Name <> "bmp" Then Exit Sub
+        Dim r As DataGridViewRow = EmailDGV.Rows(e.RowIndex)
+        e.PaintBackground(e.CellBounds, (e.State And DataGridViewElementStates.Selected) <> 0)
+        Using Farve As New SolidBrush(e.CellStyle.ForeColor)
+            e.Graphics.DrawString(r.Cells("Navn").Value.ToString & "   " & Datatodato(r.Cells("Dato").Value.ToString) & " " & r.Cells("Tid").Value.ToString, EmailDGV.Font, Farve, e.CellBounds.X + 2, e.CellBounds.Y)
+            e.Graphics.DrawString(r.Cells("Overskrift").Value.ToString, EmailDGV.Font, Farve, e.CellBounds.X + 2, e.CellBounds.Y + e.CellBounds.Height \ 2)
+        End Using
+        e.Handled = True
+    End Sub
+
+    ''' <summary>
+    ''' Mono's grid keeps the index of its first shown column when the list's columns go (DataSource
+    ''' = Nothing) and then paints past the last column; the index is set back to the first.
+    ''' </summary>
+    Private Sub EmailDGV_ColumnRemoved(sender As Object, e As DataGridViewColumnEventArgs) Handles EmailDGV.ColumnRemoved
+        Dim f As FieldInfo = GetType(DataGridView).GetField("first_col_index", BindingFlags.NonPublic Or BindingFlags.Instance)
+        If f IsNot Nothing AndAlso CInt(f.GetValue(EmailDGV)) >= EmailDGV.ColumnCount Then f.SetValue(EmailDGV, 0)
+    End Sub
+
+    ''' <summary>
     ''' The file icons of the attachment lists; Module2 and Module3 fill it for EmailListView.
     ''' </summary>
     Public Shared imageListSmall As New ImageList

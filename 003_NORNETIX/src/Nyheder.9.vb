@@ -115,7 +115,7 @@ Partial Public Class Nyheder
         AfvigerV2.Fane.Text = "0"
     End Sub
 
-    Private Sub meload_opretter_katastrofeplan(sender As Object, e As EventArgs)
+    Private Sub meload_opretter_katastrofeplan(sender As Object, e As EventArgs) Handles Me.Load
         ' Both timers are stopped before closing so that no tick runs without a logged-on user.
         If Logon_user Is Nothing Then
             LoadTimer.Enabled = False

@@ -54,12 +54,12 @@ Partial Public Class Nyheder
     Private tim As Integer
 
     ''' <summary>
-    ''' A Thread object can be started only once; starting it again after it finishes throws
-    ''' ThreadStateException, so each run needs a new Thread. Code running on these threads must
-    ''' reach form controls through Invoke or BeginInvoke, not directly.
+    ''' The mail folder lists of the WebDAV (Module2) and EWS (Module3) servers, read in the
+    ''' background. A Thread object can be started only once, so each form reads them once. Code
+    ''' running on these threads must reach form controls through Invoke or BeginInvoke.
     ''' </summary>
-    Private t2 As Thread
-    Private t3 As Thread
+    Private t2 As New Thread(AddressOf Module2.ListFolder) With {.IsBackground = True}
+    Private t3 As New Thread(AddressOf Module3.ListFolder) With {.IsBackground = True}
 
     Private timertick As Integer
 

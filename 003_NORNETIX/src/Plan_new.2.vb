@@ -18,6 +18,7 @@ Partial Class Plan_new
         Me.ChartArea1.Name = "ChartArea1"
         ' Series1 refers to the chart area and legend by name. These Name values and the strings
         ' assigned to Series1 below must stay identical.
+        Try
         Me.Chart2.ChartAreas.Add(Me.ChartArea1)
         'Legend1
         Me.Legend1.Name = "Legend1"
@@ -28,6 +29,8 @@ Partial Class Plan_new
         Me.Series1.Legend = "Legend1"
         Me.Series1.Name = "Series1"
         Me.Chart2.Series.Add(Me.Series1)
+        Catch ex As NotImplementedException ' Mono's charting holds no areas, legends or series
+        End Try
         Me.Chart2.Size = New System.Drawing.Size(300, 300)
         Me.Chart2.TabIndex = 128
         Me.Chart2.Text = "Chart2"

@@ -603,7 +603,8 @@ Partial Public Class Plan_new
     ''' records "row þ col þ initials þ kind" (Chr(254) fields, Chr(255) after each): Ikke_korrekt_indsat
     ''' for someone neither employed nor substitute that day, NoKompetence for someone without the
     ''' function's competence that day, and Fejl for someone in two work functions the same day,
-    ''' which is also listed in Fejl22 unless accepted in Ugeplan_Fejl_Accept.
+    ''' which is also listed in Fejl22 unless accepted in Ugeplan_Fejl_Accept. Then the day labels
+    ''' of who is not yet placed are refreshed (TimerFordelt_vagter).
     ''' </summary>
     Public Sub Tjek_DGV_med_traad(row As Integer, col As Integer)
         If Sogtext Is Nothing OrElse Sogtext.GetLength(0) <> DataGridView1.Rows.Count + 1 OrElse Sogtext.GetLength(1) <> DataGridView1.Columns.Count + 1 Then ReDim Sogtext(DataGridView1.Rows.Count, DataGridView1.Columns.Count)
@@ -612,6 +613,8 @@ Partial Public Class Plan_new
             Dim dag As Integer = (c + 1) \ 2 - 1
             For r As Integer = 0 To DataGridView1.Rows.Count - 1
                 If (row = -1 OrElse row = r) AndAlso (col = -1 OrElse col = c) Then Sogtext(r, c) = ""
+                ' The ids of the day, as the count of who is not placed reads them.
+                If DGV1ST(r).Koding IsNot Nothing Then DGV1ST(r).Koding(c + 1, 0) = If(DataGridView1.Rows(r).Cells(c + 1).Value, "").ToString
             Next
             For r As Integer = 0 To DataGridView1.Rows.Count - 1
                 If (row > -1 AndAlso row <> r) OrElse (col > -1 AndAlso col <> c) OrElse DGV1ST(r).Fremmode_kategori = "4" OrElse DGV1ST(r).Fremmode_kategori = "-3" Then Continue For
@@ -646,6 +649,7 @@ Partial Public Class Plan_new
             Next
         Next
         DataGridView1.Refresh()
+        TimerFordelt_vagter.Enabled = True
     End Sub
 
 End Class

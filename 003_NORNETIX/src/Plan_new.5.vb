@@ -1008,13 +1008,15 @@ Partial Public Class Plan_new
     End Sub
 
     ''' <summary>
-    ''' After a load, works out per day who is not yet placed (Plan_funk).
+    ''' After a load or a check of the grid, works out per day who is not yet placed (Plan_funk) and
+    ''' shows it in the day labels and headers.
     ''' </summary>
     Private Sub TimerFordelt_vagter_Tick(sender As Object, e As EventArgs) Handles TimerFordelt_vagter.Tick
         TimerFordelt_vagter.Enabled = False
         copy_dgv = DataGridView1
         copy_datestart = Datestart
         Plan_funk.Se_efter_Personale_der_ikke_er_fordelt_new()
+        Plan_funk.Efter_traad_Personale_fordelt()
     End Sub
 
     ''' <summary>

@@ -135,7 +135,7 @@ Partial Public Class Plan_new
 
     Private ShowFSHColumn As Boolean
 
-    Private dsAllPlanAdmin As System.Data.DataSet
+    Private dsAllPlanAdmin As New System.Data.DataSet
 
     Private dsbrugerallenavn As System.Data.DataSet
     Public dsbrugernavn As System.Data.DataSet
@@ -185,7 +185,7 @@ Partial Public Class Plan_new
     Public Shared MaxRowsDGV As Integer
     Public Shared copy_dgv As DataGridView
     Public Shared copy_datestart As DateTimePicker
-    Public Shared planDat As String
+    Public Shared planDat As String = DatoHelper.datotodate(Today)
     Public Shared AlleGrupper As ArrayList
     Public Shared CheckEjKomp As Boolean
     Public Shared FaaKompetencerFordelProcent As String = ""
@@ -222,18 +222,17 @@ Partial Public Class Plan_new
     ''' </summary>
     Private contextMenuForColumn1
     ''' <summary>
-    ''' Not WithEvents, so the chart's events need AddHandler. It stays Nothing until an
-    ''' instance is assigned.
+    ''' Not WithEvents, so the chart's events need AddHandler. Plan_Load adds it to the form.
     ''' </summary>
-    Public Chart2 As System.Windows.Forms.DataVisualization.Charting.Chart
-    Private Legend1 As System.Windows.Forms.DataVisualization.Charting.Legend
-    Private ChartArea1 As System.Windows.Forms.DataVisualization.Charting.ChartArea
-    Private Series1 As System.Windows.Forms.DataVisualization.Charting.Series
+    Public Chart2 As New System.Windows.Forms.DataVisualization.Charting.Chart
+    Private Legend1 As New System.Windows.Forms.DataVisualization.Charting.Legend
+    Private ChartArea1 As New System.Windows.Forms.DataVisualization.Charting.ChartArea
+    Private Series1 As New System.Windows.Forms.DataVisualization.Charting.Series
 
     Public Shared rowx As Integer
     Public Shared rowy As Integer
     Private Loadplan As Boolean
-    Public StopWatch As Stopwatch
+    Public StopWatch As New Stopwatch
     Public Plan_Week_StopWatch As String
     Public StopWatch_tag As String
     Public StopWatchCheckpointNumbers As Integer

@@ -335,20 +335,8 @@ Partial Public Class Plan_new_OversigtLon
     End Sub
 
     ''' <summary>
-    ''' The plan's functions in group order, table "Plan1", with " Kl: kl" after names that have a
-    ''' time.
-    ''' </summary>
-    Public Shared Function HentFunktioner(Plan As String) As DataSet
-        Dim ds As DataSet = SQL_conV2("SELECT * FROM Ugeplanadmin where Aplan = @Aplan and Lnogle = @Lnogle order by Gruppenr", "Plan1", "Plan_new_OversigtLon HentFunktioner", {New SqlClient.SqlParameter("@Aplan", Val(Plan)), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle)})
-        For Each r As DataRow In ds.Tables("Plan1").Rows
-            If r("kl").ToString.Trim <> "" Then r("Navn") = r("Navn").ToString & " Kl: " & r("kl").ToString.Trim
-        Next
-        Return ds
-    End Function
-
-    ''' <summary>
     ''' One column per day from Dat: one day in day view, the months in NumericUpDown1 in month
-    ''' mode (MD), otherwise the weeks in it. Column Tag and header Tag hold the date.
+    ''' mode (MD), otherwise the weeks in it. The column Tag holds the date.
     ''' </summary>
     Private Sub OpretCol(Antal As Integer)
         Dim Fra As Date = If(IsNumeric(Dat) AndAlso Dat <> "", datetodato(Dat, ""), DatoHelper.FindFirstDateInWeek(Today))
@@ -359,13 +347,11 @@ Partial Public Class Plan_new_OversigtLon
             Dim d As Date = Fra.AddDays(i)
             Dim c As Integer = DataGridView1.Columns.Add(datotodate(d), Dagiugen(d.DayOfWeek, False).Substring(0, 2) & vbCrLf & d.Day & "/" & d.Month)
             DataGridView1.Columns(c).Tag = datotodate(d)
-            DataGridView1.Columns(c).HeaderCell.Tag = datotodate(d)
             DataGridView1.Columns(c).SortMode = DataGridViewColumnSortMode.NotSortable
-            DataGridView1.Columns(c).Width = TrackBar1.Value
             DataGridView2.Columns.Add(datotodate(d), "")
             DataGridView2.Columns(c).Tag = datotodate(d)
-            DataGridView2.Columns(c).Width = TrackBar1.Value
         Next
+        TrackBar1_Scroll()
     End Sub
 
     ''' <summary>
@@ -380,12 +366,14 @@ Partial Public Class Plan_new_OversigtLon
         DataGridView1.Rows.Clear()
         ReDim AnsatParameter(Brugere.Count * 3, DataGridView1.Columns.Count, 1)
         ReDim CellTagValue(Brugere.Count * 3, DataGridView1.Columns.Count)
-        ReDim CellWhisText(Brugere.Count * 3, DataGridView1.Columns.Count)
+        ReDim CellWhisText(DataGridView1.Columns.Count, Brugere.Count * 3)
+        ReDim AlleArbejdsKonflikterDagen(DataGridView1.Columns.Count)
+        ReDim TransfereNormToNextPeriode(Brugere.Count * 3 + 1, DataGridView1.Columns.Count)
         ReDim CommentParameter(Brugere.Count * 3, DataGridView1.Columns.Count, 20, 7)
         For Each u As SingleUser In Brugere
             Dim p As Integer = DataGridView1.Rows.Add(3) - 1
             DataGridView1.Rows(p - 1).HeaderCell.Value = u.ID & " " & u.Navn
-            DataGridView1.Rows(p).HeaderCell.Value = Chr(255)
+            DataGridView1.Rows(p).HeaderCell.Value = CStr(Chr(255))
             Dim Person As Norm.ReturnStruct = Nothing
             Person.SingleUser = u
             Person.Id1 = u.Id1
@@ -417,6 +405,7 @@ Partial Public Class Plan_new_OversigtLon
             ReDim ChangeSinceLastUpdate(DataGridView1.Columns.Count)
             OpenAbcenseArray = OpenAbcens.GetOpenAbsence(Plannr)
             Update_DGV(Plannr)
+            GetComment(DataGridView1.Columns(0).Tag, DataGridView1.Columns.Count)
             GetSharedEmployees1()
             If DataGridView1.Rows.Count > 0 Then UdfyldData(DataGridView1.Columns(0).Tag, DataGridView1.Columns.Count - 1, KortNavn, True, BringToFront)
             Plan_new_Oversigt_Resize()
@@ -435,9 +424,9 @@ Partial Public Class Plan_new_OversigtLon
         Dim ds As DataSet = SQL_conV2("SELECT TOP 1 * FROM [plan] where Lnogle = @Lnogle and id = @id", "Plan", "Plan_new_OversigtLon Load", {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@id", Val(Plannr))})
         If ds.Tables("Plan").Rows.Count > 0 Then
             PlanNavn = ds.Tables("Plan").Rows(0)("Navn").ToString
-            ShowCodeAndPay = ds.Tables("Plan").Rows(0)("ShowCodeAndPay").ToString = "True"
             Me.Text = "Oversigt " & PlanNavn
         End If
+        LoadGrounddataPlan(Me)
         If Not IsNumeric(Dat) OrElse Dat = "" Then Dat = datotodate(DatoHelper.FindFirstDateInWeek(Today))
         MonthCalendar1.SelectionStart = datetodato(Dat, "")
         If FunktionCheckBox.Checked Then FunktionCheckBox_CheckedChanged() Else Plan_new_Oversigt_Load(True, 0, False, True)
@@ -466,12 +455,17 @@ Partial Public Class Plan_new_OversigtLon
         End If
     End Sub
 
+    ''' <summary>
+    ''' Zoom 3 to 12 gives days 30 to 120 pixels wide; Tilpasskaermbredde fits all days in the grid.
+    ''' </summary>
     Private Sub TrackBar1_Scroll() Handles TrackBar1.Scroll
+        Dim w As Integer = TrackBar1.Value * 10
+        If Tilpasskaermbredde.Checked AndAlso DataGridView1.ColumnCount > 0 Then w = Math.Max(5, (DataGridView1.Width - DataGridView1.RowHeadersWidth - 20) \ DataGridView1.ColumnCount)
         For Each c As DataGridViewColumn In DataGridView1.Columns
-            c.Width = TrackBar1.Value
+            c.Width = w
         Next
         For Each c As DataGridViewColumn In DataGridView2.Columns
-            c.Width = TrackBar1.Value
+            c.Width = w
         Next
         If FunktionCheckBox.Checked Then DataGridView1_ColumnWidthChanged(-1)
     End Sub
@@ -651,41 +645,106 @@ Partial Public Class Plan_new_OversigtLon
         KopierCeller()
     End Sub
 
-    ''' <summary>
-    ''' Pastes the copied cells (CopyUp: kind, separator, then the columns joined by Chr(253)) from
-    ''' the first selected column of the current row; kind 3 takes the function and code rows.
-    ''' </summary>
-    Private Sub PasteToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PasteToolStripMenuItem.Click
-        If CopyUp Is Nothing OrElse CopyUp.Length < 2 OrElse DataGridView1.CurrentCell Is Nothing OrElse Not LoginCheck(True) Then Exit Sub
-        Dim r As Integer = DataGridView1.CurrentCell.RowIndex
-        Dim Kode As Boolean = DataGridView1.Rows(r).HeaderCell.Value IsNot Nothing AndAlso DataGridView1.Rows(r).HeaderCell.Value.ToString = Chr(255)
-        Dim Art As String = CopyUp.Substring(0, 1)
-        If (Art = "2" AndAlso Not Kode) OrElse (Art = "1" AndAlso Kode) Then
-            MsgBox(If(Kode, "Du kan ikke indsætte en funktion i koder", "Du kan ikke indsætte arbejdstidskoder i en funktion"))
-            Exit Sub
+    Private Sub PasteToolStripMenuItem_Click() Handles PasteToolStripMenuItem.Click
+        If LoginCheck(True) = True Then
+            If DataGridView1.CurrentCell.RowIndex <> -1 Then
+                ' A row whose header is Chr(255) holds work-time codes, and other rows hold
+                ' functions. If the current row and both its neighbours are all non-code rows, the
+                ' cell is on a division text, so the paste is refused. This test needs RowIndex >
+                ' 0 and a row below the current one.
+                If DataGridView1.CurrentCell.RowIndex > 0 AndAlso DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex - 1).HeaderCell.Value <> Chr(255) AndAlso DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Value <> Chr(255) AndAlso DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex + 1).HeaderCell.Value <> Chr(255) Then
+                    MsgBox("Du kan ikke indsætte på en inddelings tekst")
+                    Exit Sub
+                End If
+                Dim FirstRow As Integer = DataGridView1.CurrentCell.RowIndex
+                Dim LastRow As Integer = DataGridView1.CurrentCell.RowIndex
+                Dim firstColumn As Integer = -1
+                Dim LastColumn As Integer = -1
+                ' Funk is 1 for functions, 2 for work-time codes and 3 for both. It stays a string
+                ' and is compared with numbers below.
+                Dim Funk As String = CopyUp.Substring(0, 1)
+                ' CopyUp holds the kind at index 0, a separator at index 1, and from index 2 the
+                ' copied columns joined by Chr(253). For example, kind 1 with two columns gives
+                ' ColumnCopyCount 2. CopyUp must hold at least two characters here.
+                Dim ColumnCopyCount As Integer = CopyUp.Substring(2, CopyUp.Length - 2).Split(Chr(253)).Length
+
+                If Funk = 2 AndAlso DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Value <> Chr(255) Then
+                    MsgBox("Du kan ikke indsætte arbejdstidskoder i en funktion")
+                    Exit Sub
+                End If
+                If Funk = 1 AndAlso DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Value = Chr(255) Then
+                    MsgBox("Du kan ikke indsætte en funktion i koder")
+                    Exit Sub
+                End If
+                ' Kind 3 covers a function row and the code row directly below it. The paste range
+                ' is widened to that pair whichever of the two rows is current.
+                If Funk = 3 Then
+                    If DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Value <> Chr(255) Then
+                        LastRow = DataGridView1.CurrentCell.RowIndex + 1
+                    End If
+                    If DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Value = Chr(255) Then
+                        FirstRow = DataGridView1.CurrentCell.RowIndex - 1
+                    End If
+                End If
+
+                ' Any column that fails TjekSuperPermission stops the whole paste, including
+                ' columns outside the selection.
+                For x As Integer = 0 To DataGridView1.ColumnCount - 1
+
+                    If TjekSuperPermission(DataGridView1.Columns(x).Tag) = False Then
+                        Exit Sub
+                    End If
+                    If firstColumn = -1 AndAlso DataGridView1.Rows(FirstRow).Cells(x).Selected = True Then
+                        firstColumn = x
+                    End If
+                    ' LastColumn is exclusive. It is the first unselected column after the
+                    ' selection, or ColumnCount when the selection runs to the last column.
+                    If firstColumn > -1 And DataGridView1.Rows(FirstRow).Cells(x).Selected = False Then
+                        LastColumn = x
+                        Exit For
+                    ElseIf firstColumn > -1 AndAlso x = DataGridView1.ColumnCount - 1 Then
+                        LastColumn = DataGridView1.ColumnCount
+                        Exit For
+                    End If
+                Next
+
+                ' A selection narrower than the copied data is widened to fit it. With columns 3
+                ' and 4 selected (LastColumn 5) and four copied columns, LastColumn becomes 7 and
+                ' columns 3 to 6 receive the paste.
+                If LastColumn - firstColumn < ColumnCopyCount Then
+                    LastColumn = firstColumn + ColumnCopyCount
+                End If
+
+                If firstColumn = -1 Then
+
+                    MsgBox("Vælg celler og indsæt igen")
+                Else
+                    ' Permission is checked only against the first column and the current row.
+                    ' Kind 3 needs both ChangeFunction and ChangeCodes.
+                    If Funk = 1 AndAlso TjekPermission(DataGridView1.Columns(firstColumn).Tag, "ChangeFunction", DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Tag, Logon_user, Plannr, OverviewAllPermission, firstColumn) = False Then
+                        Exit Sub
+                    End If
+                    If Funk = 3 AndAlso TjekPermission(DataGridView1.Columns(firstColumn).Tag, "ChangeFunction", DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Tag, Logon_user, Plannr, OverviewAllPermission, firstColumn) = False Then
+                        Exit Sub
+                    End If
+                    If Funk = 2 AndAlso TjekPermission(DataGridView1.Columns(firstColumn).Tag, "ChangeCodes", DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Tag, Logon_user, Plannr, OverviewAllPermission, firstColumn) = False Then
+                        Exit Sub
+                    End If
+                    If Funk = 3 AndAlso TjekPermission(DataGridView1.Columns(firstColumn).Tag, "ChangeCodes", DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Tag, Logon_user, Plannr, OverviewAllPermission, firstColumn) = False Then
+                        Exit Sub
+                    End If
+                    ' LastColumn - 1 turns the exclusive end into the last column to fill.
+                    PasteCeller(CopyUp, firstColumn, LastColumn - 1, FirstRow, LastRow, False, "", False, "", -1, 0, False)
+                    DataGridView1.ClearSelection()
+                    Normtimer(True, 0, "0")
+                End If
+            End If
         End If
-        Dim Forste As Integer = r, Sidste As Integer = r
-        If Art = "3" Then
-            If Kode Then Forste = r - 1 Else Sidste = r + 1
-        End If
-        Dim Fra As Integer = -1
-        For x As Integer = 0 To DataGridView1.ColumnCount - 1
-            If DataGridView1.Rows(r).Cells(x).Selected Then Fra = x : Exit For
-        Next
-        If Fra = -1 Then
-            MsgBox("Vælg celler og indsæt igen")
-            Exit Sub
-        End If
-        Dim Til As Integer = Math.Min(DataGridView1.ColumnCount, Fra + CopyUp.Substring(2).Split(Chr(253)).Length) - 1
-        If Not TjekPermission(DataGridView1.Columns(Fra).Tag, If(Art = "2", "ChangeCodes", "ChangeFunction"), DataGridView1.Rows(r).HeaderCell.Tag, Logon_user, Plannr, OverviewAllPermission, Fra) Then Exit Sub
-        PasteCeller(CopyUp, Fra, Til, Forste, Sidste, False, "", False, "", -1, 0, False)
-        DataGridView1.ClearSelection()
-        Normtimer(True, 0, "0")
     End Sub
 
     Private Sub DataGridView1_KeyDown(sender As Object, e As KeyEventArgs) Handles DataGridView1.KeyDown
         If e.Control AndAlso e.KeyCode = Keys.C Then KopierToolStripMenuItem_Click(sender, e)
-        If e.Control AndAlso e.KeyCode = Keys.V Then PasteToolStripMenuItem_Click(sender, e)
+        If e.Control AndAlso e.KeyCode = Keys.V Then PasteToolStripMenuItem_Click()
     End Sub
 
     Private Sub VisSaldi_Click(sender As Object, e As EventArgs) Handles VisSaldi.Click

@@ -57,10 +57,6 @@ Partial Public Class Plan_new_OversigtLon
         Public Id1 As Integer
     End Class
 
-    Private Sub ComboBoxGrupper_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBoxGrupper.SelectedIndexChanged
-
-    End Sub
-
     Private Sub SogBox_TextChanged(sender As Object, e As EventArgs) Handles SogBox.TextChanged
 
     End Sub

@@ -41,7 +41,6 @@ Partial Public Class Plan_new_OversigtLon
     ''' <summary>
     ''' Dim at class level declares a Private field.
     ''' </summary>
-    Dim Lock_pic As Image
     Dim update_pic As Image
     ''' <summary>
     ''' Shared fields hold one value for every open instance of this form, so setting a colour in
@@ -82,30 +81,8 @@ Partial Public Class Plan_new_OversigtLon
     Public Shared SortCellByTime As Boolean = False
     Public Shared VisAntalICelle As Boolean = False
     Public Shared VisNonKompetence As Boolean = False
-    Public NormParameter As Norm.NormParameter
     Dim dsForesporgsel As DataSet
     Dim dsComment As DataSet
-    ''' <summary>
-    ''' These stacks, like the arrays and collections declared here, stay Nothing until assigned.
-    ''' Reading Count or Length before that throws a NullReferenceException.
-    ''' </summary>
-    Dim stackTableBackward As Stack(Of StakIndhold)
-    Dim stackTableForward As Stack(Of StakIndhold)
-    Dim CopyUp As String
-    ''' <summary>
-    ''' The same rule holds for every multi-dimensional array below: ReDim Preserve only resizes the
-    ''' last dimension, so the index that grows must be the last one.
-    ''' </summary>
-    Dim CellTagValue(,) As String
-    Dim TransfereNormToNextPeriode(,) As String 'Her gemmes normen der er sidste dag i lukkeperioden, så der kan blive kigget på den, når der laves ny periode
-    ''' <summary>
-    ''' ReDim Preserve can resize only the last dimension of an array, so the employee counter has
-    ''' to stay in the last index here; changing any other dimension with Preserve raises an error
-    ''' at run time.
-    ''' </summary>
-    Dim AnsatParameter(,,) As String ' (1,,) = Alle ansatte; (2,,); (3,,) As string = Alle værdier; (,1, MyCounter) = ID; (,2,) = Navn; (,3),= Afdeling; 4,2,y) = Cpr; (,6,) = Timeløn Hvis der er tre ekstra afdelinger, så skal arrayet hænge sammen med nogle af De nedenstående (Skal retteop) og det skal schecks der hvor det er relevant: (,7,) = LevDato; (,8,) = LevBegrundelse; (,9,) ForlængetBopelDato; (,10,) = ForlængetBopelUnderskrift; ,11,) = ForsikringUdløbDato; 
-    Dim ForesporgselParameter(,,,) As String
-    Public CommentParameter(,,,) As String ' (n,,,)
     Public CommentSallary(,,) As String 'Commentar der passer ind i lon.
     ''' <summary>
     ''' Public and Shared, so any code can replace the whole array, and every instance of the form
@@ -113,36 +90,12 @@ Partial Public Class Plan_new_OversigtLon
     ''' </summary>
     Public Shared OpenAbcenseArray(,) As String
     Public sharedEployeesParameter(,,,) As String
-    Dim Godkendt() As String
-    Dim LastUpdate() As String
     Dim ChangeSinceLastUpdate() As String
-    Dim PlanNavn As String
-    Dim Load_end As String
-    ''' <summary>
-    ''' Arrays are reference types, so a Public array field hands out the array itself. A caller
-    ''' that writes into it changes what this form sees.
-    ''' </summary>
-    Public MTTKoder(,) As String
     Dim MaxMTTKoder As Integer
     Public MTTKoderColor(,) As String ' x = 0; y = MTTKoder_nr;   x =1; y =0 : Skal ikke bruges; x=1; y=1-12: Kalenderbilakke
     Dim MaxMTTKoderColor As Integer
-    Dim SwitchMode As Boolean
-    Dim CellTagSwitch1 As String
-    Dim CellTagSwitch2 As String
-    Dim MyCheckbox() As CheckBox
-    Dim MyCheckboxTextAfter() As String
-    Dim LoadPage As Boolean
     Public DateForCountNorm As Integer
-    Dim OverviewAllPermission As String
-    Dim AddingNewLine As Boolean 'Den sikre at normopgørelsen kun tages, når der tilføjes en ny række (normatimer = 0 summo, kun når ansættelsesdatoen sættes til en tidligere dato )
-    Public PlanOversigtCountds3 As DataSet 'Viser saldi!
-    Dim ShowOptalSaldi As String
     Dim SortNameList() As String
-    Dim SortNameListString As String
-    Dim CountSaldi As Boolean
-    Dim TimerBringMeToFrontTick As Integer
-    Dim ShowTextIconFromWishplan As Boolean
-    Dim dsWishPlanTekst As DataSet
     Dim CellWhisText(,) As String
     Private VagterTilSalg() As VagterTilsalgStructure
     Public ShowCodeAndPay As Boolean
@@ -190,33 +143,15 @@ Partial Public Class Plan_new_OversigtLon
     Private pillOpdater As PillIconButton
 #End Region
 
-    ''' <summary>
-    ''' Boolean fields start as False and Integer fields as 0, so FirstDayToSave and LastDayToSave
-    ''' read 0 until they are set.
-    ''' </summary>
-    Dim Pasting As Boolean
-    Dim FirstDayToSave As Integer
-    Dim LastDayToSave As Integer
-    Public StopWatch As Stopwatch
+    Public StopWatch As New Stopwatch
     Public Plan_Week_StopWatch As String
     Public StopWatch_tag As String
     Public StopWatchCheckpointNumbers As Integer
 
     Dim Panel1_load As Boolean
-    Dim MTTKoderRetteDGVOld As System.Windows.Forms.DataGridView
-    Dim OpdaterDates As String
     Dim LastNormDatToCount As Integer
-    Dim NormId1ToDO As String 'Her gemmes normdagen, som der skal beregnes for.
-    Dim ShowToolTip As String
-    Dim PrintdgvHidden As String
-    Dim PrintdgvHiddenUsed As String
-    Dim PrintdgvNow As String
-    Dim AllowPaintPrint As Boolean
     Dim bitmap As System.Drawing.Bitmap
-    Dim ShowNormPrint As Boolean
     Dim allPersonWorkRules(,) As String
-    Dim AlleArbejdsKonflikter As String
-    Dim AlleArbejdsKonflikterDagen() As String
     Dim LastCode As String
 
 End Class

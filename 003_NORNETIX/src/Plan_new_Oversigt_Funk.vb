@@ -558,7 +558,7 @@ Module Plan_new_Oversigt_Funk
     Public Function GetDsForesporgsel(ByVal sender As Object, dat As Integer, Days As Integer, Plannr As String) As DataSet
         Dim p As Date = datetodato(dat)
         Dim StrQ As String = "" : StrQ = "SELECT  * FROM Ugeplan_Forspoergsel where Dato >= " & dat &
-                                                    " and Dato <= " & datotodate(p.AddDays(Days)) & " and Lnogle = '" & ParameterGrouddata.Lokalnogle & "' and Aplan = " & Plannr & " and Days = 1 or  Dato >= " & p.AddDays(-42) & " and Dato <= " & datotodate(p.AddDays(Days)) & " and Lnogle = '" & ParameterGrouddata.Lokalnogle & "' and Aplan = " & Plannr & " and Days > 1 order by Dato"
+                                                    " and Dato <= " & datotodate(p.AddDays(Days)) & " and Lnogle = '" & ParameterGrouddata.Lokalnogle & "' and Aplan = " & Plannr & " and Days = 1 or  Dato >= " & datotodate(p.AddDays(-42)) & " and Dato <= " & datotodate(p.AddDays(Days)) & " and Lnogle = '" & ParameterGrouddata.Lokalnogle & "' and Aplan = " & Plannr & " and Days > 1 order by Dato"
         Dim ds11 As New DataSet
         ds11 = SQL_con(StrQ, "Foresporgsel", "GetDsForesporgsel")
         ds11.Tables("Foresporgsel").Columns.Add("FromConn")
@@ -599,7 +599,7 @@ Module Plan_new_Oversigt_Funk
                                                               New SqlParameter("@LicensNogle", DepLicensID(0))).Tables("Afd").Rows(0).Item("Lnogle").ToString
 
                     StrQ = "" : StrQ = "SELECT  * FROM Ugeplan_Forspoergsel where Dato >= " & dat &
-                            " and Dato <= " & datotodate(p.AddDays(Days)) & " and Lnogle = @Lnogle and Aplan = @Aplan and Days = 1 and Id11 = @Id11  or  Dato >= " & p.AddDays(-42) & " and Dato <= " & datotodate(p.AddDays(Days)) & " and Lnogle = @Lnogle and Aplan = @Aplan and Days > 1  and Id11 = @Id11 order by Dato"
+                            " and Dato <= " & datotodate(p.AddDays(Days)) & " and Lnogle = @Lnogle and Aplan = @Aplan and Days = 1 and Id11 = @Id11  or  Dato >= " & datotodate(p.AddDays(-42)) & " and Dato <= " & datotodate(p.AddDays(Days)) & " and Lnogle = @Lnogle and Aplan = @Aplan and Days > 1  and Id11 = @Id11 order by Dato"
 
                     Dim ds1 As New DataSet
                     ds1 = FillFromConnection(NewSqlConnection, StrQ, "Foresporgsel",

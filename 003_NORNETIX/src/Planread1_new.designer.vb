@@ -128,7 +128,7 @@ Partial Class Planread1_new
         Me.TypePanel.SuspendLayout()
         CType(Me.PictureBox7, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.PictureBox4, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.Chart1, System.ComponentModel.ISupportInitialize).BeginInit()
+        If System.Type.GetType("Mono.Runtime") Is Nothing Then CType(Me.Chart1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.Panel4.SuspendLayout()
         CType(Me.Uge8, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.Uge7, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -979,9 +979,9 @@ Partial Class Planread1_new
         'Chart1
         '
         ChartArea1.Name = "ChartArea1"
-        Me.Chart1.ChartAreas.Add(ChartArea1)
+        If System.Type.GetType("Mono.Runtime") Is Nothing Then Me.Chart1.ChartAreas.Add(ChartArea1)
         Legend1.Name = "Legend1"
-        Me.Chart1.Legends.Add(Legend1)
+        If System.Type.GetType("Mono.Runtime") Is Nothing Then Me.Chart1.Legends.Add(Legend1)
         Me.Chart1.Location = New System.Drawing.Point(1191, 755)
         Me.Chart1.Margin = New System.Windows.Forms.Padding(3, 5, 3, 5)
         Me.Chart1.Name = "Chart1"
@@ -1182,7 +1182,7 @@ Partial Class Planread1_new
         Me.TypePanel.PerformLayout()
         CType(Me.PictureBox7, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.PictureBox4, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.Chart1, System.ComponentModel.ISupportInitialize).EndInit()
+        If System.Type.GetType("Mono.Runtime") Is Nothing Then CType(Me.Chart1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.Panel4.ResumeLayout(False)
         CType(Me.Uge8, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.Uge7, System.ComponentModel.ISupportInitialize).EndInit()

@@ -127,7 +127,7 @@ Partial Class Planread2_new
         CType(Me.PictureBox7, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.TypePanel.SuspendLayout()
         CType(Me.PictureBox4, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.Chart1, System.ComponentModel.ISupportInitialize).BeginInit()
+        If System.Type.GetType("Mono.Runtime") Is Nothing Then CType(Me.Chart1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.PrintDGV, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.Panel4.SuspendLayout()
         CType(Me.Uge8, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -843,9 +843,9 @@ Partial Class Planread2_new
         'Chart1
         '
         ChartArea1.Name = "ChartArea1"
-        Me.Chart1.ChartAreas.Add(ChartArea1)
+        If System.Type.GetType("Mono.Runtime") Is Nothing Then Me.Chart1.ChartAreas.Add(ChartArea1)
         Legend1.Name = "Legend1"
-        Me.Chart1.Legends.Add(Legend1)
+        If System.Type.GetType("Mono.Runtime") Is Nothing Then Me.Chart1.Legends.Add(Legend1)
         Me.Chart1.Location = New System.Drawing.Point(846, 396)
         Me.Chart1.Name = "Chart1"
         Me.Chart1.Size = New System.Drawing.Size(535, 238)
@@ -1130,7 +1130,7 @@ Partial Class Planread2_new
         Me.TypePanel.ResumeLayout(False)
         Me.TypePanel.PerformLayout()
         CType(Me.PictureBox4, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.Chart1, System.ComponentModel.ISupportInitialize).EndInit()
+        If System.Type.GetType("Mono.Runtime") Is Nothing Then CType(Me.Chart1, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.PrintDGV, System.ComponentModel.ISupportInitialize).EndInit()
         Me.Panel4.ResumeLayout(False)
         CType(Me.Uge8, System.ComponentModel.ISupportInitialize).EndInit()

@@ -267,7 +267,7 @@ Module Webbrowserview
         ' A post with Tilfoj 0 and nothing pointing to it is shown alone; otherwise the whole
         ' thread from Flerenyheder is shown.
         If Nyheder.EmailDGV.Rows(datagridview1currentrow).Cells("Tilfoj").Value = 0 And flere = False Then
-            If Nyheder.TextBox3.Text <> "Sog" Or (Nyheder.TextBox3.Text = "Sog" And Nyheder.Tab.Tag.ToString <> "") Then
+            If Nyheder.TextBox3.Text <> "Sog" OrElse Nyheder.Tab.Tag.ToString <> "" Then
                 Dim att = Vedhaftninger_Til_webbrowser(Nyheder.EmailDGV.Rows(datagridview1currentrow).Cells("Id1").Value.ToString, datagridview1currentrow)
                 Dim send_til_info As String = ""
                 If Nyheder.EmailDGV.Rows(datagridview1currentrow).Cells("Afsender").Value.ToString = "" Then
@@ -330,12 +330,12 @@ Module Webbrowserview
             Nyheder.WebBrowser1.DocumentText = Make_sogeord_red(sogtext, sogtext1)
         End If
         ' Membership is tested as "-id-" so one id cannot match inside a longer one.
-        If InStr(Nyheder.EmailDGV.Rows(datagridview1currentrow).Cells("Set1").Value.ToString, "-" + Logon_user.Id1 + "-") > 0 Then
+        If InStr(Nyheder.EmailDGV.Rows(datagridview1currentrow).Cells("Set1").Value.ToString, "-" & Logon_user.Id1 & "-") > 0 Then
             Nyheder.Last.Checked = True
         Else
             Nyheder.Last.Checked = False
         End If
-        If InStr(Nyheder.EmailDGV.Rows(datagridview1currentrow).Cells("Setgem").Value.ToString, "-" + Logon_user.Id1 + "-") > 0 Then
+        If InStr(Nyheder.EmailDGV.Rows(datagridview1currentrow).Cells("Setgem").Value.ToString, "-" & Logon_user.Id1 & "-") > 0 Then
             Nyheder.Foretruknebox.Checked = True
         Else
             Nyheder.Foretruknebox.Checked = False

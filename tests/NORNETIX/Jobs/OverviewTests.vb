@@ -1,0 +1,156 @@
+Imports System.Data.SqlClient
+Imports System.Globalization
+Imports System.Reflection
+Imports System.Threading
+Imports System.Windows.Forms
+Imports NORNETIX
+
+''' <summary>
+''' The plan overview (Plan_new_OversigtLon) and the read-only plan views (Planread1_new, Planread2_new) on
+''' plan 1 of the sample data, loaded into the stand-in's "OverviewTests" database, opened the way Nyheder's
+''' menus open them, each test in an AppDomain of its own.
+''' </summary>
+Public Class OverviewTests
+
+    Private Shared Function Run(job As String) As String()
+        StandIn.Soap()
+        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        Dim bin = Path.GetDirectoryName(GetType(OverviewTests).Assembly.Location)
+        Dim d = AppDomain.CreateDomain(job, Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
+        Try
+            Return CType(CallByName(d.CreateInstanceAndUnwrap(GetType(OverviewJobs).Assembly.FullName, GetType(OverviewJobs).FullName), job, CallType.Method), String())
+        Finally
+            AppDomain.Unload(d)
+        End Try
+    End Function
+
+    ' The staff's lines, a code saved in the day's code panel (table and cell), the next week empty, the
+    ' week back showing the code again, and no message box on the way.
+    <Fact>
+    Public Sub The_overview_keeps_a_code_saved_in_its_panel_across_weeks()
+        Assert.Equal({"ANNE Anne Andersen|BO Bo Berg|CARLA Carla Dam", "|0700|1500|D", "07:00 - 15:00 D", "+7:", "0:07:00 - 15:00 D", ""}, Run("Oversigt"))
+    End Sub
+
+    ' Nyheder's plan item opens Planread1_new, a second click Planread2_new; each shows the week's
+    ' functions with their staff and moves on to the next week.
+    <Fact>
+    Public Sub The_read_only_views_show_the_week_and_the_next()
+        Assert.Equal({"Planread1_new:Dagvagt|ANNE|ANNE", "Planread1_new:Dagvagt|CARLA|CARLA", "Planread2_new:Aftenvagt|BO|BO", "Planread2_new:Aftenvagt|ANNE|ANNE", ""}, Run("Laes"))
+    End Sub
+End Class
+
+''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
+Public Class OverviewJobs
+    Inherits MarshalByRefObject
+
+    Private ReadOnly Beskeder As New List(Of String)
+    Private Id1 As New Dictionary(Of String, Integer)
+
+    Private Shared Function Sql(q As String, ParamArray p() As SqlParameter) As DataTable
+        Using c As New SqlConnection(DatoHelper.conn("")), a As New SqlDataAdapter(q, c)
+            a.SelectCommand.Parameters.AddRange(p)
+            Dim t As New DataTable
+            a.Fill(t)
+            Return t
+        End Using
+    End Function
+
+    Private Shared Function Kald(f As Object, Navn As String, ParamArray Args() As Object) As Object
+        Return f.GetType.GetMethod(Navn, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Args)
+    End Function
+
+    Private Shared Sub Vent(ms As Integer)
+        Dim Til = Now.AddMilliseconds(ms)
+        While Now < Til
+            Application.DoEvents()
+            Thread.Sleep(20)
+        End While
+    End Sub
+
+    ''' <summary>
+    ''' The state after the licence and log-in: the sample data, the department's settings and codes, and
+    ''' Anne as the plan's planner. Message boxes are noted and closed.
+    ''' </summary>
+    Private Sub Start()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
+        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
+        ParameterGrouddata.Databasenavn = "OverviewTests"
+        ParameterGrouddata.Username = "nornetix"
+        ParameterGrouddata.Password = "nornetix"
+        For Each t In {"Admin_server", "Admin_afd", "Afd", "Bet", "[Plan]", "Bruger_a", "Bruger_planer", "Ugeplanadmin", "Ugeplan_Koder", "Ugeplan", "User_Codes"}
+            Sql("DELETE FROM " & t)
+        Next
+        Sql(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")))
+        For Each r As DataRow In Sql("SELECT Id1, Bruger FROM Bruger_a").Rows
+            Id1(r("Bruger").ToString) = CInt(r("Id1"))
+        Next
+        ParameterGrouddata.Lokalnogle = "DEMO01"
+        ParameterGrouddata.TopInst = "100" : ParameterGrouddata.Inst = "110" : ParameterGrouddata.AfdKode = "A1" : ParameterGrouddata.Miljo = "Demo"
+        ParameterGrouddata.LoenSystem = "SD,19990101,30000101"
+        ParameterGrouddata.UserCodeTableFromDate = 20240101
+        ParameterGrouddata.MTT_Koder_Version = "MTTKoder2_V2"
+        ParameterMttKoder_Helligdage.load_mttkoder(ParameterGrouddata.MTT_Koder_Version)
+        ParameterGrouddata.loadGrundData()
+        Plan_funk.Alle_Users = New All_Users(True)
+        Plan_funk.Logon_user = New SingleUser
+        All_Users.GetSingelUserFromId1(Plan_funk.Logon_user, Id1("anne"))
+        Plan_funk.Logon_user.Super = "-1-"
+        Dim Lukker As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler Lukker.Tick, Sub()
+                                    For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList
+                                        Beskeder.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                                        f.Close()
+                                    Next
+                                End Sub
+        Lukker.Start()
+    End Sub
+
+    Public Function Oversigt() As String()
+        Start()
+        Plan_new_Oversigt_Funk.OpenOverview(New ToolStripMenuItem With {.Tag = "1|"}, EventArgs.Empty)
+        Dim f = NORNETIX.My.MyProject.Forms.Plan_new_OversigtLon
+        Dim g = f.DataGridView1
+        Dim r As New List(Of String) From {String.Join("|", Enumerable.Range(0, g.RowCount \ 3).Select(Function(i) CStr(g.Rows(i * 3).HeaderCell.Value)))}
+        Kald(f, "DataGridView1_CellMouseDoubleClick", g, New DataGridViewCellMouseEventArgs(0, 1, 0, 0, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)))
+        Kald(f, "ADDrow_Click", Nothing, EventArgs.Empty)
+        f.MTTKoderRetteDGV.EndEdit()
+        For Each c In {"Fra|0700", "Til|1500", "Kode|D"}
+            f.MTTKoderRetteDGV.CurrentRow.Cells(c.Split("|"c)(0)).Value = c.Split("|"c)(1)
+        Next
+        Kald(f, "GemKoder1_Click", Nothing, EventArgs.Empty)
+        Dim Mandag = DatoHelper.FindFirstDateInWeek(Today)
+        r.Add(Sql("SELECT Day1Nornetix FROM User_Codes WHERE UserID = @Id1 AND MondayDate = @Dato", New SqlParameter("@Id1", Id1("anne")), New SqlParameter("@Dato", DatoHelper.datotodate(Mandag))).Rows(0)(0).ToString)
+        r.Add(CStr(g.Rows(1).Cells(0).Value))
+        Kald(f, "Frem_Click", f.PictureBox2, Nothing)
+        Vent(2000)
+        r.Add("+" & (DatoHelper.datetodato(g.Columns(0).Tag) - Mandag).Days & ":" & CStr(g.Rows(1).Cells(0).Value))
+        Kald(f, "Tilbage_Click", f.PictureBox1, Nothing)
+        Vent(2000)
+        r.Add((DatoHelper.datetodato(g.Columns(0).Tag) - Mandag).Days & ":" & CStr(g.Rows(1).Cells(0).Value))
+        r.Add(String.Join("|", Beskeder))
+        Return r.ToArray
+    End Function
+
+    Public Function Laes() As String()
+        Start()
+        Dim Mandag = DatoHelper.FindFirstDateInWeek(Today)
+        For d = 0 To 13
+            Sql("INSERT INTO Ugeplan (Lnogle, Aplan, Dato, r1, r2, Koder_I_Nornetix, Godkendt, Bruger) VALUES ('DEMO01', 1, @Dato, @r1, @r2, '', '', '')", New SqlParameter("@Dato", DatoHelper.datotodate(Mandag.AddDays(d))),
+                New SqlParameter("@r1", "[" & Id1(If(d < 7, "anne", "carla")) & "]"), New SqlParameter("@r2", "[" & Id1(If(d < 7, "bo", "anne")) & "]"))
+        Next
+        Dim Nyheder = NORNETIX.My.MyProject.Forms.Nyheder
+        Dim r As New List(Of String)
+        For Each v As Form In {CType(NORNETIX.My.MyProject.Forms.Planread1_new, Form), NORNETIX.My.MyProject.Forms.Planread2_new}
+            Kald(Nyheder, "dPlejegruppenToolStripMenuItem_Click", New ToolStripMenuItem With {.Tag = "1"}, EventArgs.Empty)
+            Vent(1500)
+            Dim g As DataGridView = v.GetType.GetProperty("DataGridView1", BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(v)
+            Dim Raekke = If(v Is NORNETIX.My.MyProject.Forms.Planread1_new, 0, 1)
+            r.Add(v.Name & ":" & g(0, Raekke).Value.ToString.Trim & "|" & CStr(g(1, Raekke).Value) & "|" & CStr(g(13, Raekke).Value))
+            Kald(v, "PictureBox2_Click", Nothing, EventArgs.Empty)
+            Vent(1500)
+            r.Add(v.Name & ":" & g(0, Raekke).Value.ToString.Trim & "|" & CStr(g(1, Raekke).Value) & "|" & CStr(g(13, Raekke).Value))
+        Next
+        r.Add(String.Join("|", Beskeder))
+        Return r.ToArray
+    End Function
+End Class
