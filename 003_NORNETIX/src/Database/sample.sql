@@ -5,8 +5,8 @@
 INSERT INTO Admin_server (Miljo, LDAP_Server, Login_metode, LoenSystem, Dokumenter_sti, Opdaterings_Folder)
 VALUES ('Demo', 'LDAP://127.0.0.1:3389/dc=nornetix,dc=test', '', 'SD', '', '');
 
-INSERT INTO Admin_afd (Lnogle, Lnavn, Miljo, TopInst, Inst, AfdInst, AfdKode, Dokumenter, Webkode)
-VALUES ('DEMO01', 'Demoafdeling', 'Demo', '100', '110', '111', 'A1', '', '');
+INSERT INTO Admin_afd (Lnogle, Lnavn, Miljo, TopInst, Inst, AfdInst, AfdKode, Dokumenter, Webkode, ExchangeAppointmentShow, UserCodeDBFromDate)
+VALUES ('DEMO01', 'Demoafdeling', 'Demo', '100', '110', '111', 'A1', '', '', 'False', '20000101');
 
 INSERT INTO Afd (Lnogle, Afd, Inaktiv) VALUES ('DEMO01', 'Sengeafsnit', 0);
 INSERT INTO Bet (Lnogle, Bet) VALUES ('DEMO01', 'Dagvagt');

@@ -4,6 +4,7 @@ Imports NORNETIX
 ' The program's mail, calendar and message jobs, run against the Exchange stand-ins and their local
 ' mail store in a temporary folder. The modules holding these jobs are Friend, so they are reached
 ' by name.
+<Collection("Mail store")>
 Public Class MailAndCalendarTests
     Implements IDisposable
 
