@@ -34,11 +34,11 @@ Partial Public Class AdminPanel
                     ' "|", so the value must not contain "|". The row index holds only until the
                     ' grid is reloaded.
                     item.Tag = "F|" & AdgangDGV.CurrentCell.RowIndex & "|" & DataGridView2.Rows(a).Cells("id").Value.ToString
-                    item.Image = Image.FromFile(Application.StartupPath & "\Resources\Minus.jpg")
+                    item.Image = Image.FromFile(Application.StartupPath & "/Resources/Minus.jpg")
 
                 Else
                     item.Tag = "T|" & AdgangDGV.CurrentCell.RowIndex & "|" & DataGridView2.Rows(a).Cells("id").Value.ToString
-                    item.Image = Image.FromFile(Application.StartupPath & "\Resources\ok.jpg")
+                    item.Image = Image.FromFile(Application.StartupPath & "/Resources/ok.jpg")
 
                 End If
                 contextMenuSuper.Items.Add(item)
@@ -48,7 +48,7 @@ Partial Public Class AdminPanel
                 Dim item = New ToolStripMenuItem("Fjern alle")
                 AddHandler item.Click, AddressOf AddRemovePersonFromSuper
                 item.Tag = "F|" & AdgangDGV.CurrentCell.RowIndex & "|All"
-                item.Image = Image.FromFile(Application.StartupPath & "\Resources\Minus.jpg")
+                item.Image = Image.FromFile(Application.StartupPath & "/Resources/Minus.jpg")
                 contextMenuSuper.Items.Add(item)
 
 
@@ -72,11 +72,11 @@ Partial Public Class AdminPanel
             AddHandler item.Click, AddressOf AddRemovePersonFromAdmin
             If InStr(Navn, "Fjern - ") > 0 Then
                 item.Tag = "F|" & AdgangDGV.CurrentCell.RowIndex & "|1"
-                item.Image = Image.FromFile(Application.StartupPath & "\Resources\Minus.jpg")
+                item.Image = Image.FromFile(Application.StartupPath & "/Resources/Minus.jpg")
 
             Else
                 item.Tag = "T|" & AdgangDGV.CurrentCell.RowIndex & "|1"
-                item.Image = Image.FromFile(Application.StartupPath & "\Resources\ok.jpg")
+                item.Image = Image.FromFile(Application.StartupPath & "/Resources/ok.jpg")
 
             End If
             contextMenuSuper.Items.Add(item)
@@ -130,11 +130,11 @@ Partial Public Class AdminPanel
                             ' The entry uses "\" between Inst and code, so it stays one part when
                             ' the handler splits on "|".
                             item.Tag = "F|" & Longodkend.CurrentCell.RowIndex & "|" & DataGridView2.Rows(a).Cells("Inst").Value.ToString & "\" & afs(z).ToString
-                            item.Image = Image.FromFile(Application.StartupPath & "\Resources\Minus.jpg")
+                            item.Image = Image.FromFile(Application.StartupPath & "/Resources/Minus.jpg")
 
                         Else
                             item.Tag = "T|" & Longodkend.CurrentCell.RowIndex & "|" & DataGridView2.Rows(a).Cells("Inst").Value.ToString & "\" & afs(z).ToString
-                            item.Image = Image.FromFile(Application.StartupPath & "\Resources\ok.jpg")
+                            item.Image = Image.FromFile(Application.StartupPath & "/Resources/ok.jpg")
 
                         End If
                         contextMenuSuper.Items.Add(item)
@@ -146,7 +146,7 @@ Partial Public Class AdminPanel
                 Dim item = New ToolStripMenuItem("Fjern alle")
                 AddHandler item.Click, AddressOf AddRemovePersonFromSallaryApprove
                 item.Tag = "F|" & Longodkend.CurrentCell.RowIndex & "|All"
-                item.Image = Image.FromFile(Application.StartupPath & "\Resources\Minus.jpg")
+                item.Image = Image.FromFile(Application.StartupPath & "/Resources/Minus.jpg")
                 contextMenuSuper.Items.Add(item)
 
 
@@ -168,11 +168,11 @@ Partial Public Class AdminPanel
             AddHandler item.Click, AddressOf AddRemovePersonFromAdmin
             If InStr(Navn, "Fjern - ") > 0 Then
                 item.Tag = "F|" & AdgangDGV.CurrentCell.RowIndex & "|1"
-                item.Image = Image.FromFile(Application.StartupPath & "\Resources\Minus.jpg")
+                item.Image = Image.FromFile(Application.StartupPath & "/Resources/Minus.jpg")
 
             Else
                 item.Tag = "T|" & AdgangDGV.CurrentCell.RowIndex & "|1"
-                item.Image = Image.FromFile(Application.StartupPath & "\Resources\ok.jpg")
+                item.Image = Image.FromFile(Application.StartupPath & "/Resources/ok.jpg")
 
             End If
             contextMenuSuper.Items.Add(item)
@@ -212,11 +212,11 @@ Partial Public Class AdminPanel
                     AddHandler item.Click, AddressOf AddRemovePersonFromInfo
                     If InStr(AfsT, "Fjern - ") > 0 Then
                         item.Tag = "F|" & DGVInfomodul.CurrentCell.RowIndex & "|" & afs(z).ToString
-                        item.Image = Image.FromFile(Application.StartupPath & "\Resources\Minus.jpg")
+                        item.Image = Image.FromFile(Application.StartupPath & "/Resources/Minus.jpg")
 
                     Else
                         item.Tag = "T|" & DGVInfomodul.CurrentCell.RowIndex & "|" & afs(z).ToString
-                        item.Image = Image.FromFile(Application.StartupPath & "\Resources\ok.jpg")
+                        item.Image = Image.FromFile(Application.StartupPath & "/Resources/ok.jpg")
 
                     End If
                     contextMenuSuper.Items.Add(item)
@@ -227,7 +227,7 @@ Partial Public Class AdminPanel
                 Dim item = New ToolStripMenuItem("Fjern alle")
                 AddHandler item.Click, AddressOf AddRemovePersonFromInfo
                 item.Tag = "F|" & DGVInfomodul.CurrentCell.RowIndex & "|All"
-                item.Image = Image.FromFile(Application.StartupPath & "\Resources\Minus.jpg")
+                item.Image = Image.FromFile(Application.StartupPath & "/Resources/Minus.jpg")
                 contextMenuSuper.Items.Add(item)
 
 

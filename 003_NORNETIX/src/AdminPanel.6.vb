@@ -116,7 +116,7 @@ Partial Public Class AdminPanel
             ' Values must follow the column order defined above. The DataBIN cell receives the
             ' decrypted text, which Button9_Click parses again. Image.FromFile throws if the icon
             ' file is missing.
-            DataGridView5.Rows.Add(MyDataBRUGER.Tables("Bruger").Rows(i)("Id1"), MyDataBRUGER.Tables("Bruger").Rows(i)("Tjnr"), MyDataBRUGER.Tables("Bruger").Rows(i)("InstCode"), MyDataBRUGER.Tables("Bruger").Rows(i)("AfdCode"), my.Navn, datetodato(MyDataBRUGER.Tables("Bruger").Rows(i)("StartDate")).ToShortDateString, datetodato(MyDataBRUGER.Tables("Bruger").Rows(i)("EndDate")).ToShortDateString, System.Drawing.Image.FromFile(Application.StartupPath & "\Resources\txt.jpg"), TripleDES.Decrypt(CType(MyDataBRUGER.Tables("Bruger").Rows(i)("DataBin"), Byte())), MyDataBRUGER.Tables("Bruger").Rows(i)("CPRSTR"))
+            DataGridView5.Rows.Add(MyDataBRUGER.Tables("Bruger").Rows(i)("Id1"), MyDataBRUGER.Tables("Bruger").Rows(i)("Tjnr"), MyDataBRUGER.Tables("Bruger").Rows(i)("InstCode"), MyDataBRUGER.Tables("Bruger").Rows(i)("AfdCode"), my.Navn, datetodato(MyDataBRUGER.Tables("Bruger").Rows(i)("StartDate")).ToShortDateString, datetodato(MyDataBRUGER.Tables("Bruger").Rows(i)("EndDate")).ToShortDateString, System.Drawing.Image.FromFile(Application.StartupPath & "/Resources/txt.jpg"), TripleDES.Decrypt(CType(MyDataBRUGER.Tables("Bruger").Rows(i)("DataBin"), Byte())), MyDataBRUGER.Tables("Bruger").Rows(i)("CPRSTR"))
 
         Next
 

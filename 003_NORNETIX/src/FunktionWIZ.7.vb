@@ -957,7 +957,7 @@ Partial Public Class FunktionWIZ
             For nr1 = 0 To dsfuk.Tables("PlanadminFunktion").Rows.Count - 1
                 ' Each row loads minus.jpg from Resources under the startup folder, and a missing
                 ' file throws here.
-                AutofordelRegelDGV.Rows.Add(dsfuk.Tables("PlanadminFunktion").Rows(nr1).Item("RegelType"), dsfuk.Tables("PlanadminFunktion").Rows(nr1).Item("Regel"), dsfuk.Tables("PlanadminFunktion").Rows(nr1).Item("Antal"), dsfuk.Tables("PlanadminFunktion").Rows(nr1).Item("Dage"), Nr2DayinWeek(dsfuk.Tables("PlanadminFunktion").Rows(nr1).Item("Dage")), Image.FromFile(Application.StartupPath & "\Resources\minus.jpg"))
+                AutofordelRegelDGV.Rows.Add(dsfuk.Tables("PlanadminFunktion").Rows(nr1).Item("RegelType"), dsfuk.Tables("PlanadminFunktion").Rows(nr1).Item("Regel"), dsfuk.Tables("PlanadminFunktion").Rows(nr1).Item("Antal"), dsfuk.Tables("PlanadminFunktion").Rows(nr1).Item("Dage"), Nr2DayinWeek(dsfuk.Tables("PlanadminFunktion").Rows(nr1).Item("Dage")), Image.FromFile(Application.StartupPath & "/Resources/minus.jpg"))
 
                 AutofordelRegelDGV.AutoResizeRow(nr1)
 

@@ -26,7 +26,7 @@ Public Class FunktionsType
         Dim ds As DataSet = New DataSet()
         ds = SQL_con(strSQL, "Koder", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " " & System.Reflection.MethodBase.GetCurrentMethod().Name)
         Dim trashCan As Bitmap
-        Dim Clock = Image.FromFile(Application.StartupPath + "\Resources\minus.jpg")
+        Dim Clock = Image.FromFile(Application.StartupPath + "/Resources/minus.jpg")
         trashCan = New Bitmap(Clock, 20, 20)
 
 

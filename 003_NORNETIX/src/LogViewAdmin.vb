@@ -62,7 +62,7 @@ Public Class LogViewAdmin
                 ' get_int_names returns "names|count", so t(0) is the newline-joined names and
                 ' t(1) is the count of active members.
                 Dim t = get_int_names(ds.Tables("Viewlog").Rows(p)("InterestGroup").ToString).ToString.Split("|")
-                Me.OversigtDGV.Rows.Add(ds.Tables("Viewlog").Rows(p)("UserID").ToString, olduser.Navn, ds.Tables("Viewlog").Rows(p)("InterestGroup").ToString, t, 0, Image.FromFile(Application.StartupPath & "\Resources\" & "minus.jpg"))
+                Me.OversigtDGV.Rows.Add(ds.Tables("Viewlog").Rows(p)("UserID").ToString, olduser.Navn, ds.Tables("Viewlog").Rows(p)("InterestGroup").ToString, t, 0, Image.FromFile(Application.StartupPath & "/Resources/" & "minus.jpg"))
                 OversigtDGV.Rows(OversigtDGV.Rows.Count - 1).Cells("Antal").ToolTipText = t(0)
                 ' Overwrites the placeholder 0 passed to Rows.Add. This count skips inactive
                 ' members, and the delete handler allows deletion only when it is 0.
@@ -131,7 +131,7 @@ Public Class LogViewAdmin
         Me.MedlemmerDGV.Rows.Clear()
         Dim a_ds As DataSet = connect_db.SQL_con("SELECT  id,Navn,Id1,LDAPTitle,FatherID FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = UserID  where Lnogle = '" & Lokalnogle & "' and Aktive = 1 order by Navn", "Navn", "logviewadmin Load_medlemmer")
 
-        img = Image.FromFile(Application.StartupPath & "\Resources\" & "minus.jpg")
+        img = Image.FromFile(Application.StartupPath & "/Resources/" & "minus.jpg")
         ' Scaled to 20x20 to fit the 22-pixel image column.
         bmp = New Bitmap(img, 20, 20)
 

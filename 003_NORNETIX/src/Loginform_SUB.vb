@@ -182,7 +182,7 @@ Module Loginform_SUB
                 YI.Tag = LDT.Tables("Afd").Rows(z)("Id1").ToString
                 ' If the image file is missing, the exception ends the loop and the remaining
                 ' departments are not added.
-                If Afsnit = LDT.Tables("Afd").Rows(z)("Id1").ToString Then YI.Image = Image.FromFile(Application.StartupPath & "\Resources\ok.jpg")
+                If Afsnit = LDT.Tables("Afd").Rows(z)("Id1").ToString Then YI.Image = Image.FromFile(Application.StartupPath & "/Resources/ok.jpg")
                 AddHandler YI.Click, AddressOf Nyt_afsnit.AendreAfsnitFraNyheder
                 Nyheder.ÆndreAfsnitToolStripMenuItem.DropDownItems.Add(YI)
             Next

@@ -1305,11 +1305,11 @@ Partial Public Class Plan_new_OversigtLon
                     BackgroundColor.Height = 12
                     BackgroundColor.Width = sender.Columns(e.ColumnIndex).Width - 2
                     BackgroundColor.X = e.CellBounds.X
-                    Dim bmj As Image = Image.FromFile(Application.StartupPath & "\Resources\A12.png")
+                    Dim bmj As Image = Image.FromFile(Application.StartupPath & "/Resources/A12.png")
                     ' The small icon starts 7 px left of the cell. The larger one is drawn at Y 8
                     ' in grid coordinates, which is the column header area.
                     e.Graphics.DrawImage(bmj.Clone, e.CellBounds.X - 7, e.CellBounds.Y + 3, 12, 12)
-                    Dim bmk As Image = Image.FromFile(Application.StartupPath & "\Resources\A20.png")
+                    Dim bmk As Image = Image.FromFile(Application.StartupPath & "/Resources/A20.png")
                     e.Graphics.DrawImage(bmk.Clone, e.CellBounds.X, 8, 20, 20)
                     ' The message is added to the header tooltip only once, because this code runs
                     ' on every repaint.
@@ -1322,7 +1322,7 @@ Partial Public Class Plan_new_OversigtLon
 
         ' CellWhisText is indexed column first, then row.
         If ShowTextIconFromWishplan AndAlso e.ColumnIndex > -1 AndAlso e.RowIndex > -1 AndAlso CellWhisText(e.ColumnIndex, e.RowIndex) IsNot Nothing AndAlso CellWhisText(e.ColumnIndex, e.RowIndex) <> "" Then
-            Dim bmj As Image = Image.FromFile(Application.StartupPath & "\Resources\gul_T.png")
+            Dim bmj As Image = Image.FromFile(Application.StartupPath & "/Resources/gul_T.png")
             e.Graphics.DrawImage(bmj.Clone, e.CellBounds.X + e.CellBounds.Width - 10, e.CellBounds.Y + 6, 9, 9)
         End If
 

@@ -88,7 +88,7 @@ Public Class NyFunktion
                         ' groups rows by plan, then by group number.
                         Dim CDKCVR100 As String = "00000000000000" & dsFunktioner.Tables("Ugeplanadmin").Rows(k3)("Gruppenr")
                         CDKCVR100 = CDKCVR100.Substring(CDKCVR100.Length - 10, 10)
-                        MedlemmerDGV.Rows.Add(utest(k), dsFunktioner.Tables("Ugeplanadmin").Rows(k3)("Navn"), firma, Image.FromFile(Application.StartupPath & "\Resources\minus.jpg"), utest2(0) & CDKCVR100)
+                        MedlemmerDGV.Rows.Add(utest(k), dsFunktioner.Tables("Ugeplanadmin").Rows(k3)("Navn"), firma, Image.FromFile(Application.StartupPath & "/Resources/minus.jpg"), utest2(0) & CDKCVR100)
                         Exit For
                     End If
                 Next

@@ -57,7 +57,7 @@ Public Class NyPerson
             ' Dashes on both sides stop Id1 1 from matching inside "-12-".
             If InStr(notshow, "-" & ds.Tables("Data").Rows(i).Item("Id1") & "-") > 0 Then
                 Me.Listbox.SetItemChecked(Listbox.Items.Count - 1, True)
-                MedlemmerDGV.Rows.Add(ds.Tables("Data").Rows(i).Item("Id1"), Id1toNavn(ds.Tables("Data").Rows(i).Item("Fatherid")) & " (" & ds.Tables("Data").Rows(i).Item("id") & ")", "", Image.FromFile(Application.StartupPath + "\Resources\minus.jpg"))
+                MedlemmerDGV.Rows.Add(ds.Tables("Data").Rows(i).Item("Id1"), Id1toNavn(ds.Tables("Data").Rows(i).Item("Fatherid")) & " (" & ds.Tables("Data").Rows(i).Item("id") & ")", "", Image.FromFile(Application.StartupPath + "/Resources/minus.jpg"))
             End If
         Next
         ' Sorting is turned on only after filling, so the Count - 1 index above pointed at the
@@ -157,13 +157,13 @@ Public Class NyPerson
 
         For Each itemChecked In Me.Listbox.Items
             If InStr(CheckedItems, "-" & itemChecked.value & "-") > 0 AndAlso InStr(line, "-" & itemChecked.value & "-") = 0 Then
-                MedlemmerDGV.Rows.Add(itemChecked.value, itemChecked.text, "", Image.FromFile(Application.StartupPath + "\Resources\minus.jpg"))
+                MedlemmerDGV.Rows.Add(itemChecked.value, itemChecked.text, "", Image.FromFile(Application.StartupPath + "/Resources/minus.jpg"))
             End If
         Next
 
         For Each itemChecked In Me.Listbox3.Items
             If InStr(CheckedItems, "-" & itemChecked.value & "-") > 0 AndAlso InStr(line, "-" & itemChecked.value & "-") = 0 Then
-                MedlemmerDGV.Rows.Add(itemChecked.value, itemChecked.text, "", Image.FromFile(Application.StartupPath + "\Resources\minus.jpg"))
+                MedlemmerDGV.Rows.Add(itemChecked.value, itemChecked.text, "", Image.FromFile(Application.StartupPath + "/Resources/minus.jpg"))
             End If
         Next
 

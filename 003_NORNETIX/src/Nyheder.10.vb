@@ -211,14 +211,14 @@ Partial Public Class Nyheder
             If Write_to_file_txt.Get_value_from_txt("Start_Folder_Genvej") = "Ja" Then
                 Write_to_file_txt.Write_value_to_txt("Start_Folder_Genvej", "Nej")
 
-                OpstartToolStripMenuItem.Image = Image.FromFile(Application.StartupPath & "\Resources\minus.jpg")
+                OpstartToolStripMenuItem.Image = Image.FromFile(Application.StartupPath & "/Resources/minus.jpg")
 
                 If System.IO.File.Exists(Genvej_fra) = True Then
                     System.IO.File.Delete(Genvej_fra)
                 End If
             Else
                 Write_to_file_txt.Write_value_to_txt("Start_Folder_Genvej", "Ja")
-                OpstartToolStripMenuItem.Image = Image.FromFile(Application.StartupPath & "\Resources\ok.jpg")
+                OpstartToolStripMenuItem.Image = Image.FromFile(Application.StartupPath & "/Resources/ok.jpg")
                 If System.IO.File.Exists(Genvej_til) = True Then
                     ' File.Copy does not overwrite. If a shortcut is already in Startup this
                     ' throws, and the Catch then turns the setting back to "Nej" and deletes it.
@@ -229,7 +229,7 @@ Partial Public Class Nyheder
             ' Any failure in the toggle, including missing rights on the shared Startup folder,
             ' leaves the setting off and the shortcut removed.
             Write_to_file_txt.Write_value_to_txt("Start_Folder_Genvej", "Nej")
-            OpstartToolStripMenuItem.Image = Image.FromFile(Application.StartupPath & "\Resources\minus.jpg")
+            OpstartToolStripMenuItem.Image = Image.FromFile(Application.StartupPath & "/Resources/minus.jpg")
             Dim Genvej_fra As String = Environment.GetEnvironmentVariable("ALLUSERSPROFILE") + Mid(Environment.GetFolderPath(Environment.SpecialFolder.StartMenu), Environment.GetFolderPath(Environment.SpecialFolder.StartMenu).LastIndexOf("\") + 1) + Mid(Environment.GetFolderPath(Environment.SpecialFolder.Programs), Environment.GetFolderPath(Environment.SpecialFolder.Programs).LastIndexOf("\") + 1) + Mid(Environment.GetFolderPath(Environment.SpecialFolder.Startup), Environment.GetFolderPath(Environment.SpecialFolder.Startup).LastIndexOf("\") + 1) + "\NorneTix.lnk"
             If System.IO.File.Exists(Genvej_fra) = True Then
                 System.IO.File.Delete(Genvej_fra)

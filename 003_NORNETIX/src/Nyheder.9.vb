@@ -430,7 +430,7 @@ Partial Public Class Nyheder
             End If
             ' Columns in order: file name, staged path, Lokal "Ja", the minus icon and an empty
             ' Doc_overforsel.
-            DGVFiler.Rows.Add(tempfilnavn, DrevC("n") + "\Nornetix\HOStemp\TempFiler\Upload\" & tempfilnavn, "Ja", Image.FromFile(Application.StartupPath & "\Resources\minus.jpg"), "")
+            DGVFiler.Rows.Add(tempfilnavn, DrevC("n") + "\Nornetix\HOStemp\TempFiler\Upload\" & tempfilnavn, "Ja", Image.FromFile(Application.StartupPath & "/Resources/minus.jpg"), "")
         Catch ex As Exception
             ' A duplicate is recognised only by the English text "already exist" in the exception
             ' message; any other message is shown as it is.

@@ -44,7 +44,7 @@ Partial Public Class Plan_Wish_Planner
                         ' redraws the same strip, so the last one stays visible.
                         If OpenAbcenseArray(ii, 0) = DataGridView1.Rows(e.RowIndex).HeaderCell.Tag AndAlso OpenAbcenseArray(ii, 1) <= DataGridView1.Columns(DataGridView1.Columns.Count - 1).HeaderCell.Tag AndAlso OpenAbcenseArray(ii, 3) >= DataGridView1.Columns(0).HeaderCell.Tag AndAlso OpenAbcenseArray(ii, 2) < OpenAbcenseArray(ii, 3) Then
                             Dim PenIcon As Image
-                            PenIcon = Image.FromFile(Application.StartupPath & "\Resources\A12.png")
+                            PenIcon = Image.FromFile(Application.StartupPath & "/Resources/A12.png")
                             e.Graphics.DrawImage(PenIcon.Clone(), e.CellBounds.X - 7, e.CellBounds.Y + 3, 12, 12)
                             Dim rect As New Rectangle(CInt(e.CellBounds.X), CInt(e.CellBounds.Y), CInt(e.CellBounds.Width), 13)
                             Dim bg As New SolidBrush(Color.Khaki)
@@ -118,7 +118,7 @@ Partial Public Class Plan_Wish_Planner
                 ' fixed y 12 in the column header.
                 If UpdatedDiff(e.ColumnIndex) = True Then
                     Dim refresh As Image
-                    refresh = Image.FromFile(Application.StartupPath & "\Resources\Refresh.png")
+                    refresh = Image.FromFile(Application.StartupPath & "/Resources/Refresh.png")
                     e.Graphics.DrawImage(refresh.Clone(), e.CellBounds.X + e.CellBounds.Width - 12, 12, 11, 11)
                 End If
             End If
@@ -1338,8 +1338,8 @@ Partial Public Class Plan_Wish_Planner
         ' of gul_T.png.
         If e.RowIndex > -1 AndAlso e.ColumnIndex > -1 AndAlso CellValue(e.RowIndex, e.ColumnIndex, 2) IsNot Nothing AndAlso CellValue(e.RowIndex, e.ColumnIndex, 2).Trim <> "" Then
             Dim Symbol As Image
-            Symbol = Image.FromFile(Application.StartupPath & "\Resources\gul_T.png")
-            If CellValue(e.RowIndex, e.ColumnIndex, 3) = "False" Then Symbol = Image.FromFile(Application.StartupPath & "\Resources\T.png")
+            Symbol = Image.FromFile(Application.StartupPath & "/Resources/gul_T.png")
+            If CellValue(e.RowIndex, e.ColumnIndex, 3) = "False" Then Symbol = Image.FromFile(Application.StartupPath & "/Resources/T.png")
             e.Graphics.DrawImage(Symbol.Clone(), e.CellBounds.X + e.CellBounds.Width - 10, e.CellBounds.Y + 6, 9, 9)
         End If
         ' Field 5 gives the number of squares and field 6 their "|"-separated colours. The squares

@@ -224,7 +224,7 @@ Partial Public Class Plan_Wish_Planner
     ''' FileNotFoundException from New, before InitializeComponent runs. Image.FromFile also keeps
     ''' the file open while the image lives.
     ''' </summary>
-    Private Lock_pic As Image = Image.FromFile(Application.StartupPath & "\Resources\lock.png")
+    Private Lock_pic As Image = Image.FromFile(Application.StartupPath & "/Resources/lock.png")
 
     Private NormTimerAdminDS As DataSet
     Private dsWishRullePlan As DataSet

@@ -57,7 +57,7 @@ Partial Public Class Plan_new_OversigtLon
                 If ColIndex = -1 AndAlso RowIndex > -1 AndAlso e.Button = MouseButtons.Right Then
                     contextMenuForColumn1.items.clear()
                     Dim txt As String = "Rediger data (" & Id1toID(DataGridView1.Rows(RowIndex).HeaderCell.Tag, "") & ")"
-                    Dim icon1 = Image.FromFile(Application.StartupPath & "\Resources\person.jpg")
+                    Dim icon1 = Image.FromFile(Application.StartupPath & "/Resources/person.jpg")
                     Dim NewFunction1 As New ToolStripMenuItem(txt, icon1, AddressOf RedigerPersonale)
                     NewFunction1.Tag = DataGridView1.Rows(RowIndex).HeaderCell.Tag
                     contextMenuForColumn1.Items.Add(NewFunction1)

@@ -368,7 +368,7 @@ Module Plan_new_Oversigt_Funk
 
 
                             If AntalMandFundet > AntalIrum Then
-                                nload(i).Image = Image.FromFile(Application.StartupPath & "\Resources\dot.jpg")
+                                nload(i).Image = Image.FromFile(Application.StartupPath & "/Resources/dot.jpg")
                             End If
                             If Not (AntalMandFundet = 0 AndAlso AntalIrum = 0) Then
                                 Dim roomNum As String

@@ -27,11 +27,11 @@ Partial Public Class Planread2_new
                 ' The info icon in column 0 appears if any of the three description fields has
                 ' text. Chr(255) padding is ignored.
                 If (e.ColumnIndex = 0 AndAlso e.RowIndex > -1 AndAlso DGV1ST(e.RowIndex).Ugeplan_Beskrivelse IsNot Nothing AndAlso DGV1ST(e.RowIndex).Ugeplan_Beskrivelse.ToString.Trim(Chr(255)) <> "") OrElse (e.ColumnIndex = 0 AndAlso e.RowIndex > -1 AndAlso DGV1ST(e.RowIndex).Beskrivelse IsNot Nothing AndAlso DGV1ST(e.RowIndex).Beskrivelse.Trim <> "") OrElse (e.ColumnIndex = 0 AndAlso e.RowIndex > -1 AndAlso DGV1ST(e.RowIndex).Beskrivelse_link IsNot Nothing AndAlso DGV1ST(e.RowIndex).Beskrivelse_link.Trim <> "") Then
-                    Dim rcImg As Image = Image.FromFile(Application.StartupPath + "\Resources\info-32x32.png")
+                    Dim rcImg As Image = Image.FromFile(Application.StartupPath + "/Resources/info-32x32.png")
                     e.Graphics.DrawImage(rcImg.Clone, e.CellBounds.X + e.CellBounds.Width - 14, e.CellBounds.Y + 4, 12, 12)
                 End If
                 If (e.ColumnIndex = 0 AndAlso e.RowIndex > -1 AndAlso DGV1ST(e.RowIndex).Tlf IsNot Nothing AndAlso DGV1ST(e.RowIndex).Tlf.Trim <> "") Then
-                    Dim rcImg As Image = Image.FromFile(Application.StartupPath + "\Resources\Telephone-icon.png")
+                    Dim rcImg As Image = Image.FromFile(Application.StartupPath + "/Resources/Telephone-icon.png")
                     ' The phone icon sits 24 px from the right edge so it does not overlap the
                     ' info icon at 14 px.
                     e.Graphics.DrawImage(rcImg.Clone, e.CellBounds.X + e.CellBounds.Width - 24, e.CellBounds.Y + 5, 10, 10)
@@ -133,7 +133,7 @@ Partial Public Class Planread2_new
                 Dim settekstpos As Integer = 13
                 Dim Getsymbols As String = SogtextSymbolExchange
                 If Not String.IsNullOrEmpty(Getsymbols) Then
-                    Dim defaultImg As Image = Image.FromFile(Application.StartupPath + "\Resources\ur.png")
+                    Dim defaultImg As Image = Image.FromFile(Application.StartupPath + "/Resources/ur.png")
                     Dim Find As String = e.FormattedValue
                     Dim linieSymbols() As String = Getsymbols.Substring(0, Getsymbols.Length - 1).Split(Chr(255))
                     If linieSymbols.Count > 0 Then
@@ -196,7 +196,7 @@ Partial Public Class Planread2_new
                                 Try
                                     If InStr(tekstType, "Symbol|") > 0 Then
                                         Dim tt2 = tekstType.Split("|")
-                                        Dim defaultImg2 As Image = Image.FromFile(Application.StartupPath + "\Resources\" + tt2(1))
+                                        Dim defaultImg2 As Image = Image.FromFile(Application.StartupPath + "/Resources/" + tt2(1))
                                         Dim okgkel = 1
                                         Dim s2 = Chr(255) + SymbolInsertet
                                         ' This counts the symbols already drawn at the same X and
@@ -230,7 +230,7 @@ Partial Public Class Planread2_new
 
                                 If InStr(tekstType, "CheckIn|") > 0 Then
                                     Dim tt2 = tekstType.Split("|")
-                                    Dim defaultImg3 As Image = Image.FromFile(Application.StartupPath + "\Resources\" + tt2(1))
+                                    Dim defaultImg3 As Image = Image.FromFile(Application.StartupPath + "/Resources/" + tt2(1))
                                     e.Graphics.DrawImage(defaultImg3.Clone, e.CellBounds.X - 7, e.CellBounds.Y + tt + 1, 12, 12)
                                 End If
                             End If

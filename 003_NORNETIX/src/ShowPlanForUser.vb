@@ -341,7 +341,7 @@ ParameterMttKoder_Helligdage.MTTKoder, OverenskomstModule.Overenskomst, Overensk
                     r.Width = sender.Columns(e.ColumnIndex).Width - 2
                     r.X = e.CellBounds.X
                     Dim brush As New SolidBrush(Color.Red)
-                    Dim Warningimage As System.Drawing.Image = System.Drawing.Image.FromFile(Application.StartupPath() & "\Resources\" & "A20.png")
+                    Dim Warningimage As System.Drawing.Image = System.Drawing.Image.FromFile(Application.StartupPath() & "/Resources/" & "A20.png")
                     e.Graphics.DrawImage(Warningimage.Clone, e.CellBounds.X, e.CellBounds.Y + 8, 20, 20)
                     Dim ReguleringsTyper() As String = AlleArbejdsKonflikterDagen(e.ColumnIndex).Trim(Chr(255)).Split(Chr(255))
                     For rego = 0 To ReguleringsTyper.Count - 1

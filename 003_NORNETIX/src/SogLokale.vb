@@ -157,7 +157,7 @@ Public Class SogLokale
                 SogDGV(i, 0) = cellfindnav
             Else
                 Dim cellfload As New DataGridViewImageCell
-                cellfload.Value = Image.FromFile(Application.StartupPath & "\Resources\Blank.jpg")
+                cellfload.Value = Image.FromFile(Application.StartupPath & "/Resources/Blank.jpg")
                 SogDGV(i, 0) = cellfload
 
             End If

@@ -102,9 +102,9 @@ Partial Public Class Udrul_Admin
 
                     ' Wish plans have no text per function, and their Tekst column is hidden.
                     If PlanType = "WishPlan" Then
-                        FunktionDGV.Rows.Add(Values1(0), Nr2Funk(Values1(0), Plan_Wish_Planner.FunktionValue), Kode, "", Image.FromFile(Application.StartupPath & "\Resources\minus.jpg"))
+                        FunktionDGV.Rows.Add(Values1(0), Nr2Funk(Values1(0), Plan_Wish_Planner.FunktionValue), Kode, "", Image.FromFile(Application.StartupPath & "/Resources/minus.jpg"))
                     Else
-                        FunktionDGV.Rows.Add(Values1(0), ConvertNumberToVagtkode(Values1(0), dsVagtkoder, dsUgeplanadmin, False), Kode, Tekst, Image.FromFile(Application.StartupPath & "\Resources\minus.jpg"))
+                        FunktionDGV.Rows.Add(Values1(0), ConvertNumberToVagtkode(Values1(0), dsVagtkoder, dsUgeplanadmin, False), Kode, Tekst, Image.FromFile(Application.StartupPath & "/Resources/minus.jpg"))
                     End If
 
                 End If

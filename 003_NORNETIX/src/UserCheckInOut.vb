@@ -415,7 +415,7 @@ Public Class UserCheckInOut
                 Dim s As String() = Logs(i).Split("|")
                 If s.Length > 1 Then
 
-                    DataGridViewLogCheckInOut.Rows.Add(s(0), s(1), s(2), Image.FromFile(System.Windows.Forms.Application.StartupPath & "\Resources\minus.jpg"), s(3), s(4))
+                    DataGridViewLogCheckInOut.Rows.Add(s(0), s(1), s(2), Image.FromFile(System.Windows.Forms.Application.StartupPath & "/Resources/minus.jpg"), s(3), s(4))
                     If s(1) = "CheckIn" Then
                         Me.DataGridViewLogCheckInOut.Rows(Me.DataGridViewLogCheckInOut.Rows.Count - 1).Cells("Handling").Style.BackColor = Color.LightGreen
                         Me.DataGridViewLogCheckInOut.Rows(Me.DataGridViewLogCheckInOut.Rows.Count - 1).Cells("Handling").Style.SelectionBackColor = Color.LightGreen
@@ -427,7 +427,7 @@ Public Class UserCheckInOut
                     If s(4) = "True" Then
                         Me.DataGridViewLogCheckInOut.Rows(Me.DataGridViewLogCheckInOut.Rows.Count - 1).Cells("Handling").Style.BackColor = Color.Blue
                         Me.DataGridViewLogCheckInOut.Rows(Me.DataGridViewLogCheckInOut.Rows.Count - 1).Cells("Handling").Style.SelectionBackColor = Color.Blue
-                        Me.DataGridViewLogCheckInOut.Rows(Me.DataGridViewLogCheckInOut.Rows.Count - 1).Cells(3).Value = Image.FromFile(System.Windows.Forms.Application.StartupPath & "\Resources\Red_Ball.png")
+                        Me.DataGridViewLogCheckInOut.Rows(Me.DataGridViewLogCheckInOut.Rows.Count - 1).Cells(3).Value = Image.FromFile(System.Windows.Forms.Application.StartupPath & "/Resources/Red_Ball.png")
                         If ShowAllLogs.Checked = False Then
                             Me.DataGridViewLogCheckInOut.Rows(Me.DataGridViewLogCheckInOut.Rows.Count - 1).Visible = False
                         End If
@@ -524,14 +524,14 @@ Public Class UserCheckInOut
 
                 If UserCodeSets = 1 And USerCode(1) = "" And USerCode(2) = "" And USerCode(3) = "" And USerCode(4) = "" Then
 
-                    MTTKoderRetteDGV.Rows.Add(Logon_user.Id1, "", "", "", "", "", "", Image.FromFile(System.Windows.Forms.Application.StartupPath & "\Resources\minus.jpg"))
+                    MTTKoderRetteDGV.Rows.Add(Logon_user.Id1, "", "", "", "", "", "", Image.FromFile(System.Windows.Forms.Application.StartupPath & "/Resources/minus.jpg"))
                     Exit Sub
 
                 End If
 
                 If USerCode(2 + (i * 3)) <> "" OrElse USerCode(3 + (i * 3)) <> "" OrElse USerCode(4 + (i * 3)) <> "" Then
 
-                    MTTKoderRetteDGV.Rows.Add(Logon_user.Id1, "", "", "", "", "", "", Image.FromFile(System.Windows.Forms.Application.StartupPath & "\Resources\minus.jpg"))
+                    MTTKoderRetteDGV.Rows.Add(Logon_user.Id1, "", "", "", "", "", "", Image.FromFile(System.Windows.Forms.Application.StartupPath & "/Resources/minus.jpg"))
 
                     Tjek_Til_Fra_READONLY(Me, -1, MTTKoderRetteDGV.Rows.Count - 1, USerCode(4 + (i * 3)))
 

@@ -192,7 +192,7 @@ Public Class ValgMuligPersonale_new
                 ImageRect.Width = sender.Columns(e.ColumnIndex).Width - 2
                 ImageRect.X = e.CellBounds.X + ImageRect.Width
                 Dim brush As New SolidBrush(Color.Red)
-                Dim bmp As Image = Drawing.Image.FromFile(Application.StartupPath & "\Resources\flueben.jpg")
+                Dim bmp As Image = Drawing.Image.FromFile(Application.StartupPath & "/Resources/flueben.jpg")
                 e.Graphics.DrawImage(bmp.Clone, e.CellBounds.X + ImageRect.Width - 10, e.CellBounds.Y + 2, 12, 12)
                 brush.Dispose()
             End If

@@ -30,7 +30,7 @@ Public Module Vedhaft_filer
         Nyheder.DGVFiler.Rows.Clear()
         Dim ds As DataSet = connect_db.SQL_con("SELECT Id1, Navn FROM Vedhaft WHERE Id11 = @Id11 AND Lnogle = @Lnogle AND Nyhed = 'Nyhed' ORDER BY Id1", "Vedhaft", "Udfyld_vedhaftet_fil_DGVfiler", {New SqlParameter("@Id11", Id11), New SqlParameter("@Lnogle", Lokalnogle)})
         For Each v As DataRow In ds.Tables("Vedhaft").Rows
-            Nyheder.DGVFiler.Rows.Add(v("Navn").ToString, v("Id1").ToString, "Nej", Image.FromFile(Application.StartupPath & "\Resources\minus.jpg"), "")
+            Nyheder.DGVFiler.Rows.Add(v("Navn").ToString, v("Id1").ToString, "Nej", Image.FromFile(Application.StartupPath & "/Resources/minus.jpg"), "")
         Next
     End Sub
 

@@ -437,7 +437,7 @@ DoubleClickEnding:
 
         If GemRegel.Tag = "NyRegel" Then
             ' The delete image is loaded from the Resources folder next to the program.
-            AutofordelRegelDGV.Rows.Add("", "", "", "", "", System.Drawing.Image.FromFile(Application.StartupPath & "\Resources\minus.jpg"))
+            AutofordelRegelDGV.Rows.Add("", "", "", "", "", System.Drawing.Image.FromFile(Application.StartupPath & "/Resources/minus.jpg"))
             ' CurrentCell is moved to the new row so the writes below go to it.
             AutofordelRegelDGV.CurrentCell = AutofordelRegelDGV.Rows(AutofordelRegelDGV.Rows.Count - 1).Cells(0)
         End If

@@ -26,7 +26,7 @@ Public Class planDetaljeSorter
                 Dim segment2() As String
                 segment2 = segments(I).Split(Chr(254))
                 ' Every stored segment must have at least three fields, or the index 2 read fails.
-                DataGridView1.Rows.Add(segment2(0), segment2(1), segment2(2), Image.FromFile(Application.StartupPath & "\Resources\minus.jpg"))
+                DataGridView1.Rows.Add(segment2(0), segment2(1), segment2(2), Image.FromFile(Application.StartupPath & "/Resources/minus.jpg"))
             End If
         Next I
         ' AND binds tighter than OR, so the plan and Lnogle conditions are repeated on both sides.
@@ -72,7 +72,7 @@ Public Class planDetaljeSorter
 
     Private Sub GemNy_Click(sender As Object, e As EventArgs) Handles GemNy.Click
         ' A new segment starts with no functions and no time window, and it is saved at once.
-        DataGridView1.Rows.Add(TextBox1.Text, "", "", Image.FromFile(Application.StartupPath & "\Resources\minus.jpg"))
+        DataGridView1.Rows.Add(TextBox1.Text, "", "", Image.FromFile(Application.StartupPath & "/Resources/minus.jpg"))
         GemAlt()
         TextBox1.Text = ""
         GroupBox1.Visible = False
@@ -162,7 +162,7 @@ Public Class planDetaljeSorter
     End Sub
 
     Private Sub add_Function(sender As Object, e As EventArgs)
-        DataGridView2.Rows.Add(sender.tag, sender.text, Image.FromFile(Application.StartupPath & "\Resources\minus.jpg"))
+        DataGridView2.Rows.Add(sender.tag, sender.text, Image.FromFile(Application.StartupPath & "/Resources/minus.jpg"))
     End Sub
 
     ''' <summary>
@@ -196,7 +196,7 @@ Public Class planDetaljeSorter
                     ' dropped and disappear from the segment at the next Gem.
                     For I1 = 0 To contextMenuForColumn1.MenuItems.count - 1
                         If contextMenuForColumn1.MenuItems(I1).tag = segments(I) Then
-                            DataGridView2.Rows.Add(segments(I), contextMenuForColumn1.MenuItems(I1).text, Image.FromFile(Application.StartupPath & "\Resources\minus.jpg"))
+                            DataGridView2.Rows.Add(segments(I), contextMenuForColumn1.MenuItems(I1).text, Image.FromFile(Application.StartupPath & "/Resources/minus.jpg"))
 
                         End If
                     Next

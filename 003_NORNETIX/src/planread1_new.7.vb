@@ -32,7 +32,7 @@ Partial Public Class Planread1_new
                 If (e.ColumnIndex = 0 AndAlso e.RowIndex > -1 AndAlso DGV1ST(e.RowIndex).Ugeplan_Beskrivelse IsNot Nothing AndAlso DGV1ST(e.RowIndex).Ugeplan_Beskrivelse.ToString.Trim(ChrW(255)) <> "") OrElse (e.ColumnIndex = 0 AndAlso e.RowIndex > -1 AndAlso DGV1ST(e.RowIndex).Beskrivelse IsNot Nothing AndAlso DGV1ST(e.RowIndex).Beskrivelse.Trim <> "") OrElse (e.ColumnIndex = 0 AndAlso e.RowIndex > -1 AndAlso DGV1ST(e.RowIndex).Beskrivelse_link IsNot Nothing AndAlso DGV1ST(e.RowIndex).Beskrivelse_link.Trim <> "") Then
                     Dim Image1 As Image
                     Dim MyClonedImage As Image
-                    Image1 = Image.FromFile(Application.StartupPath & "\Resources\info-32x32.png")
+                    Image1 = Image.FromFile(Application.StartupPath & "/Resources/info-32x32.png")
                     MyClonedImage = Image1.Clone
                     e.Graphics.DrawImage(MyClonedImage, e.CellBounds.X + e.CellBounds.Width - 14, e.CellBounds.Y + 4, 12, 12)
                 End If
@@ -42,7 +42,7 @@ Partial Public Class Planread1_new
                 If e.ColumnIndex = 0 AndAlso e.RowIndex > -1 AndAlso DGV1ST(e.RowIndex).Tlf IsNot Nothing AndAlso DGV1ST(e.RowIndex).Tlf.Trim <> "" Then
                     Dim Image1 As Image
                     Dim MyClonedImage As Image
-                    Image1 = Image.FromFile(Application.StartupPath & "\Resources\Telephone-icon.png")
+                    Image1 = Image.FromFile(Application.StartupPath & "/Resources/Telephone-icon.png")
                     MyClonedImage = Image1.Clone
                     e.Graphics.DrawImage(MyClonedImage, e.CellBounds.X + e.CellBounds.Width - 24, e.CellBounds.Y + 5, 10, 10)
                 End If
@@ -176,7 +176,7 @@ Partial Public Class Planread1_new
                 Dim Elementtype As String = ""
                 Dim linjeHoejde As Integer = 13
                 If Not String.IsNullOrEmpty(SogtextSymbolExchange) Then
-                    Dim Image1 As Image = Image.FromFile(Application.StartupPath & "\Resources\ur.png")
+                    Dim Image1 As Image = Image.FromFile(Application.StartupPath & "/Resources/ur.png")
                     Dim visUtf8 As String = e.FormattedValue
                     Dim viselement2 As String() = SogtextSymbolExchange.Substring(0, SogtextSymbolExchange.Length - 1).Split(Chr(255))
                     If viselement2.Count > 0 Then
@@ -245,7 +245,7 @@ Partial Public Class Planread1_new
                                     Try
                                         If InStr(Symbol_Information, "Symbol|") > 0 Then
                                             Dim s = Symbol_Information.Split("|")
-                                            Dim SymbolImage As Image = Image.FromFile(Application.StartupPath & "\Resources\" & s(1))
+                                            Dim SymbolImage As Image = Image.FromFile(Application.StartupPath & "/Resources/" & s(1))
                                             Dim newX As Integer = 1
                                             Dim t As String = Chr(255) & SymbolInsertet
                                             Do While InStr(t, Chr(255) & e.CellBounds.X & Chr(254) & e.CellBounds.Y + yk & Chr(254)) > 0
@@ -288,7 +288,7 @@ Partial Public Class Planread1_new
                                     ' The check-in icon uses the same spot as the clock icon.
                                     If InStr(Symbol_Information, "CheckIn|") > 0 Then
                                         Dim s = Symbol_Information.Split("|")
-                                        Dim CheckInImage As Image = Image.FromFile(Application.StartupPath & "\Resources\" & s(1))
+                                        Dim CheckInImage As Image = Image.FromFile(Application.StartupPath & "/Resources/" & s(1))
                                         e.Graphics.DrawImage(CheckInImage.Clone(), e.CellBounds.X - 7, e.CellBounds.Y + yk + 1, 12, 12)
                                     End If
 
