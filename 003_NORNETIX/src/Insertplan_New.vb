@@ -24,7 +24,7 @@ Public Class Insertplan_New
     ''' Image.FromFile runs when the form is constructed and throws if the file is missing. The file
     ''' stays locked while the image exists.
     ''' </summary>
-    Private FileName As String = Application.StartupPath & "\Resources\dot.jpg"
+    Private FileName As String = Application.StartupPath & "/Resources/dot.jpg"
     Private img As Image = Image.FromFile(FileName)
     Private bmp As Bitmap
     Private rakke As Integer = -1

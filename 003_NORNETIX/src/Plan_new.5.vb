@@ -233,7 +233,7 @@ Partial Public Class Plan_new
                 ' Image.FromFile throws when the file is missing under
                 ' Application.StartupPath\Resources, which ends the handler before any menu is
                 ' shown. Every icon in this method depends on that folder.
-                ShowLogForFunktionItem.Image = Image.FromFile(Application.StartupPath & "\Resources\log.jpg")
+                ShowLogForFunktionItem.Image = Image.FromFile(Application.StartupPath & "/Resources/log.jpg")
                 AddHandler ShowLogForFunktionItem.Click, AddressOf ShowLogForPerson
                 ' "-1" in the person slot marks the function log. The person log item below uses
                 ' the same handler with Id1_Over in that slot. Fields: person, date tag, column,
@@ -281,7 +281,7 @@ Partial Public Class Plan_new
                 contextMenuForColumn2.Items.Add("-")
                 Dim Flyt_tilstring As String = "Flyt '" & DatoHelper.Id1toID(Id1_Over, "") & "' til ->"
                 Dim Flyt_til_menu = New System.Windows.Forms.ToolStripMenuItem(Flyt_tilstring)
-                Flyt_til_menu.Image = Image.FromFile(Application.StartupPath & "\Resources\pilned.png")
+                Flyt_til_menu.Image = Image.FromFile(Application.StartupPath & "/Resources/pilned.png")
                 Flyt_til_menu.Tag = DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag
                 ' The move targets are the first category "3" row and the first category "2" row,
                 ' skipping the category the clicked row already has. The Tag carries row indexes,
@@ -328,7 +328,7 @@ Partial Public Class Plan_new
                 contextMenuForColumn2.Items.Add("-")
                 Dim ShowLogForPersonString As String = "Se log for '" & DatoHelper.Id1toID(Id1_Over, "") & "'"
                 Dim ShowLogForPersonItem = New System.Windows.Forms.ToolStripMenuItem(ShowLogForPersonString)
-                ShowLogForPersonItem.Image = Image.FromFile(Application.StartupPath & "\Resources\log.jpg")
+                ShowLogForPersonItem.Image = Image.FromFile(Application.StartupPath & "/Resources/log.jpg")
                 AddHandler ShowLogForPersonItem.Click, AddressOf ShowLogForPerson
                 ShowLogForPersonItem.Tag = Id1_Over & "|" & DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag & "|" & hti.ColumnIndex & "|" & hti.RowIndex
                 contextMenuForColumn2.Items.Add(ShowLogForPersonItem)
@@ -340,7 +340,7 @@ Partial Public Class Plan_new
                 ' edit-data and competence items.
                 If InStr(Plan_funk.Logon_user.Super, "-" & plannr & "(") = 0 Then
                     Dim redperstext As String = "Rediger data (" & DatoHelper.Id1toID(Id1_Over, "") & ")"
-                    rediger_person_redigerMenuItem = New System.Windows.Forms.ToolStripMenuItem(redperstext, Image.FromFile(Application.StartupPath & "\Resources\person.jpg"), AddressOf RedigerPersonale)
+                    rediger_person_redigerMenuItem = New System.Windows.Forms.ToolStripMenuItem(redperstext, Image.FromFile(Application.StartupPath & "/Resources/person.jpg"), AddressOf RedigerPersonale)
                     rediger_person_redigerMenuItem.Tag = Id1_Over
                     contextMenuForColumn2.Items.Add(rediger_person_redigerMenuItem)
                 End If
@@ -360,7 +360,7 @@ Partial Public Class Plan_new
 
                 If InStr(Plan_funk.Logon_user.Super, "-" & plannr & "(") = 0 Then
                     Dim redperstext As String = "Rediger Kompetencer (" & DatoHelper.Id1toID(Id1_Over, "") & ")"
-                    rediger_kompetence_Item = New System.Windows.Forms.ToolStripMenuItem(redperstext, Image.FromFile(Application.StartupPath & "\Resources\AutoKomp.JPG"), AddressOf RedigerKompetence)
+                    rediger_kompetence_Item = New System.Windows.Forms.ToolStripMenuItem(redperstext, Image.FromFile(Application.StartupPath & "/Resources/AutoKomp.JPG"), AddressOf RedigerKompetence)
 
                     Dim HasAutokomp As Boolean = False
                     Dim HasSpecial As Boolean = False
@@ -372,23 +372,23 @@ Partial Public Class Plan_new
                         HasSpecial = KompetenceModule.HasUserKomp(navn(SendFastIkon, 11, 0), plannr, DGV1ST(hti.RowIndex).Nr, DatoHelper.datotodate(Datestart.Value), DatoHelper.datotodate(Datestart.Value.AddDays(6)))
 
                         rediger_kompetence_Item.Image = Nothing
-                        If HasSpecial Then rediger_kompetence_Item.Image = Image.FromFile(Application.StartupPath & "\Resources\kompe.JPG")
+                        If HasSpecial Then rediger_kompetence_Item.Image = Image.FromFile(Application.StartupPath & "/Resources/kompe.JPG")
                         ' Set after the special icon, so a person with both shows the AutoKomp
                         ' icon.
-                        If HasAutokomp Then rediger_kompetence_Item.Image = Image.FromFile(Application.StartupPath & "\Resources\AutoKomp.JPG")
+                        If HasAutokomp Then rediger_kompetence_Item.Image = Image.FromFile(Application.StartupPath & "/Resources/AutoKomp.JPG")
                     End If
 
                     rediger_kompetence_Item.Tag = Id1_Over
                     ' Only the missing kinds are offered. Tag is "K" or "A", then person, date tag
                     ' and function Nr.
                     If HasSpecial = False Then
-                        Dim tempFordelKompMenu As New System.Windows.Forms.ToolStripMenuItem("Tilføj kompetence", Image.FromFile(Application.StartupPath & "\Resources\kompe.JPG"), AddressOf KompetenceModule.KompDGVsave)
+                        Dim tempFordelKompMenu As New System.Windows.Forms.ToolStripMenuItem("Tilføj kompetence", Image.FromFile(Application.StartupPath & "/Resources/kompe.JPG"), AddressOf KompetenceModule.KompDGVsave)
                         tempFordelKompMenu.Tag = "K" & "|" & Id1_Over & "|" & Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag & "|" & DGV1ST(hti.RowIndex).Nr
                         rediger_kompetence_Item.DropDownItems.Add(tempFordelKompMenu)
                     End If
 
                     If HasAutokomp = False Then
-                        Dim tempFordelKompMenu As New System.Windows.Forms.ToolStripMenuItem("Tilføj kompetence og autofordeling", Image.FromFile(Application.StartupPath & "\Resources\AutoKomp.JPG"), AddressOf KompetenceModule.KompDGVsave)
+                        Dim tempFordelKompMenu As New System.Windows.Forms.ToolStripMenuItem("Tilføj kompetence og autofordeling", Image.FromFile(Application.StartupPath & "/Resources/AutoKomp.JPG"), AddressOf KompetenceModule.KompDGVsave)
                         tempFordelKompMenu.Tag = "A" & "|" & Id1_Over & "|" & Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag & "|" & DGV1ST(hti.RowIndex).Nr
                         rediger_kompetence_Item.DropDownItems.Add(tempFordelKompMenu)
                     End If
@@ -407,15 +407,15 @@ Partial Public Class Plan_new
                             For i As Integer = 0 To tempArr2.Length - 1
                                 If tempArr2(i) <> Klik_Komp(0) AndAlso tempArr2(i) <> "" Then
                                     Dim Skompname As String = "Specialkompetence: " & DatoHelper.Nr2RumSpckomp(plannr, tempArr2(i))
-                                    Dim tempKompmenutrem As New System.Windows.Forms.ToolStripMenuItem(Skompname, Image.FromFile(Application.StartupPath & "\Resources\AutoKomp.JPG"), AddressOf RedigerKompetence)
+                                    Dim tempKompmenutrem As New System.Windows.Forms.ToolStripMenuItem(Skompname, Image.FromFile(Application.StartupPath & "/Resources/AutoKomp.JPG"), AddressOf RedigerKompetence)
                                     If SendFastIkon > -1 Then
                                         HasAutokomp = KompetenceModule.HasUserKomp(navn(SendFastIkon, 10, 0), plannr, tempArr2(i), DatoHelper.datotodate(Datestart.Value), DatoHelper.datotodate(Datestart.Value.AddDays(6)))
 
                                         HasSpecial = KompetenceModule.HasUserKomp(navn(SendFastIkon, 11, 0), plannr, tempArr2(i), DatoHelper.datotodate(Datestart.Value), DatoHelper.datotodate(Datestart.Value.AddDays(6)))
 
                                         tempKompmenutrem.Image = Nothing
-                                        If HasSpecial Then tempKompmenutrem.Image = Image.FromFile(Application.StartupPath & "\Resources\kompe.JPG")
-                                        If HasAutokomp Then tempKompmenutrem.Image = Image.FromFile(Application.StartupPath & "\Resources\AutoKomp.JPG")
+                                        If HasSpecial Then tempKompmenutrem.Image = Image.FromFile(Application.StartupPath & "/Resources/kompe.JPG")
+                                        If HasAutokomp Then tempKompmenutrem.Image = Image.FromFile(Application.StartupPath & "/Resources/AutoKomp.JPG")
                                     End If
                                     contextMenuForColumn2.Items.Add(tempKompmenutrem)
                                 End If
@@ -427,7 +427,7 @@ Partial Public Class Plan_new
 
 
                 Dim createcommentString As String = "Opret kommentar..."
-                Dim createcomment = New System.Windows.Forms.ToolStripMenuItem(createcommentString, Image.FromFile(Application.StartupPath & "\Resources\skriv.jpg"), AddressOf Me.CreateComment)
+                Dim createcomment = New System.Windows.Forms.ToolStripMenuItem(createcommentString, Image.FromFile(Application.StartupPath & "/Resources/skriv.jpg"), AddressOf Me.CreateComment)
                 createcomment.Tag = Id1_Over & "|" & DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag
 
                 Dim foundRows As List(Of String())
@@ -451,7 +451,7 @@ Partial Public Class Plan_new
                 contextMenuForColumn2.Items.Add(createcomment)
 
                 Dim sendbeskedtekst As String = "Send besked til " & DatoHelper.Id1toID(Id1_Over, "") & ""
-                Dim sendbeskedtil_bruger_direkte_Item As New System.Windows.Forms.ToolStripMenuItem(sendbeskedtekst, Image.FromFile(Application.StartupPath & "\Resources\skriv.jpg"), AddressOf SendMail)
+                Dim sendbeskedtil_bruger_direkte_Item As New System.Windows.Forms.ToolStripMenuItem(sendbeskedtekst, Image.FromFile(Application.StartupPath & "/Resources/skriv.jpg"), AddressOf SendMail)
                 ' Chr(255) separates the recipients from the subject line passed to SendMail.
                 sendbeskedtil_bruger_direkte_Item.Tag = Id1_Over & Chr(255) & "Ang. d. " & DatoHelper.datetodato(Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag, "")
                 contextMenuForColumn2.Items.Add(sendbeskedtil_bruger_direkte_Item)
@@ -469,7 +469,7 @@ Partial Public Class Plan_new
                 ds = connect_db.SQL_conV2(SQLtext, "Viewlog", "NyPerson Load_allepersoner", sparameter, False, False, "", "")
                 If ds.Tables("Viewlog").Rows.Count > 0 Then
                     Dim sendbeskedtekstILasistenString As String = "Send besked til sekretær for: " & DatoHelper.Id1toID(Id1_Over, "") & ""
-                    Dim sendbeskedtil_assistent_Item As New System.Windows.Forms.ToolStripMenuItem(sendbeskedtekstILasistenString, Image.FromFile(Application.StartupPath & "\Resources\skriv.jpg"))
+                    Dim sendbeskedtil_assistent_Item As New System.Windows.Forms.ToolStripMenuItem(sendbeskedtekstILasistenString, Image.FromFile(Application.StartupPath & "/Resources/skriv.jpg"))
                     For i As Integer = 0 To ds.Tables("Viewlog").Rows.Count - 1
                         ' The recipient list starts and ends with "-": users 4 and 9 give "-4-9-".
                         SecratierString = SecratierString & ds.Tables("Viewlog").Rows(i).Item("UserID").ToString & "-"
@@ -527,7 +527,7 @@ Partial Public Class Plan_new
 
                     Dim showOtherPlanForPersonString As String = "Se plan for '" & DatoHelper.Id1toID(Id1_Over, "") & "'"
                     Dim showOtherPlanForPersonItem = New System.Windows.Forms.ToolStripMenuItem(showOtherPlanForPersonString)
-                    showOtherPlanForPersonItem.Image = Image.FromFile(Application.StartupPath & "\Resources\log.jpg")
+                    showOtherPlanForPersonItem.Image = Image.FromFile(Application.StartupPath & "/Resources/log.jpg")
                     AddHandler showOtherPlanForPersonItem.Click, AddressOf ShowPlanForPerson
                     showOtherPlanForPersonItem.Tag = plannr & "|" & Id1_Over & "|" & DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag
                     contextMenuForColumn2.Items.Add(showOtherPlanForPersonItem)
@@ -548,7 +548,7 @@ Partial Public Class Plan_new
                             Dim dato As Date = JsonDateString
                             If Datestart.Value.AddDays(Columnddate) = dato Then
                                 Dim Accepterkonflikt As New System.Windows.Forms.ToolStripMenuItem(referarray(i))
-                                Accepterkonflikt.Image = Image.FromFile(Application.StartupPath & "\Resources\A20.png")
+                                Accepterkonflikt.Image = Image.FromFile(Application.StartupPath & "/Resources/A20.png")
 
                                 Dim AccepterkonflikttoolTip As New System.Windows.Forms.ToolStripMenuItem("Accepter konflikt")
                                 AddHandler AccepterkonflikttoolTip.Click, AddressOf AcceptereKonflikt

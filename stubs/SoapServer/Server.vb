@@ -55,14 +55,6 @@ Module Server
         listener.Prefixes.Add("http://127.0.0.1:" & Setting("port") & "/")
         listener.Start()
         Console.WriteLine("SOAP stand-in listening on http://127.0.0.1:" & Setting("port") & "/, writing to " & Setting("out"))
-        ' Under Mono the listener's first request from a WCF client can go unanswered until it times out; a first
-        ' request of its own takes that turn.
-        ThreadPool.QueueUserWorkItem(Sub()
-                                         Try
-                                             Call New WebClient().DownloadString("http://127.0.0.1:" & Setting("port") & "/")
-                                         Catch ex As WebException
-                                         End Try
-                                     End Sub)
         Do
             Dim ctx = listener.GetContext()
             ThreadPool.QueueUserWorkItem(Sub() Answer(ctx))
@@ -119,6 +111,8 @@ Module Server
                 w.WriteEndElement()
             End If
         End Using
+        ' Under Mono a request on a connection the listener kept open is sometimes never answered: each answer closes it.
+        ctx.Response.KeepAlive = False
         ctx.Response.StatusCode = If(fault Is Nothing, 200, 500)
         ctx.Response.ContentType = "text/xml; charset=utf-8"
         ctx.Response.OutputStream.Write(ms.ToArray(), 0, CInt(ms.Length))
