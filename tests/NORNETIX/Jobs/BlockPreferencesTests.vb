@@ -1,0 +1,71 @@
+Imports System.Windows.Forms
+Imports NORNETIX
+
+''' <summary>
+''' BlockPreferencesAdmin, which opsatning opens for a plan, on the sample department in a database of its
+''' own: a new block configuration with a weekday and an employee is saved and shows again when the window
+''' opens anew. It runs in an AppDomain of its own with the program's config.
+''' </summary>
+Public Class BlockPreferencesTests
+
+    <Fact>
+    Public Sub A_new_block_configuration_is_saved_with_its_weekday_and_employee_and_shows_again()
+        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        Dim bin = Path.GetDirectoryName(GetType(BlockPreferencesTests).Assembly.Location)
+        Dim d = AppDomain.CreateDomain("block", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
+        Try
+            Dim jobs = d.CreateInstanceAndUnwrap(GetType(BlockPreferencesJobs).Assembly.FullName, GetType(BlockPreferencesJobs).FullName)
+            Assert.Equal({"Anne Andersen,Bo Berg,Carla Dam", "Konfiguration gemt", "Weekend|1|2|5|1", "Weekend|Bo Berg|5"},
+                         CType(CallByName(jobs, "NewConfiguration", CallType.Method), String()))
+        Finally
+            AppDomain.Unload(d)
+        End Try
+    End Sub
+End Class
+
+''' <summary>The job, run inside its own AppDomain; message boxes are closed and kept as they show.</summary>
+Public Class BlockPreferencesJobs
+    Inherits MarshalByRefObject
+
+    Private ReadOnly Shown As New List(Of String)
+    Private WithEvents Closer As New Timer With {.Interval = 100}
+
+    Private Sub Closer_Tick() Handles Closer.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+            If f.GetType.Name = "MessageBoxForm" Then
+                Shown.Add(CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+                f.Close()
+            End If
+        Next
+    End Sub
+
+    Public Function NewConfiguration() As String()
+        Closer.Start()
+        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
+        ParameterGrouddata.Databasenavn = "BlockTests" & Guid.NewGuid.ToString("N")
+        ParameterGrouddata.Username = "nornetix"
+        ParameterGrouddata.Password = "nornetix"
+        connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")), "BlockTests", Nothing, False)
+        ParameterGrouddata.Lokalnogle = "DEMO01"
+        Dim f As New BlockPreferencesAdmin With {.Plannr = 1}
+        f.Show()
+        f.Button_NyKonfiguration.PerformClick()
+        Dim r As New List(Of String) From {String.Join(",", f.ListBox_TilgaengeligeMedarbejdere.Items.Cast(Of Object))}
+        f.TextBox_Navn.Text = "Weekend"
+        f.CheckedListBox_Ugedage.SetItemChecked(5, True)
+        f.ListBox_TilgaengeligeMedarbejdere.SelectedItem = "Bo Berg"
+        f.Button_TilfoejMedarbejder.PerformClick()
+        f.Button_Gem.PerformClick()
+        r.Add(String.Join(",", Shown))
+        Dim c = CType(connect_db.SQL_con("SELECT Navn, Plannr, Interval, Ugedage, (SELECT COUNT(*) FROM Plan_Autoroaster_BlockConfigurationEmployees e WHERE e.ConfigID = b.ConfigID) FROM Plan_Autoroaster_BlockConfigurations b", "T", "BlockTests", Nothing), DataSet).Tables("T")
+        r.Add(String.Join("|", c.Rows(0).ItemArray))
+        f.Close()
+        f = New BlockPreferencesAdmin With {.Plannr = 1}
+        f.Show()
+        f.ListBox_Konfigurationer.SelectedIndex = 0
+        r.Add(f.TextBox_Navn.Text & "|" & String.Join(",", f.ListBox_TildelteMedarbejdere.Items.Cast(Of Object)) & "|" & String.Join(",", f.CheckedListBox_Ugedage.CheckedIndices.Cast(Of Integer)))
+        f.Close()
+        Closer.Stop()
+        Return r.ToArray
+    End Function
+End Class
