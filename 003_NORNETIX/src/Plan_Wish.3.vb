@@ -42,7 +42,7 @@ Partial Public Class Plan_wish
                                     End If
                                     ' Sorting only happens on this path. FreeCode entries are
                                     ' appended unsorted.
-                                    DataGridView1.Rows(0).Cells(col).Value = Plan_funk.SorterCodes(DataGridView1.Rows(0).Cells(col).Value & KodeTmp)
+                                    DataGridView1.Rows(0).Cells(col).Value = Plan_Wish_Planner.SorterCodes(DataGridView1.Rows(0).Cells(col).Value & KodeTmp)
                                     ' This keeps the part after the first "|", so "12|D" becomes
                                     ' "D". Without a "|", IndexOf is -1 and the whole code is
                                     ' kept.
@@ -348,7 +348,7 @@ Partial Public Class Plan_wish
                     If f(0) <> "" AndAlso FunktionValue(r, 0) = f(0) Then InsertInCell(r, c, Logon_user.Id1, If(FunktionValue(r, 8) = "FreeCode", String.Join("|", f.Skip(1)), ""))
                 Next
             Next
-            GemKoder("User", Logon_user.Id1 & Chr(255) & GetKoderFromDGV(c), CInt(DataGridView1.Columns(c).HeaderCell.Tag), CInt(Plannr), Logon_user.Id1, FunktionValue)
+            GemKoder("User", Logon_user.Id1 & Chr(255) & GetKoderFromDGV(c), CInt(DataGridView1.Columns(c).HeaderCell.Tag), CInt(Plannr), Logon_user.Id1, FunktionValue, "", False, c)
             TaelIHverFunktion(c)
             n += 1
         Next

@@ -241,7 +241,7 @@ Module Plan_Wish_Module
                 Dim FuncCodes As String
                 ' SorterCodes fixes the order of the tag entries, and SorterCodesCompare puts
                 ' NewCodes into that same order, so the returned string matches the tag.
-                FuncCodes = Plan_funk.SorterCodes(InsertNote.Replace(Id1 & Chr(255), ""))
+                FuncCodes = Plan_Wish_Planner.SorterCodes(InsertNote.Replace(Id1 & Chr(255), ""))
                 NewCodes = SorterCodesCompare(FuncCodes, NewCodes.Trim(Chr(254)))
 
                 InsertNote = Id1 & Chr(255) & FuncCodes

@@ -457,7 +457,7 @@ Partial Public Class Plan_Wish_Planner
             TheDaysText(col) = d("Text").ToString
             Lock(col) = d("Lock").ToString
             For r As Integer = 0 To DataGridView1.Rows.Count - 1
-                Dim Ny As String = GetShortKode(d("Koder").ToString, RowValue(r, 0))
+                Dim Ny As String = GetKode2(d("Koder").ToString, RowValue(r, 0), datetodato(d("Dato"), "").DayOfWeek, FunktionValue, CInt(d("Dato")), RowValue(r, 1), plannr)
                 If Ny = "" Then Ny = Nothing
                 If If(DataGridView1.Rows(r).Cells(col).Tag, "").ToString <> If(Ny, "") Then Aendret &= RowValue(r, 0) & "-"
                 DataGridView1.Rows(r).Cells(col).Tag = Ny
@@ -511,6 +511,14 @@ Partial Public Class Plan_Wish_Planner
         Next
     End Sub
 
+    ''' <summary>
+    ''' Orders a day's function entries ("id|from|to|code", joined by "þ") by their first start
+    ''' time; entries without a time keep their order in front.
+    ''' </summary>
+    Public Shared Function SorterCodes(Codes As String) As String
+        Return String.Join(Chr(254), Codes.Split(Chr(254)).Where(Function(k) k <> "").OrderBy(Function(k) Val((k & "||").Split("|"c)(1))))
+    End Function
+
     ' The period chosen in PeriodeDGV; before a choice the current period is loaded.
     Private ValgtPeriode As Date = Date.MinValue
 
@@ -529,6 +537,7 @@ Partial Public Class Plan_Wish_Planner
     Public Sub Plan_Wish_Planner_Load() Handles Me.Load
         Loading = True
         KeyPreview = True
+        Plan_funk.LoadGrounddataPlan(Me)
         Dim P As Func(Of SqlClient.SqlParameter()) = Function() {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Aplan", plannr)}
         Dim dsP As DataSet = SQL_conV2("SELECT PeriodeStart, PeriodeSlut FROM WishPlanAdmin where Lnogle = @Lnogle and Aplan = @Aplan order by PeriodeStart", "Periode", "Plan_Wish_Planner_Load", P())
         PeriodeDGV.Rows.Clear()
@@ -551,6 +560,10 @@ Partial Public Class Plan_Wish_Planner
         Slut = CDate(PeriodeDGV.Rows(Valgt).Cells("Slut").Value)
         AntalDage = (Slut - Start).Days
         Periode.Text = Start.ToShortDateString & " - " & Slut.ToShortDateString
+        ValgPeriodePanel.Visible = False
+        RedigerToolStripMenuItem.Enabled = True
+        OverføreToolStripMenuItem.Enabled = True
+        RulleplanerToolStripMenuItem.Enabled = True
         FunktionValue = GetFunktionInVariable(plannr, datotodate(Start), datotodate(Slut))
         AntalFunktioner = FunktionValue.GetLength(0)
 
@@ -574,7 +587,7 @@ Partial Public Class Plan_Wish_Planner
             UpdatedDiff(col) = False
             TheDaysText(col) = d("Text").ToString
             For r As Integer = 0 To DataGridView1.Rows.Count - 1
-                Dim Kode As String = GetShortKode(d("Koder").ToString, RowValue(r, 0))
+                Dim Kode As String = GetKode2(d("Koder").ToString, RowValue(r, 0), datetodato(d("Dato"), "").DayOfWeek, FunktionValue, CInt(d("Dato")), RowValue(r, 1), plannr)
                 DataGridView1.Rows(r).Cells(col).Tag = If(Kode = "", Nothing, Kode)
                 CellValue(r, col, 0) = DataGridView1.Rows(r).Cells(col).Tag
             Next

@@ -234,11 +234,12 @@ Partial Public Class Plan_Wish_Planner
         End If
     End Sub
 
-    Sub Back_Click()
+    Sub Back_Click(Optional Retning As String = "Back")
+        Dim Stakken As Stack(Of Plan_wish.StakIndhold) = If(Retning = "Back", stackTable, stackTableForward)
         Try
-            If stackTable.Count > 0 Then
+            If Stakken.Count > 0 Then
                 Dim stak As Plan_wish.StakIndhold = Nothing
-                stak = stackTable.Pop
+                stak = Stakken.Pop
                 Dim DayCol As Integer = -1
                 For c As Integer = 0 To DataGridView1.Columns.Count - 1
                     If DataGridView1.Columns(c).HeaderCell.Tag = stak.Dateint Then
@@ -314,13 +315,14 @@ Partial Public Class Plan_Wish_Planner
                 End If
                 DataGridView1.Refresh()
 
-                ' The old code is written back with "Back", which keeps the stored plan in line
-                ' with the grid.
-                Plan_Wish_Module.GemKoder("Planner", stak.OldCode, stak.Dateint, stak.Plannr, stak.Id1, FunktionValue, "Back", stak.PakkeInsert, -1, "")
+                ' The old code is written back with Retning ("Back" for undo, "Forward" for redo),
+                ' which keeps the stored plan in line with the grid and files the replaced code on
+                ' the other stack.
+                Plan_Wish_Module.GemKoder("Planner", stak.OldCode, stak.Dateint, stak.Plannr, stak.Id1, FunktionValue, Retning, stak.PakkeInsert, -1, "")
 
                 ' The recursion continues while the entry just popped was part of a package. The
                 ' first popped entry without the flag ends the chain.
-                If stackTable.Count > 0 AndAlso stak.PakkeInsert Then Back_Click()
+                If Stakken.Count > 0 AndAlso stak.PakkeInsert Then Back_Click(Retning)
                 Normtimer(stak.Id1, 0)
             End If
         Catch ex As Exception
@@ -341,5 +343,119 @@ Partial Public Class Plan_Wish_Planner
     ''' </summary>
     Private Sub Plan_Wish_Planner_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         If Plan_Wish_Planner_Overview.Created Then Plan_Wish_Planner_Overview.Close()
+    End Sub
+
+    Private Sub Tilbage_Click() Handles Tilbage.Click
+        Back_Click()
+    End Sub
+
+    Private Sub Frem_Click() Handles Frem.Click
+        Back_Click("Forward")
+    End Sub
+
+    Private Sub AdminPerioderToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AdminPerioderToolStripMenuItem.Click
+        Dim f As New WishAdmin_Perioder
+        f.ShowDialog(Me)
+    End Sub
+
+    Private Sub ÅbenPeriodeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ÅbenPeriodeToolStripMenuItem.Click
+        ValgPeriodePanel.Visible = True
+        ValgPeriodePanel.BringToFront()
+    End Sub
+
+    Private Sub UdrulRulleplanerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles UdrulRulleplanerToolStripMenuItem.Click
+        Dim f As New UdrulUserPlaner
+        UdrulUserPlaner.PlanType = "WishPlan"
+        UdrulUserPlaner.Plannr = plannr
+        f.ShowDialog(Me)
+        Plan_Wish_Planner_Load()
+    End Sub
+
+    Private Sub RedigerRulleplanerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RedigerRulleplanerToolStripMenuItem.Click
+        Dim f As New Udrul_Admin
+        Udrul_Admin.PlanType = "WishPlan"
+        Udrul_Admin.Plannr = plannr
+        Udrul_Admin.NonCodesWeekendsHolydays = NonCodesWeekendsHolydays
+        Udrul_Admin.StregdagEfterVagt = StregdagEfterVagt
+        Udrul_Admin.ShowCodeAndPay = ShowCodeAndPay
+        f.ShowDialog(Me)
+    End Sub
+
+    Private Sub RækkefølgeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RækkefølgeToolStripMenuItem.Click
+        Dim f As New Plan_new_Oversigt_sort With {.Plannr = plannr}
+        f.ShowDialog(Me)
+        Plan_Wish_Planner_Load()
+    End Sub
+
+    Private Sub ManualArbejdsplanerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ManualArbejdsplanerToolStripMenuItem.Click
+        Plan_new_OversigtLon.OpenManualHelpFile(Me, False)
+    End Sub
+
+    Private Sub SeOpdateringerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SeOpdateringerToolStripMenuItem.Click
+        ViewOpdates.Close()
+        ViewOpdates.Kategori = "P"
+        ViewOpdates.Show()
+    End Sub
+
+    ''' <summary>
+    ''' Copies the wishes of the selected cells, day by day, in the form PasteToolStripMenuItem reads.
+    ''' </summary>
+    Private Sub KopierToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles KopierToolStripMenuItem.Click
+        Copy = String.Join(Chr(253), DataGridView1.SelectedCells.Cast(Of DataGridViewCell).OrderBy(Function(c) c.ColumnIndex).Select(Function(c) If(c.Tag, "").ToString.Split(Chr(255)).Last))
+        PasteToolStripMenuItem.Enabled = True
+    End Sub
+
+    ''' <summary>
+    ''' Puts the copied days, in turn, into the selected cells and saves each through GemKoder, so
+    ''' undo follows; a day already transferred to NorneTix is left as it is.
+    ''' </summary>
+    Private Sub PasteToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PasteToolStripMenuItem.Click
+        Dim Dage() As String = Copy.Split(Chr(253))
+        Dim n As Integer = 0
+        For Each c As DataGridViewCell In DataGridView1.SelectedCells.Cast(Of DataGridViewCell).OrderBy(Function(x) x.ColumnIndex).ToList
+            Dim Id1 As Integer = CInt(RowValue(c.RowIndex, 0))
+            Dim Ny As String = Id1 & Chr(255) & Dage(n Mod Dage.Length)
+            If CInt(Plan_Wish_Module.GemKoder("Planner", Ny, CInt(DataGridView1.Columns(c.ColumnIndex).HeaderCell.Tag), plannr, Id1, FunktionValue, "", False, c.ColumnIndex, " and Lock not like '%-1000-%'")) > 0 Then
+                c.Tag = Ny
+                CellValue(c.RowIndex, c.ColumnIndex, 0) = Ny
+                UdfyldKoder(c.RowIndex, CStr(c.ColumnIndex))
+                Plan_Wish_Planner_Overview.UdfyldDGV(CStr(c.ColumnIndex))
+            End If
+            n += 1
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Moves the accepted wishes (WishPlan.Koder) of the shown period's days not yet transferred into
+    ''' the week plan: each person into the Ugeplan column r[Nr] of the NorneTix function that the
+    ''' wish function follows (GetInsertNrToPlan) and the day's times and codes into User_Codes. The
+    ''' day's Lock then holds "-1000-", which closes it in both wish-plan windows.
+    ''' </summary>
+    Private Sub OverførePlanToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OverførePlanToolStripMenuItem.Click
+        If MsgBox("Overfør ønskeplanen " & Periode.Text & " til NorneTix?", MsgBoxStyle.YesNo) <> MsgBoxResult.Yes Then Exit Sub
+        Cursor = Cursors.WaitCursor
+        Dim P As Func(Of Integer, SqlClient.SqlParameter()) = Function(Dato) {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Aplan", plannr), New SqlClient.SqlParameter("@Dato", Dato)}
+        Dim ds As DataSet = SQL_conV2("SELECT Dato, Koder FROM WishPlan WHERE Lnogle = @Lnogle AND Aplan = @Aplan AND Dato >= @Dato AND Dato <= @Til AND Lock NOT LIKE '%-1000-%'", "Plan", "Plan_Wish_Planner Overfør",
+            P(CInt(datotodate(Start))).Concat({New SqlClient.SqlParameter("@Til", CInt(datotodate(Slut)))}).ToArray)
+        For Each d As DataRow In ds.Tables("Plan").Rows
+            Dim Dato As Integer = CInt(d("Dato"))
+            SQL_command("IF NOT EXISTS (SELECT * FROM Ugeplan WHERE Dato = @Dato AND Lnogle = @Lnogle AND Aplan = @Aplan) INSERT INTO Ugeplan (Dato,Lnogle,Aplan,Log_Function,log,CheckIn) VALUES(@Dato,@Lnogle,@Aplan,'','','')", "Plan_Wish_Planner Overfør", P(Dato))
+            For r As Integer = 0 To DataGridView1.Rows.Count - 1
+                Dim Kode() As String = GetKode2(d("Koder").ToString, RowValue(r, 0), datetodato(Dato, "").DayOfWeek, FunktionValue, Dato, RowValue(r, 1), plannr).ToString.Split(Chr(255))
+                If Kode.Length < 2 Then Continue For
+                Dim Koder As String = ""
+                For Each Del As String In Kode(1).Split(Chr(254)).Where(Function(x) IsNumeric(x.Split("|"c)(0)))
+                    Dim f() As String = Del.Split("|"c)
+                    Dim Nr As String = GetInsertNrToPlan(CInt(f(0))).ToString.TrimEnd("|"c)
+                    If IsNumeric(Nr) Then SQL_command("UPDATE Ugeplan SET [r" & CInt(Nr) & "] = ISNULL([r" & CInt(Nr) & "], '') + @Id WHERE Dato = @Dato AND Lnogle = @Lnogle AND Aplan = @Aplan AND ISNULL([r" & CInt(Nr) & "], '') NOT LIKE @Soeg", "Plan_Wish_Planner Overfør",
+                        P(Dato).Concat({New SqlClient.SqlParameter("@Id", "[" & RowValue(r, 0) & "]"), New SqlClient.SqlParameter("@Soeg", "%[[]" & RowValue(r, 0) & "]%")}).ToArray)
+                    If f.Length >= 4 Then Koder &= "|" & String.Join("|", f.Skip(1))
+                Next
+                If Koder <> "" Then CodeToFromDB.SaveCodeToUserCodeDBV2(plannr, CInt(RowValue(r, 0)), Dato, Koder)
+            Next
+            SQL_command("UPDATE WishPlan SET Lock = ISNULL(Lock, '') + '-1000-' WHERE Dato = @Dato AND Lnogle = @Lnogle AND Aplan = @Aplan", "Plan_Wish_Planner Overfør", P(Dato))
+        Next
+        Cursor = Cursors.Default
+        Plan_Wish_Planner_Load()
     End Sub
 End Class

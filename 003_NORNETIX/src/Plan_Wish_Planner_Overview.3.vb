@@ -109,4 +109,12 @@ Partial Public Class Plan_Wish_Planner_Overview
         UdfyldDGV()
         JusterColumn("FromPlanner")
     End Sub
+
+    Private Sub Tilbage_Click() Handles Tilbage.Click
+        Plan_Wish_Planner.Back_Click()
+    End Sub
+
+    Private Sub Frem_Click() Handles Frem.Click
+        Plan_Wish_Planner.Back_Click("Forward")
+    End Sub
 End Class

@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Class Plan_Wish_Planner_Overview
     Inherits System.Windows.Forms.Form
 
@@ -180,6 +181,9 @@ Partial Class Plan_Wish_Planner_Overview
         'TrackBar1
         '
         Me.TrackBar1.Location = New System.Drawing.Point(312, 260)
+        Me.TrackBar1.Maximum = 150
+        Me.TrackBar1.Minimum = 26
+        Me.TrackBar1.Value = 70
         Me.TrackBar1.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
         Me.TrackBar1.Name = "TrackBar1"
         Me.TrackBar1.Size = New System.Drawing.Size(310, 45)
@@ -1038,6 +1042,22 @@ Partial Class Plan_Wish_Planner_Overview
     End Sub
 
     Private components As System.ComponentModel.IContainer
+
+    'Dispose overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
     Friend WithEvents MonthCalendar1 As System.Windows.Forms.MonthCalendar
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
     Friend WithEvents Normtid As System.Windows.Forms.Label

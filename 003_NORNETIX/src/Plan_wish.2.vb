@@ -4,7 +4,7 @@ Imports System.Threading
 Partial Public Class Plan_wish
     Inherits System.Windows.Forms.Form
 
-    Private PakkerValue(,) As String
+    Private PakkerValue(100, 10) As String
     Private Copy As String
 
     Private Sub DataGridView1_CellContentdobbeltClick(sender As Object, e As MouseEventArgs) Handles DataGridView1.MouseDoubleClick
@@ -300,7 +300,7 @@ ExitSub:
             End If
         Next
 
-        value = SorterCodesCompare(Plan_funk.SorterCodes(nycode), value)
+        value = SorterCodesCompare(Plan_Wish_Planner.SorterCodes(nycode), value)
 
         Return value
 

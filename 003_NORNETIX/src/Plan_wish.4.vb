@@ -325,6 +325,7 @@ Partial Public Class Plan_wish
     Private Sub Plan_wish_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim Para() As SqlParameter = {New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlParameter("@Aplan", Plannr.ToString)}
         Dim ds As DataSet = SQL_conV2("SELECT PeriodeStart, PeriodeSlut, Meddelelse FROM WishPlanAdmin where OpenForUser = 'True' and Lnogle = @Lnogle and Aplan = @Aplan order by PeriodeStart", "Periode", "Plan_wish Plan_wish_Load", Para, False, True, "", "")
+        IkkeHelligdage = SQL_conV2("SELECT IkkeHelligdage FROM [Plan] where Lnogle = @Lnogle and id = @Aplan", "Plan", "Plan_wish Plan_wish_Load", Para, False, True, "", "").Tables("Plan").Rows(0)(0).ToString
         PeriodeDGV.Rows.Clear()
         If PeriodeDGV.Columns.Count = 0 Then
             PeriodeDGV.Columns.Add("Start", "Start")
@@ -419,6 +420,7 @@ Partial Public Class Plan_wish
         TaelIHverFunktion()
         NormtidUdregn()
         ValgPeriodePanel.Visible = False
+        GroupBox4.Visible = True
         IndlaeserData = False
         Cursor = Cursors.Default
     End Sub
@@ -448,6 +450,7 @@ Partial Public Class Plan_wish
             End If
         Next
         Copy = String.Join(Chr(255), Dage)
+        PasteToolStripMenuItem.Enabled = True
     End Sub
 
     Private Sub PasteToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PasteToolStripMenuItem.Click

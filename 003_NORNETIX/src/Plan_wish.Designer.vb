@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Class Plan_wish
     Inherits System.Windows.Forms.Form
 
@@ -874,6 +875,22 @@ Partial Class Plan_wish
     End Sub
 
     Private components As System.ComponentModel.IContainer
+
+    'Dispose overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
     Friend WithEvents SHFSaldi As System.Windows.Forms.Button
     Friend WithEvents Fe6Button As System.Windows.Forms.Button
     Friend WithEvents FeButton As System.Windows.Forms.Button

@@ -162,6 +162,9 @@ Partial Class Plan_Wish_Planner
         'TrackBar1
         '
         Me.TrackBar1.Location = New System.Drawing.Point(216, 72)
+        Me.TrackBar1.Maximum = 150
+        Me.TrackBar1.Minimum = 26
+        Me.TrackBar1.Value = 70
         Me.TrackBar1.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
         Me.TrackBar1.Name = "TrackBar1"
         Me.TrackBar1.Size = New System.Drawing.Size(310, 69)

@@ -1342,9 +1342,9 @@ CREATE TABLE [WishPlanAdmin] (
   [OpenForUser] nvarchar(max) NULL,
   [PeriodeSlut] int NULL,
   [PeriodeStart] int NULL,
-  [Runde1] datetime NULL,
-  [Runde2] datetime NULL,
-  [Runde_Lukke3] datetime NULL,
+  [Runde1] int NULL,
+  [Runde2] int NULL,
+  [Runde_Lukke3] int NULL,
   [ServerTime] nvarchar(max) NULL,
   [UsersChoiceCode] nvarchar(max) NULL)
 
