@@ -90,6 +90,7 @@ Partial Public Class Plan_Wish_Planner_Overview
     ''' planen"), filled from the planner's cells.
     ''' </summary>
     Public Sub Plan_Wish_Planner_Overview_Load() Handles Me.Load
+        Periode.Text = Plan_Wish_Planner.Periode.Text
         DataGridView1.Rows.Clear()
         DataGridView1.Columns.Clear()
         DataGridView3.Rows.Clear()

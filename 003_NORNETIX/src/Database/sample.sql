@@ -31,3 +31,9 @@ INSERT INTO Ugeplan_Koder (Lnogle, Aplan, KoderNavn, Koder, Antal, Dato, LonSyst
 VALUES ('DEMO01', 1, 'Dag', '||D', 1, 20240101, 'SD', 'Dagvagt 7-15', 20000101, 30000101, 'White'),
        ('DEMO01', 1, 'Aften', '||A', 1, 20240101, 'SD', 'Aftenvagt 15-23', 20000101, 30000101, 'LightBlue'),
        ('DEMO01', 1, 'Fri', '||/', 1, 20240101, 'SD', 'Fridag', 20000101, 30000101, 'White');
+
+-- The wish plan: two wish functions that follow the plan's functions 1 and 2 (Nr) with their times and codes.
+UPDATE [Plan] SET WishPlanActive = 'True' WHERE Lnogle = 'DEMO01' AND id = 1;
+INSERT INTO WishPlanOpsaetning (Lnogle, Aplan, Nr, WishNavn, ShortNametext, WishKoder, Color, Bemanding1, Bemanding2, Type, Sorter, Funktions_Start, Funktions_Slut)
+VALUES ('DEMO01', 1, 1, 'Dag', 'D', '0700|1500|D,0700|1500|D,0700|1500|D,0700|1500|D,0700|1500|D,0700|1500|D,0700|1500|D', '#FFFF80', '-1-1-1-1-1-1-1-', '-1-1-1-1-1-1-1-', '', '1', 20240101, 30000101),
+       ('DEMO01', 1, 2, 'Aften', 'A', '1500|2300|A,1500|2300|A,1500|2300|A,1500|2300|A,1500|2300|A,1500|2300|A,1500|2300|A', '#80FFFF', '-1-1-1-1-1-1-1-', '-1-1-1-1-1-1-1-', '', '2', 20240101, 30000101);
