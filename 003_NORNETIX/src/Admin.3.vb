@@ -75,6 +75,13 @@ Partial Public Class Admin
             Dim c = Me.Controls.Find("Afdeling" & (count + 1), True)
             c(0).Text = ds.Tables("Afd").Rows(count).Item("Afd").ToString
             c(0).Visible = True
+            ' The rooms tab has a group of room lists for each of the first four departments.
+            If count < 4 Then
+                Me.Controls.Find("LabelAfd" & (count + 1), True)(0).Text = c(0).Text
+                Me.Controls.Find("LabelAfd" & (count + 1), True)(0).Visible = True
+                Me.Controls.Find("Groupboxafd" & (count + 1), True)(0).Visible = True
+            End If
+
 
             Dim d = Me.Controls.Find("Afdbox" & (count + 1), True)
             d(0).Visible = True

@@ -9,8 +9,8 @@ Partial Public Class Admin
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Builds the plan sharing grid from the front plans in TypeListBox1: a row per plan and a
-    ''' tick column per plan, ticked where the row's plan lets that plan's members see it
+    ''' Builds the plan sharing grid from the front plans in TypeListBox1: a tick column per plan and
+    ''' a row per plan that shares, ticked where the row's plan lets that plan's members see it
     ''' (AllowAnotherPlanMemberToSee, "-id-id-").
     ''' </summary>
     Private Sub OpretUdstilDGV()
@@ -23,14 +23,31 @@ Partial Public Class Admin
             UdstilDGV.Columns.Add(New DataGridViewCheckBoxColumn With {.Name = p("id").ToString, .HeaderText = p("Navn").ToString})
         Next
         For Each p As DataRow In Planer.Rows
-            Dim r As Integer = UdstilDGV.Rows.Add(p("Navn"))
-            UdstilDGV.Rows(r).Tag = p("id").ToString
-            For Each a As DataRow In Planer.Rows
-                UdstilDGV.Rows(r).Cells(a("id").ToString).Value = InStr(p("AllowAnotherPlanMemberToSee").ToString, "-" & a("id").ToString & "-") > 0
-            Next
+            If p("AllowAnotherPlanMemberToSee").ToString.Trim("-"c) <> "" Then UdstilRaekke(p)
         Next
         UdgiveGemButton.Enabled = False
     End Sub
+
+    Private Sub UdstilRaekke(p As DataRow)
+        Dim r As Integer = UdstilDGV.Rows.Add(p("Navn"))
+        UdstilDGV.Rows(r).Tag = p("id").ToString
+        For Each a As DataRow In CType(TypeListBox1.DataSource, DataTable).Rows
+            UdstilDGV.Rows(r).Cells(a("id").ToString).Value = InStr(p("AllowAnotherPlanMemberToSee").ToString, "-" & a("id").ToString & "-") > 0
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' "Ny" offers the front plans not yet in the grid; the one picked gets a row, whose ticks Gem saves.
+    ''' </summary>
+    Private Sub NyUdgive_Click(sender As Object, e As EventArgs) Handles NyUdgive.Click
+        NyUdgive.ContextMenuStrip = New ContextMenuStrip
+        For Each p As DataRow In CType(TypeListBox1.DataSource, DataTable).Rows
+            Dim Plan As DataRow = p
+            If Not UdstilDGV.Rows.Cast(Of DataGridViewRow).Any(Function(r) r.Tag.ToString = Plan("id").ToString) Then NyUdgive.ContextMenuStrip.Items.Add(Plan("Navn").ToString, Nothing, Sub() UdstilRaekke(Plan))
+        Next
+        NyUdgive.ContextMenuStrip.Show(NyUdgive, 0, NyUdgive.Height)
+    End Sub
+
 
     ''' <summary>
     ''' Saves the ticks of the sharing grid back as each plan's AllowAnotherPlanMemberToSee.

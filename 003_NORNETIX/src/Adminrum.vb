@@ -157,6 +157,7 @@ Partial Public Class Adminrum
         SaetTal(Rest_tid_vises, r("Rest_timer_vises"))
         SaetTal(TimerPrUgeNorm, r("TimerPrUgeNorm"), 10)
         SaetTal(VagsedlerNorm, r("AllowCodeUserChangeNorm"))
+        AdminrumOversigt.VagsedlerLoad(VagsedlerDGV, r("AllowCodeUserChange").ToString)
         NonCodesWeekendsHolydays.Text = r("NonCodesWeekendsHolydays").ToString.Trim(",")
         For i = 0 To 6
             Stregdage()(i).Checked = InStr(r("StregdagEfterVagt").ToString, "-" & i & "-") > 0
@@ -291,7 +292,21 @@ Partial Public Class Adminrum
         Bemanding2box.Text = "Ulige uger"
     End Sub
 
+    ''' <summary>The Vagtsedler codes are saved as AdminrumOversigt saves them.</summary>
+    Private Sub VagsedlerDGV_CellValueChanged() Handles VagsedlerDGV.CellValueChanged
+        If Loader Then Exit Sub
+        SQL_commandV2("UPDATE [Plan] SET AllowCodeUserChange = @Koder WHERE Lnogle = @Lnogle AND id = @Plannr", "Adminrum VagsedlerDGV", PlanParm(New SqlClient.SqlParameter("@Koder", AdminrumOversigt.VagsedlerKoder(VagsedlerDGV))))
+    End Sub
+
+    ''' <summary>"Optælling af personer": the plan's count rows, as the overview's menu opens them.</summary>
+    Private Sub Button2_Click() Handles Button2.Click
+        Dim Optaelling As New Plan_Count_PeopleUI
+        Optaelling.Plannr = Plan_new.plannr
+        Optaelling.ShowDialog(Me)
+    End Sub
+
     Private Sub Wizard_knap_Click() Handles Wizard_knap.Click
+
         Dim f As New FunktionWIZ
         f.ShowDialog(Me)
     End Sub

@@ -43,53 +43,7 @@ Public Class AdminrumOversigt
         End If
 
 
-        VagsedlerDGV.Columns.Clear()
-        VagsedlerDGV.Rows.Clear()
-
-        VagsedlerDGV.Columns.Add("Kode", "Kode")
-        Dim checkBoxColumn As New DataGridViewCheckBoxColumn(False)
-        VagsedlerDGV.Columns.Add(checkBoxColumn)
-        VagsedlerDGV.Columns(1).Name = "Sendes automatisk"
-        VagsedlerDGV.Columns(0).Width = 80
-        VagsedlerDGV.Columns(1).Width = 115
-
-
-        ' AllowCodeUserChange is a comma list of "code:flag" entries. Entries without exactly one
-        ' colon are skipped.
-        Dim verdi() As String = test.Tables("Plan").Rows(0).Item("AllowCodeUserChange").ToString.Split(",")
-        ' Codes are wrapped in commas so InStr matches whole codes only; for example ",101," is
-        ' not found inside ",1010,". Codes whose MTTKoder column 4 is 2 or 3 are added to the
-        ' fixed ones.
-        Dim BaggrundKode As String = ",101,102,A100,B100,660,"
-
-        For i = 0 To maxMTTKoder
-            If MTTKoder(i, 4) = 2 OrElse MTTKoder(i, 4) = 3 Then
-                BaggrundKode = BaggrundKode & MTTKoder(i, 1) & ","
-            End If
-        Next
-
-
-        For Each verdiValue As String In verdi
-            Dim LilleSplit() As String = verdiValue.Split(":")
-            If LilleSplit.Length = 2 Then
-                ' The box is ticked only when the flag is not "NA" and the code is in
-                ' BaggrundKode.
-                If LilleSplit(1) = "NA" OrElse InStr(BaggrundKode, "," & LilleSplit(0) & ",") = 0 Then
-                    VagsedlerDGV.Rows.Add(LilleSplit(0), False)
-                Else
-                    VagsedlerDGV.Rows.Add(LilleSplit(0), True)
-                End If
-                ' Codes outside BaggrundKode get a grey, read-only box.
-                If InStr(BaggrundKode, "," & LilleSplit(0) & ",") = 0 Then
-                    ' The grid keeps its blank new-row line at the bottom, so the row just added
-                    ' is the second to last, not the last.
-                    VagsedlerDGV.Rows(VagsedlerDGV.Rows.Count - 2).Cells(1).ReadOnly = True
-                    VagsedlerDGV.Rows(VagsedlerDGV.Rows.Count - 2).Cells(1).Style.BackColor = Color.LightGray
-
-                End If
-
-            End If
-        Next
+        VagsedlerLoad(VagsedlerDGV, test.Tables("Plan").Rows(0).Item("AllowCodeUserChange").ToString)
 
         Dim authentication = New DN2Lkey.AuthenticationHeader()
         authentication.UserName = WsAuthUsername
@@ -321,7 +275,8 @@ Public Class AdminrumOversigt
     ''' text boxes save on every keystroke. Loader must be True while code fills the controls, or
     ''' each assignment would trigger a save.
     ''' </summary>
-    Private Sub generelle_aendringer() Handles OtherplansList.MouseUp, OtherplansList.KeyUp, ForespoergselCantWishWeeksFromNow.ValueChanged, ShowOnlyAcceptPlans.CheckedChanged, SendMessageOnlyAccepted.CheckedChanged, Besked_antal_dage.ValueChanged, VagsedlerNorm.ValueChanged, ComboBoxCountFromDay.SelectedIndexChanged, ComboBoxCountToDay.SelectedIndexChanged, TextBoxCountFromDayTime.TextChanged, TextBoxCountToDayTime.TextChanged, NonCodesWeekendsHolydays.TextChanged, ArbejdstidsreglerChecked.CheckedChanged
+    Private Sub generelle_aendringer() Handles OtherplansList.MouseUp, OtherplansList.KeyUp, ForespoergselCantWishWeeksFromNow.ValueChanged, ShowOnlyAcceptPlans.CheckedChanged, SendMessageOnlyAccepted.CheckedChanged, Besked_antal_dage.ValueChanged, VagsedlerNorm.ValueChanged, ComboBoxCountFromDay.SelectedIndexChanged, ComboBoxCountToDay.SelectedIndexChanged, TextBoxCountFromDayTime.TextChanged, TextBoxCountToDayTime.TextChanged, NonCodesWeekendsHolydays.TextChanged, ArbejdstidsreglerChecked.CheckedChanged,
+            StregMonday.CheckedChanged, StregTuesday.CheckedChanged, StregWednesday.CheckedChanged, StregThursday.CheckedChanged, StregFriday.CheckedChanged, StregSaturday.CheckedChanged, StregSunday.CheckedChanged
         If Loader = True Then Exit Sub
         Dim SQLconn As New SqlClient.SqlConnection
         SQLconn.ConnectionString = conn(0)
@@ -410,5 +365,70 @@ Public Class AdminrumOversigt
         ' row in the meantime, the builder's concurrency check makes this fail.
         sqlammen.Update(test, "Plan")
         SQLconn.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Fills a Vagtsedler grid from [Plan].AllowCodeUserChange; Adminrum fills its grid the same way.
+    ''' </summary>
+    Friend Shared Sub VagsedlerLoad(VagsedlerDGV As DataGridView, AllowCodeUserChange As String)
+        VagsedlerDGV.Columns.Clear()
+        VagsedlerDGV.Rows.Clear()
+
+        VagsedlerDGV.Columns.Add("Kode", "Kode")
+        Dim checkBoxColumn As New DataGridViewCheckBoxColumn(False)
+        VagsedlerDGV.Columns.Add(checkBoxColumn)
+        VagsedlerDGV.Columns(1).Name = "Sendes automatisk"
+        VagsedlerDGV.Columns(0).Width = 80
+        VagsedlerDGV.Columns(1).Width = 115
+
+
+        ' AllowCodeUserChange is a comma list of "code:flag" entries. Entries without exactly one
+        ' colon are skipped.
+        Dim verdi() As String = AllowCodeUserChange.Split(",")
+        ' Codes are wrapped in commas so InStr matches whole codes only; for example ",101," is
+        ' not found inside ",1010,". Codes whose MTTKoder column 4 is 2 or 3 are added to the
+        ' fixed ones.
+        Dim BaggrundKode As String = ",101,102,A100,B100,660,"
+
+        For i = 0 To maxMTTKoder
+            If MTTKoder(i, 4) = 2 OrElse MTTKoder(i, 4) = 3 Then
+                BaggrundKode = BaggrundKode & MTTKoder(i, 1) & ","
+            End If
+        Next
+
+
+        For Each verdiValue As String In verdi
+            Dim LilleSplit() As String = verdiValue.Split(":")
+            If LilleSplit.Length = 2 Then
+                ' The box is ticked only when the flag is not "NA" and the code is in
+                ' BaggrundKode.
+                If LilleSplit(1) = "NA" OrElse InStr(BaggrundKode, "," & LilleSplit(0) & ",") = 0 Then
+                    VagsedlerDGV.Rows.Add(LilleSplit(0), False)
+                Else
+                    VagsedlerDGV.Rows.Add(LilleSplit(0), True)
+                End If
+                ' Codes outside BaggrundKode get a grey, read-only box.
+                If InStr(BaggrundKode, "," & LilleSplit(0) & ",") = 0 Then
+                    ' The grid keeps its blank new-row line at the bottom, so the row just added
+                    ' is the second to last, not the last.
+                    VagsedlerDGV.Rows(VagsedlerDGV.Rows.Count - 2).Cells(1).ReadOnly = True
+                    VagsedlerDGV.Rows(VagsedlerDGV.Rows.Count - 2).Cells(1).Style.BackColor = Color.LightGray
+
+                End If
+
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The grid as AllowCodeUserChange again: "code:A" for a ticked code, "code:NA" for one not ticked.
+    ''' </summary>
+    Friend Shared Function VagsedlerKoder(VagsedlerDGV As DataGridView) As String
+        Return String.Join(",", VagsedlerDGV.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow AndAlso "" & r.Cells(0).Value <> "").Select(Function(r) r.Cells(0).Value & ":" & If(CBool(If(r.Cells(1).Value, False)), "A", "NA")))
+    End Function
+
+    Private Sub VagsedlerDGV_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles VagsedlerDGV.CellValueChanged
+        If Loader = True Then Exit Sub
+        SQL_commandV2("UPDATE [Plan] SET AllowCodeUserChange = @Koder WHERE Lnogle = @Lnogle AND id = @Plannr", "AdminrumOversigt VagsedlerDGV", {New SqlClient.SqlParameter("@Koder", VagsedlerKoder(VagsedlerDGV)), New SqlClient.SqlParameter("@Lnogle", Lokalnogle), New SqlClient.SqlParameter("@Plannr", Plan_new_OversigtLon.Plannr)})
     End Sub
 End Class

@@ -23,6 +23,12 @@ Partial Public Class Nyheder
             ' The timer is switched off before any work so the menus are built only once.
             .LoadTimer.Enabled = False
         End With
+        ' Admin and the watch list's admin are for users whose SuperUser holds "admin" or "-1-".
+        Dim ErAdmin As Boolean = InStr(Logon_user.SuperUser.ToLower, "admin") > 0 OrElse InStr(Logon_user.SuperUser.ToLower, "-1-") > 0
+        AdminToolStripMenuItem.Visible = ErAdmin
+        LogViewToolStripMenuItem1.Visible = ErAdmin
+        LogViewAdminToolStripMenuItem1.Visible = ErAdmin
+
 
         Skriv.Tag = "n"
 

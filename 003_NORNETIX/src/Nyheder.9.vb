@@ -100,6 +100,11 @@ Partial Public Class Nyheder
         Admin.BringToFront()
     End Sub
 
+    Private Sub LogViewAdminToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles LogViewAdminToolStripMenuItem1.Click
+        LogViewAdmin.Show()
+        LogViewAdmin.BringToFront()
+    End Sub
+
     Private Sub News_Click(sender As Object, e As EventArgs) Handles News.Click
         ' Any open instance is closed first so that Show gets a fresh default instance instead of
         ' bringing back the old one.

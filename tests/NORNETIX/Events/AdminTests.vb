@@ -7,7 +7,9 @@ Imports NORNETIX
 ''' Admin, the site's administration window, on a site of its own in the SQL Server stand-in. Each job
 ''' runs in an AppDomain of its own, so the site key and the program's shared fields are its own.
 ''' </summary>
+<Collection("Mail store")>
 Public Class AdminTests
+
 
     Private Shared Function Run(job As String) As String()
         StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
@@ -42,6 +44,29 @@ Public Class AdminTests
     Public Sub Rooms_and_plan_rights_are_saved_where_the_program_reads_them()
         Assert.Equal({"Stue 2|2|2", "Plan 2", "-2-|-1-"}, Run("RumOgAdgang"))
     End Sub
+
+    ' Each department gets its group of room lists under its name, the third none; a room inserted in the
+    ' second department's first list is kept under that department.
+    <Fact>
+    Public Sub Each_department_has_its_room_lists()
+        Assert.Equal({"Medicin|Kirurgi|True|True|False", "Stue 7|2|1|1"}, Run("RumPrAfdeling"))
+    End Sub
+
+    ' The sharing grid lists the plans that share; "Ny" offers the others, the one picked gets a row, and
+    ' its tick is saved by Gem and shown again.
+    <Fact>
+    Public Sub Ny_adds_a_plan_to_the_sharing_and_Gem_saves_it()
+        Assert.Equal({"0", "Plan 1,Plan 2", "2|-1-", "Plan 2:True:False"}, Run("Deling"))
+    End Sub
+
+    ' Behind the licence on the sample department: Admin and the watch list's admin show in Nyheder's menus
+    ' for a user with the admin right only; they open Admin and LogViewAdmin, whose "Tilføj funktioner"
+    ' opens NyFunktion, where a ticked function is saved on the watcher's ViewLog row.
+    <Fact>
+    Public Sub Admin_menus_show_for_the_admin_right_and_open_the_watch_list_admin()
+        Assert.Equal({"False|False|False", "True|True|True", "1|Bo Berg", "Dagvagt,Aftenvagt", "-1|1-", ""}, Run("Menu"))
+    End Sub
+
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
@@ -144,4 +169,106 @@ Public Class AdminJobs
         f.Dispose()
         Return r.ToArray
     End Function
+
+    Public Function RumPrAfdeling(k As String) As String()
+        Aaben(k).Dispose()
+        Sql("INSERT INTO Afd (Afd, Inaktiv, Lnogle) VALUES ('Kirurgi', 0, @Lnogle)")
+        Dim f = Vis()
+        f.TabControl1.SelectedTab = f.TabPage2
+        Dim r As New List(Of String) From {String.Join("|", f.LabelAfd1.Text, f.LabelAfd2.Text, f.Groupboxafd1.Visible, f.Groupboxafd2.Visible, f.Groupboxafd3.Visible)}
+        f.TexttoListbox.Text = "Stue 7"
+        f.Indsat5.PerformClick()
+        r.Add(Felt("SELECT Rum, Afd, Bet FROM Rum WHERE Lnogle = @Lnogle") & "|" & f.ListBox5.Items.Count)
+        f.Dispose()
+        Return r.ToArray
+    End Function
+
+    Public Function Deling(k As String) As String()
+        Dim f = Aaben(k)
+        f.TabControl1.SelectedTab = f.TabPage4
+        Dim r As New List(Of String) From {f.UdstilDGV.Rows.Count.ToString}
+        f.NyUdgive.PerformClick()
+        Dim Valg = f.NyUdgive.ContextMenuStrip
+        r.Add(String.Join(",", Valg.Items.Cast(Of ToolStripItem).Select(Function(x) x.Text)))
+        Valg.Items(1).PerformClick()
+        f.UdstilDGV.Rows(0).Cells("1").Value = True
+        f.UdgiveGemButton.PerformClick()
+        r.Add(Felt("SELECT id, AllowAnotherPlanMemberToSee FROM [Plan] WHERE Lnogle = @Lnogle AND AllowAnotherPlanMemberToSee <> ''"))
+        f.Dispose()
+        f = Vis()
+        r.Add(String.Join(",", f.UdstilDGV.Rows.Cast(Of DataGridViewRow).Select(Function(x) x.Cells(0).Value & ":" & x.Cells("1").Value & ":" & x.Cells("2").Value)))
+        f.Dispose()
+        Return r.ToArray
+    End Function
+
+    Private ReadOnly Fejl As New List(Of String)
+    Private WithEvents Closer As New Timer With {.Interval = 100}
+
+    Private Sub Closer_Tick() Handles Closer.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+            If f.GetType.Name = "MessageBoxForm" Then f.Close()
+        Next
+    End Sub
+
+    Private Shared Sub Vent(Klar As Func(Of Boolean))
+        Dim Slut = Date.Now.AddSeconds(20)
+        Do Until Klar() OrElse Date.Now > Slut
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+    ''' <summary>The admin items of Nyheder's menus, once its menus are built after the login.</summary>
+    Private Shared Function Punkter(n As Nyheder) As String
+        Vent(Function() Not n.LoadTimer.Enabled)
+        Return String.Join("|", n.AdminToolStripMenuItem.Available, n.LogViewToolStripMenuItem1.Available, n.LogViewAdminToolStripMenuItem1.Available)
+    End Function
+
+    Public Function Menu(k As String) As String()
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("da-DK")
+        Closer.Start()
+        AddHandler Application.ThreadException, Sub(s, e) Fejl.Add(e.Exception.Message)
+        Key = "DEMO01"
+        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
+        ParameterGrouddata.Databasenavn = "AdminTests" & k
+        ParameterGrouddata.Username = "nornetix"
+        ParameterGrouddata.Password = "nornetix"
+        connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")), "AdminTests", Nothing, False)
+        connect_db.SQL_command("UPDATE Bruger_a SET Pass = @Pass", "AdminTests", {New SqlParameter("@Pass", Encoder.Encodetext("hemmelig"))}, False)
+
+        Sql("UPDATE Bruger_planer SET SuperUser = CASE id WHEN 'ANNE' THEN '-1-' ELSE '' END")
+        Sql("INSERT INTO ViewLog (Lnogle, UserID, InterestGroup, NotShowGroup, InterestFunction, NotShowFunction) SELECT @Lnogle, Id1, '-', '-', '-', '-' FROM Bruger_a WHERE Bruger = 'bo'")
+        ParameterGrouddata.Lokalnogle = Key
+        Dim f = NORNETIX.My.MyProject.Forms.Loginform
+        f.Afdeling_Load()
+        f.Login("bo", "hemmelig", False)
+        Dim r As New List(Of String) From {Punkter(NORNETIX.My.MyProject.Forms.Nyheder)}
+        NORNETIX.My.MyProject.Forms.Nyheder.Close()
+        Vent(Function() Plan_funk.Logon_user Is Nothing)
+        f.Login("anne", "hemmelig", False)
+        Dim n = NORNETIX.My.MyProject.Forms.Nyheder
+        r.Add(Punkter(n))
+        n.AdminToolStripMenuItem.PerformClick()
+        n.LogViewAdminToolStripMenuItem1.PerformClick()
+        Dim l = Application.OpenForms.OfType(Of LogViewAdmin).First
+        r.Add(Application.OpenForms.OfType(Of Admin).Count & "|" & String.Join(",", l.OversigtDGV.Rows.Cast(Of DataGridViewRow).Select(Function(x) x.Cells("Navn").Value)))
+        l.NyFunktion.PerformClick()
+        Dim nf = Application.OpenForms.OfType(Of NyFunktion).First
+        r.Add(String.Join(",", nf.Listbox.Items.Cast(Of Object).Select(Function(x) x.Text)))
+        nf.Listbox.SelectedIndex = 0
+        nf.Listbox.SetItemChecked(0, True)
+        r.Add(Sql("SELECT InterestFunction FROM ViewLog").Rows(0)(0).ToString)
+        nf.Close()
+        l.Close()
+        For i = 1 To 20
+
+            If Application.OpenForms.Count = 0 Then Exit For
+            Application.OpenForms(0).Close()
+            Application.DoEvents()
+        Next
+        Closer.Stop()
+        r.Add(String.Join(",", Fejl))
+        Return r.ToArray
+    End Function
+
 End Class

@@ -43,6 +43,19 @@ Public Class AdminrumTests
     Public Sub A_new_limit_gets_the_plans_next_id_and_an_edit_keeps_it()
         Assert.Equal({"4|Weekend|2|1|1", "4|Weekend|3|2|1"}, Run("Limits"))
     End Sub
+
+    ' The Vagtsedler codes load from AllowCodeUserChange, ticked where sent automatically, and each tick
+    ' is saved back as "code:A", an untick as "code:NA" (AdminrumOversigt loads and saves them the same way).
+    <Fact>
+    Public Sub Vagtsedler_ticks_are_saved_as_the_codes_load()
+        Assert.Equal({"101:True,102:False", "101:A,102:A", "101:NA,102:A"}, Run("Vagtsedler"))
+    End Sub
+
+    ' "Optælling af personer" opens the count rows of Adminrum's plan.
+    <Fact>
+    Public Sub Optaelling_opens_the_plans_count_rows()
+        Assert.Equal({"5"}, Run("Optaelling"))
+    End Sub
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
@@ -144,5 +157,43 @@ Public Class AdminrumJobs
         Kald(f, "Gem_funktionregler_Click")
         r.Add(Liste(Ny, " ORDER BY Id11").Split(",")(1))
         Return r.ToArray
+    End Function
+
+    Public Function Vagtsedler(k As String) As String()
+        Dim f As Form = Plan(k)
+        connect_db.SQL_command("UPDATE [Plan] SET AllowCodeUserChange = '101:A,102:NA' WHERE Lnogle = @Lnogle", "AdminrumTests", Parm, False)
+        f.Show()
+        CType(Ctl(f, "opdate"), Button).PerformClick()
+        Dim g As DataGridView = Ctl(f, "VagsedlerDGV")
+        Dim r As New List(Of String) From {String.Join(",", g.Rows.Cast(Of DataGridViewRow).Where(Function(x) Not x.IsNewRow).Select(Function(x) x.Cells(0).Value & ":" & x.Cells(1).Value))}
+        g(1, 1).Value = True
+        r.Add(Liste("SELECT AllowCodeUserChange FROM [Plan]"))
+        g(1, 0).Value = False
+        r.Add(Liste("SELECT AllowCodeUserChange FROM [Plan]"))
+        f.Dispose()
+        Return r.ToArray
+    End Function
+
+    Private WithEvents Closer As New Timer With {.Interval = 100}
+    Private Optalt As String = ""
+
+    Private Sub Closer_Tick() Handles Closer.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+            If TypeOf f Is Plan_Count_PeopleUI Then
+                Optalt = CType(f, Plan_Count_PeopleUI).Plannr
+                f.Close()
+            End If
+        Next
+    End Sub
+
+    ' The button is hidden in the designer; its Click is raised as a click raises it.
+    Public Function Optaelling(k As String) As String()
+        Dim f As Form = Plan(k)
+        f.Show()
+        Closer.Start()
+        GetType(Button).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Ctl(f, "Button2"), {EventArgs.Empty})
+        Closer.Stop()
+        f.Dispose()
+        Return {Optalt}
     End Function
 End Class
