@@ -82,7 +82,6 @@ Partial Public Class Admin
                 Me.Controls.Find("Groupboxafd" & (count + 1), True)(0).Visible = True
             End If
 
-
             Dim d = Me.Controls.Find("Afdbox" & (count + 1), True)
             d(0).Visible = True
             ' The Tag holds the department's Id1, which ties the box back to its row.

@@ -306,7 +306,6 @@ Partial Public Class Adminrum
     End Sub
 
     Private Sub Wizard_knap_Click() Handles Wizard_knap.Click
-
         Dim f As New FunktionWIZ
         f.ShowDialog(Me)
     End Sub

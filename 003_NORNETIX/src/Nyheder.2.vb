@@ -29,7 +29,6 @@ Partial Public Class Nyheder
         LogViewToolStripMenuItem1.Visible = ErAdmin
         LogViewAdminToolStripMenuItem1.Visible = ErAdmin
 
-
         Skriv.Tag = "n"
 
         Dim Afd_data As New System.Data.DataSet

@@ -5,11 +5,11 @@ Imports NORNETIX
 
 ''' <summary>
 ''' Admin, the site's administration window, on a site of its own in the SQL Server stand-in. Each job
-''' runs in an AppDomain of its own, so the site key and the program's shared fields are its own.
+''' runs in an AppDomain of its own, so the site key and the program's shared fields are its own. In the
+''' mail-store collection, as a login's Nyheder opens the mail store.
 ''' </summary>
 <Collection("Mail store")>
 Public Class AdminTests
-
 
     Private Shared Function Run(job As String) As String()
         StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
@@ -66,7 +66,6 @@ Public Class AdminTests
     Public Sub Admin_menus_show_for_the_admin_right_and_open_the_watch_list_admin()
         Assert.Equal({"False|False|False", "True|True|True", "1|Bo Berg", "Dagvagt,Aftenvagt", "-1|1-", ""}, Run("Menu"))
     End Sub
-
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
@@ -270,5 +269,4 @@ Public Class AdminJobs
         r.Add(String.Join(",", Fejl))
         Return r.ToArray
     End Function
-
 End Class
