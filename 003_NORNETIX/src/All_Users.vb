@@ -7,6 +7,8 @@ Imports System.Data.SqlClient
 Public Class All_Users
     Private Shared Brugere As DataTable
     Private Shared BrugereLnogle As String
+    ' The SD periods of the users' institutions (Bruger_Planer_Data_SD_Production).
+    Private Shared PerioderSD As DataTable
     ' SingleUser fields whose column has another name; every other field reads its own name.
     Private Shared ReadOnly Kolonner As New Dictionary(Of String, String) From {{"Id1", "UserID"}, {"PlanAnsat", "Plan_Ansat"}, {"EgenExchangeServer", "Egen_exchange_server"}, {"ExchangeEmail", "Exchange_Email"}, {"PrivateEmail", "Mail"}, {"Tjnr", "Tjnummer"}, {"AfsCode", "AfdKode"}}
 
@@ -21,6 +23,9 @@ Public Class All_Users
         If Genindlaes OrElse Brugere Is Nothing OrElse BrugereLnogle <> Lokalnogle Then
             Brugere = connect_db.SQL_con("SELECT * FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = FatherId WHERE Lnogle = @Lnogle", "Brugere", "All_Users", {New SqlParameter("@Lnogle", If(Lokalnogle, ""))}).Tables("Brugere")
             BrugereLnogle = Lokalnogle
+            Dim Inst() As String = Brugere.Rows.Cast(Of DataRow).Select(Function(r) r("Inst").ToString).Where(Function(i) i <> "").Distinct().ToArray()
+            PerioderSD = connect_db.SQL_con("SELECT * FROM Bruger_Planer_Data_SD_Production WHERE InstCode IN (" & String.Join(", ", {"''"}.Concat(Inst.Select(Function(i, n) "@I" & n))) & ") ORDER BY StartDate", "SD", "All_Users",
+                Inst.Select(Function(i, n) New SqlParameter("@I" & n, i)).ToArray()).Tables("SD")
             LastReadAllUsers = Now
         End If
     End Sub
@@ -31,7 +36,22 @@ Public Class All_Users
             Dim kol As String = If(Kolonner.ContainsKey(f.Name), Kolonner(f.Name), f.Name)
             If r.Table.Columns.Contains(kol) AndAlso r(kol).ToString <> "" Then f.SetValue(User, Convert.ChangeType(r(kol), f.FieldType))
         Next
+        Dim u As SingleUser = User
+        User.PlanAnsatSD = String.Concat(From p As DataRow In PerioderSD.Rows Where p("InstCode").ToString = u.Inst AndAlso p("AfdCode").ToString = u.AfsCode AndAlso p("Tjnr").ToString = u.Tjnr AndAlso p("CPRSTR").ToString = u.CPRSTR AndAlso u.Tjnr <> ""
+                                         Select p("StartDate").ToString & "|" & p("EndDate").ToString & "|" & p("Tjnr").ToString & "|" & p("Ansat_decimal").ToString & "|" & p("Beregningsregel").ToString.Trim & "|" & p("M_T_Lonnet").ToString & "|" & KodeForSHRegel(p) & ",")
         Return User
+    End Function
+
+    ''' <summary>
+    ''' The code of the special-consideration (SH) rule in an SD period's record, read as PerioderFromSD
+    ''' reads it: the encrypted DataBIN, else the plain Data.
+    ''' </summary>
+    Private Shared Function KodeForSHRegel(p As DataRow) As String
+        Try
+            Return PersonStructure.UdfyldStructure(TripleDES.Decrypt(CType(p("DataBIN"), Byte()))).Kode_for_SH_regel
+        Catch ex As Exception
+            Return If(p("Data").ToString.Length < 207, "", PersonStructure.UdfyldStructure(p("Data").ToString).Kode_for_SH_regel)
+        End Try
     End Function
 
     Private Shared Function Find(kol As String, vaerdi As Object, Optional kol2 As String = Nothing, Optional vaerdi2 As Object = Nothing) As DataRow

@@ -497,7 +497,7 @@ Partial Public Class Plan_new_OversigtLon
         End If
 
     End Sub
-    Private Sub Plan_new_Oversigt_LostFocus(sender As Object, e As EventArgs)
+    Private Sub Plan_new_Oversigt_LostFocus(sender As Object, e As EventArgs) Handles Me.LostFocus
     End Sub
 
 

@@ -1,4 +1,4 @@
-Partial Public Class Plan_new_OversigtLon
+﻿Partial Public Class Plan_new_OversigtLon
     Inherits System.Windows.Forms.Form
 
     Public Shared StregdagEfterVagt As String
@@ -427,9 +427,19 @@ Partial Public Class Plan_new_OversigtLon
             Me.Text = "Oversigt " & PlanNavn
         End If
         LoadGrounddataPlan(Me)
+        ' The plan's planners and the administrators get the planner menu with the plan's settings.
+        Planrediger.Visible = Logon_user IsNot Nothing AndAlso (InStr(Logon_user.Super, "-" & Plannr & "-") > 0 OrElse InStr(Logon_user.SuperUser.ToLower, "admin") > 0 OrElse InStr(Logon_user.SuperUser.ToLower, "-1-") > 0)
+        GenereltToolStripMenuItem.Visible = Planrediger.Visible
         If Not IsNumeric(Dat) OrElse Dat = "" Then Dat = datotodate(DatoHelper.FindFirstDateInWeek(Today))
         MonthCalendar1.SelectionStart = datetodato(Dat, "")
         If FunktionCheckBox.Checked Then FunktionCheckBox_CheckedChanged() Else Plan_new_Oversigt_Load(True, 0, False, True)
+    End Sub
+
+    ''' <summary>Closing stops the overview's timers, so no refresh starts on the closed window.</summary>
+    Private Sub Plan_new_Oversigt_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        For Each t As Timer In {TimerUpdateFromPlan_new, TimerUpdateEvery1min, TimerLocked, Timer_WorkinRules_begin_dowork, Timer_Normtimer_begin_dowork, TimerBringMeToFront, TimerWeekChange, TimerScroll}
+            t.Stop()
+        Next
     End Sub
 
     Private Sub Plan_new_Oversigt_Resize() Handles Me.Resize
@@ -805,7 +815,7 @@ Partial Public Class Plan_new_OversigtLon
         Menu.Items.Add("-")
         Menu.Items.Add(KopierToolStripMenuItem.Text, Nothing, Sub() KopierToolStripMenuItem.PerformClick())
         Menu.Items.Add(PasteToolStripMenuItem.Text, Nothing, Sub() PasteToolStripMenuItem.PerformClick())
-        Dim Plan As New ToolStripMenuItem("Vis plan for " & Id1toID(Id1, "")) With {.Tag = Id1}
+        Dim Plan As New ToolStripMenuItem("Vis plan for " & Id1toID(Id1, "")) With {.Tag = Plannr & "|" & Id1 & "|" & DataGridView1.Columns(e.ColumnIndex).Tag}
         AddHandler Plan.Click, AddressOf ShowPlanForPerson
         Menu.Items.Add(Plan)
         Menu.Show(Me, PointToClient(MousePosition))
@@ -944,6 +954,8 @@ Partial Public Class Plan_new_OversigtLon
         AddingNewLine = False
         TextBox_andringer.Text = ""
         Log_textbox.Visible = False
+        ADDrow.Enabled = True
+        AddRowBefore.Enabled = True
         Panel2.Visible = True
         Panel2.BringToFront()
     End Sub

@@ -3,6 +3,9 @@ Public Class Plan_new_Oversigt_sort
     Private dragRect As Rectangle
     Public Plannr As String = ""
     Private NewSort As Boolean = True
+    ' True while the rows are added by code: Mono raises CellValueChanged inside Rows.Add and
+    ' Rows.Insert, and the re-sort waits until the rows are complete.
+    Private Fylder As Boolean = False
 
     Private Sub Plan_new_Oversigt_sort_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Button5.Visible = False
@@ -24,7 +27,9 @@ Public Class Plan_new_Oversigt_sort
                                     Nothing,
                                     False, True, "", "")
         ' Plannr must name an existing plan for this Lnogle, since row 0 is read directly.
+        Fylder = True
         UdfyldDGV(ClassFastDataGridView1, dssort.Tables("Plan").Rows(0).Item("OversigtSort").ToString, Plannr)
+        Fylder = False
         ' Orders the filled rows by Nr once at load.
         ClassFastDataGridView1_CellValueChanged()
     End Sub
@@ -290,7 +295,9 @@ Public Class Plan_new_Oversigt_sort
             If ClassFastDataGridView1.Enabled = True Then
                 ' A new heading has an empty Id1 and Nr -1. GetOversigtSort treats an empty or -1
                 ' Id1 as a heading.
+                Fylder = True
                 ClassFastDataGridView1.Rows.Insert(0, TextBox1.Text, "", "", "-1")
+                Fylder = False
                 ClassFastDataGridView1.Rows(0).DefaultCellStyle.BackColor = MF.BackColor
             Else
                 ClassFastDataGridView1.Rows(CInt(TextBox1.Tag)).Cells("Navn").Value = TextBox1.Text
@@ -406,6 +413,7 @@ Public Class Plan_new_Oversigt_sort
     End Function
 
     Private Sub ClassFastDataGridView1_CellValueChanged() Handles ClassFastDataGridView1.CellValueChanged
+        If Fylder Then Exit Sub
         Dim t1 As New DataTable("table")
         t1.Columns.Add("Navn")
         t1.Columns.Add("Ini")
@@ -431,6 +439,7 @@ Public Class Plan_new_Oversigt_sort
         t1.DefaultView.Sort = "Nr, Ini"
         t1 = t1.DefaultView.ToTable()
 
+        Fylder = True
         Try
             ClassFastDataGridView1.Rows.Clear()
 
@@ -444,6 +453,7 @@ Public Class Plan_new_Oversigt_sort
         Catch ex As Exception
 
         End Try
+        Fylder = False
 
     End Sub
 

@@ -74,6 +74,8 @@ Public Class Sydabex_to_SD
             ' Each comma entry has the form [userid]|…|start|end|code, with further start|end|code
             ' triples repeating from index 2. At least five fields are needed for one triple.
             Dim koder As String() = dsU.Tables("Ugeplan").Rows(t).Item("Koder_I_Nornetix").ToString.Split(",")
+            ' From UserCodeTableFromDate on, the codes are kept in the user code table.
+            If UserCodeTableFromDate <= Dat Then koder = CodeToFromDB.GetUserCodeFromDB(1, Array.ConvertAll(Brugere, Function(b) CStr(b)), dsU.Tables("Ugeplan").Rows(t).Item("Dato").ToString)(0, 0).Trim(",").Split(",")
             For k = 0 To koder.Length - 1
                 Dim koders As String() = koder(k).Split("|")
                 If koders.Length >= 5 Then

@@ -21,6 +21,23 @@ INSERT INTO Bruger_planer (UserID, FatherID, Lnogle, id, Aktive, Afd, Bet, Super
 SELECT Id1, Id1, 'DEMO01', UPPER(Bruger), 1, '1', '1', CASE Bruger WHEN 'anne' THEN '-1-' ELSE '' END, '', ',1|20240101|99991231|0|Tj: 37|1.0000|0|0|3|M'
 FROM Bruger_a WHERE Bruger IN ('anne', 'bo', 'carla');
 
+-- The department pays through SD: each person's CPR key, institution, department code and Tj number,
+-- the plan periods under that number, and the person's SD period with its record (Data); Anne approves
+-- the department's codes for salary.
+UPDATE Bruger_a SET CPRSTR = 'c1a0f3e2d4b50001' WHERE Bruger = 'anne';
+UPDATE Bruger_a SET CPRSTR = 'c1a0f3e2d4b50002' WHERE Bruger = 'bo';
+UPDATE Bruger_a SET CPRSTR = 'c1a0f3e2d4b50003' WHERE Bruger = 'carla';
+UPDATE Bruger_planer SET Inst = '110', AfdKode = 'A1', Tjnummer = '10001', SallaryApprove = '110\A1', Plan_Ansat = ',1|20240101|30000101|0|Tj: 10001|1.0000|0|0|3|M'
+WHERE Lnogle = 'DEMO01' AND UserID = (SELECT Id1 FROM Bruger_a WHERE Bruger = 'anne');
+UPDATE Bruger_planer SET Inst = '110', AfdKode = 'A1', Tjnummer = '10002', SallaryApprove = '', Plan_Ansat = ',1|20240101|30000101|0|Tj: 10002|1.0000|0|0|3|M'
+WHERE Lnogle = 'DEMO01' AND UserID = (SELECT Id1 FROM Bruger_a WHERE Bruger = 'bo');
+UPDATE Bruger_planer SET Inst = '110', AfdKode = 'A1', Tjnummer = '10003', SallaryApprove = '', Plan_Ansat = ',1|20240101|30000101|0|Tj: 10003|1.0000|0|0|3|M'
+WHERE Lnogle = 'DEMO01' AND UserID = (SELECT Id1 FROM Bruger_a WHERE Bruger = 'carla');
+INSERT INTO Bruger_Planer_Data_SD_Production (InstCode, AfdCode, Tjnr, CPRSTR, StartDate, EndDate, Ansat_decimal, Beregningsregel, M_T_Lonnet, Processed, Data)
+VALUES ('110', 'A1', '10001', 'c1a0f3e2d4b50001', '20240101', '30000101', '10000', '', 'M', '1', 'TJ0110001A1  Anne Andersen                 Hospitalsvej 1                8000Aarhus C               M110000202401010101800001Sygeplejerske         100002024010130000101                    0000000000000000000'),
+       ('110', 'A1', '10002', 'c1a0f3e2d4b50002', '20240101', '30000101', '10000', '', 'M', '1', 'TJ0110002A1  Bo Berg                       Hospitalsvej 1                8000Aarhus C               M110000202401010202800002Sygeplejerske         100002024010130000101                    0000000000000000000'),
+       ('110', 'A1', '10003', 'c1a0f3e2d4b50003', '20240101', '30000101', '10000', '', 'M', '1', 'TJ0110003A1  Carla Dam                     Hospitalsvej 1                8000Aarhus C               M110000202401010303800003Social- og sundhedsass100002024010130000101                    0000000000000000000');
+
 INSERT INTO Ugeplanadmin (Aplan, Lnogle, Nr, Navn, Gruppenr, Start, Slut, Funktions_Start, Funktions_Slut, Fremmode_kategori, KunPlanlagger, Hent_Fra_Anden_Plan, Overskrift, DagBemanding, Bemanding1, Bemanding2)
 VALUES (1, 'DEMO01', 1, 'Dagvagt', '1', '0700', '1500', 20240101, 99991231, 0, 'False', 'False', 0, 0, '-1-1-1-1-1-1-1-', '-1-1-1-1-1-1-1-'),
        (1, 'DEMO01', 2, 'Aftenvagt', '2', '1500', '2300', 20240101, 99991231, 0, 'False', 'False', 0, 0, '-1-1-1-1-1-1-1-', '-1-1-1-1-1-1-1-');

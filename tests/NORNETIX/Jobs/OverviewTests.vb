@@ -59,6 +59,11 @@ Public Class OverviewJobs
         Return f.GetType.GetMethod(Navn, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Args)
     End Function
 
+    ''' <summary>Raises a control's event as the user's click does, through its On... method.</summary>
+    Private Shared Sub Hæv(c As Control, Navn As String, e As EventArgs)
+        c.GetType.GetMethod(Navn, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType}, Nothing).Invoke(c, {e})
+    End Sub
+
     Private Shared Sub Vent(ms As Integer)
         Dim Til = Now.AddMilliseconds(ms)
         While Now < Til
@@ -77,7 +82,7 @@ Public Class OverviewJobs
         ParameterGrouddata.Databasenavn = "OverviewTests"
         ParameterGrouddata.Username = "nornetix"
         ParameterGrouddata.Password = "nornetix"
-        For Each t In {"Admin_server", "Admin_afd", "Afd", "Bet", "[Plan]", "Bruger_a", "Bruger_planer", "Ugeplanadmin", "Ugeplan_Koder", "Ugeplan", "User_Codes"}
+        For Each t In {"Admin_server", "Admin_afd", "Afd", "Bet", "[Plan]", "Bruger_a", "Bruger_planer", "Bruger_Planer_Data_SD_Production", "Ugeplanadmin", "Ugeplan_Koder", "Ugeplan", "User_Codes"}
             Sql("DELETE FROM " & t)
         Next
         Sql(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")))
@@ -111,15 +116,15 @@ Public Class OverviewJobs
         Dim f = NORNETIX.My.MyProject.Forms.Plan_new_OversigtLon
         Dim g = f.DataGridView1
         Dim r As New List(Of String) From {String.Join("|", Enumerable.Range(0, g.RowCount \ 3).Select(Function(i) CStr(g.Rows(i * 3).HeaderCell.Value)))}
-        Kald(f, "DataGridView1_CellMouseDoubleClick", g, New DataGridViewCellMouseEventArgs(0, 1, 0, 0, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)))
-        Kald(f, "ADDrow_Click", Nothing, EventArgs.Empty)
+        Hæv(g, "OnCellMouseDoubleClick", New DataGridViewCellMouseEventArgs(0, 1, 0, 0, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)))
+        Hæv(f.DGVkoder, "OnCellClick", New DataGridViewCellEventArgs(0, f.DGVkoder.Rows.Cast(Of DataGridViewRow).First(Function(k) CStr(k.Cells("Kode").Value) = "D").Index))
         f.MTTKoderRetteDGV.EndEdit()
-        For Each c In {"Fra|0700", "Til|1500", "Kode|D"}
+        For Each c In {"Fra|0700", "Til|1500"}
             f.MTTKoderRetteDGV.CurrentRow.Cells(c.Split("|"c)(0)).Value = c.Split("|"c)(1)
         Next
-        Kald(f, "GemKoder1_Click", Nothing, EventArgs.Empty)
+        f.GemKoder1.PerformClick()
         Dim Mandag = DatoHelper.FindFirstDateInWeek(Today)
-        r.Add(Sql("SELECT Day1Nornetix FROM User_Codes WHERE UserID = @Id1 AND MondayDate = @Dato", New SqlParameter("@Id1", Id1("anne")), New SqlParameter("@Dato", DatoHelper.datotodate(Mandag))).Rows(0)(0).ToString)
+        r.Add(Sql("SELECT Day1Nornetix FROM User_Codes WHERE CPRSTR = (SELECT CPRSTR FROM Bruger_a WHERE Id1 = @Id1) AND MondayDate = @Dato", New SqlParameter("@Id1", Id1("anne")), New SqlParameter("@Dato", DatoHelper.datotodate(Mandag))).Rows(0)(0).ToString)
         r.Add(CStr(g.Rows(1).Cells(0).Value))
         Kald(f, "Frem_Click", f.PictureBox2, Nothing)
         Vent(2000)
