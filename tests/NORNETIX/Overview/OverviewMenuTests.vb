@@ -1,0 +1,274 @@
+Imports System.Data.SqlClient
+Imports System.Globalization
+Imports System.Reflection
+Imports System.Threading
+Imports System.Windows.Forms
+Imports NORNETIX
+
+''' <summary>
+''' Salary approval and the overview's menus on the sample department (its staff paid through
+''' SD), loaded under a random key into the stand-in's "OverviewMenuTests" database; each test in an
+''' AppDomain of its own with the program's config and the Danish culture.
+''' </summary>
+Public Class OverviewMenuTests
+
+    Private Shared Function Run(job As String) As String()
+        StandIn.Soap()
+        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        Dim bin = Path.GetDirectoryName(GetType(OverviewMenuTests).Assembly.Location)
+        Dim d = AppDomain.CreateDomain(job, Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
+        Try
+            Dim j = d.CreateInstanceAndUnwrap(GetType(OverviewMenuJobs).Assembly.FullName, GetType(OverviewMenuJobs).FullName)
+            Return CType(CallByName(j, job, CallType.Method, "T" & Guid.NewGuid.ToString("N")), String())
+        Finally
+            AppDomain.Unload(d)
+        End Try
+    End Function
+
+    ' Codes typed for Bo and Carla in the week plan are listed by "Godkend til løn" under their names;
+    ' Godkend marks them sent and empties the list; a later change to Bo's Monday brings that day back.
+    <Fact>
+    Public Sub Godkend_til_loen_lists_the_placed_codes_until_approved()
+        Assert.Equal({"Bo Berg|0|0700|1500|D", "Carla Dam|1|0700|1500|D", "sendt:2", "", "Bo Berg|0|1500|2300|A", ""}, Run("Godkend"))
+    End Sub
+
+    ' For the plan's planner the overview's "Plan rediger" shows, and its Rediger data and Opret fiktiv
+    ' medarbejder open their windows; a user without rights doesn't see it.
+    <Fact>
+    Public Sub Plan_rediger_opens_the_planners_windows_and_is_hidden_from_others()
+        Assert.Equal({"True", "RedigerData", "Opret_ny_person", "False"}, Run("Planrediger"))
+    End Sub
+
+    ' "Sorter rækkefølge" lists the staff by Id1 and Gem stores that order for the plan.
+    <Fact>
+    Public Sub Sorter_raekkefoelge_lists_the_staff_and_saves_the_order()
+        Assert.Equal({"3", "3", ""}, Run("Sorter"))
+    End Sub
+
+    ' The cell menu's "Vis plan for" opens that person's plan around the clicked day.
+    <Fact>
+    Public Sub Vis_plan_for_opens_the_persons_plan()
+        Assert.Equal({"Plan for 'ANNE'", ""}, Run("VisPlan"))
+    End Sub
+End Class
+
+''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
+Public Class OverviewMenuJobs
+    Inherits MarshalByRefObject
+
+    Private Key As String
+    Private ReadOnly Beskeder As New List(Of String)
+    ' Codes the code window takes, "code|from|to", one a window.
+    Private ReadOnly Koder As New Queue(Of String)
+    ' The windows that opened (by class name) and were closed.
+    Private ReadOnly Vinduer As New List(Of String)
+    Private ReadOnly Luk As New HashSet(Of String) From {"RedigerData", "Opret_ny_person"}
+    Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 150}
+
+    Private Shared Function Sql(q As String, ParamArray p() As SqlParameter) As DataTable
+        Using c As New SqlConnection(DatoHelper.conn("")), a As New SqlDataAdapter(q, c)
+            a.SelectCommand.Parameters.AddRange(p)
+            Dim t As New DataTable
+            a.Fill(t)
+            Return t
+        End Using
+    End Function
+
+    Private Shared Function Felt(o As Object, Navn As String) As Object
+        Dim t = o.GetType
+        While t IsNot Nothing
+            Dim p = t.GetProperty(Navn, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.DeclaredOnly Or BindingFlags.IgnoreCase)
+            If p IsNot Nothing Then Return p.GetValue(o)
+            Dim f = t.GetField(Navn, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.DeclaredOnly Or BindingFlags.IgnoreCase)
+            If f IsNot Nothing Then Return f.GetValue(o)
+            t = t.BaseType
+        End While
+        Return Nothing
+    End Function
+
+    ''' <summary>Raises a control's event as the user's click does, through its On... method.</summary>
+    Private Shared Sub Hæv(c As Control, Navn As String, e As EventArgs)
+        c.GetType.GetMethod(Navn, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType}, Nothing).Invoke(c, {e})
+    End Sub
+
+    Private Shared Sub Vent(ms As Integer)
+        Dim s = Stopwatch.StartNew
+        While s.ElapsedMilliseconds < ms
+            Application.DoEvents()
+            Thread.Sleep(20)
+        End While
+    End Sub
+
+    ''' <summary>
+    ''' Message boxes are noted and answered OK; the code window takes the next code of Koder; the
+    ''' windows in Luk are noted and closed.
+    ''' </summary>
+    Private Sub Closer_Tick() Handles Closer.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+            If f.GetType.Name = "MessageBoxForm" Then
+                Beskeder.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                f.DialogResult = DialogResult.OK
+            ElseIf TypeOf f Is MTTKoder_indsat AndAlso f.Tag Is Nothing AndAlso Koder.Count > 0 Then
+                f.Tag = "set"
+                Dim m As MTTKoder_indsat = f, k() As String = Koder.Dequeue.Split("|"c)
+                Hæv(m.DGVkoder, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, m.DGVkoder.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("Kode").Value) = k(0)).Index))
+                m.MTTKoderRetteDGV.CurrentRow.Cells("Fra").Value = k(1)
+                m.MTTKoderRetteDGV.CurrentRow.Cells("Til").Value = k(2)
+                CType(Felt(m, "OK"), Button).PerformClick()
+            ElseIf Luk.Contains(f.GetType.Name) Then
+                Vinduer.Add(f.GetType.Name)
+                f.Close()
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The sample department under Key, with the state after the licence and log-in of Navn (Anne is the
+    ''' plan's planner and approves its salary).
+    ''' </summary>
+    Private Sub Start(k As String, Navn As String)
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
+        Key = k
+        Closer.Start()
+        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
+        ParameterGrouddata.Databasenavn = "OverviewMenuTests"
+        ParameterGrouddata.Username = "nornetix"
+        ParameterGrouddata.Password = "nornetix"
+        ' The sample's staff and their codes (kept by institution, department and Tj number) are the same
+        ' in every run.
+        For Each t In {"Bruger_a", "Bruger_planer", "Bruger_Planer_Data_SD_Production", "User_Codes"}
+            Sql("DELETE FROM " & t)
+        Next
+        Sql(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")).Replace("DEMO01", k).Replace("'Demo'", "'" & k & "'"))
+        ParameterGrouddata.Lokalnogle = k
+        ParameterGrouddata.Afsnit = Sql("SELECT Id1 FROM Afd WHERE Lnogle = @k", New SqlParameter("@k", k)).Rows(0)(0).ToString
+        Loginform_SUB.load_systraydata()
+        ParameterMttKoder_Helligdage.load_mttkoder(ParameterGrouddata.MTT_Koder_Version)
+        ParameterGrouddata.loadGrundData()
+        Plan_funk.Alle_Users = New All_Users(True)
+        Plan_funk.Logon_user = New SingleUser
+        All_Users.GetSingelUserFromId1(Plan_funk.Logon_user, Sql("SELECT Id1 FROM Bruger_a WHERE Bruger = @b ORDER BY Id1 DESC", New SqlParameter("@b", Navn)).Rows(0)(0))
+        ' The licence services refuse here, so the login's load of the user code database reports an error.
+        Beskeder.Remove("Fejl i indlæsning af data")
+    End Sub
+
+    ''' <summary>Nyheder's plan menu: the week plan of plan 1 for the week of Mandag.</summary>
+    Private Shared Function UgePlan(Mandag As Date) As Plan_new
+        Plan_new.plannr = 1
+        Plan_new.planDat = DatoHelper.datotodate(Mandag)
+        Dim p = NORNETIX.My.MyProject.Forms.Plan_new
+        p.Show()
+        Vent(800)
+        Return p
+    End Function
+
+    Private Shared Sub Skriv(g As DataGridView, c As Integer, r As Integer, Tekst As String)
+        g.CurrentCell = g(c, r)
+        g.BeginEdit(True)
+        g.EditingControl.Text = Tekst
+        g.EndEdit()
+        Vent(500)
+    End Sub
+
+    ''' <summary>Bo on Monday's and Carla on Tuesday's day shift, each with the day code 7-15.</summary>
+    Private Function Placer(Mandag As Date) As Plan_new
+        Dim p = UgePlan(Mandag)
+        Beskeder.Clear()
+        Koder.Enqueue("D|07:00|15:00") : Koder.Enqueue("D|07:00|15:00")
+        Skriv(p.DataGridView1, 1, 0, "BO")
+        Skriv(p.DataGridView1, 3, 0, "CARLA")
+        Return p
+    End Function
+
+    ''' <summary>Plan_new's "Godkend til løn" with the week of Mandag picked; its lines.</summary>
+    Private Shared Function Godkendelse(p As Plan_new, Mandag As Date) As LonV1
+        p.GodkendTilLønToolStripMenuItem1.PerformClick()
+        Vent(300)
+        Dim l = NORNETIX.My.MyProject.Forms.LonV1
+        CType(Felt(l, "Uge"), DateTimePicker).Value = Mandag
+        Vent(300)
+        Return l
+    End Function
+
+    Private Shared Function Linjer(l As LonV1, Mandag As Date) As IEnumerable(Of String)
+        Return CType(Felt(l, "Grid"), DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("Medarbejder").Value.ToString & "|" & (CDate(r.Cells("Dato").Value) - Mandag).Days & CStr(r.Cells("Koder").Value))
+    End Function
+
+    Public Function Godkend(k As String) As String()
+        Start(k, "anne")
+        Dim Mandag = DatoHelper.FindFirstDateInWeek(Today)
+        Dim p = Placer(Mandag)
+        Dim l = Godkendelse(p, Mandag)
+        Dim r As New List(Of String)(Linjer(l, Mandag))
+        CType(Felt(l, "Godkend"), Button).PerformClick()
+        Vent(300)
+        r.Add("sendt:" & Sql("SELECT Id1 FROM User_Codes WHERE Inst = '110' AND AfdCode = 'A1' AND MondayDate = @m AND (Day1Sent = '|0700|1500|D' OR Day2Sent = '|0700|1500|D')", New SqlParameter("@m", DatoHelper.datotodate(Mandag))).Rows.Count)
+        r.Add(String.Join(",", Linjer(l, Mandag)))
+        l.Close()
+        ' Bo's Monday changed to the evening code.
+        Koder.Enqueue("A|15:00|23:00")
+        Skriv(p.DataGridView1, 1, 1, "BO")
+        l = Godkendelse(p, Mandag)
+        r.AddRange(Linjer(l, Mandag))
+        l.Close()
+        p.Close()
+        r.Add(String.Join("|", Beskeder))
+        Return r.ToArray
+    End Function
+
+    Public Function Planrediger(k As String) As String()
+        Start(k, "anne")
+        Plan_new_Oversigt_Funk.OpenOverview(New ToolStripMenuItem With {.Tag = "1|"}, EventArgs.Empty)
+        Vent(500)
+        Dim f = NORNETIX.My.MyProject.Forms.Plan_new_OversigtLon
+        Dim r As New List(Of String) From {f.Planrediger.Available.ToString}
+        For Each m In {f.RedigerDataToolStripMenuItem, f.OpretFiktivMedarbejderToolStripMenuItem}
+            m.PerformClick()
+            Vent(300)
+        Next
+        r.AddRange(Vinduer)
+        f.Close()
+        Plan_funk.Logon_user = New SingleUser
+        All_Users.GetSingelUserFromId1(Plan_funk.Logon_user, Sql("SELECT Id1 FROM Bruger_a WHERE Bruger = 'bo' ORDER BY Id1 DESC").Rows(0)(0))
+        Plan_new_Oversigt_Funk.OpenOverview(New ToolStripMenuItem With {.Tag = "1|"}, EventArgs.Empty)
+        Vent(500)
+        r.Add(NORNETIX.My.MyProject.Forms.Plan_new_OversigtLon.Planrediger.Available.ToString)
+        Return r.ToArray
+    End Function
+
+    Public Function Sorter(k As String) As String()
+        Start(k, "anne")
+        Plan_new_Oversigt_Funk.OpenOverview(New ToolStripMenuItem With {.Tag = "1|"}, EventArgs.Empty)
+        Vent(500)
+        Dim f = NORNETIX.My.MyProject.Forms.Plan_new_OversigtLon
+        Dim Id1 As New List(Of String)
+        Dim s As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler s.Tick, Sub()
+                               Dim w = Application.OpenForms.OfType(Of Plan_new_Oversigt_sort).FirstOrDefault
+                               If w Is Nothing Then Exit Sub
+                               s.Stop()
+                               Id1.AddRange(w.ClassFastDataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(x) CStr(x.Cells("Id1").Value)).Where(Function(x) IsNumeric(x) AndAlso x <> "-1"))
+                               w.Button1.PerformClick()
+                           End Sub
+        s.Start()
+        f.SorterRækkefølgeToolStripMenuItem.PerformClick()
+        Dim Gemt = Sql("SELECT OversigtSort FROM [Plan] WHERE Lnogle = @k AND id = 1", New SqlParameter("@k", k)).Rows(0)(0).ToString
+        f.Close()
+        Return {Id1.Count.ToString, Id1.Where(Function(x) Gemt.Contains(x & "¤")).Count.ToString, String.Join("|", Beskeder)}
+    End Function
+
+    Public Function VisPlan(k As String) As String()
+        Start(k, "anne")
+        Plan_new_Oversigt_Funk.OpenOverview(New ToolStripMenuItem With {.Tag = "1|"}, EventArgs.Empty)
+        Vent(500)
+        Dim f = NORNETIX.My.MyProject.Forms.Plan_new_OversigtLon
+        Hæv(f.DataGridView1, "OnCellMouseClick", New DataGridViewCellMouseEventArgs(2, 1, 0, 0, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)))
+        Dim Menu As ContextMenuStrip = Plan_new_OversigtLon.contextMenuForColumn1
+        Menu.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text.StartsWith("Vis plan for")).PerformClick()
+        Vent(1000)
+        Dim v = Application.OpenForms.OfType(Of ShowPlanForUser).FirstOrDefault
+        Dim r = {If(v Is Nothing, "", v.Text), String.Join("|", Beskeder)}
+        f.Close()
+        Return r
+    End Function
+End Class
