@@ -272,15 +272,6 @@ Partial Public Module SchedulerModuleV2
                 Return Enumerable.Range(0, Schedule.Length).Any(Function(d) IsEmployedOnDay(Me, d))
             End Get
         End Property
-
-        ''' <summary>
-        ''' Hours still missing against the target, as the candidate score weighs them.
-        ''' </summary>
-        Public ReadOnly Property FullTimeScore As Decimal
-            Get
-                Return HoursBalance
-            End Get
-        End Property
     End Class
 
     Public Function HasFunctionOnDay(emp As EmployeeInfo, specID As String, dayIdx As Integer) As Boolean

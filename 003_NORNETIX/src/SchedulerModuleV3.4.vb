@@ -266,7 +266,7 @@ Partial Public Module SchedulerModuleV3
             End If
 
             ' v2.1: Sorter kandidater efter prioritet, derefter ID
-            Dim sortedCandidates = candidates.OrderByDescending(Function(e) GetPriorityScore(e, spec)).ThenBy(Function(e) e.ID).ToList()
+            Dim sortedCandidates = candidates.OrderByDescending(Function(e) CalculateCandidateScore(e, spec, dayIndices, masterPlan, weekNum, isFirstPass)).ThenBy(Function(e) e.ID).ToList()
 
             Dim isSecondPass = Not isFirstPass
             Dim assignedInThisWeek = 0

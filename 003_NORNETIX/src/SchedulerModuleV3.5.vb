@@ -199,11 +199,11 @@ Partial Public Module SchedulerModuleV3
                         End If
 
                         ' Sortér kandidater efter score i FALDENDE rækkefølge
-                        Dim sortedCandidates = candidates.OrderByDescending(Function(c) c.FullTimeScore - GetTotalReductionHours(c, dayIndex)).ThenBy(Function(c) c.ID).ToList()
+                        Dim sortedCandidates = candidates.OrderByDescending(Function(c) CalculateIndividualScore(c, spec, dayIndex, masterPlan, isFirstPass, r2Baseline)).ThenBy(Function(c) c.ID).ToList()
 
-                        ' Candidates are sorted by FullTimeScore minus reduction hours, with ties
-                        ' broken by ID, so runs repeat in the same order. The first candidates
-                        ' that pass get the slots.
+                        ' Candidates are sorted by CalculateIndividualScore, which is recomputed
+                        ' for each day, with ties broken by ID, so runs repeat in the same order.
+                        ' The first candidates that pass get the slots.
                         Dim assignedThisRound = 0
                         Dim rejectedByCanAssign = 0
                         Dim isSecondPass As Boolean = Not isFirstPass

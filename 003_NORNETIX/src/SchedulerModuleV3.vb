@@ -497,10 +497,6 @@ Partial Public Module SchedulerModuleV3
         Return emp.ShouldSchedule AndAlso emp.TargetHoursTotal > 0
     End Function
 
-    Private Function GetPriorityScore(emp As SchedulerModuleV2.EmployeeInfo, spec As SchedulerModuleV2.FunctionSpec) As Decimal
-        Return emp.HoursBalance
-    End Function
-
     ''' <summary>
     ''' Hours already assigned in the day's week, so that the hours spread over the weeks.
     ''' </summary>

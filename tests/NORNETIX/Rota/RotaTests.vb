@@ -1,0 +1,126 @@
+Imports System.Data.SqlClient
+Imports System.Globalization
+Imports System.Reflection
+Imports System.Threading
+Imports System.Windows.Forms
+Imports NORNETIX
+
+''' <summary>
+''' Rotas, the auto roster, shift sale and check-in on a department of their own in the SQL Server stand-in,
+''' each job in an AppDomain of its own with the program's config and the Danish culture.
+''' </summary>
+Public Class RotaTests
+
+    Friend Shared Function Run(job As String) As String()
+        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        StandIn.Soap()
+        Dim bin = Path.GetDirectoryName(GetType(RotaTests).Assembly.Location)
+        Dim d = AppDomain.CreateDomain(job, Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
+        Try
+            Return CType(CallByName(d.CreateInstanceAndUnwrap(GetType(RotaJobs).Assembly.FullName, GetType(RotaJobs).FullName), job, CallType.Method, "T" & Guid.NewGuid.ToString("N")), String())
+        Finally
+            AppDomain.Unload(d)
+        End Try
+    End Function
+
+    ' "Opret plan" (V3) with Anne and Bo equally competent for a day shift needed once a day over 10 weeks, with
+    ' one free weekend before and after a worked one: each weekday is covered once, and the two get as many
+    ' shifts each, their weekends alternating.
+    <Fact>
+    Public Sub The_V3_roster_spreads_a_shift_evenly_over_equally_qualified_staff()
+        Assert.Equal({"Anne Ask 34", "Bo Berg 34", "50"}, Run("V3"))
+    End Sub
+End Class
+
+Public Class RotaJobs
+    Inherits MarshalByRefObject
+
+    Private Key As String
+    Private ReadOnly Shown As New List(Of String)
+    Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 100}
+
+    Private Sub Closer_Tick() Handles Closer.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+            If f.GetType.Name = "MessageBoxForm" Then
+                Shown.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                f.DialogResult = DialogResult.OK
+            End If
+        Next
+    End Sub
+
+    Private Function Sql(q As String) As DataTable
+        Return CType(connect_db.SQL_con(q, "T", "RotaTests", {New SqlParameter("@Lnogle", Key)}), DataSet).Tables("T")
+    End Function
+
+    Private Function Ny(Navn As String, Ini As String, Kompetence As String) As String
+        Dim Id1 = Sql("INSERT INTO Bruger_a (Navn, Bruger, Titel, Oprettet) VALUES ('" & Navn & "', '" & Ini & "', 1, 20240101); SELECT SCOPE_IDENTITY() AS Id1").Rows(0)(0).ToString
+        Sql("INSERT INTO Bruger_planer (UserID, FatherID, Lnogle, id, Aktive, Afd, Bet, Super, Lokal, Kompetence, Plan_Ansat) VALUES (" & Id1 & ", " & Id1 & ", @Lnogle, '" & Ini & "', 1, '1', '1', '-1-', '', '" & Kompetence & "', ',1|20240101|30000101|0|Tj: " & Id1 & "|1.0000|0|0|3|M')")
+        Return Id1
+    End Function
+
+    Private Shared Sub Vent(ms As Integer)
+        Dim s = Stopwatch.StartNew
+        While s.ElapsedMilliseconds < ms
+            Application.DoEvents()
+            Thread.Sleep(20)
+        End While
+    End Sub
+
+    Private Shared Function Forms() As Object
+        Return GetType(Plan_new).Assembly.GetType("NORNETIX.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+    End Function
+
+    Private Shared Function Ctl(f As Object, Navn As String) As Object
+        Return f.GetType.GetProperty(Navn, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f)
+    End Function
+
+    ''' <summary>A department with plan 1, its function Dagvagt (Nr 1) and Anne and Bo on it; then the login's steps.</summary>
+    Private Function Afdeling(k As String) As String()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
+        Key = k
+        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
+        ParameterGrouddata.Databasenavn = "RotaTests"
+        ParameterGrouddata.Username = "nornetix"
+        ParameterGrouddata.Password = "nornetix"
+        ParameterGrouddata.Lokalnogle = k
+        Sql("INSERT INTO Admin_server (Miljo, LDAP_Server, Login_metode, LoenSystem, Dokumenter_sti) VALUES (@Lnogle, '', '', 'SD,19990101,30000101', '')")
+        Sql("INSERT INTO Admin_afd (Lnogle, Lnavn, Miljo, TopInst, Inst, AfdKode, Dokumenter, Webkode, MTT_Koder_Version, UserCodeDBFromDate, ExchangeAppointmentShow) VALUES (@Lnogle, 'Afd', @Lnogle, '100', '110', 'A1', '', '', 'MTTKoder2_V3', 20240101, 'False')")
+        ParameterGrouddata.Afsnit = Sql("INSERT INTO Afd (Lnogle, Afd, Inaktiv) VALUES (@Lnogle, 'Sengeafsnit', 0); SELECT SCOPE_IDENTITY() AS Id1").Rows(0)(0).ToString
+        Sql("INSERT INTO Bet (Lnogle, Bet) VALUES (@Lnogle, 'Dagvagt')")
+        Sql("INSERT INTO [Plan] (id, Lnogle, Navn, Front, Inst, AfdCode) VALUES (1, @Lnogle, 'Plan', 'ja', '110', 'A1')")
+        Sql("INSERT INTO Ugeplanadmin (Aplan, Lnogle, Nr, Navn, Gruppenr, Start, Slut, Funktions_Start, Funktions_Slut, Fremmode_kategori, Bemanding1, Bemanding2, Overskrift, DagBemanding, KunPlanlagger, Hent_Fra_Anden_Plan) VALUES (1, @Lnogle, 1, 'Dagvagt', '1', '0700', '1500', 20240101, 99991231, 0, '-1-1-1-1-1-1-1-', '-1-1-1-1-1-1-1-', 0, 0, 'False', 'False')")
+        Sql("IF col_length('Ugeplan', 'r1') IS NULL ALTER TABLE Ugeplan ADD r1 nvarchar(4000)")
+        Dim r = {Ny("Anne Ask", "AB", "1:1,20240101:30000101:100"), Ny("Bo Berg", "BO", "1:1,20240101:30000101:100")}
+        Closer.Start()
+        Loginform_SUB.load_systraydata()
+        ParameterMttKoder_Helligdage.load_mttkoder(ParameterGrouddata.MTT_Koder_Version)
+        ParameterGrouddata.loadGrundData()
+        Plan_funk.Alle_Users = New All_Users(True)
+        Plan_funk.Logon_user = New SingleUser
+        All_Users.GetSingelUserFromId1(Plan_funk.Logon_user, r(0))
+        Return r
+    End Function
+
+    Public Function V3(k As String) As String()
+        Afdeling(k)
+        Sql("INSERT INTO Plan_Autoroaster_Vagter (VagtID, Lnogle, Aplan, Name, FunktionId, UgeplanKodeId, SammeKodeAlleDage, UgeplanKodeIds, GetCountsperWeekFromUA, ColorARGB, Activ, MinCountsPerWeekday, MaxCountsPerWeekday, PairShift, StartTime, EndTime, RequiresNextDayOff, RequireBFFriBefore, RequireBFMonAfter, DayGroups, SortOrder, BalanceDay, CompetencyLevelRequirements, AllowCompetencyFallback, HeavyDuty) " &
+            "VALUES ('D1', @Lnogle, 1, 'Dagvagt', '1', '', 0, '', 0, -1, 1, '1,1,1,1,1,1,1', '1,1,1,1,1,1,1', 0, '07:00:00', '15:00:00', 0, 0, 0, '', 0, 0, '', 0, 0)")
+        Using New frmAutoroasterSettings(k, 1, SchedulerModuleV2.CurrentSettings)
+        End Using
+        Sql("INSERT INTO Plan_Autoroaster_Settings (Lnogle, Aplan, WeekendBlockBeforeAfter) VALUES (@Lnogle, 1, 1)")
+        Sql("IF NOT EXISTS (SELECT * FROM sysobjects WHERE name='Plan_Autoroaster_Profiler' AND xtype='U') CREATE TABLE Plan_Autoroaster_Profiler (ID INT IDENTITY(1,1) PRIMARY KEY, Lnogle VARCHAR(50) NOT NULL, Aplan INT NOT NULL, Name VARCHAR(100) NOT NULL, VagtIDs VARCHAR(MAX))")
+        Sql("INSERT INTO Plan_Autoroaster_Profiler (Lnogle, Aplan, Name, VagtIDs) VALUES (@Lnogle, 1, 'Alle', 'D1')")
+        Dim a As AutoStart = Ctl(Forms(), "AutoStart")
+        a.Plannr = 1
+        a.Show()
+        Vent(500)
+        CType(Ctl(a, "Weeks"), NumericUpDown).Value = 10
+        CType(Ctl(a, "DateTimePicker1"), DateTimePicker).Value = DatoHelper.FindFirstDateInWeek(Today.AddDays(14))
+        CType(Ctl(a, "ButtonV3"), Button).PerformClick()
+        Vent(500)
+        Dim r = a.currentStaff.Select(Function(e) e.Name & " " & e.Schedule.Count(Function(v) v = "Dagvagt")).ToList
+        r.Add(CStr(Enumerable.Range(0, 70).Count(Function(d) d Mod 7 < 5 AndAlso a.currentStaff.Where(Function(e) e.Schedule(d) = "Dagvagt").Count = 1)))
+        a.Close()
+        Return r.ToArray
+    End Function
+End Class
