@@ -216,7 +216,9 @@ Public Class Vagtsalg
                     ShowKMod = HasUserKompThisDayNew(Logon_user.Id1, Logon_user.Kompetence, Plannr.Text, WhereString, (ds3.Tables("Vagt").Rows(i1).Item("Dato")))
                 End If
 
-                Dim timdif As Date = datetodato(ds3.Tables("Vagt").Rows(i1).Item("Datoudlob").ToString, "")
+                ' Datoudlob 0 is an offer without a deadline, as Vagtervalg_new reads it.
+                Dim Udlob As Boolean = Val(ds3.Tables("Vagt").Rows(i1).Item("Datoudlob").ToString) > 0
+                Dim timdif As Date = If(Udlob, datetodato(ds3.Tables("Vagt").Rows(i1).Item("Datoudlob").ToString, ""), Date.Now)
                 Dim timediff As TimeSpan = timdif.Date - Date.Now.Date
 
                 dat = datetodato(ds3.Tables("Vagt").Rows(i1).Item("Dato"), "")
@@ -268,7 +270,8 @@ Public Class Vagtsalg
                 VTSdgv.AutoResizeRow(antal - 1)
 
 
-                If ds3.Tables("Vagt").Rows(i1).Item("Datoudlob").ToString <= datotodate(Date.Now) Then
+                If Not Udlob Then
+                ElseIf ds3.Tables("Vagt").Rows(i1).Item("Datoudlob").ToString <= datotodate(Date.Now) Then
                     VTSdgv.Rows(antal - 1).Cells("Dato").Style.BackColor = Color.LightGreen
                     VTSdgv.Rows(antal - 1).Cells("Dato").ToolTipText = "Er udløbet: " & datetodato(ds3.Tables("Vagt").Rows(i1).Item("Datoudlob").ToString, "")
                 Else

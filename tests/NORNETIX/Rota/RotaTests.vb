@@ -30,6 +30,13 @@ Public Class RotaTests
     Public Sub The_V3_roster_spreads_a_shift_evenly_over_equally_qualified_staff()
         Assert.Equal({"Anne Ask 34", "Bo Berg 34", "50"}, Run("V3"))
     End Sub
+
+    ' A shift put up for sale without a deadline (Datoudlob 0, as Plan_new makes it) shows in Nyheder's
+    ' "Vagter til salg..."; Bo ticks his interest, and the planner's list (Vagtervalg_new) puts him in.
+    <Fact>
+    Public Sub A_shift_for_sale_without_a_deadline_is_shown_and_taken()
+        Assert.Equal({"Dagvagt ( 0 / 1 )|Ekstra", "1", "[bo]"}, Run("Vagtsalg"))
+    End Sub
 End Class
 
 Public Class RotaJobs
@@ -99,6 +106,53 @@ Public Class RotaJobs
         Plan_funk.Logon_user = New SingleUser
         All_Users.GetSingelUserFromId1(Plan_funk.Logon_user, r(0))
         Return r
+    End Function
+
+    ''' <summary>The department as Loginform loads it, then a log-in (password "pw") that opens Nyheder.</summary>
+    Private Function Nyheder(k As String, Ini As String) As Nyheder
+        Afdeling(k)
+        Sql("UPDATE Bruger_a SET Pass = '" & Encoder.Encodetext("pw") & "' WHERE Bruger = '" & Ini & "'")
+        If Not NORNETIX.My.MyProject.Forms.Loginform.Login(Ini, "pw", False) Then Throw New Exception(String.Join(",", Shown))
+        Dim n = NORNETIX.My.MyProject.Forms.Nyheder
+        Dim s = Stopwatch.StartNew
+        While n.ArbejdsplanerMenu.Items.Count = 0 AndAlso s.ElapsedMilliseconds < 20000
+            Vent(50)
+        End While
+        Return n
+    End Function
+
+    ''' <summary>The item with the given text under Nyheder's "Arbejdsplaner" › the plan.</summary>
+    Private Shared Function PlanMenu(n As Nyheder, Tekst As String) As ToolStripMenuItem
+        Return CType(n.ArbejdsplanerMenu.Items(0), ToolStripMenuItem).DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = Tekst)
+    End Function
+
+    Public Function Vagtsalg(k As String) As String()
+        Dim n = Nyheder(k, "BO")
+        Dim Dag = CInt(DatoHelper.datotodate(Today.AddDays(3)))
+        Dim Mandag = DatoHelper.FindFirstDateInWeek(Today.AddDays(-4))
+        For d = 0 To 27
+            Sql("INSERT INTO Ugeplan (Lnogle, Aplan, Dato, r1) VALUES (@Lnogle, 1, " & DatoHelper.datotodate(Mandag.AddDays(d)) & ", '')")
+        Next
+        ' The plan's weeks around the day, and the offer as Plan_new's "Opret vagt 'til salg'" saves it (VikarHelper.SaveFreeFunction).
+        Sql("INSERT INTO Vagtersalgtilbyd ([Plan], Lnogle, Dato, Datoudlob, Rum, Rumtype, Tekst, Antal, Kompetence, Overenskomst, GroupMember, Codning, FirstUserGetFunktion, OnlyUsers) VALUES (1, @Lnogle, " & Dag & ", 0, 1, 'Dagvagt', 'Ekstra', 1, '', '', '', '', 'False', '')")
+        Plan_new.plannr = 1
+        PlanMenu(n, "Vagter til salg...").PerformClick()
+        Vent(500)
+        Dim v = NORNETIX.My.MyProject.Forms.Vagtsalg
+        Dim g As DataGridView = Ctl(v, "VTSdgv")
+        Dim r As New List(Of String) From {g.Rows(0).Cells("Type").Value & "|" & g.Rows(0).Cells("Tekst").Value}
+        g.CurrentCell = g.Rows(0).Cells(3)
+        g.Rows(0).Cells(3).Value = True
+        r.Add(Sql("SELECT COUNT(*) FROM Vagtersalg WHERE Lnogle = @Lnogle AND Dato = " & Dag & " AND IndsatDato = 0").Rows(0)(0).ToString)
+        v.Close()
+        Dim t As New Vagtervalg_new
+        t.Show()
+        Vent(300)
+        CType(Ctl(t, "Indsaet"), Button).PerformClick()
+        r.Add(Sql("SELECT r1 FROM Ugeplan WHERE Lnogle = @Lnogle AND Dato = " & Dag).Rows(0)(0).ToString.Replace("[" & Plan_funk.Logon_user.Id1 & "]", "[bo]"))
+        t.Close()
+        n.Close()
+        Return r.ToArray
     End Function
 
     Public Function V3(k As String) As String()
