@@ -82,14 +82,15 @@ Public Class All_Users
     End Function
 
     ''' <summary>
-    ''' As above, as rows of Id1 and SingleUser with one empty row after the last.
+    ''' As above, as the rows Norm reads: Id1, "Inst/AfsCode/Tjnr" and PlanAnsatSD, with one empty row after the last.
     ''' </summary>
-    Public Shared Function GetAllFromPlanEmployedBetweenDatesWithSingleusers(Plannr As Integer, DatFra As Integer, DatTil As Integer) As Object(,)
+    Public Shared Function GetAllFromPlanEmployedBetweenDatesWithSingleusers(Plannr As Integer, DatFra As Integer, DatTil As Integer) As String(,)
         Dim u() As SingleUser = GetAllFromPlanEmployedBetweenDatesSingleUsers(Plannr, DatFra, DatTil)
-        Dim a(u.Length, 1) As Object
+        Dim a(u.Length, 2) As String
         For i As Integer = 0 To u.Length - 1
             a(i, 0) = u(i).Id1
-            a(i, 1) = u(i)
+            a(i, 1) = u(i).Inst & "/" & u(i).AfsCode & "/" & u(i).Tjnr
+            a(i, 2) = u(i).PlanAnsatSD
         Next
         Return a
     End Function

@@ -28,6 +28,8 @@ Public Class UserCheckInOut
     Dim AllLogsThisDay As String = ""
     Dim FlexTimeDayFromDB As Long = 0
     Dim CParameter(0) As CheckInOutParameter
+    ''' <summary>The [Plan].FlexParameter of Plannr, read when the window loads.</summary>
+    Dim FlexParameter As String = ""
 
 
     Private Sub UserCheckInOut_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -35,6 +37,7 @@ Public Class UserCheckInOut
         Loading = True
 
         AddHandler Me.SlutTid.KeyPress, AddressOf Plan_funk.MTTKoderRetteDGV_txtTelNo_KeyPress
+        FlexParameter = connect_db.SQL_con("SELECT FlexParameter FROM [Plan] WHERE id = @id AND Lnogle = @Lnogle", "Plan", "UserCheckInOut", {New SqlClient.SqlParameter("@id", CInt(Plannr)), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle)}).Tables("Plan").Rows(0)(0).ToString
 
         Loading = False
 
@@ -102,7 +105,7 @@ Public Class UserCheckInOut
 
         Dim ReturnCP As New CheckInOutParameter
 
-        Dim CParaList As String() = Plan_new.FlexParameter.Split(";")
+        Dim CParaList As String() = FlexParameter.Split({";"c}, StringSplitOptions.RemoveEmptyEntries)
         For Each ItemCP As String In CParaList
 
             Dim Para As String() = ItemCP.Split(",")
@@ -231,7 +234,7 @@ Public Class UserCheckInOut
 
     Public Function FindHourForDay(CodesForDay As String, UserID As Integer, Dat As Integer, Plannr As Integer, Optional NormPeriodeClass As Norm = Nothing)
 
-        Dim Codes(1, 3) As String
+        Dim Codes(0, 3) As String
         Dim StartDate As Date = datetodato(Dat, "")
         ' Both the Norm and the single code entry use the first date of the week, not Dat itself.
         StartDate = FindFirstDateInWeek(StartDate)

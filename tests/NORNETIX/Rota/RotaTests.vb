@@ -15,6 +15,12 @@ Public Class RotaTests
         StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
         StandIn.Soap()
         Dim bin = Path.GetDirectoryName(GetType(RotaTests).Assembly.Location)
+        ' The program loads its images from Application.StartupPath, which is the runner's folder here.
+        Dim Billeder = Path.Combine(Windows.Forms.Application.StartupPath, "Resources")
+        Directory.CreateDirectory(Billeder)
+        For Each f In Directory.GetFiles(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Resources")).Where(Function(x) Not File.Exists(Path.Combine(Billeder, Path.GetFileName(x))))
+            File.Copy(f, Path.Combine(Billeder, Path.GetFileName(f)))
+        Next
         Dim d = AppDomain.CreateDomain(job, Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
         Try
             Return CType(CallByName(d.CreateInstanceAndUnwrap(GetType(RotaJobs).Assembly.FullName, GetType(RotaJobs).FullName), job, CallType.Method, "T" & Guid.NewGuid.ToString("N")), String())
@@ -36,6 +42,13 @@ Public Class RotaTests
     <Fact>
     Public Sub A_shift_for_sale_without_a_deadline_is_shown_and_taken()
         Assert.Equal({"Dagvagt ( 0 / 1 )|Ekstra", "1", "[bo]"}, Run("Vagtsalg"))
+    End Sub
+
+    ' "Tjek ind/ud" from Nyheder on a plan with check-in shown and flex settings of its own: "Tjek ind"
+    ' saves the time in the day's log (CheckInOutFlex) and lists it.
+    <Fact>
+    Public Sub Checking_in_from_Nyheder_saves_the_time()
+        Assert.Equal({"CheckIn|08:00", "CheckIn|08:00"}, Run("TjekInd"))
     End Sub
 End Class
 
@@ -109,8 +122,9 @@ Public Class RotaJobs
     End Function
 
     ''' <summary>The department as Loginform loads it, then a log-in (password "pw") that opens Nyheder.</summary>
-    Private Function Nyheder(k As String, Ini As String) As Nyheder
+    Private Function Nyheder(k As String, Ini As String, Optional Indstilling As String = "") As Nyheder
         Afdeling(k)
+        If Indstilling <> "" Then Sql(Indstilling)
         Sql("UPDATE Bruger_a SET Pass = '" & Encoder.Encodetext("pw") & "' WHERE Bruger = '" & Ini & "'")
         If Not NORNETIX.My.MyProject.Forms.Loginform.Login(Ini, "pw", False) Then Throw New Exception(String.Join(",", Shown))
         Dim n = NORNETIX.My.MyProject.Forms.Nyheder
@@ -153,6 +167,22 @@ Public Class RotaJobs
         t.Close()
         n.Close()
         Return r.ToArray
+    End Function
+
+    Public Function TjekInd(k As String) As String()
+        Dim n = Nyheder(k, "AB", "UPDATE [Plan] SET NoShowComponentsPlan = 'CheckInOutShow', FlexParameter = '20240101,30000101,Flex,0,0,False,0,0,0,0' WHERE Lnogle = @Lnogle")
+        PlanMenu(n, "Tjek ind/ud").PerformClick()
+        Vent(500)
+        Dim f = Application.OpenForms.OfType(Of UserCheckInOut).Single
+        CType(Ctl(f, "SlutTid"), TextBox).Text = "08:00"
+        CType(Ctl(f, "CheckIn"), Button).PerformClick()
+        Vent(300)
+        Dim Logs = Sql("SELECT Logs FROM CheckInOutFlex WHERE Lnogle = @Lnogle").Rows(0)(0).ToString.Split("|"c)
+        Dim g As DataGridView = Ctl(f, "DataGridViewLogCheckInOut")
+        Dim r = {Logs(1) & "|" & Logs(2), CStr(g.Rows(0).Cells("Handling").Value & "|" & g.Rows(0).Cells("Tid").Value)}
+        f.Close()
+        n.Close()
+        Return r
     End Function
 
     Public Function V3(k As String) As String()
