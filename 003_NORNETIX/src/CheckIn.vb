@@ -35,22 +35,24 @@ Public Class CheckIn
         CheckInCardNew.RegCard = CheckInNewCardUID
         CheckInNewCardUID = ""
         If MessageBox.Show(Me, "Vil du registere kortet?", "Ukendt kort!", MessageBoxButtons.YesNo) = DialogResult.Yes Then
-            Dim Ny As New CheckInCardNew
-            Ny.ShowDialog(Me)
+            Using Ny As New CheckInCardNew
+                Ny.ShowDialog(Me)
+            End Using
         End If
         Timer1.Enabled = True
     End Sub
 
     ''' <summary>
-    ''' Checks user Id1 in on the open check-in window's plan today; a second check-in the same day
-    ''' is not added.
+    ''' Checks user Id1 in on the open check-in window's plan today and lists the arrival; a second
+    ''' check-in the same day is neither added nor listed.
     ''' </summary>
     Public Shared Sub CheckId1In(Id1 As String)
         Dim f As CheckIn = Application.OpenForms.OfType(Of CheckIn).FirstOrDefault
         If f Is Nothing OrElse f.Owner Is Nothing Then Return
         Dim p() As SqlParameter = {New SqlParameter("@Dato", CInt(datotodate(Today))), New SqlParameter("@Lnogle", Lokalnogle), New SqlParameter("@Aplan", CInt(CType(f.Owner, Object).plannr)), New SqlParameter("@Post", Id1 & Chr(254) & Now.ToString("HH:mm") & Chr(254) & "In" & Chr(255)), New SqlParameter("@Soeg", "%" & Chr(255) & Id1 & Chr(254) & "%"), New SqlParameter("@Sep", Chr(255))}
-        connect_db.SQL_command("UPDATE Ugeplan SET CheckIn = ISNULL(CheckIn, '') + @Post WHERE Dato = @Dato AND Lnogle = @Lnogle AND Aplan = @Aplan AND NOT (@Sep + ISNULL(CheckIn, '') LIKE @Soeg)", "CheckId1In", p)
-        f.BeginInvoke(Sub() f.Ankomne.Items.Insert(0, Now.ToString("HH:mm") & "  " & Id1toNavn(Id1)))
+        If CInt(connect_db.SQL_command("UPDATE Ugeplan SET CheckIn = ISNULL(CheckIn, '') + @Post WHERE Dato = @Dato AND Lnogle = @Lnogle AND Aplan = @Aplan AND NOT (@Sep + ISNULL(CheckIn, '') LIKE @Soeg)", "CheckId1In", p)) > 0 Then
+            f.BeginInvoke(Sub() f.Ankomne.Items.Insert(0, Now.ToString("HH:mm") & "  " & Id1toNavn(Id1)))
+        End If
     End Sub
 
     Private Sub CheckIn_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing

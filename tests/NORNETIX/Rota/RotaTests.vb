@@ -50,6 +50,14 @@ Public Class RotaTests
     Public Sub Checking_in_from_Nyheder_saves_the_time()
         Assert.Equal({"CheckIn|08:00", "CheckIn|08:00"}, Run("TjekInd"))
     End Sub
+
+    ' Plan_new's "Check personale ind..." on a plan with card check-in: an unknown card is registered to
+    ' Anne, who is checked in; presented again it checks no one in twice. The program keeps running, and
+    ' the list and Ugeplan.CheckIn each hold her once.
+    <Fact>
+    Public Sub A_registered_card_checks_in_once()
+        Assert.Equal({"1", "1", "True"}, Run("Kort"))
+    End Sub
 End Class
 
 Public Class RotaJobs
@@ -62,8 +70,16 @@ Public Class RotaJobs
     Private Sub Closer_Tick() Handles Closer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             If f.GetType.Name = "MessageBoxForm" Then
-                Shown.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                f.DialogResult = DialogResult.OK
+                Dim Tekst = CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+                Shown.Add(Tekst)
+                f.DialogResult = If(Tekst.StartsWith("Vil du registere"), DialogResult.Yes, DialogResult.OK)
+            End If
+            If TypeOf f Is CheckInCardNew AndAlso f.Tag Is Nothing Then
+                f.Tag = "set"
+                Dim n As CheckInCardNew = f
+                n.UsernameTextBox1.Text = "AB"
+                n.PasswordTextBox1.Text = "pw"
+                n.BeginInvoke(Sub() n.OK.PerformClick())
             End If
         Next
     End Sub
@@ -99,7 +115,7 @@ Public Class RotaJobs
         Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
         Key = k
         ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-        ParameterGrouddata.Databasenavn = "RotaTests"
+        ParameterGrouddata.Databasenavn = "Rota" & k
         ParameterGrouddata.Username = "nornetix"
         ParameterGrouddata.Password = "nornetix"
         ParameterGrouddata.Lokalnogle = k
@@ -182,6 +198,42 @@ Public Class RotaJobs
         Dim r = {Logs(1) & "|" & Logs(2), CStr(g.Rows(0).Cells("Handling").Value & "|" & g.Rows(0).Cells("Tid").Value)}
         f.Close()
         n.Close()
+        Return r
+    End Function
+
+    Public Function Kort(k As String) As String()
+        Dim Id = Afdeling(k)
+        Sql("UPDATE [Plan] SET CheckInCard = 'True' WHERE Lnogle = @Lnogle")
+        Sql("UPDATE Bruger_a SET Pass = '" & Encoder.Encodetext("pw") & "' WHERE Id1 = " & Id(0))
+        Dim Mandag = DatoHelper.FindFirstDateInWeek(Today)
+        For d = 0 To 6
+            Sql("INSERT INTO Ugeplan (Lnogle, Aplan, Dato, r1) VALUES (@Lnogle, 1, " & DatoHelper.datotodate(Mandag.AddDays(d)) & ", '')")
+        Next
+        Plan_new.plannr = 1
+        Plan_new.planDat = DatoHelper.datotodate(Mandag)
+        Dim p As Form = Ctl(Forms(), "Plan_new")
+        p.Show()
+        Vent(800)
+        CType(Ctl(p, "CheckPersonaleIndToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+        Vent(500)
+        SCARD.PresentCard("ACS ACR122 0", {&H4, &HA1, &H3C, &H7})
+        Dim s = Stopwatch.StartNew
+        While Sql("SELECT CardId FROM Bruger_a WHERE Id1 = " & Id(0)).Rows(0)(0).ToString = "" AndAlso s.ElapsedMilliseconds < 10000
+            Vent(200)
+        End While
+        ' What is left of the registration window is let go of while the program runs on.
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        Vent(500)
+        SCARD.PresentCard("ACS ACR122 0", Nothing)
+        Vent(500)
+        SCARD.PresentCard("ACS ACR122 0", {&H4, &HA1, &H3C, &H7})
+        Vent(1500)
+        Dim c As Form = Application.OpenForms.OfType(Of CheckIn).Single
+        Dim Liste = c.Controls.OfType(Of ListBox).Single
+        Dim r = {CStr(Liste.Items.Count), CStr(Sql("SELECT CheckIn FROM Ugeplan WHERE Lnogle = @Lnogle AND Dato = " & DatoHelper.datotodate(Today)).Rows(0)(0).ToString.Split(Chr(255)).Count(Function(x) x.StartsWith(Id(0) & Chr(254)))), CStr(p.Visible)}
+        c.Close()
+        p.Close()
         Return r
     End Function
 
