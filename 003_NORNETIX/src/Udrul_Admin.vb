@@ -101,11 +101,15 @@ Partial Public Class Udrul_Admin
                     End If
 
                     ' Wish plans have no text per function, and their Tekst column is hidden.
+                    Dim Row As New DataGridViewRow
                     If PlanType = "WishPlan" Then
-                        FunktionDGV.Rows.Add(Values1(0), Nr2Funk(Values1(0), Plan_Wish_Planner.FunktionValue), Kode, "", Image.FromFile(Application.StartupPath & "/Resources/minus.jpg"))
+                        Row.CreateCells(FunktionDGV, Values1(0), Nr2Funk(Values1(0), Plan_Wish_Planner.FunktionValue), Kode, "", Image.FromFile(Application.StartupPath & "/Resources/minus.jpg"))
                     Else
-                        FunktionDGV.Rows.Add(Values1(0), ConvertNumberToVagtkode(Values1(0), dsVagtkoder, dsUgeplanadmin, False), Kode, Tekst, Image.FromFile(Application.StartupPath & "/Resources/minus.jpg"))
+                        Row.CreateCells(FunktionDGV, Values1(0), ConvertNumberToVagtkode(Values1(0), dsVagtkoder, dsUgeplanadmin, False), Kode, Tekst, Image.FromFile(Application.StartupPath & "/Resources/minus.jpg"))
                     End If
+                    ' The row gets its values before it is added: Mono raises CellEnter inside
+                    ' Rows.Add(values) before it sets them.
+                    FunktionDGV.Rows.Add(Row)
 
                 End If
             Next
@@ -289,7 +293,11 @@ Partial Public Class Udrul_Admin
 
             If Values.Count > 2 Then
                 For iº = 1 To Values.Length - 1 Step 3
-                    MTTKoderRetteDGV.Rows.Add(e.RowIndex, FormaterTid(Values(iº)), FormaterTid(Values(iº + 1)), Plan_funk.ConvertToNewCode(Values(iº + 2)), DatoHelper.MTTKode2Forklaring(Values(iº + 2), Nothing), SplitCode1(Values(iº + 2), "Tj.kode"), SplitCode1(Values(iº + 2), "Afd"))
+                    ' Made before it is added, as FunktionDGV's rows: Mono's Rows.Add(values) raises
+                    ' CellValueChanged for each value it sets.
+                    Dim Row As New DataGridViewRow
+                    Row.CreateCells(MTTKoderRetteDGV, e.RowIndex, FormaterTid(Values(iº)), FormaterTid(Values(iº + 1)), Plan_funk.ConvertToNewCode(Values(iº + 2)), DatoHelper.MTTKode2Forklaring(Values(iº + 2), Nothing), SplitCode1(Values(iº + 2), "Tj.kode"), SplitCode1(Values(iº + 2), "Afd"))
+                    MTTKoderRetteDGV.Rows.Add(Row)
                 Next
             End If
             ' Read back by the CellValueChanged handler to know which function row to rewrite.
@@ -388,6 +396,12 @@ Partial Public Class Udrul_Admin
         For Each r As DataRow In Rulleplaner.Rows
             DataGridViewOversigt.Rows.Add(r("Id1"), "Rulleplan fra " & Datatodato(r("StartFromDate")))
         Next
+        ' The codes of all the day's functions as VisAlleKoder lists them, which GemKoder checks.
+        If MTTKoderRetteDGV1.Columns.Count = 0 Then
+            For Each k As String In {"Id1", "Fra", "Til", "Kode", "Tj.kode", "Afd", "Projekt"}
+                MTTKoderRetteDGV1.Columns.Add(k, k)
+            Next
+        End If
     End Sub
 
     Private AktivRul As Integer
@@ -420,6 +434,8 @@ Partial Public Class Udrul_Admin
         Dim Spor As Integer = Math.Max(1, CInt(Val(Rul("NumberOfPersons").ToString)))
         Dim Dage As Integer = Math.Max(7, Rul("r1").ToString.Split(","c).Length)
         TextBox1.Tag = Rul("StartFromDate").ToString
+        ' The rota's codes are checked and read as of its start.
+        KoderFromDate = CInt(Val(TextBox1.Tag))
         TextBox1.Text = If(IsNumeric(Rul("StartFromDate").ToString), Datatodato(Rul("StartFromDate")), "")
         Me.Rul.Checked = Rul("Role").ToString = "True"
         RulIkke.Checked = Not Me.Rul.Checked
@@ -446,13 +462,16 @@ Partial Public Class Udrul_Admin
         DataGridView4.Columns.Add("Spor", "Spor")
         DataGridView4.Columns.Add("Navn", "Navn")
         DataGridView4.Columns("Spor").ReadOnly = True
-        For s As Integer = 1 To Spor
-            Dim Personer As String = FindPersonFunktion(CInt(datotodate(Date.Now)), s, ds).Split("¤"c)(0).Replace(";", ",")
+        Dim Personer As Dictionary(Of Integer, String) = Enumerable.Range(1, Spor).ToDictionary(Function(s) s, Function(s) FindPersonFunktion(CInt(datotodate(Date.Now)), s, ds).Split("¤"c)(0).Replace(";", ","))
+        Dim Navne As Dictionary(Of Integer, String) = Personer.ToDictionary(Function(p) p.Key, Function(p) String.Join(", ", p.Value.Split(","c).Where(Function(x) x <> "").Select(Function(x) Id1toNavn(x))))
+        ' A row's Tag is its track number, the tracks in the order the sort buttons choose.
+        For Each s As Integer In SporOrden(Personer, Navne)
             Dim r As Integer = DataGridView2.Rows.Add()
+            DataGridView2.Rows(r).Tag = s
             DataGridView2.Rows(r).HeaderCell.Value = FindNameOfSpor(s, ds).Split(":"c)(0)
-            DataGridView2.Rows(r).HeaderCell.Tag = Personer
+            DataGridView2.Rows(r).HeaderCell.Tag = Personer(s)
             DataGridView4.Rows.Add(s, DataGridView2.Rows(r).HeaderCell.Value)
-            DataGridView1.Rows.Add(String.Join(", ", Personer.Split(","c).Where(Function(x) x <> "").Select(Function(x) Id1toNavn(x))), "")
+            DataGridView1.Rows.Add(Navne(s), "")
             Dim Dagene() As String = If(t.Columns.Contains("r" & s), Rul("r" & s).ToString, "").Split(","c)
             For d As Integer = 0 To Math.Min(Dage, Dagene.Length) - 1
                 SaetCelle(r, d, Dagene(d))
@@ -472,6 +491,22 @@ Partial Public Class Udrul_Admin
         Indlaeser = False
     End Sub
 
+    ''' <summary>
+    ''' The tracks by number, by the names of the persons on them ("Sorter efter navn"), or by the
+    ''' place of their first person in the plan's own order, OversigtSort ("Sorter efter opsætning"),
+    ''' tracks without a person in it last.
+    ''' </summary>
+    Private Function SporOrden(Personer As Dictionary(Of Integer, String), Navne As Dictionary(Of Integer, String)) As IEnumerable(Of Integer)
+        If RadioButtonSorterNavn.Checked Then Return Personer.Keys.OrderBy(Function(s) Navne(s) = "").ThenBy(Function(s) Navne(s)).ThenBy(Function(s) s)
+        If Not RadioButtonSorterOpsaetning.Checked Then Return Personer.Keys
+        Dim Orden As List(Of String) = CStr(Plan_new_Oversigt_sort.SortString(SQL_con("SELECT OversigtSort FROM [Plan] WHERE Lnogle = @Lnogle AND id = @Aplan", "Plan", "Udrul_Admin SporOrden", P()).Tables("Plan").Rows(0)(0).ToString, Plannr)).Trim("|"c).Split("|"c).ToList
+        Return Personer.Keys.OrderBy(Function(s) Personer(s).Replace("[", "").Replace("]", "").Split(","c).Select(Function(x) Orden.IndexOf(x)).Where(Function(i) i >= 0).DefaultIfEmpty(Integer.MaxValue).Min).ThenBy(Function(s) s)
+    End Function
+
+    Private Sub RadioButtonSorter_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButtonSorterRul.CheckedChanged, RadioButtonSorterNavn.CheckedChanged, RadioButtonSorterOpsaetning.CheckedChanged
+        If CType(sender, RadioButton).Checked AndAlso AktivRul <> 0 Then VisRul()
+    End Sub
+
     ''' <summary>Puts entry Vaerdi in day d of track row r: its shown functions, codes and colour.</summary>
     Private Sub SaetCelle(r As Integer, d As Integer, Vaerdi As String)
         CellValue(r, d, 1) = Vaerdi
@@ -487,9 +522,9 @@ Partial Public Class Udrul_Admin
             P().Concat({New SqlParameter("@Vaerdi", Vaerdi), New SqlParameter("@Id1", AktivRul)}).ToArray)
     End Sub
 
-    ''' <summary>Saves the days of track row r (r1..rN, entries separated by commas).</summary>
+    ''' <summary>Saves the days of row r in its track's column (r1..rN, entries separated by commas).</summary>
     Private Sub GemSpor(r As Integer)
-        GemFelt("r" & (r + 1), String.Join(",", Enumerable.Range(0, DataGridView2.Columns.Count).Select(Function(d) If(CellValue(r, d, 1), ""))))
+        GemFelt("r" & DataGridView2.Rows(r).Tag, String.Join(",", Enumerable.Range(0, DataGridView2.Columns.Count).Select(Function(d) If(CellValue(r, d, 1), ""))))
     End Sub
 
     ''' <summary>
@@ -583,7 +618,7 @@ Partial Public Class Udrul_Admin
         If Indlaeser OrElse AktivRul = 0 Then Exit Sub
         Dim Dage As Integer = CInt(AntalUger.Value) * 7
         For r As Integer = 0 To DataGridView2.Rows.Count - 1
-            GemFelt("r" & (r + 1), String.Join(",", Enumerable.Range(0, Dage).Select(Function(d) If(d < DataGridView2.Columns.Count, If(CellValue(r, d, 1), ""), ""))))
+            GemFelt("r" & DataGridView2.Rows(r).Tag, String.Join(",", Enumerable.Range(0, Dage).Select(Function(d) If(d < DataGridView2.Columns.Count, If(CellValue(r, d, 1), ""), ""))))
         Next
         VisRul()
     End Sub
@@ -675,6 +710,7 @@ Partial Public Class Udrul_Admin
     Private Sub KopierToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles KopierToolStripMenuItem.Click
         If DataGridView2.CurrentCell Is Nothing Then Exit Sub
         Udklip = {{If(CellValue(DataGridView2.CurrentCell.RowIndex, DataGridView2.CurrentCell.ColumnIndex, 1), "")}}
+        PasteToolStripMenuItem.Enabled = True
     End Sub
 
     ''' <summary>"Kopiere Celler": the block of the marked days.</summary>
@@ -686,6 +722,7 @@ Partial Public Class Udrul_Admin
         For Each c In Celler
             Udklip(c.RowIndex - r0, c.ColumnIndex - d0) = If(CellValue(c.RowIndex, c.ColumnIndex, 1), "")
         Next
+        PasteToolStripMenuItem.Enabled = True
     End Sub
 
     ''' <summary>"Indsæt": one copied day goes into every marked day, a block from the current day on.</summary>

@@ -58,6 +58,22 @@ Public Class RotaTests
     Public Sub A_registered_card_checks_in_once()
         Assert.Equal({"1", "1", "True"}, Run("Kort"))
     End Sub
+
+    ' In the rota editor (Udrul_Admin) a day of a code (Ugeplan_Koder) is double-clicked: the code panel
+    ' lists the code's times, and a changed end time is saved with the day; Kopier then Indsæt put the
+    ' day into the next one.
+    <Fact>
+    Public Sub A_rota_days_code_is_changed_in_the_code_panel_and_the_day_pasted()
+        Assert.Equal({"True|07:00|15:00|A", "{id}|0700|1600|A,{id}|0700|1600|A,,,,,", "False"}, Run("Koder"))
+    End Sub
+
+    ' The rota editor's sort buttons order the tracks (Bo, Carla and Anne on tracks 1-3) by number, by the
+    ' person's name and by the plan's own order (Carla, Anne, Bo); a day pasted into a sorted row is saved
+    ' in its own track.
+    <Fact>
+    Public Sub The_sort_buttons_reorder_the_tracks_and_days_stay_with_their_track()
+        Assert.Equal({"Spor 1|Spor 2|Spor 3", "Spor 3|Spor 1|Spor 2", "Spor 2|Spor 3|Spor 1", "{R1},,,,,,|,,,,,,|{R1},,,,,,"}, Run("Sorter"))
+    End Sub
 End Class
 
 Public Class RotaJobs
@@ -235,6 +251,70 @@ Public Class RotaJobs
         c.Close()
         p.Close()
         Return r
+    End Function
+
+    Private Shared Sub Haend(g As Control, Navn As String, e As EventArgs)
+        g.GetType.GetMethod(Navn, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType}, Nothing).Invoke(g, {e})
+    End Sub
+
+    ''' <summary>Opens the rota editor on plan 1 with a rota of one week whose tracks' days are Spor, and shows the rota.</summary>
+    Private Function Rulleplan(Spor As String(), Optional Personer As String = "") As Udrul_Admin
+        Sql("INSERT INTO WishRullePlan (Aplan, Lnogle, PlanType, NumberOfPersons, Persons, RuleName, Role, StartFromDate" & String.Concat(Spor.Select(Function(x, i) ", r" & (i + 1))) & ") VALUES (1, @Lnogle, 'NorneTix', " & Spor.Length & ", '" & Personer & "', '" & String.Concat(Spor.Select(Function(x, i) (i + 1) & ":Spor " & (i + 1) & ":2;")) & "', 'False', 20240101" & String.Concat(Spor.Select(Function(x) ", '" & x & "'")) & ")")
+        Udrul_Admin.Plannr = "1"
+        Udrul_Admin.PlanType = "NorneTix"
+        Dim f As New Udrul_Admin
+        f.Show()
+        Dim o As DataGridView = Ctl(f, "DataGridViewOversigt")
+        o.CurrentCell = o.Rows(0).Cells("Navn")
+        Haend(o, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 10, 30, 0))
+        Return f
+    End Function
+
+    Public Function Koder(k As String) As String()
+        Afdeling(k)
+        Dim Id = Sql("INSERT INTO Ugeplan_Koder (Lnogle, Aplan, KoderNavn, Koder) VALUES (@Lnogle, 1, 'Dag', '0700|1500|A'); SELECT SCOPE_IDENTITY() AS Id1").Rows(0)(0).ToString
+        Dim f = Rulleplan({"{" & Id & "},,,,,,"})
+        Dim g As DataGridView = Ctl(f, "DataGridView2")
+        g.CurrentCell = g(0, 0)
+        Haend(g, "OnCellClick", New DataGridViewCellEventArgs(0, 0))
+        Haend(g, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, 0))
+        Dim m As DataGridView = Ctl(f, "MTTKoderRetteDGV")
+        Dim r As New List(Of String) From {CStr(Ctl(f, "KodePanel").Visible) & "|" & String.Join("|", {"Fra", "Til", "Kode"}.Select(Function(c) m.Rows(0).Cells(c).Value))}
+        m.CurrentCell = m.Rows(0).Cells("Til")
+        m.BeginEdit(True)
+        m.EditingControl.Text = "16:00"
+        m.EndEdit()
+        CType(Ctl(f, "GemKoder"), Button).PerformClick()
+        g.CurrentCell = g(0, 0)
+        CType(Ctl(f, "KopierToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+        g.CurrentCell = g(1, 0)
+        CType(Ctl(f, "PasteToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+        r.Add(Sql("SELECT r1 FROM WishRullePlan WHERE Lnogle = @Lnogle").Rows(0)(0).ToString.Replace("{" & Id & "}", "{id}"))
+        r.Add(CStr(Ctl(f, "KodePanel").Visible))
+        f.Close()
+        Return r.ToArray
+    End Function
+
+    Public Function Sorter(k As String) As String()
+        Dim Id = Afdeling(k).ToList
+        Id.Add(Ny("Carla Dam", "CD", ""))
+        Sql("UPDATE [Plan] SET OversigtSort = '|" & Id(2) & "|" & Id(0) & "|" & Id(1) & "|' WHERE Lnogle = @Lnogle")
+        Dim f = Rulleplan({"{R1},,,,,,", ",,,,,,", ",,,,,,"}, "1:" & Id(1) & ":20240101:30000101;2:" & Id(2) & ":20240101:30000101;3:" & Id(0) & ":20240101:30000101")
+        Dim g As DataGridView = Ctl(f, "DataGridView2")
+        Dim Raekker As Func(Of String) = Function() String.Join("|", g.Rows.Cast(Of DataGridViewRow).Select(Function(x) x.HeaderCell.Value))
+        Dim r As New List(Of String) From {Raekker()}
+        CType(Ctl(f, "RadioButtonSorterNavn"), RadioButton).Checked = True
+        r.Add(Raekker())
+        g.CurrentCell = g(0, 1)
+        CType(Ctl(f, "KopierToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+        g.CurrentCell = g(0, 0)
+        CType(Ctl(f, "PasteToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+        CType(Ctl(f, "RadioButtonSorterOpsaetning"), RadioButton).Checked = True
+        r.Add(Raekker())
+        Dim Rul = Sql("SELECT r1, r2, r3 FROM WishRullePlan WHERE Lnogle = @Lnogle").Rows(0)
+        r.Add(String.Join("|", Rul.ItemArray))
+        f.Close()
+        Return r.ToArray
     End Function
 
     Public Function V3(k As String) As String()
