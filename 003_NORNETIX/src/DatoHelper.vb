@@ -36,10 +36,12 @@ Public Module DatoHelper
     End Function
 
     ''' <summary>
-    ''' A yyyymmdd number or text as a date; "20240509" gives 9 May 2024. tid is not used.
+    ''' A yyyymmdd number or text as a date; "20240509" gives 9 May 2024, an empty value (an unused
+    ''' slot, as the work-time rules keep them) the first date there is. tid is not used.
     ''' </summary>
     Public Function datetodato(ByVal dato As Object, Optional ByVal tid As String = "") As Date
         Dim s As String = CStr(dato)
+        If String.IsNullOrEmpty(s) Then Return Date.MinValue
         Return New Date(CInt(s.Substring(0, 4)), CInt(s.Substring(4, 2)), CInt(s.Substring(6, 2)))
     End Function
 

@@ -250,9 +250,9 @@ Partial Public Class Udrul_Admin
     End Sub
 
     ''' <summary>
-    ''' This runs on CellEndEdit. Time columns 1 and 2 are normalised with FormaterTid.
+    ''' This runs on CellEndEdit and CellContentClick. Time columns 1 and 2 are normalised with FormaterTid.
     ''' </summary>
-    Private Sub MTTKoderRetteDGV_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles MTTKoderRetteDGV.CellEndEdit
+    Private Sub MTTKoderRetteDGV_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles MTTKoderRetteDGV.CellEndEdit, MTTKoderRetteDGV.CellContentClick
         If MTTKoderRetteDGV.CurrentCellAddress.X = 1 Or MTTKoderRetteDGV.CurrentCellAddress.X = 2 Then
             MTTKoderRetteDGV.Rows(MTTKoderRetteDGV.CurrentCellAddress.Y).Cells(MTTKoderRetteDGV.CurrentCellAddress.X).Value = FormaterTid(MTTKoderRetteDGV.Rows(MTTKoderRetteDGV.CurrentCellAddress.Y).Cells(MTTKoderRetteDGV.CurrentCellAddress.X).Value)
         End If

@@ -682,7 +682,7 @@ Partial Public Class Udrul_Admin
     End Sub
 
     ''' <summary>A day is drawn in the colour of its function (CellValue layer 3).</summary>
-    Private Sub DataGridView2_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs) Handles DataGridView2.CellPainting
+    Private Sub DataGridView2_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs) Handles DataGridView2.CellPainting, DataGridView3.CellPainting
         If e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse CellValue Is Nothing OrElse e.RowIndex > CellValue.GetUpperBound(0) OrElse e.ColumnIndex > CellValue.GetUpperBound(1) Then Exit Sub
         Dim Farve As String = If(CellValue(e.RowIndex, e.ColumnIndex, 3), "").Trim
         If Farve = "" OrElse Farve = "White" Then Exit Sub
@@ -744,6 +744,69 @@ Partial Public Class Udrul_Admin
             Next
         End If
         GemMarkeredeSpor()
+    End Sub
+
+    ''' <summary>A right click in the days gives Kopier, Indsæt and Kopiere Celler.</summary>
+    Private Sub DataGridView2_MouseClick(sender As Object, e As MouseEventArgs) Handles DataGridView2.MouseClick
+        If e.Button <> MouseButtons.Right Then Exit Sub
+        Dim h As DataGridView.HitTestInfo = DataGridView2.HitTest(e.X, e.Y)
+        If h.RowIndex >= 0 AndAlso h.ColumnIndex >= 0 AndAlso Not DataGridView2(h.ColumnIndex, h.RowIndex).Selected Then DataGridView2.CurrentCell = DataGridView2(h.ColumnIndex, h.RowIndex)
+        Dim Menu As New ContextMenuStrip
+        For Each m As ToolStripMenuItem In {KopierToolStripMenuItem, PasteToolStripMenuItem, KopiereCellerToolStripMenuItem}
+            Dim Punkt As ToolStripMenuItem = m
+            Menu.Items.Add(Punkt.Text, Nothing, Sub() Punkt.PerformClick()).Enabled = Punkt.Enabled
+        Next
+        Menu.Show(DataGridView2, e.Location)
+    End Sub
+
+    ''' <summary>The day cells show their codes (CellValue layer 2), the balances the tooltip of "Afsp.".</summary>
+    Private Sub DataGridView_CellMouseMove(sender As Object, e As Object) Handles DataGridView1.CellMouseEnter, DataGridView1.CellMouseMove, DataGridView2.CellMouseEnter, DataGridView2.CellMouseMove
+        Dim g As DataGridView = sender
+        Dim Tekst As String = ""
+        If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 AndAlso e.RowIndex < g.Rows.Count Then
+            ' Layer 2 reads ",[1]|functions|from|to|code...,".
+            Dim Del() As String = If(CellValue(e.RowIndex, e.ColumnIndex, 2), "").Trim(","c).Split("|"c)
+            Tekst = If(g Is DataGridView2, String.Join(vbNewLine, Enumerable.Range(0, Math.Max(0, Del.Length - 2) \ 3).Select(Function(i) FormaterTid(Del(2 + i * 3)) & " - " & FormaterTid(Del(3 + i * 3)) & "   " & Del(4 + i * 3))), g(e.ColumnIndex, e.RowIndex).ToolTipText)
+        End If
+        If ToolTip4.GetToolTip(g) <> Tekst Then ToolTip4.SetToolTip(g, Tekst)
+    End Sub
+
+    ''' <summary>The row under the days keeps DataGridView2's horizontal place.</summary>
+    Private Sub DataGridView3_Scroll(sender As Object, e As ScrollEventArgs) Handles DataGridView3.Scroll
+        If e.ScrollOrientation = ScrollOrientation.HorizontalScroll Then DataGridView2.HorizontalScrollingOffset = DataGridView3.HorizontalScrollingOffset
+    End Sub
+
+    ''' <summary>The hidden columns (Id1, Forklaring) are not edited.</summary>
+    Private Sub MTTKoderRetteDGV_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles MTTKoderRetteDGV.CellBeginEdit
+        If Not MTTKoderRetteDGV.Columns(e.ColumnIndex).Visible Then e.Cancel = True
+    End Sub
+
+    ''' <summary>
+    ''' "Check arbejdstidsregler": the work-time rules of each track's persons (Get_Broken_Rules, as
+    ''' the wish plan checks them), with the track's days from the week of DateTimePicker3 as their
+    ''' plan; the rules broken show as the tooltip of the track's names.
+    ''' </summary>
+    Private Sub Checkarbejdstidsregler_CheckedChanged(sender As Object, e As EventArgs) Handles Checkarbejdstidsregler.CheckedChanged
+        If Not Checkarbejdstidsregler.Checked OrElse AktivRul = 0 Then Exit Sub
+        Dim Fra As Date = FindFirstDateInWeek(DateTimePicker3.Value)
+        Dim Til As Integer = CInt(datotodate(Fra.AddDays(DataGridView2.Columns.Count - 1)))
+        For r As Integer = 0 To DataGridView2.Rows.Count - 1
+            Dim Ids As List(Of String) = CStr(DataGridView2.Rows(r).HeaderCell.Tag).Replace("[", "").Replace("]", "").Split(","c).Where(Function(x) IsNumeric(x)).ToList
+            If Ids.Count = 0 Then Continue For
+            Dim Plan As New DataSet
+            Plan.Tables.Add("Plan").Columns.AddRange({New DataColumn("Id1"), New DataColumn("Dato"), New DataColumn("Koder_I_Nornetix"), New DataColumn("Aplan")})
+            For d As Integer = 0 To DataGridView2.Columns.Count - 1
+                Dim Dag As Integer = d
+                Plan.Tables("Plan").Rows.Add(d, datotodate(Fra.AddDays(d)), String.Concat(Ids.Select(Function(i) If(CellValue(r, Dag, 2), "").Replace("[1]", "[" & i & "]"))), Plannr)
+            Next
+            Dim Brugere = Ids.Select(Function(i)
+                                         Dim u As New SingleUser
+                                         All_Users.GetSingelUserFromId1(u, i)
+                                         Return New With {u.Id1, u.PlanAnsat, u.LocalSingleRules, u.ID}
+                                     End Function).ToArray
+            Dim Resultat = Newtonsoft.Json.JsonConvert.DeserializeObject(Of List(Of Get_Broken_Rules.Id1_PlanAnsat))(Get_Broken_Rules.GetWorkBreaks(Newtonsoft.Json.JsonConvert.SerializeObject(Brugere), Lokalnogle, Plannr, CInt(datotodate(Fra)), Til, CInt(datotodate(Fra)), Til, ParameterMttKoder_Helligdage.MTTKoder, OverenskomstModule.Overenskomst, OverenskomstModule.OverenskomstRegler, False, Plan))
+            DataGridView1.Rows(r).Cells("Navn").ToolTipText = String.Join(vbNewLine, Resultat.Where(Function(x) x IsNot Nothing).Select(Function(x) x.ArbejdsregelText))
+        Next
     End Sub
 
     Private Sub GemMarkeredeSpor()

@@ -74,6 +74,14 @@ Public Class RotaTests
     Public Sub The_sort_buttons_reorder_the_tracks_and_days_stay_with_their_track()
         Assert.Equal({"Spor 1|Spor 2|Spor 3", "Spor 3|Spor 1|Spor 2", "Spor 2|Spor 3|Spor 1", "{R1},,,,,,|,,,,,,|{R1},,,,,,"}, Run("Sorter"))
     End Sub
+
+    ' "Check arbejdstidsregler" in the rota editor checks each track's person with the track's days as her
+    ' plan: a day shift every day leaves Anne no free day, which her track's names tell; Bo's empty track
+    ' breaks nothing.
+    <Fact>
+    Public Sub The_rota_editor_checks_the_work_time_rules_of_each_track()
+        Assert.Equal({"True", ""}, Run("Regler"))
+    End Sub
 End Class
 
 Public Class RotaJobs
@@ -315,6 +323,17 @@ Public Class RotaJobs
         r.Add(String.Join("|", Rul.ItemArray))
         f.Close()
         Return r.ToArray
+    End Function
+
+    Public Function Regler(k As String) As String()
+        Dim Id = Afdeling(k)
+        Dim Kode = "{" & Sql("INSERT INTO Ugeplan_Koder (Lnogle, Aplan, KoderNavn, Koder) VALUES (@Lnogle, 1, 'Dag', '0700|1500|D'); SELECT SCOPE_IDENTITY() AS Id1").Rows(0)(0).ToString & "}"
+        Dim f = Rulleplan({String.Join(",", Enumerable.Repeat(Kode, 7)), ",,,,,,"}, "1:" & Id(0) & ":20240101:30000101;2:" & Id(1) & ":20240101:30000101")
+        CType(Ctl(f, "Checkarbejdstidsregler"), CheckBox).Checked = True
+        Dim g As DataGridView = Ctl(f, "DataGridView1")
+        Dim r = {CStr(g(0, 0).ToolTipText.Contains("AB  Mangler en BF.-dag")), g(0, 1).ToolTipText}
+        f.Close()
+        Return r
     End Function
 
     Public Function V3(k As String) As String()
