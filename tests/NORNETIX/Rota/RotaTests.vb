@@ -31,10 +31,10 @@ Public Class RotaTests
 
     ' "Opret plan" (V3) with Anne and Bo equally competent for a day shift needed once a day over 10 weeks, with
     ' one free weekend before and after a worked one: each weekday is covered once, and the two get as many
-    ' shifts each, their weekends alternating.
+    ' shifts each, at least two weekdays each in every week, their weekends alternating.
     <Fact>
     Public Sub The_V3_roster_spreads_a_shift_evenly_over_equally_qualified_staff()
-        Assert.Equal({"Anne Ask 34", "Bo Berg 34", "50"}, Run("V3"))
+        Assert.Equal({"Anne Ask 34", "Bo Berg 34", "50", "10"}, Run("V3"))
     End Sub
 
     ' A shift put up for sale without a deadline (Datoudlob 0, as Plan_new makes it) shows in Nyheder's
@@ -355,6 +355,7 @@ Public Class RotaJobs
         Vent(500)
         Dim r = a.currentStaff.Select(Function(e) e.Name & " " & e.Schedule.Count(Function(v) v = "Dagvagt")).ToList
         r.Add(CStr(Enumerable.Range(0, 70).Count(Function(d) d Mod 7 < 5 AndAlso a.currentStaff.Where(Function(e) e.Schedule(d) = "Dagvagt").Count = 1)))
+        r.Add(CStr(Enumerable.Range(0, 10).Count(Function(w) a.currentStaff.All(Function(e) Enumerable.Range(w * 7, 5).Count(Function(d) e.Schedule(d) = "Dagvagt") >= 2))))
         a.Close()
         Return r.ToArray
     End Function
