@@ -191,7 +191,7 @@ Partial Public Class Udrul_Admin
         Next
         ' Every row appends Chr(254), so the last separator is trimmed here.
         Farve = Farve.Trim(Chr(254))
-        Farve = Plan_Wish_Module.SorterCodesCompare(Plan_funk.SorterCodes(Kodning), Farve)
+        Farve = Plan_Wish_Module.SorterCodesCompare(Plan_Wish_Planner.SorterCodes(Kodning), Farve)
         DataGridView2.Enabled = True
         KodePanel.Visible = False
 
