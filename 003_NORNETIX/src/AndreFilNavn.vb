@@ -1,6 +1,15 @@
 Imports System.IO
 
 Public Class AndreFilNavn
+    ''' <summary>
+    ''' The documents window (Dokumenter or Link) that opened this dialog.
+    ''' </summary>
+    Private ReadOnly Property Dokumenter As Dokumenter
+        Get
+            Return CType(Owner, Dokumenter)
+        End Get
+    End Property
+
     Dim filtype As String = ""
     Dim currentrow As Integer = 0
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load

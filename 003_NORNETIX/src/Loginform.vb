@@ -110,7 +110,7 @@ Public Class Loginform
                 Return svar = "OK" OrElse svar = "True"
             Case "ad", "ldap", "windowsauthentication"
                 Try
-                    Dim o As Object = New DirectoryEntry(LDAP, Bruger, Kodeord, AuthenticationTypes.Secure).NativeObject
+                    Call New DirectoryEntry(LDAP, Bruger, Kodeord, AuthenticationTypes.Secure).RefreshCache()
                     Return True
                 Catch ex As Exception
                     Return False

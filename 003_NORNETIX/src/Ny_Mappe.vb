@@ -1,4 +1,13 @@
 Public Class Ny_Mappe
+    ''' <summary>
+    ''' The documents window (Dokumenter or Link) that opened this dialog.
+    ''' </summary>
+    Private ReadOnly Property Dokumenter As Dokumenter
+        Get
+            Return CType(Owner, Dokumenter)
+        End Get
+    End Property
+
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Close()

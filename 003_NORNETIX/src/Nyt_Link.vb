@@ -1,4 +1,13 @@
 Public Class Nyt_Link
+    ''' <summary>
+    ''' The documents window (Dokumenter or Link) that opened this dialog.
+    ''' </summary>
+    Private ReadOnly Property Dokumenter As Dokumenter
+        Get
+            Return CType(Owner, Dokumenter)
+        End Get
+    End Property
+
 
 
    

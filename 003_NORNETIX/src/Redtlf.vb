@@ -28,7 +28,8 @@ Public Class Redtlf
 
     Private Sub Gem_Click(sender As Object, e As EventArgs) Handles Gem.Click
         Grid.EndEdit()
-        connect_db.SQL_SaveDataset(ds, da, "Tlf", "Redtlf")
+        BindingContext(Grid.DataSource).EndCurrentEdit()
+        connect_db.SQL_SaveDataset(ds, da, "Tlf", "Redtlf", {New SqlParameter("@Lnogle", Lokalnogle)})
         SkrivTlftxt(DrevC("PlanerTXT") & "\Nornetix\HOStemp\Planertxt\")
         Close()
     End Sub

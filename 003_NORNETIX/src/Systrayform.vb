@@ -479,6 +479,50 @@ Partial Public Class Systrayform
     End Sub
 
     ''' <summary>
+    ''' The arrows and "Idag" over the shown person's duties move the day one back, one on or to
+    ''' today.
+    ''' </summary>
+    Private Sub Dag_Click(sender As Object, e As EventArgs) Handles Pridayfront.Click, Nextdayfront.Click, SpringIdag.Click
+        Showdatoadd = If(sender Is SpringIdag, 0, Showdatoadd + If(sender Is Nextdayfront, 1, -1))
+        NavnGridview_Udfyld()
+        getExchange()
+    End Sub
+
+    ''' <summary>
+    ''' Søg keeps the people whose name, initials or local number hold the text, of every section or,
+    ''' with "Søg alle afs.." off, of the user's own (Afsnit), and shows the first of them.
+    ''' </summary>
+    Private Sub Sog_TextChanged(sender As Object, e As EventArgs) Handles TextBox1.TextChanged, SogAlle.CheckedChanged
+        NavnGridview.CurrentCell = Nothing
+        For i As Integer = 0 To NavnGridview.Rows.Count - 1
+            With NavnGridview.Rows(i)
+                .Visible = (SogAlle.Checked OrElse navne(i, 3) = Afsnit) AndAlso (.Cells("Navn").Value & " " & .Cells("ID").Value & " " & .Cells("Lokal").Value).ToString.ToLower.Contains(TextBox1.Text.ToLower)
+                If .Visible AndAlso NavnGridview.CurrentCell Is Nothing Then NavnGridview.CurrentCell = .Cells("Navn")
+            End With
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Kalender opens the user's month with the appointments, as Nyheder's calendar button does.
+    ''' </summary>
+    Private Sub BotKalender_Click(sender As Object, e As EventArgs) Handles BotKalender.Click
+        If Logon_user Is Nothing Then
+            MsgBox("Du skal først logge ind - prøv igen!!")
+            Exit Sub
+        End If
+        If PlanPersonlig.Created Then PlanPersonlig.Close()
+        PlanPersonlig.Show()
+    End Sub
+
+    ''' <summary>
+    ''' Dokumenter opens the department's documents as Nyheder's Links item does: the Dokumenter
+    ''' window for Dokument_Version "1", Link for any other.
+    ''' </summary>
+    Private Sub DokumenterToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DokumenterToolStripMenuItem.Click
+        If Dokument_Version = "1" Then Dokumenter.Show() Else Link.Show()
+    End Sub
+
+    ''' <summary>
     ''' The front, opened from the tray icon, hides once the mouse has left it.
     ''' </summary>
     Private Sub Systrayform_Mouse(sender As Object, e As EventArgs) Handles Me.MouseHover, Me.MouseMove, Me.MouseLeave

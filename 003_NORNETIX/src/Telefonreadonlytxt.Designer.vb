@@ -28,6 +28,7 @@ Partial Class Telefonreadonlytxt
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
         Me.FilToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.LukToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.TelefonNrToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.opdatere = New System.Windows.Forms.Button()
         CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.LokalGridView, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -127,7 +128,7 @@ Partial Class Telefonreadonlytxt
         '
         'FilToolStripMenuItem
         '
-        Me.FilToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.LukToolStripMenuItem})
+        Me.FilToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.TelefonNrToolStripMenuItem, Me.LukToolStripMenuItem})
         Me.FilToolStripMenuItem.Name = "FilToolStripMenuItem"
         Me.FilToolStripMenuItem.Size = New System.Drawing.Size(29, 20)
         Me.FilToolStripMenuItem.Text = "Fil"
@@ -138,6 +139,12 @@ Partial Class Telefonreadonlytxt
         Me.LukToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.W), System.Windows.Forms.Keys)
         Me.LukToolStripMenuItem.Size = New System.Drawing.Size(152, 22)
         Me.LukToolStripMenuItem.Text = "Luk"
+        '
+        'TelefonNrToolStripMenuItem
+        '
+        Me.TelefonNrToolStripMenuItem.Name = "TelefonNrToolStripMenuItem"
+        Me.TelefonNrToolStripMenuItem.Size = New System.Drawing.Size(152, 22)
+        Me.TelefonNrToolStripMenuItem.Text = "Telefon nr."
         '
         'opdatere
         '
@@ -182,5 +189,6 @@ Partial Class Telefonreadonlytxt
     Friend WithEvents MenuStrip1 As MenuStrip
     Friend WithEvents FilToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents LukToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents TelefonNrToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents opdatere As Button
 End Class

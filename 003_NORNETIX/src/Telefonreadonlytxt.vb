@@ -96,6 +96,7 @@ Public Class Telefonreadonlytxt
             End While
 
             'indlæser Lokale numre
+            StreamReadertlforg.Close()
             StreamReadertlforg = New StreamReader(FNtlforg)
             ' Reads the file again from the start. rownr restarts because LokalGridView begins
             ' empty.
@@ -126,6 +127,7 @@ Public Class Telefonreadonlytxt
             End While
 
             'indlæser Personlige numre
+            StreamReadertlforg.Close()
             StreamReadertlforg = New StreamReader(FNtlforg)
             rownr = 0
             While StreamReadertlforg.Peek <> -1
@@ -267,7 +269,7 @@ Public Class Telefonreadonlytxt
         Nyheder.Timeroutbutton.PerformClick()
     End Sub
 
-    Private Sub TelefonNrToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub TelefonNrToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TelefonNrToolStripMenuItem.Click
         Dim Tlfform As New Redtlf
         Tlfform.ShowDialog(Me)
     End Sub

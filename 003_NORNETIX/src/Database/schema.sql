@@ -28,7 +28,7 @@ CREATE TABLE [Admin_afd] (
   [OversigtPlan] nvarchar(max) NULL,
   [SafeVersionCitrix] nvarchar(max) NULL,
   [SaveNormDB] nvarchar(max) NULL,
-  [Tlfbinary] nvarchar(max) NULL,
+  [Tlfbinary] varbinary(max) NULL,
   [TlfbinaryDato] nvarchar(max) NULL,
   [TopInst] nvarchar(max) NULL,
   [Update_Version3] nvarchar(max) NULL,
