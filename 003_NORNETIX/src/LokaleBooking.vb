@@ -32,6 +32,7 @@ Public Class LokaleBooking
     End Sub
 
     Private Sub LokaleBooking_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Lokaler_i_RumBooking()
         LokaleBox.DataSource = connect_db.SQL_con("SELECT Id1, RumNavn FROM Rumplanoprettet WHERE Lnogle = @Lnogle ORDER BY RumNavn", "Lokaler", "LokaleBooking", {New SqlParameter("@Lnogle", Lokalnogle)}).Tables("Lokaler")
         LokaleBox.DisplayMember = "RumNavn"
         LokaleBox.ValueMember = "Id1"
@@ -41,17 +42,28 @@ Public Class LokaleBooking
     End Sub
 
     ''' <summary>
-    ''' The chosen room's slots on the chosen day, or a closed panel when the day has no booking row.
+    ''' Gives each of the department's rooms its column L&lt;Id1&gt; in RumBooking and, on the booking days
+    ''' already made, a free day (288 "0") where the column is empty, as SogLokale reads every room.
+    ''' </summary>
+    Public Shared Sub Lokaler_i_RumBooking()
+        Dim Fri As String = String.Join(",", Enumerable.Repeat("0", 12 * 24))
+        For Each r As DataRow In connect_db.SQL_con("SELECT Id1 FROM Rumplanoprettet WHERE Lnogle = @Lnogle", "Lokaler", "LokaleBooking", {New SqlParameter("@Lnogle", Lokalnogle)}).Tables("Lokaler").Rows
+            Dim Kol As String = "L" & CInt(r("Id1"))
+            connect_db.SQL_command("IF col_length('RumBooking', '" & Kol & "') IS NULL ALTER TABLE RumBooking ADD " & Kol & " nvarchar(4000)", "LokaleBooking")
+            connect_db.SQL_command("UPDATE RumBooking SET " & Kol & " = @Fri WHERE " & Kol & " IS NULL AND Lnogle = @Lnogle", "LokaleBooking", {New SqlParameter("@Fri", Fri), New SqlParameter("@Lnogle", Lokalnogle)})
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The chosen room's slots on the chosen day; a day without a booking row yet is free (Bookmode
+    ''' makes the row with the first booking).
     ''' </summary>
     Private Sub Udfyld(sender As Object, e As EventArgs)
         BookPanel.Enabled = False
         If LokaleBox.SelectedValue Is Nothing Then Exit Sub
         Dim ds As DataSet = connect_db.SQL_con("SELECT * FROM RumBooking WHERE Dato = @Dato AND Lnogle = @Lnogle", "Booking", "LokaleBooking", {New SqlParameter("@Dato", CInt(datotodate(Datepicker.SelectionStart))), New SqlParameter("@Lnogle", Lokalnogle)})
-        If ds.Tables("Booking").Rows.Count = 0 Then
-            TekstAuto.Text = "Der er ikke oprettet noget for datoen"
-            Exit Sub
-        End If
-        Dim Slots() As String = ds.Tables("Booking").Rows(0)("L" & LokaleBox.SelectedValue.ToString).ToString.Split(","c)
+        Dim Slots() As String = Enumerable.Repeat("0", 12 * 24).ToArray
+        If ds.Tables("Booking").Rows.Count > 0 Then Slots = ds.Tables("Booking").Rows(0)("L" & LokaleBox.SelectedValue.ToString).ToString.Split(","c)
         For i As Integer = 0 To 12 * 24 - 1
             BookingDGV.Rows(2).Cells(i).Value = "|" & If(i < Slots.Length, Slots(i), "0") & "|"
         Next
@@ -111,6 +123,13 @@ Public Class Bookmode
         Dim Kol As String = "L" & CInt(Lokalenr)
         Dim o() As Object = connect_db.SQL_con("SELECT * FROM RumBooking WHERE Dato = @Dato AND Lnogle = @Lnogle", "Booking", "Bookmode", {New SqlParameter("@Dato", Dato), New SqlParameter("@Lnogle", Lokalnogle)}, True)
         Dim ds As DataSet = o(0)
+        If ds.Tables("Booking").Rows.Count = 0 Then
+            ' The day's first booking makes its booking row, with every room free.
+            connect_db.SQL_command("INSERT INTO RumBooking (Dato, Lnogle) VALUES (@Dato, @Lnogle)", "Bookmode", {New SqlParameter("@Dato", Dato), New SqlParameter("@Lnogle", Lokalnogle)})
+            LokaleBooking.Lokaler_i_RumBooking()
+            o = connect_db.SQL_con("SELECT * FROM RumBooking WHERE Dato = @Dato AND Lnogle = @Lnogle", "Booking", "Bookmode", {New SqlParameter("@Dato", Dato), New SqlParameter("@Lnogle", Lokalnogle)}, True)
+            ds = o(0)
+        End If
         Dim Slots() As String = ds.Tables("Booking").Rows(0)(Kol).ToString.Split(","c)
         Dim Valgt() As String = Sogdgv.Split(","c)
         For i As Integer = 0 To Math.Min(Valgt.Length, Slots.Length) - 1
@@ -124,7 +143,7 @@ Public Class Bookmode
             If Valgt(i) = "1" Then Slots(i) = CInt(Nr).ToString
         Next
         ds.Tables("Booking").Rows(0)(Kol) = String.Join(",", Slots)
-        connect_db.SQL_SaveDataset(ds, o(1), "Booking", "Bookmode")
+        connect_db.SQL_SaveDataset(ds, o(1), "Booking", "Bookmode", {New SqlParameter("@Dato", Dato), New SqlParameter("@Lnogle", Lokalnogle)})
         Close()
     End Sub
 End Class

@@ -15,9 +15,6 @@ Public Class SogLokale
             DateTimePicker1.Value = Date.Now
         End If
 
-        ' The form is hidden while the grid is built; the other Load handler makes it visible
-        ' again.
-        Me.Visible = False
         Me.WindowState = FormWindowState.Maximized
         Dim rum As Integer
         Dim span As Integer = 0
@@ -148,6 +145,16 @@ Public Class SogLokale
 
 
         Dim cellfindnav As DataGridViewImageCell
+        ' Read before the cells are replaced below, which drops their selection.
+        Do While i < (12 * 24)
+            If SogDGV.Rows(0).Cells(i).Selected Then
+                arBook(i) = 1
+            Else
+                arBook(i) = 0
+            End If
+            i = i + 1
+        Loop
+        i = 0
         Do While i < (12 * 24)
 
             If LokaleBooking.BookPanel.Enabled = True Then
@@ -160,11 +167,6 @@ Public Class SogLokale
                 cellfload.Value = Image.FromFile(Application.StartupPath & "/Resources/Blank.jpg")
                 SogDGV(i, 0) = cellfload
 
-            End If
-            If SogDGV.Rows(0).Cells(i).Selected Then
-                arBook(i) = 1
-            Else
-                arBook(i) = 0
             End If
             i = i + 1
         Loop

@@ -55,6 +55,14 @@ Public Class MiscTests
     Public Sub Ny_mappe_in_the_Link_window_makes_the_folder_under_the_document_path()
         Assert.Equal({"Link|True|Referater"}, Run("Mappe"))
     End Sub
+
+    ' A room (a Rumplanoprettet row, as AdminPlaner's "Opret nyt lokale" would make it) is booked from 8 to 9
+    ' in the week plan's "Lokaleplan › Lokale planlægning": the day's booking row is made, the slots show the
+    ' booking's number, "Søg lokale" offers no free room for that hour, and booking it again is refused.
+    <Fact>
+    Public Sub A_room_is_booked_for_an_hour_and_shows_as_booked()
+        Assert.Equal({"Mødelokale 1", "|1|x12|Personalemøde", "0", "Lokalet er optaget i det valgte tidsrum|1"}, Run("Lokale"))
+    End Sub
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain; message boxes are answered and kept as they show.</summary>
@@ -62,9 +70,9 @@ Public Class MiscJobs
     Inherits MarshalByRefObject
 
     Private Key As String
-    Private ReadOnly Shown As New List(Of String)
+    Friend ReadOnly Shown As New List(Of String)
     ''' <summary>What the timer does with a dialog while it is open (a modal dialog blocks the job).</summary>
-    Private ReadOnly Dialog As New Dictionary(Of String, Action(Of Form))
+    Friend ReadOnly Dialog As New Dictionary(Of String, Action(Of Form))
     Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 100}
 
     Private Sub Closer_Tick() Handles Closer.Tick
@@ -127,12 +135,12 @@ Public Class MiscJobs
     ''' Dokumenter_Version Version), a plan with two functions and Anne ("anne", "hemmelig") and Tester
     ''' (the directory's DN), loaded as Loginform's Afdeling_Load loads it.
     ''' </summary>
-    Friend Sub Afdeling(k As String, Metode As String, Optional Dok As String = "", Optional Version As String = "1")
+    Friend Sub Afdeling(k As String, Metode As String, Optional Dok As String = "", Optional Version As String = "1", Optional Db As String = "MiscTests")
         Key = k
         Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
         AddHandler Application.ThreadException, Sub(s, e) Shown.Add("Fejl: " & e.Exception.Message)
         ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-        ParameterGrouddata.Databasenavn = "MiscTests"
+        ParameterGrouddata.Databasenavn = Db
         ParameterGrouddata.Username = "nornetix"
         ParameterGrouddata.Password = "nornetix"
         ParameterGrouddata.Lokalnogle = k
@@ -243,6 +251,48 @@ Public Class MiscJobs
         Dim r As New List(Of String) From {l.GetType.Name & "|" & Directory.Exists(Sti & "Dok/Referater") & "|" & String.Join(",", CType(l, Dokumenter).TREE_Folder.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(x) x.Text))}
         LukAlle()
         Directory.Delete(Sti, True)
+        Return r.ToArray
+    End Function
+
+    ''' <summary>Selects the grid's first row from cell Fra to cell Til, as the user drags over them.</summary>
+    Private Shared Sub Velg(g As DataGridView, Fra As Integer, Til As Integer)
+        g.ClearSelection()
+        For c = Fra To Til : g.Rows(0).Cells(c).Selected = True : Next
+    End Sub
+
+    Public Function Lokale(k As String) As String()
+        ' The room plan shows for the departments whose key Plan_new names (testdb999), on a database of its own.
+        Afdeling("testdb999", "", Db:="MiscTests" & k)
+        Sql("INSERT INTO Rumplanoprettet (Lnogle, RumNavn, Kommentar, Lokalettilhorer, Fravarende) VALUES (@Lnogle, 'Mødelokale 1', 'ved kantinen', '', '')")
+        Login("anne", "hemmelig")
+        Plan_new.plannr = 1
+        Plan_new.planDat = DatoHelper.datotodate(DatoHelper.FindFirstDateInWeek(Today))
+        Dim p As Form = Vindue("Plan_new")
+        p.Show()
+        Vent(1000)
+        Klik(Ctl(p, "LokalePlanlægningToolStripMenuItem"))
+        Dim l As LokaleBooking = Vindue("LokaleBooking")
+        Dim r As New List(Of String) From {l.LokaleBox.Text}
+        Dialog("Bookmode") = Sub(d)
+                                 d.Controls.OfType(Of TextBox).First.Text = "Personalemøde"
+                                 d.Controls.OfType(Of Button).First.PerformClick()
+                             End Sub
+        Velg(l.BookingDGV, 96, 107)
+        Klik(l.KnapPanel.Controls.OfType(Of Button).First(Function(x) x.Text = "Book"))
+        r.Add(String.Join(",", Enumerable.Range(96, 12).Select(Function(c) l.BookingDGV.Rows(2).Cells(c).Value).Distinct) & "x" & Enumerable.Range(0, 288).Count(Function(c) l.BookingDGV.Rows(2).Cells(c).Value.ToString <> "|0|") & "|" & Sql("SELECT Tekst FROM RumBookNr WHERE Lnogle = @Lnogle").Rows(0)(0).ToString)
+        Klik(l.KnapPanel.Controls.OfType(Of Button).First(Function(x) x.Text = "Søg lokale"))
+        r.Add(CType(Ctl(Vindue("SogLokale"), "LokaleDGV"), DataGridView).Rows.Count.ToString)
+        Vindue("SogLokale").Close()
+        Shown.Clear()
+        Velg(l.BookingDGV, 96, 107)
+        ' The refusal's message box shows while the dialog's click runs; the dialog is closed after it.
+        Dialog("Bookmode") = Sub(d) d.BeginInvoke(Sub()
+                                                      d.Controls.OfType(Of Button).First.PerformClick()
+                                                      d.Close()
+                                                  End Sub)
+        Klik(l.KnapPanel.Controls.OfType(Of Button).First(Function(x) x.Text = "Book"))
+        r.Add(String.Join(",", Shown.Where(Function(x) x.StartsWith("Lokalet"))) & "|" & Sql("SELECT COUNT(*) FROM RumBookNr WHERE Lnogle = @Lnogle").Rows(0)(0).ToString)
+        LukAlle()
         Return r.ToArray
     End Function
 End Class
