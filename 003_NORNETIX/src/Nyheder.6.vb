@@ -299,6 +299,10 @@ Partial Public Class Nyheder
         End If
     End Sub
 
+    Private Sub Noteknap_Click(sender As Object, e As EventArgs) Handles Noteknap.Click, Noter.Click
+        Noteform.Show()
+    End Sub
+
     Private Sub RichTextBox1_LinkClicked(sender As Object, e As LinkClickedEventArgs)
         ' The link text is passed to the shell, which opens it with whatever handler is registered
         ' for it.

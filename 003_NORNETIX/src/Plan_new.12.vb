@@ -525,7 +525,7 @@ Partial Public Class Plan_new
     End Sub
 
     Private Sub ManualToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ManualToolStripMenuItem.Click
-
+        ManualOnline.Show()
     End Sub
 
     Private Sub RuleplanToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RuleplanToolStripMenuItem.Click

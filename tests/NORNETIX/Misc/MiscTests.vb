@@ -63,6 +63,19 @@ Public Class MiscTests
     Public Sub A_room_is_booked_for_an_hour_and_shows_as_booked()
         Assert.Equal({"Mødelokale 1", "|1|x12|Personalemøde", "0", "Lokalet er optaget i det valgte tidsrum|1"}, Run("Lokale"))
     End Sub
+
+    ' Nyheder's notes button opens the user's own notes; a note written there is saved as the window closes
+    ' (as the form stores it) and shows again when the notes are opened from the Noter menu item.
+    <Fact>
+    Public Sub Own_notes_open_from_Nyheder_and_a_saved_note_shows_again()
+        Assert.Equal({"Egne notes for: Anne Ask", "Vaqxøo|Zæyx", "Indkøb|Mælk"}, Run("Noter"))
+    End Sub
+
+    ' The week plan's Hjælp › "Vejl. overførsel MTT -> Nornetix" opens the manual's topics.
+    <Fact>
+    Public Sub The_week_plans_help_item_opens_the_manual()
+        Assert.Equal({"Manual Nornetix|Arbjedsplaner"}, Run("Manual"))
+    End Sub
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain; message boxes are answered and kept as they show.</summary>
@@ -292,6 +305,40 @@ Public Class MiscJobs
                                                   End Sub)
         Klik(l.KnapPanel.Controls.OfType(Of Button).First(Function(x) x.Text = "Book"))
         r.Add(String.Join(",", Shown.Where(Function(x) x.StartsWith("Lokalet"))) & "|" & Sql("SELECT COUNT(*) FROM RumBookNr WHERE Lnogle = @Lnogle").Rows(0)(0).ToString)
+        LukAlle()
+        Return r.ToArray
+    End Function
+
+    Public Function Noter(k As String) As String()
+        Afdeling(k, "")
+        Login("anne", "hemmelig")
+        Dim n As Form = Vindue("Nyheder")
+        Klik(Ctl(n, "Noteknap"))
+        Dim f As Noteform = Vindue("Noteform")
+        Dim r As New List(Of String) From {f.Text}
+        Klik(f.Nyknap)
+        Skriv(f.NoteDGV, f.NoteDGV.Rows(0).Cells("Overskrift"), "Indkøb")
+        Skriv(f.NoteDGV, f.NoteDGV.Rows(0).Cells("Tekst"), "Mælk")
+        f.Close()
+        r.Add(String.Join(";", Sql("SELECT Overskrift, Tekst FROM Brugernote WHERE Bruger = @Id1", New SqlParameter("@Id1", Plan_funk.Logon_user.Id1)).Rows.Cast(Of DataRow).Select(Function(x) String.Join("|", x.ItemArray))))
+        Klik(Ctl(n, "Noter"))
+        f = Vindue("Noteform")
+        r.Add(String.Join(";", f.NoteDGV.Rows.Cast(Of DataGridViewRow).Select(Function(x) x.Cells("Overskrift").Value & "|" & x.Cells("Tekst").Value)))
+        LukAlle()
+        Return r.ToArray
+    End Function
+
+    Public Function Manual(k As String) As String()
+        Afdeling(k, "")
+        Login("anne", "hemmelig")
+        Plan_new.plannr = 1
+        Plan_new.planDat = DatoHelper.datotodate(DatoHelper.FindFirstDateInWeek(Today))
+        Dim p As Form = Vindue("Plan_new")
+        p.Show()
+        Vent(1000)
+        Klik(Ctl(p, "ManualToolStripMenuItem"))
+        Dim t As TreeView = Ctl(Vindue("ManualOnline"), "TreeView1")
+        Dim r As New List(Of String) From {Vindue("ManualOnline").Visible.ToString.Replace("True", "") & t.Nodes(0).Text & "|" & t.Nodes(0).Nodes(0).Text}
         LukAlle()
         Return r.ToArray
     End Function
