@@ -42,11 +42,11 @@ Public Class MiscTests
     End Sub
 
     ' In the tray window the search keeps the people it matches and shows the first; the arrow moves the
-    ' shown person's duties a day on and "Idag" back to today.
+    ' shown person's duties a day on and "Idag" back to today; Kalender and Dokumenter open their windows.
     <Fact>
-    Public Sub The_tray_window_searches_and_moves_a_day()
+    Public Sub The_tray_window_searches_moves_a_day_and_opens_the_calendar_and_documents()
         Dim Dag = Today.AddDays(1)
-        Assert.Equal({"Anne Ask|1", {"Søndag", "Mandag", "Tirsdag", "Onsdag", "Torsdag", "Fredag", "Lørdag"}(Dag.DayOfWeek) & " " & Dag.ToString("dd-MM-yyyy") & "|True", "Idag|False"}, Run("Bakke"))
+        Assert.Equal({"Anne Ask|1", {"Søndag", "Mandag", "Tirsdag", "Onsdag", "Torsdag", "Fredag", "Lørdag"}(Dag.DayOfWeek) & " " & Dag.ToString("dd-MM-yyyy") & "|True", "Idag|False", "PlanPersonlig,Dokumenter"}, Run("Bakke"))
     End Sub
 
     ' With Dokumenter_Version other than "1" the documents open in Link; its "Ny mappe" makes the folder in
@@ -244,6 +244,9 @@ Public Class MiscJobs
         r.Add(CType(Ctl(f, "Idag"), Label).Text & "|" & CType(Ctl(f, "Rum"), TextBox).Text.Contains("Dagvagt"))
         Klik(Ctl(f, "SpringIdag"))
         r.Add(CType(Ctl(f, "Idag"), Label).Text & "|" & CType(Ctl(f, "Rum"), TextBox).Text.Contains("Dagvagt"))
+        Klik(Ctl(f, "BotKalender"))
+        Klik(Ctl(f, "DokumenterToolStripMenuItem"))
+        r.Add(String.Join(",", Application.OpenForms.Cast(Of Form).Where(Function(x) TypeOf x Is PlanPersonlig OrElse TypeOf x Is Dokumenter).Select(Function(x) x.GetType.Name)))
         LukAlle()
         Return r.ToArray
     End Function
