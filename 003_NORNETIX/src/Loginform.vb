@@ -91,6 +91,7 @@ Public Class Loginform
         LoginUsername = Bruger
         LoginPassword = Kodeord
         OutlookLoginUsername = Bruger
+        emailaddress_Loginname_for_exchange = Logon_user.ExchangeEmail
         LoginMetodeAD = If(UdenKodeord, "WindowsAuthentication", "")
         FullLog("", "", "Login OK", "")
         ' Nyheder builds its menus and news list on LoadTimer's first tick.

@@ -1358,7 +1358,7 @@ Module Module2
                     Nyheder.EmailDGV.Refresh()
                     Nyheder.webbrowserbusy = 0
                     Try
-                        Dim Firs As Integer = Nyheder.EmailDGV.FirstDisplayedCell.RowIndex
+                        Dim Firs As Integer = Nyheder.EmailDGV.FirstDisplayedScrollingRowIndex
                         Nyheder.EmailDGV.CurrentCell = Nyheder.EmailDGV.Rows(Firs).Cells("bmp")
                         Nyheder.webbrowserudfyld(0)
                     Catch ex As Exception
@@ -1577,7 +1577,7 @@ Module Module2
                     Nyheder.EmailDGV.Refresh()
                     Nyheder.webbrowserbusy = 0
                     Try
-                        Dim Firs As Integer = Nyheder.EmailDGV.FirstDisplayedCell.RowIndex
+                        Dim Firs As Integer = Nyheder.EmailDGV.FirstDisplayedScrollingRowIndex
                         Nyheder.EmailDGV.CurrentCell = Nyheder.EmailDGV.Rows(Firs).Cells("bmp")
                         Nyheder.webbrowserudfyld(0)
                     Catch ex As Exception

@@ -953,6 +953,7 @@ sprunghop:
 
         Directory.CreateDirectory(NORNETIX.DatoHelper.DrevC("n") & "\Nornetix\HOStemp\TempFiler\emails\")
         Directory.CreateDirectory(NORNETIX.DatoHelper.DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\")
+        Directory.CreateDirectory(NORNETIX.DatoHelper.DrevC("n") & "\Nornetix\HOStemp\TempFiler\Send\")
 
         Dim inbox As String = ""
         Dim strstring1 As String = header.ToString.Replace(":", "").Replace("*", "").Replace("/", "").Replace("\", "").Replace("?", "").Replace("<", "").Replace(">", "")
@@ -1514,7 +1515,7 @@ sprunghop:
             Nyheder.webbrowserbusy = 0
             Try
                 If Nyheder.EmailDGV.Rows.Count > 0 Then
-                    Dim ss = Nyheder.EmailDGV.FirstDisplayedCell.RowIndex
+                    Dim ss = Nyheder.EmailDGV.FirstDisplayedScrollingRowIndex
                     Nyheder.EmailDGV.CurrentCell = Nyheder.EmailDGV.Rows(ss).Cells("bmp")
                     Nyheder.webbrowserudfyld(0)
                 End If
@@ -1695,7 +1696,7 @@ sprunghop:
                     Nyheder.webbrowserbusy = 0
 
                     Try
-                        Dim ss = Nyheder.EmailDGV.FirstDisplayedCell.RowIndex
+                        Dim ss = Nyheder.EmailDGV.FirstDisplayedScrollingRowIndex
                         Nyheder.EmailDGV.CurrentCell = Nyheder.EmailDGV.Rows(ss).Cells("bmp")
                         Nyheder.webbrowserudfyld(0)
                     Catch ex As Exception

@@ -365,12 +365,12 @@ Partial Public Class Nyheder
         Tab.TabPages.Clear()
     End Sub
     ''' <summary>
-    ''' One-shot timer: the first tick always disables it. The mail controls are enabled only when
-    ''' an EWS server is set and EWS is in use.
+    ''' One-shot timer: the first tick always disables it. The mail controls are enabled when the
+    ''' department has a mail server: EWS, or WebDAV (ExchangeServer).
     ''' </summary>
     Private Sub TimerEmailEnable_Tick(sender As Object, e As EventArgs) Handles TimerEmailEnable.Tick
-        If EWS_server <> "" Then
-            If EWS Then
+        If EWS_server <> "" OrElse ExchangeServer <> "" Then
+            If EWS OrElse ExchangeServer <> "" Then
                 TimerEmailEnable.Enabled = False
                 Hent_email.Enabled = True
                 UlastEmail.Enabled = True

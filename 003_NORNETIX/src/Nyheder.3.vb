@@ -284,7 +284,7 @@ Partial Public Class Nyheder
                 ds_Nyhederer.Tables("Nyheder1").Columns(ds_Nyhederer.Tables("Nyheder1").Columns.Count - 1).DefaultValue = ""
                 ds_Nyhederer.Tables("Nyheder1").Columns(ds_Nyhederer.Tables("Nyheder1").Columns.Count - 1).ColumnName = "Fra"
 
-                ds_Nyhederer.Tables("Nyheder1").Columns.Add(New DataColumn("FullEmail_adress", GetType(Exchange.ItemId)))
+                ds_Nyhederer.Tables("Nyheder1").Columns.Add(New DataColumn("FullEmail_adress", GetType(Object)))
                 ds_Nyhederer.Tables("Nyheder1").Columns(ds_Nyhederer.Tables("Nyheder1").Columns.Count - 1).ColumnName = "FullEmail_adress"
 
                 ds_Nyhederer.Tables("Nyheder1").Columns.Add(New DataColumn("Folder_adress", GetType(Exchange.FolderId)))

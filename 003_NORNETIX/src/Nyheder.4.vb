@@ -11,7 +11,7 @@ Partial Public Class Nyheder
     Public WithEvents EmailTreeview As System.Windows.Forms.TreeView
     Public WithEvents EmailDGV As System.Windows.Forms.DataGridView
     Public WithEvents SogEmailCombo As System.Windows.Forms.ComboBox
-    Public WithEvents WebBrowser1 As System.Windows.Forms.WebBrowser
+    Public WithEvents WebBrowser1 As Laeserude
 
     '// BeskedKnap (Besked) 
     Private Sub Besked_Click1(sender As Object, e As EventArgs)
@@ -280,4 +280,24 @@ Partial Public Class Nyheder
     Private Sub enter_rtf1() Handles rtf1.Enter
 
     End Sub
+End Class
+
+''' <summary>
+''' Nyheder's reading pane. A reply or forward quotes the page it shows (DocumentText); a browser
+''' without an engine, as under Mono, keeps no page, so the page last given is kept and read back.
+''' </summary>
+Public Class Laeserude
+    Inherits WebBrowser
+
+    Private Side As String = ""
+
+    Public Shadows Property DocumentText As String
+        Get
+            Return If(Side <> "", Side, MyBase.DocumentText)
+        End Get
+        Set(value As String)
+            Side = value
+            MyBase.DocumentText = value
+        End Set
+    End Property
 End Class

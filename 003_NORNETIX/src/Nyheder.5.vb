@@ -34,7 +34,7 @@ Partial Public Class Nyheder
     ''' This resets every field, then fills them for a new post, an edit, a reply or an addition.
     ''' Which of these applies depends on which control has focus or which menu item is pressed.
     ''' </summary>
-    Private Sub synligskriv_Click(sender As Object, e As EventArgs)
+    Private Sub synligskriv_Click(sender As Object, e As EventArgs) Handles NytIndlægToolStripMenuItem.Click, Skriv.Click
         EmailTop.Visible = False
         Email_nyhed_resize()
         SvarbeskedPanel.Visible = False

@@ -513,7 +513,7 @@ Partial Public Class Nyheder
     ''' ("Svar", "Svar_Alle", "Forward|attachments") for the mail shown in Email_Address.
     ''' </summary>
     Private Sub Ny_Email_Click(sender As Object, e As EventArgs) Handles Ny_Email.Click
-        OpenSendBesked("")
+        OpenSendBesked("Ny_email")
     End Sub
 
     Private Sub SvarEmail_Click(sender As Object, e As EventArgs) Handles SvarEmail.Click
@@ -571,26 +571,91 @@ Partial Public Class Nyheder
         Make_bmp_nyheder(-1)
     End Sub
 
+    ''' <summary>
+    ''' A reply or forward in the EWS store is written in Send_besked_Reply_Forward_EWS, the form
+    ''' that Module3 fills with the mail answered; a new mail, and any mail over WebDAV, in Send_besked.
+    ''' </summary>
     Private Sub OpenSendBesked(Mode As String)
         If Send_besked.Created Then Send_besked.Close()
-        Send_besked.Tag = Mode
-        Send_besked.Show()
-        Send_besked.BringToFront()
+        If Send_besked_Reply_Forward_EWS.Created Then Send_besked_Reply_Forward_EWS.Close()
+        Dim f As Form = If(EWS AndAlso Mode <> "Ny_email", Send_besked_Reply_Forward_EWS, CType(Send_besked, Form))
+        f.Tag = Mode
+        f.Show()
+        f.BringToFront()
     End Sub
 
     ''' <summary>
-    ''' Moves the mail shown in Email_Address to the deleted items folder.
+    ''' Moves the mail shown in Email_Address to the deleted items folder; it leaves the list, and
+    ''' the row that takes its place is shown.
     ''' </summary>
     Private Sub Slet_mail_Click(sender As Object, e As EventArgs) Handles Slet_mail.Click
         If Email_Address.Text = "" Then Exit Sub
-        Module3.Move_email_to_deleteFolder_EWS(Email_Address.Text)
+        If EWS Then
+            Module3.Move_email_to_deleteFolder_EWS(Email_Address.Text)
+        Else
+            Module2.Move_email_to_deleteFolder(Email_Address.Text)
+        End If
+        For Each r As DataGridViewRow In EmailDGV.Rows
+            If "" & r.Cells("FullEmail_adress").Value?.ToString = Email_Address.Text Then EmailDGV.Rows.Remove(r) : Exit For
+        Next
+        webbrowserudfyld(EmailDGV.CurrentCellAddress.Y)
     End Sub
 
     ''' <summary>
-    ''' Messages dragged onto a folder are moved there (see the DragDrop handler).
+    ''' Messages dragged onto a folder are moved there by the DragDrop handler, which takes the
+    ''' selected folder: the folder under the mouse is selected.
     ''' </summary>
     Private Sub TreeView11_DragOver(sender As Object, e As DragEventArgs) Handles TreeView11.DragOver
         e.Effect = DragDropEffects.Move
+        TreeView11.SelectedNode = TreeView11.GetNodeAt(TreeView11.PointToClient(New Point(e.X, e.Y)))
+    End Sub
+
+    ''' <summary>
+    ''' Rows dragged from the list: the drag starts once the mouse, held down on a row, leaves the
+    ''' box around the point where it went down. Mails dropped on a folder of the mailbox move there
+    ''' and leave the list; messages dropped on a message folder are moved by TreeView11's handler.
+    ''' </summary>
+    Private Sub EmailDGV_MouseDown(sender As Object, e As MouseEventArgs) Handles EmailDGV.MouseDown
+        indexOfItemUnderMouseToDrag = EmailDGV.HitTest(e.X, e.Y).RowIndex
+        dragBoxFromMouseDown = If(indexOfItemUnderMouseToDrag < 0, Rectangle.Empty, New Rectangle(New Point(e.X - SystemInformation.DragSize.Width \ 2, e.Y - SystemInformation.DragSize.Height \ 2), SystemInformation.DragSize))
+    End Sub
+
+    Private Sub EmailDGV_MouseMove(sender As Object, e As MouseEventArgs) Handles EmailDGV.MouseMove
+        If (e.Button And MouseButtons.Left) = 0 OrElse dragBoxFromMouseDown = Rectangle.Empty OrElse dragBoxFromMouseDown.Contains(e.X, e.Y) Then Exit Sub
+        dragBoxFromMouseDown = Rectangle.Empty
+        EmailDGV.DoDragDrop(EmailDGV.Rows(indexOfItemUnderMouseToDrag), DragDropEffects.Move)
+    End Sub
+
+    Private Sub EmailTreeview_DragOver(sender As Object, e As DragEventArgs) Handles EmailTreeview.DragOver
+        e.Effect = DragDropEffects.Move
+    End Sub
+
+    Private Sub EmailTreeview_DragDrop(sender As Object, e As DragEventArgs) Handles EmailTreeview.DragDrop
+        Dim Mappe As TreeNode = EmailTreeview.GetNodeAt(EmailTreeview.PointToClient(New Point(e.X, e.Y)))
+        If Mappe Is Nothing Then Exit Sub
+        For Each r As DataGridViewRow In EmailDGV.SelectedRows.Cast(Of DataGridViewRow).ToList
+            If EWS Then
+                Module3.Move_email_EWS(r.Cells("FullEmail_adress").Value, Mappe.Tag)
+            Else
+                Module2.Move_email(r.Cells("FullEmail_adress").Value.ToString, Mappe.Tag)
+            End If
+            EmailDGV.Rows.Remove(r)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A row clicked in the list is shown in the reading pane.
+    ''' </summary>
+    Private Sub EmailDGV_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles EmailDGV.CellClick
+        webbrowserudfyld(e.RowIndex)
+    End Sub
+
+    ''' <summary>
+    ''' The "S" by the message text ("Signatur til beskeder") opens the user's signature.
+    ''' </summary>
+    Private Sub LabelSignatur_Click(sender As Object, e As EventArgs) Handles LabelSignatur.Click
+        Signatur.Show()
+        Signatur.BringToFront()
     End Sub
 
     ''' <summary>

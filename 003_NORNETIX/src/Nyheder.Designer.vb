@@ -204,7 +204,7 @@ Partial Class Nyheder
         Me.Beskedblink = New System.Windows.Forms.Timer(Me.components)
         Me.Beskedlas = New System.Windows.Forms.Timer(Me.components)
         Me.LoadTimer = New System.Windows.Forms.Timer(Me.components)
-        Me.WebBrowser1 = New System.Windows.Forms.WebBrowser()
+        Me.WebBrowser1 = New Laeserude()
         Me.Knappanel1 = New System.Windows.Forms.Panel()
         Me.UlastEmail = New System.Windows.Forms.Button()
         Me.SeAltUlast = New System.Windows.Forms.Button()

@@ -229,7 +229,7 @@ Namespace Independentsoft.Exchange
 
         Public ReadOnly Property ItemClass As String
             Get
-                Return If(TypeOf Me Is MeetingMessage, "IPM.Schedule.Meeting.Request", If(TypeOf Me Is Message, "IPM.Note", "IPM." & [GetType]().Name))
+                Return If(TypeOf Me Is MeetingMessage, "IPM.Schedule.Meeting.Request", If([GetType]() Is GetType(Message), "IPM.Note", "IPM." & [GetType]().Name))
             End Get
         End Property
 
@@ -307,7 +307,7 @@ Namespace Independentsoft.Exchange
     End Class
 
     Public Class Contact
-        Inherits Item
+        Inherits Message
         Public Property DisplayName As String
         Public Property GivenName As String
         Public Property MiddleName As String
@@ -336,11 +336,11 @@ Namespace Independentsoft.Exchange
     End Class
 
     Public Class Task
-        Inherits Item
+        Inherits Message
     End Class
 
     Public Class Note
-        Inherits Item
+        Inherits Message
     End Class
 
     ''' <summary>Reply, reply-all, forward, accept and decline: a new item about an existing one.</summary>

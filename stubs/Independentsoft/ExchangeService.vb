@@ -299,11 +299,14 @@ Namespace Independentsoft.Exchange
 
         ''' <summary>Saves a new item: in the given folder, else messages in Drafts and the rest in their own folder.</summary>
         Public Function CreateItem(item As Item) As ItemId
-            Dim f = If(TypeOf item Is Message, StandardFolder.Drafts, If(TypeOf item Is Appointment, StandardFolder.Calendar, CType([Enum].Parse(GetType(StandardFolder), item.GetType().Name & "s"), StandardFolder)))
+            Dim f = If(item.GetType() Is GetType(Message), StandardFolder.Drafts, If(TypeOf item Is Appointment, StandardFolder.Calendar, CType([Enum].Parse(GetType(StandardFolder), item.GetType().Name & "s"), StandardFolder)))
             Return CreateItem(item, New StandardFolderId(f)).ItemId
         End Function
 
+        ''' <summary>Saves a new item in the folder. One read as a message (contacts, tasks and notes too) is received when made, from the mailbox's owner unless it names a sender.</summary>
         Public Function CreateItem(item As Item, folderId As FolderId) As CreateItemResponse
+            Dim m = TryCast(item, Message)
+            If m IsNot Nothing Then m.From = If(m.From, New Mailbox(Box)) : m.ReceivedTime = If(m.ReceivedTime = Nothing, m.CreatedTime, m.ReceivedTime)
             Save(item, MailStore.NewFile(DirOf(folderId)))
             Return New CreateItemResponse With {.ItemId = item.ItemId}
         End Function
@@ -311,7 +314,7 @@ Namespace Independentsoft.Exchange
         ''' <summary>Saves a reply to a message in Drafts, addressed to its sender (and, for reply-all, its other recipients).</summary>
         Public Function CreateItem(reply As ResponseItem) As ItemId
             Dim org = GetMessage(reply.ReferenceItemId)
-            Dim m = Answer(reply, "RE: " & org.Subject, {org.From})
+            Dim m = Answer(reply, "RE: " & org.Subject, {org.From}, org)
             If TypeOf reply Is ReplyAllItem Then
                 m.ToRecipients.AddRange(org.ToRecipients.Where(Function(r) Not String.Equals(r.EmailAddress, Box, StringComparison.OrdinalIgnoreCase)))
                 m.CcRecipients.AddRange(org.CcRecipients)
@@ -320,8 +323,11 @@ Namespace Independentsoft.Exchange
             Return CreateItem(m)
         End Function
 
-        Private Function Answer(r As ResponseItem, subject As String, [to] As IEnumerable(Of Mailbox)) As Message
+        ''' <summary>A new message about another; a reply or forward quotes the original under its new text, as Exchange does.</summary>
+        Private Function Answer(r As ResponseItem, subject As String, [to] As IEnumerable(Of Mailbox), Optional org As Message = Nothing) As Message
             Dim m As New Message With {.Subject = subject, .Body = If(r.NewBody, New Body(""))}
+            If org IsNot Nothing Then m.Body = New Body(m.Body.Text & "<hr><b>From:</b> " & org.From?.ToString() & "<br><b>Sent:</b> " & MailStore.ToText(org.ReceivedTime) &
+                "<br><b>To:</b> " & org.DisplayTo & "<br><b>Subject:</b> " & org.Subject & "<br><br>" & org.Body?.Text)
             m.ToRecipients.AddRange([to].Where(Function(a) a IsNot Nothing))
             m.ToRecipients.AddRange(r.ToRecipients)
             m.CcRecipients.AddRange(r.CcRecipients)
@@ -335,7 +341,7 @@ Namespace Independentsoft.Exchange
 
         Public Sub Forward(forwardItem As ForwardItem)
             Dim org = GetMessage(forwardItem.ReferenceItemId)
-            Dim m = Answer(forwardItem, "FW: " & org.Subject, New Mailbox() {})
+            Dim m = Answer(forwardItem, "FW: " & org.Subject, New Mailbox() {}, org)
             m.Files.AddRange(org.Files)
             Send(CreateItem(m))
             Mark(org, LastVerbExecuted.Forward)
