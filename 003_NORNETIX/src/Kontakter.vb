@@ -132,7 +132,6 @@ Public Class Kontakter
 
         End Try
 
-        Console.Read()
 
     End Sub
 

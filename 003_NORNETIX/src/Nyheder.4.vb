@@ -14,7 +14,7 @@ Partial Public Class Nyheder
     Public WithEvents WebBrowser1 As Laeserude
 
     '// BeskedKnap (Besked) 
-    Private Sub Besked_Click1(sender As Object, e As EventArgs)
+    Private Sub Besked_Click1(sender As Object, e As EventArgs) Handles BeskedKnap.Click
         Back_Panel.Location = New Point(BeskedKnap.Left - 2, BeskedKnap.Top - 2)
         Cursor = Cursors.WaitCursor
         HentPanel.Visible = False

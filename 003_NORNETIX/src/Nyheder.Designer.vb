@@ -2053,6 +2053,7 @@ Partial Class Nyheder
         Me.SkrivEndgv.Size = New System.Drawing.Size(329, 220)
         Me.SkrivEndgv.TabIndex = 200
         Me.SkrivEndgv.TabStop = False
+        Me.SkrivEndgv.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {New System.Windows.Forms.DataGridViewCheckBoxColumn() With {.Name = "Valgt", .FillWeight = 15}, New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "Navn", .ReadOnly = True}, New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "Id1", .Visible = False}, New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "Gruppe", .Visible = False}})
         '
         'SkrivEnTil
         '
@@ -2101,6 +2102,7 @@ Partial Class Nyheder
         Me.SkrivEnTil.Size = New System.Drawing.Size(283, 186)
         Me.SkrivEnTil.TabIndex = 200
         Me.SkrivEnTil.TabStop = False
+        Me.SkrivEnTil.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "Navn", .ReadOnly = True}, New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "Id1", .Visible = False}})
         '
         'enmanedalt
         '

@@ -37,6 +37,13 @@ Public Class MailTests
                       "Personalemøde|-P1-", "Nyhed|Anne Andersen|Personalemøde", "Anne Andersen (Dagvagt/)  PersonalemødeTorsdag kl. 14", "True"}, Run("Nyhed", True))
     End Sub
 
+    ' Anne writes a message to Bo from "Skriv" (Besked), which saves it for him and opens her messages; Bo
+    ' finds it under his messages ("Beskeder") and reads it.
+    <Fact>
+    Public Sub A_message_written_from_Skriv_is_read_by_the_colleague_named()
+        Assert.Equal({"d-2-(0)-|Anne Andersen", "True", "Besked|Anne Andersen|Vagtbytte", "Emne: VagtbytteKan du tage min vagt?"}, Run("Besked", True))
+    End Sub
+
     ' The mail button lists the unread mail and shows the first; a click on another row shows that one, its
     ' subject, sender and text. In the EWS store the Contacts folder lists its contacts.
     <Fact>
@@ -53,6 +60,12 @@ Public Class MailTests
         For Each Ews In {True, False}
             Assert.Equal({"bo|Alle", "bo|Ja", "carla|Alle", "carla|Se her|vagtplan.txt"}, Run("Svar", Ews))
         Next
+    End Sub
+
+    ' Over WebDAV, a new mail is addressed from the contacts of the user's mailbox and reaches the recipient.
+    <Fact>
+    Public Sub A_new_mail_over_WebDAV_is_addressed_from_the_contacts_and_sent()
+        Assert.Equal({"carla@test.dk", "carla@test.dk;", "Kursus|anne@test.dk|Husk bogen"}, Run("NyMail", False))
     End Sub
 
     ' The mail shown is deleted: it goes to Deleted Items and leaves the list, and the next one is shown.
@@ -139,11 +152,12 @@ Public Class MailJobs
         connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")).Replace("DEMO01", k), "MailTests", Nothing, False)
         Sql("UPDATE Bruger_a SET Pass = '" & Encoder.Encodetext("hemmelig") & "', Exchange_Email = Bruger + '@test.dk'")
         Sql("UPDATE Admin_afd SET UserCodeDBFromDate = '20000101'")
+        Sql("UPDATE Bruger_planer SET SuperUser = ''")
         Sql("INSERT INTO Rum (Lnogle, Rum, Afd, Bet) VALUES (@Lnogle, 'Alle', 0, 0)")
         If Ews Then
             Sql("UPDATE Admin_server SET EWS_server = 'http://ews.test/EWS/Exchange.asmx', EWS_server_version = '2010'")
         Else
-            Sql("UPDATE Admin_server SET Exchange_server = 'http://mail.test'")
+            Sql("UPDATE Admin_server SET Exchange_server = 'http://mail.test', Exchange_server_version = '2003'")
         End If
         ParameterGrouddata.Lokalnogle = k
         NORNETIX.My.MyProject.Forms.Loginform.Afdeling_Load()
@@ -249,6 +263,28 @@ Public Class MailJobs
         Return Slut(r)
     End Function
 
+    Public Function Besked(k As String, MedEws As Boolean) As String()
+        Afdeling(k, MedEws)
+        Dim n = Login("anne")
+        Klik(n.Skriv)
+        n.Skrivenknap.PerformClick()
+        n.SkrivEndgv.CurrentCell = n.SkrivEndgv.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(x.Cells("Navn").Value) = "Bo Berg").Cells(0)
+        n.skriventilfoj.PerformClick()
+        n.Overskrift.Text = "Vagtbytte"
+        n.rtf1.Text = "Kan du tage min vagt?"
+        n.Skrivensend.PerformClick()
+        Dim r As New List(Of String) From {String.Join(";", Sql("SELECT Til, Navn FROM Mail").Rows.Cast(Of DataRow).Select(Function(x) x(0) & "|" & x(1))), n.Mailpanel1.Visible.ToString}
+        n.Close()
+        Vent(Function() Plan_funk.Logon_user Is Nothing)
+        n = Login("bo")
+        Klik(n.BeskedKnap)
+        Vent(Function() Raekker(n.EmailDGV).StartsWith("Besked"))
+        r.Add(Raekker(n.EmailDGV))
+        KlikRaekke(n.EmailDGV, 0)
+        r.Add(Rude(n).Substring(Rude(n).IndexOf("Emne")))
+        Return Slut(r)
+    End Function
+
     Public Function Laes(k As String, MedEws As Boolean) As String()
         Afdeling(k, MedEws)
         Send("bo", "anne", "Vagtbytte", "Kan du tage min vagt?")
@@ -281,8 +317,8 @@ Public Class MailJobs
         Afdeling(k, MedEws)
         Send("bo", "anne,carla", "Vagtplan", "Kan du tage min vagt?", "vagtplan.txt")
         Dim n = Post("anne")
-        Vent(Function() Directory.Exists(DatoHelper.DrevC("n") & "\Nornetix\HOStemp\TempFiler\emails"))
-        Thread.Sleep(1000)
+        ' Over WebDAV the mail's files are fetched in the background for the forward.
+        Vent(Function() Ews OrElse Directory.GetFiles(DatoHelper.DrevC("n") & "\Nornetix\HOStemp\TempFiler\emails", "vagtplan.txt", SearchOption.AllDirectories).Any)
         KlikRaekke(n.EmailDGV, 0)
         Skriv(n.SvarEmail, "Ja")
         Skriv(n.SvarAlleEmail, "Alle")
@@ -295,6 +331,28 @@ Public Class MailJobs
             Next
         Next
         r.Sort()
+        Return Slut(r)
+    End Function
+
+    Public Function NyMail(k As String, MedEws As Boolean) As String()
+        Afdeling(k, MedEws)
+        Postkasse("anne").CreateItem(New Contact With {.DisplayName = "Carla Dam", .Email1Address = Adresse("carla")})
+        Dim n = Login("anne")
+        Klik(n.Ny_Email)
+        Dim s = NORNETIX.My.MyProject.Forms.Send_besked
+        s.Til.PerformClick()
+        Dim c = NORNETIX.My.MyProject.Forms.Kontakter
+        Vent(Function() c.Visible)
+        c.Sog_knap.PerformClick()
+        Dim r As New List(Of String) From {String.Join(",", c.ListView1.Items.Cast(Of ListViewItem).Select(Function(x) x.Text))}
+        c.ListView1.Items(0).Focused = True
+        c.Til.PerformClick()
+        c.OK.PerformClick()
+        r.Add(s.Til_box.Text)
+        s.Emne.Text = "Kursus"
+        s.rtf1.Text = "Husk bogen"
+        s.Button1.PerformClick()
+        r.AddRange(Mappe("carla", StandardFolder.Inbox).Select(Function(x) x.Subject & "|" & CType(x, Independentsoft.Exchange.Message).From.EmailAddress & "|" & x.BodyPlainText.Trim))
         Return Slut(r)
     End Function
 
@@ -317,8 +375,8 @@ Public Class MailJobs
         Send("carla", "anne", "Kursus", "Husk bogen")
         Dim n = Post("anne")
         Dim i = n.EmailDGV.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(x.Cells("Overskrift").Value) = "Vagtbytte").Index
-        n.EmailDGV.ClearSelection()
-        n.EmailDGV.Rows(i).Selected = True
+        ' The mouse goes down on the row (which selects it) and the drag starts.
+        n.EmailDGV.CurrentCell = n.EmailDGV.Rows(i).Cells("bmp")
         Dim Drafts = n.EmailTreeview.Nodes.Cast(Of TreeNode).First(Function(t) t.Text = "Drafts")
         Dim p = n.EmailTreeview.PointToScreen(New Drawing.Point(Drafts.Bounds.X + 2, Drafts.Bounds.Y + 2))
         Dim Data As New DataObject(n.EmailDGV.Rows(i))
