@@ -30,7 +30,8 @@ Public Class MailTests
     End Function
 
     ' Anne opens "Nyt indlæg": saved empty, the form names what is missing; filled in, the item is kept for
-    ' her section. Bo, logged in after her, has it among his unread news and reads it in the pane.
+    ' her plan. Bo, logged in after her, has it among his unread news and reads it in the pane; his "Skriv"
+    ' opens the write panel.
     <Fact>
     Public Sub A_news_item_written_from_the_menu_is_read_by_another_user()
         Assert.Equal({"Fejl:|* Ingen overskrift|* Ingen kategori valgt|* Udløbsdato ikke valgt|* Der er ikke valgt modtager",
