@@ -60,7 +60,7 @@ Public Class Form1
         replace_files(comm(2))
 
         p = New Process()
-        p.StartInfo.FileName = System.IO.Path.GetDirectoryName(Application.ExecutablePath) + "\NorneTix.exe"
+        p.StartInfo.FileName = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Application.ExecutablePath), "NorneTix.exe")
         Dim st As String = ""
         If comm.Count > 1 Then st = comm(1)
         p.StartInfo.Arguments = "Opdatering," + st
@@ -137,6 +137,7 @@ Public Class Form1
                     System.IO.File.Replace(sti + "\upgrade" + stri, sti + stri, Nothing)
 
                 Else
+                    Directory.CreateDirectory(sti + stri.Substring(0, stri.LastIndexOf("\")))
                     System.IO.File.Move(sti + "\upgrade" + stri, sti + stri)
 
                 End If

@@ -59,7 +59,7 @@ Public Class Form1
 
         install = New System.Diagnostics.Process
 
-        install.StartInfo.FileName = System.IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath) & "\NorneTix.exe"
+        install.StartInfo.FileName = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath), "NorneTix.exe")
         Dim ver_no As String = ""
 
         If parts.Count > 1 Then
@@ -135,6 +135,7 @@ Public Class Form1
 
                 ' File.Replace needs an existing destination, so new files are moved instead.
                 If IO.File.Exists(sti & file_name) = False Then
+                    IO.Directory.CreateDirectory(sti & file_name.Substring(0, file_name.LastIndexOf("\")))
                     IO.File.Move(sti & "\upgrade" & file_name, sti & file_name)
                 Else
                     IO.File.Replace(sti & "\upgrade" & file_name, sti & file_name, Nothing)

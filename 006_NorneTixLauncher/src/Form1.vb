@@ -332,7 +332,7 @@ Public Class Form1
 
                     ' Start NorneTix exe Fresh install from update has been executed.
 
-                    Dim StartNorneTixExe As String = Funtioner.DrevC("AppInstallFolder") & "\" & Version & "\NorneTix.exe"
+                    Dim StartNorneTixExe As String = Path.Combine(Funtioner.DrevC("AppInstallFolder"), Version, "NorneTix.exe")
                     System.Diagnostics.Process.Start(StartNorneTixExe)
 
 
@@ -346,7 +346,7 @@ Public Class Form1
 
                 If RedBallExist Then
 
-                    Dim StartNorneTixExe As String = Funtioner.DrevC("AppInstallFolder") & "\" & Version & "\NorneTix.exe"
+                    Dim StartNorneTixExe As String = Path.Combine(Funtioner.DrevC("AppInstallFolder"), Version, "NorneTix.exe")
                     System.Diagnostics.Process.Start(StartNorneTixExe)
 
                 Else
@@ -397,7 +397,7 @@ Public Class Form1
 
         Try
             Dim SafeVersion As String = FindSafeCitrixVersion(Lnnogle)
-            Dim StartNorneTixExe As String = Funtioner.DrevC("AppInstallFolder") & "\" & SafeVersion & "\NorneTix.exe"
+            Dim StartNorneTixExe As String = Path.Combine(Funtioner.DrevC("AppInstallFolder"), SafeVersion, "NorneTix.exe")
             System.Diagnostics.Process.Start(StartNorneTixExe)
         Catch ex As Exception
 
