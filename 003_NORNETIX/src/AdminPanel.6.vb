@@ -517,7 +517,7 @@ Partial Public Class AdminPanel
     ''' Whether the licence has functions with a template (Ugeplanadmin.Skabelon) to build from.
     ''' </summary>
     Private Function HasTemplatePlans() As Boolean
-        Dim ds As DataSet = connect_db.SQL_con("SELECT TOP 1 Id1 FROM Ugeplanadmin WHERE Lnogle = @Lnogle AND Skabelon <> ''", "Skabelon", "HasTemplatePlans", {New SqlParameter("@Lnogle", "" & Lnogle)})
+        Dim ds As DataSet = connect_db.SQL_con("SELECT TOP 1 adminId1 FROM Ugeplanadmin WHERE Lnogle = @Lnogle AND Skabelon <> ''", "Skabelon", "HasTemplatePlans", {New SqlParameter("@Lnogle", "" & Lnogle)})
         Return ds.Tables("Skabelon").Rows.Count > 0
     End Function
 

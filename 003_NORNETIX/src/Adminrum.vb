@@ -203,7 +203,7 @@ Partial Public Class Adminrum
         Dgv.Rows.Insert(Til, Raekke)
         Dgv.CurrentCell = Dgv(1, Til)
         Dim Kolonne As String = If(Dgv Is Printdgv, "Gruppenr1", "Gruppenr")
-        Dim p() As Object = SQL_conV2("SELECT Id1, Nr, " & Kolonne & " FROM Ugeplanadmin where Aplan = @Plannr and Lnogle = @Lnogle", "Funk", "Adminrum Flyt", PlanParm(), True)
+        Dim p() As Object = SQL_conV2("SELECT adminId1, Nr, " & Kolonne & " FROM Ugeplanadmin where Aplan = @Plannr and Lnogle = @Lnogle", "Funk", "Adminrum Flyt", PlanParm(), True)
         For Each f As DataRow In p(0).Tables("Funk").Rows
             For i = 0 To Dgv.Rows.Count - 1
                 If Dgv(0, i).Value.ToString = f("Nr").ToString Then f(Kolonne) = i + 1
@@ -332,7 +332,7 @@ Partial Public Class Adminrum
         Dim Afkrydset As Boolean = CBool(If(KonfliktDGV(e.ColumnIndex, e.RowIndex).Value, False))
         Dim Andet As String = KonfliktDGV(1, e.ColumnIndex - 2).Value.ToString
         Dim Nr As Object = KonfliktDGV(1, e.RowIndex).Value
-        Dim p() As Object = SQL_conV2("SELECT Id1, " & Kolonne & " FROM Ugeplanadmin where Aplan = @Plannr and Lnogle = @Lnogle and Nr = @Nr", "Funk", "Adminrum KonfliktDGV", PlanParm(New SqlClient.SqlParameter("@Nr", Nr)), True)
+        Dim p() As Object = SQL_conV2("SELECT adminId1, " & Kolonne & " FROM Ugeplanadmin where Aplan = @Plannr and Lnogle = @Lnogle and Nr = @Nr", "Funk", "Adminrum KonfliktDGV", PlanParm(New SqlClient.SqlParameter("@Nr", Nr)), True)
         For Each f As DataRow In p(0).Tables("Funk").Rows
             Dim Liste As String = f(Kolonne).ToString
             If Liste = "" Then Liste = "-"

@@ -132,6 +132,7 @@ Partial Public Class FunktionWIZ
     Dim Gruppenr As Integer
     Dim Nr As Integer
     Dim Hoejste_NR As Integer
+    Dim plannr As Integer = Plan_new.plannr
     ''' <summary>
     ''' These timers are Friend WithEvents, unlike the Private fields around them, so Tick handlers
     ''' can bind to them through Handles clauses.

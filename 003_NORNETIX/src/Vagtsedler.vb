@@ -35,7 +35,7 @@ Public Class Vagtsedler
         Vagtdgv.Columns.Add("Slut", "Slut")
         Vagtdgv.Columns.Add("Varighed", "Varighed")
         Vagtdgv.Columns.Add("NorneTixCode", "Planlagt")
-        Vagtdgv.Columns.Add("Orgcode", "Opr. kode")
+        Vagtdgv.Columns.Add("OrgCode", "Opr. kode")
         Vagtdgv.Columns.Add("UsersCode", "Ny kode")
         Vagtdgv.Columns.Add("Tekst", "Tekst")
         Vagtdgv.Columns.Add("Kommentar", "Kommentar")
@@ -314,7 +314,7 @@ Public Class Vagtsedler
             Me.Vagtdgv.Rows(Vagtdgv.Rows.Count - 1).Cells("Tekst").ReadOnly = True
             Me.Vagtdgv.Rows(Vagtdgv.Rows.Count - 1).Cells("Godkendt").ReadOnly = True
             Me.Vagtdgv.Rows(Vagtdgv.Rows.Count - 1).Cells("NorneTixCode").ReadOnly = True
-            Me.Vagtdgv.Rows(Vagtdgv.Rows.Count - 1).Cells("Orgcode").ReadOnly = True
+            Me.Vagtdgv.Rows(Vagtdgv.Rows.Count - 1).Cells("OrgCode").ReadOnly = True
             Me.Vagtdgv.Rows(Vagtdgv.Rows.Count - 1).Cells("UsersCode").ReadOnly = True
             Me.Vagtdgv.Rows(Vagtdgv.Rows.Count - 1).Cells("Dato").Tag = dataset1.Tables("Vagtsedler").Rows(row).Item("Dato")
             Vagtdgv.AutoResizeRow(Vagtdgv.Rows.Count - 1)
@@ -331,7 +331,7 @@ Public Class Vagtsedler
         Vagtdgv.Columns("OrgCode").Visible = True
         Vagtdgv.Columns("UsersCode").Visible = True
         Vagtdgv.Columns("Start").Visible = True
-        Vagtdgv.Columns("slut").Visible = True
+        Vagtdgv.Columns("Slut").Visible = True
         Vagtdgv.Columns("Varighed").Visible = True
 
         Dim down = 0
@@ -349,7 +349,7 @@ Public Class Vagtsedler
             If Vagtdgv.Rows(down).Cells("OrgCode").Value.ToString <> "" Then OrgCode = True
             If Vagtdgv.Rows(down).Cells("UsersCode").Value.ToString <> "" Then UsersCode = True
             If Vagtdgv.Rows(down).Cells("Start").Value.ToString <> "" Then StartTid = True
-            If Vagtdgv.Rows(down).Cells("slut").Value.ToString <> "" Then SlutTid = True
+            If Vagtdgv.Rows(down).Cells("Slut").Value.ToString <> "" Then SlutTid = True
             If Vagtdgv.Rows(down).Cells("Varighed").Value.ToString <> "" Then VarighedTid = True
             down = down + 1
         Loop
@@ -358,7 +358,7 @@ Public Class Vagtsedler
         If OrgCode = False Then Vagtdgv.Columns("OrgCode").Visible = False
         If UsersCode = False Then Vagtdgv.Columns("UsersCode").Visible = False
         If StartTid = False Then Vagtdgv.Columns("Start").Visible = False
-        If SlutTid = False Then Vagtdgv.Columns("slut").Visible = False
+        If SlutTid = False Then Vagtdgv.Columns("Slut").Visible = False
         If VarighedTid = False Then Vagtdgv.Columns("Varighed").Visible = False
 
         Vagtdgv.Columns("Start").Width = ("35")

@@ -318,7 +318,7 @@ efteropdater:
     ''' functions that follow it (same Nr) take over its staffing and colour.
     ''' </summary>
     Public Shared Sub UpdateWishFunctions(plannr As Object, funktionsid As Object)
-        SQL_command("UPDATE WishPlanOpsaetning SET Bemanding1 = (SELECT Bemanding1 FROM Ugeplanadmin WHERE Id1 = @Id1), Bemanding2 = (SELECT Bemanding2 FROM Ugeplanadmin WHERE Id1 = @Id1), Color = (SELECT Farve_baggrund_funktion FROM Ugeplanadmin WHERE Id1 = @Id1) WHERE Aplan = @Aplan AND Lnogle = @Lnogle AND Nr = (SELECT Nr FROM Ugeplanadmin WHERE Id1 = @Id1)", "UpdateWishFunctions",
+        SQL_command("UPDATE WishPlanOpsaetning SET Bemanding1 = (SELECT Bemanding1 FROM Ugeplanadmin WHERE adminId1 = @Id1), Bemanding2 = (SELECT Bemanding2 FROM Ugeplanadmin WHERE adminId1 = @Id1), Color = (SELECT Farve_baggrund_funktion FROM Ugeplanadmin WHERE adminId1 = @Id1) WHERE Aplan = @Aplan AND Lnogle = @Lnogle AND Nr = (SELECT Nr FROM Ugeplanadmin WHERE adminId1 = @Id1)", "UpdateWishFunctions",
                     {New SqlClient.SqlParameter("@Id1", CInt(funktionsid)), New SqlClient.SqlParameter("@Aplan", CInt(plannr)), New SqlClient.SqlParameter("@Lnogle", Lokalnogle)})
     End Sub
 

@@ -40,7 +40,8 @@ Module Operations
         {"GetPermissionForPlans", AddressOf PermissionForPlans},
         {"GetFunctionName", Function(r) String.Concat(Shared_(r("Lnogle"), r("Aplan")).Where(Function(t) r("Nr") = "All" OrElse t("Nr").ToString = r("Nr")).Select(Function(t) t("Nr") & Chr(254) & t("Funktion") & Chr(255)))},
         {"IsThisFunctionSharedToOthers", Function(r) String.Join("¤", Rows("Deling").Where(Function(t) t("FraLn") = r("Ln") AndAlso t("Aplan").ToString = r("Plan")).Select(Function(t) t("TilNavn") & "#" & t("PlanNavn") & "#" & t("Nr")))},
-        {"GetFunctionForAWeekV3", AddressOf FunctionsForAWeek}
+        {"GetFunctionForAWeekV3", AddressOf FunctionsForAWeek},
+        {"GetAllUpdates", AddressOf AllUpdates}
     }
 
     Function Run(r As Req) As Object
@@ -198,6 +199,16 @@ Module Operations
         ds.Tables.Add("Plan").Columns.Add("Manual", GetType(Byte()))
         Dim f = Path.Combine(Setting("data"), file)
         ds.Tables(0).Rows.Add(If(IO.File.Exists(f), IO.File.ReadAllBytes(f), CObj(DBNull.Value)))
+        Return ds
+    End Function
+
+    ''' <summary>The program's updates up to the version asked for that are shown for VisesFor (one of the row's letters).</summary>
+    Function AllUpdates(r As Req) As Object
+        Dim ds As New DataSet
+        ds.Tables.Add(Data.Tables("Updates").Clone())
+        For Each t In Rows("Updates").Where(Function(x) x("VisesFor").ToString.Contains(r("VisesFor")) AndAlso New Version(x("Version")) <= New Version(r("Version")))
+            ds.Tables(0).ImportRow(t)
+        Next
         Return ds
     End Function
 

@@ -1,7 +1,8 @@
 -- NorneTix database: one table for each table the programs' SQL reads or writes, with the columns
 -- and types their statements and readers use. Dates the programs compare as numbers are int yyyymmdd.
 -- The Plan_Autoroaster_ tables BlockConfigurations, BlockConfigurationEmployees, BlockConfigPeriods,
--- PatternRules, Profiler and Settings are created by the program itself when they are missing.
+-- PatternRules and Profiler are created by the program itself when they are missing; Settings, which
+-- AutoStart reads before opsatning would create it, is here as frmAutoroasterSettings creates it.
 -- Ugeplan's column r<Nr> of each function is added by the program when the function is made.
 
 CREATE TABLE [Admin_afd] (
@@ -196,7 +197,7 @@ CREATE TABLE [Bruger_Planer_Data_SD_Production] (
   [CPRBIN] nvarchar(max) NULL,
   [CPRSTR] nvarchar(max) NULL,
   [Data] nvarchar(max) NULL,
-  [DataBIN] nvarchar(max) NULL,
+  [DataBIN] varbinary(max) NULL,
   [EndDate] nvarchar(max) NULL,
   [Header] nvarchar(max) NULL,
   [InstCode] nvarchar(max) NULL,
@@ -315,7 +316,7 @@ CREATE TABLE [Kompetence] (
   [DateStart] int NULL,
   [KompNavn] nvarchar(max) NULL,
   [Lnogle] nvarchar(max) NULL,
-  [Nr] int NULL,
+  [Nr] nvarchar(max) NULL,
   [PaaPlan] nvarchar(max) NULL,
   [special] nvarchar(max) NULL,
   [UserWithKompetence] nvarchar(max) NULL)
@@ -460,7 +461,7 @@ CREATE TABLE [PDFplaner] (
 CREATE TABLE [Plan] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [AfdCode] nvarchar(max) NULL,
-  [Afsp_Saldo] nvarchar(max) NULL,
+  [Afsp_Saldo] varbinary(max) NULL,
   [AllowAnotherPlanMemberToSee] nvarchar(max) NULL,
   [AllowAnotherUserSameWeek] nvarchar(max) NULL,
   [AllowCodeUserChange] nvarchar(max) NULL,
@@ -506,11 +507,13 @@ CREATE TABLE [Plan] (
   [Lnogle] nvarchar(max) NULL,
   [LogoutTime] nvarchar(max) NULL,
   [Lukket_rum_farve] nvarchar(max) NULL,
+  [MTT_Saldo] varbinary(max) NULL,
+  [MTT_Saldo2] varbinary(max) NULL,
   [Navn] nvarchar(max) NULL,
   [NoBlockUserRulesWishPlan] nvarchar(max) NULL,
   [NonCodesWeekendsHolydays] nvarchar(max) NULL,
   [NormOnOff] nvarchar(max) NULL,
-  [NormSaldo] nvarchar(max) NULL,
+  [NormSaldo] varbinary(max) NULL,
   [NoShowComponentsPlan] nvarchar(max) NULL,
   [Nr] int NULL,
   [OpenRullePlan] nvarchar(max) NULL,
@@ -570,6 +573,26 @@ CREATE TABLE [Plan_Autoroaster_SavedSchedules] (
   [Profil] nvarchar(max) NULL,
   [Staff] nvarchar(max) NULL,
   [Weeks] int NULL)
+
+CREATE TABLE [Plan_Autoroaster_Settings] (
+  [ID] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+  [Lnogle] varchar(50) NOT NULL,
+  [Aplan] int NOT NULL,
+  [TransferFri] bit NOT NULL DEFAULT 0,
+  [TransferFriKode] nvarchar(100) DEFAULT '/',
+  [TransferBF] bit NOT NULL DEFAULT 0,
+  [TransferBFKode] nvarchar(100) DEFAULT 'BF',
+  [TransferSovnDag] bit NOT NULL DEFAULT 0,
+  [TransferSovnDagKode] nvarchar(100) DEFAULT '',
+  [TransferRules] nvarchar(max) NULL,
+  [WeekendBlockBeforeAfter] int NOT NULL DEFAULT 3,
+  [FreeFromHeavyShift] int NOT NULL DEFAULT 3,
+  [MaxKonsekutiveDage] int NOT NULL DEFAULT 6,
+  [FairnessHistoryWeeks] int NOT NULL DEFAULT 12,
+  [ModifiedBy] nvarchar(100) NULL,
+  [ModifiedDate] datetime NULL,
+  [WeekendDefaultCode] nvarchar(100) DEFAULT 'BF',
+  CONSTRAINT [UQ_Autoroaster_Settings] UNIQUE ([Lnogle], [Aplan]))
 
 CREATE TABLE [Plan_Autoroaster_V3Config] (
   [Id] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
@@ -1015,8 +1038,7 @@ CREATE TABLE [Ugeplan_web_new] (
   [Tekst] nvarchar(max) NULL)
 
 CREATE TABLE [Ugeplanadmin] (
-  [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
-  [adminId1] int NULL,
+  [adminId1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [Adskild] nvarchar(max) NULL,
   [Alle_rette] nvarchar(max) NULL,
   [AlsoInsertInFunction] nvarchar(max) NULL,
@@ -1049,6 +1071,7 @@ CREATE TABLE [Ugeplanadmin] (
   [Foretrukne] nvarchar(max) NULL,
   [fra] nvarchar(max) NULL,
   [Fremmode_kategori] int NULL,
+  [Front] int NULL,
   [funktioner] nvarchar(max) NULL,
   [FunktionList] nvarchar(max) NULL,
   [Funktions_regel] nvarchar(max) NULL,
@@ -1266,7 +1289,6 @@ CREATE TABLE [Vagtsedler] (
   [Id11] int NULL,
   [Kommentar] nvarchar(max) NULL,
   [Lnogle] nvarchar(max) NULL,
-  [Navn] nvarchar(max) NULL,
   [Oprettet] nvarchar(max) NULL,
   [OrgCode] nvarchar(max) NULL,
   [Plan] int NULL,
