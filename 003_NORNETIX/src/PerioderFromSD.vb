@@ -103,10 +103,14 @@ Public Class PerioderFromSD
                 dr(i).Item("Ansat_decimal") = Math.Round(AnsatDecimal * 30 / 37).ToString("00000")
             End If
             ''' End lønkatagori ændring *****************************************************
-            DataGridView1.Rows.Add(dr(i).Item("Tjnr"), dr(i).Item("InstCode"), dr(i).Item("Afdcode"), p.Navn _
+            ' The row gets its values before it is added: Mono raises CellEnter inside Rows.Add(values)
+            ' before the values are set, and CellEnter reads the record.
+            Dim Row As New DataGridViewRow
+            Row.CreateCells(DataGridView1, dr(i).Item("Tjnr"), dr(i).Item("InstCode"), dr(i).Item("Afdcode"), p.Navn _
               , DatoHelper.DatetoDato(CStr(dr(i).Item("StartDate")), "").ToShortDateString,
                 DatoHelper.DatetoDato(CStr(dr(i).Item("EndDate")), "").ToShortDateString _
                , dr(i).Item("Beregningsregel").ToString, (dr(i).Item("Ansat_decimal").ToString.Substring(0, 1) & "." & dr(i).Item("Ansat_decimal").ToString.Substring(1, 4)), FormatNumber(((37 * CInt(dr(i).Item("Ansat_decimal").ToString)) / 10000), 2), AES)
+            DataGridView1.Rows.Add(Row)
         Next
     End Sub
 

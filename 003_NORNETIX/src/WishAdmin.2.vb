@@ -314,12 +314,12 @@ efteropdater:
     End Sub
 
     ''' <summary>
-    ''' After NorneTix function funktionsid (Ugeplanadmin) of plan plannr is saved, the wish
+    ''' After NorneTix function number funktionsid (Ugeplanadmin.Nr) of plan plannr is saved, the wish
     ''' functions that follow it (same Nr) take over its staffing and colour.
     ''' </summary>
     Public Shared Sub UpdateWishFunctions(plannr As Object, funktionsid As Object)
-        SQL_command("UPDATE WishPlanOpsaetning SET Bemanding1 = (SELECT Bemanding1 FROM Ugeplanadmin WHERE adminId1 = @Id1), Bemanding2 = (SELECT Bemanding2 FROM Ugeplanadmin WHERE adminId1 = @Id1), Color = (SELECT Farve_baggrund_funktion FROM Ugeplanadmin WHERE adminId1 = @Id1) WHERE Aplan = @Aplan AND Lnogle = @Lnogle AND Nr = (SELECT Nr FROM Ugeplanadmin WHERE adminId1 = @Id1)", "UpdateWishFunctions",
-                    {New SqlClient.SqlParameter("@Id1", CInt(funktionsid)), New SqlClient.SqlParameter("@Aplan", CInt(plannr)), New SqlClient.SqlParameter("@Lnogle", Lokalnogle)})
+        SQL_command("UPDATE WishPlanOpsaetning SET Bemanding1 = (SELECT TOP 1 Bemanding1 FROM Ugeplanadmin WHERE Aplan = @Aplan AND Lnogle = @Lnogle AND Nr = @Nr), Bemanding2 = (SELECT TOP 1 Bemanding2 FROM Ugeplanadmin WHERE Aplan = @Aplan AND Lnogle = @Lnogle AND Nr = @Nr), Color = (SELECT TOP 1 Farve_baggrund_funktion FROM Ugeplanadmin WHERE Aplan = @Aplan AND Lnogle = @Lnogle AND Nr = @Nr) WHERE Aplan = @Aplan AND Lnogle = @Lnogle AND Nr = @Nr", "UpdateWishFunctions",
+                    {New SqlClient.SqlParameter("@Nr", CInt(funktionsid)), New SqlClient.SqlParameter("@Aplan", CInt(plannr)), New SqlClient.SqlParameter("@Lnogle", Lokalnogle)})
     End Sub
 
     Private Sub Gem3()
