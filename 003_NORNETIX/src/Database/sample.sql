@@ -1,5 +1,6 @@
 -- Sample data for trying NorneTix by hand: an environment, a department with a section and a duty,
--- a plan, three staff on it, two functions (with their Ugeplan columns) and three codes.
+-- a plan, three staff on it (Anne plans the plan and has the admin right), two functions (with their
+-- Ugeplan columns) and three codes.
 -- No licence key is stored (Admin_afd.LicensNogle stays empty): the launcher and the program still
 -- need a key the licence service grants.
 INSERT INTO Admin_server (Miljo, LDAP_Server, Login_metode, LoenSystem, Dokumenter_sti, Opdaterings_Folder)
@@ -17,8 +18,8 @@ VALUES ('Anne Andersen', 'anne', 1, 20240101, '', '', '', '', ''),
        ('Bo Berg', 'bo', 1, 20240101, '', '', '', '', ''),
        ('Carla Dam', 'carla', 2, 20240101, '', '', '', '', '');
 
-INSERT INTO Bruger_planer (UserID, FatherID, Lnogle, id, Aktive, Afd, Bet, Super, Lokal, Plan_Ansat)
-SELECT Id1, Id1, 'DEMO01', UPPER(Bruger), 1, '1', '1', CASE Bruger WHEN 'anne' THEN '-1-' ELSE '' END, '', ',1|20240101|30000101|0|Tj: 37|1.0000|0|0|3|M'
+INSERT INTO Bruger_planer (UserID, FatherID, Lnogle, id, Aktive, Afd, Bet, Super, SuperUser, Lokal, Plan_Ansat)
+SELECT Id1, Id1, 'DEMO01', UPPER(Bruger), 1, '1', '1', CASE Bruger WHEN 'anne' THEN '-1-' ELSE '' END, CASE Bruger WHEN 'anne' THEN '-1-' ELSE '' END, '', ',1|20240101|30000101|0|Tj: 37|1.0000|0|0|3|M'
 FROM Bruger_a WHERE Bruger IN ('anne', 'bo', 'carla');
 
 -- The department pays through SD: each person's CPR key, institution, department code and Tj number,
