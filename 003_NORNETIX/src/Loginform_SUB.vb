@@ -72,7 +72,7 @@ Module Loginform_SUB
         LoginMetode = LDT.Tables("Version").Rows(0)("Login_metode").ToString
         Exchange_server_version = LDT.Tables("Version").Rows(0)("Exchange_server_version").ToString
         Exchange_server_Kald = LDT.Tables("Version").Rows(0)("Exchange_server_Kald").ToString
-        All_ExchangeServer = LDT.Tables("Version").Rows(0)("Exchange_server").ToString
+        ExchangeServer = LDT.Tables("Version").Rows(0)("Exchange_server").ToString
 
         webkode = LDT.Tables("Version").Rows(0)("Webkode").ToString
 

@@ -21,7 +21,8 @@ Public Function SkrivoverHtml(ByVal dat As String)
         If System.IO.File.Exists(DatoHelper.DrevC("PlanerTXT") & "\Nornetix\HOStemp\Planertxt\Planoversigt.txt") = True Then
             System.IO.File.Delete(DatoHelper.DrevC("PlanerTXT") & "\Nornetix\HOStemp\Planertxt\Planoversigt.txt")
         End If
-        Dim myfile As New System.IO.StreamWriter(DatoHelper.DrevC("PlanerTXT") & "\Nornetix\HOStemp\Planertxt\Planoversigt.txt")
+        ' Lines end in CR LF as on Windows, which the readers take out (Backup_Plans, Login_Offline).
+        Dim myfile As New System.IO.StreamWriter(DatoHelper.DrevC("PlanerTXT") & "\Nornetix\HOStemp\Planertxt\Planoversigt.txt") With {.NewLine = vbCrLf}
         ' First line: the attachment location without its trailing backslash, Chr(255), then
         ' "Planertxt\;". Each plan with Front = 'ja' follows on its own line, ending in ";".
         myfile.WriteLine(ParameterGrouddata.Encrypted_vedhaftninger_placering.TrimEnd("\") & Chr(255) & "Planertxt\;")

@@ -54,7 +54,7 @@ Public Class PlanPersonlig
                 If k(i + 2) <> "" Then Tekst &= FormaterTid(k(i)) & "-" & FormaterTid(k(i + 1)) & " " & k(i + 2) & vbCrLf
             Next
             Dim n As Integer = (datetodato(u("Dato")) - Fra).Days
-            If Tekst <> "" Then Monthview.Rows(n \ 7 * 2 + 1).Cells(n Mod 7 + 1).Value &= Id2Plan(u("Aplan")) & ": " & Tekst
+            If Tekst <> "" Then Monthview.Rows((n \ 7) * 2 + 1).Cells(n Mod 7 + 1).Value &= Id2Plan(u("Aplan")) & ": " & Tekst
         Next
         If EWS Then Get_kalender_EWS.Udfyld_Outlook_maaned() Else Get_kalender.Udfyld_Outlook_maaned()
     End Sub

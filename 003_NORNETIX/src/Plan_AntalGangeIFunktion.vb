@@ -567,7 +567,7 @@ Module Plan_AntalGangeIFunktion
             Raekker.AddRange(Funk.Select(Function(f) {f("Navn").ToString, f("Nr").ToString}))
         Else
             Dim Valgt = If(Funktioner Is Nothing, New List(Of String), Funktioner.CheckedItems.Cast(Of DataRowView).Select(Function(v) v("Nr").ToString).ToList)
-            Funk = SQL_conV2("select Navn, Nr from Ugeplanadmin where Aplan = @Aplan and Lnogle = @Lnogle", "UgeplanAdmin", "Plan_AntalGangeIFunktion SogPersonFuktion", P()).Tables("UgeplanAdmin").Rows.Cast(Of DataRow).Where(Function(f) Valgt.Contains(f("Nr").ToString)).ToList
+            Funk = CType(SQL_conV2("select Navn, Nr from Ugeplanadmin where Aplan = @Aplan and Lnogle = @Lnogle", "UgeplanAdmin", "Plan_AntalGangeIFunktion SogPersonFuktion", P()), DataSet).Tables("UgeplanAdmin").Rows.Cast(Of DataRow).Where(Function(f) Valgt.Contains(f("Nr").ToString)).ToList
             ' The site's users in the order of Plan_new's name list (Allemaxnavnid1 of them).
             For Each u As DataRow In SQL_conV2("SELECT Id1, Navn, Plan_Ansat FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = UserID where Lnogle = @Lnogle order by id", "Bruger", "Plan_AntalGangeIFunktion SogPersonFuktion", P()).Tables("Bruger").Rows
                 Raekker.Add(If(Ansat_I_En_Del_Af_Perioden(Plannr, u("Plan_Ansat").ToString, DatFra, DatTil) = "Ja", {u("Navn").ToString, u("Id1").ToString}, Nothing))

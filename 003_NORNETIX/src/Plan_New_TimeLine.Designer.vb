@@ -31,7 +31,7 @@ Partial Class Plan_New_TimeLine
         Me.TypePanel = New System.Windows.Forms.Panel()
         Me.CheckBox1 = New System.Windows.Forms.CheckBox()
         Me.TypeListBox1 = New System.Windows.Forms.CheckedListBox()
-        CType(Me.Chart1, System.ComponentModel.ISupportInitialize).BeginInit()
+        If System.Type.GetType("Mono.Runtime") Is Nothing Then CType(Me.Chart1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.PictureBox7, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.TypePanel.SuspendLayout()
         Me.SuspendLayout()
@@ -39,9 +39,9 @@ Partial Class Plan_New_TimeLine
         'Chart1
         '
         ChartArea7.Name = "ChartArea1"
-        Me.Chart1.ChartAreas.Add(ChartArea7)
+        If System.Type.GetType("Mono.Runtime") Is Nothing Then Me.Chart1.ChartAreas.Add(ChartArea7)
         Legend7.Name = "Legend1"
-        Me.Chart1.Legends.Add(Legend7)
+        If System.Type.GetType("Mono.Runtime") Is Nothing Then Me.Chart1.Legends.Add(Legend7)
         Me.Chart1.Location = New System.Drawing.Point(12, 181)
         Me.Chart1.Name = "Chart1"
         Me.Chart1.Size = New System.Drawing.Size(908, 186)
@@ -122,7 +122,7 @@ Partial Class Plan_New_TimeLine
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
         Me.Name = "Plan_New_TimeLine"
         Me.Text = "Time fordeling"
-        CType(Me.Chart1, System.ComponentModel.ISupportInitialize).EndInit()
+        If System.Type.GetType("Mono.Runtime") Is Nothing Then CType(Me.Chart1, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.PictureBox7, System.ComponentModel.ISupportInitialize).EndInit()
         Me.TypePanel.ResumeLayout(False)
         Me.TypePanel.PerformLayout()

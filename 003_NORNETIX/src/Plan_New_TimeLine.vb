@@ -62,6 +62,8 @@ Public Class Plan_New_TimeLine
     ''' Count looks up the series by these names, so renaming any of them breaks Count.
     ''' </summary>
     Sub NewChart(sender As Object)
+        ' Mono's chart control is not implemented: under Mono the chart stays empty.
+        If System.Type.GetType("Mono.Runtime") IsNot Nothing Then Exit Sub
 
         sender.Series.clear
 
@@ -109,6 +111,7 @@ Public Class Plan_New_TimeLine
         End With
     End Sub
     Public Sub Count(sender As Object, DGV As DataGridView, DGV1ST() As Plan_new.Datagridview1Structure, Plannr_ As String, Dat As String, Helligdage As String(,), Optional Nornetix_koder As String = "-1", Optional Functioner As String = "-")
+        If System.Type.GetType("Mono.Runtime") IsNot Nothing Then Exit Sub
         Cursor = Cursors.WaitCursor
         sender.Series("Fremmøde").Points.Clear()
         sender.Series("Tilkald").Points.Clear()

@@ -392,6 +392,48 @@ foundit:
         e.PaintContent(e.CellBounds)
     End Sub
 
+    ''' <summary>
+    ''' The printed week draws its day cells as the read views' printed grids do: with the plan's
+    ''' counts shown (VisAntalICelle), or for a function that counts other functions
+    ''' (CountFromFunctions), "placed (breaks)/needed" in the cell's corner. PrintDGV's columns are
+    ''' DataGridView1's, so the day's [Id1]s are one column to the right.
+    ''' </summary>
+    Private Sub PrintDGV_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs) Handles PrintDGV.CellPainting
+        e.Handled = True
+        e.PaintBackground(e.CellBounds, True)
+        If e.RowIndex > -1 AndAlso e.RowIndex < DataGridView1.Rows.Count AndAlso e.ColumnIndex > 0 AndAlso e.ColumnIndex < 14 AndAlso e.ColumnIndex Mod 2 = 1 AndAlso DataGridView1.Columns(e.ColumnIndex).HeaderCell.Tag IsNot Nothing Then
+            Dim Samlet As Boolean = DGV1ST(e.RowIndex).CountFromFunctions IsNot Nothing AndAlso DGV1ST(e.RowIndex).CountFromFunctions.Trim("-"c) <> ""
+            Dim Dato As Integer = CInt(DataGridView1.Columns(e.ColumnIndex).HeaderCell.Tag), Dag As Integer = (e.ColumnIndex - 1) \ 2
+            Dim Behov() As String = CType(NumberInRoomSettings(If(DGV1ST(e.RowIndex).Aben, ""), Dato, Helligdage, TaelSomAndenDag), String())
+            If (VisAntalICelle AndAlso Behov.Length > Dag AndAlso IsNumeric(Behov(Dag)) AndAlso CInt(Behov(Dag)) > 0) OrElse Samlet Then
+                Dim Celle As String = If(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex + 1).Value, "").ToString
+                Dim Antal As Integer = CInt(AntalIrumDenneDag(Celle, Hvem_er_ansat_denne_dag(Dag) & Hvem_er_vikar_denne_dag(Dag), CInt(plannr), Dato))
+                ' A function fetched from another plan (Hent) is counted there, with no staff filter.
+                If IsNumeric(DGV1ST(e.RowIndex).Hent) AndAlso DGV1ST(e.RowIndex).Hent <> "-1" Then Antal = CInt(AntalIrumDenneDag(Celle, "", CInt(DGV1ST(e.RowIndex).Hent), Dato))
+                Dim Pauser As Integer = 0
+                If Samlet Then
+                    For r As Integer = 0 To DataGridView1.Rows.Count - 1
+                        If InStr("-" & DGV1ST(e.RowIndex).CountFromFunctions & "-", "-" & DGV1ST(r).Nr & "-") = 0 Then Continue For
+                        Dim Andet As String = If(DataGridView1.Rows(r).Cells(e.ColumnIndex + 1).Value, "").ToString
+                        Antal += CInt(AntalIrumDenneDag(Andet, Hvem_er_ansat_denne_dag(Dag) & Hvem_er_vikar_denne_dag(Dag), CInt(plannr), Dato))
+                        ' Each "# [" is one person on a break, who is not counted as present.
+                        Pauser += Andet.Length - Andet.Replace("# [", "  ").Length
+                    Next
+                End If
+                Dim Noedvendig As Integer = CInt(Val(If(Behov.Length > Dag, Behov(Dag), "0"))) + AntalEkstra_I_Funktion(Celle)
+                Dim Tekst As String = CStr(Antal - Pauser) & If(Pauser > 0, " (" & Pauser & ")", "") & "/" & Noedvendig
+                Dim Skrift As New Font("Verdana", 8, FontStyle.Italic)
+                Dim x As Single = e.CellBounds.X + e.CellBounds.Width - 7 - Tekst.Length * 7
+                If Samlet Then
+                    x = e.CellBounds.X + e.CellBounds.Width \ 2 - 7 - Tekst.Length * 7
+                    Skrift = New Font("Verdana", PrintDGV.Rows(e.RowIndex).InheritedStyle.Font.Size - 2, FontStyle.Bold)
+                End If
+                e.Graphics.DrawString(Tekst, Skrift, If(Samlet OrElse Antal - Pauser <> Noedvendig, Brushes.Black, Brushes.DarkGray), New RectangleF(x, e.CellBounds.Bottom - 24, 100, 50))
+            End If
+        End If
+        e.PaintContent(e.CellBounds)
+    End Sub
+
     Private Sub DataGridView3_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView3.CellValueChanged
         ' Changes made while Loadplan is True update no counts.
         If Not Loadplan Then

@@ -1466,6 +1466,28 @@ Partial Public Class Plan_new
         TextRenderer.DrawText(e.Graphics, e.Item.Text, ListViewFiler.Font, e.Bounds, Color.Black, TextFormatFlags.Left Or TextFormatFlags.VerticalCenter)
     End Sub
 
+    ''' <summary>The lines drawn across the list (group headings) follow its new column widths.</summary>
+    Private Sub ListViewFiler_ColumnWidthChanged(sender As Object, e As ColumnWidthChangedEventArgs) Handles ListViewFiler.ColumnWidthChanged
+        ListViewFiler.Invalidate()
+    End Sub
+
+    ''' <summary>A row of the count (Søg) shows its count a day as the tooltip of the cell under the mouse.</summary>
+    Private Sub DataGridViewAntalIFunktion_CellMouseMove(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridViewAntalIFunktion.CellMouseMove
+        Dim v = Plan_AntalGangeIFunktion.Values
+        If e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse v Is Nothing Then Exit Sub
+        For r As Integer = 0 To v.GetUpperBound(1)
+            If v(0, r, 1) <> CStr(DataGridViewAntalIFunktion.Rows(e.RowIndex).Cells(0).Value) Then Continue For
+            DataGridViewAntalIFunktion.Rows(e.RowIndex).Cells(e.ColumnIndex).ToolTipText = String.Join(vbCrLf, Enumerable.Range(1, v.GetUpperBound(0)).Where(Function(i) v(i, r, 2) <> "").Select(Function(i) v(i, 0, 0) & ": " & v(i, r, 2)))
+            Exit For
+        Next
+    End Sub
+
+    ''' <summary>"Timeoversigt": the hours of the plan's people through the day (Plan_New_TimeLine).</summary>
+    Private Sub TimeoversigtToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles TimeoversigtToolStripMenuItem1.Click
+        Plan_New_TimeLine.Close()
+        Plan_New_TimeLine.Show()
+    End Sub
+
     ''' <summary>A click on the red list of people below their norm puts it away.</summary>
     Private Sub ListViewNormMinus_Click(sender As Object, e As EventArgs) Handles ListViewNormMinus.Click
         ListViewNormMinus.Visible = False

@@ -580,18 +580,18 @@ Partial Public Class Plan_new
                             Dim tagitem2 As String = ""
                             If sogrsk(3) = "NoKompetence" Then
                                 Tooltiptext = "Ej kompetence"
-                                Ikon_det_valgt_bru = "\Resources\A20.png"
+                                Ikon_det_valgt_bru = "/Resources/A20.png"
                                 tagitem2 = plannr & Chr(23) & Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag & Chr(23) & DatoHelper.Dagiugen(DatoHelper.datetodato(Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag, "").DayOfWeek, True) & ": " & DatoHelper.Id1toID(Id1_Over, "") & " Har ikke kompetence til: " & DGV1ST(hti.RowIndex).Rum.ToString.Replace(vbCrLf, " ") & Chr(23) & Id1_Over
                             End If
                             If sogrsk(3) = "Ikke_korrekt_indsat" Then
                                 Tooltiptext = "Ikke korrekt indsat"
-                                Ikon_det_valgt_bru = "\Resources\A20.png"
+                                Ikon_det_valgt_bru = "/Resources/A20.png"
                                 tagitem2 = plannr & Chr(23) & Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag & Chr(23) & DatoHelper.Dagiugen(DatoHelper.datetodato(Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag, "").DayOfWeek, True) & ": " & DGV1ST(hti.RowIndex).Rum.ToString.Replace(vbCrLf, " ") & " " & DatoHelper.Id1toID(Id1_Over, "") & " Ikke korrekt indsat" & Chr(23) & Id1_Over
                             End If
 
                             If sogrsk(3) = "Fejl" Then
                                 Tooltiptext = "Kan ikke være i to rum"
-                                Ikon_det_valgt_bru = "\Resources\A20.png"
+                                Ikon_det_valgt_bru = "/Resources/A20.png"
                                 Dim findfejlString As String = ""
 
                                 For FE As Integer = 0 To Fejl22.Items.Count - 1
@@ -816,13 +816,14 @@ Partial Public Class Plan_new
     End Sub
 
     ''' <summary>
-    ''' Tag "person|date|column|row"; person -1 shows the function's log, otherwise the plan's.
+    ''' Tag "person|date|column|row"; person -1 shows the function's log, otherwise (and with no Tag,
+    ''' as from "Se log for fordeling") the plan's.
     ''' </summary>
     Private Sub ShowLogForPerson(sender As Object, e As EventArgs)
         LogForm.Plannr = plannr
         LogForm.TypePlan = "Ugeplan"
         LogForm.OnskePlanActive = False
-        LogForm.FunktionNR = If(TagDel(sender, 0) = "-1", DGV1ST(CInt(TagDel(sender, 3))).Nr, "")
+        LogForm.FunktionNR = If(sender.Tag IsNot Nothing AndAlso TagDel(sender, 0) = "-1", DGV1ST(CInt(TagDel(sender, 3))).Nr, "")
         Dim f As New LogForm
         f.Show(Me)
     End Sub
@@ -968,7 +969,8 @@ Partial Public Class Plan_new
         Tjek_DGV_med_traad(-1, -1)
     End Sub
 
-    Private Sub Cballe_CheckedChanged(sender As Object, e As EventArgs) Handles Cballe.CheckedChanged
+    ''' <summary>"Fordel" names what it distributes: all functions, or the current row's.</summary>
+    Private Sub Cballe_CheckedChanged(sender As Object, e As EventArgs) Handles Cballe.CheckedChanged, DataGridView1.CellEnter, DataGridView1.CurrentCellChanged
         If Cballe.Checked Then
             Fordelknap.Text = "I alle rum"
         ElseIf DataGridView1.CurrentRow IsNot Nothing Then

@@ -234,7 +234,7 @@ Partial Public Class Plan_new
     End Sub
 
     Private Sub OversigtToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OversigtToolStripMenuItem.Click
-        Me.Oversigt.Show()
+        My.Forms.Oversigt.Show()
     End Sub
 
 

@@ -2,6 +2,16 @@
 Partial Public Class Plan_new
     Inherits System.Windows.Forms.Form
 
+    'Form overrides dispose to clean up the component list: its timers stop with the form.
+    <System.Diagnostics.DebuggerNonUserCode()>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then components.Dispose()
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 

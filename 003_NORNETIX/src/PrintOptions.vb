@@ -16,6 +16,8 @@ Public Class PrintOptions
     Public Shared VisNorm As Boolean
 
     Private Sub PrintOptions_Load(sender As Object, e As EventArgs) Handles Me.Load
+        ' Until OK is clicked the dialog counts as cancelled, so closing it with its X is a cancel.
+        Cancel = True
         Try
             Dim Fields As String = Get_value_from_txt("PrintPlan")
 

@@ -43,6 +43,10 @@ Module Tlftxt
 
             con.Close()
             Create_txtbin_from_txtorg(MainFolder)
+            ' Beside the phone list the plans' overview and their weeks are kept for the offline
+            ' window (Login_Offline, Planreadbackup).
+            SkrivoverHtml(datotodate(Today))
+            Backup_Plans_Tlf.Backup_Plans(MainFolder)
 
         Catch ex As Exception
             ' Any failure deletes tlf.org so the unencrypted list is not left in the folder.

@@ -18,7 +18,7 @@ VALUES ('Anne Andersen', 'anne', 1, 20240101, '', '', '', '', ''),
        ('Carla Dam', 'carla', 2, 20240101, '', '', '', '', '');
 
 INSERT INTO Bruger_planer (UserID, FatherID, Lnogle, id, Aktive, Afd, Bet, Super, Lokal, Plan_Ansat)
-SELECT Id1, Id1, 'DEMO01', UPPER(Bruger), 1, '1', '1', CASE Bruger WHEN 'anne' THEN '-1-' ELSE '' END, '', ',1|20240101|99991231|0|Tj: 37|1.0000|0|0|3|M'
+SELECT Id1, Id1, 'DEMO01', UPPER(Bruger), 1, '1', '1', CASE Bruger WHEN 'anne' THEN '-1-' ELSE '' END, '', ',1|20240101|30000101|0|Tj: 37|1.0000|0|0|3|M'
 FROM Bruger_a WHERE Bruger IN ('anne', 'bo', 'carla');
 
 INSERT INTO Ugeplanadmin (Aplan, Lnogle, Nr, Navn, Gruppenr, Start, Slut, Funktions_Start, Funktions_Slut, Fremmode_kategori, KunPlanlagger, Hent_Fra_Anden_Plan, Overskrift, DagBemanding, Bemanding1, Bemanding2)
