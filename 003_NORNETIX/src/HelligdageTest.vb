@@ -14,6 +14,8 @@ Public Class HelligdageTest
         ' RichTextBox font it sets.
         BuildUI()
         Label1.Text = "Viser hvis der udrulles med 07:00 - 15:00 100 1 år frem fra dato på: " & DatoHelper.Id1toNavn(UserID)
+        ' The payroll system's holidays (SD_Holyday), read once whoever opens this first.
+        ParameterGrouddata.Load_Agreements_and_SallarySort()
         For i = 0 To ParameterGrouddata.SD_Holyday.Tables(0).Rows.Count - 1
             ' Holidays count from today's date to one year ahead, both ends included; others are
             ' skipped.

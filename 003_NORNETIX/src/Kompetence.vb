@@ -24,4 +24,91 @@ Partial Public Class Kompetence
         Next
         Return String.Join("-", Entries)
     End Function
+
+    ''' <summary>
+    ''' The persons on the plan now or later (UserID, Navn and their two competence fields).
+    ''' </summary>
+    Private Brugere As DataTable
+
+    ''' <summary>
+    ''' Basis: the plan's persons (rows, Tag the user id) against its competences (columns, Tag the
+    ''' number KompetenceModule keeps them under): the plan's functions (Ugeplanadmin, as
+    ''' KompDGVsave reads them) and the special competences of the Kompetence table ("K" and their
+    ''' Nr). The person in Tag, when given, is the current row.
+    ''' </summary>
+    Private Sub Kompetence_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Dim p() As SqlClient.SqlParameter = {New SqlClient.SqlParameter("@Plan", Plannr), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@PaaPlan", "%-" & Plannr & "-%")}
+        KompDGV.ReadOnly = True
+        KompDGV.Columns.Add("Navn", "Navn")
+        For Each r As DataRow In SQL_con("SELECT Nr, Navn FROM Ugeplanadmin WHERE Aplan = @Plan AND Lnogle = @Lnogle AND Hent_Fra_Anden_Plan <> 'True' AND Fremmode_kategori <> -1 ORDER BY Gruppenr", "Rum", "Kompetence_Load", p).Tables("Rum").Rows
+            KompDGV.Columns.Add(New DataGridViewCheckBoxColumn With {.HeaderText = r("Navn").ToString, .Tag = r("Nr").ToString})
+        Next
+        For Each r As DataRow In SQL_con("SELECT Nr, KompNavn FROM Kompetence WHERE Lnogle = @Lnogle AND PaaPlan LIKE @PaaPlan ORDER BY KompNavn", "Komp", "Kompetence_Load", p).Tables("Komp").Rows
+            KompDGV.Columns.Add(New DataGridViewCheckBoxColumn With {.HeaderText = r("KompNavn").ToString, .Tag = "K" & r("Nr").ToString})
+        Next
+        Brugere = SQL_con("SELECT UserID, Navn, Plan_Ansat, Kompetence, Kompetence_alle FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = FatherID WHERE Lnogle = @Lnogle ORDER BY Navn", "Bruger", "Kompetence_Load", p).Tables("Bruger")
+        For Each r As DataRow In Brugere.Select()
+            If Plan_funk.Ansat_I_Fremtid(Plannr, r("Plan_Ansat").ToString) <> "Ja" Then Brugere.Rows.Remove(r)
+        Next
+        Dim Ids As String = String.Join(",", Brugere.Rows.Cast(Of DataRow).Select(Function(r) "[" & r("UserID").ToString & "]"))
+        Dim Grupper As ArrayList = Plan_funk.Get_grupper_as_ArrayList(" ---- Alle ----", Ids.Replace("[", "").Replace("]", ""), False, 0, CInt(datotodate(Today)), 30000101)
+        Grupper(0).ShortName = Ids
+        ComboBoxGrupper.DisplayMember = "FullName"
+        ComboBoxGrupper.DataSource = Grupper
+        For Each Raekke As DataGridViewRow In KompDGV.Rows
+            If CStr(Raekke.Tag) = CStr(Tag) AndAlso CStr(Tag) <> "" Then KompDGV.CurrentCell = Raekke.Cells(0)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The persons of the chosen group. A ticked cell is a competence today in
+    ''' Bruger_planer.Kompetence, where the auto roster looks; a light green one is in
+    ''' Kompetence_alle, which the plan's checks read.
+    ''' </summary>
+    Private Sub ComboBoxGrupper_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBoxGrupper.SelectedIndexChanged
+        If Brugere Is Nothing OrElse ComboBoxGrupper.SelectedItem Is Nothing Then Exit Sub
+        KompDGV.Rows.Clear()
+        Dim Idag As Integer = CInt(datotodate(Today))
+        For Each r As DataRow In Brugere.Rows
+            If InStr(CType(ComboBoxGrupper.SelectedItem, class8).ShortName, "[" & r("UserID").ToString & "]") = 0 Then Continue For
+            Dim Raekke As DataGridViewRow = KompDGV.Rows(KompDGV.Rows.Add(r("Navn")))
+            Raekke.Tag = r("UserID").ToString
+            For c As Integer = 1 To KompDGV.Columns.Count - 1
+                Dim Nr As String = KompDGV.Columns(c).Tag.ToString
+                Raekke.Cells(c).Value = HasUserKomp(r("Kompetence").ToString, CStr(Plannr), Nr, Idag, Idag)
+                Raekke.Cells(c).Style.BackColor = If(HasUserKomp(r("Kompetence_alle").ToString, CStr(Plannr), Nr, Idag, Idag), Color.LightGreen, Color.Empty)
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A click on a cell of a plan that may be changed gives the person the competence from this
+    ''' week with auto distribution (KompDGVsave, "A"), or takes it from this week on.
+    ''' </summary>
+    Private Sub KompDGV_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles KompDGV.CellContentClick
+        If ReadonlyPlan OrElse e.RowIndex < 0 OrElse e.ColumnIndex < 1 Then Exit Sub
+        Dim UserID As String = KompDGV.Rows(e.RowIndex).Tag.ToString
+        Dim Nr As String = KompDGV.Columns(e.ColumnIndex).Tag.ToString
+        If CBool(KompDGV(e.ColumnIndex, e.RowIndex).Value) Then
+            Dim Res As Object() = SQL_con("SELECT TOP 1 UserID, Kompetence, Kompetence_alle FROM Bruger_planer WHERE Lnogle = @Lnogle AND UserID = @UserID", "Bruger", "KompDGV_CellContentClick", {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@UserID", UserID)}, True)
+            Dim r As DataRow = CType(Res(0), DataSet).Tables("Bruger").Rows(0)
+            For Each Felt As String In {"Kompetence", "Kompetence_alle"}
+                Dim Komp As String = r(Felt).ToString
+                r(Felt) = (RemoveKompForNr(Nr, Komp) & MergeDates(FindKompForNr(Nr, Komp, CInt(datotodate(Today)), Plannr), "", Nr)).Replace("--", "-")
+            Next
+            SQL_SaveDataset(Res(0), Res(1), "Bruger", "KompDGV_CellContentClick", Nothing, True, "", "", "")
+        Else
+            KompDGVsave(New Label With {.Tag = "A|" & UserID & "|" & datotodate(Today) & "|" & Nr}, e)
+        End If
+        Dim Ny As DataRow = SQL_con("SELECT Kompetence, Kompetence_alle FROM Bruger_planer WHERE Lnogle = @Lnogle AND UserID = @UserID", "Bruger", "Kompetence_Load", {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@UserID", UserID)}).Tables("Bruger").Rows(0)
+        Dim Bruger As DataRow = Brugere.Select("UserID = " & UserID)(0)
+        Bruger("Kompetence") = Ny("Kompetence")
+        Bruger("Kompetence_alle") = Ny("Kompetence_alle")
+        ComboBoxGrupper_SelectedIndexChanged(sender, e)
+    End Sub
+
+    Private Sub Kopi_Click(sender As Object, e As EventArgs) Handles Kopi.Click
+        KompDGV.SelectAll()
+        Clipboard.SetDataObject(KompDGV.GetClipboardContent())
+    End Sub
 End Class

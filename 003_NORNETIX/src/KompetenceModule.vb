@@ -418,7 +418,8 @@ Module KompetenceModule
 
     ''' <summary>
     ''' sender.Tag holds four "|"-separated parts: flag, UserID, a date, and the number used as
-    ''' PlanNr1. Flag "A" also updates Kompetence; any other flag changes only Kompetence_alle.
+    ''' PlanNr1. Flag "A" also updates Kompetence; any other flag changes only Kompetence_alle. The
+    ''' plan is Kompetence.Plannr, which the callers set.
     ''' </summary>
     Public Sub KompDGVsave(sender As Object, e As EventArgs)
         Dim GridName() As String = sender.tag.ToString().Split("|")
@@ -433,13 +434,13 @@ Module KompetenceModule
 
         Dim ds2 As New DataSet
         ds2.Clear()
-        ds2 = SQL_con("SELECT * FROM Ugeplanadmin where Aplan = " & Plan_new.plannr & " and Lnogle = '" & Lokalnogle & "' and Hent_Fra_Anden_Plan <> 'True' and Fremmode_kategori <> -1 order by Gruppenr", "Rum", "Kompetence_Load", Nothing, False, True, "", "")
+        ds2 = SQL_con("SELECT * FROM Ugeplanadmin where Aplan = " & Kompetence.Plannr & " and Lnogle = '" & Lokalnogle & "' and Hent_Fra_Anden_Plan <> 'True' and Fremmode_kategori <> -1 order by Gruppenr", "Rum", "Kompetence_Load", Nothing, False, True, "", "")
 
         If GridName(0) = "A" Then
-            dsKomp.Tables("Bruger").Rows(0)("Kompetence") = Kompetence.ConvertOldToNewKompetence(Plan_new.plannr, dsKomp.Tables("Bruger").Rows(0)("Kompetence").ToString(), dsKomp.Tables("Bruger").Rows(0)("Funktioner").ToString(), "", ds2, "Rum").ToString()
+            dsKomp.Tables("Bruger").Rows(0)("Kompetence") = Kompetence.ConvertOldToNewKompetence(Kompetence.Plannr, dsKomp.Tables("Bruger").Rows(0)("Kompetence").ToString(), dsKomp.Tables("Bruger").Rows(0)("Funktioner").ToString(), "", ds2, "Rum").ToString()
         End If
 
-        dsKomp.Tables("Bruger").Rows(0)("Kompetence_alle") = Kompetence.ConvertOldToNewKompetence(Plan_new.plannr, dsKomp.Tables("Bruger").Rows(0)("Kompetence_alle").ToString(), dsKomp.Tables("Bruger").Rows(0)("Funktioner").ToString(), "Kompetence_alle", ds2, "Rum").ToString()
+        dsKomp.Tables("Bruger").Rows(0)("Kompetence_alle") = Kompetence.ConvertOldToNewKompetence(Kompetence.Plannr, dsKomp.Tables("Bruger").Rows(0)("Kompetence_alle").ToString(), dsKomp.Tables("Bruger").Rows(0)("Funktioner").ToString(), "Kompetence_alle", ds2, "Rum").ToString()
 
         Dim PlanNr1 = GridName(3)
         ' The new range starts on the first day of the clicked date's week, with percent 100.
@@ -448,8 +449,8 @@ Module KompetenceModule
 
         ' Old ranges must be read here, before RemoveKompForNr below deletes every entry for this
         ' number from the same field.
-        Dim OldKomp As String = FindKompForNr(PlanNr1, dsKomp.Tables("Bruger").Rows(0)("Kompetence").ToString(), GridName(2), Plan_new.plannr)
-        Dim OldKompAll As String = FindKompForNr(PlanNr1, dsKomp.Tables("Bruger").Rows(0)("Kompetence_alle").ToString(), GridName(2), Plan_new.plannr)
+        Dim OldKomp As String = FindKompForNr(PlanNr1, dsKomp.Tables("Bruger").Rows(0)("Kompetence").ToString(), GridName(2), Kompetence.Plannr)
+        Dim OldKompAll As String = FindKompForNr(PlanNr1, dsKomp.Tables("Bruger").Rows(0)("Kompetence_alle").ToString(), GridName(2), Kompetence.Plannr)
 
         If GridName(0) = "A" Then
             NewDates = MergeDates(OldKomp, NewDates.Trim(","), PlanNr1)
@@ -547,15 +548,15 @@ Module KompetenceModule
 
     Public Function RemoveKompForNr(ByVal Nr As String, ByVal Komp As String)
         ' Old-format entries "-plan|nr-" are removed as well.
-        If InStr(Komp, "-" & Plan_new.plannr & "|" & Nr & "-") > 0 Then Komp = Komp.Replace("-" & Plan_new.plannr & "|" & Nr & "-", "-")
+        If InStr(Komp, "-" & Kompetence.Plannr & "|" & Nr & "-") > 0 Then Komp = Komp.Replace("-" & Kompetence.Plannr & "|" & Nr & "-", "-")
         Dim ThisData As String = ""
-        Dim IX = Komp.IndexOf("-" & Plan_new.plannr & ":" & Nr & ",")
+        Dim IX = Komp.IndexOf("-" & Kompetence.Plannr & ":" & Nr & ",")
         ' Repeats until no entry for this plan and number is left, so duplicates go too. Each
         ' entry is replaced by one "-" to keep its neighbours apart. Example:
         ' "-4:7,100:200:100-5:2,1:9:100-" without 7 becomes "-5:2,1:9:100-".
-        While Komp.IndexOf("-" & Plan_new.plannr & ":" & Nr & ",") > -1
+        While Komp.IndexOf("-" & Kompetence.Plannr & ":" & Nr & ",") > -1
             ThisData = ""
-            IX = Komp.IndexOf("-" & Plan_new.plannr & ":" & Nr & ",")
+            IX = Komp.IndexOf("-" & Kompetence.Plannr & ":" & Nr & ",")
             If IX >= 0 Then
                 Dim IE = Komp.IndexOf("-", IX + 1)
                 ThisData = Komp.Substring(IX, IE - IX + 1)
@@ -569,8 +570,8 @@ Module KompetenceModule
 
     Public Function MergeDates(ByVal OldKomp As String, ByVal NewDates As String, ByVal Nr As String)
         Dim allOldKompDates As String() = OldKomp.Trim("-").Split(",")
-        ' The header always uses the open plan's number, whatever plan the old entry named.
-        Dim StartData As String = Plan_new.plannr & ":" & Nr & ","
+        ' The header always uses the number of the plan being edited, whatever plan the old entry named.
+        Dim StartData As String = Kompetence.Plannr & ":" & Nr & ","
         Dim newDateList() As String = NewDates.Trim(",").Split(",")
         Dim NewdateFrom As Integer = 0
         Dim NewDateTo As Integer = 0

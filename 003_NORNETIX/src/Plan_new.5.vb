@@ -359,6 +359,8 @@ Partial Public Class Plan_new
                 Dim rediger_kompetence_Item As System.Windows.Forms.ToolStripMenuItem
 
                 If InStr(Plan_funk.Logon_user.Super, "-" & plannr & "(") = 0 Then
+                    Kompetence.Plannr = plannr
+                    Kompetence.ReadonlyPlan = False
                     Dim redperstext As String = "Rediger Kompetencer (" & DatoHelper.Id1toID(Id1_Over, "") & ")"
                     rediger_kompetence_Item = New System.Windows.Forms.ToolStripMenuItem(redperstext, Image.FromFile(Application.StartupPath & "/Resources/AutoKomp.JPG"), AddressOf RedigerKompetence)
 

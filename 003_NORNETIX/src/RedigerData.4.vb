@@ -632,6 +632,39 @@ Partial Public Class RedigerData
         Tjenestenummer.Text = ""
     End Sub
 
+    ''' <summary>
+    ''' An hourly paid period has no fraction of employment and no hours a week, so their fields
+    ''' are hidden while it is ticked; for an SD person (Tjenestenummer locked) Opret_Ny_Periode
+    ''' keeps them hidden.
+    ''' </summary>
+    Private Sub Vikar_new_CheckedChanged(sender As Object, e As EventArgs) Handles Vikar_new.CheckedChanged
+        For Each c As Control In {Normtimer, Normtimer_antal, Label30, TextBox1}
+            c.Visible = Not Vikar_new.Checked AndAlso Not Tjenestenummer.ReadOnly
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A shared position: the person gets a Bruger_planer row in another department of the same
+    ''' environment, on a plan of it chosen here, from today, with the person's Tj.nr. and that
+    ''' department's institution and section code.
+    ''' </summary>
+    Private Sub DelestillingButton_Click(sender As Object, e As EventArgs) Handles DelestillingButton.Click
+        Dim Afdelinger As DataTable = connect_db.SQL_con("SELECT Lnogle, Lnavn, Inst, AfdKode FROM Admin_afd WHERE Miljo = @Miljo AND Lnogle <> @Lnogle ORDER BY Lnavn", "Afd", "RedigerData Delestilling", {New SqlParameter("@Miljo", ParameterGrouddata.Miljo), New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle)}).Tables("Afd")
+        MsgBox_custom.svar = "Delestilling i hvilken afdeling?|250|" & String.Concat(Afdelinger.Rows.Cast(Of DataRow).Select(Function(r) r("Lnogle") & "|" & r("Lnavn") & "|"))
+        Call New MsgBox_custom().ShowDialog(Me)
+        Dim Afdeling As DataRow = Afdelinger.Rows.Cast(Of DataRow).FirstOrDefault(Function(r) r("Lnogle").ToString = MsgBox_custom.svar)
+        If Afdeling Is Nothing Then Exit Sub
+        Dim Planer As DataTable = connect_db.SQL_con("SELECT id, Navn FROM [Plan] WHERE Lnogle = @Lnogle ORDER BY id", "Plan", "RedigerData Delestilling", {New SqlParameter("@Lnogle", Afdeling("Lnogle"))}).Tables("Plan")
+        MsgBox_custom.svar = "På hvilken plan?|250|" & String.Concat(Planer.Rows.Cast(Of DataRow).Select(Function(r) r("id") & "|" & r("Navn") & "|"))
+        Call New MsgBox_custom().ShowDialog(Me)
+        If MsgBox_custom.svar = "0" Then Exit Sub
+        Dim u As New SingleUser
+        All_Users.GetSingelUserFromId1(u, Id1)
+        Dim Stilling As New PersonStructure.ai With {.Tjnummer = u.Tjnr, .Afdelingkode = Afdeling("AfdKode").ToString, .Startdato = DatoHelper.datotodate(Today), .Slutdato = "30000101", .Beregningsregel = ""}
+        Dim Svar As Object = PersonupdateHelper.CreateNewBrugerPlaner(CInt(MsgBox_custom.svar), Afdeling("Lnogle").ToString, Id1, Afdeling("Inst").ToString, Stilling, Brugernavn.Text, FatherID, "", True)
+        MsgBox(If(IsNumeric(Svar), "Delestilling oprettet i " & Afdeling("Lnavn").ToString, Svar))
+    End Sub
+
 #Region "Hent og vis personer"
 
     ''' <summary>
@@ -642,7 +675,7 @@ Partial Public Class RedigerData
 
     ''' <summary>
     ''' The list of persons (hidden when no plan is given, as for one's own data), the period and
-    ''' symbol lists, and the person in Tag (a user id) ready to edit.
+    ''' symbol lists, and the person in Tag (a user id; none when empty) ready to edit.
     ''' </summary>
     Private Sub RedigerData_Load(sender As Object, e As EventArgs) Handles Me.Load
         Personale.Columns.Add("Id1", "Id1")
@@ -664,14 +697,19 @@ Partial Public Class RedigerData
         For Each r As DataRow In connect_db.SQL_con("SELECT Id, Name FROM Overenskomster ORDER BY Name", "Overenskomster", "RedigerData Load").Tables("Overenskomster").Rows
             OverenskomstCombo.Items.Add(New class8(r("Name").ToString, r("Id").ToString))
         Next
-        Alle = connect_db.SQL_con("SELECT UserID, id, Navn, Log, Plan_Ansat, Aktive FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = FatherID WHERE Lnogle = @Lnogle ORDER BY Navn", "Alle", "RedigerData Load", {New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle)}).Tables("Alle")
+        Alle = connect_db.SQL_con("SELECT UserID, id, Navn, Log, Plan_Ansat, Aktive, LocalSingleRules FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = FatherID WHERE Lnogle = @Lnogle ORDER BY Navn", "Alle", "RedigerData Load", {New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle)}).Tables("Alle")
         Personale.Visible = Plannr <> ""
         GroupBox6.Visible = Personale.Visible
         GroupBox5.Enabled = Personale.Visible
         Panel3.Enabled = False
         Button1.Enabled = False
         Fyld_personale(sender, e)
-        If Tag IsNot Nothing Then Hent_person(CInt(Tag))
+        Dim Ids As String = String.Join(",", Alle.Rows.Cast(Of DataRow).Select(Function(r) "[" & r("UserID").ToString & "]"))
+        Dim Grupper As ArrayList = Plan_funk.Get_grupper_as_ArrayList(" ---- Alle ----", Ids.Replace("[", "").Replace("]", ""), False, 0, CInt(DatoHelper.datotodate(Today)), 30000101)
+        Grupper(0).ShortName = Ids
+        ComboBoxGrupper.DisplayMember = "FullName"
+        ComboBoxGrupper.DataSource = Grupper
+        If CStr(Tag) <> "" Then Hent_person(CInt(Tag))
     End Sub
 
     ''' <summary>
@@ -745,6 +783,7 @@ Partial Public Class RedigerData
         PictureBox1.Image = Image
         PictureBox1.SizeMode = PictureBoxSizeMode.Zoom
         PerioderSD.Visible = r("Tjnummer").ToString <> ""
+        DelestillingButton.Enabled = True
         Ansat_Oversigt.Items.Clear()
         For Each p As String In r("Plan_Ansat").ToString.Split(","c)
             If p.Split("|"c).Length > 2 Then Vis_periode(p)
@@ -890,7 +929,7 @@ Partial Public Class RedigerData
     End Sub
 
     Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button8.Click
-        Dim x As New HelligdageTest With {.UserID = Id1, .Plannr = CInt(Plannr), .Normnr = CInt(Val(NormtidComboBox.Text))}
+        Dim x As New HelligdageTest With {.UserID = Id1, .Plannr = CInt(Val(Plannr)), .Normnr = CInt(Val(NormtidComboBox.Text))}
         x.ShowDialog(Me)
     End Sub
 
@@ -991,6 +1030,119 @@ Partial Public Class RedigerData
     Private Sub ComboBox1_DrawItem(sender As Object, e As DrawItemEventArgs) Handles ComboBox1.DrawItem
         e.DrawBackground()
         If e.Index >= 0 Then e.Graphics.DrawImage(ImageList1.Images(e.Index), e.Bounds.X + 2, e.Bounds.Y + 2)
+    End Sub
+
+#End Region
+
+#Region "Arbejdstids regler"
+
+    ''' <summary>
+    ''' The plan's persons, filtered as the person list is and by group, against the rules a person
+    ''' can be given for periods (OverenskomstArbejdstidsRegler, names beginning with "+", the local
+    ''' ones of agreement 0 where LnoglePlan names this plan; column Tag "agreement|name"). A cell shows the person's periods of that rule on this plan, kept in
+    ''' Bruger_planer.LocalSingleRules as "agreement|name|plan|from|to|from|to...", entries
+    ''' separated by commas, which the rule checks read (GetUserOverenskostRegler).
+    ''' </summary>
+    Private Sub Fyld_regler(sender As Object, e As EventArgs) Handles Filternavn2.TextChanged, Fast2.CheckedChanged, Timeloenned2.CheckedChanged, ComboBoxGrupper.SelectedIndexChanged
+        If Alle Is Nothing OrElse ComboBoxGrupper.SelectedItem Is Nothing Then Exit Sub
+        If DataGridViewATR.Columns.Count = 0 Then
+            DataGridViewATR.Columns.Add("Navn", "Navn")
+            For Each r As DataRow In connect_db.SQL_con("SELECT OverenskomstId, Navn, Beskrivelse FROM OverenskomstArbejdstidsRegler WHERE Navn LIKE '+%' AND (OverenskomstId <> '0' OR LnoglePlan LIKE @LnoglePlan) ORDER BY Navn", "Regler", "RedigerData Fyld_regler", {New SqlParameter("@LnoglePlan", "%-" & ParameterGrouddata.Lokalnogle & "|" & Plannr & "-%")}).Tables("Regler").Rows
+                DataGridViewATR.Columns.Add(New DataGridViewTextBoxColumn With {.HeaderText = r("Navn").ToString, .ToolTipText = r("Beskrivelse").ToString, .Tag = r("OverenskomstId") & "|" & r("Navn")})
+            Next
+            DataGridViewATR.DefaultCellStyle.WrapMode = DataGridViewTriState.True
+        End If
+        DataGridViewATR.Rows.Clear()
+        For Each r As DataRow In Alle.Rows
+            Dim PlanAnsat As String = r("Plan_Ansat").ToString
+            If Plan_funk.Ansat_I_Fremtid(Plannr, PlanAnsat) = "Ja" AndAlso If(Plan_funk.Ansat_I_Fremtid_Som_Timelønned(Plannr, PlanAnsat) = "Ja", Timeloenned2.Checked, Fast2.Checked) AndAlso r("Navn").ToString.ToLower.Contains(Filternavn2.Text.ToLower) AndAlso InStr(CType(ComboBoxGrupper.SelectedItem, class8).ShortName, "[" & r("UserID").ToString & "]") > 0 Then
+                Dim Raekke As DataGridViewRow = DataGridViewATR.Rows(DataGridViewATR.Rows.Add(r("Navn")))
+                Raekke.Tag = r
+                For c As Integer = 1 To DataGridViewATR.Columns.Count - 1
+                    Dim Start As String = DataGridViewATR.Columns(c).Tag.ToString & "|" & Plannr & "|"
+                    Vis_regel(Raekke.Cells(c), If(r("LocalSingleRules").ToString.Split(","c).FirstOrDefault(Function(x) x.StartsWith(Start)), Start).Substring(Start.Length))
+                Next
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Periods "from|to|from|to..." (yyyymmdd) in the cell's Tag, shown one a line.
+    ''' </summary>
+    Private Sub Vis_regel(Celle As DataGridViewCell, Perioder As String)
+        Celle.Tag = Perioder
+        Dim d() As String = Perioder.Split("|"c)
+        Celle.Value = String.Join(vbNewLine, Enumerable.Range(0, d.Length \ 2).Select(Function(i) DatoHelper.Datatodato(d(2 * i)) & " - " & DatoHelper.Datatodato(d(2 * i + 1))))
+    End Sub
+
+    ''' <summary>
+    ''' Gives the cell's person its periods of the cell's rule on this plan, in place of those before.
+    ''' </summary>
+    Private Sub Gem_regel(Celle As DataGridViewCell, Perioder As String)
+        Dim r As DataRow = Celle.OwningRow.Tag
+        Dim Start As String = DataGridViewATR.Columns(Celle.ColumnIndex).Tag.ToString & "|" & Plannr & "|"
+        Dim Regler As List(Of String) = r("LocalSingleRules").ToString.Split(","c).Where(Function(x) x <> "" AndAlso Not x.StartsWith(Start)).ToList
+        If Perioder <> "" Then Regler.Add(Start & Perioder)
+        r("LocalSingleRules") = String.Join(",", Regler)
+        connect_db.SQL_command("UPDATE Bruger_planer SET LocalSingleRules = @Regler WHERE UserID = @UserID AND Lnogle = @Lnogle", "RedigerData Gem_regel", {New SqlParameter("@Regler", r("LocalSingleRules")), New SqlParameter("@UserID", r("UserID")), New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle)})
+        Vis_regel(Celle, Perioder)
+    End Sub
+
+    ''' <summary>
+    ''' Opens a rule cell's periods in DGVWRTime to be changed, added to or removed.
+    ''' </summary>
+    Private Sub DataGridViewATR_CellMouseDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridViewATR.CellMouseDoubleClick
+        If e.RowIndex < 0 OrElse e.ColumnIndex < 1 Then Exit Sub
+        If DGVWRTime.Columns.Count = 0 Then
+            DGVWRTime.Columns.Add("Fra", "Fra")
+            DGVWRTime.Columns.Add("Til", "Til")
+        End If
+        PanelWR.Tag = DataGridViewATR(e.ColumnIndex, e.RowIndex)
+        DGVWRTime.Rows.Clear()
+        Dim d() As String = CStr(DataGridViewATR(e.ColumnIndex, e.RowIndex).Tag).Split("|"c)
+        For i As Integer = 0 To d.Length - 2 Step 2
+            DGVWRTime.Rows.Add(DatoHelper.Datatodato(d(i)), DatoHelper.Datatodato(d(i + 1)))
+        Next
+        PanelWR.Visible = True
+    End Sub
+
+    Private Sub DGVWRTime_CellMouseDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DGVWRTime.CellMouseDoubleClick
+        If e.RowIndex < 0 Then Exit Sub
+        MonthCalendar1.Tag = DGVWRTime(e.ColumnIndex, e.RowIndex)
+        MonthCalendar1.SetDate(CDate(DGVWRTime(e.ColumnIndex, e.RowIndex).Value))
+        MonthCalendar1.Visible = True
+        MonthCalendar1.BringToFront()
+    End Sub
+
+    Private Sub MonthCalendar1_DateSelected(sender As Object, e As DateRangeEventArgs) Handles MonthCalendar1.DateSelected
+        CType(MonthCalendar1.Tag, DataGridViewCell).Value = e.Start.ToShortDateString
+        MonthCalendar1.Visible = False
+    End Sub
+
+    ''' <summary>
+    ''' A new period from today, open-ended (to 1-1-3000).
+    ''' </summary>
+    Private Sub NyLinieRegler_Click(sender As Object, e As EventArgs) Handles NyLinieRegler.Click
+        DGVWRTime.Rows.Add(Today.ToShortDateString, New Date(3000, 1, 1).ToShortDateString)
+    End Sub
+
+    Private Sub GemRegelerDato_Click(sender As Object, e As EventArgs) Handles GemRegelerDato.Click
+        Gem_regel(PanelWR.Tag, String.Join("|", DGVWRTime.Rows.Cast(Of DataGridViewRow).Select(Function(x) DatoHelper.datotodate(x.Cells(0).Value) & "|" & DatoHelper.datotodate(x.Cells(1).Value))))
+        CancelReglerDato_Click(sender, e)
+    End Sub
+
+    Private Sub CancelReglerDato_Click(sender As Object, e As EventArgs) Handles CancelReglerDato.Click
+        PanelWR.Visible = False
+        MonthCalendar1.Visible = False
+    End Sub
+
+    ''' <summary>
+    ''' Ctrl+C takes a rule cell's periods (CopyTag), Ctrl+V gives them to the current cell.
+    ''' </summary>
+    Private Sub DataGridViewATR_KeyDown(sender As Object, e As KeyEventArgs) Handles DataGridViewATR.KeyDown
+        If DataGridViewATR.CurrentCell Is Nothing OrElse DataGridViewATR.CurrentCell.ColumnIndex < 1 OrElse Not e.Control Then Exit Sub
+        If e.KeyCode = Keys.C Then CopyTag = CStr(DataGridViewATR.CurrentCell.Tag)
+        If e.KeyCode = Keys.V AndAlso CopyTag IsNot Nothing Then Gem_regel(DataGridViewATR.CurrentCell, CopyTag)
     End Sub
 
 #End Region

@@ -1,0 +1,246 @@
+Imports System.Data.SqlClient
+Imports System.Globalization
+Imports System.Reflection
+Imports System.Threading
+Imports System.Windows.Forms
+Imports NORNETIX
+
+''' <summary>
+''' Staff data (RedigerData), the competence overview (Kompetence) and the holiday check, opened from the
+''' week plan (Plan_new) as a planner opens them, after the steps the login takes, on a department of its
+''' own in the SQL Server stand-in; each job in an AppDomain of its own with the program's config and the
+''' Danish culture.
+''' </summary>
+Public Class StaffTests
+
+    Private Shared Function Run(job As String) As String()
+        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        StandIn.Soap()
+        Dim bin = Path.GetDirectoryName(GetType(StaffTests).Assembly.Location)
+        Dim d = AppDomain.CreateDomain("staff", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
+        Try
+            Dim jobs = d.CreateInstanceAndUnwrap(GetType(StaffJobs).Assembly.FullName, GetType(StaffJobs).FullName)
+            Return CType(CallByName(jobs, job, CallType.Method, "T" & Guid.NewGuid.ToString("N")), String())
+        Finally
+            AppDomain.Unload(d)
+        End Try
+    End Function
+
+    ' Redigere › "Personale..." lists the plan's staff with no one chosen; Bo, picked in the list, gets a new
+    ' mobile number that "Gem" saves.
+    <Fact>
+    Public Sub Personale_from_the_week_plan_edits_and_saves_the_chosen_person()
+        Assert.Equal({"Anne Ask,Bo Berg,Carla Dam|False", "Bo Berg|True", "55667788"}, Run("Personale"))
+    End Sub
+
+    ' "Delestilling..." on Bo offers the environment's other department and then its plans; the one chosen
+    ' gives Bo a Bruger_planer row there, from today, under a user id of its own with Bo as its father.
+    <Fact>
+    Public Sub Delestilling_gives_the_person_a_row_in_the_other_department()
+        Dim r = Run("Delestilling")
+        Assert.Equal({"Afd B", "Plan B", "Delestilling oprettet i Afd B"}, r.Take(3))
+        Assert.Equal("True|,2|" & Today.ToString("yyyyMMdd") & "|30000101|0|Tj: 4711|1.0000|0|0|3|M|4711|B1|120", r(3))
+    End Sub
+
+    ' The holiday check of a period of Bo's lists the holidays of the coming year, loading them itself.
+    <Fact>
+    Public Sub Holiday_check_lists_the_coming_years_holidays()
+        Dim Jul = New Date(If(Today > New Date(Today.Year, 12, 25), Today.Year + 1, Today.Year), 12, 25)
+        Dim r = Run("Helligdage")
+        Assert.Contains(Jul.ToString("dd-MM-yyyy") & " Juledag", r(0))
+        Assert.Equal("11", r(1))
+    End Sub
+End Class
+
+''' <summary>The jobs, run inside their own AppDomain; message boxes are answered OK.</summary>
+Public Class StaffJobs
+    Inherits MarshalByRefObject
+
+    Private Key As String
+    ''' <summary>The texts of the message boxes, as they show.</summary>
+    Private ReadOnly Shown As New List(Of String)
+    Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 100}
+    ''' <summary>What a user does in a window the plan opens: when the condition holds, the step is taken.</summary>
+    Private ReadOnly Trin As New Queue(Of Tuple(Of Func(Of Boolean), Action))
+
+    Private Sub Closer_Tick() Handles Closer.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+            If f.GetType.Name = "MessageBoxForm" AndAlso f.DialogResult = DialogResult.None Then
+                Shown.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                f.DialogResult = DialogResult.OK
+            End If
+        Next
+        ' Taken from the message loop, not from the tick: a window the step opens would stop the timer.
+        If Trin.Count > 0 AndAlso Trin.Peek.Item1.Invoke() Then Application.OpenForms(0).BeginInvoke(Trin.Dequeue.Item2)
+    End Sub
+
+    Private Sub Naar(Betingelse As Func(Of Boolean), Handling As Action)
+        Trin.Enqueue(Tuple.Create(Betingelse, Handling))
+    End Sub
+
+    Private Shared Function Aaben(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible)
+    End Function
+
+    Private Function Sql(q As String) As DataTable
+        Return CType(connect_db.SQL_con(q, "T", "StaffTests", {New SqlParameter("@Lnogle", Key)}), DataSet).Tables("T")
+    End Function
+
+    Private Function Ny(Navn As String, Ini As String, Super As String) As String
+        Dim Id1 = Sql("INSERT INTO Bruger_a (Navn, Bruger, Titel, Oprettet) VALUES ('" & Navn & "', '" & Ini & Key & "', 1, 20240101); SELECT SCOPE_IDENTITY() AS Id1").Rows(0)(0).ToString
+        Sql("INSERT INTO Bruger_planer (UserID, FatherID, Lnogle, id, Aktive, Afd, Bet, Super, Lokal, Tjnummer, Plan_Ansat) VALUES (" & Id1 & ", " & Id1 & ", @Lnogle, '" & Ini & "', 1, '1', '1', '" & Super & "', '', '4711', ',1|20240101|30000101|0|Tj: 7|1.0000|0|0|3|M')")
+        Return Id1
+    End Function
+
+    Private Shared Sub Raise(c As Object, Metode As String, a As EventArgs)
+        c.GetType.GetMethod(Metode, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {a.GetType}, Nothing).Invoke(c, {a})
+    End Sub
+
+    Private Shared Function Ctl(f As Object, Navn As String) As Object
+        Return f.GetType.GetProperty(Navn, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f)
+    End Function
+
+    Private Shared Sub Vent(ms As Integer)
+        Dim s = Stopwatch.StartNew
+        While s.ElapsedMilliseconds < ms
+            Application.DoEvents()
+            Thread.Sleep(20)
+        End While
+    End Sub
+
+    ''' <summary>
+    ''' Two departments of one environment (the second with a plan of its own), three staff on plan 1 with
+    ''' two functions, the steps the login takes as Anne, and the week plan opened from Nyheder's plan menu.
+    ''' </summary>
+    Private Function Ugeplan(k As String) As Form
+        Key = k
+        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
+        ParameterGrouddata.Databasenavn = "StaffTests"
+        ParameterGrouddata.Username = "nornetix"
+        ParameterGrouddata.Password = "nornetix"
+        ParameterGrouddata.Lokalnogle = k
+        Sql("INSERT INTO Admin_server (Miljo, LDAP_Server, Login_metode, LoenSystem, Dokumenter_sti) VALUES (@Lnogle, '', '', 'SD,19990101,30000101', '')")
+        Sql("INSERT INTO Admin_afd (Lnogle, Lnavn, Miljo, TopInst, Inst, AfdKode, Dokumenter, Webkode, MTT_Koder_Version, UserCodeDBFromDate, ExchangeAppointmentShow) VALUES (@Lnogle, 'Afd A', @Lnogle, '100', '110', 'A1', '', '', 'MTTKoder2_V3', 20240101, 'False'), (@Lnogle + 'B', 'Afd B', @Lnogle, '100', '120', 'B1', '', '', 'MTTKoder2_V3', 20240101, 'False')")
+        ParameterGrouddata.Afsnit = Sql("INSERT INTO Afd (Lnogle, Afd, Inaktiv) VALUES (@Lnogle, 'Sengeafsnit', 0); SELECT SCOPE_IDENTITY() AS Id1").Rows(0)(0).ToString
+        Sql("INSERT INTO Bet (Lnogle, Bet) VALUES (@Lnogle, 'Dagvagt')")
+        Sql("INSERT INTO [Plan] (id, Lnogle, Navn, Front, Inst, AfdCode) VALUES (1, @Lnogle, 'Plan', 'ja', '110', 'A1'), (2, @Lnogle + 'B', 'Plan B', 'ja', '120', 'B1')")
+        Dim a = Ny("Anne Ask", "AB", "-1-")
+        Ny("Bo Berg", "BO", "")
+        Ny("Carla Dam", "CD", "")
+        For Each f In {"1, 'Dagvagt', '1', '0700', '1500'", "2, 'Aftenvagt', '2', '1500', '2300'"}
+            Sql("INSERT INTO Ugeplanadmin (Aplan, Lnogle, Nr, Navn, Gruppenr, Start, Slut, Funktions_Start, Funktions_Slut, Fremmode_kategori, Bemanding1, Bemanding2, Overskrift, DagBemanding, KunPlanlagger, Hent_Fra_Anden_Plan) VALUES (1, @Lnogle, " & f & ", 20240101, 99991231, 0, '-1-1-1-1-1-1-1-', '-1-1-1-1-1-1-1-', 0, 0, 'False', 'False')")
+        Next
+        Sql("IF col_length('Ugeplan', 'r1') IS NULL ALTER TABLE Ugeplan ADD r1 nvarchar(4000)")
+        Sql("IF col_length('Ugeplan', 'r2') IS NULL ALTER TABLE Ugeplan ADD r2 nvarchar(4000)")
+        Closer.Start()
+        Loginform_SUB.load_systraydata()
+        ParameterMttKoder_Helligdage.load_mttkoder(ParameterGrouddata.MTT_Koder_Version)
+        ParameterGrouddata.loadGrundData()
+        Plan_funk.Alle_Users = New All_Users(True)
+        Plan_funk.Logon_user = New SingleUser
+        All_Users.GetSingelUserFromId1(Plan_funk.Logon_user, a)
+        Plan_new.plannr = 1
+        Plan_new.planDat = DatoHelper.datotodate(DatoHelper.FindFirstDateInWeek(Today))
+        Dim Forms = GetType(Plan_new).Assembly.GetType("NORNETIX.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        Dim p As Form = Forms.GetType.GetProperty("Plan_new").GetValue(Forms)
+        p.Show()
+        Vent(800)
+        Return p
+    End Function
+
+    ''' <summary>Redigere › "Personale..." of the week plan, with the steps queued before it.</summary>
+    Private Sub Personale_menu(p As Form)
+        CType(Ctl(p, "IDRumToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+    End Sub
+
+    ''' <summary>The person of that name picked in RedigerData's list.</summary>
+    Private Shared Sub Vaelg(f As RedigerData, Navn As String)
+        Dim r = f.Personale.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(x.Cells("Navn").Value) = Navn)
+        Raise(f.Personale, "OnCellClick", New DataGridViewCellEventArgs(1, r.Index))
+    End Sub
+
+    Private Function Kultur(Of T)(Job As Func(Of T)) As T
+        Dim Foer = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
+        Try
+            Return Job()
+        Finally
+            Closer.Stop()
+            Thread.CurrentThread.CurrentCulture = Foer
+        End Try
+    End Function
+
+    Public Function Personale(k As String) As String()
+        Return Kultur(Function()
+                          Dim p = Ugeplan(k)
+                          Dim r As New List(Of String)
+                          Naar(Function() Aaben(Of RedigerData)() IsNot Nothing,
+                               Sub()
+                                   Dim f = Aaben(Of RedigerData)()
+                                   r.Add(String.Join(",", f.Personale.Rows.Cast(Of DataGridViewRow).Select(Function(x) x.Cells("Navn").Value)) & "|" & f.Button1.Enabled)
+                                   Vaelg(f, "Bo Berg")
+                                   r.Add(f.Navn.Text & "|" & f.Button1.Enabled)
+                                   f.Tlfmob.Text = "55667788"
+                                   f.Button1.PerformClick()
+                                   f.Close()
+                               End Sub)
+                          Personale_menu(p)
+                          r.Add(Sql("SELECT Tlfmob FROM Bruger_a WHERE Navn = 'Bo Berg' AND Bruger = 'BO' + @Lnogle").Rows(0)(0).ToString)
+                          p.Close()
+                          Return r.ToArray
+                      End Function)
+    End Function
+
+    Public Function Delestilling(k As String) As String()
+        Return Kultur(Function()
+                          Dim p = Ugeplan(k)
+                          Dim r As New List(Of String)
+                          Dim Valg = Sub(Tekst As String)
+                                         Dim b = Aaben(Of MsgBox_custom)().Controls.OfType(Of Button).Single(Function(x) x.Text = Tekst)
+                                         r.Add(b.Text)
+                                         b.PerformClick()
+                                     End Sub
+                          Naar(Function() Aaben(Of RedigerData)() IsNot Nothing,
+                               Sub()
+                                   Dim f = Aaben(Of RedigerData)()
+                                   Vaelg(f, "Bo Berg")
+                                   f.DelestillingButton.PerformClick()
+                                   f.Close()
+                               End Sub)
+                          Naar(Function() Aaben(Of MsgBox_custom)() IsNot Nothing, Sub() Valg("Afd B"))
+                          Naar(Function() Aaben(Of MsgBox_custom)() IsNot Nothing, Sub() Valg("Plan B"))
+                          Personale_menu(p)
+                          r.Add(Shown.Last)
+                          Dim Bo = Sql("SELECT Id1 FROM Bruger_a WHERE Bruger = 'BO' + @Lnogle").Rows(0)(0)
+                          Dim Ny = Sql("SELECT UserID, FatherID, Plan_Ansat, Tjnummer, AfdKode, Inst FROM Bruger_planer WHERE Lnogle = @Lnogle + 'B'").Rows(0)
+                          r.Add((CInt(Ny("UserID")) <> CInt(Bo) AndAlso CInt(Ny("FatherID")) = CInt(Bo)) & "|" & String.Join("|", Ny.ItemArray.Skip(2)))
+                          p.Close()
+                          Return r.ToArray
+                      End Function)
+    End Function
+
+    Public Function Helligdage(k As String) As String()
+        Return Kultur(Function()
+                          Dim p = Ugeplan(k)
+                          Dim Tekst As String = ""
+                          Naar(Function() Aaben(Of RedigerData)() IsNot Nothing,
+                               Sub()
+                                   Dim f = Aaben(Of RedigerData)()
+                                   Vaelg(f, "Bo Berg")
+                                   f.Ansat_Oversigt.Items(0).Selected = True
+                                   Raise(f.Ansat_Oversigt, "OnClick", EventArgs.Empty)
+                                   f.Button8.PerformClick()
+                                   f.Close()
+                               End Sub)
+                          Naar(Function() Aaben(Of HelligdageTest)() IsNot Nothing,
+                               Sub()
+                                   Dim h = Aaben(Of HelligdageTest)()
+                                   Tekst = h.RichTextBox1.Text
+                                   h.Close()
+                               End Sub)
+                          Personale_menu(p)
+                          p.Close()
+                          Return {Tekst, Tekst.Split(vbLf).Count(Function(l) Text.RegularExpressions.Regex.IsMatch(l, "^\d\d-\d\d-\d{4} ")).ToString}
+                      End Function)
+    End Function
+End Class
