@@ -90,6 +90,7 @@ Partial Public Class Plan_Wish_Planner_Overview
     ''' planen"), filled from the planner's cells.
     ''' </summary>
     Public Sub Plan_Wish_Planner_Overview_Load() Handles Me.Load
+        Periode.Text = Plan_Wish_Planner.Periode.Text
         DataGridView1.Rows.Clear()
         DataGridView1.Columns.Clear()
         DataGridView3.Rows.Clear()
@@ -108,5 +109,13 @@ Partial Public Class Plan_Wish_Planner_Overview
         ReDim FunktionCellValue(DataGridView1.Columns.Count, DataGridView1.Rows.Count, 2)
         UdfyldDGV()
         JusterColumn("FromPlanner")
+    End Sub
+
+    Private Sub Tilbage_Click() Handles Tilbage.Click
+        Plan_Wish_Planner.Back_Click()
+    End Sub
+
+    Private Sub Frem_Click() Handles Frem.Click
+        Plan_Wish_Planner.Back_Click("Forward")
     End Sub
 End Class
