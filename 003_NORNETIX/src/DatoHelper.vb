@@ -37,11 +37,12 @@ Public Module DatoHelper
 
     ''' <summary>
     ''' A yyyymmdd number or text as a date; "20240509" gives 9 May 2024, an empty value (an unused
-    ''' slot, as the work-time rules keep them) the first date there is. tid is not used.
+    ''' slot, as the work-time rules keep them) or 0 (a span not yet found) the first date there is.
+    ''' tid is not used.
     ''' </summary>
     Public Function datetodato(ByVal dato As Object, Optional ByVal tid As String = "") As Date
         Dim s As String = CStr(dato)
-        If String.IsNullOrEmpty(s) Then Return Date.MinValue
+        If String.IsNullOrEmpty(s) OrElse s = "0" Then Return Date.MinValue
         Return New Date(CInt(s.Substring(0, 4)), CInt(s.Substring(4, 2)), CInt(s.Substring(6, 2)))
     End Function
 
@@ -86,11 +87,12 @@ Public Module DatoHelper
     End Function
 
     ''' <summary>
-    ''' The weekday's Danish name from a DayOfWeek number (Sunday 0), capitalised when Stort.
+    ''' The weekday's Danish name from a DayOfWeek number (Sunday 0), or a weekday number Monday 1 to
+    ''' Sunday 7 as the holidays keep it (DayInWeek), capitalised when Stort.
     ''' </summary>
     Public Function Dagiugen(ByVal dag As Integer, Optional ByVal Stort As Boolean = False) As String
-        If Stort Then Return StrConv(Dage(dag), VbStrConv.ProperCase)
-        Return Dage(dag)
+        If Stort Then Return StrConv(Dage(dag Mod 7), VbStrConv.ProperCase)
+        Return Dage(dag Mod 7)
     End Function
 
     ''' <summary>

@@ -460,6 +460,8 @@ Public Class ParameterGrouddata
                 Bet(i, 1) = DataSet.Tables("Bet").Rows(i).Item("Bet")
                 i += 1
             End While
+            ' The department's norm periods, whose AutoSH the holiday codes read (UdrulModul).
+            Plan_Norm_Admin = connect_db.SQL_con("SELECT * FROM Plan_Norm_Admin WHERE Lnogle = @Lnogle", "Norm", "loadGrundData", {New SqlClient.SqlParameter("@Lnogle", Lokalnogle)})
             Systrayform.LoadingGrunddataBusy = False
         End If
 

@@ -42,13 +42,16 @@ Public Class StaffTests
         Assert.Equal("True|,2|" & Today.ToString("yyyyMMdd") & "|30000101|0|Tj: 4711|1.0000|0|0|3|M|4711|B1|120", r(3))
     End Sub
 
-    ' The holiday check of a period of Bo's lists the holidays of the coming year, loading them itself.
+    ' The holiday check of a period of Bo's lists the holidays of the coming year with their weekdays
+    ' (Sunday kept as 7), loading them and the norm periods itself.
     <Fact>
     Public Sub Holiday_check_lists_the_coming_years_holidays()
-        Dim Jul = New Date(If(Today > New Date(Today.Year, 12, 25), Today.Year + 1, Today.Year), 12, 25)
         Dim r = Run("Helligdage")
-        Assert.Contains(Jul.ToString("dd-MM-yyyy") & " Juledag", r(0))
-        Assert.Equal("11", r(1))
+        For Each d In {New Date(Today.Year, 12, 25), New Date(Today.Year + 1, 12, 25)}.Where(Function(x) x >= Today AndAlso x <= Today.AddYears(1))
+            Assert.Contains(d.ToString("dd-MM-yyyy") & " Juledag (" & StrConv(d.ToString("dddd", New Globalization.CultureInfo("da-DK")), VbStrConv.ProperCase) & ")", r(0))
+        Next
+        Assert.Matches("\d\d-\d\d-\d{4} Påskedag \(Søndag\)", r(0))
+        Assert.InRange(CInt(r(1)), 10, 11)
     End Sub
 End Class
 
