@@ -90,20 +90,17 @@ Partial Public Class Kompetence
         Dim UserID As String = KompDGV.Rows(e.RowIndex).Tag.ToString
         Dim Nr As String = KompDGV.Columns(e.ColumnIndex).Tag.ToString
         If CBool(KompDGV(e.ColumnIndex, e.RowIndex).Value) Then
-            Dim Res As Object() = SQL_con("SELECT TOP 1 UserID, Kompetence, Kompetence_alle FROM Bruger_planer WHERE Lnogle = @Lnogle AND UserID = @UserID", "Bruger", "KompDGV_CellContentClick", {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@UserID", UserID)}, True)
-            Dim r As DataRow = CType(Res(0), DataSet).Tables("Bruger").Rows(0)
-            For Each Felt As String In {"Kompetence", "Kompetence_alle"}
-                Dim Komp As String = r(Felt).ToString
-                r(Felt) = (RemoveKompForNr(Nr, Komp) & MergeDates(FindKompForNr(Nr, Komp, CInt(datotodate(Today)), Plannr), "", Nr)).Replace("--", "-")
-            Next
-            SQL_SaveDataset(Res(0), Res(1), "Bruger", "KompDGV_CellContentClick", Nothing, True, "", "", "")
+            Dim p() As SqlClient.SqlParameter = {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@UserID", UserID)}
+            Dim r As DataRow = SQL_con("SELECT TOP 1 Kompetence, Kompetence_alle FROM Bruger_planer WHERE Lnogle = @Lnogle AND UserID = @UserID", "Bruger", "KompDGV_CellContentClick", p).Tables("Bruger").Rows(0)
+            Dim Ny() As String = {"Kompetence", "Kompetence_alle"}.Select(Function(Felt) CStr(RemoveKompForNr(Nr, r(Felt).ToString) & MergeDates(FindKompForNr(Nr, r(Felt).ToString, CInt(datotodate(Today)), Plannr), "", Nr)).Replace("--", "-")).ToArray
+            SQL_command("UPDATE Bruger_planer SET Kompetence = @Kompetence, Kompetence_alle = @Alle WHERE Lnogle = @Lnogle AND UserID = @UserID", "KompDGV_CellContentClick", {New SqlClient.SqlParameter("@Kompetence", Ny(0)), New SqlClient.SqlParameter("@Alle", Ny(1)), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@UserID", UserID)})
         Else
             KompDGVsave(New Label With {.Tag = "A|" & UserID & "|" & datotodate(Today) & "|" & Nr}, e)
         End If
-        Dim Ny As DataRow = SQL_con("SELECT Kompetence, Kompetence_alle FROM Bruger_planer WHERE Lnogle = @Lnogle AND UserID = @UserID", "Bruger", "Kompetence_Load", {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@UserID", UserID)}).Tables("Bruger").Rows(0)
+        Dim Gemt As DataRow = SQL_con("SELECT Kompetence, Kompetence_alle FROM Bruger_planer WHERE Lnogle = @Lnogle AND UserID = @UserID", "Bruger", "Kompetence_Load", {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@UserID", UserID)}).Tables("Bruger").Rows(0)
         Dim Bruger As DataRow = Brugere.Select("UserID = " & UserID)(0)
-        Bruger("Kompetence") = Ny("Kompetence")
-        Bruger("Kompetence_alle") = Ny("Kompetence_alle")
+        Bruger("Kompetence") = Gemt("Kompetence")
+        Bruger("Kompetence_alle") = Gemt("Kompetence_alle")
         ComboBoxGrupper_SelectedIndexChanged(sender, e)
     End Sub
 

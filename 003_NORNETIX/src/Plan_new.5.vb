@@ -582,18 +582,18 @@ Partial Public Class Plan_new
                             Dim tagitem2 As String = ""
                             If sogrsk(3) = "NoKompetence" Then
                                 Tooltiptext = "Ej kompetence"
-                                Ikon_det_valgt_bru = "\Resources\A20.png"
+                                Ikon_det_valgt_bru = "/Resources/A20.png"
                                 tagitem2 = plannr & Chr(23) & Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag & Chr(23) & DatoHelper.Dagiugen(DatoHelper.datetodato(Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag, "").DayOfWeek, True) & ": " & DatoHelper.Id1toID(Id1_Over, "") & " Har ikke kompetence til: " & DGV1ST(hti.RowIndex).Rum.ToString.Replace(vbCrLf, " ") & Chr(23) & Id1_Over
                             End If
                             If sogrsk(3) = "Ikke_korrekt_indsat" Then
                                 Tooltiptext = "Ikke korrekt indsat"
-                                Ikon_det_valgt_bru = "\Resources\A20.png"
+                                Ikon_det_valgt_bru = "/Resources/A20.png"
                                 tagitem2 = plannr & Chr(23) & Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag & Chr(23) & DatoHelper.Dagiugen(DatoHelper.datetodato(Me.DataGridView1.Columns(hti.ColumnIndex).HeaderCell.Tag, "").DayOfWeek, True) & ": " & DGV1ST(hti.RowIndex).Rum.ToString.Replace(vbCrLf, " ") & " " & DatoHelper.Id1toID(Id1_Over, "") & " Ikke korrekt indsat" & Chr(23) & Id1_Over
                             End If
 
                             If sogrsk(3) = "Fejl" Then
                                 Tooltiptext = "Kan ikke være i to rum"
-                                Ikon_det_valgt_bru = "\Resources\A20.png"
+                                Ikon_det_valgt_bru = "/Resources/A20.png"
                                 Dim findfejlString As String = ""
 
                                 For FE As Integer = 0 To Fejl22.Items.Count - 1

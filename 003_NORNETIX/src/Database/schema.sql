@@ -133,8 +133,7 @@ CREATE TABLE [Bruger_a_Fiktive] (
   [Parametre] nvarchar(max) NULL)
 
 CREATE TABLE [Bruger_planer] (
-  [Bruger_planerID] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
-  [AdminId1] nvarchar(max) NULL,
+  [AdminId1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
   [Afd] nvarchar(max) NULL,
   [AfdKode] nvarchar(max) NULL,
   [AfspLocal] nvarchar(max) NULL,

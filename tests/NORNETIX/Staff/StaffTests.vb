@@ -42,6 +42,16 @@ Public Class StaffTests
         Assert.Equal("True|,2|" & Today.ToString("yyyyMMdd") & "|30000101|0|Tj: 4711|1.0000|0|0|3|M|4711|B1|120", r(3))
     End Sub
 
+    ' "Rediger Kompetencer" on Bo's cell in the week plan lists the plan's staff against its functions, with
+    ' Carla's competence ticked; a tick gives Bo the evening shift's competence from this week, with auto
+    ' distribution, as KompetenceModule reads it for the plan and the auto roster parses it; a second
+    ' click takes it away from this week on.
+    <Fact>
+    Public Sub Competence_ticked_in_the_overview_is_read_by_KompetenceModule()
+        Assert.Equal({"Navn,Dagvagt,Aftenvagt", "Anne Ask|False|False", "Bo Berg|False|False", "Carla Dam|True|False",
+                      "True|True|2", "False|False|0"}, Run("Kompetence"))
+    End Sub
+
     ' The holiday check of a period of Bo's lists the holidays of the coming year with their weekdays
     ' (Sunday kept as 7), loading them and the norm periods itself.
     <Fact>
@@ -244,6 +254,55 @@ Public Class StaffJobs
                           Personale_menu(p)
                           p.Close()
                           Return {Tekst, Tekst.Split(vbLf).Count(Function(l) Text.RegularExpressions.Regex.IsMatch(l, "^\d\d-\d\d-\d{4} ")).ToString}
+                      End Function)
+    End Function
+
+    Public Function Kompetence(k As String) As String()
+        Return Kultur(Function()
+                          Dim p = Ugeplan(k)
+                          Sql("UPDATE Bruger_planer SET Kompetence = '-1:1,20240101:30000101:100-' WHERE Lnogle = @Lnogle AND id = 'CD'")
+                          Dim Bo = Sql("SELECT UserID FROM Bruger_planer WHERE Lnogle = @Lnogle AND id = 'BO'").Rows(0)(0).ToString
+                          Dim r As New List(Of String)
+                          Dim g As DataGridView = Ctl(p, "DataGridView1")
+                          g.CurrentCell = g(1, 0)
+                          g.BeginEdit(True)
+                          g.EditingControl.Text = "BO"
+                          g.EndEdit()
+                          Vent(500)
+                          ' The right click on Bo's line in Monday's day shift, as the mouse gives it.
+                          Dim Celle = g.GetCellDisplayRectangle(1, 0, False)
+                          Raise(g, "OnCellMouseMove", New DataGridViewCellMouseEventArgs(1, 0, 5, 3, New MouseEventArgs(MouseButtons.None, 0, Celle.X + 5, Celle.Y + 3, 0)))
+                          Cursor.Position = p.PointToScreen(New Drawing.Point(g.Left + Celle.X + 5, g.Top + Celle.Y + 3))
+                          Raise(g, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, Celle.X + 5, Celle.Y + 3, 0))
+                          Dim Menu As ContextMenuStrip = Ctl(p, "contextMenuForColumn2")
+                          Dim Rediger = Menu.Items.OfType(Of ToolStripMenuItem).First(Function(x) x.Text = "Rediger Kompetencer (BO)")
+                          Menu.Close()
+                          Dim Klik = Sub(Raekke As String, Kolonne As String)
+                                         Dim f = Aaben(Of NORNETIX.Kompetence)()
+                                         Dim Rk = f.KompDGV.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(x.Cells(0).Value) = Raekke).Index
+                                         Dim Kl = f.KompDGV.Columns.Cast(Of DataGridViewColumn).First(Function(x) x.HeaderText = Kolonne).Index
+                                         Raise(f.KompDGV, "OnCellContentClick", New DataGridViewCellEventArgs(Kl, Rk))
+                                     End Sub
+                          Dim Laes = Sub()
+                                         Dim t = Sql("SELECT Kompetence, Kompetence_alle FROM Bruger_planer WHERE Lnogle = @Lnogle AND UserID = " & Bo).Rows(0)
+                                         Dim Idag = CInt(DatoHelper.datotodate(Today))
+                                         r.Add(KompetenceModule.HasUserKomp(t(0).ToString, "1", "2", Idag, Idag) & "|" & KompetenceModule.HasUserKomp(t(1).ToString, "1", "2", Idag, Idag) & "|" &
+                                               SchedulerModuleV2.ParseCompetencyPeriods(t(0).ToString, "1").Where(Function(x) x.FunktionId = "2" AndAlso x.FromDate <= Idag AndAlso x.ToDate >= Idag).Select(Function(x) x.FunktionId).DefaultIfEmpty("0").First)
+                                     End Sub
+                          Naar(Function() Aaben(Of NORNETIX.Kompetence)() IsNot Nothing,
+                               Sub()
+                                   Dim f = Aaben(Of NORNETIX.Kompetence)()
+                                   r.Add(String.Join(",", f.KompDGV.Columns.Cast(Of DataGridViewColumn).Select(Function(x) x.HeaderText)))
+                                   r.AddRange(f.KompDGV.Rows.Cast(Of DataGridViewRow).Select(Function(x) String.Join("|", x.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value))))
+                                   Klik("Bo Berg", "Aftenvagt")
+                                   Laes()
+                                   Klik("Bo Berg", "Aftenvagt")
+                                   Laes()
+                                   f.Close()
+                               End Sub)
+                          Rediger.PerformClick()
+                          p.Close()
+                          Return r.ToArray
                       End Function)
     End Function
 End Class
