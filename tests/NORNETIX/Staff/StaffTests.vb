@@ -52,6 +52,16 @@ Public Class StaffTests
                       "True|True|2", "False|False|0"}, Run("Kompetence"))
     End Sub
 
+    ' On "Arbejdstids regler" Bo gets the local rule +HVT from a date picked in the calendar; the period is
+    ' kept in LocalSingleRules, where the rule check (GetUserOverenskostRegler) finds it from that day on,
+    ' and Ctrl+C, Ctrl+V gives Carla the same.
+    <Fact>
+    Public Sub A_work_time_rule_given_on_the_tab_is_read_by_the_rule_check()
+        Dim Fra = Today.AddDays(7).ToString("yyyyMMdd")
+        Assert.Equal({"Navn,+HVT", "Anne Ask|,Bo Berg|,Carla Dam|", "Bo Berg|" & Today.AddDays(7).ToString("dd-MM-yyyy") & " - 01-01-3000",
+                      "0|+HVT|1|" & Fra & "|30000101", "0|+HVT|1|" & Fra & "|30000101", "False|True|480"}, Run("Regler"))
+    End Sub
+
     ' The holiday check of a period of Bo's lists the holidays of the coming year with their weekdays
     ' (Sunday kept as 7), loading them and the norm periods itself.
     <Fact>
@@ -302,6 +312,46 @@ Public Class StaffJobs
                                End Sub)
                           Rediger.PerformClick()
                           p.Close()
+                          Return r.ToArray
+                      End Function)
+    End Function
+
+    Public Function Regler(k As String) As String()
+        Return Kultur(Function()
+                          Dim p = Ugeplan(k)
+                          Sql("INSERT INTO OverenskomstArbejdstidsRegler (OverenskomstId, Navn, Beskrivelse, AntalDageTimer, HvorMangeGange, OverTid, DateFrom, DateTo, LnoglePlan, BF8Timer, MindstAntalDognEfterHiandenNedTil8timer, Overskrift) VALUES ('0', '+HVT', 'Nedsat hviletid', '8', '2', '28', 20000101, 30000101, '-' + @Lnogle + '|1-', 'False', '1', '')")
+                          Dim r As New List(Of String)
+                          Dim Linjer = Function(g As DataGridView) String.Join(",", g.Rows.Cast(Of DataGridViewRow).Select(Function(x) String.Join("|", x.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value))))
+                          Naar(Function() Aaben(Of RedigerData)() IsNot Nothing,
+                               Sub()
+                                   Dim f = Aaben(Of RedigerData)()
+                                   f.TabControl1.SelectedTab = f.TabPage2
+                                   Dim g = f.DataGridViewATR
+                                   r.Add(String.Join(",", g.Columns.Cast(Of DataGridViewColumn).Select(Function(x) x.HeaderText)))
+                                   r.Add(Linjer(g))
+                                   Dim Bo = g.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(x.Cells(0).Value) = "Bo Berg").Index
+                                   Raise(g, "OnCellMouseDoubleClick", New DataGridViewCellMouseEventArgs(1, Bo, 5, 5, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)))
+                                   f.NyLinieRegler.PerformClick()
+                                   Raise(f.DGVWRTime, "OnCellMouseDoubleClick", New DataGridViewCellMouseEventArgs(0, 0, 5, 5, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)))
+                                   Raise(f.MonthCalendar1, "OnDateSelected", New DateRangeEventArgs(Today.AddDays(7), Today.AddDays(7)))
+                                   f.GemRegelerDato.PerformClick()
+                                   r.Add(String.Join("|", g.Rows(Bo).Cells.Cast(Of DataGridViewCell).Take(2).Select(Function(c) c.Value)))
+                                   g.CurrentCell = g(1, Bo)
+                                   Raise(g, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.C))
+                                   g.CurrentCell = g(1, g.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(x.Cells(0).Value) = "Carla Dam").Index)
+                                   Raise(g, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.V))
+                                   f.Close()
+                               End Sub)
+                          Personale_menu(p)
+                          p.Close()
+                          For Each Ini In {"BO", "CD"}
+                              r.Add(Sql("SELECT LocalSingleRules FROM Bruger_planer WHERE Lnogle = @Lnogle AND id = '" & Ini & "'").Rows(0)(0).ToString)
+                          Next
+                          OverenskomstModule.LoadOverenskomster_and_Regler()
+                          Dim Bo_ As New SingleUser
+                          All_Users.GetSingelUserFromId1(Bo_, Sql("SELECT UserID FROM Bruger_planer WHERE Lnogle = @Lnogle AND id = 'BO'").Rows(0)(0))
+                          Dim Regel = Function(Dag As Date) OverenskomstModule.GetUserOverenskostRegler(CInt(Dag.ToString("yyyyMMdd")), CInt(Dag.ToString("yyyyMMdd")), "0", r(3), "", Bo_.PlanAnsat, "1", OverenskomstModule.Overenskomst, OverenskomstModule.OverenskomstRegler, Bo_)
+                          r.Add(Regel(Today).NedsatHVTAktiv & "|" & Regel(Today.AddDays(8)).NedsatHVTAktiv & "|" & Regel(Today.AddDays(8)).NedsatHVTtimer)
                           Return r.ToArray
                       End Function)
     End Function
