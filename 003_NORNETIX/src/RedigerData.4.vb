@@ -1039,9 +1039,10 @@ Partial Public Class RedigerData
     ''' <summary>
     ''' The plan's persons, filtered as the person list is and by group, against the rules a person
     ''' can be given for periods (OverenskomstArbejdstidsRegler, names beginning with "+", the local
-    ''' ones of agreement 0 where LnoglePlan names this plan; column Tag "agreement|name"). A cell shows the person's periods of that rule on this plan, kept in
-    ''' Bruger_planer.LocalSingleRules as "agreement|name|plan|from|to|from|to...", entries
-    ''' separated by commas, which the rule checks read (GetUserOverenskostRegler).
+    ''' ones of agreement 0 where LnoglePlan names this plan; column Tag "agreement|name"). A cell
+    ''' shows the person's periods of that rule on this plan, kept in Bruger_planer.LocalSingleRules
+    ''' as "agreement|name|plan|from|to|from|to...", entries separated by commas, which the rule
+    ''' checks read (GetUserOverenskostRegler).
     ''' </summary>
     Private Sub Fyld_regler(sender As Object, e As EventArgs) Handles Filternavn2.TextChanged, Fast2.CheckedChanged, Timeloenned2.CheckedChanged, ComboBoxGrupper.SelectedIndexChanged
         If Alle Is Nothing OrElse ComboBoxGrupper.SelectedItem Is Nothing Then Exit Sub

@@ -7,6 +7,7 @@ Imports NORNETIX
 ''' RedigerData, the staff-data editor, on a department of its own in the SQL Server stand-in (and the
 ''' SOAP stand-in its save reports to). The job runs in an AppDomain of its own with the program's config.
 ''' </summary>
+<Collection("Staff data")>
 Public Class RedigerDataTests
 
     ' Opened on a person by user id, one field and the person's period changed, saved by "Gem", read back

@@ -11,6 +11,7 @@ Imports NORNETIX
 ''' own in the SQL Server stand-in; each job in an AppDomain of its own with the program's config and the
 ''' Danish culture.
 ''' </summary>
+<Collection("Staff data")>
 Public Class StaffTests
 
     Private Shared Function Run(job As String) As String()
@@ -93,8 +94,9 @@ Public Class StaffJobs
                 f.DialogResult = DialogResult.OK
             End If
         Next
-        ' Taken from the message loop, not from the tick: a window the step opens would stop the timer.
-        If Trin.Count > 0 AndAlso Trin.Peek.Item1.Invoke() Then Application.OpenForms(0).BeginInvoke(Trin.Dequeue.Item2)
+        ' Taken from the message loop of the window last opened, not from the tick: a window the step opens
+        ' would stop the timer.
+        If Trin.Count > 0 AndAlso Trin.Peek.Item1.Invoke() Then Application.OpenForms(Application.OpenForms.Count - 1).BeginInvoke(Trin.Dequeue.Item2)
     End Sub
 
     Private Sub Naar(Betingelse As Func(Of Boolean), Handling As Action)
@@ -109,9 +111,11 @@ Public Class StaffJobs
         Return CType(connect_db.SQL_con(q, "T", "StaffTests", {New SqlParameter("@Lnogle", Key)}), DataSet).Tables("T")
     End Function
 
+    Private Bet As String
+
     Private Function Ny(Navn As String, Ini As String, Super As String) As String
         Dim Id1 = Sql("INSERT INTO Bruger_a (Navn, Bruger, Titel, Oprettet) VALUES ('" & Navn & "', '" & Ini & Key & "', 1, 20240101); SELECT SCOPE_IDENTITY() AS Id1").Rows(0)(0).ToString
-        Sql("INSERT INTO Bruger_planer (UserID, FatherID, Lnogle, id, Aktive, Afd, Bet, Super, Lokal, Tjnummer, Plan_Ansat) VALUES (" & Id1 & ", " & Id1 & ", @Lnogle, '" & Ini & "', 1, '1', '1', '" & Super & "', '', '4711', ',1|20240101|30000101|0|Tj: 7|1.0000|0|0|3|M')")
+        Sql("INSERT INTO Bruger_planer (UserID, FatherID, Lnogle, id, Aktive, Afd, Bet, Super, Lokal, Tjnummer, Plan_Ansat) VALUES (" & Id1 & ", " & Id1 & ", @Lnogle, '" & Ini & "', 1, '" & ParameterGrouddata.Afsnit & "', '" & Bet & "', '" & Super & "', '', '4711', ',1|20240101|30000101|0|Tj: 7|1.0000|0|0|3|M')")
         Return Id1
     End Function
 
@@ -145,7 +149,7 @@ Public Class StaffJobs
         Sql("INSERT INTO Admin_server (Miljo, LDAP_Server, Login_metode, LoenSystem, Dokumenter_sti) VALUES (@Lnogle, '', '', 'SD,19990101,30000101', '')")
         Sql("INSERT INTO Admin_afd (Lnogle, Lnavn, Miljo, TopInst, Inst, AfdKode, Dokumenter, Webkode, MTT_Koder_Version, UserCodeDBFromDate, ExchangeAppointmentShow) VALUES (@Lnogle, 'Afd A', @Lnogle, '100', '110', 'A1', '', '', 'MTTKoder2_V3', 20240101, 'False'), (@Lnogle + 'B', 'Afd B', @Lnogle, '100', '120', 'B1', '', '', 'MTTKoder2_V3', 20240101, 'False')")
         ParameterGrouddata.Afsnit = Sql("INSERT INTO Afd (Lnogle, Afd, Inaktiv) VALUES (@Lnogle, 'Sengeafsnit', 0); SELECT SCOPE_IDENTITY() AS Id1").Rows(0)(0).ToString
-        Sql("INSERT INTO Bet (Lnogle, Bet) VALUES (@Lnogle, 'Dagvagt')")
+        Bet = Sql("INSERT INTO Bet (Lnogle, Bet) VALUES (@Lnogle, 'Dagvagt'); SELECT SCOPE_IDENTITY() AS Id1").Rows(0)(0).ToString
         Sql("INSERT INTO [Plan] (id, Lnogle, Navn, Front, Inst, AfdCode) VALUES (1, @Lnogle, 'Plan', 'ja', '110', 'A1'), (2, @Lnogle + 'B', 'Plan B', 'ja', '120', 'B1')")
         Dim a = Ny("Anne Ask", "AB", "-1-")
         Ny("Bo Berg", "BO", "")
@@ -205,6 +209,7 @@ Public Class StaffJobs
                                    r.Add(f.Navn.Text & "|" & f.Button1.Enabled)
                                    f.Tlfmob.Text = "55667788"
                                    f.Button1.PerformClick()
+                                   f.andring = False ' a refused save is seen in the data, not as a window left open
                                    f.Close()
                                End Sub)
                           Personale_menu(p)
