@@ -24,15 +24,6 @@ Partial Public Class RedigerData
     End Sub
 
     ''' <summary>
-    ''' The tabs follow the window, and the lists of persons and rules take the height they get.
-    ''' </summary>
-    Private Sub RedigerData_Resize() Handles Me.Resize
-        TabControl1.Size = New Size(ClientSize.Width - 42, ClientSize.Height - 63)
-        Personale.Height = TabPage1.Height - Personale.Top - 25
-        DataGridViewATR.Size = New Size(TabPage2.Width - 22, TabPage2.Height - DataGridViewATR.Top - 18)
-    End Sub
-
-    ''' <summary>
     ''' Runs for every close, including Escape and the title-bar button, so the unsaved-changes
     ''' guard below applies to all of them.
     ''' </summary>
