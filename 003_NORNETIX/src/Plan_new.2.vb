@@ -537,6 +537,7 @@ Partial Class Plan_new
         ' The same comma wrapping makes Lokalnogle match only a whole list entry.
         If DatoHelper.Id1toNavn(Plan_funk.Logon_user.Id1).ToString.ToLower.IndexOf("adminpi") = 0 OrElse InStr(",belsavo100,testdb999,", "," & ParameterGrouddata.Lokalnogle.ToLower & ",") > 0 Then
             FileForSDlønToolStripMenuItem.Visible = True
+            IntegrationToSDlønToolStripMenuItem.Visible = True
         End If
 
         ParameterGrouddata.loadGrundData()

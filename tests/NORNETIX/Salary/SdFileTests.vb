@@ -1,0 +1,146 @@
+Imports System.Data.SqlClient
+Imports System.Globalization
+Imports System.Reflection
+Imports System.Threading
+Imports System.Windows.Forms
+Imports NORNETIX
+
+''' <summary>
+''' The SD-løn file of the week plan, on the sample department (its staff paid through SD) loaded under the
+''' key testdb999, one of the departments the SD file items show for, into the stand-in's "SdFileTests"
+''' database; in an AppDomain of its own with the program's config and the Danish culture.
+''' </summary>
+Public Class SdFileTests
+
+    ' Codes typed for Bo and Carla in the week plan are written by Løn / MTT-Liste › "Integration to SD-løn"
+    ' to the file named in its save dialog: a line a person, under the Tj number, with the day, times and code.
+    <Fact>
+    Public Sub Integration_to_SD_loen_writes_the_placed_codes()
+        StandIn.Soap()
+        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        Dim bin = Path.GetDirectoryName(GetType(SdFileTests).Assembly.Location)
+        Dim d = AppDomain.CreateDomain("sdfile", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
+        Try
+            Dim j = d.CreateInstanceAndUnwrap(GetType(SdFileJobs).Assembly.FullName, GetType(SdFileJobs).FullName)
+            Assert.Equal({"True", "10002|107001500D", "10003|207001500D", "Filen er gemt"}, CType(CallByName(j, "SdFil", CallType.Method), String()))
+        Finally
+            AppDomain.Unload(d)
+        End Try
+    End Sub
+End Class
+
+''' <summary>The job, run inside its own AppDomain with the program's config.</summary>
+Public Class SdFileJobs
+    Inherits MarshalByRefObject
+
+    Const Key As String = "testdb999"
+    Private ReadOnly Fil As String = Path.Combine(Path.GetTempPath(), "SdFileTests-" & Guid.NewGuid.ToString("N") & ".txt")
+    Private ReadOnly Beskeder As New List(Of String)
+    Private ReadOnly Koder As New Queue(Of String)
+    Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 150}
+
+    Private Shared Function Sql(q As String, ParamArray p() As SqlParameter) As DataTable
+        Using c As New SqlConnection(DatoHelper.conn("")), a As New SqlDataAdapter(q, c)
+            a.SelectCommand.Parameters.AddRange(p)
+            Dim t As New DataTable
+            a.Fill(t)
+            Return t
+        End Using
+    End Function
+
+    Private Shared Function Felt(o As Object, Navn As String) As Object
+        Dim t = o.GetType
+        While t IsNot Nothing
+            Dim f = t.GetField(Navn, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.DeclaredOnly)
+            If f IsNot Nothing Then Return f.GetValue(o)
+            Dim p = t.GetProperty(Navn, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.DeclaredOnly)
+            If p IsNot Nothing Then Return p.GetValue(o)
+            t = t.BaseType
+        End While
+        Return Nothing
+    End Function
+
+    Private Shared Sub Vent(ms As Integer)
+        Dim s = Stopwatch.StartNew
+        While s.ElapsedMilliseconds < ms
+            Application.DoEvents()
+            Thread.Sleep(20)
+        End While
+    End Sub
+
+    ''' <summary>
+    ''' Message boxes are noted and answered OK; the code window takes the next code of Koder; the save
+    ''' dialog (under Mono a form of the dialog's own) gets Fil typed as file name and its save button.
+    ''' </summary>
+    Private Sub Closer_Tick() Handles Closer.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+            If f.GetType.Name = "MessageBoxForm" Then
+                Beskeder.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                f.DialogResult = DialogResult.OK
+            ElseIf TypeOf f Is MTTKoder_indsat AndAlso f.Tag Is Nothing AndAlso Koder.Count > 0 Then
+                f.Tag = "set"
+                Dim m As MTTKoder_indsat = f, k() As String = Koder.Dequeue.Split("|"c)
+                m.DGVkoder.GetType.GetMethod("OnCellDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m.DGVkoder, {New DataGridViewCellEventArgs(0, m.DGVkoder.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("Kode").Value) = k(0)).Index)})
+                m.MTTKoderRetteDGV.CurrentRow.Cells("Fra").Value = k(1)
+                m.MTTKoderRetteDGV.CurrentRow.Cells("Til").Value = k(2)
+                CType(Felt(m, "OK"), Button).PerformClick()
+            ElseIf TypeOf Felt(f, "owner") Is SaveFileDialog AndAlso f.Tag Is Nothing Then
+                f.Tag = "set"
+                Dim s = Felt(f, "owner")
+                CType(Felt(s, "fileNameComboBox"), ComboBox).Text = Fil
+                CType(Felt(s, "openSaveButton"), Button).PerformClick()
+            End If
+        Next
+    End Sub
+
+    Private Shared Sub Skriv(g As DataGridView, c As Integer, r As Integer, Tekst As String)
+        g.CurrentCell = g(c, r)
+        g.BeginEdit(True)
+        g.EditingControl.Text = Tekst
+        g.EndEdit()
+        Vent(500)
+    End Sub
+
+    Public Function SdFil() As String()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
+        Closer.Start()
+        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
+        ParameterGrouddata.Databasenavn = "SdFileTests"
+        ParameterGrouddata.Username = "nornetix"
+        ParameterGrouddata.Password = "nornetix"
+        ' The sample, loaded anew under the key each run.
+        For Each t In {"Admin_server", "Admin_afd", "Afd", "Bet", "[Plan]", "Bruger_a", "Bruger_planer", "Bruger_Planer_Data_SD_Production", "Ugeplanadmin", "Ugeplan_Koder", "WishPlanOpsaetning", "Ugeplan", "User_Codes"}
+            Sql("DELETE FROM " & t)
+        Next
+        Sql(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")).Replace("DEMO01", Key).Replace("'Demo'", "'" & Key & "'"))
+        ' The state after the licence and Anne's log-in.
+        ParameterGrouddata.Lokalnogle = Key
+        ParameterGrouddata.Afsnit = Sql("SELECT Id1 FROM Afd WHERE Lnogle = @k", New SqlParameter("@k", Key)).Rows(0)(0).ToString
+        Loginform_SUB.load_systraydata()
+        ParameterMttKoder_Helligdage.load_mttkoder(ParameterGrouddata.MTT_Koder_Version)
+        ParameterGrouddata.loadGrundData()
+        Plan_funk.Alle_Users = New All_Users(True)
+        Plan_funk.Logon_user = New SingleUser
+        All_Users.GetSingelUserFromId1(Plan_funk.Logon_user, Sql("SELECT Id1 FROM Bruger_a WHERE Bruger = 'anne'").Rows(0)(0))
+        ' Nyheder's plan menu: the week plan of a coming week, made when asked; Bo on Monday's and Carla on
+        ' Tuesday's day shift, each with the day code 7-15.
+        Dim Mandag = DatoHelper.FindFirstDateInWeek(Today.AddDays(14))
+        Plan_new.plannr = 1
+        Plan_new.planDat = DatoHelper.datotodate(Mandag)
+        Dim p = NORNETIX.My.MyProject.Forms.Plan_new
+        p.Show()
+        Vent(800)
+        Koder.Enqueue("D|07:00|15:00") : Koder.Enqueue("D|07:00|15:00")
+        Skriv(p.DataGridView1, 1, 0, "BO")
+        Skriv(p.DataGridView1, 3, 0, "CARLA")
+        Beskeder.Clear()
+        Dim r As New List(Of String) From {p.IntegrationToSDlønToolStripMenuItem.Available.ToString}
+        p.IntegrationToSDlønToolStripMenuItem.PerformClick()
+        Vent(300)
+        p.Close()
+        Closer.Stop()
+        If File.Exists(Fil) Then r.AddRange(File.ReadAllLines(Fil).Select(Function(l) l.Substring(6, 5) & "|" & l.Substring(23).Trim))
+        r.AddRange(Beskeder.Select(Function(b) b.Replace(": " & Fil, "")))
+        Return r.ToArray
+    End Function
+End Class
