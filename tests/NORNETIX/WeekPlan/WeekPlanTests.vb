@@ -150,7 +150,12 @@ Public Class WeekPlanJobs
         Return g.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))).ToArray
     End Function
 
+    ''' <summary>The open window of that type, waited for up to 20 s (a busy machine opens it late).</summary>
     Private Shared Function Aaben(Of T As Form)() As T
+        Dim s = Stopwatch.StartNew
+        While Not Application.OpenForms.OfType(Of T).Any AndAlso s.ElapsedMilliseconds < 20000
+            Vent(100)
+        End While
         Return Application.OpenForms.OfType(Of T).FirstOrDefault
     End Function
 
