@@ -15,7 +15,7 @@ Public Class LauncherJobs
     Private Sub Closer_Tick() Handles Closer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             If f.GetType.Name = "MessageBoxForm" Then
-                Shown.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                Shown.Add(Beskedtekst(f))
                 f.Close()
             End If
         Next

@@ -209,14 +209,6 @@ Public Class AdminJobs
         Next
     End Sub
 
-    Private Shared Sub Vent(Klar As Func(Of Boolean))
-        Dim Slut = Date.Now.AddSeconds(20)
-        Do Until Klar() OrElse Date.Now > Slut
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-    End Sub
-
     ''' <summary>The admin items of Nyheder's menus, once its menus are built after the login.</summary>
     Private Shared Function Punkter(n As Nyheder) As String
         Vent(Function() Not n.LoadTimer.Enabled)

@@ -50,7 +50,7 @@ Public Class LoginJobs
     Private Sub Closer_Tick() Handles Closer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             If f.GetType.Name = "MessageBoxForm" Then
-                Shown.Add(CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+                Shown.Add(Beskedtekst(f))
                 f.Close()
             End If
         Next
@@ -90,14 +90,6 @@ Public Class LoginJobs
         f.Afdeling_Load()
         Return f
     End Function
-
-    Private Shared Sub Vent(Klar As Func(Of Boolean))
-        Dim Slut = Date.Now.AddSeconds(20)
-        Do Until Klar() OrElse Date.Now > Slut
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-    End Sub
 
     Private Shared Function Raekker(g As DataGridView) As String
         Return String.Join(",", g.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("Type").Value & "|" & r.Cells("Navn").Value & "|" & r.Cells("Overskrift").Value))

@@ -64,14 +64,6 @@ Public Class OverviewJobs
         c.GetType.GetMethod(Navn, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType}, Nothing).Invoke(c, {e})
     End Sub
 
-    Private Shared Sub Vent(ms As Integer)
-        Dim Til = Now.AddMilliseconds(ms)
-        While Now < Til
-            Application.DoEvents()
-            Thread.Sleep(20)
-        End While
-    End Sub
-
     ''' <summary>
     ''' The state after the licence and log-in: the sample data, the department's settings and codes, and
     ''' Anne as the plan's planner. Message boxes are noted and closed.
@@ -103,7 +95,7 @@ Public Class OverviewJobs
         Dim Lukker As New Windows.Forms.Timer With {.Interval = 200}
         AddHandler Lukker.Tick, Sub()
                                     For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList
-                                        Beskeder.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                                        Beskeder.Add(Beskedtekst(f))
                                         f.Close()
                                     Next
                                 End Sub

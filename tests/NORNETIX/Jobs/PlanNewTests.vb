@@ -68,14 +68,6 @@ Public Class PlanNewJobs
         Return f.GetType.GetProperty(Navn, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f)
     End Function
 
-    Private Shared Sub Vent(ms As Integer)
-        Dim s = Stopwatch.StartNew
-        While s.ElapsedMilliseconds < ms
-            Application.DoEvents()
-            Thread.Sleep(20)
-        End While
-    End Sub
-
     Private Shared Sub Skriv(g As DataGridView, c As Integer, r As Integer, Tekst As String)
         g.CurrentCell = g(c, r)
         g.BeginEdit(True)

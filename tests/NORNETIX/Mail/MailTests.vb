@@ -103,7 +103,7 @@ Public Class MailJobs
     Private Sub Closer_Tick() Handles Closer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             If f.GetType.Name = "MessageBoxForm" Then
-                Shown.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                Shown.Add(Beskedtekst(f))
                 f.Close()
             End If
         Next
@@ -112,14 +112,6 @@ Public Class MailJobs
     Private Function Sql(q As String) As DataTable
         Return CType(connect_db.SQL_con(q, "T", "MailTests", {New SqlParameter("@Lnogle", Key)}), DataSet).Tables("T")
     End Function
-
-    Private Shared Sub Vent(Klar As Func(Of Boolean))
-        Dim Slut = Date.Now.AddSeconds(20)
-        Do Until Klar() OrElse Date.Now > Slut
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Loop
-    End Sub
 
     ''' <summary>Where a user's mail lands: the login name in the EWS store, the address over WebDAV.</summary>
     Private Function Adresse(Bruger As String) As String

@@ -91,7 +91,7 @@ Public Class MiscJobs
     Private Sub Closer_Tick() Handles Closer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             If f.GetType.Name = "MessageBoxForm" Then
-                Shown.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                Shown.Add(Beskedtekst(f))
                 f.Close()
             ElseIf Dialog.ContainsKey(f.GetType.Name) AndAlso f.Tag Is Nothing Then
                 f.Tag = "set"
@@ -133,14 +133,6 @@ Public Class MiscJobs
         g.BeginEdit(True)
         g.EditingControl.Text = Tekst
         g.EndEdit()
-    End Sub
-
-    Friend Shared Sub Vent(ms As Integer)
-        Dim s = Stopwatch.StartNew
-        While s.ElapsedMilliseconds < ms
-            Application.DoEvents()
-            Thread.Sleep(20)
-        End While
     End Sub
 
     ''' <summary>

@@ -91,14 +91,6 @@ Public Class OverviewMenuJobs
         c.GetType.GetMethod(Navn, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType}, Nothing).Invoke(c, {e})
     End Sub
 
-    Private Shared Sub Vent(ms As Integer)
-        Dim s = Stopwatch.StartNew
-        While s.ElapsedMilliseconds < ms
-            Application.DoEvents()
-            Thread.Sleep(20)
-        End While
-    End Sub
-
     ''' <summary>
     ''' Message boxes are noted and answered OK; the code window takes the next code of Koder; the
     ''' windows in Luk are noted and closed.
@@ -106,7 +98,7 @@ Public Class OverviewMenuJobs
     Private Sub Closer_Tick() Handles Closer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             If f.GetType.Name = "MessageBoxForm" Then
-                Beskeder.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                Beskeder.Add(Beskedtekst(f))
                 f.DialogResult = DialogResult.OK
             ElseIf TypeOf f Is MTTKoder_indsat AndAlso f.Tag Is Nothing AndAlso Koder.Count > 0 Then
                 f.Tag = "set"

@@ -94,7 +94,7 @@ Public Class RotaJobs
     Private Sub Closer_Tick() Handles Closer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             If f.GetType.Name = "MessageBoxForm" Then
-                Dim Tekst = CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+                Dim Tekst = Beskedtekst(f)
                 Shown.Add(Tekst)
                 f.DialogResult = If(Tekst.StartsWith("Vil du registere"), DialogResult.Yes, DialogResult.OK)
             End If
@@ -117,14 +117,6 @@ Public Class RotaJobs
         Sql("INSERT INTO Bruger_planer (UserID, FatherID, Lnogle, id, Aktive, Afd, Bet, Super, Lokal, Kompetence, Plan_Ansat) VALUES (" & Id1 & ", " & Id1 & ", @Lnogle, '" & Ini & "', 1, '1', '1', '-1-', '', '" & Kompetence & "', ',1|20240101|30000101|0|Tj: " & Id1 & "|1.0000|0|0|3|M')")
         Return Id1
     End Function
-
-    Private Shared Sub Vent(ms As Integer)
-        Dim s = Stopwatch.StartNew
-        While s.ElapsedMilliseconds < ms
-            Application.DoEvents()
-            Thread.Sleep(20)
-        End While
-    End Sub
 
     Private Shared Function Forms() As Object
         Return GetType(Plan_new).Assembly.GetType("NORNETIX.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)

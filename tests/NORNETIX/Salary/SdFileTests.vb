@@ -60,14 +60,6 @@ Public Class SdFileJobs
         Return Nothing
     End Function
 
-    Private Shared Sub Vent(ms As Integer)
-        Dim s = Stopwatch.StartNew
-        While s.ElapsedMilliseconds < ms
-            Application.DoEvents()
-            Thread.Sleep(20)
-        End While
-    End Sub
-
     ''' <summary>
     ''' Message boxes are noted and answered OK; the code window takes the next code of Koder; the save
     ''' dialog (under Mono a form of the dialog's own) gets Fil typed as file name and its save button.
@@ -75,7 +67,7 @@ Public Class SdFileJobs
     Private Sub Closer_Tick() Handles Closer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             If f.GetType.Name = "MessageBoxForm" Then
-                Beskeder.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                Beskeder.Add(Beskedtekst(f))
                 f.DialogResult = DialogResult.OK
             ElseIf TypeOf f Is MTTKoder_indsat AndAlso f.Tag Is Nothing AndAlso Koder.Count > 0 Then
                 f.Tag = "set"

@@ -95,14 +95,6 @@ Public Class SchemaJobs
         Return f.GetType.GetProperty(Navn, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f)
     End Function
 
-    Private Shared Sub Vent(ms As Integer)
-        Dim s = Stopwatch.StartNew
-        While s.ElapsedMilliseconds < ms
-            Application.DoEvents()
-            Thread.Sleep(20)
-        End While
-    End Sub
-
     Private Shared Sub Klik(p As Form, Punkt As String)
         CType(Ctl(p, Punkt), ToolStripMenuItem).PerformClick()
         Vent(500)

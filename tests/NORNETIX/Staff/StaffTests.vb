@@ -90,7 +90,7 @@ Public Class StaffJobs
     Private Sub Closer_Tick() Handles Closer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             If f.GetType.Name = "MessageBoxForm" AndAlso f.DialogResult = DialogResult.None Then
-                Shown.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                Shown.Add(Beskedtekst(f))
                 f.DialogResult = DialogResult.OK
             End If
         Next
@@ -126,14 +126,6 @@ Public Class StaffJobs
     Private Shared Function Ctl(f As Object, Navn As String) As Object
         Return f.GetType.GetProperty(Navn, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f)
     End Function
-
-    Private Shared Sub Vent(ms As Integer)
-        Dim s = Stopwatch.StartNew
-        While s.ElapsedMilliseconds < ms
-            Application.DoEvents()
-            Thread.Sleep(20)
-        End While
-    End Sub
 
     ''' <summary>
     ''' Two departments of one environment (the second with a plan of its own), three staff on plan 1 with

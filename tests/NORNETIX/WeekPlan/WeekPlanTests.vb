@@ -138,24 +138,13 @@ Public Class WeekPlanJobs
         Return i
     End Function
 
-    Private Shared Sub Vent(ms As Integer)
-        Dim s = Stopwatch.StartNew
-        While s.ElapsedMilliseconds < ms
-            Application.DoEvents()
-            Thread.Sleep(20)
-        End While
-    End Sub
-
     Private Shared Function Rows(g As DataGridView) As String()
         Return g.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))).ToArray
     End Function
 
     ''' <summary>The open window of that type, waited for up to 20 s (a busy machine opens it late).</summary>
     Private Shared Function Aaben(Of T As Form)() As T
-        Dim s = Stopwatch.StartNew
-        While Not Application.OpenForms.OfType(Of T).Any AndAlso s.ElapsedMilliseconds < 20000
-            Vent(100)
-        End While
+        Vent(Function() Application.OpenForms.OfType(Of T).Any)
         Return Application.OpenForms.OfType(Of T).FirstOrDefault
     End Function
 

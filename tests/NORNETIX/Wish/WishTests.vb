@@ -79,7 +79,7 @@ Public Class WishJobs
     Private Sub Lukker_Tick() Handles Lukker.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             If f.GetType.Name = "MessageBoxForm" Then
-                Beskeder.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                Beskeder.Add(Beskedtekst(f))
                 f.DialogResult = DialogResult.Yes
             ElseIf TypeOf f Is WishAdmin_Perioder AndAlso f.Tag Is Nothing AndAlso LavPeriode Then
                 Dim p As WishAdmin_Perioder = f
@@ -101,14 +101,6 @@ Public Class WishJobs
     Private Function Raekker(q As String) As String()
         Return Sql(q).Rows.Cast(Of DataRow).Select(Function(x) String.Join("|", x.ItemArray).Replace(Id1("bo") & "ÿ", "bÿ").Replace(Id1("carla") & "ÿ", "cÿ").Replace("[" & Id1("bo") & "]", "[b]")).ToArray
     End Function
-
-    Private Shared Sub Vent(ms As Integer)
-        Dim Til = Now.AddMilliseconds(ms)
-        While Now < Til
-            Application.DoEvents()
-            Thread.Sleep(20)
-        End While
-    End Sub
 
     Private Shared Function Menu(Items As ToolStripItemCollection, ParamArray Sti() As String) As ToolStripMenuItem
         Dim m As ToolStripMenuItem = Items.OfType(Of ToolStripMenuItem).First(Function(x) x.Text = Sti(0))
