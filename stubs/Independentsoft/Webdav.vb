@@ -235,13 +235,13 @@ Namespace Independentsoft.Webdav.Exchange
             Return Search(query, Nothing)
         End Function
 
-        ''' <summary>Runs the query over the folders and items directly in its From folder.</summary>
+        ''' <summary>Runs the query over the folders and items directly in its From folder; items come newest first, as the EWS stand-in lists them, unless the query orders them.</summary>
         Public Function Search(query As Sql.SqlQuery, range As RowRange) As MultiStatus
             Dim folderUrl = query.From.Url
             Dim d = PathOf(folderUrl)
             If Not Directory.Exists(d) Then Throw New WebException("404 Not Found: " & folderUrl)
             Dim found = Directory.GetDirectories(d).Select(Function(s) New Entry With {.Address = UrlOf(folderUrl, Path.GetFileName(s)) & "/", .Folder = Path.GetFileName(s)}).
-                Concat(Directory.GetFiles(d).Select(Function(f) New Entry With {.Address = UrlOf(folderUrl, Path.GetFileName(f)), .Item = Load(f, Nothing)})).
+                Concat(Directory.GetFiles(d).OrderByDescending(AddressOf IO.File.GetLastWriteTimeUtc).Select(Function(f) New Entry With {.Address = UrlOf(folderUrl, Path.GetFileName(f)), .Item = Load(f, Nothing)})).
                 Where(Function(e) query.Where.Test(e))
             If query.OrderBy IsNot Nothing Then
                 Dim key As Func(Of Entry, String) = Function(e) If(MailStore.ToText(e.Raw(query.OrderBy.Property)), "")
