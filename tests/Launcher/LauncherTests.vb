@@ -11,14 +11,7 @@ Imports ICSharpCode.SharpZipLib.Zip
 Public Class LauncherTests
 
     Private Shared Function Run(job As String, ParamArray args() As Object) As String()
-        Dim bin = Path.GetDirectoryName(GetType(LauncherTests).Assembly.Location)
-        Dim d = AppDomain.CreateDomain("launcher", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTixLauncher.exe.config")})
-        Try
-            Dim jobs = d.CreateInstanceAndUnwrap(GetType(LauncherJobs).Assembly.FullName, GetType(LauncherJobs).FullName)
-            Return CType(CallByName(jobs, job, CallType.Method, args), String()).Select(Function(s) s.Replace(vbLf, " ")).ToArray
-        Finally
-            AppDomain.Unload(d)
-        End Try
+        Return CType(StandIn.InDomain(GetType(LauncherJobs), "NorneTixLauncher.exe.config", job, args), String()).Select(Function(s) s.Replace(vbLf, " ")).ToArray
     End Function
 
     ''' <summary>Without the SOAP stand-in the launcher would fall back to the directory servers its code names.</summary>
@@ -55,7 +48,7 @@ Public Class LauncherTests
 
     <Fact>
     Public Sub A_typed_key_is_refused_by_the_licence_service_and_the_database()
-        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        StandIn.SqlServer()
         Dim shown = Run("Licence", "NO-SUCH-KEY")
         Assert.Equal("Indtast licensnøgle", shown(0))
         Assert.StartsWith("Fejl på webservices - timeout - prøv igen - ", shown(1))

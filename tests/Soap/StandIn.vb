@@ -34,6 +34,34 @@ Public Module StandIn
         End SyncLock
     End Sub
 
+    ''' <summary>The SQL Server stand-in, started when nothing listens on its port yet.</summary>
+    Public Sub SqlServer()
+        Ensure(14330, Path.Combine(Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+    End Sub
+
+    ''' <summary>
+    ''' Calls job, with args, on a new object of the class jobs in an AppDomain of its own, based in the
+    ''' tests' folder with the config file named there, and unloads the domain when the job has returned.
+    ''' </summary>
+    Public Function InDomain(jobs As Type, config As String, job As String, ParamArray args As Object()) As Object
+        Dim bin = Path.GetDirectoryName(jobs.Assembly.Location)
+        Dim d = AppDomain.CreateDomain(job, Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, config)})
+        Try
+            Return CallByName(d.CreateInstanceAndUnwrap(jobs.Assembly.FullName, jobs.FullName), job, CallType.Method, args)
+        Finally
+            AppDomain.Unload(d)
+        End Try
+    End Function
+
+    ''' <summary>Copies the program's images beside the test runner: the program loads them from Application.StartupPath, the runner's folder in a test run.</summary>
+    Public Sub Billeder()
+        Dim Mappe = Path.Combine(Windows.Forms.Application.StartupPath, "Resources")
+        Directory.CreateDirectory(Mappe)
+        For Each f In Directory.GetFiles(Path.Combine(Top, "003_NORNETIX", "src", "Resources")).Where(Function(x) Not File.Exists(Path.Combine(Mappe, Path.GetFileName(x))))
+            File.Copy(f, Path.Combine(Mappe, Path.GetFileName(f)))
+        Next
+    End Sub
+
     Public Function Soap() As String
         Ensure(8090, SoapServer)
         Return "http://127.0.0.1:8090/"

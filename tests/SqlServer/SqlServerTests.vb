@@ -10,15 +10,8 @@ Imports NorneTixLauncher
 Public Class SqlServerTests
 
     Private Shared Function Run(job As String, key As String) As String()
-        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
-        Dim bin = Path.GetDirectoryName(GetType(SqlServerTests).Assembly.Location)
-        Dim d = AppDomain.CreateDomain("sql", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTixLauncher.exe.config")})
-        Try
-            Dim jobs = d.CreateInstanceAndUnwrap(GetType(SqlServerJobs).Assembly.FullName, GetType(SqlServerJobs).FullName)
-            Return CType(CallByName(jobs, job, CallType.Method, key), String())
-        Finally
-            AppDomain.Unload(d)
-        End Try
+        StandIn.SqlServer()
+        Return CType(StandIn.InDomain(GetType(SqlServerJobs), "NorneTixLauncher.exe.config", job, key), String())
     End Function
 
     <Fact>

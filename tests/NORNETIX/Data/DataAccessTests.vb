@@ -9,15 +9,8 @@ Imports NORNETIX
 Public Class DataAccessTests
 
     Private Shared Function Run(job As String) As String()
-        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
-        Dim bin = Path.GetDirectoryName(GetType(DataAccessTests).Assembly.Location)
-        Dim d = AppDomain.CreateDomain("data", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
-        Try
-            Dim jobs = d.CreateInstanceAndUnwrap(GetType(DataAccessJobs).Assembly.FullName, GetType(DataAccessJobs).FullName)
-            Return CType(CallByName(jobs, job, CallType.Method, "T" & Guid.NewGuid.ToString("N")), String())
-        Finally
-            AppDomain.Unload(d)
-        End Try
+        StandIn.SqlServer()
+        Return CType(StandIn.InDomain(GetType(DataAccessJobs), "NorneTix.exe.config", job, "T" & Guid.NewGuid.ToString("N")), String())
     End Function
 
     <Fact>
@@ -37,10 +30,7 @@ Public Class DataAccessJobs
     Inherits MarshalByRefObject
 
     Private Shared Function P(key As String) As SqlParameter()
-        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-        ParameterGrouddata.Databasenavn = "NorneTixData"
-        ParameterGrouddata.Username = "nornetix"
-        ParameterGrouddata.Password = "nornetix"
+        Forbind("NorneTixData")
         ParameterGrouddata.Lokalnogle = key
         Return {New SqlParameter("@Lnogle", key)}
     End Function

@@ -12,15 +12,8 @@ Imports NORNETIX
 Public Class AdminTests
 
     Private Shared Function Run(job As String) As String()
-        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
-        Dim bin = Path.GetDirectoryName(GetType(AdminTests).Assembly.Location)
-        Dim d = AppDomain.CreateDomain("admin", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
-        Try
-            Dim jobs = d.CreateInstanceAndUnwrap(GetType(AdminJobs).Assembly.FullName, GetType(AdminJobs).FullName)
-            Return CType(CallByName(jobs, job, CallType.Method, "T" & Guid.NewGuid.ToString("N")), String())
-        Finally
-            AppDomain.Unload(d)
-        End Try
+        StandIn.SqlServer()
+        Return CType(StandIn.InDomain(GetType(AdminJobs), "NorneTix.exe.config", job, "T" & Guid.NewGuid.ToString("N")), String())
     End Function
 
     ' The list shows the site's employed with their unread news; a new person saved from the edit box
@@ -85,10 +78,7 @@ Public Class AdminJobs
     ''' <summary>A site with a department, a profession, two front plans, Anne (employed) and an unread news item.</summary>
     Private Function Aaben(k As String) As Admin
         Key = k
-        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-        ParameterGrouddata.Databasenavn = "AdminTests"
-        ParameterGrouddata.Username = "nornetix"
-        ParameterGrouddata.Password = "nornetix"
+        Forbind("AdminTests")
         ParameterGrouddata.Lokalnogle = k
         ParameterGrouddata.LoginMetode = ""
         Sql("INSERT INTO Bet (Bet, Lnogle) VALUES ('Sygeplejerske', @Lnogle)")
@@ -220,10 +210,7 @@ Public Class AdminJobs
         Closer.Start()
         AddHandler Application.ThreadException, Sub(s, e) Fejl.Add(e.Exception.Message)
         Key = "DEMO01"
-        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-        ParameterGrouddata.Databasenavn = "AdminTests" & k
-        ParameterGrouddata.Username = "nornetix"
-        ParameterGrouddata.Password = "nornetix"
+        Forbind("AdminTests" & k)
         connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")), "AdminTests", Nothing, False)
         connect_db.SQL_command("UPDATE Bruger_a SET Pass = @Pass", "AdminTests", {New SqlParameter("@Pass", Encoder.Encodetext("hemmelig"))}, False)
 

@@ -10,15 +10,8 @@ Imports NORNETIX
 Public Class AdminrumTests
 
     Private Shared Function Run(job As String) As String()
-        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
-        Dim bin = Path.GetDirectoryName(GetType(AdminrumTests).Assembly.Location)
-        Dim d = AppDomain.CreateDomain("adminrum", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
-        Try
-            Dim jobs = d.CreateInstanceAndUnwrap(GetType(AdminrumJobs).Assembly.FullName, GetType(AdminrumJobs).FullName)
-            Return CType(CallByName(jobs, job, CallType.Method, "T" & Guid.NewGuid.ToString("N")), String())
-        Finally
-            AppDomain.Unload(d)
-        End Try
+        StandIn.SqlServer()
+        Return CType(StandIn.InDomain(GetType(AdminrumJobs), "NorneTix.exe.config", job, "T" & Guid.NewGuid.ToString("N")), String())
     End Function
 
     ' Nothing is saved before Update has loaded the plan; after it, each change writes the settings to
@@ -71,10 +64,7 @@ Public Class AdminrumJobs
     ''' <summary>A plan (id 5) with two functions, Stue (1) and Kontor (2), and Adminrum's default instance.</summary>
     Private Function Plan(k As String) As Object
         Key = k
-        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-        ParameterGrouddata.Databasenavn = "NorneTixData"
-        ParameterGrouddata.Username = "nornetix"
-        ParameterGrouddata.Password = "nornetix"
+        Forbind("NorneTixData")
         ParameterGrouddata.Lokalnogle = k
         Plan_new.plannr = 5
         connect_db.SQL_command("INSERT INTO [Plan] (Lnogle, id, WorkRules, StregdagEfterVagt, ErrorColorUnknow) VALUES (@Lnogle, 5, 'True', '-2-', 'Red')", "AdminrumTests", Parm, False)
@@ -82,11 +72,6 @@ Public Class AdminrumJobs
         connect_db.SQL_command("INSERT INTO Ugeplanadmin (Lnogle, Aplan, Nr, Navn, Gruppenr, Gruppenr1, Kontrol) VALUES (@Lnogle, 5, 2, 'Kontor', '2', '1', '-')", "AdminrumTests", Parm, False)
         Dim Forms = GetType(Plan_new).Assembly.GetType("NORNETIX.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
         Return Forms.GetType.GetProperty("Adminrum").GetValue(Forms)
-    End Function
-
-    ''' <summary>A control of the form (its WithEvents fields are Friend).</summary>
-    Private Shared Function Ctl(f As Object, Navn As String) As Object
-        Return f.GetType.GetProperty(Navn, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
     End Function
 
     Private Shared Sub Kald(f As Object, Navn As String, ParamArray Args() As Object)

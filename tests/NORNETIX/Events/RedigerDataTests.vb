@@ -14,17 +14,10 @@ Public Class RedigerDataTests
     ' from Bruger_a and Bruger_planer and shown again when the person is opened anew.
     <Fact>
     Public Sub A_person_opened_changed_and_saved_reads_back()
-        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        StandIn.SqlServer()
         StandIn.Soap()
-        Dim bin = Path.GetDirectoryName(GetType(RedigerDataTests).Assembly.Location)
-        Dim d = AppDomain.CreateDomain("redigerdata", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
-        Try
-            Dim job = CType(d.CreateInstanceAndUnwrap(GetType(RedigerDataJob).Assembly.FullName, GetType(RedigerDataJob).FullName), RedigerDataJob)
-            Assert.Equal({"Anne Berg|AB|1|5|Sygeplejerske|Medicin|Plan 1|7", "22334455|,1|20240101|30000101|0|Tj: 8|1.0000|0|0|3|M|105", "22334455|8"},
-                         job.Run("T" & Guid.NewGuid.ToString("N")))
-        Finally
-            AppDomain.Unload(d)
-        End Try
+        Assert.Equal({"Anne Berg|AB|1|5|Sygeplejerske|Medicin|Plan 1|7", "22334455|,1|20240101|30000101|0|Tj: 8|1.0000|0|0|3|M|105", "22334455|8"},
+                     CType(StandIn.InDomain(GetType(RedigerDataJob), "NorneTix.exe.config", "Run", "T" & Guid.NewGuid.ToString("N")), String()))
     End Sub
 End Class
 
@@ -46,10 +39,7 @@ Public Class RedigerDataJob
 
     Public Function Run(k As String) As String()
         Key = k
-        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-        ParameterGrouddata.Databasenavn = "RedigerDataTests"
-        ParameterGrouddata.Username = "nornetix"
-        ParameterGrouddata.Password = "nornetix"
+        Forbind("RedigerDataTests")
         ParameterGrouddata.Lokalnogle = k
         Dim Bet = Sql("INSERT INTO Bet (Bet, Lnogle) VALUES ('Sygeplejerske', @Lnogle); SELECT SCOPE_IDENTITY() AS Id1").Rows(0)(0)
         Dim Afd = Sql("INSERT INTO Afd (Afd, Inaktiv, Lnogle) VALUES ('Medicin', 0, @Lnogle); SELECT SCOPE_IDENTITY() AS Id1").Rows(0)(0)

@@ -10,14 +10,8 @@ Imports NORNETIX
 Public Class Udrul_AdminTests
 
     Friend Shared Function Run(jobs As Type, job As String) As String()
-        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
-        Dim bin = Path.GetDirectoryName(GetType(Udrul_AdminTests).Assembly.Location)
-        Dim d = AppDomain.CreateDomain(job, Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
-        Try
-            Return CType(CallByName(d.CreateInstanceAndUnwrap(jobs.Assembly.FullName, jobs.FullName), job, CallType.Method, "T" & Guid.NewGuid.ToString("N")), String())
-        Finally
-            AppDomain.Unload(d)
-        End Try
+        StandIn.SqlServer()
+        Return CType(StandIn.InDomain(jobs, "NorneTix.exe.config", job, "T" & Guid.NewGuid.ToString("N")), String())
     End Function
 
     ' "Opret rulleplan" gives the ticked person a track from the chosen Monday on, and his functions in the
@@ -33,16 +27,9 @@ Public Class Udrul_AdminJobs
     Inherits MarshalByRefObject
 
     Friend Shared Function Sql(k As String, s As String) As DataTable
-        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-        ParameterGrouddata.Databasenavn = "NorneTixData"
-        ParameterGrouddata.Username = "nornetix"
-        ParameterGrouddata.Password = "nornetix"
+        Forbind("NorneTixData")
         ParameterGrouddata.Lokalnogle = k
         Return CType(connect_db.SQL_conV2(s, "T", "Tests", {New SqlParameter("@Lnogle", k)}, False, False), DataSet).Tables("T")
-    End Function
-
-    Friend Shared Function Ctl(f As Object, Navn As String) As Object
-        Return f.GetType.GetProperty(Navn, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f)
     End Function
 
     Friend Shared Function Kald(f As Object, Navn As String, ParamArray Args() As Object) As Object

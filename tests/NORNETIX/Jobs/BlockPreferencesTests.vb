@@ -10,16 +10,9 @@ Public Class BlockPreferencesTests
 
     <Fact>
     Public Sub A_new_block_configuration_is_saved_with_its_weekday_and_employee_and_shows_again()
-        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
-        Dim bin = Path.GetDirectoryName(GetType(BlockPreferencesTests).Assembly.Location)
-        Dim d = AppDomain.CreateDomain("block", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
-        Try
-            Dim jobs = d.CreateInstanceAndUnwrap(GetType(BlockPreferencesJobs).Assembly.FullName, GetType(BlockPreferencesJobs).FullName)
-            Assert.Equal({"Anne Andersen,Bo Berg,Carla Dam", "Konfiguration gemt", "Weekend|1|2|5|1", "Weekend|Bo Berg|5"},
-                         CType(CallByName(jobs, "NewConfiguration", CallType.Method), String()))
-        Finally
-            AppDomain.Unload(d)
-        End Try
+        StandIn.SqlServer()
+        Assert.Equal({"Anne Andersen,Bo Berg,Carla Dam", "Konfiguration gemt", "Weekend|1|2|5|1", "Weekend|Bo Berg|5"},
+                     CType(StandIn.InDomain(GetType(BlockPreferencesJobs), "NorneTix.exe.config", "NewConfiguration"), String()))
     End Sub
 End Class
 
@@ -41,10 +34,7 @@ Public Class BlockPreferencesJobs
 
     Public Function NewConfiguration() As String()
         Closer.Start()
-        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-        ParameterGrouddata.Databasenavn = "BlockTests" & Guid.NewGuid.ToString("N")
-        ParameterGrouddata.Username = "nornetix"
-        ParameterGrouddata.Password = "nornetix"
+        Forbind("BlockTests" & Guid.NewGuid.ToString("N"))
         connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")), "BlockTests", Nothing, False)
         ParameterGrouddata.Lokalnogle = "DEMO01"
         Dim f As New BlockPreferencesAdmin With {.Plannr = 1}

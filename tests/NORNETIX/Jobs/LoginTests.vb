@@ -13,16 +13,9 @@ Imports NORNETIX
 Public Class LoginTests
 
     Private Shared Function Run(job As String) As String()
-        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        StandIn.SqlServer()
         StandIn.Soap()
-        Dim bin = Path.GetDirectoryName(GetType(LoginTests).Assembly.Location)
-        Dim d = AppDomain.CreateDomain("login", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
-        Try
-            Dim jobs = d.CreateInstanceAndUnwrap(GetType(LoginJobs).Assembly.FullName, GetType(LoginJobs).FullName)
-            Return CType(CallByName(jobs, job, CallType.Method), String())
-        Finally
-            AppDomain.Unload(d)
-        End Try
+        Return CType(StandIn.InDomain(GetType(LoginJobs), "NorneTix.exe.config", job), String())
     End Function
 
     ' Nyheder lists the unread news and, under its mail button, the folders and unread mail of the
@@ -67,10 +60,7 @@ Public Class LoginJobs
     Private Function Afdeling(MedPost As Boolean) As Loginform
         Closer.Start()
         AddHandler Application.ThreadException, Sub(s, e) Shown.Add("Fejl: " & e.Exception.Message)
-        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-        ParameterGrouddata.Databasenavn = "LoginTests" & Guid.NewGuid.ToString("N")
-        ParameterGrouddata.Username = "nornetix"
-        ParameterGrouddata.Password = "nornetix"
+        Forbind("LoginTests" & Guid.NewGuid.ToString("N"))
         connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")), "LoginTests", Nothing, False)
         ' The department's settings that a real database holds and the sample leaves empty.
         connect_db.SQL_command("UPDATE Admin_afd SET ExchangeAppointmentShow = 'False', UserCodeDBFromDate = '20000101'", "LoginTests", Nothing, False)

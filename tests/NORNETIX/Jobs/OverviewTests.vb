@@ -14,14 +14,8 @@ Public Class OverviewTests
 
     Private Shared Function Run(job As String) As String()
         StandIn.Soap()
-        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
-        Dim bin = Path.GetDirectoryName(GetType(OverviewTests).Assembly.Location)
-        Dim d = AppDomain.CreateDomain(job, Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
-        Try
-            Return CType(CallByName(d.CreateInstanceAndUnwrap(GetType(OverviewJobs).Assembly.FullName, GetType(OverviewJobs).FullName), job, CallType.Method), String())
-        Finally
-            AppDomain.Unload(d)
-        End Try
+        StandIn.SqlServer()
+        Return CType(StandIn.InDomain(GetType(OverviewJobs), "NorneTix.exe.config", job), String())
     End Function
 
     ' The staff's lines, a code saved in the day's code panel (table and cell), the next week empty, the
@@ -46,23 +40,9 @@ Public Class OverviewJobs
     Private ReadOnly Beskeder As New List(Of String)
     Private Id1 As New Dictionary(Of String, Integer)
 
-    Private Shared Function Sql(q As String, ParamArray p() As SqlParameter) As DataTable
-        Using c As New SqlConnection(DatoHelper.conn("")), a As New SqlDataAdapter(q, c)
-            a.SelectCommand.Parameters.AddRange(p)
-            Dim t As New DataTable
-            a.Fill(t)
-            Return t
-        End Using
-    End Function
-
     Private Shared Function Kald(f As Object, Navn As String, ParamArray Args() As Object) As Object
         Return f.GetType.GetMethod(Navn, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Args)
     End Function
-
-    ''' <summary>Raises a control's event as the user's click does, through its On... method.</summary>
-    Private Shared Sub Hæv(c As Control, Navn As String, e As EventArgs)
-        c.GetType.GetMethod(Navn, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType}, Nothing).Invoke(c, {e})
-    End Sub
 
     ''' <summary>
     ''' The state after the licence and log-in: the sample data, the department's settings and codes, and
@@ -70,10 +50,7 @@ Public Class OverviewJobs
     ''' </summary>
     Private Sub Start()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
-        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-        ParameterGrouddata.Databasenavn = "OverviewTests"
-        ParameterGrouddata.Username = "nornetix"
-        ParameterGrouddata.Password = "nornetix"
+        Forbind("OverviewTests")
         For Each t In {"Admin_server", "Admin_afd", "Afd", "Bet", "[Plan]", "Bruger_a", "Bruger_planer", "Bruger_Planer_Data_SD_Production", "Ugeplanadmin", "Ugeplan_Koder", "Ugeplan", "User_Codes"}
             Sql("DELETE FROM " & t)
         Next

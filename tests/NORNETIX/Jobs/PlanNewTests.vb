@@ -18,16 +18,9 @@ Public Class PlanNewTests
     ' not placed leaves out the one placed.
     <Fact>
     Public Sub People_typed_into_the_week_and_their_code_are_kept()
-        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        StandIn.SqlServer()
         StandIn.Soap()
-        Dim bin = Path.GetDirectoryName(GetType(PlanNewTests).Assembly.Location)
-        Dim d = AppDomain.CreateDomain("plannew", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
-        Try
-            Dim jobs = d.CreateInstanceAndUnwrap(GetType(PlanNewJobs).Assembly.FullName, GetType(PlanNewJobs).FullName)
-            Assert.Equal({"Dagvagt|AB|", "Aftenvagt||BO", "[a]|", "|[b]", "|1500|2300|A", "Mandag (0/2) (BO),(CD)"}, CType(CallByName(jobs, "Uge", CallType.Method, "T" & Guid.NewGuid.ToString("N")), String()))
-        Finally
-            AppDomain.Unload(d)
-        End Try
+        Assert.Equal({"Dagvagt|AB|", "Aftenvagt||BO", "[a]|", "|[b]", "|1500|2300|A", "Mandag (0/2) (BO),(CD)"}, CType(StandIn.InDomain(GetType(PlanNewJobs), "NorneTix.exe.config", "Uge", "T" & Guid.NewGuid.ToString("N")), String()))
     End Sub
 End Class
 
@@ -64,18 +57,6 @@ Public Class PlanNewJobs
         Return Id1
     End Function
 
-    Private Shared Function Ctl(f As Object, Navn As String) As Object
-        Return f.GetType.GetProperty(Navn, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f)
-    End Function
-
-    Private Shared Sub Skriv(g As DataGridView, c As Integer, r As Integer, Tekst As String)
-        g.CurrentCell = g(c, r)
-        g.BeginEdit(True)
-        g.EditingControl.Text = Tekst
-        g.EndEdit()
-        Vent(300)
-    End Sub
-
     Private Shared Function Aaben() As Form
         Dim Forms = GetType(Plan_new).Assembly.GetType("NORNETIX.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
         Dim f As Form = Forms.GetType.GetProperty("Plan_new").GetValue(Forms)
@@ -89,10 +70,7 @@ Public Class PlanNewJobs
         Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
         Try
             Key = k
-            ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-            ParameterGrouddata.Databasenavn = "PlanNewTests"
-            ParameterGrouddata.Username = "nornetix"
-            ParameterGrouddata.Password = "nornetix"
+            Forbind("PlanNewTests")
             ParameterGrouddata.Lokalnogle = k
             Sql("INSERT INTO Admin_server (Miljo, LDAP_Server, Login_metode, LoenSystem, Dokumenter_sti) VALUES (@Lnogle, '', '', 'SD,19990101,30000101', '')")
             Sql("INSERT INTO Admin_afd (Lnogle, Lnavn, Miljo, TopInst, Inst, AfdKode, Dokumenter, Webkode, MTT_Koder_Version, UserCodeDBFromDate, ExchangeAppointmentShow) VALUES (@Lnogle, 'Afd', @Lnogle, '100', '110', 'A1', '', '', 'MTTKoder2_V3', 20240101, 'False')")
@@ -119,8 +97,8 @@ Public Class PlanNewJobs
             Plan_new.planDat = DatoHelper.datotodate(Mandag)
             Dim p = Aaben()
             Dim g As DataGridView = Ctl(p, "DataGridView1")
-            Skriv(g, 1, 0, "AB")
-            Skriv(g, 3, 1, "BO")
+            Skriv(g, 1, 0, "AB", 300)
+            Skriv(g, 3, 1, "BO", 300)
             p.Close()
             p = Aaben()
             g = Ctl(p, "DataGridView1")

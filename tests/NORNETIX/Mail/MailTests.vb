@@ -17,16 +17,9 @@ Imports NORNETIX
 Public Class MailTests
 
     Private Shared Function Run(job As String, Ews As Boolean) As String()
-        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        StandIn.SqlServer()
         StandIn.Soap()
-        Dim bin = Path.GetDirectoryName(GetType(MailTests).Assembly.Location)
-        Dim d = AppDomain.CreateDomain("mail", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
-        Try
-            Dim jobs = d.CreateInstanceAndUnwrap(GetType(MailJobs).Assembly.FullName, GetType(MailJobs).FullName)
-            Return CType(CallByName(jobs, job, CallType.Method, "M" & Guid.NewGuid.ToString("N").Substring(0, 12), Ews), String())
-        Finally
-            AppDomain.Unload(d)
-        End Try
+        Return CType(StandIn.InDomain(GetType(MailJobs), "NorneTix.exe.config", job, "M" & Guid.NewGuid.ToString("N").Substring(0, 12), Ews), String())
     End Function
 
     ' Anne opens "Nyt indlæg": saved empty, the form names what is missing; filled in, the item is kept for
@@ -136,10 +129,7 @@ Public Class MailJobs
         Ews = MedEws
         Closer.Start()
         AddHandler Application.ThreadException, Sub(s, e) Shown.Add("Fejl: " & e.Exception.ToString)
-        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-        ParameterGrouddata.Databasenavn = "MailTests" & k
-        ParameterGrouddata.Username = "nornetix"
-        ParameterGrouddata.Password = "nornetix"
+        Forbind("MailTests" & k)
         Store = Path.Combine(Path.GetTempPath(), k)
         Environment.SetEnvironmentVariable("NORNETIX_MAILSTORE", Store)
         connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")).Replace("DEMO01", k), "MailTests", Nothing, False)
@@ -193,7 +183,7 @@ Public Class MailJobs
 
     ''' <summary>Raises a control's event as the user's click or drag does.</summary>
     Private Shared Sub Rejs(c As Control, Hvad As String, e As EventArgs)
-        c.GetType.GetMethod(Hvad, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType}, Nothing).Invoke(c, {e})
+        Hæv(c, Hvad, e)
         Application.DoEvents()
     End Sub
 

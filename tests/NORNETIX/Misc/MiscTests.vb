@@ -14,16 +14,9 @@ Imports NORNETIX
 Public Class MiscTests
 
     Private Shared Function Run(job As String) As String()
-        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        StandIn.SqlServer()
         StandIn.Soap()
-        Dim bin = Path.GetDirectoryName(GetType(MiscTests).Assembly.Location)
-        Dim d = AppDomain.CreateDomain("misc", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
-        Try
-            Dim jobs = d.CreateInstanceAndUnwrap(GetType(MiscJobs).Assembly.FullName, GetType(MiscJobs).FullName)
-            Return CType(CallByName(jobs, job, CallType.Method, "T" & Guid.NewGuid.ToString("N")), String())
-        Finally
-            AppDomain.Unload(d)
-        End Try
+        Return CType(StandIn.InDomain(GetType(MiscJobs), "NorneTix.exe.config", job, "T" & Guid.NewGuid.ToString("N")), String())
     End Function
 
     ' With Login_metode LDAP the password is checked by a bind to the department's directory server
@@ -104,10 +97,6 @@ Public Class MiscJobs
         Return CType(connect_db.SQL_con(q, "T", "MiscTests", {New SqlParameter("@Lnogle", Key)}.Concat(p).ToArray), DataSet).Tables("T")
     End Function
 
-    Friend Shared Function Ctl(f As Object, Navn As String) As Object
-        Return f.GetType.GetProperty(Navn, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f)
-    End Function
-
     Private Shared Function Forms() As Object
         Return GetType(Plan_new).Assembly.GetType("NORNETIX.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
     End Function
@@ -144,10 +133,7 @@ Public Class MiscJobs
         Key = k
         Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
         AddHandler Application.ThreadException, Sub(s, e) Shown.Add("Fejl: " & e.Exception.Message)
-        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-        ParameterGrouddata.Databasenavn = Db
-        ParameterGrouddata.Username = "nornetix"
-        ParameterGrouddata.Password = "nornetix"
+        Forbind(Db)
         ParameterGrouddata.Lokalnogle = k
         Sql("INSERT INTO Admin_server (Miljo, LDAP_Server, Login_metode, LoenSystem, Dokumenter_sti) VALUES (@Lnogle, 'LDAP://127.0.0.1:3389/dc=nornetix,dc=test', @Metode, 'SD,19990101,30000101', @Sti)", New SqlParameter("@Metode", Metode), New SqlParameter("@Sti", Dok))
         Sql("INSERT INTO Admin_afd (Lnogle, Lnavn, Miljo, TopInst, Inst, AfdKode, Dokumenter, Dokumenter_Version, Webkode, MTT_Koder_Version, UserCodeDBFromDate, ExchangeAppointmentShow) VALUES (@Lnogle, 'Afd', @Lnogle, '100', '110', 'A1', 'Dok', @Version, '', 'MTTKoder2_V3', 20240101, 'False')", New SqlParameter("@Version", Version))

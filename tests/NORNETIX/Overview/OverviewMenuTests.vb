@@ -14,15 +14,8 @@ Public Class OverviewMenuTests
 
     Private Shared Function Run(job As String) As String()
         StandIn.Soap()
-        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
-        Dim bin = Path.GetDirectoryName(GetType(OverviewMenuTests).Assembly.Location)
-        Dim d = AppDomain.CreateDomain(job, Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
-        Try
-            Dim j = d.CreateInstanceAndUnwrap(GetType(OverviewMenuJobs).Assembly.FullName, GetType(OverviewMenuJobs).FullName)
-            Return CType(CallByName(j, job, CallType.Method, "T" & Guid.NewGuid.ToString("N")), String())
-        Finally
-            AppDomain.Unload(d)
-        End Try
+        StandIn.SqlServer()
+        Return CType(StandIn.InDomain(GetType(OverviewMenuJobs), "NorneTix.exe.config", job, "T" & Guid.NewGuid.ToString("N")), String())
     End Function
 
     ' Codes typed for Bo and Carla in the week plan are listed by "Godkend til løn" under their names;
@@ -65,15 +58,6 @@ Public Class OverviewMenuJobs
     Private ReadOnly Luk As New HashSet(Of String) From {"RedigerData", "Opret_ny_person"}
     Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 150}
 
-    Private Shared Function Sql(q As String, ParamArray p() As SqlParameter) As DataTable
-        Using c As New SqlConnection(DatoHelper.conn("")), a As New SqlDataAdapter(q, c)
-            a.SelectCommand.Parameters.AddRange(p)
-            Dim t As New DataTable
-            a.Fill(t)
-            Return t
-        End Using
-    End Function
-
     Private Shared Function Felt(o As Object, Navn As String) As Object
         Dim t = o.GetType
         While t IsNot Nothing
@@ -86,11 +70,6 @@ Public Class OverviewMenuJobs
         Return Nothing
     End Function
 
-    ''' <summary>Raises a control's event as the user's click does, through its On... method.</summary>
-    Private Shared Sub Hæv(c As Control, Navn As String, e As EventArgs)
-        c.GetType.GetMethod(Navn, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType}, Nothing).Invoke(c, {e})
-    End Sub
-
     ''' <summary>
     ''' Message boxes are noted and answered OK; the code window takes the next code of Koder; the
     ''' windows in Luk are noted and closed.
@@ -102,11 +81,7 @@ Public Class OverviewMenuJobs
                 f.DialogResult = DialogResult.OK
             ElseIf TypeOf f Is MTTKoder_indsat AndAlso f.Tag Is Nothing AndAlso Koder.Count > 0 Then
                 f.Tag = "set"
-                Dim m As MTTKoder_indsat = f, k() As String = Koder.Dequeue.Split("|"c)
-                Hæv(m.DGVkoder, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, m.DGVkoder.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("Kode").Value) = k(0)).Index))
-                m.MTTKoderRetteDGV.CurrentRow.Cells("Fra").Value = k(1)
-                m.MTTKoderRetteDGV.CurrentRow.Cells("Til").Value = k(2)
-                CType(Felt(m, "OK"), Button).PerformClick()
+                Kode(f, Koder.Dequeue)
             ElseIf Luk.Contains(f.GetType.Name) Then
                 Vinduer.Add(f.GetType.Name)
                 f.Close()
@@ -122,10 +97,7 @@ Public Class OverviewMenuJobs
         Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
         Key = k
         Closer.Start()
-        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-        ParameterGrouddata.Databasenavn = "OverviewMenuTests"
-        ParameterGrouddata.Username = "nornetix"
-        ParameterGrouddata.Password = "nornetix"
+        Forbind("OverviewMenuTests")
         ' The sample's staff and their codes (kept by institution, department and Tj number) are the same
         ' in every run.
         For Each t In {"Bruger_a", "Bruger_planer", "Bruger_Planer_Data_SD_Production", "User_Codes"}
@@ -153,14 +125,6 @@ Public Class OverviewMenuJobs
         Vent(800)
         Return p
     End Function
-
-    Private Shared Sub Skriv(g As DataGridView, c As Integer, r As Integer, Tekst As String)
-        g.CurrentCell = g(c, r)
-        g.BeginEdit(True)
-        g.EditingControl.Text = Tekst
-        g.EndEdit()
-        Vent(500)
-    End Sub
 
     ''' <summary>Bo on Monday's and Carla on Tuesday's day shift, each with the day code 7-15.</summary>
     Private Function Placer(Mandag As Date) As Plan_new

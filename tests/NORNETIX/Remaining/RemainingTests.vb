@@ -9,11 +9,8 @@ Imports NORNETIX
 Public Class RemainingTests
 
     Private Shared Sub Database()
-        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
-        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-        ParameterGrouddata.Databasenavn = "RemainingTests"
-        ParameterGrouddata.Username = "nornetix"
-        ParameterGrouddata.Password = "nornetix"
+        StandIn.SqlServer()
+        Forbind("RemainingTests")
         ParameterGrouddata.Lokalnogle = "Rest"
     End Sub
 

@@ -12,21 +12,10 @@ Imports NORNETIX
 Public Class RotaTests
 
     Friend Shared Function Run(job As String) As String()
-        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        StandIn.SqlServer()
         StandIn.Soap()
-        Dim bin = Path.GetDirectoryName(GetType(RotaTests).Assembly.Location)
-        ' The program loads its images from Application.StartupPath, which is the runner's folder here.
-        Dim Billeder = Path.Combine(Windows.Forms.Application.StartupPath, "Resources")
-        Directory.CreateDirectory(Billeder)
-        For Each f In Directory.GetFiles(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Resources")).Where(Function(x) Not File.Exists(Path.Combine(Billeder, Path.GetFileName(x))))
-            File.Copy(f, Path.Combine(Billeder, Path.GetFileName(f)))
-        Next
-        Dim d = AppDomain.CreateDomain(job, Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
-        Try
-            Return CType(CallByName(d.CreateInstanceAndUnwrap(GetType(RotaJobs).Assembly.FullName, GetType(RotaJobs).FullName), job, CallType.Method, "T" & Guid.NewGuid.ToString("N")), String())
-        Finally
-            AppDomain.Unload(d)
-        End Try
+        StandIn.Billeder()
+        Return CType(StandIn.InDomain(GetType(RotaJobs), "NorneTix.exe.config", job, "T" & Guid.NewGuid.ToString("N")), String())
     End Function
 
     ' "Opret plan" (V3) with Anne and Bo equally competent for a day shift needed once a day over 10 weeks, with
@@ -122,18 +111,11 @@ Public Class RotaJobs
         Return GetType(Plan_new).Assembly.GetType("NORNETIX.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
     End Function
 
-    Private Shared Function Ctl(f As Object, Navn As String) As Object
-        Return f.GetType.GetProperty(Navn, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f)
-    End Function
-
     ''' <summary>A department with plan 1, its function Dagvagt (Nr 1) and Anne and Bo on it; then the login's steps.</summary>
     Private Function Afdeling(k As String) As String()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
         Key = k
-        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-        ParameterGrouddata.Databasenavn = "Rota" & k
-        ParameterGrouddata.Username = "nornetix"
-        ParameterGrouddata.Password = "nornetix"
+        Forbind("Rota" & k)
         ParameterGrouddata.Lokalnogle = k
         Sql("INSERT INTO Admin_server (Miljo, LDAP_Server, Login_metode, LoenSystem, Dokumenter_sti) VALUES (@Lnogle, '', '', 'SD,19990101,30000101', '')")
         Sql("INSERT INTO Admin_afd (Lnogle, Lnavn, Miljo, TopInst, Inst, AfdKode, Dokumenter, Webkode, MTT_Koder_Version, UserCodeDBFromDate, ExchangeAppointmentShow) VALUES (@Lnogle, 'Afd', @Lnogle, '100', '110', 'A1', '', '', 'MTTKoder2_V3', 20240101, 'False')")

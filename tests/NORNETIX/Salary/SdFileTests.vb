@@ -17,15 +17,8 @@ Public Class SdFileTests
     <Fact>
     Public Sub Integration_to_SD_loen_writes_the_placed_codes()
         StandIn.Soap()
-        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
-        Dim bin = Path.GetDirectoryName(GetType(SdFileTests).Assembly.Location)
-        Dim d = AppDomain.CreateDomain("sdfile", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
-        Try
-            Dim j = d.CreateInstanceAndUnwrap(GetType(SdFileJobs).Assembly.FullName, GetType(SdFileJobs).FullName)
-            Assert.Equal({"True", "10002|107001500D", "10003|207001500D", "Filen er gemt"}, CType(CallByName(j, "SdFil", CallType.Method), String()))
-        Finally
-            AppDomain.Unload(d)
-        End Try
+        StandIn.SqlServer()
+        Assert.Equal({"True", "10002|107001500D", "10003|207001500D", "Filen er gemt"}, CType(StandIn.InDomain(GetType(SdFileJobs), "NorneTix.exe.config", "SdFil"), String()))
     End Sub
 End Class
 
@@ -38,15 +31,6 @@ Public Class SdFileJobs
     Private ReadOnly Beskeder As New List(Of String)
     Private ReadOnly Koder As New Queue(Of String)
     Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 150}
-
-    Private Shared Function Sql(q As String, ParamArray p() As SqlParameter) As DataTable
-        Using c As New SqlConnection(DatoHelper.conn("")), a As New SqlDataAdapter(q, c)
-            a.SelectCommand.Parameters.AddRange(p)
-            Dim t As New DataTable
-            a.Fill(t)
-            Return t
-        End Using
-    End Function
 
     Private Shared Function Felt(o As Object, Navn As String) As Object
         Dim t = o.GetType
@@ -71,11 +55,7 @@ Public Class SdFileJobs
                 f.DialogResult = DialogResult.OK
             ElseIf TypeOf f Is MTTKoder_indsat AndAlso f.Tag Is Nothing AndAlso Koder.Count > 0 Then
                 f.Tag = "set"
-                Dim m As MTTKoder_indsat = f, k() As String = Koder.Dequeue.Split("|"c)
-                m.DGVkoder.GetType.GetMethod("OnCellDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m.DGVkoder, {New DataGridViewCellEventArgs(0, m.DGVkoder.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("Kode").Value) = k(0)).Index)})
-                m.MTTKoderRetteDGV.CurrentRow.Cells("Fra").Value = k(1)
-                m.MTTKoderRetteDGV.CurrentRow.Cells("Til").Value = k(2)
-                CType(Felt(m, "OK"), Button).PerformClick()
+                Kode(f, Koder.Dequeue)
             ElseIf TypeOf Felt(f, "owner") Is SaveFileDialog AndAlso f.Tag Is Nothing Then
                 f.Tag = "set"
                 Dim s = Felt(f, "owner")
@@ -85,21 +65,10 @@ Public Class SdFileJobs
         Next
     End Sub
 
-    Private Shared Sub Skriv(g As DataGridView, c As Integer, r As Integer, Tekst As String)
-        g.CurrentCell = g(c, r)
-        g.BeginEdit(True)
-        g.EditingControl.Text = Tekst
-        g.EndEdit()
-        Vent(500)
-    End Sub
-
     Public Function SdFil() As String()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
         Closer.Start()
-        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-        ParameterGrouddata.Databasenavn = "SdFileTests"
-        ParameterGrouddata.Username = "nornetix"
-        ParameterGrouddata.Password = "nornetix"
+        Forbind("SdFileTests")
         ' The sample, loaded anew under the key each run.
         For Each t In {"Admin_server", "Admin_afd", "Afd", "Bet", "[Plan]", "Bruger_a", "Bruger_planer", "Bruger_Planer_Data_SD_Production", "Ugeplanadmin", "Ugeplan_Koder", "WishPlanOpsaetning", "Ugeplan", "User_Codes"}
             Sql("DELETE FROM " & t)

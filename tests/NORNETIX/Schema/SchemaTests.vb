@@ -13,16 +13,9 @@ Imports NORNETIX
 Public Class SchemaTests
 
     Private Shared Function Run(job As String, ParamArray args As Object()) As String()
-        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        StandIn.SqlServer()
         StandIn.Soap()
-        Dim bin = Path.GetDirectoryName(GetType(SchemaTests).Assembly.Location)
-        Dim d = AppDomain.CreateDomain("schema", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
-        Try
-            Dim jobs = d.CreateInstanceAndUnwrap(GetType(SchemaJobs).Assembly.FullName, GetType(SchemaJobs).FullName)
-            Return CType(CallByName(jobs, job, CallType.Method, New Object() {"T" & Guid.NewGuid.ToString("N")}.Concat(args).ToArray), String())
-        Finally
-            AppDomain.Unload(d)
-        End Try
+        Return CType(StandIn.InDomain(GetType(SchemaJobs), "NorneTix.exe.config", job, New Object() {"T" & Guid.NewGuid.ToString("N")}.Concat(args).ToArray), String())
     End Function
 
     ' "Indsæt ny ferie saldo 1" and "Indsæt ny Norm time saldo" store the chosen PDFs on the plan (varbinary
@@ -91,10 +84,6 @@ Public Class SchemaJobs
         Return CType(connect_db.SQL_con(q, "T", "SchemaTests", {New SqlParameter("@Lnogle", Key)}), DataSet).Tables("T")
     End Function
 
-    Private Shared Function Ctl(f As Object, Navn As String) As Object
-        Return f.GetType.GetProperty(Navn, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f)
-    End Function
-
     Private Shared Sub Klik(p As Form, Punkt As String)
         CType(Ctl(p, Punkt), ToolStripMenuItem).PerformClick()
         Vent(500)
@@ -104,10 +93,7 @@ Public Class SchemaJobs
     Private Function Aaben(k As String) As Form
         Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
         Key = k
-        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-        ParameterGrouddata.Databasenavn = "SchemaTests" & k
-        ParameterGrouddata.Username = "nornetix"
-        ParameterGrouddata.Password = "nornetix"
+        Forbind("SchemaTests" & k)
         ParameterGrouddata.Lokalnogle = k
         connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")).Replace("DEMO01", k), "SchemaTests", Nothing, False)
         Closer.Start()

@@ -12,10 +12,7 @@ Public Class ProgramSoapTests
 
         ''' <summary>Points the program at a database of the SQL stand-in holding its Admin_server row.</summary>
         Private Sub Database()
-            ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-            ParameterGrouddata.Databasenavn = "SoapTests"
-            ParameterGrouddata.Username = "nornetix"
-            ParameterGrouddata.Password = "nornetix"
+            Forbind("SoapTests")
             ParameterGrouddata.Miljo = "SoapTests"
             Using con As New SqlConnection(DatoHelper.conn("")), cmd As New SqlCommand("IF OBJECT_ID('Admin_server') IS NULL CREATE TABLE Admin_server (Id1 int IDENTITY(1,1) NOT NULL PRIMARY KEY, Miljo nvarchar(50) NULL, MTTKoder nvarchar(max) NULL, Helligdage nvarchar(max) NULL, Titel nvarchar(max) NULL); " &
                                                                                         "IF NOT EXISTS (SELECT * FROM Admin_server WHERE Miljo = @m) INSERT INTO Admin_server (Miljo, MTTKoder, Helligdage, Titel) VALUES (@m, '', '', '')", con)
@@ -45,7 +42,7 @@ Public Class ProgramSoapTests
 
     Private Shared Function InProgramDomain(Of T)(work As Func(Of Probe, T)) As T
         StandIn.Soap()
-        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        StandIn.SqlServer()
         Dim dir = Path.GetDirectoryName(GetType(Probe).Assembly.Location)
         Dim dom = AppDomain.CreateDomain("soap2", Nothing, New AppDomainSetup With {.ApplicationBase = dir, .ConfigurationFile = Path.Combine(dir, "NorneTix.exe.config")})
         Try

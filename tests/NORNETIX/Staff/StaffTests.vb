@@ -15,16 +15,9 @@ Imports NORNETIX
 Public Class StaffTests
 
     Private Shared Function Run(job As String) As String()
-        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        StandIn.SqlServer()
         StandIn.Soap()
-        Dim bin = Path.GetDirectoryName(GetType(StaffTests).Assembly.Location)
-        Dim d = AppDomain.CreateDomain("staff", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
-        Try
-            Dim jobs = d.CreateInstanceAndUnwrap(GetType(StaffJobs).Assembly.FullName, GetType(StaffJobs).FullName)
-            Return CType(CallByName(jobs, job, CallType.Method, "T" & Guid.NewGuid.ToString("N")), String())
-        Finally
-            AppDomain.Unload(d)
-        End Try
+        Return CType(StandIn.InDomain(GetType(StaffJobs), "NorneTix.exe.config", job, "T" & Guid.NewGuid.ToString("N")), String())
     End Function
 
     ' Redigere › "Personale..." lists the plan's staff with no one chosen; Bo, picked in the list, gets a new
@@ -123,20 +116,13 @@ Public Class StaffJobs
         c.GetType.GetMethod(Metode, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {a.GetType}, Nothing).Invoke(c, {a})
     End Sub
 
-    Private Shared Function Ctl(f As Object, Navn As String) As Object
-        Return f.GetType.GetProperty(Navn, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f)
-    End Function
-
     ''' <summary>
     ''' Two departments of one environment (the second with a plan of its own), three staff on plan 1 with
     ''' two functions, the steps the login takes as Anne, and the week plan opened from Nyheder's plan menu.
     ''' </summary>
     Private Function Ugeplan(k As String) As Form
         Key = k
-        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-        ParameterGrouddata.Databasenavn = "StaffTests"
-        ParameterGrouddata.Username = "nornetix"
-        ParameterGrouddata.Password = "nornetix"
+        Forbind("StaffTests")
         ParameterGrouddata.Lokalnogle = k
         Sql("INSERT INTO Admin_server (Miljo, LDAP_Server, Login_metode, LoenSystem, Dokumenter_sti) VALUES (@Lnogle, '', '', 'SD,19990101,30000101', '')")
         Sql("INSERT INTO Admin_afd (Lnogle, Lnavn, Miljo, TopInst, Inst, AfdKode, Dokumenter, Webkode, MTT_Koder_Version, UserCodeDBFromDate, ExchangeAppointmentShow) VALUES (@Lnogle, 'Afd A', @Lnogle, '100', '110', 'A1', '', '', 'MTTKoder2_V3', 20240101, 'False'), (@Lnogle + 'B', 'Afd B', @Lnogle, '100', '120', 'B1', '', '', 'MTTKoder2_V3', 20240101, 'False')")

@@ -83,16 +83,9 @@ Public Class WeekPlanRun
     Public ReadOnly Onsdag As String = DatoHelper.FindFirstDateInWeek(Today).AddDays(2).ToString("dd-MM-yyyy")
 
     Public Sub New()
-        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        StandIn.SqlServer()
         StandIn.Soap()
-        Dim bin = Path.GetDirectoryName(GetType(WeekPlanRun).Assembly.Location)
-        Dim d = AppDomain.CreateDomain("weekplan", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
-        Try
-            Dim jobs = d.CreateInstanceAndUnwrap(GetType(WeekPlanJobs).Assembly.FullName, GetType(WeekPlanJobs).FullName)
-            Results = CType(CallByName(jobs, "Alle", CallType.Method, "T" & Guid.NewGuid.ToString("N")), Dictionary(Of String, String()))
-        Finally
-            AppDomain.Unload(d)
-        End Try
+        Results = CType(StandIn.InDomain(GetType(WeekPlanJobs), "NorneTix.exe.config", "Alle", "T" & Guid.NewGuid.ToString("N")), Dictionary(Of String, String()))
     End Sub
 
     Public Function Job(Navn As String) As String()
@@ -123,10 +116,6 @@ Public Class WeekPlanJobs
 
     Private Function Sql(q As String, ParamArray p() As SqlParameter) As DataTable
         Return CType(connect_db.SQL_con(q, "T", "WeekPlanTests", {New SqlParameter("@Lnogle", Key)}.Concat(p).ToArray), DataSet).Tables("T")
-    End Function
-
-    Private Shared Function Ctl(f As Object, Navn As String) As Object
-        Return f.GetType.GetProperty(Navn, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f)
     End Function
 
     Private Shared Function Item(m As ToolStripItemCollection, ParamArray Sti() As String) As ToolStripMenuItem
@@ -185,10 +174,7 @@ Public Class WeekPlanJobs
         Dim r As New Dictionary(Of String, String())
         Key = k
         AddHandler Application.ThreadException, Sub(s, e) Fejl.Add(e.Exception.Message)
-        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-        ParameterGrouddata.Databasenavn = "WeekPlanTests" & Guid.NewGuid.ToString("N")
-        ParameterGrouddata.Username = "nornetix"
-        ParameterGrouddata.Password = "nornetix"
+        Forbind("WeekPlanTests" & Guid.NewGuid.ToString("N"))
         connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")).Replace("'DEMO01'", "'" & Key & "'"), "WeekPlanTests", Nothing, False)
         Sql("UPDATE Admin_afd SET ExchangeAppointmentShow = 'False', UserCodeDBFromDate = '20000101' WHERE Lnogle = @Lnogle")
         Sql("UPDATE Bruger_a SET Pass = @Pass WHERE Id1 IN (SELECT UserID FROM Bruger_planer WHERE Lnogle = @Lnogle AND id = 'ANNE')", New SqlParameter("@Pass", Encoder.Encodetext("hemmelig")))

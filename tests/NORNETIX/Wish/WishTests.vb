@@ -14,21 +14,10 @@ Imports NORNETIX
 Public Class WishTests
 
     Private Shared Function Run(job As String) As String()
-        StandIn.Ensure(14330, Path.Combine(StandIn.Top, "stubs", "SqlServer", "bin", "Debug", "net48", "SqlServer.exe"))
+        StandIn.SqlServer()
         StandIn.Soap()
-        Dim bin = Path.GetDirectoryName(GetType(WishTests).Assembly.Location)
-        ' The planner loads its images from Application.StartupPath, which in a test run is the runner's folder.
-        Dim Billeder = Path.Combine(Path.GetDirectoryName(Path.GetFullPath(Environment.GetCommandLineArgs()(0))), "Resources")
-        Directory.CreateDirectory(Billeder)
-        For Each f In Directory.GetFiles(Path.Combine(bin, "Resources")).Where(Function(x) Not File.Exists(Path.Combine(Billeder, Path.GetFileName(x))))
-            File.Copy(f, Path.Combine(Billeder, Path.GetFileName(f)))
-        Next
-        Dim d = AppDomain.CreateDomain(job, Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "NorneTix.exe.config")})
-        Try
-            Return CType(CallByName(d.CreateInstanceAndUnwrap(GetType(WishJobs).Assembly.FullName, GetType(WishJobs).FullName), job, CallType.Method, "W" & Guid.NewGuid.ToString("N").Substring(0, 8)), String())
-        Finally
-            AppDomain.Unload(d)
-        End Try
+        StandIn.Billeder()
+        Return CType(StandIn.InDomain(GetType(WishJobs), "NorneTix.exe.config", job, "W" & Guid.NewGuid.ToString("N").Substring(0, 8)), String())
     End Function
 
     ' Bo wishes Dag on the first day and Aften on the second (a double-click each); on the fourth day, locked, the
@@ -114,10 +103,7 @@ Public Class WishJobs
     Private Function Login(k As String, Bruger As String, Periode As Boolean, Optional Koder As String = "") As Form
         Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
         Key = k
-        ParameterGrouddata.Serverstreng = "127.0.0.1,14330"
-        ParameterGrouddata.Databasenavn = "WishTests" & k
-        ParameterGrouddata.Username = "nornetix"
-        ParameterGrouddata.Password = "nornetix"
+        Forbind("WishTests" & k)
         connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")).Replace("DEMO01", k).Replace("'Demo',", "'" & k & "',"), "WishTests", Nothing, False)
         Sql("UPDATE Bruger_a SET Pass = @Pass", New SqlParameter("@Pass", Encoder.Encodetext("hemmelig")))
         If Periode Then
