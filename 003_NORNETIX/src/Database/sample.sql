@@ -50,6 +50,9 @@ VALUES ('DEMO01', 1, 'Dag', '||D', 1, 20240101, 'SD', 'Dagvagt 7-15', 20000101, 
        ('DEMO01', 1, 'Aften', '||A', 1, 20240101, 'SD', 'Aftenvagt 15-23', 20000101, 30000101, 'LightBlue'),
        ('DEMO01', 1, 'Fri', '||/', 1, 20240101, 'SD', 'Fridag', 20000101, 30000101, 'White');
 
+-- The plan's own parts: the auto roster (Plan_new › Rediger › Autoplan), Tjek ind/ud and card check-in.
+UPDATE [Plan] SET AutoPlan = 'True', NoShowComponentsPlan = 'CheckInOutShow', CheckInCard = 'True' WHERE Lnogle = 'DEMO01' AND id = 1;
+
 -- The wish plan: two wish functions that follow the plan's functions 1 and 2 (Nr) with their times and codes.
 UPDATE [Plan] SET WishPlanActive = 'True' WHERE Lnogle = 'DEMO01' AND id = 1;
 INSERT INTO WishPlanOpsaetning (Lnogle, Aplan, Nr, WishNavn, ShortNametext, WishKoder, Color, Bemanding1, Bemanding2, Type, Sorter, Funktions_Start, Funktions_Slut)
