@@ -254,16 +254,13 @@ Partial Public Class Admin
     End Sub
 
     ''' <summary>
-    ''' One handler serves all seventeen delete buttons. It finds the list from the button that has
-    ''' focus, not from sender. It then deletes the selected row from Rum and reloads only that
-    ''' list.
+    ''' One handler serves all seventeen delete buttons. It finds the list from the button clicked
+    ''' (sender). It then deletes the selected row from Rum and reloads only that list.
     ''' </summary>
     Private Sub slet_Click(sender As Object, e As EventArgs) Handles SletFalles.Click, Slet16.Click, Slet15.Click, Slet14.Click, Slet13.Click, SLet012.Click, Slet011.Click, Slet010.Click, Slet09.Click, Slet08.Click, Slet07.Click, Slet06.Click, Slet05.Click, Slet04.Click, Slet03.Click, Slet02.Click, Slet01.Click
         Dim a As String = "Er du sikker på at du vil slette?"
         Dim AdpatTitle As String = "Slette?"
 
-        ' The Focused checks come after this dialog. They rely on focus returning to the clicked
-        ' button once the dialog closes.
         If MessageBox.Show(Me, a, AdpatTitle, MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
 
             Dim ln As ListBox
@@ -271,9 +268,9 @@ Partial Public Class Admin
             Dim stafd As Integer
             Dim stbet As Integer
 
-            ' Each block sets ln, the row id and the Afd/Bet pair for its list. At most one block
-            ' matches, because only one button can hold focus.
-            If Slet01.Focused Then
+            ' Each block sets ln, the row id and the Afd/Bet pair for its list. Only the block of the
+            ' clicked button matches.
+            If sender Is Slet01 Then
                 ln = ListBox1
                 ' SelectedValue is read before the index check. With no selection it is Nothing,
                 ' which converts to 0, so this line does not throw. The check below then exits
@@ -293,7 +290,7 @@ Partial Public Class Admin
 
             End If
 
-            If Slet02.Focused Then
+            If sender Is Slet02 Then
                 ln = ListBox2
                 stVaersdi = ln.SelectedValue
                 stafd = 1
@@ -307,7 +304,7 @@ Partial Public Class Admin
 
             End If
 
-            If Slet03.Focused Then
+            If sender Is Slet03 Then
                 ln = ListBox3
                 stVaersdi = ln.SelectedValue
                 stafd = 1
@@ -321,7 +318,7 @@ Partial Public Class Admin
 
             End If
 
-            If Slet04.Focused Then
+            If sender Is Slet04 Then
                 ln = ListBox4
                 stVaersdi = ln.SelectedValue
                 stafd = 1
@@ -335,7 +332,7 @@ Partial Public Class Admin
 
             End If
 
-            If Slet05.Focused Then
+            If sender Is Slet05 Then
                 ln = ListBox5
                 stVaersdi = ln.SelectedValue
                 stafd = 2
@@ -349,7 +346,7 @@ Partial Public Class Admin
 
             End If
 
-            If Slet06.Focused Then
+            If sender Is Slet06 Then
                 ln = ListBox6
                 stVaersdi = ln.SelectedValue
                 stafd = 2
@@ -363,7 +360,7 @@ Partial Public Class Admin
 
             End If
 
-            If Slet07.Focused Then
+            If sender Is Slet07 Then
                 ln = ListBox7
                 stVaersdi = ln.SelectedValue
                 stafd = 2
@@ -377,7 +374,7 @@ Partial Public Class Admin
 
             End If
 
-            If Slet08.Focused Then
+            If sender Is Slet08 Then
                 ln = ListBox8
                 stVaersdi = ln.SelectedValue
                 stafd = 2
@@ -391,7 +388,7 @@ Partial Public Class Admin
 
             End If
 
-            If Slet09.Focused Then
+            If sender Is Slet09 Then
                 ln = ListBox9
                 stVaersdi = ln.SelectedValue
                 stafd = 3
@@ -405,7 +402,7 @@ Partial Public Class Admin
 
             End If
 
-            If Slet010.Focused Then
+            If sender Is Slet010 Then
                 ln = ListBox10
                 stVaersdi = ln.SelectedValue
                 stafd = 3
@@ -419,7 +416,7 @@ Partial Public Class Admin
 
             End If
 
-            If Slet011.Focused Then
+            If sender Is Slet011 Then
                 ln = ListBox11
                 stVaersdi = ln.SelectedValue
                 stafd = 3
@@ -433,7 +430,7 @@ Partial Public Class Admin
 
             End If
 
-            If SLet012.Focused Then
+            If sender Is SLet012 Then
                 ln = ListBox12
                 stVaersdi = ln.SelectedValue
                 stafd = 3
@@ -447,7 +444,7 @@ Partial Public Class Admin
 
             End If
 
-            If Slet13.Focused Then
+            If sender Is Slet13 Then
                 ln = ListBox13
                 stVaersdi = ln.SelectedValue
                 stafd = 4
@@ -461,7 +458,7 @@ Partial Public Class Admin
 
             End If
 
-            If Slet14.Focused Then
+            If sender Is Slet14 Then
                 ln = ListBox14
                 stVaersdi = ln.SelectedValue
                 stafd = 4
@@ -475,7 +472,7 @@ Partial Public Class Admin
 
             End If
 
-            If Slet15.Focused Then
+            If sender Is Slet15 Then
                 ln = ListBox15
                 stVaersdi = ln.SelectedValue
                 stafd = 4
@@ -489,7 +486,7 @@ Partial Public Class Admin
 
             End If
 
-            If Slet16.Focused Then
+            If sender Is Slet16 Then
                 ln = ListBox16
                 stVaersdi = ln.SelectedValue
                 stafd = 4
@@ -503,7 +500,7 @@ Partial Public Class Admin
 
             End If
 
-            If SletFalles.Focused Then
+            If sender Is SletFalles Then
                 ln = ListBox17
                 stVaersdi = ln.SelectedValue
                 stafd = 0

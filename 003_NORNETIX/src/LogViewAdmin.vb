@@ -62,7 +62,11 @@ Public Class LogViewAdmin
                 ' get_int_names returns "names|count", so t(0) is the newline-joined names and
                 ' t(1) is the count of active members.
                 Dim t = get_int_names(ds.Tables("Viewlog").Rows(p)("InterestGroup").ToString).ToString.Split("|")
-                Me.OversigtDGV.Rows.Add(ds.Tables("Viewlog").Rows(p)("UserID").ToString, olduser.Navn, ds.Tables("Viewlog").Rows(p)("InterestGroup").ToString, t, 0, Image.FromFile(Application.StartupPath & "/Resources/" & "minus.jpg"))
+                ' The row gets its values before it is added: Mono raises CellEnter inside Rows.Add(values)
+                ' before the values are set, and CellEnter reads the row's UserID and Medlemmer.
+                Dim Row As New DataGridViewRow
+                Row.CreateCells(Me.OversigtDGV, ds.Tables("Viewlog").Rows(p)("UserID").ToString, olduser.Navn, ds.Tables("Viewlog").Rows(p)("InterestGroup").ToString, t, 0, Image.FromFile(Application.StartupPath & "/Resources/" & "minus.jpg"))
+                Me.OversigtDGV.Rows.Add(Row)
                 OversigtDGV.Rows(OversigtDGV.Rows.Count - 1).Cells("Antal").ToolTipText = t(0)
                 ' Overwrites the placeholder 0 passed to Rows.Add. This count skips inactive
                 ' members, and the delete handler allows deletion only when it is 0.
@@ -481,7 +485,7 @@ Public Class LogViewAdmin
         Me.Enabled = True
     End Sub
     Private Sub LogView_EnabledChanged(sender As Object, e As EventArgs) Handles Me.EnabledChanged
-        If Me.Enabled Then
+        If Me.Enabled AndAlso Me.OversigtDGV.CurrentRow IsNot Nothing Then
             UpdateFunktions()
         End If
 
