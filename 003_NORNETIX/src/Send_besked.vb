@@ -224,6 +224,7 @@ Public Class Send_besked
 
         Dim inbox As String = resource.Mailbox
         message.To = Til_box.Text
+        message.Cc = CC_box.Text
         message.Subject = Me.Emne.Text
         message.HtmlDescription = ConvertToHTML(Me.rtf1, False, "image")
         Dim href As String = ""
