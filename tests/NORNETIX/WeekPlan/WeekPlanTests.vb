@@ -64,6 +64,12 @@ Public Class WeekPlanTests
         Assert.Equal({"Time fordeling", "Dagvagt,Aftenvagt"}, Run.Job("Timeoversigt"))
     End Sub
 
+    ' The sample plan turns on its own parts: Plan_new's Autoplan and card check-in, Nyheder's "Tjek ind/ud".
+    <Fact>
+    Public Sub The_sample_plan_shows_auto_plan_and_check_in()
+        Assert.Equal({"True|True|True"}, Run.Job("Dele"))
+    End Sub
+
     ' The read view's "Print 'Kalender'" shows the user's shift under its own date.
     <Fact>
     Public Sub Kalender_shows_the_shift_in_its_week()
@@ -213,6 +219,8 @@ Public Class WeekPlanJobs
                                   Vent(500)
                                   Return Rows(Ctl(Aaben(Of Planreadbackup), "DataGridView1"))
                               End Function)
+            Koer(r, "Dele", Function() {CType(Ctl(p, "AutoplanToolStripMenuItem"), ToolStripItem).Available & "|" & CType(Ctl(p, "CheckPersonaleIndToolStripMenuItem"), ToolStripItem).Available & "|" &
+                                        Item(n.ArbejdsplanerMenu.Items, "Demoplan").DropDownItems.OfType(Of ToolStripItem).Any(Function(x) x.Text = "Tjek ind/ud")})
             Koer(r, "Skriv", Function() Skriv(Grid, 1, 0, "ANNE"))
             Koer(r, "Fordel", Function()
                                   Grid.CurrentCell = Grid(3, 1)
