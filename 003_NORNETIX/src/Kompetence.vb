@@ -29,6 +29,8 @@ Partial Public Class Kompetence
     ''' The persons on the plan now or later (UserID, Navn and their two competence fields).
     ''' </summary>
     Private Brugere As DataTable
+    ''' <summary>The persons' two fields as the window found them, for "Fortryd".</summary>
+    Private Foer As DataTable
 
     ''' <summary>
     ''' Basis: the plan's persons (rows, Tag the user id) against its competences (columns, Tag the
@@ -50,6 +52,14 @@ Partial Public Class Kompetence
         For Each r As DataRow In Brugere.Select()
             If Plan_funk.Ansat_I_Fremtid(Plannr, r("Plan_Ansat").ToString) <> "Ja" Then Brugere.Rows.Remove(r)
         Next
+        Foer = Brugere.Copy()
+        DataGridView1.ReadOnly = True
+        DataGridView1.Columns.Add("Kompetence", "Kompetence")
+        DataGridView1.Columns.Add(New DataGridViewCheckBoxColumn)
+        Dim Personer As List(Of class8) = Brugere.Rows.Cast(Of DataRow).Select(Function(r) New class8(r("Navn").ToString, r("UserID").ToString)).ToList
+        PersonComboBox.DisplayMember = "FullName"
+        PersonComboBox.DataSource = Personer
+        If Personer.FindIndex(Function(x) x.ShortName = CStr(Tag)) >= 0 Then PersonComboBox.SelectedIndex = Personer.FindIndex(Function(x) x.ShortName = CStr(Tag))
         Dim Ids As String = String.Join(",", Brugere.Rows.Cast(Of DataRow).Select(Function(r) "[" & r("UserID").ToString & "]"))
         Dim Grupper As ArrayList = Plan_funk.Get_grupper_as_ArrayList(" ---- Alle ----", Ids.Replace("[", "").Replace("]", ""), False, 0, CInt(datotodate(Today)), 30000101)
         Grupper(0).ShortName = Ids
@@ -90,18 +100,91 @@ Partial Public Class Kompetence
         Dim UserID As String = KompDGV.Rows(e.RowIndex).Tag.ToString
         Dim Nr As String = KompDGV.Columns(e.ColumnIndex).Tag.ToString
         If CBool(KompDGV(e.ColumnIndex, e.RowIndex).Value) Then
-            Dim p() As SqlClient.SqlParameter = {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@UserID", UserID)}
-            Dim r As DataRow = SQL_con("SELECT TOP 1 Kompetence, Kompetence_alle FROM Bruger_planer WHERE Lnogle = @Lnogle AND UserID = @UserID", "Bruger", "KompDGV_CellContentClick", p).Tables("Bruger").Rows(0)
-            Dim Ny() As String = {"Kompetence", "Kompetence_alle"}.Select(Function(Felt) CStr(RemoveKompForNr(Nr, r(Felt).ToString) & MergeDates(FindKompForNr(Nr, r(Felt).ToString, CInt(datotodate(Today)), Plannr), "", Nr)).Replace("--", "-")).ToArray
-            SQL_command("UPDATE Bruger_planer SET Kompetence = @Kompetence, Kompetence_alle = @Alle WHERE Lnogle = @Lnogle AND UserID = @UserID", "KompDGV_CellContentClick", {New SqlClient.SqlParameter("@Kompetence", Ny(0)), New SqlClient.SqlParameter("@Alle", Ny(1)), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@UserID", UserID)})
+            Gem(UserID, Nr, "")
         Else
             KompDGVsave(New Label With {.Tag = "A|" & UserID & "|" & datotodate(Today) & "|" & Nr}, e)
         End If
-        Dim Gemt As DataRow = SQL_con("SELECT Kompetence, Kompetence_alle FROM Bruger_planer WHERE Lnogle = @Lnogle AND UserID = @UserID", "Bruger", "Kompetence_Load", {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@UserID", UserID)}).Tables("Bruger").Rows(0)
-        Dim Bruger As DataRow = Brugere.Select("UserID = " & UserID)(0)
-        Bruger("Kompetence") = Gemt("Kompetence")
-        Bruger("Kompetence_alle") = Gemt("Kompetence_alle")
-        ComboBoxGrupper_SelectedIndexChanged(sender, e)
+        Gemt(UserID)
+    End Sub
+
+    ''' <summary>
+    ''' Gives the person the competence Nr in both fields from this week at Procent percent, or takes it
+    ''' from this week on when Procent is empty; MergeDates keeps the ranges before this week.
+    ''' </summary>
+    Private Sub Gem(UserID As String, Nr As String, Procent As String)
+        Dim p() As SqlClient.SqlParameter = {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@UserID", UserID)}
+        Dim r As DataRow = SQL_con("SELECT TOP 1 Kompetence, Kompetence_alle FROM Bruger_planer WHERE Lnogle = @Lnogle AND UserID = @UserID", "Bruger", "KompDGV_CellContentClick", p).Tables("Bruger").Rows(0)
+        Dim Fra As String = If(Procent = "", "", datotodate(FindFirstDateInWeek(Today)) & ":30000101:" & Procent)
+        Dim Ny() As String = {"Kompetence", "Kompetence_alle"}.Select(Function(Felt) CStr(RemoveKompForNr(Nr, r(Felt).ToString) & MergeDates(FindKompForNr(Nr, r(Felt).ToString, CInt(datotodate(Today)), Plannr), Fra, Nr)).Replace("--", "-")).ToArray
+        SQL_command("UPDATE Bruger_planer SET Kompetence = @Kompetence, Kompetence_alle = @Alle WHERE Lnogle = @Lnogle AND UserID = @UserID", "KompDGV_CellContentClick", {New SqlClient.SqlParameter("@Kompetence", Ny(0)), New SqlClient.SqlParameter("@Alle", Ny(1)), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@UserID", UserID)})
+    End Sub
+
+    ''' <summary>
+    ''' After a save: the persons' fields read again and both tabs shown anew, and the staff that the
+    ''' log-in read (All_Users, where the auto roster's "Opret plan" looks) read again.
+    ''' </summary>
+    Private Sub Gemt(ParamArray UserIDs() As String)
+        For Each UserID As String In UserIDs
+            Dim Ny As DataRow = SQL_con("SELECT Kompetence, Kompetence_alle FROM Bruger_planer WHERE Lnogle = @Lnogle AND UserID = @UserID", "Bruger", "Kompetence_Load", {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@UserID", UserID)}).Tables("Bruger").Rows(0)
+            Dim Bruger As DataRow = Brugere.Select("UserID = " & UserID)(0)
+            Bruger("Kompetence") = Ny("Kompetence")
+            Bruger("Kompetence_alle") = Ny("Kompetence_alle")
+        Next
+        Plan_funk.Alle_Users = New All_Users(True)
+        ComboBoxGrupper_SelectedIndexChanged(Me, EventArgs.Empty)
+        PersonComboBox_SelectedIndexChanged(Me, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>
+    ''' Udvidet - personlig: the chosen person's competences, a row each (Tag the number), ticked and
+    ''' light green as on Basis; red is a training period this week (1000 percent or more), whose shifts
+    ''' the distribution marks "+% Oplæring".
+    ''' </summary>
+    Private Sub PersonComboBox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles PersonComboBox.SelectedIndexChanged
+        If Brugere Is Nothing OrElse PersonComboBox.SelectedItem Is Nothing Then Exit Sub
+        Dim r As DataRow = Brugere.Select("UserID = " & CType(PersonComboBox.SelectedItem, class8).ShortName)(0)
+        Dim Idag As Integer = CInt(datotodate(Today))
+        DataGridView1.Rows.Clear()
+        DataGridView1.Columns(1).HeaderText = r("Navn").ToString
+        For c As Integer = 1 To KompDGV.Columns.Count - 1
+            Dim Nr As String = KompDGV.Columns(c).Tag.ToString
+            Dim Raekke As DataGridViewRow = DataGridView1.Rows(DataGridView1.Rows.Add(KompDGV.Columns(c).HeaderText, HasUserKomp(r("Kompetence").ToString, CStr(Plannr), Nr, Idag, Idag)))
+            Raekke.Tag = Nr
+            If HasUserKomp(r("Kompetence_alle").ToString, CStr(Plannr), Nr, Idag, Idag) Then Raekke.Cells(1).Style.BackColor = Color.LightGreen
+            If Val(GetUserKompProcentAndDates(r("Kompetence").ToString, CStr(Plannr), Nr, Idag, Idag).ToString.Split("|"c)(2)) >= 1000 Then Raekke.Cells(1).Style.BackColor = Color.Red
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Udvidet - personlig: the competences of the rows with a selected cell, from this week, as the week
+    ''' plan's menu gives them: "Vælg" green (Kompetence_alle, KompDGVsave "K"), green and ticked for auto
+    ''' distribution ("A"), or in training (both fields at 1000 percent); "Fravælg" takes them from this
+    ''' week on, as a click on a ticked cell of Basis does.
+    ''' </summary>
+    Private Sub Personlig_Click(sender As Object, e As EventArgs) Handles ButtonGreen.Click, Button1.Click, OplaeringButton.Click, ButtonRemoveGreen.Click
+        If ReadonlyPlan OrElse PersonComboBox.SelectedItem Is Nothing Then Exit Sub
+        Dim UserID As String = CType(PersonComboBox.SelectedItem, class8).ShortName
+        For Each Nr As String In DataGridView1.SelectedCells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.OwningRow.Tag)).Distinct.ToList
+            If sender Is ButtonGreen OrElse sender Is Button1 Then
+                KompDGVsave(New Label With {.Tag = If(sender Is Button1, "A", "K") & "|" & UserID & "|" & datotodate(Today) & "|" & Nr}, e)
+            Else
+                Gem(UserID, Nr, If(sender Is OplaeringButton, "1000", ""))
+            End If
+        Next
+        Gemt(UserID)
+    End Sub
+
+    ''' <summary>"Fortryd alle ændringer foretaget": each person's two fields back as the window found them.</summary>
+    Private Sub Fortryd_Click(sender As Object, e As EventArgs) Handles Fortryd.Click
+        If ReadonlyPlan Then Exit Sub
+        Dim Aendret As New List(Of String)
+        For Each r As DataRow In Foer.Rows
+            Dim Nu As DataRow = Brugere.Select("UserID = " & r("UserID").ToString)(0)
+            If Nu("Kompetence").ToString = r("Kompetence").ToString AndAlso Nu("Kompetence_alle").ToString = r("Kompetence_alle").ToString Then Continue For
+            SQL_command("UPDATE Bruger_planer SET Kompetence = @Kompetence, Kompetence_alle = @Alle WHERE Lnogle = @Lnogle AND UserID = @UserID", "Kompetence Fortryd", {New SqlClient.SqlParameter("@Kompetence", r("Kompetence")), New SqlClient.SqlParameter("@Alle", r("Kompetence_alle")), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@UserID", r("UserID").ToString)})
+            Aendret.Add(r("UserID").ToString)
+        Next
+        Gemt(Aendret.ToArray)
     End Sub
 
     Private Sub Kopi_Click(sender As Object, e As EventArgs) Handles Kopi.Click

@@ -496,6 +496,8 @@ Module KompetenceModule
         dsKomp.Tables("Bruger").Rows(0)("Kompetence_alle") = dsKomp.Tables("Bruger").Rows(0)("Kompetence_alle").ToString().Replace("--", "-")
 
         SQL_SaveDataset(dsKomp, Adp, "Bruger", "KompDGV_CellContentClick", Nothing, True, "", "", "")
+        ' The staff read at log-in, where the auto roster looks, read again with the new competence.
+        Plan_funk.Alle_Users = New All_Users(True)
 
         ' Reloading and clicking OK rebuild the grid. The scroll position is saved first and
         ' restored after, inside Try, because the saved index may no longer exist.
