@@ -96,6 +96,9 @@ Public Class Loginform
         FullLog("", "", "Login OK", "")
         ' Nyheder builds its menus and news list on LoadTimer's first tick.
         Nyheder.LoadTimer.Enabled = True
+        ' Nyheder's tray icon takes over from this form's, which goes with it, and opens the tray window.
+        Nyheder.Sysbakke.Visible = True
+        AddHandler Nyheder.Sysbakke.MouseClick, AddressOf Sysbakke_MouseClick
         Nyheder.Show()
         Close()
         Return True
@@ -110,6 +113,8 @@ Public Class Loginform
                 Dim svar As String = New Hash.HashSoapClient().VerifyHash(hc, TripleDES.Encrypt(Kodeord), TripleDES.Encrypt(Pass))
                 Return svar = "OK" OrElse svar = "True"
             Case "ad", "ldap", "windowsauthentication"
+                ' A bind with an empty password is anonymous, which the directory lets through.
+                If Kodeord = "" Then Return False
                 Try
                     Call New DirectoryEntry(LDAP, Bruger, Kodeord, AuthenticationTypes.Secure).RefreshCache()
                     Return True

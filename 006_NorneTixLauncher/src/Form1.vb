@@ -234,7 +234,9 @@ Public Class Form1
 
             Catch ex As Exception
 
-                If InStr(ex.ToString.ToLower, "ukendt brugernavn") > 0 Then
+                ' A wrong user name or password: Windows' logon failure (0x8007052E) or the LDAP result 49,
+                ' invalid credentials, of Mono's directory client.
+                If ex.HResult = &H8007052E OrElse ex.GetType.Name = "LdapException" AndAlso CObj(ex).ResultCode = 49 Then
                     ADFail = True
                 Else
                     ADerror = ex.Message.ToString
