@@ -37,8 +37,7 @@ Public Class LauncherTests
     <Fact>
     Public Sub A_wrong_password_is_refused_by_the_directory()
         Dim shown = Login("cn=tester,dc=nornetix,dc=test", "wrong", True)
-        Assert.Equal({"Ingen kontakt til AD - Vælg fanebladet 'Indtast licensnøgle'   Fejl: Invalid Credentials",
-                      "TabPage1,IndtastLicensNogle / IndtastLicensNogle"}, shown)
+        Assert.Equal({"Forkert Brugernavn/Password - Vælg fanebladet 'Indtast licensnøgle'", "TabPage1,IndtastLicensNogle / TabPage1"}, shown)
     End Sub
 
     <Fact>
