@@ -954,8 +954,11 @@ Public Class Insertplan_New
             Plan_new.nyplan = 0
             Plan_new.Datotop.Text = "Uge:" & Date2Weeknumber(ForsteDag) & " - " & ForsteDag
             Plan_new.Ugedato = Plan_new.Datomandag(Plan_new.MonthCalendar1.SelectionStart.Date)
-            ' The planner grid and week HTML are only rebuilt when user codes were written.
+            ' The planner grid and week HTML are only rebuilt when user codes were written. The week
+            ' already shown is not loaded again by Datomandag, so the grid reads the imported week anew
+            ' before the week's text is written from it.
             If Indsatplan_Update_from_to.OnlyMttListeUpdate = False Then
+                Plan_new.RefreshPlan()
                 Plan_new.Udfyld_Datagridview2_Koder()
                 PlanerHtml_new.SkrivUgeHtml_New(Nothing, False)
             End If

@@ -17,6 +17,8 @@ Public Class LogForm
     ''' When set, only changes made from this time on are shown.
     ''' </summary>
     Protected Siden As Date = Date.MinValue
+    ''' <summary>When set, only the lines of this person (Id1) are shown.</summary>
+    Public Person As String = ""
     Protected ReadOnly Fra As New DateTimePicker With {.Left = 10, .Top = 10, .Width = 120, .Format = DateTimePickerFormat.Short, .Value = Today.AddDays(-28)}
     Protected ReadOnly Til As New DateTimePicker With {.Left = 140, .Top = 10, .Width = 120, .Format = DateTimePickerFormat.Short, .Value = Today.AddDays(28)}
     Private WithEvents Vis As New Button With {.Left = 270, .Top = 8, .Text = "Vis"}
@@ -47,7 +49,7 @@ Public Class LogForm
             For Each Linje As String In d("Log_Function").ToString.Trim(Chr(255)).Split(Chr(255))
                 Dim f() As String = Linje.Split(Chr(254))
                 Dim Tid As Date
-                If f.Length < 5 OrElse (Nr <> "" AndAlso f(4) <> Nr) OrElse Siden > Date.MinValue AndAlso (Not Date.TryParse(f(1), Tid) OrElse Tid < Siden) Then Continue For
+                If f.Length < 5 OrElse (Nr <> "" AndAlso f(4) <> Nr) OrElse (Person <> "" AndAlso f(0) <> Person) OrElse Siden > Date.MinValue AndAlso (Not Date.TryParse(f(1), Tid) OrElse Tid < Siden) Then Continue For
                 Dim Navn() As DataRow = Funk.Select("Nr = '" & f(4).Replace("'", "") & "'")
                 Grid.Rows.Add(Datatodato(d("Dato")), f(1), If(Navn.Length > 0, Navn(0)("Navn").ToString, f(4)), Id1toID(f(0)) & If(f.Length > 5 AndAlso f(5).Trim <> "", " (" & f(5).Trim & ")", ""), f(2), Id1toNavn(f(3)))
             Next

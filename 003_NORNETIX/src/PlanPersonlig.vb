@@ -43,17 +43,22 @@ Public Class PlanPersonlig
         Dim p() As SqlParameter = {New SqlParameter("@Lnogle", Lokalnogle), New SqlParameter("@Fra", CInt(datotodate(Fra))), New SqlParameter("@Til", CInt(datotodate(Til)))}
         Dim Admin As DataTable = connect_db.SQL_con("SELECT Aplan, Nr, Navn FROM Ugeplanadmin WHERE Lnogle = @Lnogle AND Funktions_Slut >= @Fra AND Funktions_Start <= @Til", "Admin", "PlanPersonlig", p).Tables("Admin")
         Dim Uge As DataTable = connect_db.SQL_con("SELECT * FROM Ugeplan WHERE Lnogle = @Lnogle AND Dato >= @Fra AND Dato <= @Til", "Ugeplan", "PlanPersonlig", p).Tables("Ugeplan")
+        ' From UserCodeTableFromDate on the user's codes are kept in User_Codes, not in the plan's Koder_I_Nornetix.
+        Dim Brugerkoder(,) As String = CodeToFromDB.GetUserCodeFromDB(42, {CStr(Logon_user.Id1)}, CInt(datotodate(Fra)))
         For Each u As DataRow In Uge.Rows
             Dim Tekst As String = ""
             For Each a As DataRow In Admin.Select("Aplan = " & u("Aplan").ToString)
                 Dim Celle As String = u("r" & a("Nr").ToString).ToString
                 If InStr(Celle, "[" & Logon_user.Id1 & "]") > 0 Then Tekst &= a("Navn").ToString & " " & Get_text_after_userId1(Celle, Logon_user.Id1) & vbCrLf
             Next
-            Dim k() As String = Plan_funk.Hent_Brugers_koder_i_dag(Logon_user.Id1, u("Koder_I_Nornetix").ToString).ToString.Split("|"c)
+            Dim n As Integer = (datetodato(u("Dato")) - Fra).Days
+            Dim Koder As String = u("Koder_I_Nornetix").ToString
+            ' The day's codes are the person's, not a plan's: they are shown with the first plan of the day only.
+            If UserCodeTableFromDate <= CInt(u("Dato")) Then Koder = Brugerkoder(n, 0) : Brugerkoder(n, 0) = ","
+            Dim k() As String = Plan_funk.Hent_Brugers_koder_i_dag(Logon_user.Id1, Koder).ToString.Split("|"c)
             For i As Integer = 2 To k.Length - 3 Step 3
                 If k(i + 2) <> "" Then Tekst &= FormaterTid(k(i)) & "-" & FormaterTid(k(i + 1)) & " " & k(i + 2) & vbCrLf
             Next
-            Dim n As Integer = (datetodato(u("Dato")) - Fra).Days
             If Tekst <> "" Then Monthview.Rows((n \ 7) * 2 + 1).Cells(n Mod 7 + 1).Value &= Id2Plan(u("Aplan")) & ": " & Tekst
         Next
         If EWS Then Get_kalender_EWS.Udfyld_Outlook_maaned() Else Get_kalender.Udfyld_Outlook_maaned()

@@ -679,13 +679,15 @@ Partial Public Class Plan_new
 
     ''' <summary>
     ''' Writes the hidden text of a day cell (shown column col or its hidden column) to the
-    ''' function's column of the day's Ugeplan row.
+    ''' function's column of the day's Ugeplan row, and the week's text (Ugeplantxt, which the local
+    ''' backup and the views of the weeks before and after read) from the grid.
     ''' </summary>
     Private Sub GemCelle(row As Integer, col As Integer)
         Dim c As Integer = If(col Mod 2 = 1, col, col - 1)
         SQL_command("UPDATE Ugeplan SET [r" & CInt(DGV1ST(row).Nr) & "] = @Tekst, andret = @Andret, andret_af = @Af WHERE Lnogle = @Lnogle AND Aplan = @Aplan AND Dato = @Dato", "Plan_new GemCelle",
             {New SqlParameter("@Tekst", If(DataGridView1.Rows(row).Cells(c + 1).Value, "").ToString), New SqlParameter("@Andret", Date.Now.ToString.Replace("/", "-").Replace(".", ":")),
              New SqlParameter("@Af", Logon_user.Navn), New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlParameter("@Aplan", plannr), New SqlParameter("@Dato", CInt(DataGridView1.Columns(c).HeaderCell.Tag))}, False)
+        PlanerHtml_new.SkrivUgeHtml_New(Nothing, False)
     End Sub
 
     ''' <summary>
@@ -818,15 +820,15 @@ Partial Public Class Plan_new
     End Sub
 
     ''' <summary>
-    ''' Tag "person|date|column|row"; person -1 shows the function's log, otherwise (and with no Tag,
-    ''' as from "Se log for fordeling") the plan's.
+    ''' Tag "person|date|column|row"; person -1 shows the function's log, another the person's, and
+    ''' no Tag (as from "Se log for fordeling") the plan's.
     ''' </summary>
     Private Sub ShowLogForPerson(sender As Object, e As EventArgs)
         LogForm.Plannr = plannr
         LogForm.TypePlan = "Ugeplan"
         LogForm.OnskePlanActive = False
         LogForm.FunktionNR = If(sender.Tag IsNot Nothing AndAlso TagDel(sender, 0) = "-1", DGV1ST(CInt(TagDel(sender, 3))).Nr, "")
-        Dim f As New LogForm
+        Dim f As New LogForm With {.Person = If(sender.Tag IsNot Nothing AndAlso TagDel(sender, 0) <> "-1", TagDel(sender, 0), "")}
         f.Show(Me)
     End Sub
 
@@ -990,7 +992,9 @@ Partial Public Class Plan_new
         DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex + 1).Value = bruger2nr(If(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex).Value, "").ToString, e.ColumnIndex)
         Aendrefelt_gem_ej = False
         GemCelle(e.RowIndex, e.ColumnIndex)
-        Plan_log.Ugeplan_log_Function(Logon_user.Id1, "Rettet", DGV1ST(e.RowIndex).Nr, DataGridView1.Columns(e.ColumnIndex).HeaderCell.Tag, plannr, Logon_user.Id1, "", "Ugeplan", "")
+        For Each Id1 As String In All_Users.GetAllId1_fromCell(If(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex + 1).Value, "").ToString)
+            Plan_log.Ugeplan_log_Function(Id1, "Rettet", DGV1ST(e.RowIndex).Nr, DataGridView1.Columns(e.ColumnIndex).HeaderCell.Tag, plannr, Logon_user.Id1, "", "Ugeplan", "")
+        Next
         Tjek_DGV_med_traad(-1, -1)
     End Sub
 

@@ -1,0 +1,170 @@
+Imports System.Data.SqlClient
+Imports System.Globalization
+Imports System.Threading
+Imports System.Windows.Forms
+Imports NORNETIX
+
+''' <summary>
+''' The week plan's log and local backup and the read views' calendar on the sample department, loaded under
+''' a random key into a database of its own, behind the licence, with anne logged in. She types ANNE into this
+''' Monday's day shift and BO into Tuesday's, each with the day code 7-15; the tests check the jobs that follow.
+''' </summary>
+Public Class WeekPlanJobsTests
+    Implements IClassFixture(Of WeekPlanJobsRun)
+
+    Private ReadOnly Run As WeekPlanJobsRun
+
+    Public Sub New(r As WeekPlanJobsRun)
+        Run = r
+    End Sub
+
+    ' "Se log for fordeling" has a line for each person placed, made by the user; "Se log for 'BO'" shows his only.
+    <Fact>
+    Public Sub The_log_names_the_people_placed()
+        Assert.Equal({"Dagvagt|ANNE|Anne Andersen", "Dagvagt|BO|Anne Andersen", "BO: Dagvagt|BO|Anne Andersen"}, Run.Job("Log"))
+    End Sub
+
+    ' A week made by typing is kept in the local backup that "Se tidligere planer" shows.
+    <Fact>
+    Public Sub Se_tidligere_planer_shows_the_week_typed()
+        Assert.Equal({"Dagvagt |ANNE|BO|||||", "Aftenvagt |||||||"}, Run.Job("Backup"))
+    End Sub
+
+    ' The read view's "Print 'Kalender'" shows the times and code of the shift, which are kept in User_Codes.
+    <Fact>
+    Public Sub Kalender_shows_the_code_of_the_shift()
+        Assert.Equal({Run.Mandag & "=Demoplan: Dagvagt |07:00-15:00 D"}, Run.Job("Kalender"))
+    End Sub
+End Class
+
+''' <summary>The run, shared by the tests of the class.</summary>
+Public Class WeekPlanJobsRun
+    Public ReadOnly Results As Dictionary(Of String, String())
+    Public ReadOnly Mandag As String = DatoHelper.FindFirstDateInWeek(Today).ToString("dd-MM-yyyy")
+
+    Public Sub New()
+        StandIn.SqlServer()
+        StandIn.Soap()
+        StandIn.Billeder()
+        Results = CType(StandIn.InDomain(GetType(WeekPlanJobsJobs), "NorneTix.exe.config", "Alle", "T" & Guid.NewGuid.ToString("N")), Dictionary(Of String, String()))
+    End Sub
+
+    Public Function Job(Navn As String) As String()
+        Return If(Results.ContainsKey(Navn), Results(Navn), {"not run"})
+    End Function
+End Class
+
+''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
+Public Class WeekPlanJobsJobs
+    Inherits MarshalByRefObject
+
+    Private ReadOnly Fejl As New List(Of String)
+    Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 100}
+
+    ''' <summary>Message boxes are answered OK, the code window gets the day code 7-15 and own data are closed.</summary>
+    Private Sub Closer_Tick() Handles Closer.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+            If f.GetType.Name = "MessageBoxForm" Then
+                f.DialogResult = DialogResult.OK
+            ElseIf TypeOf f Is MTTKoder_indsat AndAlso f.Tag Is Nothing Then
+                f.Tag = "D"
+                Kode(CType(f, MTTKoder_indsat), "D|07:00|15:00")
+            ElseIf TypeOf f Is RedigerData Then
+                f.Close()
+            End If
+        Next
+    End Sub
+
+    Private Shared Function Item(m As ToolStripItemCollection, ParamArray Sti() As String) As ToolStripMenuItem
+        Dim i As ToolStripMenuItem = Nothing
+        For Each s In Sti
+            i = m.OfType(Of ToolStripMenuItem).First(Function(x) x.Text = s)
+            m = i.DropDownItems
+        Next
+        Return i
+    End Function
+
+    ''' <summary>The open window of that type, waited for up to 20 s.</summary>
+    Private Shared Function Aaben(Of T As Form)() As T
+        Vent(Function() Application.OpenForms.OfType(Of T).Any)
+        Return Application.OpenForms.OfType(Of T).FirstOrDefault
+    End Function
+
+    ''' <summary>The lines of the log window, "Funktion|Medarbejder|Af"; the window is closed.</summary>
+    Private Shared Function Log() As String()
+        Dim f = Aaben(Of LogForm)()
+        Dim Linjer = f.Controls.OfType(Of DataGridView).First.Rows.Cast(Of DataGridViewRow).Select(Function(x) CStr(x.Cells(2).Value) & "|" & CStr(x.Cells(3).Value) & "|" & CStr(x.Cells(5).Value)).ToArray
+        f.Close()
+        Vent(300)
+        Return Linjer
+    End Function
+
+    ''' <summary>Runs a job and keeps its result, or the errors it raises.</summary>
+    Private Sub Koer(r As Dictionary(Of String, String()), Navn As String, Job As Func(Of String()))
+        Fejl.Clear()
+        Try
+            r(Navn) = Job()
+        Catch ex As Exception
+            Fejl.Add(If(ex.InnerException, ex).Message)
+        End Try
+        Vent(300)
+        If Fejl.Any Then r(Navn) = Fejl.Select(Function(x) "Fejl: " & x).ToArray
+    End Sub
+
+    Public Function Alle(Key As String) As Dictionary(Of String, String())
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
+        Dim r As New Dictionary(Of String, String())
+        AddHandler Application.ThreadException, Sub(s, e) Fejl.Add(e.Exception.Message)
+        Forbind("WeekPlanJobsTests" & Guid.NewGuid.ToString("N"))
+        connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")).Replace("'DEMO01'", "'" & Key & "'"), "WeekPlanJobsTests", Nothing, False)
+        Sql("UPDATE Bruger_a SET Pass = @Pass WHERE Id1 IN (SELECT UserID FROM Bruger_planer WHERE Lnogle = @Lnogle AND id = 'ANNE')", New SqlParameter("@Pass", Encoder.Encodetext("hemmelig")), New SqlParameter("@Lnogle", Key))
+        Dim Backup = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Nornetix", "HOStemp", "Planertxt")
+        If Directory.Exists(Backup) Then Directory.Delete(Backup, True)
+        Closer.Start()
+        Try
+            ParameterGrouddata.Lokalnogle = Key
+            Dim l = NORNETIX.My.MyProject.Forms.Loginform
+            l.Afdeling_Load()
+            l.Login("anne", "hemmelig", False)
+            Vent(1500)
+            Dim n = NORNETIX.My.MyProject.Forms.Nyheder
+            Item(CType(Ctl(n, "RedigereToolStripMenuItem"), ToolStripMenuItem).DropDownItems, "Demoplan", "Demoplan").PerformClick()
+            Vent(1500)
+            Dim p = NORNETIX.My.MyProject.Forms.Plan_new
+            Dim Grid As DataGridView = Ctl(p, "DataGridView1")
+            Skriv(Grid, 1, 0, "ANNE", 1500)
+            Skriv(Grid, 3, 0, "BO", 1500)
+            Koer(r, "Log", Function()
+                               CType(Ctl(p, "SeLogForFordelingToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+                               Dim Linjer = Log()
+                               ' A right-click on BO's cell with the pointer on it, as the grid's menu reads it.
+                               Dim rc = Grid.GetCellDisplayRectangle(3, 0, False)
+                               Cursor.Position = Grid.PointToScreen(New Drawing.Point(rc.X + 5, rc.Y + 5))
+                               Hæv(Grid, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, rc.X + 5, rc.Y + 5, 0))
+                               Hæv(Grid, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, rc.X + 5, rc.Y + 5, 0))
+                               CType(Ctl(p, "contextMenuForColumn2"), ContextMenuStrip).Items.Cast(Of ToolStripItem).First(Function(x) x.Text = "Se log for 'BO'").PerformClick()
+                               Return Linjer.Concat(Log().Select(Function(x) "BO: " & x)).ToArray
+                           End Function)
+            Koer(r, "Backup", Function()
+                                  CType(Ctl(n, "EgneDataToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+                                  CType(Ctl(p, "SeTidligerePlanerToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+                                  Vent(500)
+                                  Dim g As DataGridView = Ctl(Aaben(Of Planreadbackup), "DataGridView1")
+                                  Return g.Rows.Cast(Of DataGridViewRow).Select(Function(x) String.Join("|", x.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))).ToArray
+                              End Function)
+            Koer(r, "Kalender", Function()
+                                    Item(CType(Ctl(n, "PlejeplanToolStripMenuItem"), ToolStripMenuItem).DropDownItems, "Demoplan", "Plan").PerformClick()
+                                    Vent(1500)
+                                    CType(Ctl(NORNETIX.My.MyProject.Forms.Planread1_new, "PrintPersonligPlanToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+                                    Dim g = Aaben(Of PlanPersonlig).Monthview
+                                    Return Enumerable.Range(0, g.RowCount \ 2).SelectMany(Function(w) Enumerable.Range(1, 7).Where(Function(c) CStr(g(c, w * 2 + 1).Value) <> "").Select(Function(c) CStr(g(c, w * 2).Value) & "=" & CStr(g(c, w * 2 + 1).Value).Replace(vbCrLf, "|").Trim("|"c))).ToArray
+                                End Function)
+            Return r
+        Finally
+            Closer.Stop()
+            For Each f In Application.OpenForms.Cast(Of Form).ToList
+                f.Dispose()
+            Next
+        End Try
+    End Function
+End Class
