@@ -73,7 +73,7 @@ Partial Public Class Nyheder
         End If
     End Sub
     '// LasEgenKnap (Lasteget)
-    Private Sub LasEgenKnap_Click(sender As Object, e As EventArgs) Handles LasEgenKnap.Click
+    Private Sub LasEgenKnap_Click(sender As Object, e As EventArgs) Handles LasEgenKnap.Click, LæsIEgenGruppeToolStripMenuItem.Click
         Back_Panel.Location = New Point(LasEgenKnap.Left - 2, LasEgenKnap.Top - 2)
         HentPanel.Visible = False
         Cursor = Cursors.WaitCursor
@@ -89,7 +89,7 @@ Partial Public Class Nyheder
         Cursor = Cursors.Default
     End Sub
     '// Sealle (till)
-    Private Sub Sealle_Click(sender As Object, e As EventArgs)
+    Private Sub Sealle_Click(sender As Object, e As EventArgs) Handles SeAlleKnap.Click, LæsAltIAfdelingenToolStripMenuItem.Click
         Cursor = Cursors.WaitCursor
         EmailDGV.DataSource = Nothing
         Tab.Tag = ""
@@ -105,7 +105,7 @@ Partial Public Class Nyheder
 
     End Sub
     '// Foretrukne ( der hver person vælger hvilken afdelinger man vil se) 
-    Private Sub Foretrukne_Click(sender As Object, e As EventArgs)
+    Private Sub Foretrukne_Click(sender As Object, e As EventArgs) Handles ForetrukneKnap.Click, SeForetrukneToolStripMenuItem.Click
         Cursor = Cursors.WaitCursor
         EmailDGV.DataSource = Nothing
         Tab.Tag = ""
@@ -119,8 +119,8 @@ Partial Public Class Nyheder
         webbrowserbusy = 0
         Cursor = Cursors.Default
     End Sub
-    '// Sogknap (Søgningknap) 
-    Private Sub Sog_Click(sender As Object, e As EventArgs)
+    '// SogKnappen (Søgningknap) 
+    Private Sub Sog_Click(sender As Object, e As EventArgs) Handles SogKnappen.Click, SøgIIndlægToolStripMenuItem.Click
         enmaned.Visible = False
         enmanedalt.Visible = False
         SeEgneIndlag.Visible = False
@@ -225,8 +225,18 @@ Partial Public Class Nyheder
         WebBrowser1.DocumentText = html
         ListViewFiler.Items.Clear()
     End Sub
+    '// Sogknap (Søg i søgepanelet): lister indlæg efter søgeord, datoer og kategori, eller efter den valgte fane
+    Private Sub Sogknap_Click(sender As Object, e As EventArgs) Handles Sogknap.Click
+        Cursor = Cursors.WaitCursor
+        EmailDGV.DataSource = Nothing
+        webbrowserbusy = 1
+        Udfyld_NyhedsoversigtDGV(False)
+        webbrowserudfyld(0)
+        webbrowserbusy = 0
+        Cursor = Cursors.Default
+    End Sub
     '// Søgeknapknap (søg nyheder indenfor en maned)
-    Private Sub SogEnManed_Click(sender As Object, e As EventArgs)
+    Private Sub SogEnManed_Click(sender As Object, e As EventArgs) Handles enmaned.Click
         Cursor = Cursors.WaitCursor
         EmailDGV.DataSource = Nothing
         Tab.Tag = ""
@@ -241,7 +251,7 @@ Partial Public Class Nyheder
         Cursor = Cursors.Default
     End Sub
     '// Søgknap (søg nyheder minus en manedid)
-    Private Sub SogEnManedAlt_Click(sender As Object, e As EventArgs)
+    Private Sub SogEnManedAlt_Click(sender As Object, e As EventArgs) Handles enmanedalt.Click
         Cursor = Cursors.WaitCursor
         EmailDGV.DataSource = Nothing
         Tab.Tag = ""
@@ -271,9 +281,9 @@ Partial Public Class Nyheder
         Cursor = Cursors.Default
     End Sub
 
-    Private Sub retteClick(sender As Object, e As EventArgs)
+    Private Sub retteClick(sender As Object, e As EventArgs) Handles Rette.Click
         ' Reuses the menu item's Click handlers instead of duplicating the edit logic.
-        TilføjeIndlægToolStripMenuItem.PerformClick()
+        RetteIndlægToolStripMenuItem.PerformClick()
 
     End Sub
 

@@ -32,9 +32,9 @@ Partial Public Class Nyheder
 
     ''' <summary>
     ''' This resets every field, then fills them for a new post, an edit, a reply or an addition.
-    ''' Which of these applies depends on which control has focus or which menu item is pressed.
+    ''' Which of these applies depends on the button or menu item clicked (sender).
     ''' </summary>
-    Private Sub synligskriv_Click(sender As Object, e As EventArgs) Handles NytIndlægToolStripMenuItem.Click, Skriv.Click
+    Private Sub synligskriv_Click(sender As Object, e As EventArgs) Handles NytIndlægToolStripMenuItem.Click, Skriv.Click, RetteIndlægToolStripMenuItem.Click, TilføjeIndlægToolStripMenuItem.Click, Skrivtilfoj.Click
         EmailTop.Visible = False
         Email_nyhed_resize()
         SvarbeskedPanel.Visible = False
@@ -142,7 +142,7 @@ Partial Public Class Nyheder
         For i = 0 To CheckedListBoxAfdelinger.Items.Count - 1
             CheckedListBoxAfdelinger.SetItemChecked(i, False)
         Next
-        If Rette.Focused OrElse RetteIndlægToolStripMenuItem.Pressed = True OrElse Skrivtilfoj.Focused OrElse TilføjeIndlægToolStripMenuItem.Pressed = True Then
+        If Rette.Focused OrElse sender Is RetteIndlægToolStripMenuItem OrElse sender Is Skrivtilfoj OrElse sender Is TilføjeIndlægToolStripMenuItem Then
             Try
                 ' If no row is current, the error is ignored and retteid1 keeps its previous
                 ' value.
@@ -236,7 +236,7 @@ Partial Public Class Nyheder
         TextBox3.Text = "Skriv"
         ' Only editing and the add menu item load the stored post. The Skrivtilfoj button path
         ' sets retteid1 but skips this load.
-        If Rette.Focused OrElse RetteIndlægToolStripMenuItem.Pressed = True OrElse TilføjeIndlægToolStripMenuItem.Pressed = True Then
+        If Rette.Focused OrElse sender Is RetteIndlægToolStripMenuItem OrElse sender Is TilføjeIndlægToolStripMenuItem Then
             ' MinDate must drop before the stored expiry is assigned below. Otherwise an already
             ' expired post would set Value under MinDate and throw.
             DateTimePicker2.MinDate = CDate("01-01-1900")
@@ -247,7 +247,7 @@ Partial Public Class Nyheder
             ' Single quotes in Lokalnogle are doubled so they stay inside the SQL literal.
             ' retteid1 is an Integer, so only digits are concatenated.
             ds = SQL_con("select TOP 1 * from Nyheder where Id1 = " + CStr(retteid1) + " and Lnogle = '" & Replace(Lokalnogle, "'", "''") & "'", "Nyheder", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name + " " + System.Reflection.MethodBase.GetCurrentMethod().Name, Nothing, False, True, "", "")
-            If RetteIndlægToolStripMenuItem.Pressed = True Then
+            If sender Is RetteIndlægToolStripMenuItem Then
                 Tilfojelse.Text = "Rette i indlæg"
                 ' Rows(0) throws if no post matched retteid1 for this Lnogle.
                 Overskrift.Text = ds.Tables("Nyheder").Rows(0).Item("Overskrift").ToString
@@ -368,7 +368,7 @@ Partial Public Class Nyheder
                 Besked_Udløb.Checked = False
             End If
             ' The popup flag is never carried over when making an addition.
-            If ds.Tables("Nyheder").Rows(0).Item("ShowAsPopup").ToString = "True" AndAlso Not TilføjeIndlægToolStripMenuItem.Pressed _
+            If ds.Tables("Nyheder").Rows(0).Item("ShowAsPopup").ToString = "True" AndAlso sender IsNot TilføjeIndlægToolStripMenuItem _
                 Then
                 ShowAsPopup.Checked = True
             Else
@@ -388,7 +388,7 @@ Partial Public Class Nyheder
 
         End If
 
-        If Skrivtilfoj.Focused OrElse TilføjeIndlægToolStripMenuItem.Pressed = True Then
+        If sender Is Skrivtilfoj OrElse sender Is TilføjeIndlægToolStripMenuItem Then
             Tilfojelse.Visible = True
 
             ' VB treats Nothing as an empty string here, so a blank preview counts as no chosen

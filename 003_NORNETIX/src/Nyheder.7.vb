@@ -9,9 +9,9 @@ Partial Public Class Nyheder
     ''' unticking gives "-12-" again. Appending only keeps the format if the stored value already
     ''' ends with "-".
     ''' </summary>
-    Private Sub Foretruknebox_CheckedChanged(sender As Object, e As EventArgs) Handles Foretruknebox.CheckedChanged
-        ' Setting Checked raises this handler again, and this same test makes that second call
-        ' exit as well.
+    Private Sub Foretruknebox_CheckedChanged(sender As Object, e As EventArgs) Handles Foretruknebox.Click
+        ' Only the user's tick runs this (Click, after the box has changed): the reading pane sets
+        ' Checked to show the item's state, which must not store it again.
         If EmailDGV.Rows.Count = 0 Or EmailDGV.CurrentRow Is Nothing Then
             Foretruknebox.Checked = False
             Exit Sub
@@ -442,7 +442,7 @@ Partial Public Class Nyheder
 
     End Sub
 
-    Private Sub Sog_hover(sender As Object, e As EventArgs)
+    Private Sub Sog_hover(sender As Object, e As EventArgs) Handles SogKnappen.MouseHover
         enmaned.Visible = True
         enmanedalt.Visible = True
         ' Under LockCrossPlans the cross-plan search is only enabled for SuperUser values
@@ -681,6 +681,22 @@ Partial Public Class Nyheder
 
     Private Sub bulletsToolStripButton_Click(sender As Object, e As EventArgs) Handles bulletsToolStripButton.Click
         rtf1.SelectionBullet = Not rtf1.SelectionBullet
+    End Sub
+
+    ''' <summary>
+    ''' Bold, italic and underline turn their style on or off for the selected text, as bullets do;
+    ''' the toolbar then shows the text's style again.
+    ''' </summary>
+    Private Sub fontToolStripButton_Click(sender As Object, e As EventArgs) Handles boldToolStripButton.Click, italicToolStripButton.Click, underlineToolStripButton.Click
+        If rtf1.SelectionFont Is Nothing Then Exit Sub
+        Dim stil = If(sender Is boldToolStripButton, FontStyle.Bold, If(sender Is italicToolStripButton, FontStyle.Italic, FontStyle.Underline))
+        rtf1.SelectionFont = New Font(rtf1.SelectionFont, rtf1.SelectionFont.Style Xor stil)
+        rtf1_SelectionChanged(sender, e)
+    End Sub
+
+    Private Sub alignToolStripButton_Click(sender As Object, e As EventArgs) Handles alignLeftToolStripButton.Click, alignCenterToolStripButton.Click, alignRightToolStripButton.Click
+        rtf1.SelectionAlignment = If(sender Is alignLeftToolStripButton, HorizontalAlignment.Left, If(sender Is alignCenterToolStripButton, HorizontalAlignment.Center, HorizontalAlignment.Right))
+        rtf1_SelectionChanged(sender, e)
     End Sub
 
     ''' <summary>
