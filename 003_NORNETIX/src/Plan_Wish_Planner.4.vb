@@ -408,14 +408,14 @@ Partial Public Class Plan_Wish_Planner
     ''' <summary>
     ''' The same width nudge runs on each tick to keep redrawing the headers while work runs.
     ''' </summary>
-    Private Sub Timer_Normtimer_Working()
+    Private Sub Timer_Normtimer_Working() Handles Timer_Norm_Working.Tick
 
         DataGridView1.RowHeadersWidth += 1
         DataGridView1.RowHeadersWidth -= 1
 
     End Sub
 
-    Private Sub backWorker_RunWorkerCompleted()
+    Private Sub backWorker_RunWorkerCompleted() Handles BGWorker.RunWorkerCompleted
 
         ' Only once the queue is empty does the timer stop and the saldi reload for the collected
         ' ids.

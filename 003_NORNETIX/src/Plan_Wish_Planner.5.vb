@@ -7,7 +7,7 @@ Partial Public Class Plan_Wish_Planner
     Public WithEvents CheckBoxNOrmThisPeriod As CheckBox
 
     Private Sub backWorker_DoWork(ByVal sender As Object,
-    ByVal e As System.ComponentModel.DoWorkEventArgs)
+    ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BGWorker.DoWork
         ' The argument is "date|ids". The date is in part 0. Part 1 is a comma-wrapped list of Id1
         ' values, where ",0," means every row.
         Dim str() As String = e.Argument.ToString.Split(New Char() {"|"c})
@@ -379,6 +379,11 @@ Partial Public Class Plan_Wish_Planner
         Udrul_Admin.StregdagEfterVagt = StregdagEfterVagt
         Udrul_Admin.ShowCodeAndPay = ShowCodeAndPay
         f.ShowDialog(Me)
+    End Sub
+
+    ''' <summary>"Genberegn normtimer" counts the hours and norms of every person again, as a change does for the persons it touches.</summary>
+    Private Sub GenberegnNormtimerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles GenberegnNormtimerToolStripMenuItem.Click
+        Normtimer("0")
     End Sub
 
     Private Sub RækkefølgeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RækkefølgeToolStripMenuItem.Click

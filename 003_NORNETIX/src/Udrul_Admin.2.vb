@@ -253,6 +253,8 @@ Partial Public Class Udrul_Admin
     ''' This runs on CellEndEdit and CellContentClick. Time columns 1 and 2 are normalised with FormaterTid.
     ''' </summary>
     Private Sub MTTKoderRetteDGV_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles MTTKoderRetteDGV.CellEndEdit, MTTKoderRetteDGV.CellContentClick
+        ' Under Mono a line typed into the new row is still the new row here, and its cells read as empty.
+        If e.RowIndex = MTTKoderRetteDGV.NewRowIndex Then Exit Sub
         If MTTKoderRetteDGV.CurrentCellAddress.X = 1 Or MTTKoderRetteDGV.CurrentCellAddress.X = 2 Then
             MTTKoderRetteDGV.Rows(MTTKoderRetteDGV.CurrentCellAddress.Y).Cells(MTTKoderRetteDGV.CurrentCellAddress.X).Value = FormaterTid(MTTKoderRetteDGV.Rows(MTTKoderRetteDGV.CurrentCellAddress.Y).Cells(MTTKoderRetteDGV.CurrentCellAddress.X).Value)
         End If
