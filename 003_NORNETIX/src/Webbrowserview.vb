@@ -290,7 +290,8 @@ Module Webbrowserview
             Dim WW As IO.StreamWriter
             ' The thread is written to a file so the browser can load it by path, with the
             ' "#Anker" fragment when the selected post is not the first of its thread.
-            ' StreamWriter replaces the file each time.
+            ' StreamWriter replaces the file each time; the folder is made here, as only Oversigt's Load made it.
+            IO.Directory.CreateDirectory(DrevC("n") + "\Nornetix\HOStemp\Doc")
             WW = New IO.StreamWriter(DrevC("n") + "\Nornetix\HOStemp\Doc\flere.htm")
             If flere = True Then
                 WW.Write(Flerenyheder(Nyheder.EmailDGV.Rows(datagridview1currentrow).Cells("Id1").Value))

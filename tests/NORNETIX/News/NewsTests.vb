@@ -136,9 +136,6 @@ Public Class NewsJobs
 
     Public Function Ret(k As String) As String()
         Dim n = Login(k, "anne")
-        ' The folder a thread with an addition is written to for the reading pane (Webbrowserview), which
-        ' the program makes only in Oversigt's Load.
-        Directory.CreateDirectory(DatoHelper.DrevC("n") & "\Nornetix\HOStemp\Doc")
         Vaelg(n, "Personalemøde")
         n.Rette.PerformClick()
         Dim r As New List(Of String) From {n.Tilfojelse.Text & "|" & n.Overskrift.Text}
