@@ -748,8 +748,9 @@ Public Class Insertplan_New
             Dim ds2 As New DataSet
             Dim Enstel As Integer = 0
             ' Only lines containing "|" are employee lines. Their first field is a service number
-            ' and fields 1 to 7 are Monday to Sunday.
-            Dim arr1() As String = RichTextBox1.Text.Split(vbLf)
+            ' and fields 1 to 7 are Monday to Sunday. The plan text keeps CRLF, which a text box may
+            ' hand back as it is, so the CR is dropped and Sunday's codes do not end in it.
+            Dim arr1() As String = RichTextBox1.Text.Replace(vbCr, "").Split(vbLf)
             Dim maximal_enstel As Integer = arr1.Count
             Do Until Enstel = maximal_enstel
                 If InStr(arr1(Enstel), "|") > 0 Then

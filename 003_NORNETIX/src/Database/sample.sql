@@ -39,9 +39,9 @@ VALUES ('110', 'A1', '10001', 'c1a0f3e2d4b50001', '20240101', '30000101', '10000
        ('110', 'A1', '10002', 'c1a0f3e2d4b50002', '20240101', '30000101', '10000', '', 'M', '1', 'TJ0110002A1  Bo Berg                       Hospitalsvej 1                8000Aarhus C               M110000202401010202800002Sygeplejerske         100002024010130000101                    0000000000000000000'),
        ('110', 'A1', '10003', 'c1a0f3e2d4b50003', '20240101', '30000101', '10000', '', 'M', '1', 'TJ0110003A1  Carla Dam                     Hospitalsvej 1                8000Aarhus C               M110000202401010303800003Social- og sundhedsass100002024010130000101                    0000000000000000000');
 
-INSERT INTO Ugeplanadmin (Aplan, Lnogle, Nr, Navn, Gruppenr, Start, Slut, Funktions_Start, Funktions_Slut, Fremmode_kategori, KunPlanlagger, Hent_Fra_Anden_Plan, Overskrift, DagBemanding, Bemanding1, Bemanding2)
-VALUES (1, 'DEMO01', 1, 'Dagvagt', '1', '0700', '1500', 20240101, 30000101, 0, 'False', 'False', 0, 0, '-1-1-1-1-1-1-1-', '-1-1-1-1-1-1-1-'),
-       (1, 'DEMO01', 2, 'Aftenvagt', '2', '1500', '2300', 20240101, 30000101, 0, 'False', 'False', 0, 0, '-1-1-1-1-1-1-1-', '-1-1-1-1-1-1-1-');
+INSERT INTO Ugeplanadmin (Aplan, Lnogle, Nr, Navn, Gruppenr, Start, Slut, Funktions_Start, Funktions_Slut, Fremmode_kategori, KunPlanlagger, Hent_Fra_Anden_Plan, Overskrift, DagBemanding, Bemanding1, Bemanding2, Tilhorende_koder, Indsat_Ved_Indlasning)
+VALUES (1, 'DEMO01', 1, 'Dagvagt', '1', '0700', '1500', 20240101, 30000101, 0, 'False', 'False', 0, 0, '-1-1-1-1-1-1-1-', '-1-1-1-1-1-1-1-', 'D', 1),
+       (1, 'DEMO01', 2, 'Aftenvagt', '2', '1500', '2300', 20240101, 30000101, 0, 'False', 'False', 0, 0, '-1-1-1-1-1-1-1-', '-1-1-1-1-1-1-1-', 'A', 1);
 IF col_length('Ugeplan', 'r1') IS NULL ALTER TABLE Ugeplan ADD r1 nvarchar(4000);
 IF col_length('Ugeplan', 'r2') IS NULL ALTER TABLE Ugeplan ADD r2 nvarchar(4000);
 
