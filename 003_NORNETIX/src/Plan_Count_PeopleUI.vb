@@ -39,7 +39,8 @@ Public Class Plan_Count_PeopleUI
 
     Private Sub Gem_Click(sender As Object, e As EventArgs) Handles Gem.Click
         Grid.EndEdit()
-        connect_db.SQL_SaveDataset(ds, da, "Count", "Plan_Count_PeopleUI")
+        BindingContext(Grid.DataSource).EndCurrentEdit()
+        connect_db.SQL_SaveDataset(ds, da, "Count", "Plan_Count_PeopleUI", {New SqlParameter("@Lnogle", Lokalnogle), New SqlParameter("@Aplan", CInt(Plannr))})
         Plan_Count_People.AllGroupWithDates = Nothing
         Close()
     End Sub

@@ -355,7 +355,8 @@
     End Sub
 
     ''' <summary>
-    ''' Three rows per employee of the plan in the shown days, sorted by initials: the function
+    ''' Three rows per employee of the plan in the shown days, sorted by initials, or with
+    ''' SorterChecked in the plan's own order (Sorter rækkefølge; staff not in it first): the function
     ''' line, the code line (header Chr(255)) and the request line; their header Tag is the Id1.
     ''' AnsatParameter(row, column, 0) is 1 on days the employee is employed on the plan.
     ''' </summary>
@@ -363,6 +364,10 @@
         If DataGridView1.Columns.Count = 0 Then Exit Sub
         Dim Fra As Integer = DataGridView1.Columns(0).Tag, Til As Integer = DataGridView1.Columns(DataGridView1.Columns.Count - 1).Tag
         Dim Brugere = All_Users.GetAllFromPlanEmployedBetweenDatesSingleUsers(CInt(Plan), Fra, Til).OrderBy(Function(u) u.ID).ToList
+        If SorterChecked.Checked Then
+            Dim Orden As List(Of String) = CStr(Plan_new_Oversigt_sort.SortString(SQL_conV2("SELECT OversigtSort FROM [Plan] WHERE Lnogle = @Lnogle AND id = @id", "Plan", "Plan_new_OversigtLon Update_DGV", {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@id", Val(Plan))}).Tables("Plan").Rows(0)(0).ToString, Plan)).Trim("|"c).Split("|"c).ToList
+            Brugere = Brugere.OrderBy(Function(u) Orden.IndexOf(CStr(u.Id1))).ToList
+        End If
         DataGridView1.Rows.Clear()
         ReDim AnsatParameter(Brugere.Count * 3, DataGridView1.Columns.Count, 1)
         ReDim CellTagValue(Brugere.Count * 3, DataGridView1.Columns.Count)
@@ -405,6 +410,20 @@
             ReDim ChangeSinceLastUpdate(DataGridView1.Columns.Count)
             OpenAbcenseArray = OpenAbcens.GetOpenAbsence(Plannr)
             Update_DGV(Plannr)
+            ' The count rows that cover the shown days, with the numbers the planner wants, as Plan_new
+            ' fills its count grid; their counts are in the cells' Tag.
+            Dim Diff As DataSet = SQL_conV2("SELECT * FROM PlanOversigtCountDiff WHERE Lnogle = @Lnogle AND Aplan = @Aplan", "Count", "Plan_new_OversigtLon Load", {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Aplan", Val(Plannr))})
+            For Each Row As DataRow In PlanOversigtCountds3.Tables("Count").Rows
+                If Row("DateFrom").ToString <= DataGridView1.Columns(DataGridView1.Columns.Count - 1).Tag AndAlso Row("DateTo").ToString >= DataGridView1.Columns(0).Tag Then
+                    Dim n As Integer = DataGridView2.Rows.Add()
+                    DataGridView2.Rows(n).HeaderCell.Value = Row("Name").ToString
+                    DataGridView2.Rows(n).Tag = Row
+                    For Each Par In GetValuesFromDiff(Diff, Row("Id1").ToString).Split(";"c).Select(Function(x) x.Split(":"c)).Where(Function(x) x.Length = 2 AndAlso DataGridView2.Columns.Contains(x(0)))
+                        DataGridView2.Rows(n).Cells(Par(0)).Value = Par(1)
+                    Next
+                End If
+            Next
+            CountPeople("Oversigt", -1, -1, False)
             GetComment(DataGridView1.Columns(0).Tag, DataGridView1.Columns.Count)
             GetSharedEmployees1()
             If DataGridView1.Rows.Count > 0 Then UdfyldData(DataGridView1.Columns(0).Tag, DataGridView1.Columns.Count - 1, KortNavn, True, BringToFront)
@@ -427,12 +446,14 @@
             Me.Text = "Oversigt " & PlanNavn
         End If
         LoadGrounddataPlan(Me)
+        PlanOversigtCountds3 = SQL_conV2("SELECT * FROM PlanOversigtCount WHERE Pages LIKE '%Oversigt%' AND Lnogle = @Lnogle AND Aplan = @Aplan ORDER BY OrderBy", "Count", "Plan_new_OversigtLon Load", {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Aplan", Val(Plannr))})
         ' The plan's planners and the administrators get the planner menu with the plan's settings.
         Planrediger.Visible = Logon_user IsNot Nothing AndAlso (InStr(Logon_user.Super, "-" & Plannr & "-") > 0 OrElse InStr(Logon_user.SuperUser.ToLower, "admin") > 0 OrElse InStr(Logon_user.SuperUser.ToLower, "-1-") > 0)
-        GenereltToolStripMenuItem.Visible = Planrediger.Visible
+        GenereltToolStripMenuItem.Visible = Planrediger.Available
         If Not IsNumeric(Dat) OrElse Dat = "" Then Dat = datotodate(DatoHelper.FindFirstDateInWeek(Today))
         MonthCalendar1.SelectionStart = datetodato(Dat, "")
         If FunktionCheckBox.Checked Then FunktionCheckBox_CheckedChanged() Else Plan_new_Oversigt_Load(True, 0, False, True)
+        Load_end = "Ja"
     End Sub
 
     ''' <summary>Closing stops the overview's timers, so no refresh starts on the closed window.</summary>

@@ -357,13 +357,13 @@ Partial Public Class Plan_new_OversigtLon
             Dim b As Integer
             a = 20000101
             b = 30000101
-            ' Rows without a DataRow tag keep these wide default bounds. Otherwise items 24 and 25
-            ' of the row give the range the column tag is compared with.
+            ' Rows without a DataRow tag keep these wide default bounds. Otherwise the row's DateFrom
+            ' and DateTo give the range the column tag is compared with.
             If Not IsNumeric(DataGridView2.Rows(e.RowIndex).Tag) AndAlso DataGridView2.Rows(e.RowIndex).Tag IsNot Nothing Then
-                Dim theGidArray() As Object = CType(DataGridView2.Rows(e.RowIndex).Tag, DataRow).ItemArray
+                Dim theGidRow As DataRow = CType(DataGridView2.Rows(e.RowIndex).Tag, DataRow)
 
-                a = CInt(theGidArray(24))
-                b = CInt(theGidArray(25))
+                a = CInt(theGidRow("DateFrom"))
+                b = CInt(theGidRow("DateTo"))
             End If
 
             Dim customFont As New Font("Verdana", 8, FontStyle.Regular)
