@@ -41,11 +41,10 @@ Public Class StartPathTests
 
     ''' <summary>The viewable top-level windows of the X client that made the window titled Title.</summary>
     Private Shared Function WindowsBeside(Title As String) As String()
-        Dim Vinduer = Run("xwininfo", "-root -children").Split({vbLf}, StringSplitOptions.None).Select(Function(l) Text.RegularExpressions.Regex.Match(l, "^\s+(0x[0-9a-f]+) ")).Where(Function(m) m.Success) _
-            .Select(Function(m) Run("xwininfo", "-id " & m.Groups(1).Value)).Where(Function(v) v.Contains("IsViewable")) _
-            .Select(Function(v) Text.RegularExpressions.Regex.Match(v, "Window id: 0x([0-9a-f]+) ""?(.*?)""?\n")).ToList
+        Dim Vinduer = Run("xwininfo", "-root -children").Split({vbLf}, StringSplitOptions.None).Select(Function(l) Text.RegularExpressions.Regex.Match(l, "^\s+(0x[0-9a-f]+) (?:""(.*?)""|\(has no name\)): ")).Where(Function(m) m.Success).ToList
         Dim Klient = Vinduer.Where(Function(m) m.Groups(2).Value = Title).Select(Function(m) Convert.ToInt64(m.Groups(1).Value, 16) >> 21).FirstOrDefault
-        Return Vinduer.Where(Function(m) Convert.ToInt64(m.Groups(1).Value, 16) >> 21 = Klient).Select(Function(m) m.Groups(2).Value).ToArray
+        ' Only that client's windows are asked whether they are viewable: the test run leaves many others.
+        Return Vinduer.Where(Function(m) Klient <> 0 AndAlso Convert.ToInt64(m.Groups(1).Value, 16) >> 21 = Klient AndAlso Run("xwininfo", "-id " & m.Groups(1).Value).Contains("IsViewable")).Select(Function(m) m.Groups(2).Value).ToArray
     End Function
 
     Private Shared Function Run(exe As String, args As String) As String
