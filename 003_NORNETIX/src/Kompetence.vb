@@ -116,13 +116,19 @@ Partial Public Class Kompetence
         Dim r As DataRow = SQL_con("SELECT TOP 1 Kompetence, Kompetence_alle FROM Bruger_planer WHERE Lnogle = @Lnogle AND UserID = @UserID", "Bruger", "KompDGV_CellContentClick", p).Tables("Bruger").Rows(0)
         Dim Fra As String = If(Procent = "", "", datotodate(FindFirstDateInWeek(Today)) & ":30000101:" & Procent)
         Dim Ny() As String = {"Kompetence", "Kompetence_alle"}.Select(Function(Felt) CStr(RemoveKompForNr(Nr, r(Felt).ToString) & MergeDates(FindKompForNr(Nr, r(Felt).ToString, CInt(datotodate(Today)), Plannr), Fra, Nr)).Replace("--", "-")).ToArray
-        SQL_command("UPDATE Bruger_planer SET Kompetence = @Kompetence, Kompetence_alle = @Alle WHERE Lnogle = @Lnogle AND UserID = @UserID", "KompDGV_CellContentClick", {New SqlClient.SqlParameter("@Kompetence", Ny(0)), New SqlClient.SqlParameter("@Alle", Ny(1)), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@UserID", UserID)})
+        GemFelter(UserID, Ny(0), Ny(1))
     End Sub
 
     ''' <summary>
-    ''' After a save: the persons' fields read again and both tabs shown anew, and the staff that the
-    ''' log-in read (All_Users, where the auto roster's "Opret plan" looks) read again.
+    ''' Writes the person's two competence fields, and reads the staff that the log-in read again (All_Users,
+    ''' where the auto roster's "Opret plan" looks), as KompDGVsave does after its save.
     ''' </summary>
+    Private Sub GemFelter(UserID As String, Kompetence As Object, Alle As Object)
+        SQL_command("UPDATE Bruger_planer SET Kompetence = @Kompetence, Kompetence_alle = @Alle WHERE Lnogle = @Lnogle AND UserID = @UserID", "Kompetence GemFelter", {New SqlClient.SqlParameter("@Kompetence", Kompetence), New SqlClient.SqlParameter("@Alle", Alle), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@UserID", UserID)})
+        Plan_funk.Alle_Users = New All_Users(True)
+    End Sub
+
+    ''' <summary>After a save: the persons' fields read again and both tabs shown anew.</summary>
     Private Sub Gemt(ParamArray UserIDs() As String)
         For Each UserID As String In UserIDs
             Dim Ny As DataRow = SQL_con("SELECT Kompetence, Kompetence_alle FROM Bruger_planer WHERE Lnogle = @Lnogle AND UserID = @UserID", "Bruger", "Kompetence_Load", {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@UserID", UserID)}).Tables("Bruger").Rows(0)
@@ -130,7 +136,6 @@ Partial Public Class Kompetence
             Bruger("Kompetence") = Ny("Kompetence")
             Bruger("Kompetence_alle") = Ny("Kompetence_alle")
         Next
-        Plan_funk.Alle_Users = New All_Users(True)
         ComboBoxGrupper_SelectedIndexChanged(Me, EventArgs.Empty)
         PersonComboBox_SelectedIndexChanged(Me, EventArgs.Empty)
     End Sub
@@ -181,7 +186,7 @@ Partial Public Class Kompetence
         For Each r As DataRow In Foer.Rows
             Dim Nu As DataRow = Brugere.Select("UserID = " & r("UserID").ToString)(0)
             If Nu("Kompetence").ToString = r("Kompetence").ToString AndAlso Nu("Kompetence_alle").ToString = r("Kompetence_alle").ToString Then Continue For
-            SQL_command("UPDATE Bruger_planer SET Kompetence = @Kompetence, Kompetence_alle = @Alle WHERE Lnogle = @Lnogle AND UserID = @UserID", "Kompetence Fortryd", {New SqlClient.SqlParameter("@Kompetence", r("Kompetence")), New SqlClient.SqlParameter("@Alle", r("Kompetence_alle")), New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@UserID", r("UserID").ToString)})
+            GemFelter(r("UserID").ToString, r("Kompetence"), r("Kompetence_alle"))
             Aendret.Add(r("UserID").ToString)
         Next
         Gemt(Aendret.ToArray)
