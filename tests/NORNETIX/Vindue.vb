@@ -77,4 +77,95 @@ Public Module Vindue
             Return t
         End Using
     End Function
+
+    ''' <summary>The menu item at the end of the path of item texts Sti, from the items m.</summary>
+    Public Function Item(m As ToolStripItemCollection, ParamArray Sti() As String) As ToolStripMenuItem
+        Dim i As ToolStripMenuItem = Nothing
+        For Each s In Sti
+            i = m.OfType(Of ToolStripMenuItem).First(Function(x) x.Text = s)
+            m = i.DropDownItems
+        Next
+        Return i
+    End Function
+
+    ''' <summary>The open window of that type, waited for up to 20 s (a busy machine opens it late).</summary>
+    Public Function Aaben(Of T As Form)() As T
+        Vent(Function() Application.OpenForms.OfType(Of T).Any)
+        Return Application.OpenForms.OfType(Of T).FirstOrDefault
+    End Function
+
+    ''' <summary>
+    ''' Answers Mono's file dialog, a form of its own whose field owner is the FileDialog: Fil typed as the file
+    ''' name and its open or save button clicked. False for any other form.
+    ''' </summary>
+    Public Function Fildialog(f As Form, Fil As String) As Boolean
+        Dim Felt = Function(o As Object, Navn As String) As Object
+                       Dim t = o.GetType
+                       While t IsNot Nothing
+                           Dim x = t.GetField(Navn, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.DeclaredOnly)
+                           If x IsNot Nothing Then Return x.GetValue(o)
+                           t = t.BaseType
+                       End While
+                       Return Nothing
+                   End Function
+        Dim d = Felt(f, "owner")
+        If Not TypeOf d Is FileDialog Then Return False
+        CType(Felt(d, "fileNameComboBox"), ComboBox).Text = Fil
+        CType(Felt(d, "openSaveButton"), Button).PerformClick()
+        Return True
+    End Function
+
+    ''' <summary>The sample department under the key Key in a new database named Navn and a Guid, with anne's password "hemmelig".</summary>
+    Public Sub Eksempel(Navn As String, Key As String)
+        Forbind(Navn & Guid.NewGuid.ToString("N"))
+        connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")).Replace("'DEMO01'", "'" & Key & "'"), Navn, Nothing, False)
+        Sql("UPDATE Bruger_a SET Pass = @Pass WHERE Id1 IN (SELECT UserID FROM Bruger_planer WHERE Lnogle = @Lnogle AND id = 'ANNE')", New SqlParameter("@Pass", Encoder.Encodetext("hemmelig")), New SqlParameter("@Lnogle", Key))
+    End Sub
+
+    ''' <summary>Anne's log-in behind the licence, under the key the licence file gives: the department's load, the log-in, Nyheder.</summary>
+    Public Sub LogInd(Key As String)
+        ParameterGrouddata.Lokalnogle = Key
+        Dim l = NORNETIX.My.MyProject.Forms.Loginform
+        l.Afdeling_Load()
+        l.Login("anne", "hemmelig", False)
+        Vent(1500)
+    End Sub
 End Module
+
+''' <summary>
+''' The jobs of a class that one run in an AppDomain of its own clicks through in turn (JobRun): each job's result,
+''' or the errors it ends in or raises on the window thread.
+''' </summary>
+Public MustInherit Class Jobkoersel
+    Inherits MarshalByRefObject
+
+    Protected ReadOnly Fejl As New List(Of String)
+
+    ''' <summary>Runs a job and keeps its result, or the error it ends in.</summary>
+    Protected Sub Koer(r As Dictionary(Of String, String()), Navn As String, Job As Func(Of String()))
+        Fejl.Clear()
+        Try
+            r(Navn) = Job()
+        Catch ex As Exception
+            Fejl.Add(If(ex.InnerException, ex).Message)
+        End Try
+        Vent(300)
+        If Fejl.Any Then r(Navn) = Fejl.Select(Function(x) "Fejl: " & x).ToArray
+    End Sub
+End Class
+
+''' <summary>The run of the jobs T ("Alle", under a random key), shared by the tests of a class.</summary>
+Public Class JobRun(Of T As Jobkoersel)
+    Public ReadOnly Results As Dictionary(Of String, String())
+
+    Public Sub New()
+        StandIn.SqlServer()
+        StandIn.Soap()
+        StandIn.Billeder()
+        Results = CType(StandIn.InDomain(GetType(T), "NorneTix.exe.config", "Alle", "T" & Guid.NewGuid.ToString("N")), Dictionary(Of String, String()))
+    End Sub
+
+    Public Function Job(Navn As String) As String()
+        Return If(Results.ContainsKey(Navn), Results(Navn), {"not run"})
+    End Function
+End Class

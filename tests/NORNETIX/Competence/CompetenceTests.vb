@@ -74,22 +74,15 @@ Public Class CompetenceJobs
     Private Function Ugeplan(k As String) As Plan_new
         Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
         Key = k
-        Forbind("CompetenceTests" & Guid.NewGuid.ToString("N"))
-        connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")).Replace("'DEMO01'", "'" & k & "'"), "CompetenceTests", Nothing, False)
-        Sql("UPDATE Bruger_a SET Pass = @Pass WHERE Bruger = 'anne'", New SqlParameter("@Pass", Encoder.Encodetext("hemmelig")))
+        Eksempel("CompetenceTests", k)
         Dim Bo = Sql("SELECT UserID FROM Bruger_planer WHERE Lnogle = @Lnogle AND id = 'BO'").Rows(0)(0).ToString
         For d = 0 To 6
             Sql("INSERT INTO Ugeplan (Lnogle, Aplan, Dato, r1, r2, Koder_I_Nornetix, Godkendt, Bruger, Ugeplantxt) VALUES (@Lnogle, 1, @Dato, @r1, '', '', '', '', '')",
                 New SqlParameter("@Dato", DatoHelper.datotodate(DatoHelper.FindFirstDateInWeek(Today).AddDays(d))), New SqlParameter("@r1", If(d = 0, "[" & Bo & "]", "")))
         Next
         Closer.Start()
-        ParameterGrouddata.Lokalnogle = k
-        Dim l = NORNETIX.My.MyProject.Forms.Loginform
-        l.Afdeling_Load()
-        l.Login("anne", "hemmelig", False)
-        Vent(1500)
-        Dim m As ToolStripMenuItem = Ctl(NORNETIX.My.MyProject.Forms.Nyheder, "RedigereToolStripMenuItem")
-        m.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(x) x.Text = "Demoplan").DropDownItems.OfType(Of ToolStripMenuItem).First(Function(x) x.Text = "Demoplan").PerformClick()
+        LogInd(k)
+        Item(CType(Ctl(NORNETIX.My.MyProject.Forms.Nyheder, "RedigereToolStripMenuItem"), ToolStripMenuItem).DropDownItems, "Demoplan", "Demoplan").PerformClick()
         Vent(1500)
         Return NORNETIX.My.MyProject.Forms.Plan_new
     End Function

@@ -41,16 +41,6 @@ Public Class ImportJobs
     Private Importerer As Boolean
     Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 150}
 
-    Private Shared Function Felt(o As Object, Navn As String) As Object
-        Dim t = o.GetType
-        While t IsNot Nothing
-            Dim f = t.GetField(Navn, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.DeclaredOnly)
-            If f IsNot Nothing Then Return f.GetValue(o)
-            t = t.BaseType
-        End While
-        Return Nothing
-    End Function
-
     ''' <summary>
     ''' Message boxes are answered OK, and noted from the import on; the open dialog (under Mono a form of the dialog's
     ''' own) gets the PDF typed as file name and its open button; the import's choice of people is confirmed; own data
@@ -61,11 +51,8 @@ Public Class ImportJobs
             If f.GetType.Name = "MessageBoxForm" Then
                 If Importerer Then Linjer.Add("Besked: " & Beskedtekst(f))
                 f.DialogResult = DialogResult.OK
-            ElseIf TypeOf Felt(f, "owner") Is OpenFileDialog AndAlso f.Tag Is Nothing Then
+            ElseIf f.Tag Is Nothing AndAlso Fildialog(f, Fil) Then
                 f.Tag = "set"
-                Dim s = Felt(f, "owner")
-                CType(Felt(s, "fileNameComboBox"), ComboBox).Text = Fil
-                CType(Felt(s, "openSaveButton"), Button).PerformClick()
             ElseIf TypeOf f Is Indsatplan_Update_from_to AndAlso f.Tag Is Nothing Then
                 f.Tag = "set"
                 CType(Ctl(f, "OK"), Button).PerformClick()
@@ -97,31 +84,16 @@ Public Class ImportJobs
         Return g.Rows.Cast(Of DataGridViewRow).Select(Function(x) String.Join("|", Kolonner.Select(Function(c) CStr(x.Cells(c).Value))))
     End Function
 
-    Private Shared Function Item(m As ToolStripItemCollection, ParamArray Sti() As String) As ToolStripMenuItem
-        Dim i As ToolStripMenuItem = Nothing
-        For Each s In Sti
-            i = m.OfType(Of ToolStripMenuItem).First(Function(x) x.Text = s)
-            m = i.DropDownItems
-        Next
-        Return i
-    End Function
-
     Public Function Importer(Key As String) As String()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
         AddHandler Application.ThreadException, Sub(s, e) Linjer.Add("Fejl: " & e.Exception.Message)
-        Forbind("ImportTests" & Guid.NewGuid.ToString("N"))
-        connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")).Replace("'DEMO01'", "'" & Key & "'"), "ImportTests", Nothing, False)
-        Sql("UPDATE Bruger_a SET Pass = @Pass WHERE Id1 IN (SELECT UserID FROM Bruger_planer WHERE Lnogle = @Lnogle AND id = 'ANNE')", New SqlParameter("@Pass", Encoder.Encodetext("hemmelig")), New SqlParameter("@Lnogle", Key))
+        Eksempel("ImportTests", Key)
         Dim Backup = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Nornetix", "HOStemp", "Planertxt")
         If Directory.Exists(Backup) Then Directory.Delete(Backup, True)
         Lonliste(DatoHelper.FindFirstDateInWeek(Today))
         Closer.Start()
         Try
-            ParameterGrouddata.Lokalnogle = Key
-            Dim l = NORNETIX.My.MyProject.Forms.Loginform
-            l.Afdeling_Load()
-            l.Login("anne", "hemmelig", False)
-            Vent(1500)
+            LogInd(Key)
             Dim n = NORNETIX.My.MyProject.Forms.Nyheder
             Item(CType(Ctl(n, "RedigereToolStripMenuItem"), ToolStripMenuItem).DropDownItems, "Demoplan", "Demoplan").PerformClick()
             Vent(1500)

@@ -11,11 +11,11 @@ Imports NORNETIX
 ''' program's config, the Danish culture) clicks through the jobs in turn; each test checks one job.
 ''' </summary>
 Public Class OverviewJobsTests
-    Implements IClassFixture(Of OverviewJobsRun)
+    Implements IClassFixture(Of JobRun(Of OverviewJobsJobs))
 
-    Private ReadOnly Run As OverviewJobsRun
+    Private ReadOnly Run As JobRun(Of OverviewJobsJobs)
 
-    Public Sub New(r As OverviewJobsRun)
+    Public Sub New(r As JobRun(Of OverviewJobsJobs))
         Run = r
     End Sub
 
@@ -39,27 +39,11 @@ Public Class OverviewJobsTests
     End Sub
 End Class
 
-''' <summary>The run, shared by the tests of the class.</summary>
-Public Class OverviewJobsRun
-    Public ReadOnly Results As Dictionary(Of String, String())
-
-    Public Sub New()
-        StandIn.SqlServer()
-        StandIn.Soap()
-        Results = CType(StandIn.InDomain(GetType(OverviewJobsJobs), "NorneTix.exe.config", "Alle", "T" & Guid.NewGuid.ToString("N")), Dictionary(Of String, String()))
-    End Sub
-
-    Public Function Job(Navn As String) As String()
-        Return If(Results.ContainsKey(Navn), Results(Navn), {"not run"})
-    End Function
-End Class
-
 ''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
 Public Class OverviewJobsJobs
-    Inherits MarshalByRefObject
+    Inherits Jobkoersel
 
     Private Key As String
-    Private ReadOnly Fejl As New List(Of String)
     Private ReadOnly Vist As New List(Of String)
     Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 150}
 
@@ -95,15 +79,6 @@ Public Class OverviewJobsJobs
         Next
     End Sub
 
-    Private Shared Function Item(m As ToolStripItemCollection, ParamArray Sti() As String) As ToolStripMenuItem
-        Dim i As ToolStripMenuItem = Nothing
-        For Each s In Sti
-            i = m.OfType(Of ToolStripMenuItem).First(Function(x) x.Text = s)
-            m = i.DropDownItems
-        Next
-        Return i
-    End Function
-
     ''' <summary>Nyheder's Redigere › Demoplan › Oversigt; the overview once it has its staff.</summary>
     Private Shared Function Oversigt() As Plan_new_OversigtLon
         Item(CType(Ctl(NORNETIX.My.MyProject.Forms.Nyheder, "RedigereToolStripMenuItem"), ToolStripMenuItem).DropDownItems, "Demoplan", "Oversigt").PerformClick()
@@ -123,26 +98,12 @@ Public Class OverviewJobsJobs
         Return String.Join("|", Enumerable.Range(0, f.DataGridView1.RowCount \ 3).Select(Function(i) CStr(f.DataGridView1.Rows(i * 3).HeaderCell.Value).Split(" "c)(0)))
     End Function
 
-    ''' <summary>Runs a job and keeps its result, or the error it ends in.</summary>
-    Private Sub Koer(r As Dictionary(Of String, String()), Navn As String, Job As Func(Of String()))
-        Fejl.Clear()
-        Try
-            r(Navn) = Job()
-        Catch ex As Exception
-            Fejl.Add(If(ex.InnerException, ex).Message)
-        End Try
-        Vent(300)
-        If Fejl.Any Then r(Navn) = Fejl.Select(Function(x) "Fejl: " & x).ToArray
-    End Sub
-
     Public Function Alle(k As String) As Dictionary(Of String, String())
         Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
         Dim r As New Dictionary(Of String, String())
         Key = k
         AddHandler Application.ThreadException, Sub(s, e) Fejl.Add(e.Exception.Message)
-        Forbind("OverviewJobsTests" & Guid.NewGuid.ToString("N"))
-        connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")).Replace("'DEMO01'", "'" & Key & "'"), "OverviewJobsTests", Nothing, False)
-        Sql("UPDATE Bruger_a SET Pass = @Pass WHERE Id1 IN (SELECT UserID FROM Bruger_planer WHERE Lnogle = @Lnogle AND id = 'ANNE')", New SqlParameter("@Lnogle", Key), New SqlParameter("@Pass", Encoder.Encodetext("hemmelig")))
+        Eksempel("OverviewJobsTests", Key)
         ' This week, with anne on the day shift and bo on the evening shift every day, and a count row of
         ' the plan's people in all functions.
         Dim Id1 = Sql("SELECT UserID, id FROM Bruger_planer WHERE Lnogle = @Lnogle", New SqlParameter("@Lnogle", Key)).Rows.Cast(Of DataRow).ToDictionary(Function(x) x("id").ToString, Function(x) x("UserID").ToString)
@@ -153,11 +114,7 @@ Public Class OverviewJobsJobs
         Sql("INSERT INTO PlanOversigtCount (Lnogle, Aplan, Name, Pages, Functions, Groups, OrderBy, DateFrom, DateTo) VALUES (@Lnogle, 1, 'Alle', 'Ugeplan,Oversigt', '', '', '1', 20240101, 30000101)", New SqlParameter("@Lnogle", Key))
         Closer.Start()
         Try
-            ParameterGrouddata.Lokalnogle = Key
-            Dim l = NORNETIX.My.MyProject.Forms.Loginform
-            l.Afdeling_Load()
-            l.Login("anne", "hemmelig", False)
-            Vent(1500)
+            LogInd(Key)
             Koer(r, "Optaelling", Function()
                                       Dim f = Oversigt()
                                       Dim Foer = Optalt(f)

@@ -32,18 +32,6 @@ Public Class SdFileJobs
     Private ReadOnly Koder As New Queue(Of String)
     Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 150}
 
-    Private Shared Function Felt(o As Object, Navn As String) As Object
-        Dim t = o.GetType
-        While t IsNot Nothing
-            Dim f = t.GetField(Navn, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.DeclaredOnly)
-            If f IsNot Nothing Then Return f.GetValue(o)
-            Dim p = t.GetProperty(Navn, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.DeclaredOnly)
-            If p IsNot Nothing Then Return p.GetValue(o)
-            t = t.BaseType
-        End While
-        Return Nothing
-    End Function
-
     ''' <summary>
     ''' Message boxes are noted and answered OK; the code window takes the next code of Koder; the save
     ''' dialog (under Mono a form of the dialog's own) gets Fil typed as file name and its save button.
@@ -56,11 +44,8 @@ Public Class SdFileJobs
             ElseIf TypeOf f Is MTTKoder_indsat AndAlso f.Tag Is Nothing AndAlso Koder.Count > 0 Then
                 f.Tag = "set"
                 Kode(f, Koder.Dequeue)
-            ElseIf TypeOf Felt(f, "owner") Is SaveFileDialog AndAlso f.Tag Is Nothing Then
+            ElseIf f.Tag Is Nothing AndAlso Fildialog(f, Fil) Then
                 f.Tag = "set"
-                Dim s = Felt(f, "owner")
-                CType(Felt(s, "fileNameComboBox"), ComboBox).Text = Fil
-                CType(Felt(s, "openSaveButton"), Button).PerformClick()
             End If
         Next
     End Sub

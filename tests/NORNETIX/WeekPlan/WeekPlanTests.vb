@@ -12,11 +12,11 @@ Imports NORNETIX
 ''' in turn; each test checks the result of one job.
 ''' </summary>
 Public Class WeekPlanTests
-    Implements IClassFixture(Of WeekPlanRun)
+    Implements IClassFixture(Of JobRun(Of WeekPlanJobs))
 
-    Private ReadOnly Run As WeekPlanRun
+    Private ReadOnly Run As JobRun(Of WeekPlanJobs)
 
-    Public Sub New(r As WeekPlanRun)
+    Public Sub New(r As JobRun(Of WeekPlanJobs))
         Run = r
     End Sub
 
@@ -73,7 +73,7 @@ Public Class WeekPlanTests
     ' The read view's "Print 'Kalender'" shows the user's shift under its own date.
     <Fact>
     Public Sub Kalender_shows_the_shift_in_its_week()
-        Assert.Equal({Run.Onsdag & "=Demoplan: Dagvagt"}, Run.Job("Kalender"))
+        Assert.Equal({DatoHelper.FindFirstDateInWeek(Today).AddDays(2).ToString("dd-MM-yyyy") & "=Demoplan: Dagvagt"}, Run.Job("Kalender"))
     End Sub
 
     ' Saving one's own data writes the local copies, and "Se tidligere planer" shows the week from them.
@@ -83,28 +83,11 @@ Public Class WeekPlanTests
     End Sub
 End Class
 
-''' <summary>The run, shared by the tests of the class.</summary>
-Public Class WeekPlanRun
-    Public ReadOnly Results As Dictionary(Of String, String())
-    Public ReadOnly Onsdag As String = DatoHelper.FindFirstDateInWeek(Today).AddDays(2).ToString("dd-MM-yyyy")
-
-    Public Sub New()
-        StandIn.SqlServer()
-        StandIn.Soap()
-        Results = CType(StandIn.InDomain(GetType(WeekPlanJobs), "NorneTix.exe.config", "Alle", "T" & Guid.NewGuid.ToString("N")), Dictionary(Of String, String()))
-    End Sub
-
-    Public Function Job(Navn As String) As String()
-        Return If(Results.ContainsKey(Navn), Results(Navn), {"not run"})
-    End Function
-End Class
-
 ''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
 Public Class WeekPlanJobs
-    Inherits MarshalByRefObject
+    Inherits Jobkoersel
 
     Private Key As String
-    Private ReadOnly Fejl As New List(Of String)
     Private ReadOnly Vist As New List(Of String)
     Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 100}
 
@@ -124,23 +107,8 @@ Public Class WeekPlanJobs
         Return CType(connect_db.SQL_con(q, "T", "WeekPlanTests", {New SqlParameter("@Lnogle", Key)}.Concat(p).ToArray), DataSet).Tables("T")
     End Function
 
-    Private Shared Function Item(m As ToolStripItemCollection, ParamArray Sti() As String) As ToolStripMenuItem
-        Dim i As ToolStripMenuItem = Nothing
-        For Each s In Sti
-            i = m.OfType(Of ToolStripMenuItem).First(Function(x) x.Text = s)
-            m = i.DropDownItems
-        Next
-        Return i
-    End Function
-
     Private Shared Function Rows(g As DataGridView) As String()
         Return g.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))).ToArray
-    End Function
-
-    ''' <summary>The open window of that type, waited for up to 20 s (a busy machine opens it late).</summary>
-    Private Shared Function Aaben(Of T As Form)() As T
-        Vent(Function() Application.OpenForms.OfType(Of T).Any)
-        Return Application.OpenForms.OfType(Of T).FirstOrDefault
     End Function
 
     ''' <summary>A right-click on a day cell, with the pointer on it, as the grid's menu reads it.</summary>
@@ -163,27 +131,13 @@ Public Class WeekPlanJobs
         Return {}
     End Function
 
-    ''' <summary>Runs a job and keeps its result, or the error it ends in.</summary>
-    Private Sub Koer(r As Dictionary(Of String, String()), Navn As String, Job As Func(Of String()))
-        Fejl.Clear()
-        Try
-            r(Navn) = Job()
-        Catch ex As Exception
-            Fejl.Add(If(ex.InnerException, ex).Message)
-        End Try
-        Vent(300)
-        If Fejl.Any Then r(Navn) = Fejl.Select(Function(x) "Fejl: " & x).ToArray
-    End Sub
-
     Public Function Alle(k As String) As Dictionary(Of String, String())
         Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
         Dim r As New Dictionary(Of String, String())
         Key = k
         AddHandler Application.ThreadException, Sub(s, e) Fejl.Add(e.Exception.Message)
-        Forbind("WeekPlanTests" & Guid.NewGuid.ToString("N"))
-        connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")).Replace("'DEMO01'", "'" & Key & "'"), "WeekPlanTests", Nothing, False)
+        Eksempel("WeekPlanTests", Key)
         Sql("UPDATE Admin_afd SET ExchangeAppointmentShow = 'False', UserCodeDBFromDate = '20000101' WHERE Lnogle = @Lnogle")
-        Sql("UPDATE Bruger_a SET Pass = @Pass WHERE Id1 IN (SELECT UserID FROM Bruger_planer WHERE Lnogle = @Lnogle AND id = 'ANNE')", New SqlParameter("@Pass", Encoder.Encodetext("hemmelig")))
         Dim Id1 = Sql("SELECT UserID, id FROM Bruger_planer WHERE Lnogle = @Lnogle").Rows.Cast(Of DataRow).ToDictionary(Function(x) x("id").ToString, Function(x) x("UserID").ToString)
         ' This week, with anne on Wednesday's day shift and a saved text of Monday's week for the backup.
         Dim Mandag = DatoHelper.FindFirstDateInWeek(Today)
@@ -195,11 +149,7 @@ Public Class WeekPlanJobs
         If Directory.Exists(Backup) Then Directory.Delete(Backup, True)
         Closer.Start()
         Try
-            ParameterGrouddata.Lokalnogle = Key
-            Dim l = NORNETIX.My.MyProject.Forms.Loginform
-            l.Afdeling_Load()
-            l.Login("anne", "hemmelig", False)
-            Vent(1500)
+            LogInd(Key)
             Dim n = NORNETIX.My.MyProject.Forms.Nyheder
             Koer(r, "Kalender", Function()
                                     Item(CType(Ctl(n, "PlejeplanToolStripMenuItem"), ToolStripMenuItem).DropDownItems, "Demoplan", "Plan").PerformClick()

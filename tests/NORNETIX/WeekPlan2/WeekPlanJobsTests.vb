@@ -10,11 +10,11 @@ Imports NORNETIX
 ''' Monday's day shift and BO into Tuesday's, each with the day code 7-15; the tests check the jobs that follow.
 ''' </summary>
 Public Class WeekPlanJobsTests
-    Implements IClassFixture(Of WeekPlanJobsRun)
+    Implements IClassFixture(Of JobRun(Of WeekPlanJobsJobs))
 
-    Private ReadOnly Run As WeekPlanJobsRun
+    Private ReadOnly Run As JobRun(Of WeekPlanJobsJobs)
 
-    Public Sub New(r As WeekPlanJobsRun)
+    Public Sub New(r As JobRun(Of WeekPlanJobsJobs))
         Run = r
     End Sub
 
@@ -33,32 +33,14 @@ Public Class WeekPlanJobsTests
     ' The read view's "Print 'Kalender'" shows the times and code of the shift, which are kept in User_Codes.
     <Fact>
     Public Sub Kalender_shows_the_code_of_the_shift()
-        Assert.Equal({Run.Mandag & "=Demoplan: Dagvagt |07:00-15:00 D"}, Run.Job("Kalender"))
+        Assert.Equal({DatoHelper.FindFirstDateInWeek(Today).ToString("dd-MM-yyyy") & "=Demoplan: Dagvagt |07:00-15:00 D"}, Run.Job("Kalender"))
     End Sub
-End Class
-
-''' <summary>The run, shared by the tests of the class.</summary>
-Public Class WeekPlanJobsRun
-    Public ReadOnly Results As Dictionary(Of String, String())
-    Public ReadOnly Mandag As String = DatoHelper.FindFirstDateInWeek(Today).ToString("dd-MM-yyyy")
-
-    Public Sub New()
-        StandIn.SqlServer()
-        StandIn.Soap()
-        StandIn.Billeder()
-        Results = CType(StandIn.InDomain(GetType(WeekPlanJobsJobs), "NorneTix.exe.config", "Alle", "T" & Guid.NewGuid.ToString("N")), Dictionary(Of String, String()))
-    End Sub
-
-    Public Function Job(Navn As String) As String()
-        Return If(Results.ContainsKey(Navn), Results(Navn), {"not run"})
-    End Function
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
 Public Class WeekPlanJobsJobs
-    Inherits MarshalByRefObject
+    Inherits Jobkoersel
 
-    Private ReadOnly Fejl As New List(Of String)
     Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 100}
 
     ''' <summary>Message boxes are answered OK, the code window gets the day code 7-15 and own data are closed.</summary>
@@ -75,21 +57,6 @@ Public Class WeekPlanJobsJobs
         Next
     End Sub
 
-    Private Shared Function Item(m As ToolStripItemCollection, ParamArray Sti() As String) As ToolStripMenuItem
-        Dim i As ToolStripMenuItem = Nothing
-        For Each s In Sti
-            i = m.OfType(Of ToolStripMenuItem).First(Function(x) x.Text = s)
-            m = i.DropDownItems
-        Next
-        Return i
-    End Function
-
-    ''' <summary>The open window of that type, waited for up to 20 s.</summary>
-    Private Shared Function Aaben(Of T As Form)() As T
-        Vent(Function() Application.OpenForms.OfType(Of T).Any)
-        Return Application.OpenForms.OfType(Of T).FirstOrDefault
-    End Function
-
     ''' <summary>The lines of the log window, "Funktion|Medarbejder|Af"; the window is closed.</summary>
     Private Shared Function Log() As String()
         Dim f = Aaben(Of LogForm)()
@@ -99,34 +66,16 @@ Public Class WeekPlanJobsJobs
         Return Linjer
     End Function
 
-    ''' <summary>Runs a job and keeps its result, or the errors it raises.</summary>
-    Private Sub Koer(r As Dictionary(Of String, String()), Navn As String, Job As Func(Of String()))
-        Fejl.Clear()
-        Try
-            r(Navn) = Job()
-        Catch ex As Exception
-            Fejl.Add(If(ex.InnerException, ex).Message)
-        End Try
-        Vent(300)
-        If Fejl.Any Then r(Navn) = Fejl.Select(Function(x) "Fejl: " & x).ToArray
-    End Sub
-
     Public Function Alle(Key As String) As Dictionary(Of String, String())
         Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
         Dim r As New Dictionary(Of String, String())
         AddHandler Application.ThreadException, Sub(s, e) Fejl.Add(e.Exception.Message)
-        Forbind("WeekPlanJobsTests" & Guid.NewGuid.ToString("N"))
-        connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")).Replace("'DEMO01'", "'" & Key & "'"), "WeekPlanJobsTests", Nothing, False)
-        Sql("UPDATE Bruger_a SET Pass = @Pass WHERE Id1 IN (SELECT UserID FROM Bruger_planer WHERE Lnogle = @Lnogle AND id = 'ANNE')", New SqlParameter("@Pass", Encoder.Encodetext("hemmelig")), New SqlParameter("@Lnogle", Key))
+        Eksempel("WeekPlanJobsTests", Key)
         Dim Backup = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Nornetix", "HOStemp", "Planertxt")
         If Directory.Exists(Backup) Then Directory.Delete(Backup, True)
         Closer.Start()
         Try
-            ParameterGrouddata.Lokalnogle = Key
-            Dim l = NORNETIX.My.MyProject.Forms.Loginform
-            l.Afdeling_Load()
-            l.Login("anne", "hemmelig", False)
-            Vent(1500)
+            LogInd(Key)
             Dim n = NORNETIX.My.MyProject.Forms.Nyheder
             Item(CType(Ctl(n, "RedigereToolStripMenuItem"), ToolStripMenuItem).DropDownItems, "Demoplan", "Demoplan").PerformClick()
             Vent(1500)
