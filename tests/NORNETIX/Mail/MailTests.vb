@@ -62,6 +62,12 @@ Public Class MailTests
         Assert.Equal({"carla@test.dk", "carla@test.dk;", "Kursus|anne@test.dk|Husk bogen"}, Run("NyMail", False))
     End Sub
 
+    ' Over WebDAV a new mail reaches the addresses typed in both "Til" and "Cc".
+    <Fact>
+    Public Sub A_new_mail_over_WebDAV_reaches_its_Cc()
+        Assert.Equal({"bo|Kursus", "carla|Kursus"}, Run("Cc", False))
+    End Sub
+
     ' The mail shown is deleted: it goes to Deleted Items and leaves the list, and the next one is shown.
     <Fact>
     Public Sub A_deleted_mail_leaves_the_list()
@@ -336,6 +342,22 @@ Public Class MailJobs
         s.rtf1.Text = "Husk bogen"
         s.Button1.PerformClick()
         r.AddRange(Mappe("carla", StandardFolder.Inbox).Select(Function(x) x.Subject & "|" & CType(x, Independentsoft.Exchange.Message).From.EmailAddress & "|" & x.BodyPlainText.Trim))
+        Return Slut(r)
+    End Function
+
+    Public Function Cc(k As String, MedEws As Boolean) As String()
+        Afdeling(k, MedEws)
+        Klik(Login("anne").Ny_Email)
+        Dim s = NORNETIX.My.MyProject.Forms.Send_besked
+        s.Til_box.Text = Adresse("bo")
+        s.CC_box.Text = Adresse("carla")
+        s.Emne.Text = "Kursus"
+        s.rtf1.Text = "Husk bogen"
+        s.Button1.PerformClick()
+        Dim r As New List(Of String)
+        For Each b In {"bo", "carla"}
+            r.AddRange(Mappe(b, StandardFolder.Inbox).Select(Function(x) b & "|" & x.Subject))
+        Next
         Return Slut(r)
     End Function
 
