@@ -44,7 +44,7 @@ Public Class Grupper
 
     Private Sub Grupper_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Brugere = connect_db.SQL_con("SELECT UserID, Navn FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = FatherID WHERE Lnogle = @Lnogle AND Aktive = 1 AND Bruger <> 'Admin' ORDER BY Navn", "Brugere", "Grupper", {New SqlParameter("@Lnogle", Lokalnogle)}).Tables("Brugere")
-        Medlemmer.Columns.Add(New DataGridViewComboBoxColumn With {.Name = "Id1", .HeaderText = "Medarbejder", .DataSource = Brugere, .DisplayMember = "Navn", .ValueMember = "UserID", .Width = 250})
+        Medlemmer.Columns.Add(New DataGridViewComboBoxColumn With {.Name = "Id1", .HeaderText = "Medarbejder", .DataSource = Brugere, .DisplayMember = "Navn", .ValueMember = "Navn", .Width = 250})
         Medlemmer.Columns.Add("Fra", "Fra (dd-mm-åååå)")
         Medlemmer.Columns.Add("Til", "Til (dd-mm-åååå)")
         If ShowOnlySharedPerson <> "" Then
@@ -79,7 +79,7 @@ Public Class Grupper
         For Each m As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(g("Medlemmer").ToString, "\[([^\]]*)\](\d{8})?-?(\d{8})?")
             If Brugere.Select("UserID = '" & m.Groups(1).Value.Replace("'", "") & "'").Length = 0 Then Continue For
             Dim i As Integer = Medlemmer.Rows.Add()
-            Medlemmer.Rows(i).Cells("Id1").Value = Brugere.Select("UserID = '" & m.Groups(1).Value.Replace("'", "") & "'")(0)("UserID")
+            Medlemmer.Rows(i).Cells("Id1").Value = Brugere.Select("UserID = '" & m.Groups(1).Value.Replace("'", "") & "'")(0)("Navn")
             If m.Groups(2).Success Then Medlemmer.Rows(i).Cells("Fra").Value = datetodato(m.Groups(2).Value).ToShortDateString
             If m.Groups(3).Success Then Medlemmer.Rows(i).Cells("Til").Value = datetodato(m.Groups(3).Value).ToShortDateString
         Next
@@ -116,7 +116,7 @@ Public Class Grupper
         For Each r As DataGridViewRow In Medlemmer.Rows
             If r.IsNewRow OrElse r.Cells("Id1").Value Is Nothing Then Continue For
             Dim Fra As String = Dato(r.Cells("Fra").Value), Til As String = Dato(r.Cells("Til").Value)
-            m.Add("[" & r.Cells("Id1").Value.ToString & "]" & If(Fra & Til = "", "", Fra & "-" & Til))
+            m.Add("[" & Brugere.Select("Navn = '" & r.Cells("Id1").Value.ToString.Replace("'", "''") & "'")(0)("UserID").ToString & "]" & If(Fra & Til = "", "", Fra & "-" & Til))
         Next
         Dim p() As SqlParameter = {New SqlParameter("@Navn", Navn.Text.Trim), New SqlParameter("@Medlemmer", String.Join(",", m)), New SqlParameter("@Lnogle", Lokalnogle), New SqlParameter("@Id1", If(Liste.SelectedIndex < 0, -1, Liste.SelectedValue))}
         If Liste.SelectedIndex < 0 Then

@@ -45,6 +45,8 @@ Public Class LogViewAdmin
         Me.MedlemmerDGV.Columns("Id1").Visible = False
         Udfyld()
         Load_allepersoner()
+        ' The rows above were entered while the flag was True, and Mono enters no cell after: the current watcher is shown here.
+        If Me.OversigtDGV.CurrentCell IsNot Nothing Then DataGridView1_CellEnter(Me.OversigtDGV, New DataGridViewCellEventArgs(Me.OversigtDGV.CurrentCell.ColumnIndex, Me.OversigtDGV.CurrentCell.RowIndex))
 
     End Sub
     ''' <summary>
