@@ -2,8 +2,9 @@ Imports System.Data.SqlClient
 
 ''' <summary>
 ''' Corrections to the salary list (MTT list) for the week shown in Plan_new: each employee and
-''' day where the codes now set in NorneTix (Koder_I_Nornetix) differ from the codes read in from
-''' the salary list (Koder_I_MTT), with the functions the employee has that day.
+''' day where the codes now set in NorneTix (Koder_I_Nornetix; from UserCodeTableFromDate on
+''' User_Codes) differ from the codes read in from the salary list (Koder_I_MTT), with the
+''' functions the employee has that day.
 ''' </summary>
 Public Class MTTliste_New
     Inherits Form
@@ -42,11 +43,16 @@ Public Class MTTliste_New
         Dim Admin As DataSet = connect_db.SQL_con("SELECT * FROM Ugeplanadmin WHERE Aplan = @Aplan AND Lnogle = @Lnogle", "PlanAdmin", "MTTliste_New_Load", p)
         Dim Uge As DataSet = connect_db.SQL_con("SELECT * FROM Ugeplan WHERE Aplan = @Aplan AND Lnogle = @Lnogle AND Dato >= @Fra AND Dato <= @Til ORDER BY Dato", "Ugeplan", "MTTliste_New_Load", p)
         Text = "MTT-liste rettelser uge " & Date2Weeknumber(datetodato(Plan_new.Ugedato)) & " - " & Id2Plan(Plan_new.plannr)
+        ' From UserCodeTableFromDate on the codes set in NorneTix are kept in User_Codes, not in the
+        ' plan's Koder_I_Nornetix; they are read for the week plan's staff, as the week plan reads them.
+        Dim Brugerkoder(,) As String = CodeToFromDB.GetUserCodeFromDB(7, Enumerable.Range(0, 7).Select(Function(d) Plan_new.Hvem_er_ansat_denne_dag(d) & Plan_new.Hvem_er_vikar_denne_dag(d)).ToArray, Plan_new.Ugedato)
         For Each u As DataRow In Uge.Tables("Ugeplan").Rows
-            Dim Ids As New HashSet(Of String)(All_Users.GetAllId1_fromCell(u("Koder_I_MTT").ToString & u("Koder_I_Nornetix").ToString))
+            Dim Koder_I_Nornetix As String = u("Koder_I_Nornetix").ToString
+            If UserCodeTableFromDate <= CInt(u("Dato")) Then Koder_I_Nornetix = Brugerkoder((datetodato(u("Dato")) - datetodato(Plan_new.Ugedato)).Days, 0)
+            Dim Ids As New HashSet(Of String)(All_Users.GetAllId1_fromCell(u("Koder_I_MTT").ToString & Koder_I_Nornetix))
             For Each Id In Ids
                 Dim MTT As String = Plan_funk.Hent_Brugers_koder_i_dag(Id, u("Koder_I_MTT").ToString).ToString
-                Dim NorneTix As String = Plan_funk.Hent_Brugers_koder_i_dag(Id, u("Koder_I_Nornetix").ToString).ToString
+                Dim NorneTix As String = Plan_funk.Hent_Brugers_koder_i_dag(Id, Koder_I_Nornetix).ToString
                 If MTT.TrimEnd("|"c) <> NorneTix.TrimEnd("|"c) Then Grid.Rows.Add(Datatodato(u("Dato")), Id1toNavn(Id), Koder(MTT), Koder(NorneTix), paa_planen_denne_dag(u("Dato").ToString, Id, Admin, Uge, False))
             Next
         Next

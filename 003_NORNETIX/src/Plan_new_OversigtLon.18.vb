@@ -347,6 +347,9 @@
             Dim d As Date = Fra.AddDays(i)
             Dim c As Integer = DataGridView1.Columns.Add(datotodate(d), Dagiugen(d.DayOfWeek, False).Substring(0, 2) & vbCrLf & d.Day & "/" & d.Month)
             DataGridView1.Columns(c).Tag = datotodate(d)
+            ' The code view (Vagtkoder_Kontering_Load) reads the date from the header's Tag; the
+            ' employee view keeps the user who has the day open there.
+            If FunktionCheckBox.Checked Then DataGridView1.Columns(c).HeaderCell.Tag = datotodate(d)
             DataGridView1.Columns(c).SortMode = DataGridViewColumnSortMode.NotSortable
             DataGridView2.Columns.Add(datotodate(d), "")
             DataGridView2.Columns(c).Tag = datotodate(d)
@@ -405,7 +408,7 @@
             DsUgeplanAdmin = HentFunktioner(Plannr)
             OpretCol(NumericUpDown1.Value)
             ReDim Helligdage(Math.Max(DataGridView1.Columns.Count, 7), 12)
-            ReDim Godkendt(DataGridView1.Columns.Count + 7)
+            ReDim Godkendt(Math.Max(DataGridView1.Columns.Count + 7, 180))
             ReDim LastUpdate(DataGridView1.Columns.Count)
             ReDim ChangeSinceLastUpdate(DataGridView1.Columns.Count)
             OpenAbcenseArray = OpenAbcens.GetOpenAbsence(Plannr)
