@@ -508,6 +508,7 @@ Partial Public Class RedigerData
         Slet_Fra_Plan_class.Id1 = UserID_tjek.Text
         Dim x As New Slet_Fra_Plan_class
         x.ShowDialog(Me)
+        Hent_person(Id1)
     End Sub
     ''' <summary>
     ''' The person's Plan_Ansat as Ansat_Oversigt lists it, one period ("plan|start|end|...") in

@@ -323,9 +323,13 @@ Partial Public Class Udrul_Admin
     Private Sub FunktionDGV_LostFocus(sender As Object, e As DataGridViewCellEventArgs) Handles MTTKoderRetteDGV.CellValueChanged
         If FunktionDGV.Rows.Count = 0 Then Exit Sub
         ' Mono raises this for a line typed into the new row while it is still the new row, whose
-        ' cells read as empty until the edit has ended and made it a row of its own; it is read then.
+        ' cells read as empty until the edit has ended and made it a row of its own; it is read then,
+        ' a time formatted as the end-edit formats it on the other rows.
         If e.RowIndex >= 0 AndAlso e.RowIndex = MTTKoderRetteDGV.NewRowIndex Then
-            BeginInvoke(New Action(Sub() FunktionDGV_LostFocus(sender, New DataGridViewCellEventArgs(e.ColumnIndex, -1))))
+            BeginInvoke(New Action(Sub()
+                                       If e.ColumnIndex = 1 Or e.ColumnIndex = 2 Then MTTKoderRetteDGV(e.ColumnIndex, e.RowIndex).Value = FormaterTid(MTTKoderRetteDGV(e.ColumnIndex, e.RowIndex).Value)
+                                       FunktionDGV_LostFocus(sender, New DataGridViewCellEventArgs(e.ColumnIndex, -1))
+                                   End Sub))
             Exit Sub
         End If
         UdfylderMTTDGV = True
