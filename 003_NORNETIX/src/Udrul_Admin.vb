@@ -332,6 +332,9 @@ Partial Public Class Udrul_Admin
                                    End Sub))
             Exit Sub
         End If
+        ' A time typed into a line Mono has just made a row of its own is read here before any end-edit formats
+        ' it; it is set only when it changes, so the change raised by setting it stops there.
+        If e.RowIndex >= 0 AndAlso (e.ColumnIndex = 1 Or e.ColumnIndex = 2) AndAlso MTTKoderRetteDGV(e.ColumnIndex, e.RowIndex).Value <> FormaterTid(MTTKoderRetteDGV(e.ColumnIndex, e.RowIndex).Value) Then MTTKoderRetteDGV(e.ColumnIndex, e.RowIndex).Value = FormaterTid(MTTKoderRetteDGV(e.ColumnIndex, e.RowIndex).Value)
         UdfylderMTTDGV = True
         Dim Senddata As String
         If MTTKoderRetteDGV.Rows.Count > 0 Then

@@ -26,11 +26,11 @@ Public Class Staff2Tests
         Assert.Equal({Igaar.ToString("dd-MM-yyyy"), ",1|20240101|" & Igaar.ToString("yyyyMMdd") & "|0|Tj: 10002|1.0000|0|0|3|M"}, Run.Job("Fjern"))
     End Sub
 
-    ' Redigere › "Rulleplan..." › "Rediger Rulleplaner...": "700" typed into the code panel's new line is saved
-    ' by Gem as 07:00, as the D line's typed times are.
+    ' Redigere › "Rulleplan..." › "Rediger Rulleplaner...": "700" and "900" typed into the code panel's new line
+    ' are saved by Gem as 07:00 and 09:00, as the D line's typed times are.
     <Fact>
     Public Sub A_time_typed_into_a_new_code_line_is_saved_as_a_time()
-        Assert.Equal({"{dag}|1500|2300|D|0700|1500|A,,,,,,"}, Run.Job("Kode"))
+        Assert.Equal({"{dag}|1500|2300|D|0700|0900|A,,,,,,"}, Run.Job("Kode"))
     End Sub
 End Class
 
@@ -109,7 +109,7 @@ Public Class Staff2Jobs
                                                                Skriv(m, 2, 0, "23:00")
                                                                Dim Ny = m.RowCount - 1
                                                                Skriv(m, 1, Ny, "700")
-                                                               Skriv(m, 2, Ny, "1500")
+                                                               Skriv(m, 2, Ny, "900")
                                                                Skriv(m, 3, Ny, "A")
                                                                CType(Ctl(f, "GemKoder"), Button).PerformClick()
                                                                f.Close()
