@@ -347,6 +347,12 @@ Partial Public Class Plan_new
         LedigVagtPanel.Refresh()
     End Sub
 
+    Private Sub DataGridView1_CurrentCellChanged(sender As Object, e As EventArgs) Handles DataGridView1.CurrentCellChanged
+        ' A cell with shifts for sale shows the panel, which its Paint places on the cell.
+        LedigVagtPanel.Visible = VikarHelper.FindIdForVagtsalgString(VagterTilSalg, DataGridView1.CurrentCellAddress.X, DataGridView1.CurrentCellAddress.Y) <> ""
+        LedigVagtPanel.Refresh()
+    End Sub
+
     Private Sub DataGridView1_EditingControlShowings(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles DataGridView1.EditingControlShowing
         If TypeOf e.Control Is TextBox Then
             Dim tb As New TextBox

@@ -230,7 +230,7 @@ Partial Public Class Plan_new
     ''' This compiles only with Option Strict Off, and a misspelt member fails at run time, not
     ''' at build.
     ''' </summary>
-    Private contextMenuForColumn1
+    Private contextMenuForColumn1 = New ContextMenu()
     ''' <summary>
     ''' Not WithEvents, so the chart's events need AddHandler. Plan_Load adds it to the form.
     ''' </summary>

@@ -2,14 +2,14 @@ Imports System.Data.SqlClient
 
 ''' <summary>
 ''' Edits a shift for sale (Vagtersalgtilbyd row VikarId1Function) on Plan_new's plan: how many,
-''' the deadline, the text, the coding and who may take it (groups, competences, agreements), saved
-''' with VikarHelper.SaveFreeFunction.
+''' the deadline (none when unticked), the text, the coding and who may take it (groups,
+''' competences, agreements), saved with VikarHelper.SaveFreeFunction.
 ''' </summary>
 Public Class Vikar
     Inherits Form
     Public VikarId1Function As Integer
     Private ReadOnly Antal As New NumericUpDown With {.Left = 110, .Top = 10, .Width = 60, .Minimum = 0, .Maximum = 99}
-    Private ReadOnly Udlob As New DateTimePicker With {.Left = 110, .Top = 40, .Width = 120, .Format = DateTimePickerFormat.Short}
+    Private ReadOnly Udlob As New DateTimePicker With {.Left = 110, .Top = 40, .Width = 120, .Format = DateTimePickerFormat.Short, .ShowCheckBox = True}
     Private ReadOnly Tekst As New TextBox With {.Left = 110, .Top = 70, .Width = 330}
     Private ReadOnly Kodning As New TextBox With {.Left = 110, .Top = 100, .Width = 330}
     Private ReadOnly Forste As New CheckBox With {.Left = 110, .Top = 130, .Width = 330, .Text = "Første ansøger får vagten"}
@@ -44,6 +44,7 @@ Public Class Vikar
         Text = "Vagt til salg: " & Tilbud("Rumtype").ToString & " " & Datatodato(Tilbud("Dato"))
         Antal.Value = Math.Min(99, Math.Max(0, CInt(Val(Tilbud("Antal").ToString))))
         If Val(Tilbud("Datoudlob").ToString) > 0 Then Udlob.Value = datetodato(Tilbud("Datoudlob"))
+        Udlob.Checked = Val(Tilbud("Datoudlob").ToString) > 0
         Tekst.Text = Tilbud("Tekst").ToString
         Kodning.Text = Tilbud("Codning").ToString
         Forste.Checked = Tilbud("FirstUserGetFunktion").ToString = "True"
@@ -58,7 +59,7 @@ Public Class Vikar
 
     Private Sub Gem_Click(sender As Object, e As EventArgs) Handles Gem.Click
         VikarHelper.SaveFreeFunction(VikarId1Function, CInt(Tilbud("Plan")), CInt(Tilbud("Rum")), Tilbud("Rumtype").ToString, CInt(Antal.Value), CInt(Tilbud("Dato")), Tekst.Text,
-            VikarHelper.GetValuesFromListBox(Kompetencer), VikarHelper.GetValuesFromListBox(Overenskomster), VikarHelper.GetValuesFromListBox(Grupper), CStr(Besked.Checked), Kodning.Text, Forste.Checked, CInt(datotodate(Udlob.Value)), Tilbud("OnlyUsers").ToString)
+            VikarHelper.GetValuesFromListBox(Kompetencer), VikarHelper.GetValuesFromListBox(Overenskomster), VikarHelper.GetValuesFromListBox(Grupper), CStr(Besked.Checked), Kodning.Text, Forste.Checked, If(Udlob.Checked, CInt(datotodate(Udlob.Value)), 0), Tilbud("OnlyUsers").ToString)
         Close()
     End Sub
 End Class

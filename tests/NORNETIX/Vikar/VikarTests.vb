@@ -1,0 +1,87 @@
+Imports System.Data.SqlClient
+Imports System.Globalization
+Imports System.Threading
+Imports System.Windows.Forms
+Imports NORNETIX
+
+''' <summary>
+''' A shift for sale edited in Vikar from its cell in the week plan, on the sample department (its plan with the
+''' substitute module, [Plan].Vikar, which no window sets) under a key of its own, behind the licence, anne logged in.
+''' </summary>
+Public Class VikarTests
+
+    ' The cell's menu "Opret vagt i 'til salg' Vikar" offers Sunday's day shift (1, no text); on the cell its sale
+    ' panel shows, and a double-click on it opens Vikar, where 3 and a text are saved to the offer, still with no deadline.
+    <Fact>
+    Public Sub A_shift_for_sale_is_changed_in_Vikar_from_its_cell()
+        StandIn.SqlServer()
+        StandIn.Soap()
+        StandIn.Billeder()
+        Assert.Equal({"1||0", "Panel: True", "3|Ring til Anne|0"}, CType(StandIn.InDomain(GetType(VikarJobs), "NorneTix.exe.config", "Salg", "V" & Guid.NewGuid.ToString("N").Substring(0, 12)), String()))
+    End Sub
+End Class
+
+''' <summary>The job, run inside its own AppDomain: input boxes take their default, Vikar gets 3 and a text and Gem.</summary>
+Public Class VikarJobs
+    Inherits MarshalByRefObject
+
+    Private ReadOnly Fejl As New List(Of String)
+    Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 100}
+
+    Private Sub Closer_Tick() Handles Closer.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+            If f.GetType.Name = "MessageBoxForm" Then
+                f.DialogResult = DialogResult.OK
+            ElseIf f.GetType Is GetType(Form) AndAlso f.AcceptButton IsNot Nothing AndAlso f.Visible Then
+                f.AcceptButton.PerformClick()
+            ElseIf TypeOf f Is Vikar AndAlso f.Tag Is Nothing AndAlso f.Visible Then
+                f.Tag = "x"
+                f.Controls.OfType(Of NumericUpDown).First.Value = 3
+                f.Controls.OfType(Of TextBox).First.Text = "Ring til Anne"
+                f.Controls.OfType(Of Button).First.PerformClick()
+            End If
+        Next
+    End Sub
+
+    Public Function Salg(k As String) As String()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
+        AddHandler Application.ThreadException, Sub(s, e) Fejl.Add("Fejl: " & e.Exception.ToString)
+        Eksempel("VikarTests", k)
+        Sql("UPDATE [Plan] SET Vikar = 'True' WHERE Lnogle = @Lnogle", New SqlParameter("@Lnogle", k))
+        Closer.Start()
+        Dim r As New List(Of String)
+        Try
+            LogInd(k)
+            Item(CType(Ctl(NORNETIX.My.MyProject.Forms.Nyheder, "RedigereToolStripMenuItem"), ToolStripMenuItem).DropDownItems, "Demoplan", "Demoplan").PerformClick()
+            Dim p = NORNETIX.My.MyProject.Forms.Plan_new
+            Dim Grid As DataGridView = Ctl(p, "DataGridView1")
+            Vent(Function() Grid.Rows.Count > 0)
+            Dim Tilbud = Function() String.Join(";", Sql("SELECT Antal, Tekst, Datoudlob FROM Vagtersalgtilbyd WHERE Lnogle = @Lnogle", New SqlParameter("@Lnogle", k)).Rows.Cast(Of DataRow).Select(Function(x) x(0) & "|" & x(1) & "|" & x(2)))
+            ' A right-click on Sunday's day shift, with the pointer on it, as the grid's menu reads it; the window,
+            ' wider than Xvfb's screen, is moved left to bring Sunday onto it.
+            p.Left = -1000
+            Vent(300)
+            Dim rc = Grid.GetCellDisplayRectangle(13, 0, False)
+            Cursor.Position = Grid.PointToScreen(New Drawing.Point(rc.X + 5, rc.Y + 5))
+            Hæv(Grid, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, rc.X + 5, rc.Y + 5, 0))
+            CType(Ctl(p, "contextMenuForColumn2"), ContextMenuStrip).Items.Cast(Of ToolStripItem).First(Function(x) x.Text = "Opret vagt i 'til salg' Vikar").PerformClick()
+            Vent(500)
+            r.Add(Tilbud())
+            Grid.CurrentCell = Grid(13, 0)
+            Vent(500)
+            Dim Panel As Panel = Ctl(p, "LedigVagtPanel")
+            r.Add("Panel: " & Panel.Visible)
+            Hæv(Panel, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0))
+            Vent(500)
+            r.Add(Tilbud())
+        Catch ex As Exception
+            Fejl.Add("Fejl: " & ex.ToString)
+        Finally
+            Closer.Stop()
+            For Each f In Application.OpenForms.Cast(Of Form).ToList
+                f.Dispose()
+            Next
+        End Try
+        Return r.Concat(Fejl).ToArray
+    End Function
+End Class
