@@ -470,6 +470,7 @@ Public Class VikarHelper
         ' PaaPlan holds plan numbers wrapped in "-", so '%-5-%' matches plan 5 but not 15.
         Dim dsSpcKomp As DataSet = SQL_con("SELECT * FROM Kompetence where Lnogle = '" & Lokalnogle & "' and PaaPlan like '%-" & plannr & "-%' order by KompNavn", "SpcKomp", "Kompetence_Loa special kompetence", Nothing, False, True, "", "")
         dsSpcKomp.Tables("SpcKomp").Columns.Add("Selected")
+        dsSpcKomp.Tables("SpcKomp").Columns.Add("UserWithKompetence")
 
         For row1 As Integer = 0 To dsSpcKomp.Tables("SpcKomp").Rows.Count - 1
             dsSpcKomp.Tables("SpcKomp").Rows(row1)("Beskrivelse") = ""
@@ -508,6 +509,7 @@ Public Class VikarHelper
         Dim ds As DataSet = SQL_con("SELECT * FROM Overenskomster order by id", "Overenskomst", "overenskomst", Nothing, False, True, "", "")
 
         ds.Tables("Overenskomst").Columns.Add("Selected")
+        ds.Tables("Overenskomst").Columns.Add("PersonsInThisOverenkomst")
         Dim localPersons As String = ""
         For row As Integer = 0 To ds.Tables("Overenskomst").Rows.Count - 1
             For row1 = 0 To dsbrugernavn.Tables("Bruger").Rows.Count - 1

@@ -317,8 +317,7 @@ CREATE TABLE [Kompetence] (
   [Lnogle] nvarchar(max) NULL,
   [Nr] nvarchar(max) NULL,
   [PaaPlan] nvarchar(max) NULL,
-  [special] nvarchar(max) NULL,
-  [UserWithKompetence] nvarchar(max) NULL)
+  [special] nvarchar(max) NULL)
 
 CREATE TABLE [Mail] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
@@ -445,8 +444,7 @@ CREATE TABLE [Overenskomster] (
   [AfspParameterStandard] nvarchar(max) NULL,
   [Beskrivelse] nvarchar(max) NULL,
   [Helligdage] nvarchar(max) NULL,
-  [Name] nvarchar(max) NULL,
-  [PersonsInThisOverenkomst] nvarchar(max) NULL)
+  [Name] nvarchar(max) NULL)
 
 CREATE TABLE [PDFplaner] (
   [Id1] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
