@@ -2297,6 +2297,25 @@ Partial Public Class Plan_new
 
                 End If
 
+                ' Checkpoints are 2 when neither counters nor norm hours are shown, and 3 when
+                ' exactly one of them is. When both are shown, the value is left as it was.
+                If DataGridView3.Rows.Count = 0 AndAlso Norm_timer_aktive_paa_plan = False Then
+                    StopWatchCheckpointNumbers = 2
+                End If
+
+                If DataGridView3.Rows.Count = 0 AndAlso Norm_timer_aktive_paa_plan = True Then
+                    StopWatchCheckpointNumbers = 3
+                End If
+
+                If DataGridView3.Rows.Count > 0 AndAlso Norm_timer_aktive_paa_plan = False Then
+                    StopWatchCheckpointNumbers = 3
+                End If
+
+                ' Elapsed seconds are appended with the "Ugeplan|" label before the norm hours and
+                ' working rules start, whose checkpoints (Norm, WR) follow it, the rules' at once when
+                ' they are not shown. The watch was started at 24 and keeps running.
+                StopWatch_tag += StopWatch.Elapsed.TotalSeconds.ToString & "Ugeplan|"
+
                 Normtimer()
 
                 WorkingRules("")
@@ -2389,24 +2408,6 @@ Partial Public Class Plan_new
 
                 TimerBringMeToFrontTick = 220
 
-
-                ' Checkpoints are 2 when neither counters nor norm hours are shown, and 3 when
-                ' exactly one of them is. When both are shown, the value is left as it was.
-                If DataGridView3.Rows.Count = 0 AndAlso Norm_timer_aktive_paa_plan = False Then
-                    StopWatchCheckpointNumbers = 2
-                End If
-
-                If DataGridView3.Rows.Count = 0 AndAlso Norm_timer_aktive_paa_plan = True Then
-                    StopWatchCheckpointNumbers = 3
-                End If
-
-                If DataGridView3.Rows.Count > 0 AndAlso Norm_timer_aktive_paa_plan = False Then
-                    StopWatchCheckpointNumbers = 3
-                End If
-
-                ' Elapsed seconds are appended with the "Ugeplan|" label. The watch was started at
-                ' 24 and keeps running.
-                StopWatch_tag += StopWatch.Elapsed.TotalSeconds.ToString & "Ugeplan|"
 
             End If
 

@@ -1075,6 +1075,7 @@ Partial Public Class Plan_new
         If MsgBox("Vil du slette hele ugens plan?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             DeletePlan(True)
             OK.PerformClick()
+            PlanerHtml_new.SkrivUgeHtml_New(Nothing, False)
         End If
     End Sub
 
