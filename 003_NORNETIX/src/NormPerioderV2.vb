@@ -100,7 +100,11 @@ Public Class NormPerioderV2
         plan = CType(SQL_conV2("SELECT * from Plan_Norm_Admin where Lnogle = @Lnogle and Aplan = @Aplan", "Planer", "Plan_admin Datagrid1_udfyld", Params, False, True, "", ""), DataSet)
 
         For i As Integer = 0 To plan.Tables("Planer").Rows.Count - 1
-            DataGridView1.Rows.Add(plan.Tables("Planer").Rows(i)("Id1"), plan.Tables("Planer").Rows(i)("NormNavn"), plan.Tables("Planer").Rows(i)("Tid"))
+            ' The row gets its values before it is added: Mono raises CellEnter inside Rows.Add(values)
+            ' before the values are set, and CellEnter (FillDGV2) reads the row's Navn and Id1.
+            Dim Row As New DataGridViewRow
+            Row.CreateCells(DataGridView1, plan.Tables("Planer").Rows(i)("Id1"), plan.Tables("Planer").Rows(i)("NormNavn"), plan.Tables("Planer").Rows(i)("Tid"))
+            DataGridView1.Rows.Add(Row)
 
             ' A group without periods is marked red, matching the check in CancelAll.
             If plan.Tables("Planer").Rows(i)("Tid") = "" Then
