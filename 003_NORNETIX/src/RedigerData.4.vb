@@ -583,6 +583,7 @@ Partial Public Class RedigerData
         Opret_Ny_Periode.Enabled = False
         Slet_fra_plan.Enabled = False
         ID_Fejl.Visible = False
+        Normgrupper(Plannr)
 
 
         Dim SBruger As Object = New SingleUser
@@ -886,6 +887,7 @@ Partial Public Class RedigerData
         Normtimer_antal.Text = f(5)
         TextBox1.Text = FormatNumber(37 * Val(f(5)), 2)
         NedskrivSHCheckbox.Checked = f(6) = "1"
+        Normgrupper(f(0))
         NormtidComboBox.SelectedIndex = NormtidComboBox.FindStringExact(f(7))
         OverenskomstCombo.SelectedItem = OverenskomstCombo.Items.Cast(Of class8).FirstOrDefault(Function(x) x.ShortName = f(8))
         CheckboxImport.Checked = f(9) = "I"
@@ -906,6 +908,16 @@ Partial Public Class RedigerData
         Vis_periode(Periode)
         Aendret(sender, e)
         Button4_Click(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' Normperiode offers the plan's norm groups (Plan_Norm_Admin.Id1, made in NormPerioderV2), read as the period is shown.
+    ''' </summary>
+    Private Sub Normgrupper(Plan As String)
+        NormtidComboBox.Items.Clear()
+        For Each r As DataRow In connect_db.SQL_con("SELECT Id1 FROM Plan_Norm_Admin WHERE Aplan = @Plan AND Lnogle = @Lnogle ORDER BY Id1", "Norm", "RedigerData Normgrupper", {New SqlParameter("@Plan", Plan), New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle)}).Tables("Norm").Rows
+            NormtidComboBox.Items.Add(r("Id1").ToString)
+        Next
     End Sub
 
     Private Sub Slet_periode_Click(sender As Object, e As EventArgs) Handles Slet_periode.Click

@@ -32,6 +32,13 @@ Public Class Staff2Tests
     Public Sub A_time_typed_into_a_new_code_line_is_saved_as_a_time()
         Assert.Equal({"{dag}|1500|2300|D|0700|0900|A,,,,,,"}, Run.Job("Kode"))
     End Sub
+
+    ' Redigere › "Personale...": a norm group made for the plan (Id1 3, after two of another plan) is offered in
+    ' the period's Normperiode, and Gem keeps it as the period's field 7 in Plan_Ansat.
+    <Fact>
+    Public Sub A_norm_group_of_the_plan_is_chosen_in_Normperiode_and_saved()
+        Assert.Equal({"3", "3"}, Run.Job("Norm"))
+    End Sub
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
@@ -116,6 +123,23 @@ Public Class Staff2Jobs
                                                            End Sub)
                                 Item(Menu, "Rulleplan...", "Rediger Rulleplaner...").PerformClick()
                                 Return {Sql("SELECT r1 FROM WishRullePlan WHERE Lnogle = @Lnogle").Rows(0)(0).ToString.Replace("{" & Dag & "}", "{dag}")}.Concat(Beskeder).ToArray
+                            End Function)
+            Koer(r, "Norm", Function()
+                                Beskeder.Clear()
+                                Sql("INSERT INTO Plan_Norm_Admin (Aplan, Lnogle, NormNavn) VALUES (2, @Lnogle, 'Anden'), (2, @Lnogle, 'Anden'), (1, @Lnogle, 'Dag')")
+                                Dim Gruppe = Sql("SELECT Id1 FROM Plan_Norm_Admin WHERE Aplan = 1 AND Lnogle = @Lnogle").Rows(0)(0).ToString
+                                Naar(GetType(RedigerData), Sub(f)
+                                                               Dim d = CType(f, RedigerData)
+                                                               Hæv(d.Personale, "OnCellClick", New DataGridViewCellEventArgs(1, d.Personale.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(x.Cells("ID").Value) = "CARLA").Index))
+                                                               d.Ansat_Oversigt.Items(0).Selected = True
+                                                               Hæv(d.Ansat_Oversigt, "OnClick", EventArgs.Empty)
+                                                               d.NormtidComboBox.SelectedItem = Gruppe
+                                                               d.Opret_Ny_Periode_OK.PerformClick()
+                                                               d.Button1.PerformClick()
+                                                               d.Close()
+                                                           End Sub)
+                                Item(Menu, "Personale...").PerformClick()
+                                Return {Gruppe, Sql("SELECT Plan_Ansat FROM Bruger_planer WHERE Lnogle = @Lnogle AND id = 'CARLA'").Rows(0)(0).ToString.Split("|"c)(7)}.Concat(Beskeder).ToArray
                             End Function)
             Return r
         Finally
