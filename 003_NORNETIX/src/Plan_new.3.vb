@@ -2297,8 +2297,9 @@ Partial Public Class Plan_new
 
                 End If
 
-                ' Checkpoints are 2 when neither counters nor norm hours are shown, and 3 when
-                ' exactly one of them is. When both are shown, the value is left as it was.
+                ' Checkpoints are 2 when neither counters nor norm hours are shown, 3 when exactly
+                ' one of them is, and 4 when both are.
+                If DataGridView3.Rows.Count > 0 AndAlso Norm_timer_aktive_paa_plan = True Then StopWatchCheckpointNumbers = 4
                 If DataGridView3.Rows.Count = 0 AndAlso Norm_timer_aktive_paa_plan = False Then
                     StopWatchCheckpointNumbers = 2
                 End If
@@ -2311,9 +2312,9 @@ Partial Public Class Plan_new
                     StopWatchCheckpointNumbers = 3
                 End If
 
-                ' Elapsed seconds are appended with the "Ugeplan|" label before the norm hours and
-                ' working rules start, whose checkpoints (Norm, WR) follow it, the rules' at once when
-                ' they are not shown. The watch was started at 24 and keeps running.
+                ' Elapsed seconds are appended with the "Ugeplan|" label before the head count, norm
+                ' hours and working rules start, whose checkpoints (A, Norm, WR) follow it, the rules'
+                ' at once when they are not shown. The watch was started at 24 and keeps running.
                 StopWatch_tag += StopWatch.Elapsed.TotalSeconds.ToString & "Ugeplan|"
 
                 Normtimer()

@@ -334,6 +334,11 @@ Partial Public Class Plan_new
             Plan_Count_People.CountPeople("Ugeplan", -1, -1, False)
         Catch ex As Exception
         End Try
+        ' The head count's checkpoint (A) is appended once in a load of a plan with count rows. It
+        ' follows the Ugeplan checkpoint at once, before the rules' and norm hours', which save.
+        If StopWatch_tag <> "" AndAlso DataGridView3.Rows.Count > 0 AndAlso InStr(StopWatch_tag, "A|") = 0 Then
+            StopWatch_tag += StopWatch.Elapsed.TotalSeconds.ToString & "A|"
+        End If
     End Sub
 
     ''' <summary>

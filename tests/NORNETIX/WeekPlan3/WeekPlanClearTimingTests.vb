@@ -6,7 +6,7 @@ Imports NORNETIX
 ''' <summary>
 ''' The week plan's Rediger › "Slet alle felter" and Hjælp › Hastighedstest on the sample department, behind the
 ''' licence, with anne logged in: she opens Demoplan (a load the speed test times), types ANNE into this Monday's
-''' day shift and empties the week.
+''' day shift, empties the week, and opens the plan again once it has a count row.
 ''' </summary>
 Public Class WeekPlanClearTimingTests
     Implements IClassFixture(Of JobRun(Of WeekPlanClearTimingJobs))
@@ -27,6 +27,12 @@ Public Class WeekPlanClearTimingTests
     <Fact>
     Public Sub Hastighedstest_lists_the_load_with_its_timings()
         Assert.Contains("Plan_new|tid||tid|", Run.Job("Hastighed"))
+    End Sub
+
+    ' A plan with a count row leaves its row too, with the head count's timing (A) beside the window's and the rules'.
+    <Fact>
+    Public Sub Hastighedstest_lists_the_load_of_a_plan_with_count_rows_with_its_head_count_timing()
+        Assert.Contains("Plan_new|tid||tid|tid", Run.Job("Antal"))
     End Sub
 End Class
 
@@ -64,13 +70,15 @@ Public Class WeekPlanClearTimingJobs
             Item(CType(Ctl(n, "RedigereToolStripMenuItem"), ToolStripMenuItem).DropDownItems, "Demoplan", "Demoplan").PerformClick()
             Vent(1500)
             Dim p = NORNETIX.My.MyProject.Forms.Plan_new
-            Koer(r, "Hastighed", Function()
-                                     CType(Ctl(p, "HastighedstestToolStripMenuItem"), ToolStripMenuItem).PerformClick()
-                                     Dim g = Aaben(Of HastighedsTest).Controls.OfType(Of DataGridView).First
-                                     Vent(Function() g.Rows.Count > 0)
-                                     Dim Tid = Function(x As DataGridViewRow, c As String) If(CStr(x.Cells(c).Value) <> "", "tid", "")
-                                     Return g.Rows.Cast(Of DataGridViewRow).Select(Function(x) CStr(x.Cells("Form").Value) & "|" & Tid(x, "LoadForm") & "|" & Tid(x, "LoadNorm") & "|" & Tid(x, "LoadWorkRules") & "|" & Tid(x, "LoadAvCount")).ToArray
-                                 End Function)
+            ' Hjælp › Hastighedstest of the open plan: its rows as "form|" and "tid" for each timing filled.
+            Dim Hastighed = Function() As String()
+                                CType(Ctl(NORNETIX.My.MyProject.Forms.Plan_new, "HastighedstestToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+                                Dim g = Aaben(Of HastighedsTest).Controls.OfType(Of DataGridView).First
+                                Vent(Function() g.Rows.Count > 0)
+                                Dim Tid = Function(x As DataGridViewRow, c As String) If(CStr(x.Cells(c).Value) <> "", "tid", "")
+                                Return g.Rows.Cast(Of DataGridViewRow).Select(Function(x) CStr(x.Cells("Form").Value) & "|" & Tid(x, "LoadForm") & "|" & Tid(x, "LoadNorm") & "|" & Tid(x, "LoadWorkRules") & "|" & Tid(x, "LoadAvCount")).ToArray
+                            End Function
+            Koer(r, "Hastighed", Hastighed)
             Koer(r, "Slet", Function()
                                 Skriv(CType(Ctl(p, "DataGridView1"), DataGridView), 1, 0, "ANNE", 1500)
                                 CType(Ctl(p, "SletAlleFelterToolStripMenuItem"), ToolStripMenuItem).PerformClick()
@@ -80,6 +88,13 @@ Public Class WeekPlanClearTimingJobs
                                 Dim g As DataGridView = Ctl(Aaben(Of Planreadbackup), "DataGridView1")
                                 Return g.Rows.Cast(Of DataGridViewRow).Select(Function(x) String.Join("|", x.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))).ToArray
                             End Function)
+            Koer(r, "Antal", Function()
+                                 Aaben(Of HastighedsTest).Close()
+                                 Sql("INSERT INTO PlanOversigtCount (Aplan, DateFrom, DateTo, Functions, Groups, Lnogle, Name, OrderBy, Pages) VALUES (1, 20000101, 29991231, '', '', @Lnogle, 'Antal', '1', 'Ugeplan')", New SqlClient.SqlParameter("@Lnogle", Key))
+                                 Item(CType(Ctl(n, "RedigereToolStripMenuItem"), ToolStripMenuItem).DropDownItems, "Demoplan", "Demoplan").PerformClick()
+                                 Vent(Function() Sql("SELECT Id1 FROM HastigshedsTest WHERE LoadAvCount <> ''").Rows.Count > 0)
+                                 Return Hastighed()
+                             End Function)
             Return r
         Finally
             Closer.Stop()
