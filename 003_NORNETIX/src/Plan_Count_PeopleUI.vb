@@ -8,7 +8,7 @@ Public Class Plan_Count_PeopleUI
     Inherits Form
     Public Plannr As String = ""
     Public ClosedUgeplan As Boolean
-    Private WithEvents Grid As New DataGridView With {.Dock = DockStyle.Fill, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill, .AllowUserToAddRows = False}
+    Private ReadOnly Grid As New DataGridView With {.Dock = DockStyle.Fill, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill}
     Private ReadOnly Hjaelp As New Label With {.Dock = DockStyle.Right, .Width = 250}
     Private WithEvents Gem As New Button With {.Dock = DockStyle.Bottom, .Text = "Gem"}
     Private ds As DataSet, da As SqlDataAdapter
@@ -28,7 +28,7 @@ Public Class Plan_Count_PeopleUI
         ds.Tables("Count").Columns("Pages").DefaultValue = If(ClosedUgeplan, "Oversigt", "Ugeplan,Oversigt")
         ds.Tables("Count").Columns("DateFrom").DefaultValue = CInt(datotodate(Today))
         ds.Tables("Count").Columns("DateTo").DefaultValue = 30000101
-        ds.Tables("Count").Rows.Add()
+        NyRaekke.Tilbyd(Grid, ds.Tables("Count"), "Name", "Functions", "Groups", "OrderBy")
         Grid.DataSource = ds.Tables("Count")
         For Each k As String In {"Id1", "Lnogle", "Aplan"}
             If Grid.Columns.Contains(k) Then Grid.Columns(k).Visible = False
@@ -41,25 +41,9 @@ Public Class Plan_Count_PeopleUI
     Private Sub Gem_Click(sender As Object, e As EventArgs) Handles Gem.Click
         Grid.EndEdit()
         BindingContext(Grid.DataSource).EndCurrentEdit()
-        For Each r In ds.Tables("Count").Select("", "", DataViewRowState.Added).Where(AddressOf Tom)
-            r.Delete()
-        Next
+        NyRaekke.Fjern(ds.Tables("Count"))
         connect_db.SQL_SaveDataset(ds, da, "Count", "Plan_Count_PeopleUI", {New SqlParameter("@Lnogle", Lokalnogle), New SqlParameter("@Aplan", CInt(Plannr))})
         Plan_Count_People.AllGroupWithDates = Nothing
         Close()
     End Sub
-
-    ''' <summary>
-    ''' A new count row is typed into the blank row under the list, and a new blank row follows once it is
-    ''' filled in: under Mono the grid's own new row adds two rows to a bound table and splits the typed
-    ''' values between them.
-    ''' </summary>
-    Private Sub Grid_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles Grid.CellValueChanged
-        If Not ds.Tables("Count").Select().Any(AddressOf Tom) Then ds.Tables("Count").Rows.Add()
-    End Sub
-
-    Private Shared Function Tom(r As DataRow) As Boolean
-        ' An array: Mono has no Concat of four objects (a varargs call there).
-        Return String.Concat({r("Name"), r("Functions"), r("Groups"), r("OrderBy")}).Trim = ""
-    End Function
 End Class

@@ -6,7 +6,7 @@ Imports System.Data.SqlClient
 ''' </summary>
 Public Class Redtlf
     Inherits Form
-    Private WithEvents Grid As New DataGridView With {.Dock = DockStyle.Fill, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill, .AllowUserToAddRows = False}
+    Private ReadOnly Grid As New DataGridView With {.Dock = DockStyle.Fill, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill}
     Private WithEvents Gem As New Button With {.Dock = DockStyle.Bottom, .Text = "Gem"}
     Private ds As DataSet, da As SqlDataAdapter
 
@@ -21,7 +21,7 @@ Public Class Redtlf
         ds = o(0)
         da = o(1)
         ds.Tables("Tlf").Columns("Lnogle").DefaultValue = Lokalnogle
-        ds.Tables("Tlf").Rows.Add()
+        NyRaekke.Tilbyd(Grid, ds.Tables("Tlf"), "Navn", "Tlf", "Tlfmob", "Sogeord", "Transport")
         Grid.DataSource = ds.Tables("Tlf")
         Grid.Columns("Id1").Visible = False
         Grid.Columns("Lnogle").Visible = False
@@ -30,24 +30,9 @@ Public Class Redtlf
     Private Sub Gem_Click(sender As Object, e As EventArgs) Handles Gem.Click
         Grid.EndEdit()
         BindingContext(Grid.DataSource).EndCurrentEdit()
-        For Each r In ds.Tables("Tlf").Select("", "", DataViewRowState.Added).Where(AddressOf Tom)
-            r.Delete()
-        Next
+        NyRaekke.Fjern(ds.Tables("Tlf"))
         connect_db.SQL_SaveDataset(ds, da, "Tlf", "Redtlf", {New SqlParameter("@Lnogle", Lokalnogle)})
         SkrivTlftxt(DrevC("PlanerTXT") & "\Nornetix\HOStemp\Planertxt\")
         Close()
     End Sub
-
-    ''' <summary>
-    ''' A new number is typed into the blank row under the list, and a new blank row follows once it is
-    ''' filled in: under Mono the grid's own new row adds two rows to a bound table and splits the typed
-    ''' values between them.
-    ''' </summary>
-    Private Sub Grid_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles Grid.CellValueChanged
-        If Not ds.Tables("Tlf").Select().Any(AddressOf Tom) Then ds.Tables("Tlf").Rows.Add()
-    End Sub
-
-    Private Shared Function Tom(r As DataRow) As Boolean
-        Return String.Concat(r("Navn"), r("Tlf"), r("Tlfmob"), r("Sogeord"), r("Transport")).Trim = ""
-    End Function
 End Class

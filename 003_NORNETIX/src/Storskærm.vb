@@ -8,7 +8,7 @@ Imports System.Data.SqlClient
 Public Class Storskærm
     Inherits Form
     Public Aplan As Integer
-    Private WithEvents Grid As New DataGridView With {.Dock = DockStyle.Fill, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill, .AllowUserToAddRows = False}
+    Private ReadOnly Grid As New DataGridView With {.Dock = DockStyle.Fill, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill}
     Private WithEvents Gem As New Button With {.Dock = DockStyle.Bottom, .Text = "Gem"}
     Private ds As DataSet, da As SqlDataAdapter
 
@@ -24,7 +24,7 @@ Public Class Storskærm
         ds.Tables("Plan").Columns("Aplan").DefaultValue = Aplan
         ds.Tables("Plan").Columns("Lnogle").DefaultValue = Lokalnogle
         ds.Tables("Plan").Columns("Active").DefaultValue = "True"
-        ds.Tables("Plan").Rows.Add()
+        NyRaekke.Tilbyd(Grid, ds.Tables("Plan"), "PlanName", "Funktioner")
         Grid.DataSource = ds.Tables("Plan")
         For Each k As String In {"Id1", "Aplan", "Lnogle"}
             If Grid.Columns.Contains(k) Then Grid.Columns(k).Visible = False
@@ -34,23 +34,8 @@ Public Class Storskærm
     Private Sub Gem_Click(sender As Object, e As EventArgs) Handles Gem.Click
         Grid.EndEdit()
         BindingContext(Grid.DataSource).EndCurrentEdit()
-        For Each r In ds.Tables("Plan").Select("", "", DataViewRowState.Added).Where(AddressOf Tom)
-            r.Delete()
-        Next
+        NyRaekke.Fjern(ds.Tables("Plan"))
         connect_db.SQL_SaveDataset(ds, da, "Plan", "Storskærm", {New SqlParameter("@Aplan", Aplan), New SqlParameter("@Lnogle", Lokalnogle)})
         Close()
     End Sub
-
-    ''' <summary>
-    ''' A new layout is typed into the blank row under the list, and a new blank row follows once it is
-    ''' filled in: under Mono the grid's own new row adds two rows to a bound table and splits the typed
-    ''' values between them.
-    ''' </summary>
-    Private Sub Grid_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles Grid.CellValueChanged
-        If Not ds.Tables("Plan").Select().Any(AddressOf Tom) Then ds.Tables("Plan").Rows.Add()
-    End Sub
-
-    Private Shared Function Tom(r As DataRow) As Boolean
-        Return String.Concat(r("PlanName"), r("Funktioner")).Trim = ""
-    End Function
 End Class

@@ -7,7 +7,7 @@ Imports System.Data.SqlClient
 Public Class Vagtkoder
     Inherits Form
     Public Plannr As String = ""
-    Private WithEvents Grid As New DataGridView With {.Dock = DockStyle.Fill, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill, .AllowUserToAddRows = False}
+    Private ReadOnly Grid As New DataGridView With {.Dock = DockStyle.Fill, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill}
     Private WithEvents Gem As New Button With {.Dock = DockStyle.Bottom, .Text = "Gem"}
     Private ds As DataSet, da As SqlDataAdapter
 
@@ -28,7 +28,7 @@ Public Class Vagtkoder
             .Item("DateFrom").DefaultValue = CInt(datotodate(Today))
             .Item("DateTo").DefaultValue = 30000101
         End With
-        ds.Tables("Koder").Rows.Add()
+        NyRaekke.Tilbyd(Grid, ds.Tables("Koder"), "KoderNavn", "Koder", "Tekst", "Color", "LonSystem", "Overenskomst", "Ugeplan", "SortOrder", "OrderVagtkoder")
         Grid.DataSource = ds.Tables("Koder")
         For Each k As String In {"Id1", "Lnogle", "Aplan", "Dato", "Antal"}
             If Grid.Columns.Contains(k) Then Grid.Columns(k).Visible = False
@@ -38,23 +38,8 @@ Public Class Vagtkoder
     Private Sub Gem_Click(sender As Object, e As EventArgs) Handles Gem.Click
         Grid.EndEdit()
         BindingContext(Grid.DataSource).EndCurrentEdit()
-        For Each r In ds.Tables("Koder").Select("", "", DataViewRowState.Added).Where(AddressOf Tom)
-            r.Delete()
-        Next
+        NyRaekke.Fjern(ds.Tables("Koder"))
         connect_db.SQL_SaveDataset(ds, da, "Koder", "Vagtkoder", {New SqlParameter("@Lnogle", Lokalnogle), New SqlParameter("@Aplan", CInt(Plannr))})
         Close()
     End Sub
-
-    ''' <summary>
-    ''' A new code is typed into the blank row under the list, and a new blank row follows once it is
-    ''' filled in: under Mono the grid's own new row adds two rows to a bound table and splits the typed
-    ''' values between them.
-    ''' </summary>
-    Private Sub Grid_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles Grid.CellValueChanged
-        If Not ds.Tables("Koder").Select().Any(AddressOf Tom) Then ds.Tables("Koder").Rows.Add()
-    End Sub
-
-    Private Shared Function Tom(r As DataRow) As Boolean
-        Return String.Concat(r("KoderNavn"), r("Koder"), r("Tekst"), r("Color"), r("LonSystem"), r("Overenskomst"), r("Ugeplan"), r("SortOrder"), r("OrderVagtkoder")).Trim = ""
-    End Function
 End Class
