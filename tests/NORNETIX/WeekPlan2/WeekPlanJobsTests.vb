@@ -5,9 +5,10 @@ Imports System.Windows.Forms
 Imports NORNETIX
 
 ''' <summary>
-''' The week plan's log and local backup and the read views' calendar on the sample department, loaded under
-''' a random key into a database of its own, behind the licence, with anne logged in. She types ANNE into this
-''' Monday's day shift and BO into Tuesday's, each with the day code 7-15; the tests check the jobs that follow.
+''' The week plan's log, local backup, "Slet alle felter" and speed test and the read views' calendar on the sample
+''' department, loaded under a random key into a database of its own, behind the licence, with anne logged in. She
+''' opens Demoplan (a load the speed test times), types ANNE into this Monday's day shift and BO into Tuesday's, each
+''' with the day code 7-15, empties the week at last, and opens the plan again once it has a count row.
 ''' </summary>
 Public Class WeekPlanJobsTests
     Implements IClassFixture(Of JobRun(Of WeekPlanJobsJobs))
@@ -35,6 +36,24 @@ Public Class WeekPlanJobsTests
     Public Sub Kalender_shows_the_code_of_the_shift()
         Assert.Equal({DatoHelper.FindFirstDateInWeek(Today).ToString("dd-MM-yyyy") & "=Demoplan: Dagvagt |07:00-15:00 D"}, Run.Job("Kalender"))
     End Sub
+
+    ' After "Slet alle felter" the week's text is written again, so "Se tidligere planer" shows no one.
+    <Fact>
+    Public Sub Se_tidligere_planer_shows_no_one_after_Slet_alle_felter()
+        Assert.Equal({"Dagvagt |||||||", "Aftenvagt |||||||"}, Run.Job("Slet"))
+    End Sub
+
+    ' The plan's load leaves a row with its timings: the window's (Ugeplan) and the working rules' (WR).
+    <Fact>
+    Public Sub Hastighedstest_lists_the_load_with_its_timings()
+        Assert.Contains("Plan_new|tid||tid|", Run.Job("Hastighed"))
+    End Sub
+
+    ' A plan with a count row leaves its row too, with the head count's timing (A) beside the window's and the rules'.
+    <Fact>
+    Public Sub Hastighedstest_lists_the_load_of_a_plan_with_count_rows_with_its_head_count_timing()
+        Assert.Contains("Plan_new|tid||tid|tid", Run.Job("Antal"))
+    End Sub
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
@@ -43,11 +62,11 @@ Public Class WeekPlanJobsJobs
 
     Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 100}
 
-    ''' <summary>Message boxes are answered OK, the code window gets the day code 7-15 and own data are closed.</summary>
+    ''' <summary>"Vil du slette hele ugens plan?" is answered Yes, other message boxes OK, the code window gets the day code 7-15 and own data are closed.</summary>
     Private Sub Closer_Tick() Handles Closer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             If f.GetType.Name = "MessageBoxForm" Then
-                f.DialogResult = DialogResult.OK
+                f.DialogResult = If(Beskedtekst(f).StartsWith("Vil du slette"), DialogResult.Yes, DialogResult.OK)
             ElseIf TypeOf f Is MTTKoder_indsat AndAlso f.Tag Is Nothing Then
                 f.Tag = "D"
                 Kode(CType(f, MTTKoder_indsat), "D|07:00|15:00")
@@ -80,6 +99,16 @@ Public Class WeekPlanJobsJobs
             Item(CType(Ctl(n, "RedigereToolStripMenuItem"), ToolStripMenuItem).DropDownItems, "Demoplan", "Demoplan").PerformClick()
             Vent(1500)
             Dim p = NORNETIX.My.MyProject.Forms.Plan_new
+            ' Hjælp › Hastighedstest of the open plan: its rows as "form|" and "tid" for each timing filled.
+            Dim Hastighed = Function() As String()
+                                CType(Ctl(NORNETIX.My.MyProject.Forms.Plan_new, "HastighedstestToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+                                Dim g = Aaben(Of HastighedsTest).Controls.OfType(Of DataGridView).First
+                                Vent(Function() g.Rows.Count > 0)
+                                Dim Tid = Function(x As DataGridViewRow, c As String) If(CStr(x.Cells(c).Value) <> "", "tid", "")
+                                Return g.Rows.Cast(Of DataGridViewRow).Select(Function(x) CStr(x.Cells("Form").Value) & "|" & Tid(x, "LoadForm") & "|" & Tid(x, "LoadNorm") & "|" & Tid(x, "LoadWorkRules") & "|" & Tid(x, "LoadAvCount")).ToArray
+                            End Function
+            ' Before any cell is typed, whose save would time the load anew.
+            Koer(r, "Hastighed", Hastighed)
             Dim Grid As DataGridView = Ctl(p, "DataGridView1")
             Skriv(Grid, 1, 0, "ANNE", 1500)
             Skriv(Grid, 3, 0, "BO", 1500)
@@ -94,13 +123,18 @@ Public Class WeekPlanJobsJobs
                                CType(Ctl(p, "contextMenuForColumn2"), ContextMenuStrip).Items.Cast(Of ToolStripItem).First(Function(x) x.Text = "Se log for 'BO'").PerformClick()
                                Return Linjer.Concat(Log().Select(Function(x) "BO: " & x)).ToArray
                            End Function)
-            Koer(r, "Backup", Function()
-                                  CType(Ctl(n, "EgneDataToolStripMenuItem"), ToolStripMenuItem).PerformClick()
-                                  CType(Ctl(p, "SeTidligerePlanerToolStripMenuItem"), ToolStripMenuItem).PerformClick()
-                                  Vent(500)
-                                  Dim g As DataGridView = Ctl(Aaben(Of Planreadbackup), "DataGridView1")
-                                  Return g.Rows.Cast(Of DataGridViewRow).Select(Function(x) String.Join("|", x.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))).ToArray
-                              End Function)
+            ' Egne data, then "Se tidligere planer": the backup's week, a row a function.
+            Dim Tidligere = Function() As String()
+                                CType(Ctl(n, "EgneDataToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+                                CType(Ctl(p, "SeTidligerePlanerToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+                                Vent(500)
+                                Dim b = Aaben(Of Planreadbackup)
+                                Dim g As DataGridView = Ctl(b, "DataGridView1")
+                                Dim Uge = g.Rows.Cast(Of DataGridViewRow).Select(Function(x) String.Join("|", x.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))).ToArray
+                                b.Close()
+                                Return Uge
+                            End Function
+            Koer(r, "Backup", Tidligere)
             Koer(r, "Kalender", Function()
                                     Item(CType(Ctl(n, "PlejeplanToolStripMenuItem"), ToolStripMenuItem).DropDownItems, "Demoplan", "Plan").PerformClick()
                                     Vent(1500)
@@ -108,6 +142,18 @@ Public Class WeekPlanJobsJobs
                                     Dim g = Aaben(Of PlanPersonlig).Monthview
                                     Return Enumerable.Range(0, g.RowCount \ 2).SelectMany(Function(w) Enumerable.Range(1, 7).Where(Function(c) CStr(g(c, w * 2 + 1).Value) <> "").Select(Function(c) CStr(g(c, w * 2).Value) & "=" & CStr(g(c, w * 2 + 1).Value).Replace(vbCrLf, "|").Trim("|"c))).ToArray
                                 End Function)
+            Koer(r, "Slet", Function()
+                                CType(Ctl(p, "SletAlleFelterToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+                                Vent(1500)
+                                Return Tidligere()
+                            End Function)
+            Koer(r, "Antal", Function()
+                                 Aaben(Of HastighedsTest).Close()
+                                 Sql("INSERT INTO PlanOversigtCount (Aplan, DateFrom, DateTo, Functions, Groups, Lnogle, Name, OrderBy, Pages) VALUES (1, 20000101, 29991231, '', '', @Lnogle, 'Antal', '1', 'Ugeplan')", New SqlParameter("@Lnogle", Key))
+                                 Item(CType(Ctl(n, "RedigereToolStripMenuItem"), ToolStripMenuItem).DropDownItems, "Demoplan", "Demoplan").PerformClick()
+                                 Vent(Function() Sql("SELECT Id1 FROM HastigshedsTest WHERE LoadAvCount <> ''").Rows.Count > 0)
+                                 Return Hastighed()
+                             End Function)
             Return r
         Finally
             Closer.Stop()
