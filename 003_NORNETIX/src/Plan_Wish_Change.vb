@@ -9,12 +9,14 @@ Public Class Plan_Wish_Change
     Private ReadOnly Grid As New DataGridView With {.Dock = DockStyle.Fill, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill}
     Private WithEvents Gem As New Button With {.Dock = DockStyle.Bottom, .Text = "Gem"}
     Private ReadOnly Row As Integer = Plan_Wish_Planner.SelectedRow, Col As Integer = Plan_Wish_Planner.SelectedCol
+    Private ReadOnly Funk As New DataTable
 
     Public Sub New()
         StartPosition = FormStartPosition.CenterParent
         ClientSize = New Size(500, 250)
         Controls.AddRange({Grid, Gem})
-        Dim Funk As New DataTable
+        ' Made here: else Mono makes it as the first drop-down binds, and that ends the edit with "System.Data.DataRowView".
+        BindingContext = New BindingContext
         Funk.Columns.Add("Nr")
         Funk.Columns.Add("Navn")
         For f As Integer = 0 To Plan_Wish_Planner.AntalFunktioner - 1
@@ -45,12 +47,18 @@ Public Class Plan_Wish_Change
         Dim Id1 As Integer = CInt(Plan_Wish_Planner.RowValue(Row, 0))
         Dim Planner As Plan_Wish_Planner = CType(Owner, Plan_Wish_Planner)
         Dim Dat As Integer = CInt(Planner.DataGridView1.Columns(Col).HeaderCell.Tag)
+        ' Mono's drop-down cell keeps the name shown, not the number (ValueMember): the number is looked up by the name.
+        For Each r As DataGridViewRow In Grid.Rows
+            Dim n As DataRow = Funk.Rows.Cast(Of DataRow).FirstOrDefault(Function(x) x("Navn").Equals(r.Cells(0).Value))
+            If n IsNot Nothing Then r.Cells(0).Value = n("Nr")
+        Next
         Dim Dele = Grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow AndAlso If(r.Cells(0).Value, "").ToString <> "").Select(Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) If(c.Value, "").ToString.Replace(":", "").Replace("|", ""))))
         Dim Ny As String = Id1 & Chr(255) & String.Join(Chr(254), Dele)
         Plan_Wish_Module.GemKoder("Planner", Ny, Dat, Plan_Wish_Planner.plannr, Id1, Plan_Wish_Planner.FunktionValue, "", False, Col)
         Planner.DataGridView1.Rows(Row).Cells(Col).Tag = Ny
         Plan_Wish_Planner.CellValue(Row, Col, 0) = Ny
         Planner.UdfyldKoder(Row, CStr(Col))
+        Plan_Wish_Planner_Overview.UdfyldDGV(CStr(Col))
         Close()
     End Sub
 End Class

@@ -44,6 +44,13 @@ Public Class WishTests
         Assert.Equal({"[b]|", "|[b]", "|0700|1500|D", "|1500|2300|A", "28", ""}, Run("Overfor"))
     End Sub
 
+    ' Anne double-clicks Bo's locked day, picks Aften in place of Dag in the drop-down and clicks Gem: the day holds
+    ' Aften's number, and the overview shows Bo under Aften at once.
+    <Fact>
+    Public Sub The_planner_changes_a_wish_to_another_function_and_the_overview_follows()
+        Assert.Equal({",bÿ2|0700|1500|D", "|BO", ""}, Run("Aendre"))
+    End Sub
+
     ' With no period yet, the planner makes one in Admin Perioder; the planner then shows it, its days exist, and
     ' the staff member's wish plan opens on it with its text.
     <Fact>
@@ -76,6 +83,10 @@ Public Class WishJobs
                 p.Opretny.PerformClick()
                 p.Tekst.Text = "Skriv jeres ønsker"
                 p.Gem.PerformClick()
+            ElseIf TypeOf f Is Plan_Wish_Change AndAlso f.Tag Is Nothing Then
+                f.Tag = "valgt"
+                Skriv(f.Controls.OfType(Of DataGridView).First, 0, 0, "Aften")
+                f.Controls.OfType(Of Button).First.PerformClick()
             ElseIf f.Modal Then
                 Aabnet.Add(f.GetType.Name)
                 f.Close()
@@ -218,6 +229,14 @@ Public Class WishJobs
         r.Add(Sql("SELECT COUNT(*) FROM WishPlan WHERE Lnogle = @Lnogle AND Lock LIKE '%-1000-%'").Rows(0)(0).ToString)
         r.Add(Fejl())
         Return r.ToArray
+    End Function
+
+    Public Function Aendre(k As String) As String()
+        Dim g = Planlaeggeren(Login(k, "anne", True, "###,bÿ1")).DataGridView1
+        Dobbelt(g, 3, g.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(x.HeaderCell.Value).Trim = "BO").Index)
+        Dim o = NORNETIX.My.MyProject.Forms.Plan_Wish_Planner_Overview.DataGridView1
+        Return {Sql("SELECT Koder FROM WishPlan WHERE Lnogle = @Lnogle AND Dato = @Dato", New SqlParameter("@Dato", DatoHelper.datotodate(Mandag.AddDays(3)))).Rows(0)(0).ToString.Replace(Id1("bo") & "ÿ", "bÿ"),
+                CStr(o(3, 0).Value) & "|" & CStr(o(3, 1).Value), Fejl()}
     End Function
 
     Public Function Periode(k As String) As String()
