@@ -15,14 +15,18 @@ Public Class Plan_Wish_Change
         StartPosition = FormStartPosition.CenterParent
         ClientSize = New Size(500, 250)
         Controls.AddRange({Grid, Gem})
-        ' Made here: else Mono makes it as the first drop-down binds, and that ends the edit with "System.Data.DataRowView".
+        ' Made here: else Mono makes it as the first drop-down opens, and that ends the edit.
         BindingContext = New BindingContext
         Funk.Columns.Add("Nr")
         Funk.Columns.Add("Navn")
+        ' The drop-down holds the names, unbound: under Mono a bound one shows the number and opens on the first
+        ' function. Load and Gem look the name and the number up in Funk.
+        Dim Kol As New DataGridViewComboBoxColumn With {.Name = "Funktion", .HeaderText = "Funktion"}
         For f As Integer = 0 To Plan_Wish_Planner.AntalFunktioner - 1
             Funk.Rows.Add(Plan_Wish_Planner.FunktionValue(f, 0), Plan_Wish_Planner.FunktionValue(f, 3))
+            Kol.Items.Add(Plan_Wish_Planner.FunktionValue(f, 3))
         Next
-        Grid.Columns.Add(New DataGridViewComboBoxColumn With {.Name = "Funktion", .HeaderText = "Funktion", .DataSource = Funk, .ValueMember = "Nr", .DisplayMember = "Navn"})
+        Grid.Columns.Add(Kol)
         For Each k As String In {"Fra", "Til", "Kode"}
             Grid.Columns.Add(k, k)
         Next
@@ -35,6 +39,8 @@ Public Class Plan_Wish_Change
         Dim Kode As String = If(dgv.Rows(Row).Cells(Col).Tag, "").ToString
         For Each Del As String In Kode.Substring(Kode.IndexOf(Chr(255)) + 1).Split(Chr(254)).Where(Function(d) d <> "")
             Dim f() As String = Del.Split("|"c)
+            Dim n As DataRow = Funk.Rows.Cast(Of DataRow).FirstOrDefault(Function(x) x("Nr").Equals(f(0)))
+            If n IsNot Nothing Then f(0) = CStr(n("Navn"))
             If f.Length < 4 Then Grid.Rows.Add(f(0), "", "", "")
             For i As Integer = 3 To f.Length - 1 Step 3
                 Grid.Rows.Add(f(0), f(i - 2), f(i - 1), f(i))
@@ -47,7 +53,7 @@ Public Class Plan_Wish_Change
         Dim Id1 As Integer = CInt(Plan_Wish_Planner.RowValue(Row, 0))
         Dim Planner As Plan_Wish_Planner = CType(Owner, Plan_Wish_Planner)
         Dim Dat As Integer = CInt(Planner.DataGridView1.Columns(Col).HeaderCell.Tag)
-        ' Mono's drop-down cell keeps the name shown, not the number (ValueMember): the number is looked up by the name.
+        ' The cells hold the function's name: the number is looked up by the name.
         For Each r As DataGridViewRow In Grid.Rows
             Dim n As DataRow = Funk.Rows.Cast(Of DataRow).FirstOrDefault(Function(x) x("Navn").Equals(r.Cells(0).Value))
             If n IsNot Nothing Then r.Cells(0).Value = n("Nr")

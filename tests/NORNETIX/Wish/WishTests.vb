@@ -44,11 +44,12 @@ Public Class WishTests
         Assert.Equal({"[b]|", "|[b]", "|0700|1500|D", "|1500|2300|A", "28", ""}, Run("Overfor"))
     End Sub
 
-    ' Anne double-clicks Bo's locked day, picks Aften in place of Dag in the drop-down and clicks Gem: the day holds
-    ' Aften's number, and the overview shows Bo under Aften at once.
+    ' Anne double-clicks Bo's locked day, where he wishes Dag and Aften: the second row shows Aften; she clicks into
+    ' it and out, picks Aften in place of Dag in the first and clicks Gem: the day holds Aften's number twice, and
+    ' the overview shows Bo under Aften at once.
     <Fact>
     Public Sub The_planner_changes_a_wish_to_another_function_and_the_overview_follows()
-        Assert.Equal({",bÿ2|0700|1500|D", "|BO", ""}, Run("Aendre"))
+        Assert.Equal({",bÿ2|0700|1500|Dþ2|1500|2300|A", "|BO", "Aften", ""}, Run("Aendre"))
     End Sub
 
     ' With no period yet, the planner makes one in Admin Perioder; the planner then shows it, its days exist, and
@@ -67,6 +68,7 @@ Public Class WishJobs
     Private ReadOnly Aabnet As New List(Of String)
     Private Key As String
     Private LavPeriode As Boolean
+    Private Vist As String
     Private Id1 As New Dictionary(Of String, Integer)
     Private Mandag As Date = DatoHelper.FindFirstDateInWeek(Today.AddDays(14))
     Private WithEvents Lukker As New Windows.Forms.Timer With {.Interval = 200}
@@ -85,7 +87,12 @@ Public Class WishJobs
                 p.Gem.PerformClick()
             ElseIf TypeOf f Is Plan_Wish_Change AndAlso f.Tag Is Nothing Then
                 f.Tag = "valgt"
-                Skriv(f.Controls.OfType(Of DataGridView).First, 0, 0, "Aften")
+                Dim g = f.Controls.OfType(Of DataGridView).First
+                Vist = CStr(g(0, 1).FormattedValue)
+                g.CurrentCell = g(0, 1)
+                g.BeginEdit(True)
+                g.EndEdit()
+                Skriv(g, 0, 0, "Aften")
                 f.Controls.OfType(Of Button).First.PerformClick()
             ElseIf f.Modal Then
                 Aabnet.Add(f.GetType.Name)
@@ -232,11 +239,11 @@ Public Class WishJobs
     End Function
 
     Public Function Aendre(k As String) As String()
-        Dim g = Planlaeggeren(Login(k, "anne", True, "###,bÿ1")).DataGridView1
+        Dim g = Planlaeggeren(Login(k, "anne", True, "###,bÿ1þ2")).DataGridView1
         Dobbelt(g, 3, g.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(x.HeaderCell.Value).Trim = "BO").Index)
         Dim o = NORNETIX.My.MyProject.Forms.Plan_Wish_Planner_Overview.DataGridView1
         Return {Sql("SELECT Koder FROM WishPlan WHERE Lnogle = @Lnogle AND Dato = @Dato", New SqlParameter("@Dato", DatoHelper.datotodate(Mandag.AddDays(3)))).Rows(0)(0).ToString.Replace(Id1("bo") & "ÿ", "bÿ"),
-                CStr(o(3, 0).Value) & "|" & CStr(o(3, 1).Value), Fejl()}
+                CStr(o(3, 0).Value) & "|" & CStr(o(3, 1).Value), Vist, Fejl()}
     End Function
 
     Public Function Periode(k As String) As String()
