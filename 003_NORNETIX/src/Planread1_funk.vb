@@ -81,7 +81,7 @@ Module Planread1_funk
             '3 = dato
             '4 = Funktion
             '5 = Overbooket
-            '6 = Aplan
+            '6 = the plan's rights (the view's OverviewAllPermission)
 
 
             Dim tupper As SingleUser = New SingleUser

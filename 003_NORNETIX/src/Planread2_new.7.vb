@@ -430,7 +430,7 @@ Partial Public Class Planread2_new
         Dim Dato As String = DataGridView1.Columns(c).HeaderCell.Tag.ToString
         Dim Med As Boolean = InStr(If(DataGridView1.Rows(h.RowIndex).Cells(c + 1).Value, "").ToString, "[" & Logon_user.Id1 & "]") > 0
         contextMenuForColumn1.MenuItems.Clear()
-        contextMenuForColumn1.MenuItems.Add(New MenuItem(If(Med, "Fjern mig", "Indsæt mig"), AddressOf Planread1_funk.InsertMe) With {.Tag = (Not Med).ToString & "#" & plannr & "#" & Logon_user.Id1 & "#" & Nr & "#" & Dato & "#False#" & Nr})
+        contextMenuForColumn1.MenuItems.Add(New MenuItem(If(Med, "Fjern mig", "Indsæt mig"), AddressOf Planread1_funk.InsertMe) With {.Tag = (Not Med).ToString & "#" & plannr & "#" & Logon_user.Id1 & "#" & Nr & "#" & Dato & "#False#" & OverviewAllPermission})
         If Med Then contextMenuForColumn1.MenuItems.Add(New MenuItem("Tekst...", AddressOf Planread1_funk.InsertMeTextAfter) With {.Tag = plannr & "|" & Logon_user.Id1 & "|" & Nr & "|" & Dato})
         contextMenuForColumn1.Show(Me, PointToClient(Control.MousePosition))
     End Sub
