@@ -122,12 +122,12 @@ Public Module Vindue
         Sql("UPDATE Bruger_a SET Pass = @Pass WHERE Id1 IN (SELECT UserID FROM Bruger_planer WHERE Lnogle = @Lnogle AND id = 'ANNE')", New SqlParameter("@Pass", Encoder.Encodetext("hemmelig")), New SqlParameter("@Lnogle", Key))
     End Sub
 
-    ''' <summary>Anne's log-in behind the licence, under the key the licence file gives: the department's load, the log-in, Nyheder.</summary>
-    Public Sub LogInd(Key As String)
+    ''' <summary>A user's log-in (anne unless Bruger names another, password "hemmelig") behind the licence, under the key the licence file gives: the department's load, the log-in, Nyheder.</summary>
+    Public Sub LogInd(Key As String, Optional Bruger As String = "anne")
         ParameterGrouddata.Lokalnogle = Key
         Dim l = NORNETIX.My.MyProject.Forms.Loginform
         l.Afdeling_Load()
-        l.Login("anne", "hemmelig", False)
+        l.Login(Bruger, "hemmelig", False)
         Vent(1500)
     End Sub
 End Module

@@ -53,10 +53,7 @@ Public Class PlanViewsJobs
         Closer.Start()
         Dim r As New List(Of String)
         Try
-            ParameterGrouddata.Lokalnogle = k
-            NORNETIX.My.MyProject.Forms.Loginform.Afdeling_Load()
-            NORNETIX.My.MyProject.Forms.Loginform.Login("bo", "hemmelig", False)
-            Vent(1500)
+            LogInd(k, "bo")
             Item(CType(Ctl(NORNETIX.My.MyProject.Forms.Nyheder, "PlejeplanToolStripMenuItem"), ToolStripMenuItem).DropDownItems, "Demoplan", "Plan").PerformClick()
             Dim v = NORNETIX.My.MyProject.Forms.Planread1_new
             Dim Grid As DataGridView = Ctl(v, "DataGridView1")
