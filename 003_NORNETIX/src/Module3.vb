@@ -1206,7 +1206,7 @@ sprunghop:
                 Dim hentefil As String = NORNETIX.DatoHelper.DrevC("n") & "\Nornetix\HOStemp\TempFiler\emails\" & subfolder & "\" & foundFile.Name
                 Dim gemfil As String = NORNETIX.DatoHelper.DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\" & foundFile.Name
 
-                If System.IO.File.Exists(hentefil) = True Then System.IO.File.Copy(hentefil, gemfil)
+                If System.IO.File.Exists(hentefil) = True Then System.IO.File.Copy(hentefil, gemfil, True)
 
 
             Next

@@ -161,7 +161,6 @@ Public Class JobRun(Of T As Jobkoersel)
     Public Sub New()
         StandIn.SqlServer()
         StandIn.Soap()
-        StandIn.Billeder()
         Results = CType(StandIn.InDomain(GetType(T), "NorneTix.exe.config", "Alle", "T" & Guid.NewGuid.ToString("N")), Dictionary(Of String, String()))
     End Sub
 

@@ -42,8 +42,10 @@ Public Module StandIn
     ''' <summary>
     ''' Calls job, with args, on a new object of the class jobs in an AppDomain of its own, based in the
     ''' tests' folder with the config file named there, and unloads the domain when the job has returned.
+    ''' The program's images are copied beside the runner first, so that no job depends on an earlier one.
     ''' </summary>
     Public Function InDomain(jobs As Type, config As String, job As String, ParamArray args As Object()) As Object
+        Billeder()
         Dim bin = Path.GetDirectoryName(jobs.Assembly.Location)
         Dim d = AppDomain.CreateDomain(job, Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, config)})
         Try

@@ -12,7 +12,6 @@ Public Class AdminJobsTests
 
     Private Shared Function Run(job As String) As String()
         StandIn.SqlServer()
-        StandIn.Billeder()
         Return CType(StandIn.InDomain(GetType(AdminJobsJobs), "NorneTix.exe.config", job), String())
     End Function
 

@@ -15,7 +15,6 @@ Public Class CompetenceTests
     Private Shared Function Run(job As String) As String()
         StandIn.SqlServer()
         StandIn.Soap()
-        StandIn.Billeder()
         Return CType(StandIn.InDomain(GetType(CompetenceJobs), "NorneTix.exe.config", job, "T" & Guid.NewGuid.ToString("N")), String())
     End Function
 

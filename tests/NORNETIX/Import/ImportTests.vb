@@ -23,7 +23,6 @@ Public Class ImportTests
     Public Sub The_imported_week_is_in_the_plan_and_its_backup()
         StandIn.SqlServer()
         StandIn.Soap()
-        StandIn.Billeder()
         Dim r = CType(StandIn.InDomain(GetType(ImportJobs), "NorneTix.exe.config", "Importer", "T" & Guid.NewGuid.ToString("N")), String())
         Dim Mandag = DatoHelper.FindFirstDateInWeek(Today)
         Dim Uge = DatoHelper.Date2Weeknumber(Mandag) & ", " & Mandag.AddDays(3).Year

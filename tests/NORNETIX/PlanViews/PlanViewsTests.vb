@@ -17,7 +17,6 @@ Public Class PlanViewsTests
     Public Sub Indsaet_mig_and_Fjern_mig_put_bo_into_and_out_of_the_day_shift()
         StandIn.SqlServer()
         StandIn.Soap()
-        StandIn.Billeder()
         Assert.Equal({"Indsæt mig: [ANNE],[BO]|BO +(Indsat fra læseplan) 1", "Fjern mig: [ANNE]|BO +(Indsat fra læseplan) 1|BO -(Fjernet fra læseplan) 1"},
                      CType(StandIn.InDomain(GetType(PlanViewsJobs), "NorneTix.exe.config", "Mig", "P" & Guid.NewGuid.ToString("N").Substring(0, 12)), String()))
     End Sub

@@ -14,7 +14,6 @@ Public Class RotaTests
     Friend Shared Function Run(job As String) As String()
         StandIn.SqlServer()
         StandIn.Soap()
-        StandIn.Billeder()
         Return CType(StandIn.InDomain(GetType(RotaJobs), "NorneTix.exe.config", job, "T" & Guid.NewGuid.ToString("N")), String())
     End Function
 

@@ -13,7 +13,6 @@ Public Class RotaJobsTests
     Private Shared Function Run(job As String) As String()
         StandIn.SqlServer()
         StandIn.Soap()
-        StandIn.Billeder()
         Return CType(StandIn.InDomain(GetType(Rota2Jobs), "NorneTix.exe.config", job, "R" & Guid.NewGuid.ToString("N").Substring(0, 8)), String())
     End Function
 

@@ -16,7 +16,6 @@ Public Class VikarTests
     Public Sub A_shift_for_sale_is_changed_in_Vikar_from_its_cell()
         StandIn.SqlServer()
         StandIn.Soap()
-        StandIn.Billeder()
         Assert.Equal({"1||0", "Panel: True", "3|Ring til Anne|0"}, CType(StandIn.InDomain(GetType(VikarJobs), "NorneTix.exe.config", "Salg", "V" & Guid.NewGuid.ToString("N").Substring(0, 12)), String()))
     End Sub
 End Class

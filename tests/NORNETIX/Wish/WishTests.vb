@@ -16,7 +16,6 @@ Public Class WishTests
     Private Shared Function Run(job As String) As String()
         StandIn.SqlServer()
         StandIn.Soap()
-        StandIn.Billeder()
         Return CType(StandIn.InDomain(GetType(WishJobs), "NorneTix.exe.config", job, "W" & Guid.NewGuid.ToString("N").Substring(0, 8)), String())
     End Function
 
