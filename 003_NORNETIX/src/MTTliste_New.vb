@@ -53,7 +53,7 @@ Public Class MTTliste_New
             For Each Id In Ids
                 Dim MTT As String = Plan_funk.Hent_Brugers_koder_i_dag(Id, u("Koder_I_MTT").ToString).ToString
                 Dim NorneTix As String = Plan_funk.Hent_Brugers_koder_i_dag(Id, Koder_I_Nornetix).ToString
-                If MTT.TrimEnd("|"c) <> NorneTix.TrimEnd("|"c) Then Grid.Rows.Add(Datatodato(u("Dato")), Id1toNavn(Id), Koder(MTT), Koder(NorneTix), paa_planen_denne_dag(u("Dato").ToString, Id, Admin, Uge, False))
+                If Koder(MTT) <> Koder(NorneTix) Then Grid.Rows.Add(Datatodato(u("Dato")), Id1toNavn(Id), Koder(MTT), Koder(NorneTix), paa_planen_denne_dag(u("Dato").ToString, Id, Admin, Uge, False))
             Next
         Next
     End Sub

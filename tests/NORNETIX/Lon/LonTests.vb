@@ -25,7 +25,8 @@ Public Class LonTests
         Assert.Equal({"Aften:BO|", "Dag:ANNE|BO"}, Run.Job("Vagtkoder"))
     End Sub
 
-    ' Løn / MTT-Liste › "MTT-Liste (Rettelser)" lists only Bo's Tuesday, which the payroll list lacks.
+    ' Løn / MTT-Liste › "MTT-Liste (Rettelser)" lists only Bo's Tuesday, which the payroll list lacks; Anne's Monday,
+    ' the same times and code without the payroll entry's label, is not listed.
     <Fact>
     Public Sub MTT_liste_rettelser_lists_the_days_that_differ()
         Assert.Equal({"1|Bo Berg||07:00-15:00 D"}, Run.Job("Rettelser"))
@@ -74,6 +75,8 @@ Public Class LonJobs
                                      Return f.DataGridView1.Rows.Cast(Of DataGridViewRow).Where(Function(x) x.Visible).Select(Function(x) CStr(x.HeaderCell.Value) & ":" & CStr(x.Cells(0).Value) & "|" & CStr(x.Cells(1).Value)).ToArray
                                  End Function)
             Koer(r, "Rettelser", Function()
+                                     ' Anne's Monday code as typed in NorneTix, without the payroll entry's label.
+                                     Sql("UPDATE User_Codes SET Day1Nornetix = '|0700|1500|D' WHERE Lnogle = @Lnogle AND UserID = @Id", New SqlParameter("@Lnogle", Key), New SqlParameter("@Id", CInt(Id1("ANNE"))))
                                      Item(Redigere, "Demoplan", "Demoplan").PerformClick()
                                      Item(Aaben(Of Plan_new)().MenuStrip1.Items, "Løn / MTT-Liste", "MTT-Liste (Rettelser)").PerformClick()
                                      Dim g = Aaben(Of MTTliste_New)().Controls.OfType(Of DataGridView).First
