@@ -159,7 +159,7 @@ Public Module DatoHelper
     End Function
 
     ''' <summary>
-    ''' The text that follows "[Id1]" in a plan cell, up to the next id. Id1 may carry its brackets.
+    ''' The text that follows "[Id1]" in a plan cell, up to the next id and without the "," that joins it. Id1 may carry its brackets.
     ''' The flag is not used.
     ''' </summary>
     Public Function Get_text_after_userId1(ByVal Cell As String, ByVal Id1 As String, Optional ByVal Visning As Boolean = False) As String
@@ -167,7 +167,7 @@ Public Module DatoHelper
         Dim p As Integer = InStr(Cell, tag, CompareMethod.Binary)
         If p = 0 Then Return ""
         Dim rest As String = Cell.Substring(p - 1 + tag.Length)
-        If rest.IndexOf("[") >= 0 Then rest = rest.Substring(0, rest.IndexOf("["))
+        If rest.IndexOf("[") >= 0 Then rest = rest.Substring(0, rest.IndexOf("[")).TrimEnd(","c)
         Return rest
     End Function
 

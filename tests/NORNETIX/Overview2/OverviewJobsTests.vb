@@ -37,6 +37,13 @@ Public Class OverviewJobsTests
     Public Sub Sorter_efter_opsaetning_shows_the_saved_order()
         Assert.Equal({"ANNE|BO|CARLA", "CARLA|BO|ANNE"}, Run.Job("Sorter"))
     End Sub
+
+    ' On the day the week plan joins anne and bo in the day shift ("[anne],[bo]") anne's line shows
+    ' the function alone, without the "," that joins bo.
+    <Fact>
+    Public Sub Two_in_one_function_show_no_comma()
+        Assert.Equal({"Dagvagt"}, Run.Job("Delt"))
+    End Sub
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
@@ -104,12 +111,13 @@ Public Class OverviewJobsJobs
         Key = k
         AddHandler Application.ThreadException, Sub(s, e) Fejl.Add(e.Exception.Message)
         Eksempel("OverviewJobsTests", Key)
-        ' This week, with anne on the day shift and bo on the evening shift every day, and a count row of
-        ' the plan's people in all functions.
+        ' This week, with anne on the day shift and bo on the evening shift every day (on a day not today
+        ' bo on the day shift too), and a count row of the plan's people in all functions.
         Dim Id1 = Sql("SELECT UserID, id FROM Bruger_planer WHERE Lnogle = @Lnogle", New SqlParameter("@Lnogle", Key)).Rows.Cast(Of DataRow).ToDictionary(Function(x) x("id").ToString, Function(x) x("UserID").ToString)
         Dim Mandag = DatoHelper.FindFirstDateInWeek(Today)
+        Dim Delt = If(Today = Mandag, 1, 0)
         For d = 0 To 6
-            Sql("INSERT INTO Ugeplan (Lnogle, Aplan, Dato, r1, r2, Koder_I_Nornetix, Godkendt, Bruger) VALUES (@Lnogle, 1, @Dato, @r1, @r2, '', '', '')", New SqlParameter("@Lnogle", Key), New SqlParameter("@Dato", DatoHelper.datotodate(Mandag.AddDays(d))), New SqlParameter("@r1", "[" & Id1("ANNE") & "]"), New SqlParameter("@r2", "[" & Id1("BO") & "]"))
+            Sql("INSERT INTO Ugeplan (Lnogle, Aplan, Dato, r1, r2, Koder_I_Nornetix, Godkendt, Bruger) VALUES (@Lnogle, 1, @Dato, @r1, @r2, '', '', '')", New SqlParameter("@Lnogle", Key), New SqlParameter("@Dato", DatoHelper.datotodate(Mandag.AddDays(d))), New SqlParameter("@r1", "[" & Id1("ANNE") & "]" & If(d = Delt, ",[" & Id1("BO") & "]", "")), New SqlParameter("@r2", "[" & Id1("BO") & "]"))
         Next
         Sql("INSERT INTO PlanOversigtCount (Lnogle, Aplan, Name, Pages, Functions, Groups, OrderBy, DateFrom, DateTo) VALUES (@Lnogle, 1, 'Alle', 'Ugeplan,Oversigt', '', '', '1', 20240101, 30000101)", New SqlParameter("@Lnogle", Key))
         Closer.Start()
@@ -146,6 +154,10 @@ Public Class OverviewJobsJobs
                                     Fejl.Remove("Ingen licens")
                                     Return {Vises}.Concat(Vist).ToArray
                                 End Function)
+            Koer(r, "Delt", Function()
+                                Dim f = Oversigt()
+                                Return {CStr(f.DataGridView1.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(x.HeaderCell.Value).StartsWith("ANNE")).Cells(Delt).Value)}
+                            End Function)
             Return r
         Finally
             Closer.Stop()
