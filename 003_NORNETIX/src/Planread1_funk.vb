@@ -140,7 +140,7 @@ Module Planread1_funk
                         ' Trims spaces and then commas left at either end after the removal.
                         text_d1 = text_d1.Trim
                         text_d1 = text_d1.Trim(",")
-                        text_d1 = text_d1.Replace(",,", "")
+                        text_d1 = text_d1.Replace(",,", ",")
                         Call Ugeplan_log_Function(InsertMeData(2), "-(Fjernet fra læseplan)", InsertMeData(3), InsertMeData(4), InsertMeData(1), CInt(InsertMeData(2)), "", "Ugeplan", "")
                     End If
                 End If
