@@ -118,4 +118,16 @@ Partial Public Class Plan_Wish_Planner_Overview
     Private Sub Frem_Click() Handles Frem.Click
         Plan_Wish_Planner.Back_Click("Forward")
     End Sub
+
+    ''' <summary>
+    ''' Locks the days of the selected cells for the planner ("-0-" in WishPlan.Lock), or opens a locked day again,
+    ''' then reloads the planner, so its Lock and both views follow.
+    ''' </summary>
+    Private Sub LockButton_Click() Handles LockButton.Click
+        For Each Dato As Integer In DataGridView1.SelectedCells.Cast(Of DataGridViewCell).Select(Function(c) CInt(DataGridView1.Columns(c.ColumnIndex).HeaderCell.Tag)).Distinct
+            SQL_command("UPDATE WishPlan SET Lock = CASE WHEN ISNULL(Lock, '') LIKE '%-0-%' THEN REPLACE(Lock, '-0-', '') ELSE ISNULL(Lock, '') + '-0-' END WHERE Dato = @Dato AND Lnogle = @Lnogle AND Aplan = @Aplan", "Plan_Wish_Planner_Overview LockButton",
+                {New SqlParameter("@Dato", Dato), New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlParameter("@Aplan", Plan_Wish_Planner.plannr)})
+        Next
+        Plan_Wish_Planner.Plan_Wish_Planner_Load()
+    End Sub
 End Class

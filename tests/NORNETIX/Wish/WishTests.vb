@@ -52,6 +52,13 @@ Public Class WishTests
         Assert.Equal({",bÿ2|0700|1500|Dþ2|1500|2300|A", "|BO", "Aften", ""}, Run("Aendre"))
     End Sub
 
+    ' Anne selects Bo's day in the overview and clicks LockButton: the day is locked and her double-click on it opens
+    ' Plan_Wish_Change; a second click opens the day again, and the double-click is refused.
+    <Fact>
+    Public Sub The_planner_locks_a_day_with_LockButton_and_opens_it_again()
+        Assert.Equal({"--0-", "Aften", "-", "Planen er ikke låst", ""}, Run("Laase"))
+    End Sub
+
     ' With no period yet, the planner makes one in Admin Perioder; the planner then shows it, its days exist, and
     ' the staff member's wish plan opens on it with its text.
     <Fact>
@@ -244,6 +251,18 @@ Public Class WishJobs
         Dim o = NORNETIX.My.MyProject.Forms.Plan_Wish_Planner_Overview.DataGridView1
         Return {Sql("SELECT Koder FROM WishPlan WHERE Lnogle = @Lnogle AND Dato = @Dato", New SqlParameter("@Dato", DatoHelper.datotodate(Mandag.AddDays(3)))).Rows(0)(0).ToString.Replace(Id1("bo") & "ÿ", "bÿ"),
                 CStr(o(3, 0).Value) & "|" & CStr(o(3, 1).Value), Vist, Fejl()}
+    End Function
+
+    Public Function Laase(k As String) As String()
+        Dim g = Planlaeggeren(Login(k, "anne", True, "#,bÿ1þ2")).DataGridView1
+        Dim o = NORNETIX.My.MyProject.Forms.Plan_Wish_Planner_Overview
+        Dim Klik = Function() As String
+                       o.DataGridView1.CurrentCell = o.DataGridView1(1, 0)
+                       o.LockButton.PerformClick()
+                       Dobbelt(g, 1, g.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(x.HeaderCell.Value).Trim = "BO").Index)
+                       Return Sql("SELECT Lock FROM WishPlan WHERE Lnogle = @Lnogle AND Dato = @Dato", New SqlParameter("@Dato", DatoHelper.datotodate(Mandag.AddDays(1)))).Rows(0)(0).ToString
+                   End Function
+        Return {Klik(), Vist, Klik(), Beskeder.Last, Fejl()}
     End Function
 
     Public Function Periode(k As String) As String()
