@@ -322,6 +322,10 @@ Partial Public Class Udrul_Admin
 
     Private Sub FunktionDGV_LostFocus(sender As Object, e As DataGridViewCellEventArgs) Handles MTTKoderRetteDGV.CellValueChanged
         If FunktionDGV.Rows.Count = 0 Then Exit Sub
+        ' A change made while the code lines are filled or read is not read again: under Mono a read nested in the
+        ' read below makes a line just typed into the new row the new row again, whose posted re-read then posts
+        ' itself without end.
+        If UdfylderMTTDGV Then Exit Sub
         ' Mono raises this for a line typed into the new row while it is still the new row, whose
         ' cells read as empty until the edit has ended and made it a row of its own; it is read then,
         ' a time formatted as the end-edit formats it on the other rows.

@@ -10,11 +10,11 @@ Imports NORNETIX
 ''' </summary>
 Public Class RotaJobsTests
 
-    Private Shared Function Run(job As String) As String()
+    Private Shared Function Run(job As String, ParamArray args() As Object) As String()
         StandIn.SqlServer()
         StandIn.Soap()
         StandIn.Billeder()
-        Return CType(StandIn.InDomain(GetType(Rota2Jobs), "NorneTix.exe.config", job, "R" & Guid.NewGuid.ToString("N").Substring(0, 8)), String())
+        Return CType(StandIn.InDomain(GetType(Rota2Jobs), "NorneTix.exe.config", job, {CObj("R" & Guid.NewGuid.ToString("N").Substring(0, 8))}.Concat(args).ToArray), String())
     End Function
 
     ' A day of a rota with the sample's code Dag (D, no times) is double-clicked; in the code panel the D line
@@ -22,6 +22,13 @@ Public Class RotaJobsTests
     <Fact>
     Public Sub A_code_line_typed_into_the_code_panel_is_saved_with_the_rota_day()
         Assert.Equal({"{dag}|0700|1500|D|1500|2300|A,,,,,,", "False", ""}, Run("Kodelinje"))
+    End Sub
+
+    ' As above, with the new line's code typed before its times: the line is read as each cell is typed, the window
+    ' answers (a read without end would have it closed after 30 seconds), and Gem saves the line.
+    <Fact>
+    Public Sub A_new_code_line_typed_code_first_is_saved_and_the_window_answers()
+        Assert.Equal({"{dag}|0700|1500|D|1500|2300|A,,,,,,", "False", ""}, Run("Kodelinje", True))
     End Sub
 
     ' The planner's Rediger › "Genberegn normtimer" counts the norm and balance shown for each person: Bo's
@@ -77,7 +84,7 @@ Public Class Rota2Jobs
         Return NORNETIX.My.MyProject.Forms.Nyheder
     End Function
 
-    Public Function Kodelinje(k As String) As String()
+    Public Function Kodelinje(k As String, Optional KodeFoerst As Boolean = False) As String()
         Login(k)
         Dim Dag = Sql("SELECT Id1 FROM Ugeplan_Koder WHERE Lnogle = @Lnogle AND KoderNavn = 'Dag'").Rows(0)(0).ToString
         Sql("INSERT INTO WishRullePlan (Aplan, Lnogle, PlanType, NumberOfPersons, Persons, RuleName, Role, StartFromDate, r1) VALUES (1, @Lnogle, 'NorneTix', 1, '', '1:Spor 1:2;', 'False', 20240101, @r1)", New SqlParameter("@r1", "{" & Dag & "},,,,,,"))
@@ -96,9 +103,13 @@ Public Class Rota2Jobs
         Skriv(m, 1, 0, "07:00")
         Skriv(m, 2, 0, "15:00")
         Dim Ny = m.RowCount - 1
-        Skriv(m, 1, Ny, "15:00")
-        Skriv(m, 2, Ny, "23:00")
-        Skriv(m, 3, Ny, "A")
+        ' A line read without end keeps the window from answering: it is closed after 30 seconds, so the job ends.
+        Using Vagt As New Threading.Timer(Sub() f.BeginInvoke(New Action(AddressOf f.Dispose)), Nothing, 30000, Timeout.Infinite)
+            If KodeFoerst Then Skriv(m, 3, Ny, "A")
+            Skriv(m, 1, Ny, "15:00")
+            Skriv(m, 2, Ny, "23:00")
+            If Not KodeFoerst Then Skriv(m, 3, Ny, "A")
+        End Using
         CType(Ctl(f, "GemKoder"), Button).PerformClick()
         Vent(300)
         Dim r As New List(Of String) From {Sql("SELECT r1 FROM WishRullePlan WHERE Lnogle = @Lnogle").Rows(0)(0).ToString.Replace("{" & Dag & "}", "{dag}"), CStr(Ctl(f, "KodePanel").Visible), Fejl()}
