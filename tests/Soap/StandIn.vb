@@ -56,7 +56,7 @@ Public Module StandIn
     End Function
 
     ''' <summary>Copies the program's images beside the test runner: the program loads them from Application.StartupPath, the runner's folder in a test run.</summary>
-    Public Sub Billeder()
+    Private Sub Billeder()
         Dim Mappe = Path.Combine(Windows.Forms.Application.StartupPath, "Resources")
         Directory.CreateDirectory(Mappe)
         For Each f In Directory.GetFiles(Path.Combine(Top, "003_NORNETIX", "src", "Resources")).Where(Function(x) Not File.Exists(Path.Combine(Mappe, Path.GetFileName(x))))
