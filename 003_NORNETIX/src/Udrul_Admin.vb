@@ -140,6 +140,12 @@ Partial Public Class Udrul_Admin
     End Sub
 
     Private Sub GemKoder_Click(sender As Object, e As EventArgs) Handles GemKoder.Click
+        ' Under Mono the click that ends the edit of a line typed into the new row only posts the line's read
+        ' (FunktionDGV_LostFocus), which runs here, before the checks and the save. Leaving the current cell first
+        ' ends Mono's edit of the new row, which removing the placeholder row would leave standing: the grid would
+        ' then add no new row and show its last line as the new one.
+        MTTKoderRetteDGV.CurrentCell = Nothing
+        Application.DoEvents()
         ' Keeps the placeholder row out of both checks.
         MTTKoderRetteDGV.AllowUserToAddRows = False
         ' MTTKoderRetteDGV1 holds the codes of all functions of the day. A failed check leaves the

@@ -20,14 +20,23 @@ Public Class RotaJobsTests
     ' gets its times and a code line typed into the new row (15:00, 23:00, A) is saved with it by Gem.
     <Fact>
     Public Sub A_code_line_typed_into_the_code_panel_is_saved_with_the_rota_day()
-        Assert.Equal({"{dag}|0700|1500|D|1500|2300|A,,,,,,", "False", ""}, Run("Kodelinje"))
+        Assert.Equal({"{dag}|0700|1500|D|1500|2300|A,,,,,,", "False", "", "", "07:00|15:00|D;15:00|23:00|A;||"}, Run("Kodelinje"))
     End Sub
 
     ' As above, with the new line's code typed before its times: the line is read as each cell is typed, the window
     ' answers (a read without end would have it closed after 30 seconds), and Gem saves the line.
     <Fact>
     Public Sub A_new_code_line_typed_code_first_is_saved_and_the_window_answers()
-        Assert.Equal({"{dag}|0700|1500|D|1500|2300|A,,,,,,", "False", ""}, Run("Kodelinje", True))
+        Assert.Equal({"{dag}|0700|1500|D|1500|2300|A,,,,,,", "False", "", "", "07:00|15:00|D;15:00|23:00|A;||"}, Run("Kodelinje", True))
+    End Sub
+
+    ' A new line of only a code, with Gem clicked at once, as the click that ends the edit reaches the grid under
+    ' Mono: FRI, which needs no times, is saved, and the day opened again shows it; D, which does need times, is
+    ' stopped by the check, and the panel stays open.
+    <Fact>
+    Public Sub A_new_code_line_of_only_a_code_is_read_by_Gem_clicked_at_once()
+        Assert.Equal({"{dag}|0700|1500|D|||FRI,,,,,,", "False", "", "", "07:00|15:00|D;||FRI;||"}, Run("Kodelinje", False, "FRI"))
+        Assert.Equal({"{dag},,,,,,", "True", "", "linie 2 / kode: D, mangler 'Til'/'Fra' tider", ""}, Run("Kodelinje", False, "D"))
     End Sub
 
     ' The planner's Rediger › "Genberegn normtimer" counts the norm and balance shown for each person: Bo's
@@ -83,7 +92,7 @@ Public Class Rota2Jobs
         Return NORNETIX.My.MyProject.Forms.Nyheder
     End Function
 
-    Public Function Kodelinje(k As String, Optional KodeFoerst As Boolean = False) As String()
+    Public Function Kodelinje(k As String, Optional KodeFoerst As Boolean = False, Optional Alene As String = "") As String()
         Login(k)
         Dim Dag = Sql("SELECT Id1 FROM Ugeplan_Koder WHERE Lnogle = @Lnogle AND KoderNavn = 'Dag'").Rows(0)(0).ToString
         Sql("INSERT INTO WishRullePlan (Aplan, Lnogle, PlanType, NumberOfPersons, Persons, RuleName, Role, StartFromDate, r1) VALUES (1, @Lnogle, 'NorneTix', 1, '', '1:Spor 1:2;', 'False', 20240101, @r1)", New SqlParameter("@r1", "{" & Dag & "},,,,,,"))
@@ -104,14 +113,27 @@ Public Class Rota2Jobs
         Dim Ny = m.RowCount - 1
         ' A line read without end keeps the window from answering: it is closed after 30 seconds, so the job ends.
         Using Vagt As New Threading.Timer(Sub() f.BeginInvoke(New Action(AddressOf f.Dispose)), Nothing, 30000, Timeout.Infinite)
-            If KodeFoerst Then Skriv(m, 3, Ny, "A")
-            Skriv(m, 1, Ny, "15:00")
-            Skriv(m, 2, Ny, "23:00")
-            If Not KodeFoerst Then Skriv(m, 3, Ny, "A")
+            If Alene <> "" Then
+                ' No wait: Gem is clicked before the grid has run the line's posted read.
+                Skriv(m, 3, Ny, Alene, 0)
+            Else
+                If KodeFoerst Then Skriv(m, 3, Ny, "A")
+                Skriv(m, 1, Ny, "15:00")
+                Skriv(m, 2, Ny, "23:00")
+                If Not KodeFoerst Then Skriv(m, 3, Ny, "A")
+            End If
         End Using
+        Dim n = Beskeder.Count
         CType(Ctl(f, "GemKoder"), Button).PerformClick()
         Vent(300)
-        Dim r As New List(Of String) From {Sql("SELECT r1 FROM WishRullePlan WHERE Lnogle = @Lnogle").Rows(0)(0).ToString.Replace("{" & Dag & "}", "{dag}"), CStr(Ctl(f, "KodePanel").Visible), Fejl()}
+        Dim r As New List(Of String) From {Sql("SELECT r1 FROM WishRullePlan WHERE Lnogle = @Lnogle").Rows(0)(0).ToString.Replace("{" & Dag & "}", "{dag}"), CStr(Ctl(f, "KodePanel").Visible), Fejl(), String.Join("|", Beskeder.Skip(n))}
+        ' A saved day opened again: its lines, and the new row under them.
+        Dim Linjer = ""
+        If Not CType(Ctl(f, "KodePanel"), Control).Visible Then
+            Hæv(g, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, 0))
+            Linjer = String.Join(";", m.Rows.Cast(Of DataGridViewRow).Select(Function(x) CStr(x.Cells("Fra").Value) & "|" & CStr(x.Cells("Til").Value) & "|" & CStr(x.Cells("Kode").Value)))
+        End If
+        r.Add(Linjer)
         f.Close()
         Return r.ToArray
     End Function
