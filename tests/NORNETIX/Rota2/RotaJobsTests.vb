@@ -126,10 +126,11 @@ Public Class Rota2Jobs
         Dim n = Beskeder.Count
         CType(Ctl(f, "GemKoder"), Button).PerformClick()
         Vent(300)
-        Dim r As New List(Of String) From {Sql("SELECT r1 FROM WishRullePlan WHERE Lnogle = @Lnogle").Rows(0)(0).ToString.Replace("{" & Dag & "}", "{dag}"), CStr(Ctl(f, "KodePanel").Visible), Fejl(), String.Join("|", Beskeder.Skip(n))}
+        Dim Aaben = CType(Ctl(f, "KodePanel"), Control).Visible
+        Dim r As New List(Of String) From {Sql("SELECT r1 FROM WishRullePlan WHERE Lnogle = @Lnogle").Rows(0)(0).ToString.Replace("{" & Dag & "}", "{dag}"), CStr(Aaben), Fejl(), String.Join("|", Beskeder.Skip(n))}
         ' A saved day opened again: its lines, and the new row under them.
         Dim Linjer = ""
-        If Not CType(Ctl(f, "KodePanel"), Control).Visible Then
+        If Not Aaben Then
             Hæv(g, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, 0))
             Linjer = String.Join(";", m.Rows.Cast(Of DataGridViewRow).Select(Function(x) CStr(x.Cells("Fra").Value) & "|" & CStr(x.Cells("Til").Value) & "|" & CStr(x.Cells("Kode").Value)))
         End If
