@@ -1,4 +1,5 @@
 using System;
+using System.Security.Cryptography;
 
 namespace RsaDotNet
 {
@@ -10,7 +11,7 @@ namespace RsaDotNet
             int num2 = bits - num;
             new Random();
             bool flag = false;
-            Random random = new Random();
+            Random random = new CryptoRandom();
 
             while (!flag)
             {
@@ -41,6 +42,17 @@ namespace RsaDotNet
                 }
             }
             return true;
+        }
+
+        // genPseudoPrime draws every random number through NextBytes.
+        private sealed class CryptoRandom : Random
+        {
+            private readonly RandomNumberGenerator rng = RandomNumberGenerator.Create();
+
+            public override void NextBytes(byte[] buffer)
+            {
+                rng.GetBytes(buffer);
+            }
         }
     }
 }
