@@ -641,10 +641,10 @@ Partial Public Class Admin
             Afdcombo.DisplayMember = "FullName"
             Betcombo.DisplayMember = "FullName"
             For Each r As DataRow In CType(connect_db.SQL_con("SELECT Id1, Afd FROM Afd WHERE Lnogle = @Lnogle AND ISNULL(Inaktiv, 0) = 0 ORDER BY Id1", "Afd", "VisPerson", SqlPar()), DataSet).Tables("Afd").Rows
-                Afdcombo.Items.Add(New class8(r("Afd").ToString, r("Id1").ToString))
+                Afdcombo.Items.Add(New GroupItem(r("Afd").ToString, r("Id1").ToString))
             Next
             For Each r As DataRow In CType(connect_db.SQL_con("SELECT Id1, Bet FROM Bet WHERE Lnogle = @Lnogle ORDER BY Id1", "Bet", "VisPerson", SqlPar()), DataSet).Tables("Bet").Rows
-                Betcombo.Items.Add(New class8(r("Bet").ToString, r("Id1").ToString))
+                Betcombo.Items.Add(New GroupItem(r("Bet").ToString, r("Id1").ToString))
             Next
         End If
         Dim t As DataTable = CType(connect_db.SQL_con("SELECT Bruger, Navn, Adr, Postby, Tlf, Tlfmob, Fnr, Mail, Afsender, Log_Ud_Tid, id, Lokal, Afd, Bet, Ledelsen, beredskabsplan, Bruger_planer.transport, Aktive FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = UserID WHERE Id1 = @Id1 AND Lnogle = @Lnogle", "Bruger", "VisPerson", SqlPar("@Id1", CInt(Val(Id1)))), DataSet).Tables("Bruger")
@@ -665,8 +665,8 @@ Partial Public Class Admin
         SendSom.Text = p("Afsender").ToString
         LogUd.Text = p("Log_Ud_Tid").ToString
         Lokal.Text = p("Lokal").ToString
-        Afdcombo.SelectedItem = Afdcombo.Items.Cast(Of class8).FirstOrDefault(Function(x) x.ShortName = p("Afd").ToString)
-        Betcombo.SelectedItem = Betcombo.Items.Cast(Of class8).FirstOrDefault(Function(x) x.ShortName = p("Bet").ToString)
+        Afdcombo.SelectedItem = Afdcombo.Items.Cast(Of GroupItem).FirstOrDefault(Function(x) x.ShortName = p("Afd").ToString)
+        Betcombo.SelectedItem = Betcombo.Items.Cast(Of GroupItem).FirstOrDefault(Function(x) x.ShortName = p("Bet").ToString)
         Lja.Checked = p("Ledelsen").ToString = "Ja"
         Lnej.Checked = Not Lja.Checked
         Bja.Checked = p("beredskabsplan").ToString.ToLower = "ja"
@@ -738,7 +738,7 @@ Partial Public Class Admin
             SqlPar("@Bruger", Bruger.Text.Trim, "@Navn", Navn.Text.Trim, "@Adr", Adr.Text, "@Postby", Post.Text, "@Tlf", Tlf.Text, "@Tlfmob", Tlfmob.Text, "@Fnr", If(Fastnr.Checked, "F", "M"), "@Mail", Email.Text, "@Afsender", SendSom.Text,
                    "@Pass", If(Pass.Text = UaendretKode, "", KodeTilDb(Pass.Text)), "@Id1", CInt(Id1)))
         connect_db.SQL_command("UPDATE Bruger_planer SET id = @ID, Lokal = @Lokal, Afd = @Afd, Bet = @Bet, Ledelsen = @Ledelsen, beredskabsplan = @Beredskab, transport = @Transport, Aktive = @Aktive WHERE UserID = @Id1 AND Lnogle = @Lnogle", "Gem_Click",
-            SqlPar("@ID", ID.Text.Trim.ToUpper, "@Lokal", Lokal.Text, "@Afd", CType(Afdcombo.SelectedItem, class8).ShortName, "@Bet", CType(Betcombo.SelectedItem, class8).ShortName, "@Ledelsen", If(Lja.Checked, "Ja", "Nej"), "@Beredskab", If(Bja.Checked, "ja", "nej"),
+            SqlPar("@ID", ID.Text.Trim.ToUpper, "@Lokal", Lokal.Text, "@Afd", CType(Afdcombo.SelectedItem, GroupItem).ShortName, "@Bet", CType(Betcombo.SelectedItem, GroupItem).ShortName, "@Ledelsen", If(Lja.Checked, "Ja", "Nej"), "@Beredskab", If(Bja.Checked, "ja", "nej"),
                    "@Transport", CStr(timer.Value) & CInt(min.Value).ToString("00"), "@Aktive", If(R3.Checked, 3, 1), "@Id1", CInt(Id1)))
         Dim b As Integer = Enumerable.Range(0, Brugere.GetLength(0)).First(Function(x) Brugere(x, 0) Is Nothing OrElse Brugere(x, 0) = Id1)
         Brugere(b, 0) = Id1

@@ -25,12 +25,12 @@ Public Class AdminInsertPeople
         Dim t As DataTable = connect_db.SQL_conV2("SELECT Id1, id, Navn FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = UserID WHERE Lnogle = @Lnogle AND Aktive = 1 AND ISNULL(Plan_Ansat, '') NOT LIKE @Plan ORDER BY Navn", "Bruger", "AdminInsertPeople",
             {New SqlParameter("@Lnogle", Lokalnogle), New SqlParameter("@Plan", "%," & Plannr() & "|%")}).Tables("Bruger")
         For Each r As DataRow In t.Rows
-            Personer.Items.Add(New class8(r("Navn").ToString & " (" & r("id").ToString & ")", r("Id1").ToString))
+            Personer.Items.Add(New GroupItem(r("Navn").ToString & " (" & r("id").ToString & ")", r("Id1").ToString))
         Next
     End Sub
 
     Private Sub Indsaet_Click(sender As Object, e As EventArgs) Handles Indsaet.Click
-        For Each p As class8 In Personer.CheckedItems
+        For Each p As GroupItem In Personer.CheckedItems
             connect_db.SQL_command("UPDATE Bruger_planer SET Plan_Ansat = ISNULL(Plan_Ansat, '') + @Ansat WHERE UserID = @Id1 AND Lnogle = @Lnogle", "AdminInsertPeople",
                 {New SqlParameter("@Ansat", "," & Plannr() & "|" & datotodate(Fra.Value) & "|30000101|0|Tj: |1.0000|0|0|3|M"), New SqlParameter("@Id1", CInt(p.ShortName)), New SqlParameter("@Lnogle", Lokalnogle)})
         Next

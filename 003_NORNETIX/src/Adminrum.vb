@@ -122,7 +122,7 @@ Partial Public Class Adminrum
             For Each Boks As ComboBox In {ComboBoxCountFromDay, ComboBoxCountToDay}
                 Dim Dage As New ArrayList
                 For Each d As String In "1Mandag,2Tirsdag,3Onsdag,4Torsdag,5Fredag,6Lørdag,0Søndag".Split(",")
-                    Dage.Add(New class8(d.Substring(1), d.Substring(0, 1)))
+                    Dage.Add(New GroupItem(d.Substring(1), d.Substring(0, 1)))
                 Next
                 Boks.DataSource = Dage : Boks.DisplayMember = "FullName" : Boks.ValueMember = "ShortName"
             Next
@@ -138,7 +138,7 @@ Partial Public Class Adminrum
         CheckedListBoxFunktioner.Items.Clear()
         CheckedListBoxFunktioner.DisplayMember = "FullName"
         For Each f As DataRow In Funk.Rows
-            CheckedListBoxFunktioner.Items.Add(New class8(f("Navn").ToString, f("Nr").ToString), InStr(r("FaaKompetencerEjIndsaette").ToString, "-" & f("Nr").ToString & "-") > 0)
+            CheckedListBoxFunktioner.Items.Add(New GroupItem(f("Navn").ToString, f("Nr").ToString), InStr(r("FaaKompetencerEjIndsaette").ToString, "-" & f("Nr").ToString & "-") > 0)
         Next
         ArbejdstidsreglerChecked.Checked = r("WorkRules").ToString = "True"
         NoBlockUserRulesWishPlan.Checked = r("NoBlockUserRulesWishPlan").ToString = "True"
@@ -234,7 +234,7 @@ Partial Public Class Adminrum
         r("FaaKompetencer") = If(AutofordelFaaKompetencer.Checked, TrackBar1.Value.ToString, "")
         ' The functions people with few competences must not be put in, as "-Nr-Nr-".
         Dim EjIndsaette As String = "-"
-        For Each f As class8 In CheckedListBoxFunktioner.CheckedItems
+        For Each f As GroupItem In CheckedListBoxFunktioner.CheckedItems
             EjIndsaette &= f.ShortName & "-"
         Next
         r("FaaKompetencerEjIndsaette") = EjIndsaette

@@ -204,7 +204,7 @@ Public Class AdminrumOversigt
         Dim kope_people_Autofill As New ArrayList
 
         For i = 0 To test.Tables("Plan").Rows.Count - 1
-            kope_people_Autofill.Add(New class8(test.Tables("Plan").Rows(i).Item("Navn"), test.Tables("Plan").Rows(i).Item("id")))
+            kope_people_Autofill.Add(New GroupItem(test.Tables("Plan").Rows(i).Item("Navn"), test.Tables("Plan").Rows(i).Item("id")))
         Next
 
         If kope_people_Autofill.Count > 0 Then
@@ -240,13 +240,13 @@ Public Class AdminrumOversigt
         Loader = True
         Dim kope_people_Autofill As New ArrayList
 
-        kope_people_Autofill.Add(New class8("Mandag", 1))
-        kope_people_Autofill.Add(New class8("Tirsdag", 2))
-        kope_people_Autofill.Add(New class8("Onsdag", 3))
-        kope_people_Autofill.Add(New class8("Torsdag", 4))
-        kope_people_Autofill.Add(New class8("Fredag", 5))
-        kope_people_Autofill.Add(New class8("Lørdag", 6))
-        kope_people_Autofill.Add(New class8("Søndag", 0))
+        kope_people_Autofill.Add(New GroupItem("Mandag", 1))
+        kope_people_Autofill.Add(New GroupItem("Tirsdag", 2))
+        kope_people_Autofill.Add(New GroupItem("Onsdag", 3))
+        kope_people_Autofill.Add(New GroupItem("Torsdag", 4))
+        kope_people_Autofill.Add(New GroupItem("Fredag", 5))
+        kope_people_Autofill.Add(New GroupItem("Lørdag", 6))
+        kope_people_Autofill.Add(New GroupItem("Søndag", 0))
 
         ComboBoxCountFromDay.DataSource = kope_people_Autofill
         ComboBoxCountFromDay.DisplayMember = "FullName"
@@ -254,13 +254,13 @@ Public Class AdminrumOversigt
         ComboBoxCountFromDay.SelectedIndex = 0
 
         kope_people_Autofill = New ArrayList
-        kope_people_Autofill.Add(New class8("Mandag", 1))
-        kope_people_Autofill.Add(New class8("Tirsdag", 2))
-        kope_people_Autofill.Add(New class8("Onsdag", 3))
-        kope_people_Autofill.Add(New class8("Torsdag", 4))
-        kope_people_Autofill.Add(New class8("Fredag", 5))
-        kope_people_Autofill.Add(New class8("Lørdag", 6))
-        kope_people_Autofill.Add(New class8("Søndag", 0))
+        kope_people_Autofill.Add(New GroupItem("Mandag", 1))
+        kope_people_Autofill.Add(New GroupItem("Tirsdag", 2))
+        kope_people_Autofill.Add(New GroupItem("Onsdag", 3))
+        kope_people_Autofill.Add(New GroupItem("Torsdag", 4))
+        kope_people_Autofill.Add(New GroupItem("Fredag", 5))
+        kope_people_Autofill.Add(New GroupItem("Lørdag", 6))
+        kope_people_Autofill.Add(New GroupItem("Søndag", 0))
 
         ComboBoxCountToDay.DataSource = kope_people_Autofill
         ComboBoxCountToDay.DisplayMember = "FullName"

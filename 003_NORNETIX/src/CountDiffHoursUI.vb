@@ -45,13 +45,13 @@ Public Class CountDiffHoursUI
 
     Private Sub CountDiffHoursUI_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         For Each u As SingleUser In All_Users.GetAllFromPlanEmployedBetweenDatesSingleUsers(Plan_new.plannr, CInt(Today.Year & "0101"), CInt(Today.Year & "1231")).OrderBy(Function(x) x.Navn)
-            Ansatte.Items.Add(New class8(u.Navn & " (" & u.ID & ")", CStr(u.Id1)), True)
+            Ansatte.Items.Add(New GroupItem(u.Navn & " (" & u.ID & ")", CStr(u.Id1)), True)
         Next
     End Sub
 
     Private Sub Opdater_Click(sender As Object, e As EventArgs) Handles Opdater.Click
         Cursor = Cursors.WaitCursor
-        Dim Personer As String = "-" & String.Join("-", Ansatte.CheckedItems.Cast(Of class8).Select(Function(c) c.ShortName)) & "-"
+        Dim Personer As String = "-" & String.Join("-", Ansatte.CheckedItems.Cast(Of GroupItem).Select(Function(c) c.ShortName)) & "-"
         If Personer.Trim("-"c) <> "" Then CountDiffHours.rv(Personer, Plan_new.plannr)
         Cursor = Cursors.Default
         Close()

@@ -300,15 +300,15 @@ Partial Public Class FunktionWIZ
         Dim Places As New ArrayList()
 
         ' ShortName carries the rule code "1" to "8", and index 0 is the "Vælg" placeholder.
-        Places.Add(New class8(language.Translate("Vælg"), 0))
-        Places.Add(New class8(language.Translate("Start tidspunkt er senere"), "1"))
-        Places.Add(New class8(language.Translate("Slut tidspunkt er tidligere"), "2"))
-        Places.Add(New class8(language.Translate("Start/slut tidspunkt ikke passer"), "3"))
-        Places.Add(New class8(language.Translate("Start tidspunkt ikke passer"), "4"))
-        Places.Add(New class8(language.Translate("Slut tidspunkt ikke passer"), "5"))
-        Places.Add(New class8(language.Translate("Start tidspunkt er tidligere"), "6"))
-        Places.Add(New class8(language.Translate("Slut tidspunkt er senere"), "7"))
-        Places.Add(New class8(language.Translate("Altid"), "8"))
+        Places.Add(New GroupItem(language.Translate("Vælg"), 0))
+        Places.Add(New GroupItem(language.Translate("Start tidspunkt er senere"), "1"))
+        Places.Add(New GroupItem(language.Translate("Slut tidspunkt er tidligere"), "2"))
+        Places.Add(New GroupItem(language.Translate("Start/slut tidspunkt ikke passer"), "3"))
+        Places.Add(New GroupItem(language.Translate("Start tidspunkt ikke passer"), "4"))
+        Places.Add(New GroupItem(language.Translate("Slut tidspunkt ikke passer"), "5"))
+        Places.Add(New GroupItem(language.Translate("Start tidspunkt er tidligere"), "6"))
+        Places.Add(New GroupItem(language.Translate("Slut tidspunkt er senere"), "7"))
+        Places.Add(New GroupItem(language.Translate("Altid"), "8"))
         InsertTimeBox.DataSource = Places
         InsertTimeBox.DisplayMember = "FullName"
         InsertTimeBox.ValueMember = "ShortName"
@@ -317,9 +317,9 @@ Partial Public Class FunktionWIZ
         Dim Dates As New ArrayList()
 
         ' The values "All", "Even" and "Uneven" are what ComboBoxDates returns.
-        Dates.Add(New class8(language.Translate("Alle datoer"), "All"))
-        Dates.Add(New class8(language.Translate("Lige datoer"), "Even"))
-        Dates.Add(New class8(language.Translate("Ulige datoer"), "Uneven"))
+        Dates.Add(New GroupItem(language.Translate("Alle datoer"), "All"))
+        Dates.Add(New GroupItem(language.Translate("Lige datoer"), "Even"))
+        Dates.Add(New GroupItem(language.Translate("Ulige datoer"), "Uneven"))
 
         ComboBoxDates.DataSource = Dates
         ComboBoxDates.DisplayMember = "FullName"

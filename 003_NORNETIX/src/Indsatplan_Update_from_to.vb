@@ -32,7 +32,7 @@ Public Class Indsatplan_Update_from_to
             Til.Value = Insertplan_New.Udfyld_slut
         End If
         For Each u As SingleUser In All_Users.GetAllFromPlanEmployedBetweenDatesSingleUsers(CInt(Plan_new.plannr), CInt(datotodate(Fra.Value)), CInt(datotodate(Til.Value)))
-            Ansatte.Items.Add(New class8(Id1toNavn(u.Id1) & " (" & Id1toID(u.Id1) & ")", CStr(u.Id1)))
+            Ansatte.Items.Add(New GroupItem(Id1toNavn(u.Id1) & " (" & Id1toID(u.Id1) & ")", CStr(u.Id1)))
         Next
         Ansatte.DisplayMember = "FullName"
     End Sub
@@ -47,7 +47,7 @@ Public Class Indsatplan_Update_from_to
                 MsgBox("Vælg de ansatte der skal indsættes")
                 Return
             End If
-            TilIndsaettelse = String.Join(",", Ansatte.CheckedItems.Cast(Of class8).Select(Function(c) c.ShortName))
+            TilIndsaettelse = String.Join(",", Ansatte.CheckedItems.Cast(Of GroupItem).Select(Function(c) c.ShortName))
         End If
         Insertplan_New.Udfyld_start = Fra.Value.Date
         Insertplan_New.Udfyld_slut = Til.Value.Date

@@ -56,7 +56,7 @@ Partial Public Class Kompetence
         DataGridView1.ReadOnly = True
         DataGridView1.Columns.Add("Kompetence", "Kompetence")
         DataGridView1.Columns.Add(New DataGridViewCheckBoxColumn)
-        Dim Personer As List(Of class8) = Brugere.Rows.Cast(Of DataRow).Select(Function(r) New class8(r("Navn").ToString, r("UserID").ToString)).ToList
+        Dim Personer As List(Of GroupItem) = Brugere.Rows.Cast(Of DataRow).Select(Function(r) New GroupItem(r("Navn").ToString, r("UserID").ToString)).ToList
         PersonComboBox.DisplayMember = "FullName"
         PersonComboBox.DataSource = Personer
         If Personer.FindIndex(Function(x) x.ShortName = CStr(Tag)) >= 0 Then PersonComboBox.SelectedIndex = Personer.FindIndex(Function(x) x.ShortName = CStr(Tag))
@@ -80,7 +80,7 @@ Partial Public Class Kompetence
         KompDGV.Rows.Clear()
         Dim Idag As Integer = CInt(datotodate(Today))
         For Each r As DataRow In Brugere.Rows
-            If InStr(CType(ComboBoxGrupper.SelectedItem, class8).ShortName, "[" & r("UserID").ToString & "]") = 0 Then Continue For
+            If InStr(CType(ComboBoxGrupper.SelectedItem, GroupItem).ShortName, "[" & r("UserID").ToString & "]") = 0 Then Continue For
             Dim Raekke As DataGridViewRow = KompDGV.Rows(KompDGV.Rows.Add(r("Navn")))
             Raekke.Tag = r("UserID").ToString
             For c As Integer = 1 To KompDGV.Columns.Count - 1
@@ -147,7 +147,7 @@ Partial Public Class Kompetence
     ''' </summary>
     Private Sub PersonComboBox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles PersonComboBox.SelectedIndexChanged
         If Brugere Is Nothing OrElse PersonComboBox.SelectedItem Is Nothing Then Exit Sub
-        Dim r As DataRow = Brugere.Select("UserID = " & CType(PersonComboBox.SelectedItem, class8).ShortName)(0)
+        Dim r As DataRow = Brugere.Select("UserID = " & CType(PersonComboBox.SelectedItem, GroupItem).ShortName)(0)
         Dim Idag As Integer = CInt(datotodate(Today))
         DataGridView1.Rows.Clear()
         DataGridView1.Columns(1).HeaderText = r("Navn").ToString
@@ -168,7 +168,7 @@ Partial Public Class Kompetence
     ''' </summary>
     Private Sub Personlig_Click(sender As Object, e As EventArgs) Handles ButtonGreen.Click, Button1.Click, OplaeringButton.Click, ButtonRemoveGreen.Click
         If ReadonlyPlan OrElse PersonComboBox.SelectedItem Is Nothing Then Exit Sub
-        Dim UserID As String = CType(PersonComboBox.SelectedItem, class8).ShortName
+        Dim UserID As String = CType(PersonComboBox.SelectedItem, GroupItem).ShortName
         For Each Nr As String In DataGridView1.SelectedCells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.OwningRow.Tag)).Distinct.ToList
             If sender Is ButtonGreen OrElse sender Is Button1 Then
                 KompDGVsave(New Label With {.Tag = If(sender Is Button1, "A", "K") & "|" & UserID & "|" & datotodate(Today) & "|" & Nr}, e)

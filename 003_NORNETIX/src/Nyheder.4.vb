@@ -168,7 +168,7 @@ Partial Public Class Nyheder
                 ' Node 0 is skipped and the loop stops after index 5, so at most five folders are
                 ' offered. With 8 folders, indices 1 to 5 are listed.
                 For i = 1 To Module3.listfolder_treenode.Nodes.Count - 1
-                    sogEmailliste.Add(New class8(Module3.listfolder_treenode.Nodes(i).Text, Module3.listfolder_treenode.Nodes(i).Tag))
+                    sogEmailliste.Add(New GroupItem(Module3.listfolder_treenode.Nodes(i).Text, Module3.listfolder_treenode.Nodes(i).Tag))
                     If i = 5 Then
                         Exit For
                     End If
@@ -179,7 +179,7 @@ Partial Public Class Nyheder
 
                 Dim i As Integer
                 For i = 1 To Module2.listfolder_treenode.Nodes.Count - 1
-                    sogEmailliste.Add(New class8(Module2.listfolder_treenode.Nodes(i).Text, Module2.listfolder_treenode.Nodes(i).Tag))
+                    sogEmailliste.Add(New GroupItem(Module2.listfolder_treenode.Nodes(i).Text, Module2.listfolder_treenode.Nodes(i).Tag))
                     If i = 5 Then
                         Exit For
                     End If

@@ -19,21 +19,21 @@ Public Class Plan_AdminUsers
 
     Private Sub Plan_AdminUsers_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         For i As Integer = 0 To ParameterGrouddata.MaxPlaner
-            If ParameterGrouddata.Planer(i, 0) <> "" Then Plan.Items.Add(New class8(ParameterGrouddata.Planer(i, 1), ParameterGrouddata.Planer(i, 0)))
+            If ParameterGrouddata.Planer(i, 0) <> "" Then Plan.Items.Add(New GroupItem(ParameterGrouddata.Planer(i, 1), ParameterGrouddata.Planer(i, 0)))
         Next
         If Plan.Items.Count > 0 Then Plan.SelectedIndex = 0
     End Sub
 
     Private Sub Plan_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Plan.SelectedIndexChanged
         Grid.Rows.Clear()
-        For Each u As SingleUser In All_Users.GetAllFromPlanEmployedBetweenDatesSingleUsers(CInt(CType(Plan.SelectedItem, class8).ShortName), CInt(datotodate(Today)), CInt(datotodate(Today.AddYears(1)))).OrderBy(Function(x) x.Navn)
+        For Each u As SingleUser In All_Users.GetAllFromPlanEmployedBetweenDatesSingleUsers(CInt(CType(Plan.SelectedItem, GroupItem).ShortName), CInt(datotodate(Today)), CInt(datotodate(Today.AddYears(1)))).OrderBy(Function(x) x.Navn)
             Grid.Rows.Add(u.Id1, u.Navn, u.ID, u.Titel)
         Next
     End Sub
 
     Private Sub Grid_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles Grid.CellDoubleClick
         If e.RowIndex < 0 Then Return
-        Dim f As New RedigerData With {.Tag = Grid.Rows(e.RowIndex).Cells("Id1").Value, .Plannr = CType(Plan.SelectedItem, class8).ShortName, .FromPlanAdminUsers = True}
+        Dim f As New RedigerData With {.Tag = Grid.Rows(e.RowIndex).Cells("Id1").Value, .Plannr = CType(Plan.SelectedItem, GroupItem).ShortName, .FromPlanAdminUsers = True}
         f.ShowDialog(Me)
         Plan_funk.Alle_Users = New All_Users(True)
         Plan_SelectedIndexChanged(Nothing, Nothing)

@@ -24,7 +24,7 @@ Public Class Plan_New_TimeLine
         ' List item x stands for grid row x and DGV1ST(x). The check and uncheck loops below rely
         ' on this index alignment.
         For x = 0 To Plan_new.MaxRowsDGV - 1
-            uthorAL.Add(New class8(Plan_new.DGV1ST(x).Rum, Plan_new.DGV1ST(x).Nr))
+            uthorAL.Add(New GroupItem(Plan_new.DGV1ST(x).Rum, Plan_new.DGV1ST(x).Nr))
         Next
 
         If uthorAL.Count > 0 Then
@@ -122,10 +122,10 @@ Public Class Plan_New_TimeLine
         ' so the SQL like '%-' + Nr + '-%' matches only whole numbers. If nothing is checked, it
         ' stays "-" and no function filter is applied.
         If Functioner = "-" Then
-            For Each maskine As class8 In CheckedListBox1.CheckedItems
+            For Each maskine As GroupItem In CheckedListBox1.CheckedItems
             Next
             Dim x = 0
-            For Each maskine As class8 In CheckedListBox1.Items
+            For Each maskine As GroupItem In CheckedListBox1.Items
 
                 If CheckedListBox1.GetItemCheckState(x) = CheckState.Checked Then
                     Functioner = Functioner & maskine.ShortName & "-"

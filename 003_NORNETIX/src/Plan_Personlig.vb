@@ -32,7 +32,7 @@ Public Class Plan_Personlig
         Text = "Personlig plan - " & Id2Plan(Plannr)
         Dim Fra As Integer = CInt(datotodate(Today.AddMonths(-1))), Til As Integer = CInt(datotodate(Today.AddYears(1)))
         For Each u As SingleUser In All_Users.GetAllFromPlanEmployedBetweenDatesSingleUsers(Plannr, Fra, Til).OrderBy(Function(x) x.Navn)
-            Dim i As Integer = Person.Items.Add(New class8(u.Navn & " (" & u.ID & ")", CStr(u.Id1)))
+            Dim i As Integer = Person.Items.Add(New GroupItem(u.Navn & " (" & u.ID & ")", CStr(u.Id1)))
             If Logon_user IsNot Nothing AndAlso u.Id1 = Logon_user.Id1 Then Person.SelectedIndex = i
         Next
         If Person.SelectedIndex < 0 AndAlso Person.Items.Count > 0 Then Person.SelectedIndex = 0
@@ -41,7 +41,7 @@ Public Class Plan_Personlig
     Private Sub Udfyld(sender As Object, e As EventArgs) Handles Person.SelectedIndexChanged, Maaned.ValueChanged
         Grid.Rows.Clear()
         If Person.SelectedItem Is Nothing Then Return
-        Dim Id1 As String = CType(Person.SelectedItem, class8).ShortName
+        Dim Id1 As String = CType(Person.SelectedItem, GroupItem).ShortName
         Dim Start As New Date(Maaned.Value.Year, Maaned.Value.Month, 1)
         Dim Fra As Date = FindFirstDateInWeek(Start)
         Dim Uger As Integer = CInt(Math.Ceiling((Start.AddMonths(1) - Fra).TotalDays / 7))

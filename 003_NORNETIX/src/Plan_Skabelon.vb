@@ -43,7 +43,7 @@ Public Class Plan_Skabelon
         Start.Value = FindFirstDateInWeek(Today)
         Admin = connect_db.SQL_con("SELECT Nr, Navn, Skabelon FROM Ugeplanadmin WHERE Aplan = @Aplan AND Lnogle = @Lnogle AND Overskrift = '0' AND Funktions_Slut >= @Idag ORDER BY Gruppenr", "Admin", "Plan_Skabelon", {New SqlParameter("@Aplan", CInt(Plan_new.plannr)), New SqlParameter("@Lnogle", Lokalnogle), New SqlParameter("@Idag", CInt(datotodate(Today)))}).Tables("Admin")
         For Each u As SingleUser In All_Users.GetAllFromPlanEmployedBetweenDatesSingleUsers(CInt(Plan_new.plannr), CInt(datotodate(Today)), CInt(datotodate(Today.AddYears(1))))
-            Personer.Items.Add(New class8(Id1toNavn(u.Id1), CStr(u.Id1)))
+            Personer.Items.Add(New GroupItem(Id1toNavn(u.Id1), CStr(u.Id1)))
         Next
         Funktion.DataSource = Admin
         Funktion.DisplayMember = "Navn"
@@ -74,7 +74,7 @@ Public Class Plan_Skabelon
     Private Sub Personer_DoubleClick(sender As Object, e As EventArgs) Handles Personer.DoubleClick
         If Grid.CurrentCell Is Nothing OrElse Personer.SelectedItem Is Nothing Then Return
         Dim v As String = If(Grid.CurrentCell.Value, "").ToString
-        Grid.CurrentCell.Value = If(v = "", "", v & vbCrLf) & "[" & CType(Personer.SelectedItem, class8).ShortName & "]"
+        Grid.CurrentCell.Value = If(v = "", "", v & vbCrLf) & "[" & CType(Personer.SelectedItem, GroupItem).ShortName & "]"
     End Sub
 
     Private Sub Gem_Click(sender As Object, e As EventArgs) Handles Gem.Click

@@ -1635,7 +1635,7 @@ Module Plan_Wish_Module
                                                     If Plan_Wish_Planner.FunktionValue(Row, 13).ToString <> "" Then
                                                         Dim Found1 = False
                                                         For gruppcounter = 0 To Plan_Wish_Planner.ComboBoxGruppe.Items.Count - 1
-                                                            Dim groupfunk1 = CType(Plan_Wish_Planner.ComboBoxGruppe.Items(gruppcounter), NORNETIX.class8).ShortName.Split("-")
+                                                            Dim groupfunk1 = CType(Plan_Wish_Planner.ComboBoxGruppe.Items(gruppcounter), NORNETIX.GroupItem).ShortName.Split("-")
                                                             If groupfunk1.Length > 1 AndAlso InStr("-" & Plan_Wish_Planner.FunktionValue(Row, 13).ToString, "-" & groupfunk1(1) & "-") > 0 AndAlso InStr(groupfunk1(2), SkabellonKoder(i10).Trim) > 0 Then Found1 = True : Exit For
 
                                                         Next

@@ -86,7 +86,7 @@ Partial Module Plan_funk
         String_Array = Valg.Split("|")
 
         For i = 0 To String_Array.Length - 1
-            AL.Add(New Class8(String_Array(i), ""))
+            AL.Add(New GroupItem(String_Array(i), ""))
         Next
 
         Dim i2 As Integer = 0
@@ -96,7 +96,7 @@ Partial Module Plan_funk
                 If AlleNavne = "" Then
                     Dim IGroup As String = Grupper.findInGroup(CStr(DS_Temp.Tables("Grupper").Rows(i2)("Medlemmer")), StartDate, SlutDate)
                     If IGroup <> "" Then
-                        AL.Add(New Class8(DS_Temp.Tables("Grupper").Rows(i2)("Gruppenavn").ToString, "-" & DS_Temp.Tables("Grupper").Rows(i2)("Id1").ToString & "-" & IGroup))
+                        AL.Add(New GroupItem(DS_Temp.Tables("Grupper").Rows(i2)("Gruppenavn").ToString, "-" & DS_Temp.Tables("Grupper").Rows(i2)("Id1").ToString & "-" & IGroup))
                     End If
                 Else
                     Dim StringArray_Navne As String()
@@ -104,13 +104,13 @@ Partial Module Plan_funk
                     Dim sti As String = Grupper.findInGroup(CStr(DS_Temp.Tables("Grupper").Rows(i2)("Medlemmer")), StartDate, SlutDate)
                     For i = 0 To StringArray_Navne.Count - 1
                         If InStr(sti, "[" & StringArray_Navne(i).ToString & "]") > 0 Then
-                            AL.Add(New Class8(DS_Temp.Tables("Grupper").Rows(i2)("Gruppenavn").ToString, "-" & DS_Temp.Tables("Grupper").Rows(i2)("Id1").ToString & "-" & sti))
+                            AL.Add(New GroupItem(DS_Temp.Tables("Grupper").Rows(i2)("Gruppenavn").ToString, "-" & DS_Temp.Tables("Grupper").Rows(i2)("Id1").ToString & "-" & sti))
                             Exit For
                         End If
                     Next
                 End If
             Else
-                AL.Add(New Class8(DS_Temp.Tables("Grupper").Rows(i2)("Gruppenavn").ToString, CStr(DS_Temp.Tables("Grupper").Rows(i2)("Id1"))))
+                AL.Add(New GroupItem(DS_Temp.Tables("Grupper").Rows(i2)("Gruppenavn").ToString, CStr(DS_Temp.Tables("Grupper").Rows(i2)("Id1"))))
             End If
         Next
 
@@ -131,7 +131,7 @@ Partial Module Plan_funk
                         End If
                     End If
                 Next
-                AL.Add(New Class8("Kompe: " & DS_Temp.Tables("admin").Rows(i2)("Navn").ToString, IDs))
+                AL.Add(New GroupItem("Kompe: " & DS_Temp.Tables("admin").Rows(i2)("Navn").ToString, IDs))
             Next
             DS_Temp.Clear()
         End If
@@ -152,7 +152,7 @@ Partial Module Plan_funk
                     End If
                 Next
                 If IDs <> "0," Then
-                    AL.Add(New Class8("Spc Kompe: " & DS_Temp.Tables("admin").Rows(i2)("KompNavn").ToString, IDs))
+                    AL.Add(New GroupItem("Spc Kompe: " & DS_Temp.Tables("admin").Rows(i2)("KompNavn").ToString, IDs))
                 End If
             Next
         End If
@@ -163,18 +163,18 @@ Partial Module Plan_funk
     Public Function Get_Ugedage_as_ArrayList() As ArrayList
         Dim Al As New ArrayList
 
-        Al.Add(New Class8("Man-Søn", "-0-1-2-3-4-5-6-"))
-        Al.Add(New Class8("Man-Tors", "-0-1-2-3-"))
-        Al.Add(New Class8("Man-Fre", "-0-1-2-3-4-"))
-        Al.Add(New Class8("Fre-Søn", "-4-5-6-"))
-        Al.Add(New Class8("Lør-Søn", "-5-6-"))
-        Al.Add(New Class8("Mandag", "-0-"))
-        Al.Add(New Class8("Tirsdag", "-1-"))
-        Al.Add(New Class8("Onsdag", "-2-"))
-        Al.Add(New Class8("Torsdag", "-3-"))
-        Al.Add(New Class8("Fredag", "-4-"))
-        Al.Add(New Class8("Lørdag", "-5-"))
-        Al.Add(New Class8("Søndag", "-6-"))
+        Al.Add(New GroupItem("Man-Søn", "-0-1-2-3-4-5-6-"))
+        Al.Add(New GroupItem("Man-Tors", "-0-1-2-3-"))
+        Al.Add(New GroupItem("Man-Fre", "-0-1-2-3-4-"))
+        Al.Add(New GroupItem("Fre-Søn", "-4-5-6-"))
+        Al.Add(New GroupItem("Lør-Søn", "-5-6-"))
+        Al.Add(New GroupItem("Mandag", "-0-"))
+        Al.Add(New GroupItem("Tirsdag", "-1-"))
+        Al.Add(New GroupItem("Onsdag", "-2-"))
+        Al.Add(New GroupItem("Torsdag", "-3-"))
+        Al.Add(New GroupItem("Fredag", "-4-"))
+        Al.Add(New GroupItem("Lørdag", "-5-"))
+        Al.Add(New GroupItem("Søndag", "-6-"))
         Return Al
     End Function
 
@@ -190,13 +190,13 @@ Partial Module Plan_funk
 
 
         For i = 0 To String_Array.Length - 1
-            AL.Add(New Class8(String_Array(i), ""))
+            AL.Add(New GroupItem(String_Array(i), ""))
         Next
 
         Gemt = ","
         For i = 0 To StringArray_Navne.Count - 1
             If InStr(Gemt, "[" & StringArray_Navne(i) & "]") = 0 Then
-                AL.Add(New Class8(DatoHelper.Id1toNavn(StringArray_Navne(i)), "[" & StringArray_Navne(i) & "]"))
+                AL.Add(New GroupItem(DatoHelper.Id1toNavn(StringArray_Navne(i)), "[" & StringArray_Navne(i) & "]"))
                 Gemt += "[" & StringArray_Navne(i) & "]"
             End If
         Next
@@ -214,7 +214,7 @@ Partial Module Plan_funk
             Dim String_Array As String()
             String_Array = Valg.Split("|")
             For i = 0 To String_Array.Length - 1
-                AL.Add(New Class8(String_Array(i), ""))
+                AL.Add(New GroupItem(String_Array(i), ""))
             Next
         End If
 
@@ -228,7 +228,7 @@ Partial Module Plan_funk
         End If
         For i = 0 To StringArray_Navne.Count - 1
             If InStr(Gemt, "[" & StringArray_Navne(i) & "]") = 0 Then
-                AL.Add(New Class8(DatoHelper.Id1toID(StringArray_Navne(i), ""), ClampsFirst & StringArray_Navne(i) & ClampsLast))
+                AL.Add(New GroupItem(DatoHelper.Id1toID(StringArray_Navne(i), ""), ClampsFirst & StringArray_Navne(i) & ClampsLast))
                 Gemt += "[" & StringArray_Navne(i) & "]"
             End If
         Next
@@ -266,9 +266,9 @@ Partial Module Plan_funk
 
         DS_Temp = connect_db.SQL_con("SELECT * FROM Ugeplanadmin where Aplan = " & Plan_new.plannr & " and Lnogle = '" & ParameterGrouddata.Lokalnogle & "' and Funktions_Slut >= " & Dato & " order by Gruppenr", "Plan", "Get_Funktioner_as_ArrayList", Nothing, False, True, "", "")
         Dim AL As New ArrayList
-        AL.Add(New Class8(Valg, ""))
+        AL.Add(New GroupItem(Valg, ""))
         For i = 0 To DS_Temp.Tables("Plan").Rows.Count - 1
-            AL.Add(New Class8(CStr(DS_Temp.Tables("Plan").Rows(i)("Navn")), CStr(DS_Temp.Tables("Plan").Rows(i)("Nr"))))
+            AL.Add(New GroupItem(CStr(DS_Temp.Tables("Plan").Rows(i)("Navn")), CStr(DS_Temp.Tables("Plan").Rows(i)("Nr"))))
         Next
 
         Return AL

@@ -69,8 +69,8 @@ Public Class Class8NameComparer
     Implements System.Collections.IComparer
 
     Public Function Compare(x As Object, y As Object) As Integer Implements IComparer.Compare
-        Dim firstItem As class8 = DirectCast(x, class8)
-        Dim secondItem As class8 = DirectCast(y, class8)
+        Dim firstItem As GroupItem = DirectCast(x, GroupItem)
+        Dim secondItem As GroupItem = DirectCast(y, GroupItem)
         Return System.String.Compare(firstItem.FullName, secondItem.FullName, System.StringComparison.CurrentCultureIgnoreCase)
     End Function
 End Class

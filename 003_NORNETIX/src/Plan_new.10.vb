@@ -356,7 +356,7 @@ Partial Public Class Plan_new
 
             Dim id1nr As String() = ComboBoxGrupper.SelectedValue.ToString.Split(",")
             Dim gruppens_In_nr As String = ""
-            If id1nr.Count <> 1 AndAlso id1nr(0) <> "NORNETIX.class8" Then
+            If id1nr.Count <> 1 AndAlso id1nr(0) <> "NORNETIX.GroupItem" Then
                 For i = 1 To id1nr.Count - 1
                     If id1nr(i) <> "" Then
                         If gruppens_In_nr <> "" Then

@@ -98,7 +98,7 @@ Module Plan_new_Oversigt_Funk
         Plan_new_OversigtLon.WWidth = w
         Plan_new_OversigtLon.Show()
         For x As Integer = 0 To Plan_new_OversigtLon.ComboBoxGrupper.Items.Count - 1
-            If InStr(CType(Plan_new_OversigtLon.ComboBoxGrupper.Items(x), Class8).ShortName.ToString, "-" & Gruppe(0) & "-") > 0 Then
+            If InStr(CType(Plan_new_OversigtLon.ComboBoxGrupper.Items(x), GroupItem).ShortName.ToString, "-" & Gruppe(0) & "-") > 0 Then
                 Plan_new_OversigtLon.ComboBoxGrupper.SelectedIndex = x
                 Exit Sub
             End If

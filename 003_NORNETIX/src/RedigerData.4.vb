@@ -697,7 +697,7 @@ Partial Public Class RedigerData
         SymbolListBox.DisplayMember = "FullName"
         OverenskomstCombo.DisplayMember = "FullName"
         For Each r As DataRow In connect_db.SQL_con("SELECT Id, Name FROM Overenskomster ORDER BY Name", "Overenskomster", "RedigerData Load").Tables("Overenskomster").Rows
-            OverenskomstCombo.Items.Add(New class8(r("Name").ToString, r("Id").ToString))
+            OverenskomstCombo.Items.Add(New GroupItem(r("Name").ToString, r("Id").ToString))
         Next
         Alle = connect_db.SQL_con("SELECT UserID, id, Navn, Log, Plan_Ansat, Aktive, LocalSingleRules FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = FatherID WHERE Lnogle = @Lnogle ORDER BY Navn", "Alle", "RedigerData Load", {New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle)}).Tables("Alle")
         Personale.Visible = Plannr <> ""
@@ -889,7 +889,7 @@ Partial Public Class RedigerData
         NedskrivSHCheckbox.Checked = f(6) = "1"
         Normgrupper(f(0))
         NormtidComboBox.SelectedIndex = NormtidComboBox.FindStringExact(f(7))
-        OverenskomstCombo.SelectedItem = OverenskomstCombo.Items.Cast(Of class8).FirstOrDefault(Function(x) x.ShortName = f(8))
+        OverenskomstCombo.SelectedItem = OverenskomstCombo.Items.Cast(Of GroupItem).FirstOrDefault(Function(x) x.ShortName = f(8))
         CheckboxImport.Checked = f(9) = "I"
     End Sub
 
@@ -902,7 +902,7 @@ Partial Public Class RedigerData
         Dim Rettet As ListViewItem = If(Slet_periode.Visible, CType(Slet_periode.Tag, ListViewItem), Nothing)
         Dim f() As String = (If(Rettet Is Nothing, Plannr & "||||||||3", Rettet.Tag.ToString) & "|||||||||").Split("|"c)
         Dim Brok As Double = If(Normtimer_antal.Text.Trim = "", 1, Val(Normtimer_antal.Text.Replace(",", ".")))
-        Dim Ovk As String = If(OverenskomstCombo.SelectedItem Is Nothing, f(8), CType(OverenskomstCombo.SelectedItem, class8).ShortName)
+        Dim Ovk As String = If(OverenskomstCombo.SelectedItem Is Nothing, f(8), CType(OverenskomstCombo.SelectedItem, GroupItem).ShortName)
         Dim Periode As String = String.Join("|", {f(0), DatoHelper.datotodate(DateTimePicker1.Value), DatoHelper.datotodate(DateTimePicker2.Value), If(Vikar_new.Checked, "1", "0"), "Tj: " & Tjenestenummer.Text.Trim, Brok.ToString("0.0000", Globalization.CultureInfo.InvariantCulture), If(NedskrivSHCheckbox.Checked, "1", "0"), If(NormtidComboBox.Text = "", "0", NormtidComboBox.Text), Ovk, If(CheckboxImport.Checked, "I", "M")})
         If Rettet IsNot Nothing Then Rettet.Remove()
         Vis_periode(Periode)
@@ -995,7 +995,7 @@ Partial Public Class RedigerData
     Private Sub AddSymbol_Click(sender As Object, e As EventArgs) Handles AddSymbol.Click
         SymbolListBox.Items.Clear()
         For Each r As DataRow In connect_db.SQL_con("SELECT Nr, Navn FROM Ugeplanadmin WHERE Aplan = @Plan AND Lnogle = @Lnogle ORDER BY Nr", "Funktioner", "RedigerData AddSymbol", {New SqlParameter("@Plan", Plannr), New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle)}).Tables("Funktioner").Rows
-            SymbolListBox.Items.Add(New class8(r("Navn").ToString, r("Nr").ToString))
+            SymbolListBox.Items.Add(New GroupItem(r("Navn").ToString, r("Nr").ToString))
         Next
         RetteSymbolString.Text = ""
         SymbolText.Text = ""
@@ -1013,7 +1013,7 @@ Partial Public Class RedigerData
         SymbolText.Text = f(3)
         SymbolAlleFunktionerCheckbox.Checked = f(0) = "-0-"
         For i As Integer = 0 To SymbolListBox.Items.Count - 1
-            SymbolListBox.SetItemChecked(i, InStr(f(0), "-" & CType(SymbolListBox.Items(i), class8).ShortName & "-") > 0)
+            SymbolListBox.SetItemChecked(i, InStr(f(0), "-" & CType(SymbolListBox.Items(i), GroupItem).ShortName & "-") > 0)
         Next
     End Sub
 
@@ -1024,7 +1024,7 @@ Partial Public Class RedigerData
     End Sub
 
     Private Sub Symbol_OK_Click(sender As Object, e As EventArgs) Handles Button2.Click
-        Dim Funktioner As String = If(SymbolAlleFunktionerCheckbox.Checked, "-0-", "-" & String.Join("-", SymbolListBox.CheckedItems.Cast(Of class8).Select(Function(x) x.ShortName)) & "-")
+        Dim Funktioner As String = If(SymbolAlleFunktionerCheckbox.Checked, "-0-", "-" & String.Join("-", SymbolListBox.CheckedItems.Cast(Of GroupItem).Select(Function(x) x.ShortName)) & "-")
         Gem_symbol(RetteSymbolString.Text, Funktioner & Chr(254) & "[" & Id1 & "]" & Chr(254) & "Symbol|" & ComboBox1.Text & Chr(254) & SymbolText.Text & Chr(255))
         SymbolPanel.Visible = False
     End Sub
@@ -1069,7 +1069,7 @@ Partial Public Class RedigerData
         DataGridViewATR.Rows.Clear()
         For Each r As DataRow In Alle.Rows
             Dim PlanAnsat As String = r("Plan_Ansat").ToString
-            If Plan_funk.Ansat_I_Fremtid(Plannr, PlanAnsat) = "Ja" AndAlso If(Plan_funk.Ansat_I_Fremtid_Som_Timelønned(Plannr, PlanAnsat) = "Ja", Timeloenned2.Checked, Fast2.Checked) AndAlso r("Navn").ToString.ToLower.Contains(Filternavn2.Text.ToLower) AndAlso InStr(CType(ComboBoxGrupper.SelectedItem, class8).ShortName, "[" & r("UserID").ToString & "]") > 0 Then
+            If Plan_funk.Ansat_I_Fremtid(Plannr, PlanAnsat) = "Ja" AndAlso If(Plan_funk.Ansat_I_Fremtid_Som_Timelønned(Plannr, PlanAnsat) = "Ja", Timeloenned2.Checked, Fast2.Checked) AndAlso r("Navn").ToString.ToLower.Contains(Filternavn2.Text.ToLower) AndAlso InStr(CType(ComboBoxGrupper.SelectedItem, GroupItem).ShortName, "[" & r("UserID").ToString & "]") > 0 Then
                 Dim Raekke As DataGridViewRow = DataGridViewATR.Rows(DataGridViewATR.Rows.Add(r("Navn")))
                 Raekke.Tag = r
                 For c As Integer = 1 To DataGridViewATR.Columns.Count - 1

@@ -38,7 +38,7 @@ Public Class Slet_Fra_Plan_class
         All_Users.GetSingelUserFromId1(u, Id1)
         Text = "Slet " & u.Navn & " fra plan"
         For Each p As String In u.PlanAnsat.Split(","c).Select(Function(x) x.Split("|"c)(0)).Where(Function(x) x <> "").Distinct
-            Plan.Items.Add(New class8(Id2Plan(p), p))
+            Plan.Items.Add(New GroupItem(Id2Plan(p), p))
         Next
         If Plan.Items.Count > 0 Then Plan.SelectedIndex = 0
     End Sub
@@ -48,7 +48,7 @@ Public Class Slet_Fra_Plan_class
         Dim u As New SingleUser
         All_Users.GetSingelUserFromId1(u, Id1)
         connect_db.SQL_command("UPDATE Bruger_planer SET Plan_Ansat = @Ansat WHERE UserID = @Id1 AND Lnogle = @Lnogle", "Slet_Fra_Plan_class",
-            {New SqlClient.SqlParameter("@Ansat", Afslut(u.PlanAnsat, CType(Plan.SelectedItem, class8).ShortName, CInt(datotodate(Fra.Value)))), New SqlClient.SqlParameter("@Id1", CInt(Id1)), New SqlClient.SqlParameter("@Lnogle", Lokalnogle)})
+            {New SqlClient.SqlParameter("@Ansat", Afslut(u.PlanAnsat, CType(Plan.SelectedItem, GroupItem).ShortName, CInt(datotodate(Fra.Value)))), New SqlClient.SqlParameter("@Id1", CInt(Id1)), New SqlClient.SqlParameter("@Lnogle", Lokalnogle)})
         Plan_funk.Alle_Users = New All_Users(True)
         Close()
     End Sub

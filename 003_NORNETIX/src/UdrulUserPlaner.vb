@@ -32,7 +32,7 @@ Public Class UdrulUserPlaner
         Rulleplaner = connect_db.SQL_con("SELECT * FROM WishRullePlan WHERE Lnogle = @Lnogle AND Aplan = @Aplan AND PlanType = @PlanType", "Admin", "UdrulUserPlaner", P()).Tables("Admin")
         For i As Integer = 0 To Rulleplaner.Rows.Count - 1
             Dim Navn As String = String.Join(", ", Enumerable.Range(1, CInt(Val(Rulleplaner.Rows(i)("NumberOfPersons").ToString))).Select(Function(r) FindNameOfSpor(r, Udsnit(i)).Split(":"c)(0)).Where(Function(n) n <> ""))
-            Planer.Items.Add(New class8("Rulleplan fra " & Datatodato(Rulleplaner.Rows(i)("StartFromDate")) & If(Navn = "", "", ": " & Navn), CStr(i)), True)
+            Planer.Items.Add(New GroupItem("Rulleplan fra " & Datatodato(Rulleplaner.Rows(i)("StartFromDate")) & If(Navn = "", "", ": " & Navn), CStr(i)), True)
         Next
     End Sub
 
@@ -51,7 +51,7 @@ Public Class UdrulUserPlaner
         Cursor = Cursors.WaitCursor
         Dim Vagtkoder As DataSet = connect_db.SQL_con("SELECT * FROM Ugeplan_Koder WHERE Lnogle = @Lnogle AND Aplan = @Aplan", "Koder", "UdrulUserPlaner", P())
         Dim Antal As Integer = 0
-        For Each Valgt As class8 In Planer.CheckedItems
+        For Each Valgt As GroupItem In Planer.CheckedItems
             Dim ds As DataSet = Udsnit(CInt(Valgt.ShortName))
             For d As Integer = 0 To (Til.Value.Date - Fra.Value.Date).Days
                 Dim Dato As Integer = CInt(datotodate(Fra.Value.Date.AddDays(d)))

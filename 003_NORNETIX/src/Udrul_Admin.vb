@@ -30,7 +30,7 @@ Partial Public Class Udrul_Admin
             Dim Id1 = DataGridView2.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Tag.ToString
             Dim IdArray() As String = Id1.Split(",")
             For iº = 0 To IdArray.Length - 1 Step 1
-                ComboArray.Add(New class8(Id1toNavn(IdArray(iº)), IdArray(iº)))
+                ComboArray.Add(New GroupItem(Id1toNavn(IdArray(iº)), IdArray(iº)))
             Next
             If IdArray.Length = 1 Then
                 ComboBox1.Visible = False
@@ -854,7 +854,7 @@ Partial Public Class Udrul_Admin
         ComboBoxRul.DataSource = Enumerable.Range(1, DataGridView2.Rows.Count).ToList
         ComboBoxMedarbejder.DisplayMember = "FullName"
         ComboBoxMedarbejder.ValueMember = "ShortName"
-        ComboBoxMedarbejder.DataSource = All_Users.GetAllFromPlanEmployedBetweenDatesSingleUsers(CInt(Plannr), CInt(datotodate(Today)), 30000101).OrderBy(Function(u) u.Navn).Select(Function(u) New class8(u.Navn, CStr(u.Id1))).ToList
+        ComboBoxMedarbejder.DataSource = All_Users.GetAllFromPlanEmployedBetweenDatesSingleUsers(CInt(Plannr), CInt(datotodate(Today)), 30000101).OrderBy(Function(u) u.Navn).Select(Function(u) New GroupItem(u.Navn, CStr(u.Id1))).ToList
         If sender Is RedigerPersonale Then
             Dim r As DataGridViewRow = PersonDGV.CurrentRow
             Id1.Text = CStr(r.Index)
@@ -891,7 +891,7 @@ Partial Public Class Udrul_Admin
         CheckedListBoxOpretrul.Items.Clear()
         CheckedListBoxOpretrul.DisplayMember = "FullName"
         For Each u In All_Users.GetAllFromPlanEmployedBetweenDatesSingleUsers(CInt(Plannr), CInt(datotodate(Today)), 30000101).OrderBy(Function(x) x.Navn)
-            CheckedListBoxOpretrul.Items.Add(New class8(u.Navn, CStr(u.Id1)))
+            CheckedListBoxOpretrul.Items.Add(New GroupItem(u.Navn, CStr(u.Id1)))
         Next
         TextBoxOpretrul.Text = ""
         DateTimePickerOpretrul.Value = FindFirstDateInWeek(Today)
@@ -911,7 +911,7 @@ Partial Public Class Udrul_Admin
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Dim Fra As Date = DateTimePickerOpretrul.Value.Date
         Dim Dage As Integer = CInt(Math.Max(1, NumericUpDownOpretrul.Value)) * 7
-        Dim Personer As List(Of class8) = CheckedListBoxOpretrul.CheckedItems.Cast(Of class8).Take(20).ToList
+        Dim Personer As List(Of GroupItem) = CheckedListBoxOpretrul.CheckedItems.Cast(Of GroupItem).Take(20).ToList
         Dim Spor As Integer = Math.Max(1, Personer.Count)
         Dim Plan As DataTable = SQL_con("SELECT * FROM Ugeplan WHERE Lnogle = @Lnogle AND Aplan = @Aplan AND Dato >= @Fra AND Dato < @Til", "Ugeplan", "Udrul_Admin Opret",
             P().Concat({New SqlParameter("@Fra", CInt(datotodate(Fra))), New SqlParameter("@Til", CInt(datotodate(Fra.AddDays(Dage))))}).ToArray).Tables("Ugeplan")

@@ -21,17 +21,17 @@ Public Class UdskrivPersonale
 
     Private Sub UdskrivPersonale_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         For i As Integer = 0 To ParameterGrouddata.MaxPlaner
-            If ParameterGrouddata.Planer(i, 0) <> "" Then Valg.Items.Add(New class8("Plan: " & ParameterGrouddata.Planer(i, 1), "P" & ParameterGrouddata.Planer(i, 0)))
+            If ParameterGrouddata.Planer(i, 0) <> "" Then Valg.Items.Add(New GroupItem("Plan: " & ParameterGrouddata.Planer(i, 1), "P" & ParameterGrouddata.Planer(i, 0)))
         Next
         Grupperne = connect_db.SQL_con("SELECT Id1, Gruppenavn, Medlemmer FROM Grupper WHERE Lnogle = @Lnogle ORDER BY Gruppenavn", "Grupper", "UdskrivPersonale", {New SqlParameter("@Lnogle", Lokalnogle)}).Tables("Grupper")
         For Each g As DataRow In Grupperne.Rows
-            Valg.Items.Add(New class8("Gruppe: " & g("Gruppenavn").ToString, "G" & g("Id1").ToString))
+            Valg.Items.Add(New GroupItem("Gruppe: " & g("Gruppenavn").ToString, "G" & g("Id1").ToString))
         Next
     End Sub
 
     Private Sub Valg_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Valg.SelectedIndexChanged
         Grid.Rows.Clear()
-        Dim v As String = CType(Valg.SelectedItem, class8).ShortName
+        Dim v As String = CType(Valg.SelectedItem, GroupItem).ShortName
         Dim Dag As Integer = CInt(datotodate(Today))
         Dim Ids As IEnumerable(Of String)
         If v.StartsWith("P") Then

@@ -2,7 +2,7 @@
 ''' An item of the program's list and combo boxes: FullName is shown (DisplayMember), ShortName
 ''' is the value (ValueMember). The constructor takes FullName before ShortName.
 ''' </summary>
-Public Class class8
+Public Class GroupItem
     Public Property FullName As String
     Public Property ShortName As String
 
