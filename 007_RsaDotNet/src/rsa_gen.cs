@@ -7,23 +7,23 @@ namespace RsaDotNet
     {
         public static bool RSA_generate_key_ex(ref rsa_st rsa, int bits, bignum_st e_value, bn_gencb_st cb)
         {
-            int num = (bits + 1) / 2;
-            int num2 = bits - num;
+            int pBits = (bits + 1) / 2;
+            int qBits = bits - pBits;
             new Random();
-            bool flag = false;
+            bool found = false;
             Random random = new CryptoRandom();
 
-            while (!flag)
+            while (!found)
             {
-                rsa.p = bignum_class.genPseudoPrime(num, 64, random);
-                rsa.q = bignum_class.genPseudoPrime(num2, 64, random);
+                rsa.p = bignum_class.genPseudoPrime(pBits, 64, random);
+                rsa.q = bignum_class.genPseudoPrime(qBits, 64, random);
                 if (rsa.p != 0)
                 {
                     if (rsa.q < rsa.p)
                     {
-                        bignum_class a = rsa.q;
+                        bignum_class smaller = rsa.q;
                         rsa.q = rsa.p;
-                        rsa.p = a;
+                        rsa.p = smaller;
                     }
                     rsa.t = rsa.p.gcd(rsa.q);
                     if (!(rsa.t != 1))
@@ -37,7 +37,7 @@ namespace RsaDotNet
                         rsa.d = rsa.e.modInverse(rsa.phi);
                         rsa.n = rsa.p * rsa.q;
                         rsa.u = rsa.p.modInverse(rsa.q);
-                        flag = true;
+                        found = true;
                     }
                 }
             }
