@@ -9,7 +9,6 @@ namespace RsaDotNet
         {
             int pBits = (bits + 1) / 2;
             int qBits = bits - pBits;
-            new Random();
             bool found = false;
             Random random = new CryptoRandom();
 
@@ -26,14 +25,14 @@ namespace RsaDotNet
                         rsa.p = smaller;
                     }
                     rsa.t = rsa.p.gcd(rsa.q);
-                    if (!(rsa.t != 1))
+                    if (rsa.t == 1)
                     {
                         rsa.dmp1 = rsa.p - 1L;
                         rsa.dmq1 = rsa.q - 1L;
                         rsa.phi = rsa.dmp1 * rsa.dmq1;
                         rsa.G = rsa.dmp1.gcd(rsa.dmq1);
-                        rsa.F = (rsa.phi) / (rsa.G);
-                        rsa.e = (bignum_class)65537L;
+                        rsa.F = rsa.phi / rsa.G;
+                        rsa.e = 65537L;
                         rsa.d = rsa.e.modInverse(rsa.phi);
                         rsa.n = rsa.p * rsa.q;
                         rsa.u = rsa.p.modInverse(rsa.q);
