@@ -326,11 +326,11 @@ Public Class Form1
                 Try
                     CreateDirectory(Funtioner.DrevC("AppInstallFolder") & "\" & Version)
 
-                    Dim UpdateFolderLp18autoformat As String = FindUpdatefolder(Lnnogle)
+                    Dim UpdateFolder As String = FindUpdatefolder(Lnnogle)
                     ProgressLabel.Text = "Updater NorneTix - vent...."
                     ProgressLabel.Refresh()
                     'This one take som time to run - might be optmes by making the update code a bit faster.
-                    NorneTixLauncher.Update.UpdateCitrix(Version, UpdateFolderLp18autoformat)
+                    NorneTixLauncher.Update.UpdateCitrix(Version, UpdateFolder)
 
                     ' Start NorneTix exe Fresh install from update has been executed.
 
