@@ -163,7 +163,7 @@ Public Module DatoHelper
     ''' The flag is not used.
     ''' </summary>
     Public Function Get_text_after_userId1(ByVal Cell As String, ByVal Id1 As String, Optional ByVal Visning As Boolean = False) As String
-        Dim tag As String = "[" & CStr(Id1).Trim("["c, "]"c) & "]"
+        Dim tag As String = "[" & Id1.Trim("["c, "]"c) & "]"
         Dim p As Integer = InStr(Cell, tag, CompareMethod.Binary)
         If p = 0 Then Return ""
         Dim rest As String = Cell.Substring(p - 1 + tag.Length)

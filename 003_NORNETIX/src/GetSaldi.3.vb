@@ -22,7 +22,7 @@ Partial Module GetSaldi
     ''' else only the comma-separated Id1s. Mode is not used here.
     ''' </summary>
     Public Sub GetSaldiBackGround(Type As String, Dat As Integer, Mode As Integer, Id1 As String, f As Object)
-        If Not SaldiKolonner.ContainsKey(CStr(Type)) Then Exit Sub
+        If Not SaldiKolonner.ContainsKey(Type) Then Exit Sub
         Dim g As DataGridView = f.dgvSaldiBig
         Dim Kolonner As String() = SaldiKolonner(Type)
         If g.Columns.Count <> Kolonner.Length + 1 OrElse g.Columns(1).HeaderText <> Kolonner(0) Then

@@ -31,7 +31,7 @@ Public Class Indsatplan_Update_from_to
             Fra.Value = Insertplan_New.Udfyld_start
             Til.Value = Insertplan_New.Udfyld_slut
         End If
-        For Each u As SingleUser In All_Users.GetAllFromPlanEmployedBetweenDatesSingleUsers(CInt(Plan_new.plannr), CInt(datotodate(Fra.Value)), CInt(datotodate(Til.Value)))
+        For Each u As SingleUser In All_Users.GetAllFromPlanEmployedBetweenDatesSingleUsers(Plan_new.plannr, CInt(datotodate(Fra.Value)), CInt(datotodate(Til.Value)))
             Ansatte.Items.Add(New GroupItem(Id1toNavn(u.Id1) & " (" & Id1toID(u.Id1) & ")", CStr(u.Id1)))
         Next
         Ansatte.DisplayMember = "FullName"
