@@ -185,12 +185,12 @@ Partial Public Class AutoStart
                             ' holding X and Y, B holding only X, and requirements X:1 then Y:1, X
                             ' takes A first and Y then finds no one.
                             For Each req In cSpc.CompetencyLevelRequirements
-                                Dim compName As String = req.CompetencyId
+                                Dim compId As String = req.CompetencyId
                                 Dim reqCount As Integer = req.RequiredCount
 
                                 Dim competentList As List(Of SchedulerModuleV2.EmployeeInfo) =
                                 (From ppl As SchedulerModuleV2.EmployeeInfo In remainingPool
-                                 Where HasCompetencyId(ppl, compName)).ToList
+                                 Where HasCompetencyId(ppl, compId)).ToList
 
                                 Dim toRemove As Integer = Math.Min(reqCount, competentList.Count)
 
@@ -293,11 +293,11 @@ Partial Public Class AutoStart
                     Dim remainingPool As List(Of SchedulerModuleV2.EmployeeInfo) = (From ppl As SchedulerModuleV2.EmployeeInfo In currentStaff
                                                                                      Where ppl.Schedule(dayCounter) = cSpc.Name).ToList()
                     For Each req In cSpc.CompetencyLevelRequirements
-                        Dim compName As String = req.CompetencyId
+                        Dim compId As String = req.CompetencyId
                         Dim reqCount As Integer = req.RequiredCount
                         Dim competentList As List(Of SchedulerModuleV2.EmployeeInfo) =
                             (From ppl As SchedulerModuleV2.EmployeeInfo In remainingPool
-                             Where HasCompetencyId(ppl, compName)).ToList
+                             Where HasCompetencyId(ppl, compId)).ToList
                         Dim toRemove As Integer = Math.Min(reqCount, competentList.Count)
                         For r As Integer = 0 To toRemove - 1
                             remainingPool.Remove(competentList(r))
