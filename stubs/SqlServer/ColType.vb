@@ -7,7 +7,7 @@ Imports System.Text
 Class ColType
     Public Tds, Size, Prec, Scale As Integer
     Shared ReadOnly Inv As CultureInfo = CultureInfo.InvariantCulture
-    Shared ReadOnly Collation As Byte() = {9, 4, &HD0, 0, &H34}
+    Friend Shared ReadOnly Collation As Byte() = {9, 4, &HD0, 0, &H34}
     Shared ReadOnly Day0 As New Date(1900, 1, 1)
     Const IntN = &H26, BitN = &H68, FltN = &H6D, DecN = &H6A, DateN = &H6F, NVar = &HE7, VarBin = &HA5
 
@@ -159,15 +159,15 @@ Class ColType
             Case &H30, &H32, &H34, &H38, &H7F, &H3B, &H3E, &H3D, &H3A, &H3C, &H7A   ' fixed-length types
                 Dim n = If(t = &H30 Or t = &H32, 1, If(t = &H34, 2, If(t = &H38 Or t = &H3B Or t = &H3A Or t = &H7A, 4, 8)))
                 Return Fixed(t, r.Bytes(n))
-            Case &H26, &H68, &H6D, &H6F, &H6E, &H24
+            Case IntN, BitN, FltN, DateN, &H6E, &H24
                 r.B()
                 Dim n = r.B()
                 If n = 0 Then Return DBNull.Value
                 Dim b = r.Bytes(n)
                 If t = &H24 Then Return New Guid(b).ToString()
-                Dim ft = If(t = &H26, If(n = 1, &H30, If(n = 2, &H34, If(n = 4, &H38, &H7F))), If(t = &H68, &H32, If(t = &H6D, If(n = 4, &H3B, &H3E), If(t = &H6F, If(n = 4, &H3A, &H3D), If(n = 4, &H7A, &H3C)))))
+                Dim ft = If(t = IntN, If(n = 1, &H30, If(n = 2, &H34, If(n = 4, &H38, &H7F))), If(t = BitN, &H32, If(t = FltN, If(n = 4, &H3B, &H3E), If(t = DateN, If(n = 4, &H3A, &H3D), If(n = 4, &H7A, &H3C)))))
                 Return Fixed(ft, b)
-            Case &H6A, &H6C
+            Case DecN, &H6C
                 r.B() : r.B()
                 Dim sc = r.B(), n = r.B()
                 If n = 0 Then Return DBNull.Value
@@ -188,9 +188,9 @@ Class ColType
                 Dim days = b(tn) Or (CInt(b(tn + 1)) << 8) Or (CInt(b(tn + 2)) << 16)
                 If t = &H29 Then Return New TimeSpan(tm * CLng(Math.Pow(10, 7 - sc))).ToString()
                 Return New Date(1, 1, 1).AddDays(days).AddTicks(tm * CLng(Math.Pow(10, 7 - sc)))
-            Case &HE7, &HA7, &HEF, &HAF, &HA5, &HAD
+            Case NVar, &HA7, &HEF, &HAF, VarBin, &HAD
                 Dim max = r.U16()
-                If t <> &HA5 AndAlso t <> &HAD Then r.Bytes(5)
+                If t <> VarBin AndAlso t <> &HAD Then r.Bytes(5)
                 Dim b As Byte()
                 If max = &HFFFF Then
                     Dim total = r.I64()
@@ -207,8 +207,8 @@ Class ColType
                     If n = &HFFFF Then Return DBNull.Value
                     b = r.Bytes(n)
                 End If
-                If t = &HA5 OrElse t = &HAD Then Return b
-                Return If(t = &HE7 OrElse t = &HEF, Encoding.Unicode.GetString(b), Encoding.GetEncoding(1252).GetString(b))
+                If t = VarBin OrElse t = &HAD Then Return b
+                Return If(t = NVar OrElse t = &HEF, Encoding.Unicode.GetString(b), Encoding.GetEncoding(1252).GetString(b))
             Case Else
                 Throw New SqlError("The stand-in does not take parameters of TDS type " & t & ".", 8016)
         End Select

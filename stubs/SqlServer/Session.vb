@@ -102,7 +102,7 @@ Class Session
             Return
         End Try
         w.EnvChange(1, Encoding.Unicode.GetBytes(dbName), {}, True)
-        w.EnvChange(7, {9, 4, &HD0, 0, &H34}, {})
+        w.EnvChange(7, ColType.Collation, {})
         If size >= 512 AndAlso size <= 32767 Then PacketSize = size
         w.EnvChange(4, Encoding.Unicode.GetBytes(PacketSize.ToString()), Encoding.Unicode.GetBytes("4096"), True)
         Dim a As New TdsWriter
