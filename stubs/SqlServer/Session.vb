@@ -105,9 +105,9 @@ Class Session
         w.EnvChange(7, ColType.Collation, {})
         If size >= 512 AndAlso size <= 32767 Then PacketSize = size
         w.EnvChange(4, Encoding.Unicode.GetBytes(PacketSize.ToString()), Encoding.Unicode.GetBytes("4096"), True)
-        Dim a As New TdsWriter
-        a.B(1) : a.Raw({&H74, 0, 0, 4}) : a.BVarChar("Microsoft SQL Server") : a.Raw({15, 0, 7, &HD0})
-        w.Token(&HAD, a)
+        Dim ack As New TdsWriter
+        ack.B(1) : ack.Raw({&H74, 0, 0, 4}) : ack.BVarChar("Microsoft SQL Server") : ack.Raw({15, 0, 7, &HD0})
+        w.Token(&HAD, ack)
         w.Done(&HFD, 0, 0, 0)
         Db.Run("CREATE TEMP VIEW IF NOT EXISTS sysobjects AS SELECT name COLLATE NOCASE AS name, name AS id, 'U' AS xtype FROM sqlite_master WHERE type = 'table'", Nothing)
         Db.Run("CREATE TEMP VIEW IF NOT EXISTS sys_columns AS SELECT m.name COLLATE NOCASE AS object_id, p.name COLLATE NOCASE AS name FROM sqlite_master m, pragma_table_info(m.name) p WHERE m.type = 'table'", Nothing)
@@ -235,18 +235,18 @@ Class Session
         Next
         If Browse Then
             Dim tables = res.Cols.Where(Function(c) c.Table IsNot Nothing).Select(Function(c) c.Table).Distinct(StringComparer.OrdinalIgnoreCase).ToList()
-            Dim tn As New TdsWriter, ci As New TdsWriter
+            Dim tabName As New TdsWriter, colInfo As New TdsWriter
             For Each t In tables
-                tn.B(1) : tn.UsVarChar(t)
+                tabName.B(1) : tabName.UsVarChar(t)
             Next
             For i = 0 To res.Cols.Count - 1
                 Dim c = res.Cols(i)
                 Dim diff = c.Table IsNot Nothing AndAlso c.Origin <> c.Name
-                ci.B(i + 1) : ci.B(If(c.Table Is Nothing, 0, tables.FindIndex(Function(x) x.Equals(c.Table, StringComparison.OrdinalIgnoreCase)) + 1))
-                ci.B(If(c.Table Is Nothing, 4, 0) Or If(c.IsKey, 8, 0) Or If(diff, &H20, 0))
-                If diff Then ci.BVarChar(c.Origin)
+                colInfo.B(i + 1) : colInfo.B(If(c.Table Is Nothing, 0, tables.FindIndex(Function(x) x.Equals(c.Table, StringComparison.OrdinalIgnoreCase)) + 1))
+                colInfo.B(If(c.Table Is Nothing, 4, 0) Or If(c.IsKey, 8, 0) Or If(diff, &H20, 0))
+                If diff Then colInfo.BVarChar(c.Origin)
             Next
-            w.Token(&HA4, tn) : w.Token(&HA5, ci)
+            w.Token(&HA4, tabName) : w.Token(&HA5, colInfo)
         End If
         If FmtOnly Then Return
         For Each row In res.Rows

@@ -3,64 +3,64 @@
 Imports System.Runtime.InteropServices
 
 Class Sqlite
-    Const Lib3 As String = "sqlite3"
-    <DllImport(Lib3, CharSet:=CharSet.Unicode)> Shared Function sqlite3_open16(f As String, ByRef db As IntPtr) As Integer
+    Const SqliteLibrary As String = "sqlite3"
+    <DllImport(SqliteLibrary, CharSet:=CharSet.Unicode)> Shared Function sqlite3_open16(f As String, ByRef db As IntPtr) As Integer
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_close_v2(db As IntPtr) As Integer
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_close_v2(db As IntPtr) As Integer
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_busy_timeout(db As IntPtr, ms As Integer) As Integer
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_busy_timeout(db As IntPtr, ms As Integer) As Integer
     End Function
-    <DllImport(Lib3, CharSet:=CharSet.Unicode)> Shared Function sqlite3_prepare16_v2(db As IntPtr, sql As String, n As Integer, ByRef stmt As IntPtr, ByRef tail As IntPtr) As Integer
+    <DllImport(SqliteLibrary, CharSet:=CharSet.Unicode)> Shared Function sqlite3_prepare16_v2(db As IntPtr, sql As String, n As Integer, ByRef stmt As IntPtr, ByRef tail As IntPtr) As Integer
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_step(st As IntPtr) As Integer
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_step(st As IntPtr) As Integer
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_finalize(st As IntPtr) As Integer
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_finalize(st As IntPtr) As Integer
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_column_count(st As IntPtr) As Integer
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_column_count(st As IntPtr) As Integer
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_column_name16(st As IntPtr, i As Integer) As IntPtr
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_column_name16(st As IntPtr, i As Integer) As IntPtr
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_column_decltype16(st As IntPtr, i As Integer) As IntPtr
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_column_decltype16(st As IntPtr, i As Integer) As IntPtr
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_column_table_name16(st As IntPtr, i As Integer) As IntPtr
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_column_table_name16(st As IntPtr, i As Integer) As IntPtr
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_column_origin_name16(st As IntPtr, i As Integer) As IntPtr
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_column_origin_name16(st As IntPtr, i As Integer) As IntPtr
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_column_type(st As IntPtr, i As Integer) As Integer
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_column_type(st As IntPtr, i As Integer) As Integer
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_column_int64(st As IntPtr, i As Integer) As Long
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_column_int64(st As IntPtr, i As Integer) As Long
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_column_double(st As IntPtr, i As Integer) As Double
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_column_double(st As IntPtr, i As Integer) As Double
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_column_text16(st As IntPtr, i As Integer) As IntPtr
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_column_text16(st As IntPtr, i As Integer) As IntPtr
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_column_bytes16(st As IntPtr, i As Integer) As Integer
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_column_bytes16(st As IntPtr, i As Integer) As Integer
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_column_blob(st As IntPtr, i As Integer) As IntPtr
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_column_blob(st As IntPtr, i As Integer) As IntPtr
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_column_bytes(st As IntPtr, i As Integer) As Integer
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_column_bytes(st As IntPtr, i As Integer) As Integer
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_bind_parameter_count(st As IntPtr) As Integer
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_bind_parameter_count(st As IntPtr) As Integer
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_bind_parameter_name(st As IntPtr, i As Integer) As IntPtr
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_bind_parameter_name(st As IntPtr, i As Integer) As IntPtr
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_bind_int64(st As IntPtr, i As Integer, v As Long) As Integer
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_bind_int64(st As IntPtr, i As Integer, v As Long) As Integer
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_bind_double(st As IntPtr, i As Integer, v As Double) As Integer
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_bind_double(st As IntPtr, i As Integer, v As Double) As Integer
     End Function
-    <DllImport(Lib3, CharSet:=CharSet.Unicode)> Shared Function sqlite3_bind_text16(st As IntPtr, i As Integer, v As String, n As Integer, d As IntPtr) As Integer
+    <DllImport(SqliteLibrary, CharSet:=CharSet.Unicode)> Shared Function sqlite3_bind_text16(st As IntPtr, i As Integer, v As String, n As Integer, d As IntPtr) As Integer
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_bind_blob(st As IntPtr, i As Integer, v As Byte(), n As Integer, d As IntPtr) As Integer
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_bind_blob(st As IntPtr, i As Integer, v As Byte(), n As Integer, d As IntPtr) As Integer
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_bind_null(st As IntPtr, i As Integer) As Integer
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_bind_null(st As IntPtr, i As Integer) As Integer
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_changes(db As IntPtr) As Integer
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_changes(db As IntPtr) As Integer
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_errmsg16(db As IntPtr) As IntPtr
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_errmsg16(db As IntPtr) As IntPtr
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_get_autocommit(db As IntPtr) As Integer
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_get_autocommit(db As IntPtr) As Integer
     End Function
-    <DllImport(Lib3)> Shared Function sqlite3_table_column_metadata(db As IntPtr, d As IntPtr, t As Byte(), c As Byte(), ByRef typ As IntPtr, ByRef coll As IntPtr, ByRef notNull As Integer, ByRef pk As Integer, ByRef autoInc As Integer) As Integer
+    <DllImport(SqliteLibrary)> Shared Function sqlite3_table_column_metadata(db As IntPtr, d As IntPtr, t As Byte(), c As Byte(), ByRef typ As IntPtr, ByRef coll As IntPtr, ByRef notNull As Integer, ByRef pk As Integer, ByRef autoInc As Integer) As Integer
     End Function
 
     ''' <summary>One column of a result: its name, declared type and, where it comes straight from a table, that table and column.</summary>
@@ -117,14 +117,14 @@ Class Sqlite
                 Bind(st, i, v)
             Next
             Dim res As New Result
-            Dim n2 = sqlite3_column_count(st)
-            For i = 0 To n2 - 1
+            Dim colCount = sqlite3_column_count(st)
+            For i = 0 To colCount - 1
                 Dim c As New Col With {.Name = Str(sqlite3_column_name16(st, i)), .DeclType = Str(sqlite3_column_decltype16(st, i)),
                     .Table = Str(sqlite3_column_table_name16(st, i)), .Origin = Str(sqlite3_column_origin_name16(st, i))}
                 If c.Table IsNot Nothing Then
-                    Dim t, co As IntPtr, nn, pk, ai As Integer
-                    If sqlite3_table_column_metadata(Db, IntPtr.Zero, Utf8(c.Table), Utf8(c.Origin), t, co, nn, pk, ai) = 0 Then
-                        c.IsKey = pk <> 0 : c.AutoInc = ai <> 0 Or (pk <> 0 AndAlso String.Equals(c.DeclType, "INTEGER", StringComparison.OrdinalIgnoreCase))
+                    Dim typ, coll As IntPtr, notNull, pk, autoInc As Integer
+                    If sqlite3_table_column_metadata(Db, IntPtr.Zero, Utf8(c.Table), Utf8(c.Origin), typ, coll, notNull, pk, autoInc) = 0 Then
+                        c.IsKey = pk <> 0 : c.AutoInc = autoInc <> 0 Or (pk <> 0 AndAlso String.Equals(c.DeclType, "INTEGER", StringComparison.OrdinalIgnoreCase))
                     End If
                 End If
                 res.Cols.Add(c)
@@ -133,8 +133,8 @@ Class Sqlite
                 rc = sqlite3_step(st)
                 If rc = 101 Then Exit Do
                 If rc <> 100 Then Throw New SqlError(ErrText(), If(rc = 5 Or rc = 6, 1205, If(rc = 19, 2627, 50000)))
-                Dim row(n2 - 1) As Object
-                For i = 0 To n2 - 1
+                Dim row(colCount - 1) As Object
+                For i = 0 To colCount - 1
                     Select Case sqlite3_column_type(st, i)
                         Case 1 : row(i) = sqlite3_column_int64(st, i)
                         Case 2 : row(i) = sqlite3_column_double(st, i)
@@ -148,7 +148,7 @@ Class Sqlite
                 Next
                 res.Rows.Add(row)
             Loop
-            res.Changes = If(n2 = 0, sqlite3_changes(Db), 0)
+            res.Changes = If(colCount = 0, sqlite3_changes(Db), 0)
             Return res
         Finally
             sqlite3_finalize(st)
