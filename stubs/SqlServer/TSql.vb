@@ -35,8 +35,8 @@ Module TSql
 
     ''' <summary>Splits a batch into statements, with IF / ELSE and BEGIN ... END as nodes.</summary>
     Function Parse(sql As String) As List(Of Stmt)
-        Dim toks = Tokenize(sql), pos = 0
-        Return ParseList(toks, pos, False)
+        Dim pos = 0
+        Return ParseList(Tokenize(sql), pos, False)
     End Function
 
     Function ParseList(t As List(Of String), ByRef pos As Integer, block As Boolean) As List(Of Stmt)

@@ -29,8 +29,7 @@ Module TdsServer
         Next
         If load IsNot Nothing Then
             Dim s As New Session(Nothing) With {.Db = OpenDb(dbName)}
-            Dim w As New TdsWriter
-            Dim ok = s.RunBatch(File.ReadAllText(load), Nothing, w, False)
+            Dim ok = s.RunBatch(File.ReadAllText(load), Nothing, New TdsWriter, False)
             If Not ok Then Console.Error.WriteLine(s.LastError)
             s.Db.Close()
             Return If(ok, 0, 1)
