@@ -158,8 +158,7 @@ Module Server
         Dim dir = Path.Combine(Setting("out"), folder)
         Directory.CreateDirectory(dir)
         If name Is Nothing Then name = Date.Now.ToString("yyyyMMddHHmmssfff") & "-" & Interlocked.Increment(Counter) & ".txt"
-        Dim f = Path.Combine(dir, String.Concat(name.Split(Path.GetInvalidFileNameChars())))
-        IO.File.WriteAllText(f, text, Encoding.UTF8)
+        IO.File.WriteAllText(Path.Combine(dir, String.Concat(name.Split(Path.GetInvalidFileNameChars()))), text, Encoding.UTF8)
         Return "OK"
     End Function
 End Module
