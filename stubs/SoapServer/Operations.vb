@@ -11,7 +11,7 @@ Module Operations
     ReadOnly Licence As String() = {"DN2Lkey", "Licensnogle_webservices", "Ln", "CountUsersWebServicesHTTPS"}
     ReadOnly Years As IEnumerable(Of Integer) = Enumerable.Range(Date.Today.Year - 10, 21)
 
-    ReadOnly Table As New Dictionary(Of String, Func(Of Req, Object)) From {
+    ReadOnly Handlers As New Dictionary(Of String, Func(Of Req, Object)) From {
         {"Helligdage_MTT_Ver4", AddressOf CodesAndHolidays}, {"Helligdage_MTT_Ver3", AddressOf CodesAndHolidays},
         {"Helligdage_MTT_Ver2", AddressOf CodesAndHolidays},
         {"Titler/HelloWorld", Function(r) Encode(String.Concat(Rows("Titel").Select(Function(t) t("Titel") & "[" & t("Nr") & "|"))) & "SLUT"},
@@ -38,7 +38,7 @@ Module Operations
         {"GetParaForUserCode", AddressOf ParaForUserCode},
         {"GetDataTableKMD", Function(r) Data.Tables("KMDStrukture")},
         {"GetPermissionForPlans", AddressOf PermissionForPlans},
-        {"GetFunctionName", Function(r) String.Concat(Shared_(r("Lnogle"), r("Aplan")).Where(Function(t) r("Nr") = "All" OrElse t("Nr").ToString = r("Nr")).Select(Function(t) t("Nr") & Chr(254) & t("Funktion") & Chr(255)))},
+        {"GetFunctionName", Function(r) String.Concat(SharedFunctions(r("Lnogle"), r("Aplan")).Where(Function(t) r("Nr") = "All" OrElse t("Nr").ToString = r("Nr")).Select(Function(t) t("Nr") & Chr(254) & t("Funktion") & Chr(255)))},
         {"IsThisFunctionSharedToOthers", Function(r) String.Join("¤", Rows("Deling").Where(Function(t) t("FraLn") = r("Ln") AndAlso t("Aplan").ToString = r("Plan")).Select(Function(t) t("TilNavn") & "#" & t("PlanNavn") & "#" & t("Nr")))},
         {"GetFunctionForAWeekV3", AddressOf FunctionsForAWeek},
         {"GetAllUpdates", AddressOf AllUpdates}
@@ -47,7 +47,7 @@ Module Operations
     Function Run(r As Req) As Object
         If Licence.Contains(r.Service) Then Return Refuse(r)
         Dim h As Func(Of Req, Object) = Nothing
-        If Table.TryGetValue(r.Service & "/" & r.Op, h) OrElse Table.TryGetValue(r.Op, h) Then Return h(r)
+        If Handlers.TryGetValue(r.Service & "/" & r.Op, h) OrElse Handlers.TryGetValue(r.Op, h) Then Return h(r)
         Throw New SoapFault("Ukendt operation: " & r.Service & "/" & r.Op)
     End Function
 
@@ -230,7 +230,7 @@ Module Operations
     End Function
 
     ''' <summary>The functions of a department's plan that it shares (table Deling).</summary>
-    Function Shared_(lnogle As String, aplan As String) As IEnumerable(Of DataRow)
+    Function SharedFunctions(lnogle As String, aplan As String) As IEnumerable(Of DataRow)
         Return Rows("Deling").Where(Function(t) t("FraLnogle") = lnogle AndAlso t("Aplan").ToString = aplan)
     End Function
 
@@ -250,7 +250,7 @@ Module Operations
             Dim k = info.Split(";"c)
             If k.Length < 3 Then Continue For
             Dim nr = k(2).Split(Chr(254))(0)
-            Dim grant = Shared_(k(0), k(1)).FirstOrDefault(Function(t) t("TilLnogle") = r("FromLnogle") AndAlso t("Nr").ToString = nr)
+            Dim grant = SharedFunctions(k(0), k(1)).FirstOrDefault(Function(t) t("TilLnogle") = r("FromLnogle") AndAlso t("Nr").ToString = nr)
             If grant Is Nothing OrElse Not IsNumeric(nr) Then Continue For
             Dim week As New List(Of String) From {k(0), grant("Funktion"), r("Dat")}
             Using con As New SqlConnection(Setting("sql")), cmd As New SqlCommand("SELECT TOP 7 r" & CInt(nr) & " FROM Ugeplan WHERE Lnogle = @l AND Aplan = @a AND Dato >= @d ORDER BY Dato", con)
