@@ -313,38 +313,38 @@ Namespace Independentsoft.Exchange
 
         ''' <summary>Saves a reply to a message in Drafts, addressed to its sender (and, for reply-all, its other recipients).</summary>
         Public Function CreateItem(reply As ResponseItem) As ItemId
-            Dim org = GetMessage(reply.ReferenceItemId)
-            Dim m = Answer(reply, "RE: " & org.Subject, {org.From}, org)
+            Dim original = GetMessage(reply.ReferenceItemId)
+            Dim m = Answer(reply, "RE: " & original.Subject, {original.From}, original)
             If TypeOf reply Is ReplyAllItem Then
-                m.ToRecipients.AddRange(org.ToRecipients.Where(Function(r) Not String.Equals(r.EmailAddress, Box, StringComparison.OrdinalIgnoreCase)))
-                m.CcRecipients.AddRange(org.CcRecipients)
+                m.ToRecipients.AddRange(original.ToRecipients.Where(Function(r) Not String.Equals(r.EmailAddress, Box, StringComparison.OrdinalIgnoreCase)))
+                m.CcRecipients.AddRange(original.CcRecipients)
             End If
-            Mark(org, If(TypeOf reply Is ReplyAllItem, LastVerbExecuted.ReplyAll, LastVerbExecuted.ReplySender))
+            Mark(original, If(TypeOf reply Is ReplyAllItem, LastVerbExecuted.ReplyAll, LastVerbExecuted.ReplySender))
             Return CreateItem(m)
         End Function
 
         ''' <summary>A new message about another; a reply or forward quotes the original under its new text, as Exchange does.</summary>
-        Private Function Answer(r As ResponseItem, subject As String, [to] As IEnumerable(Of Mailbox), Optional org As Message = Nothing) As Message
+        Private Function Answer(r As ResponseItem, subject As String, [to] As IEnumerable(Of Mailbox), Optional original As Message = Nothing) As Message
             Dim m As New Message With {.Subject = subject, .Body = If(r.NewBody, New Body(""))}
-            If org IsNot Nothing Then m.Body = New Body(m.Body.Text & "<hr><b>From:</b> " & org.From?.ToString() & "<br><b>Sent:</b> " & MailStore.ToText(org.ReceivedTime) &
-                "<br><b>To:</b> " & org.DisplayTo & "<br><b>Subject:</b> " & org.Subject & "<br><br>" & org.Body?.Text)
+            If original IsNot Nothing Then m.Body = New Body(m.Body.Text & "<hr><b>From:</b> " & original.From?.ToString() & "<br><b>Sent:</b> " & MailStore.ToText(original.ReceivedTime) &
+                "<br><b>To:</b> " & original.DisplayTo & "<br><b>Subject:</b> " & original.Subject & "<br><br>" & original.Body?.Text)
             m.ToRecipients.AddRange([to].Where(Function(a) a IsNot Nothing))
             m.ToRecipients.AddRange(r.ToRecipients)
             m.CcRecipients.AddRange(r.CcRecipients)
             Return m
         End Function
 
-        Private Sub Mark(org As Message, verb As LastVerbExecuted)
-            org.LastVerbExecuted = verb
-            Save(org, FileOf(org.ItemId))
+        Private Sub Mark(original As Message, verb As LastVerbExecuted)
+            original.LastVerbExecuted = verb
+            Save(original, FileOf(original.ItemId))
         End Sub
 
         Public Sub Forward(forwardItem As ForwardItem)
-            Dim org = GetMessage(forwardItem.ReferenceItemId)
-            Dim m = Answer(forwardItem, "FW: " & org.Subject, New Mailbox() {}, org)
-            m.Files.AddRange(org.Files)
+            Dim original = GetMessage(forwardItem.ReferenceItemId)
+            Dim m = Answer(forwardItem, "FW: " & original.Subject, New Mailbox() {}, original)
+            m.Files.AddRange(original.Files)
             Send(CreateItem(m))
-            Mark(org, LastVerbExecuted.Forward)
+            Mark(original, LastVerbExecuted.Forward)
         End Sub
 
         Public Function CreateAttachment(attachment As FileAttachment, parentItemId As ItemId) As AttachmentId
