@@ -61,7 +61,7 @@ Public Class LonJobs
         Sql("INSERT INTO User_Codes (UserID, Lnogle, Aplan, CPRSTR, Tjnr, AfdCode, Inst, Week, Year, MondayDate, Del, Day1Nornetix, Day2Nornetix) " &
             "SELECT a.Id1, p.Lnogle, 1, a.CPRSTR, p.Tjnummer, p.AfdKode, p.Inst, @Uge, @Aar, @Mandag, 0, CASE a.Bruger WHEN 'anne' THEN 'Dag|0700|1500|D' ELSE 'Aften|1500|2300|A' END, CASE a.Bruger WHEN 'bo' THEN 'Dag|0700|1500|D' ELSE '' END " &
             "FROM Bruger_a a JOIN Bruger_planer p ON p.UserID = a.Id1 WHERE p.Lnogle = @Lnogle AND a.Bruger IN ('anne', 'bo')",
-            New SqlParameter("@Uge", CInt(Uge)), New SqlParameter("@Aar", CInt(CodeToFromDB.FindYearOfWeek(Mandag, CInt(Uge)))), New SqlParameter("@Mandag", CInt(DatoHelper.datotodate(Mandag))), New SqlParameter("@Lnogle", Key))
+            New SqlParameter("@Uge", Uge), New SqlParameter("@Aar", CInt(CodeToFromDB.FindYearOfWeek(Mandag, Uge))), New SqlParameter("@Mandag", CInt(DatoHelper.datotodate(Mandag))), New SqlParameter("@Lnogle", Key))
         Closer.Start()
         Try
             LogInd(Key)

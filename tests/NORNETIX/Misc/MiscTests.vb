@@ -198,7 +198,7 @@ Public Class MiscJobs
                                Dim e As DataGridView = f.Controls.OfType(Of DataGridView).First
                                r.Add(e.Rows(0).Cells("Navn").Value & "|" & e.Rows(0).Cells("Tlf").Value)
                                Skriv(e, e.Rows(0).Cells("Tlf"), "7777")
-                               CType(f.Controls.OfType(Of Button).First, Button).PerformClick()
+                               f.Controls.OfType(Of Button).First.PerformClick()
                            End Sub
         Klik(Ctl(t, "TelefonNrToolStripMenuItem"))
         Klik(Ctl(t, "opdatere"))
