@@ -69,7 +69,6 @@ Public Class SqlServerJobs
             End Try
         End Using
         ' With StopAtError off SQL_con hands back what it filled so far, without retrying.
-        Dim ds = CType(Funtioner.SQL_con("SELECT * FROM " & table, "Admin", "", False, False), DataSet)
-        Return {number, ds.Tables.Contains("Admin").ToString}
+        Return {number, CType(Funtioner.SQL_con("SELECT * FROM " & table, "Admin", "", False, False), DataSet).Tables.Contains("Admin").ToString}
     End Function
 End Class

@@ -59,7 +59,6 @@ Public Class DataAccessJobs
         connect_db.SQL_command("INSERT INTO Ugeplan (Dato, Aplan, Lnogle) VALUES (20240506, 1, @Lnogle)", "DataAccessTests", P(key), False)
         Plan_log.Ugeplan_log_Function(7, "Sat ind", 1, 20240506, 1, 3)
         Plan_log.Ugeplan_log_Function(8, "Taget ud", 1, 20240506, 1, 3)
-        Dim t = CType(connect_db.SQL_conV2("SELECT Log_Function FROM Ugeplan WHERE Lnogle = @Lnogle", "Log", "DataAccessTests", P(key), False, False), DataSet).Tables("Log")
-        Return t.Rows(0)(0).ToString.Trim(Chr(255)).Split(Chr(255)).SelectMany(Function(l) l.Split(Chr(254)).Where(Function(f, i) i = 0 OrElse i = 2 OrElse i = 4)).ToArray
+        Return CType(connect_db.SQL_conV2("SELECT Log_Function FROM Ugeplan WHERE Lnogle = @Lnogle", "Log", "DataAccessTests", P(key), False, False), DataSet).Tables("Log").Rows(0)(0).ToString.Trim(Chr(255)).Split(Chr(255)).SelectMany(Function(l) l.Split(Chr(254)).Where(Function(f, i) i = 0 OrElse i = 2 OrElse i = 4)).ToArray
     End Function
 End Class

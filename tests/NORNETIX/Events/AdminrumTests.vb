@@ -80,8 +80,7 @@ Public Class AdminrumJobs
 
     ''' <summary>The rows of a SELECT on the test's key: rows joined by ",", fields by "|".</summary>
     Private Function Liste(sql As String, Optional Orden As String = "") As String
-        Dim t = CType(connect_db.SQL_conV2(sql & " WHERE Lnogle = @Lnogle" & Orden, "T", "AdminrumTests", Parm, False, False), DataSet).Tables("T")
-        Return String.Join(",", t.Rows.Cast(Of DataRow).Select(Function(x) String.Join("|", x.ItemArray)))
+        Return String.Join(",", CType(connect_db.SQL_conV2(sql & " WHERE Lnogle = @Lnogle" & Orden, "T", "AdminrumTests", Parm, False, False), DataSet).Tables("T").Rows.Cast(Of DataRow).Select(Function(x) String.Join("|", x.ItemArray)))
     End Function
 
     Public Function Settings(k As String) As String()

@@ -60,8 +60,7 @@ Public Class RedigerDataJob
         f.Opret_Ny_Periode_OK.PerformClick()
         f.Button1.PerformClick()
         f.Dispose()
-        Dim t = Sql("SELECT Tlfmob, Plan_Ansat, transport FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = FatherID WHERE Lnogle = @Lnogle")
-        r.Add(String.Join("|", t.Rows(0).ItemArray))
+        r.Add(String.Join("|", Sql("SELECT Tlfmob, Plan_Ansat, transport FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = FatherID WHERE Lnogle = @Lnogle").Rows(0).ItemArray))
 
         f = Aaben(Id1)
         r.Add(f.Tlfmob.Text & "|" & f.Ansat_Oversigt.Items(0).SubItems(3).Text)

@@ -47,8 +47,7 @@ Public Class BlockPreferencesJobs
         f.Button_TilfoejMedarbejder.PerformClick()
         f.Button_Gem.PerformClick()
         r.Add(String.Join(",", Shown))
-        Dim c = CType(connect_db.SQL_con("SELECT Navn, Plannr, Interval, Ugedage, (SELECT COUNT(*) FROM Plan_Autoroaster_BlockConfigurationEmployees e WHERE e.ConfigID = b.ConfigID) FROM Plan_Autoroaster_BlockConfigurations b", "T", "BlockTests", Nothing), DataSet).Tables("T")
-        r.Add(String.Join("|", c.Rows(0).ItemArray))
+        r.Add(String.Join("|", CType(connect_db.SQL_con("SELECT Navn, Plannr, Interval, Ugedage, (SELECT COUNT(*) FROM Plan_Autoroaster_BlockConfigurationEmployees e WHERE e.ConfigID = b.ConfigID) FROM Plan_Autoroaster_BlockConfigurations b", "T", "BlockTests", Nothing), DataSet).Tables("T").Rows(0).ItemArray))
         f.Close()
         f = New BlockPreferencesAdmin With {.Plannr = 1}
         f.Show()

@@ -122,8 +122,7 @@ Public Class LoginJobs
         Dim r As New List(Of String) From {f.Login("anne", "forkert", False) & "|" & f.Login("bo", "", False) & "|" & (Plan_funk.Logon_user Is Nothing)}
         ParameterGrouddata.LoginMetode = "hash"
         ' The hash is stored as RedigerData stores a new password under this method.
-        Dim Tekst = New Hash.HashSoapClient().NewHash(New Hash.AuthenticationHeader With {.UserName = ParameterGrouddata.WsAuthUsername, .Password = ParameterGrouddata.WsAuthPassword}, TripleDES.Encrypt("hemmelig"))
-        connect_db.SQL_command("UPDATE Bruger_a SET Pass = @Pass WHERE Bruger = 'anne'", "LoginTests", {New SqlParameter("@Pass", Tekst)}, False)
+        connect_db.SQL_command("UPDATE Bruger_a SET Pass = @Pass WHERE Bruger = 'anne'", "LoginTests", {New SqlParameter("@Pass", New Hash.HashSoapClient().NewHash(New Hash.AuthenticationHeader With {.UserName = ParameterGrouddata.WsAuthUsername, .Password = ParameterGrouddata.WsAuthPassword}, TripleDES.Encrypt("hemmelig")))}, False)
         r.Add(f.Login("anne", "forkert", False) & "|" & f.Login("anne", "hemmelig", False))
         LukAlle()
         r.Add(String.Join(",", Shown.Where(Function(s) s.StartsWith("Forkert")).Distinct))

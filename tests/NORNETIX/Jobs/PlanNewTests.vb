@@ -38,8 +38,7 @@ Public Class PlanNewJobs
             If TypeOf f Is MTTKoder_indsat AndAlso f.Tag Is Nothing Then
                 f.Tag = "set"
                 Dim m As MTTKoder_indsat = f
-                Dim a = m.DGVkoder.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("Kode").Value) = "A").Index
-                m.GetType.GetMethod("VaelgKode", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m, {m.DGVkoder, New DataGridViewCellEventArgs(0, a)})
+                m.GetType.GetMethod("VaelgKode", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m, {m.DGVkoder, New DataGridViewCellEventArgs(0, m.DGVkoder.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("Kode").Value) = "A").Index)})
                 m.MTTKoderRetteDGV.CurrentRow.Cells("Fra").Value = "15:00"
                 m.MTTKoderRetteDGV.CurrentRow.Cells("Til").Value = "23:00"
                 CType(m.GetType.GetProperty("OK", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(m), Button).PerformClick()

@@ -79,8 +79,7 @@ Public Class LonJobs
                                      Sql("UPDATE User_Codes SET Day1Nornetix = '|0700|1500|D' WHERE Lnogle = @Lnogle AND UserID = @Id", New SqlParameter("@Lnogle", Key), New SqlParameter("@Id", CInt(Id1("ANNE"))))
                                      Item(Redigere, "Demoplan", "Demoplan").PerformClick()
                                      Item(Aaben(Of Plan_new)().MenuStrip1.Items, "Løn / MTT-Liste", "MTT-Liste (Rettelser)").PerformClick()
-                                     Dim g = Aaben(Of MTTliste_New)().Controls.OfType(Of DataGridView).First
-                                     Return g.Rows.Cast(Of DataGridViewRow).Select(Function(x) (CDate(x.Cells(0).Value) - Mandag).Days & "|" & String.Join("|", {1, 2, 3}.Select(Function(c) CStr(x.Cells(c).Value)))).ToArray
+                                     Return Aaben(Of MTTliste_New)().Controls.OfType(Of DataGridView).First.Rows.Cast(Of DataGridViewRow).Select(Function(x) (CDate(x.Cells(0).Value) - Mandag).Days & "|" & String.Join("|", {1, 2, 3}.Select(Function(c) CStr(x.Cells(c).Value)))).ToArray
                                  End Function)
             Return r
         Finally

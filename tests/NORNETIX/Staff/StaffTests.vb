@@ -160,8 +160,7 @@ Public Class StaffJobs
 
     ''' <summary>The person of that name picked in RedigerData's list.</summary>
     Private Shared Sub Vaelg(f As RedigerData, Navn As String)
-        Dim r = f.Personale.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(x.Cells("Navn").Value) = Navn)
-        Raise(f.Personale, "OnCellClick", New DataGridViewCellEventArgs(1, r.Index))
+        Raise(f.Personale, "OnCellClick", New DataGridViewCellEventArgs(1, f.Personale.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(x.Cells("Navn").Value) = Navn).Index))
     End Sub
 
     Private Function Kultur(Of T)(Job As Func(Of T)) As T

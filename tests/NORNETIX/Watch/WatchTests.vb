@@ -80,8 +80,7 @@ Public Class WatchJobs
                                    Dim u = Aaben(Of UdskrivPersonale)()
                                    Dim v = u.Controls.OfType(Of ComboBox).First
                                    v.SelectedIndex = v.Items.Count - 1
-                                   Dim l = String.Join(",", u.Controls.OfType(Of DataGridView).First.Rows.Cast(Of DataGridViewRow).Select(Function(x) x.Cells("Navn").Value))
-                                   Return {(Gemt = "[" & Id1("BO") & "],[" & Id1("CARLA") & "]").ToString, Vist, l}
+                                   Return {(Gemt = "[" & Id1("BO") & "],[" & Id1("CARLA") & "]").ToString, Vist, String.Join(",", u.Controls.OfType(Of DataGridView).First.Rows.Cast(Of DataGridViewRow).Select(Function(x) x.Cells("Navn").Value))}
                                End Function)
             Koer(r, "Overvaagning", Function()
                                         ' Bo made a watcher on "Tilføj/fjern adgang", Carla ticked as his member, a function
