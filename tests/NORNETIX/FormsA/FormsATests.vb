@@ -1,6 +1,6 @@
 Imports NORNETIX
 
-' Forms A: the competence fields that the plan and competence screens convert before the
+' The competence fields that the plan and competence screens convert before the
 ' scheduler reads a person's competences.
 Public Class FormsATests
 

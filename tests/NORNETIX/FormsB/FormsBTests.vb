@@ -1,7 +1,7 @@
 Imports System.Data
 Imports NORNETIX
 
-' Forms B: whether the plan editor may open a week that another user holds.
+' Whether the plan editor may open a week that another user holds.
 Public Class FormsBTests
 
     Private Shared Function Uge(Bruger As String, Navn As String, Logtid As Integer) As DataSet
