@@ -44,7 +44,7 @@ Public Class ProgramSoapTests
         StandIn.Soap()
         StandIn.SqlServer()
         Dim dir = Path.GetDirectoryName(GetType(Probe).Assembly.Location)
-        Dim dom = AppDomain.CreateDomain("soap2", Nothing, New AppDomainSetup With {.ApplicationBase = dir, .ConfigurationFile = Path.Combine(dir, "NorneTix.exe.config")})
+        Dim dom = AppDomain.CreateDomain("soap", Nothing, New AppDomainSetup With {.ApplicationBase = dir, .ConfigurationFile = Path.Combine(dir, "NorneTix.exe.config")})
         Try
             Return work(CType(dom.CreateInstanceAndUnwrap(GetType(Probe).Assembly.FullName, GetType(Probe).FullName), Probe))
         Finally

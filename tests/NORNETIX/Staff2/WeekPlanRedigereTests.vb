@@ -9,12 +9,12 @@ Imports NORNETIX
 ''' on the sample department under a random key in a database of its own, behind the licence with anne logged
 ''' in. One run in an AppDomain of its own (the program's config, the Danish culture) clicks through the jobs.
 ''' </summary>
-Public Class Staff2Tests
-    Implements IClassFixture(Of JobRun(Of Staff2Jobs))
+Public Class WeekPlanRedigereTests
+    Implements IClassFixture(Of JobRun(Of WeekPlanRedigereJobs))
 
-    Private ReadOnly Run As JobRun(Of Staff2Jobs)
+    Private ReadOnly Run As JobRun(Of WeekPlanRedigereJobs)
 
-    Public Sub New(r As JobRun(Of Staff2Jobs))
+    Public Sub New(r As JobRun(Of WeekPlanRedigereJobs))
         Run = r
     End Sub
 
@@ -42,7 +42,7 @@ Public Class Staff2Tests
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
-Public Class Staff2Jobs
+Public Class WeekPlanRedigereJobs
     Inherits Jobkoersel
 
     Private Key As String
@@ -77,7 +77,7 @@ Public Class Staff2Jobs
         Dim r As New Dictionary(Of String, String())
         Key = k
         AddHandler Application.ThreadException, Sub(s, e) Fejl.Add(e.Exception.Message)
-        Eksempel("Staff2Tests", Key)
+        Eksempel("WeekPlanRedigereTests", Key)
         Closer.Start()
         Try
             LogInd(Key)

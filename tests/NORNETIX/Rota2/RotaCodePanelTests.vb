@@ -8,12 +8,12 @@ Imports NORNETIX
 ''' The rota editor's code panel and the wish planner's norm recount on the sample department, loaded under a
 ''' key of its own into a database of its own, behind the log-in; each job in an AppDomain of its own.
 ''' </summary>
-Public Class RotaJobsTests
+Public Class RotaCodePanelTests
 
     Private Shared Function Run(job As String, ParamArray args() As Object) As String()
         StandIn.SqlServer()
         StandIn.Soap()
-        Return CType(StandIn.InDomain(GetType(Rota2Jobs), "NorneTix.exe.config", job, {CObj("R" & Guid.NewGuid.ToString("N").Substring(0, 8))}.Concat(args).ToArray), String())
+        Return CType(StandIn.InDomain(GetType(RotaCodePanelJobs), "NorneTix.exe.config", job, {CObj("R" & Guid.NewGuid.ToString("N").Substring(0, 8))}.Concat(args).ToArray), String())
     End Function
 
     ' A day of a rota with the sample's code Dag (D, no times) is double-clicked; in the code panel the D line
@@ -49,7 +49,7 @@ Public Class RotaJobsTests
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain; message boxes are answered and kept.</summary>
-Public Class Rota2Jobs
+Public Class RotaCodePanelJobs
     Inherits MarshalByRefObject
 
     Private ReadOnly Beskeder As New List(Of String)
@@ -67,7 +67,7 @@ Public Class Rota2Jobs
     End Sub
 
     Private Function Sql(q As String, ParamArray p() As SqlParameter) As DataTable
-        Return CType(connect_db.SQL_con(q, "T", "RotaJobsTests", {New SqlParameter("@Lnogle", Key)}.Concat(p).ToArray), DataSet).Tables("T")
+        Return CType(connect_db.SQL_con(q, "T", "RotaCodePanelTests", {New SqlParameter("@Lnogle", Key)}.Concat(p).ToArray), DataSet).Tables("T")
     End Function
 
     Private Function Fejl() As String
@@ -78,8 +78,8 @@ Public Class Rota2Jobs
     Private Function Login(k As String, Optional Data As Action = Nothing) As Form
         Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
         Key = k
-        Forbind("RotaJobsTests" & k)
-        connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")).Replace("DEMO01", k).Replace("'Demo',", "'" & k & "',"), "RotaJobsTests", Nothing, False)
+        Forbind("RotaCodePanelTests" & k)
+        connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")).Replace("DEMO01", k).Replace("'Demo',", "'" & k & "',"), "RotaCodePanelTests", Nothing, False)
         Sql("UPDATE Bruger_a SET Pass = @Pass", New SqlParameter("@Pass", Encoder.Encodetext("hemmelig")))
         If Data IsNot Nothing Then Data()
         ParameterGrouddata.Lokalnogle = k

@@ -4,7 +4,7 @@ Imports NORNETIX
 
 ' The shared classes and modules that the plan windows call: groups, templates, SHF days,
 ' attachments, the day's functions and project codes.
-Public Class Modules2Tests
+Public Class SharedModulesTests
 
     <Fact>
     Public Sub Groups_CountMembersOnlyInTheirPeriod()
@@ -40,7 +40,7 @@ Public Class Modules2Tests
 
     <Fact>
     Public Sub Attachment_IsStoredEncryptedAndReadBack()
-        Dim Mappe As String = IO.Path.Combine(IO.Path.GetTempPath(), "Modules2Tests_" & Guid.NewGuid.ToString("N"))
+        Dim Mappe As String = IO.Path.Combine(IO.Path.GetTempPath(), "SharedModulesTests_" & Guid.NewGuid.ToString("N"))
         Dim Fil As String = IO.Path.Combine(Mappe, "a.txt")
         IO.Directory.CreateDirectory(Mappe)
         IO.File.WriteAllText(Fil, "Hemmelig æøå")

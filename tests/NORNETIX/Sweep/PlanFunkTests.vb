@@ -3,7 +3,7 @@ Imports NORNETIX
 
 ' The SD holiday rule that the norm count and the rota rollout read, and the key filter of the
 ' time fields.
-Public Class SweepTests
+Public Class PlanFunkTests
 
     Private Shared Function Run(method As String, ParamArray args As Object()) As Object
         Return GetType(ParameterGrouddata).Assembly.GetType("NORNETIX.Plan_funk").GetMethod(method).Invoke(Nothing, args)

@@ -6,16 +6,16 @@ Imports NORNETIX
 
 ''' <summary>
 ''' The plan overview opened from Nyheder's Redigere › Demoplan › Oversigt after anne's log-in behind the
-''' licence, on the sample department under a random key in an "OverviewJobsTests" database of its own:
+''' licence, on the sample department under a random key in an "OverviewFromNyhederTests" database of its own:
 ''' the plan's settings, its count rows and its own staff order. One run in an AppDomain of its own (the
 ''' program's config, the Danish culture) clicks through the jobs in turn; each test checks one job.
 ''' </summary>
-Public Class OverviewJobsTests
-    Implements IClassFixture(Of JobRun(Of OverviewJobsJobs))
+Public Class OverviewFromNyhederTests
+    Implements IClassFixture(Of JobRun(Of OverviewFromNyhederJobs))
 
-    Private ReadOnly Run As JobRun(Of OverviewJobsJobs)
+    Private ReadOnly Run As JobRun(Of OverviewFromNyhederJobs)
 
-    Public Sub New(r As JobRun(Of OverviewJobsJobs))
+    Public Sub New(r As JobRun(Of OverviewFromNyhederJobs))
         Run = r
     End Sub
 
@@ -47,7 +47,7 @@ Public Class OverviewJobsTests
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
-Public Class OverviewJobsJobs
+Public Class OverviewFromNyhederJobs
     Inherits Jobkoersel
 
     Private Key As String
@@ -110,7 +110,7 @@ Public Class OverviewJobsJobs
         Dim r As New Dictionary(Of String, String())
         Key = k
         AddHandler Application.ThreadException, Sub(s, e) Fejl.Add(e.Exception.Message)
-        Eksempel("OverviewJobsTests", Key)
+        Eksempel("OverviewFromNyhederTests", Key)
         ' This week, with anne on the day shift and bo on the evening shift every day (on a day not today
         ' bo on the day shift too), and a count row of the plan's people in all functions.
         Dim Id1 = Sql("SELECT UserID, id FROM Bruger_planer WHERE Lnogle = @Lnogle", New SqlParameter("@Lnogle", Key)).Rows.Cast(Of DataRow).ToDictionary(Function(x) x("id").ToString, Function(x) x("UserID").ToString)

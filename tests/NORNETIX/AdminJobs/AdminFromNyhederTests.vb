@@ -8,11 +8,11 @@ Imports NORNETIX
 ''' Each job runs in an AppDomain of its own; message boxes are answered Ja and kept as they show.
 ''' </summary>
 <Collection("Mail store")>
-Public Class AdminJobsTests
+Public Class AdminFromNyhederTests
 
     Private Shared Function Run(job As String) As String()
         StandIn.SqlServer()
-        Return CType(StandIn.InDomain(GetType(AdminJobsJobs), "NorneTix.exe.config", job), String())
+        Return CType(StandIn.InDomain(GetType(AdminFromNyhederJobs), "NorneTix.exe.config", job), String())
     End Function
 
     ' On "Beskeder (Rum)" Slet, answered Ja, deletes the room chosen in the shared list and in the
@@ -31,7 +31,7 @@ Public Class AdminJobsTests
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
-Public Class AdminJobsJobs
+Public Class AdminFromNyhederJobs
     Inherits MarshalByRefObject
 
     Private ReadOnly Shown As New List(Of String)
@@ -52,9 +52,9 @@ Public Class AdminJobsJobs
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("da-DK")
         Closer.Start()
         AddHandler Application.ThreadException, Sub(s, e) Fejl.Add(e.Exception.Message)
-        Forbind("AdminJobsTests" & Guid.NewGuid.ToString("N"))
-        connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")), "AdminJobsTests", Nothing, False)
-        connect_db.SQL_command("UPDATE Bruger_a SET Pass = @Pass WHERE Bruger = 'anne'", "AdminJobsTests", {New SqlParameter("@Pass", Encoder.Encodetext("hemmelig"))}, False)
+        Forbind("AdminFromNyhederTests" & Guid.NewGuid.ToString("N"))
+        connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")), "AdminFromNyhederTests", Nothing, False)
+        connect_db.SQL_command("UPDATE Bruger_a SET Pass = @Pass WHERE Bruger = 'anne'", "AdminFromNyhederTests", {New SqlParameter("@Pass", Encoder.Encodetext("hemmelig"))}, False)
         ParameterGrouddata.Lokalnogle = "DEMO01"
         Dim f = NORNETIX.My.MyProject.Forms.Loginform
         f.Afdeling_Load()

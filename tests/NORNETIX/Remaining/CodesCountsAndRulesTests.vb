@@ -6,11 +6,11 @@ Imports NORNETIX
 ''' count rows, and the new work time rule engine. The tests that use the SQL stand-in share this class,
 ''' as they set the program's shared connection fields.
 ''' </summary>
-Public Class RemainingTests
+Public Class CodesCountsAndRulesTests
 
     Private Shared Sub Database()
         StandIn.SqlServer()
-        Forbind("RemainingTests")
+        Forbind("CodesCountsAndRulesTests")
         ParameterGrouddata.Lokalnogle = "Rest"
     End Sub
 
@@ -32,7 +32,7 @@ Public Class RemainingTests
     <Fact>
     Public Sub HeadCountWanted_IsStoredAndReadBackByTheWeekView()
         Database()
-        connect_db.SQL_command("DELETE FROM PlanOversigtCountDiff", "RemainingTests")
+        connect_db.SQL_command("DELETE FROM PlanOversigtCountDiff", "CodesCountsAndRulesTests")
         Dim t As New DataTable
         t.Columns.Add("Id1")
         Dim Row = t.Rows.Add("4")

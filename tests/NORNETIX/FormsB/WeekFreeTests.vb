@@ -2,7 +2,7 @@ Imports System.Data
 Imports NORNETIX
 
 ' Whether the plan editor may open a week that another user holds.
-Public Class FormsBTests
+Public Class WeekFreeTests
 
     Private Shared Function Uge(Bruger As String, Navn As String, Logtid As Integer) As DataSet
         Dim ds As New DataSet

@@ -2,7 +2,7 @@ Imports NORNETIX
 
 ' The competence fields that the plan and competence screens convert before the
 ' scheduler reads a person's competences.
-Public Class FormsATests
+Public Class CompetenceEntriesTests
 
     <Fact>
     Public Sub OldCompetenceEntries_BecomeDatedEntriesTheSchedulerReads()

@@ -10,12 +10,12 @@ Imports NORNETIX
 ''' opens Demoplan (a load the speed test times), types ANNE into this Monday's day shift and BO into Tuesday's, each
 ''' with the day code 7-15, empties the week at last, and opens the plan again once it has a count row.
 ''' </summary>
-Public Class WeekPlanJobsTests
-    Implements IClassFixture(Of JobRun(Of WeekPlanJobsJobs))
+Public Class TypedWeekTests
+    Implements IClassFixture(Of JobRun(Of TypedWeekJobs))
 
-    Private ReadOnly Run As JobRun(Of WeekPlanJobsJobs)
+    Private ReadOnly Run As JobRun(Of TypedWeekJobs)
 
-    Public Sub New(r As JobRun(Of WeekPlanJobsJobs))
+    Public Sub New(r As JobRun(Of TypedWeekJobs))
         Run = r
     End Sub
 
@@ -57,7 +57,7 @@ Public Class WeekPlanJobsTests
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
-Public Class WeekPlanJobsJobs
+Public Class TypedWeekJobs
     Inherits Jobkoersel
 
     Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 100}
@@ -89,7 +89,7 @@ Public Class WeekPlanJobsJobs
         Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
         Dim r As New Dictionary(Of String, String())
         AddHandler Application.ThreadException, Sub(s, e) Fejl.Add(e.Exception.Message)
-        Eksempel("WeekPlanJobsTests", Key)
+        Eksempel("TypedWeekTests", Key)
         Dim Backup = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Nornetix", "HOStemp", "Planertxt")
         If Directory.Exists(Backup) Then Directory.Delete(Backup, True)
         Closer.Start()
