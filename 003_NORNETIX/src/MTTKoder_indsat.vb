@@ -37,7 +37,7 @@ Public Class MTTKoder_indsat
         If Owner IsNot Nothing Then Location = Owner.PointToScreen(New Point(X, Y))
         Dim Pos As Integer = Col_der_rettes - 1
         If Pos > 0 Then Pos = CInt(Math.Round(Pos / 2))
-        mPlannr = CInt(Plan_new.plannr)
+        mPlannr = Plan_new.plannr
         mDato = CInt(datotodate(Plan_new.Datestart.Value.AddDays(Pos)))
         Vis(Plan_funk.Hent_Brugers_koder_i_dag(Id1, Plan_new.Nornetix_MTTKoder(Pos)).ToString)
     End Sub

@@ -39,7 +39,7 @@ Public Class MTTliste_New
     End Function
 
     Private Sub MTTliste_New_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim p() As SqlParameter = {New SqlParameter("@Aplan", CInt(Plan_new.plannr)), New SqlParameter("@Lnogle", Lokalnogle), New SqlParameter("@Fra", CInt(Plan_new.Ugedato)), New SqlParameter("@Til", CInt(Plan_new.Ugedato2))}
+        Dim p() As SqlParameter = {New SqlParameter("@Aplan", Plan_new.plannr), New SqlParameter("@Lnogle", Lokalnogle), New SqlParameter("@Fra", Plan_new.Ugedato), New SqlParameter("@Til", Plan_new.Ugedato2)}
         Dim Admin As DataSet = connect_db.SQL_con("SELECT * FROM Ugeplanadmin WHERE Aplan = @Aplan AND Lnogle = @Lnogle", "PlanAdmin", "MTTliste_New_Load", p)
         Dim Uge As DataSet = connect_db.SQL_con("SELECT * FROM Ugeplan WHERE Aplan = @Aplan AND Lnogle = @Lnogle AND Dato >= @Fra AND Dato <= @Til ORDER BY Dato", "Ugeplan", "MTTliste_New_Load", p)
         Text = "MTT-liste rettelser uge " & Date2Weeknumber(datetodato(Plan_new.Ugedato)) & " - " & Id2Plan(Plan_new.plannr)

@@ -539,7 +539,7 @@ Partial Public Class Nyheder
         Dim personer As New List(Of String) From {mail("Oprettet").ToString}
         If sender Is SvarAlleKnap2 Then personer.AddRange(From m As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(mail("Til").ToString, "-(\d+)-\(") Select m.Groups(1).Value)
         SkrivBesked("SV: " & EmailDGV.CurrentRow.Cells("Overskrift").Value.ToString)
-        For Each fatherId In personer.Distinct().Where(Function(p) p <> CStr(Logon_user.FatherID))
+        For Each fatherId In personer.Distinct().Where(Function(p) p <> Logon_user.FatherID)
             Dim r As DataRowCollection = SQL_conV2("SELECT TOP 1 Navn, UserID FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = FatherId WHERE Lnogle = @Lnogle AND FatherId = @FatherId", "Bruger", "Nyheder Svar",
                                                    {New SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlParameter("@FatherId", fatherId)}).Tables("Bruger").Rows
             If r.Count > 0 Then SkrivEnTil.Rows.Add(r(0)("Navn"), r(0)("UserID"))

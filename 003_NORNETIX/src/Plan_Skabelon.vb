@@ -41,8 +41,8 @@ Public Class Plan_Skabelon
     Private Sub Plan_Skabelon_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Text = "Skabelon - " & Id2Plan(Plan_new.plannr)
         Start.Value = FindFirstDateInWeek(Today)
-        Admin = connect_db.SQL_con("SELECT Nr, Navn, Skabelon FROM Ugeplanadmin WHERE Aplan = @Aplan AND Lnogle = @Lnogle AND Overskrift = '0' AND Funktions_Slut >= @Idag ORDER BY Gruppenr", "Admin", "Plan_Skabelon", {New SqlParameter("@Aplan", CInt(Plan_new.plannr)), New SqlParameter("@Lnogle", Lokalnogle), New SqlParameter("@Idag", CInt(datotodate(Today)))}).Tables("Admin")
-        For Each u As SingleUser In All_Users.GetAllFromPlanEmployedBetweenDatesSingleUsers(CInt(Plan_new.plannr), CInt(datotodate(Today)), CInt(datotodate(Today.AddYears(1))))
+        Admin = connect_db.SQL_con("SELECT Nr, Navn, Skabelon FROM Ugeplanadmin WHERE Aplan = @Aplan AND Lnogle = @Lnogle AND Overskrift = '0' AND Funktions_Slut >= @Idag ORDER BY Gruppenr", "Admin", "Plan_Skabelon", {New SqlParameter("@Aplan", Plan_new.plannr), New SqlParameter("@Lnogle", Lokalnogle), New SqlParameter("@Idag", CInt(datotodate(Today)))}).Tables("Admin")
+        For Each u As SingleUser In All_Users.GetAllFromPlanEmployedBetweenDatesSingleUsers(Plan_new.plannr, CInt(datotodate(Today)), CInt(datotodate(Today.AddYears(1))))
             Personer.Items.Add(New GroupItem(Id1toNavn(u.Id1), CStr(u.Id1)))
         Next
         Funktion.DataSource = Admin
@@ -86,7 +86,7 @@ Public Class Plan_Skabelon
             Next
         Next
         Dim Skabelon As String = String.Join(Chr(255), Dele)
-        connect_db.SQL_command("UPDATE Ugeplanadmin SET Skabelon = @Skabelon WHERE Aplan = @Aplan AND Lnogle = @Lnogle AND Nr = @Nr", "Plan_Skabelon", {New SqlParameter("@Skabelon", Skabelon), New SqlParameter("@Aplan", CInt(Plan_new.plannr)), New SqlParameter("@Lnogle", Lokalnogle), New SqlParameter("@Nr", Admin.Rows(Funktion.SelectedIndex)("Nr"))})
+        connect_db.SQL_command("UPDATE Ugeplanadmin SET Skabelon = @Skabelon WHERE Aplan = @Aplan AND Lnogle = @Lnogle AND Nr = @Nr", "Plan_Skabelon", {New SqlParameter("@Skabelon", Skabelon), New SqlParameter("@Aplan", Plan_new.plannr), New SqlParameter("@Lnogle", Lokalnogle), New SqlParameter("@Nr", Admin.Rows(Funktion.SelectedIndex)("Nr"))})
         Admin.Rows(Funktion.SelectedIndex)("Skabelon") = Skabelon
     End Sub
 End Class

@@ -407,7 +407,7 @@ foundit:
             Dim Behov() As String = CType(NumberInRoomSettings(If(DGV1ST(e.RowIndex).Aben, ""), Dato, Helligdage, TaelSomAndenDag), String())
             If (VisAntalICelle AndAlso Behov.Length > Dag AndAlso IsNumeric(Behov(Dag)) AndAlso CInt(Behov(Dag)) > 0) OrElse Samlet Then
                 Dim Celle As String = If(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex + 1).Value, "").ToString
-                Dim Antal As Integer = CInt(AntalIrumDenneDag(Celle, Hvem_er_ansat_denne_dag(Dag) & Hvem_er_vikar_denne_dag(Dag), CInt(plannr), Dato))
+                Dim Antal As Integer = CInt(AntalIrumDenneDag(Celle, Hvem_er_ansat_denne_dag(Dag) & Hvem_er_vikar_denne_dag(Dag), plannr, Dato))
                 ' A function fetched from another plan (Hent) is counted there, with no staff filter.
                 If IsNumeric(DGV1ST(e.RowIndex).Hent) AndAlso DGV1ST(e.RowIndex).Hent <> "-1" Then Antal = CInt(AntalIrumDenneDag(Celle, "", CInt(DGV1ST(e.RowIndex).Hent), Dato))
                 Dim Pauser As Integer = 0
@@ -415,7 +415,7 @@ foundit:
                     For r As Integer = 0 To DataGridView1.Rows.Count - 1
                         If InStr("-" & DGV1ST(e.RowIndex).CountFromFunctions & "-", "-" & DGV1ST(r).Nr & "-") = 0 Then Continue For
                         Dim Andet As String = If(DataGridView1.Rows(r).Cells(e.ColumnIndex + 1).Value, "").ToString
-                        Antal += CInt(AntalIrumDenneDag(Andet, Hvem_er_ansat_denne_dag(Dag) & Hvem_er_vikar_denne_dag(Dag), CInt(plannr), Dato))
+                        Antal += CInt(AntalIrumDenneDag(Andet, Hvem_er_ansat_denne_dag(Dag) & Hvem_er_vikar_denne_dag(Dag), plannr, Dato))
                         ' Each "# [" is one person on a break, who is not counted as present.
                         Pauser += Andet.Length - Andet.Replace("# [", "  ").Length
                     Next

@@ -645,8 +645,8 @@ Partial Public Class Plan_new
     Private Sub OversigtToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles OversigtToolStripMenuItem1.Click
         Cursor = Cursors.WaitCursor
         Plan_new_OversigtLon.Plannr = plannr
-        Plan_new_OversigtLon.Dat = CInt(Ugedato)
-        Plan_new_OversigtLon.DatoPaaEksternPlan = CInt(Ugedato)
+        Plan_new_OversigtLon.Dat = Ugedato
+        Plan_new_OversigtLon.DatoPaaEksternPlan = Ugedato
         Plan_new_OversigtLon.Show()
         Cursor = Cursors.Default
     End Sub
@@ -1239,7 +1239,7 @@ Partial Public Class Plan_new
     Private Sub ForespoergselLabel_Click(sender As Object, e As EventArgs) Handles ForespoergselLabel.Click, ForespoergselPanel.Click, ForespoergselPanel.MouseClick
         TimerForespoergelBlink.Enabled = False
         ForespoergselPanel.BackColor = Color.Gainsboro
-        Plan_Forespoerg_planlaegger.PlanId = CInt(plannr)
+        Plan_Forespoerg_planlaegger.PlanId = plannr
         Plan_Forespoerg_planlaegger.Load_Forespoergelser("", "")
         Plan_Forespoerg_planlaegger.Show()
         Plan_Forespoerg_planlaegger.BringToFront()
@@ -1515,7 +1515,7 @@ Partial Public Class Plan_new
         If Bredde = 22 Then Exit Sub
         Panel3.BringToFront()
         Dim ds As DataSet = SQL_conV2("SELECT Id11, Dato, Text FROM Ugeplan_Comment where Lnogle = @Lnogle and Aplan = @Aplan and Dato <= @Til and EndDato >= @Fra order by Dato", "Comment", "Plan_new Kommentar",
-            {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Aplan", plannr), New SqlClient.SqlParameter("@Fra", CInt(Ugedato)), New SqlClient.SqlParameter("@Til", CInt(Ugedato2))})
+            {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@Aplan", plannr), New SqlClient.SqlParameter("@Fra", Ugedato), New SqlClient.SqlParameter("@Til", Ugedato2)})
         Kommentar_plan.Text = String.Join(vbCrLf, ds.Tables("Comment").Rows.Cast(Of DataRow).Select(Function(r) DatoHelper.Id1toID(r("Id11"), "") & " " & DatoHelper.datetodato(r("Dato"), "").ToShortDateString & ": " & r("Text").ToString))
     End Sub
 

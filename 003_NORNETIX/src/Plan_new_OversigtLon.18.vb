@@ -541,7 +541,7 @@
     ''' Kort puts the codes on one line.
     ''' </summary>
     Public Shared Function PresentCodev2(sender As Object, Code As String, MedTomme As Boolean, ShowCodeAndPay As Boolean, VisVagtkode As Boolean, DGVProject As DataGridView, Kort As Boolean) As String
-        Dim d() As String = If(Code, "").ToString.Split("|"c)
+        Dim d() As String = If(Code, "").Split("|"c)
         Dim Linjer As New List(Of String)
         For i As Integer = 3 To d.Length - 1 Step 3
             Dim Kode As String = Plan_funk.SplitCode1(d(i), "Code").ToString

@@ -380,7 +380,7 @@ Partial Public Class Plan_wish
         For i As Integer = 0 To AntalDage - 1
             Dim d As Date = Start.AddDays(i)
             DataGridView1.Columns.Add("D" & i, Dagiugen(d.DayOfWeek, False) & " " & d.Day & "/" & d.Month)
-            DataGridView1.Columns(i).HeaderCell.Tag = datotodate(d).ToString
+            DataGridView1.Columns(i).HeaderCell.Tag = datotodate(d)
             DataGridView1.Columns(i).SortMode = DataGridViewColumnSortMode.NotSortable
             DataGridView1.Columns(i).Width = 30 + TrackBar1.Value * 15
             Dim S() As String = FindNorm_Overenskomst(Plannr, PlanAnsat, datotodate(d), False, IkkeHelligdage, Overenskomst, OverenskomstRegler, Logon_user).ToString.Split("|")
@@ -536,7 +536,7 @@ Partial Public Class Plan_wish
 
     ''' <summary>Scrolls the grid to the day picked in the calendar.</summary>
     Private Sub MonthCalendar1_MouseUp(sender As Object, e As MouseEventArgs) Handles MonthCalendar1.MouseUp
-        Dim Dag As String = datotodate(MonthCalendar1.SelectionStart).ToString
+        Dim Dag As String = datotodate(MonthCalendar1.SelectionStart)
         For c As Integer = 0 To DataGridView1.ColumnCount - 1
             If CStr(DataGridView1.Columns(c).HeaderCell.Tag) = Dag Then DataGridView1.FirstDisplayedScrollingColumnIndex = c : Exit For
         Next

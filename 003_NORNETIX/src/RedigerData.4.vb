@@ -813,7 +813,7 @@ Partial Public Class RedigerData
         Combo.SelectedIndex = 0
         For i As Integer = 0 To Antal - 1
             Combo.Items.Add(liste(i, 1))
-            If CStr(liste(i, 0)) = Id1 Then Combo.SelectedIndex = Combo.Items.Count - 1
+            If liste(i, 0) = Id1 Then Combo.SelectedIndex = Combo.Items.Count - 1
         Next
     End Sub
 

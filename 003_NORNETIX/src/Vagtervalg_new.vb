@@ -22,7 +22,7 @@ Public Class Vagtervalg_new
     End Sub
 
     Private Shared Function P(Optional Ekstra As SqlParameter() = Nothing) As SqlParameter()
-        Return {New SqlParameter("@Plan", CInt(Plan_new.plannr)), New SqlParameter("@Lnogle", Lokalnogle), New SqlParameter("@Idag", CInt(datotodate(Today)))}.Concat(If(Ekstra, {})).ToArray
+        Return {New SqlParameter("@Plan", Plan_new.plannr), New SqlParameter("@Lnogle", Lokalnogle), New SqlParameter("@Idag", CInt(datotodate(Today)))}.Concat(If(Ekstra, {})).ToArray
     End Function
 
     ''' <summary>

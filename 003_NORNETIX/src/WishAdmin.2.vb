@@ -264,7 +264,7 @@ efteropdater:
     ''' </summary>
     Private Sub udfyldDatagridview1()
         Dim ds As DataSet = SQL_con("SELECT Id1, WishNavn AS Navn, Funktions_Start, Funktions_Slut FROM WishPlanOpsaetning WHERE Lnogle = @Lnogle AND Aplan = @Aplan" & If(UdgaaetFunktioner.Checked, "", " AND Funktions_Slut >= @Idag") & " ORDER BY Sorter", "Funktioner", "udfyldDatagridview1",
-                                    {New SqlClient.SqlParameter("@Lnogle", Lokalnogle), New SqlClient.SqlParameter("@Aplan", CInt(Plan_Wish_Planner.plannr)), New SqlClient.SqlParameter("@Idag", CInt(datotodate(Date.Now)))})
+                                    {New SqlClient.SqlParameter("@Lnogle", Lokalnogle), New SqlClient.SqlParameter("@Aplan", Plan_Wish_Planner.plannr), New SqlClient.SqlParameter("@Idag", CInt(datotodate(Date.Now)))})
         DataGridView1.DataSource = ds.Tables("Funktioner")
         DataGridView1.Columns("Id1").Visible = False
     End Sub
