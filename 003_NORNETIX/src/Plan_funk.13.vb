@@ -245,7 +245,7 @@ Partial Module Plan_funk
                 SortList.Add(AL(A))
             Next
             'http://stackoverflow.com/questions/2868499/sorting-objects-inside-array-list-vb-net
-            SortList.Sort(New Class8NameComparer())
+            SortList.Sort(New GroupItemNameComparer())
 
             Dim FirstPart As New ArrayList
             For i = 0 To LenghtOfWrappedHeader - 1

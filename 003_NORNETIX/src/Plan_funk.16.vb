@@ -65,7 +65,7 @@ Public Module ExtensionMethods
 End Module
 
 
-Public Class Class8NameComparer
+Public Class GroupItemNameComparer
     Implements System.Collections.IComparer
 
     Public Function Compare(x As Object, y As Object) As Integer Implements IComparer.Compare
