@@ -660,7 +660,7 @@ Partial Public Class Plan_new
         If sender Is SeFeriesaldoToolStripMenuItem Then Felt = "MTT_Saldo"
         If sender Is SeFerieSaldo2ToolStripMenuItem Then Felt = "MTT_Saldo2"
         If sender Is SeAfspSaldoToolStripMenuItem Then Felt = "Afsp_Saldo"
-        Dim ds As DataSet = connect_db.SQL_con("SELECT TOP 1 " & Felt & " FROM [plan] where Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and id = " & Val(plannr), "Plan", "Plan_new SeSaldoToolStripMenuItem_Click", Nothing, False, True, "", "")
+        Dim ds As DataSet = connect_db.SQL_con("SELECT TOP 1 " & Felt & " FROM [plan] where Lnogle = @Lnogle and id = @id", "Plan", "Plan_new SeSaldoToolStripMenuItem_Click", {New SqlClient.SqlParameter("@Lnogle", Lokalnogle), New SqlClient.SqlParameter("@id", plannr)}, False, True, "", "")
         If ds.Tables("Plan").Rows(0).Item(Felt).ToString = "" Then
             MsgBox("Der er ikke uploaded en saldo. Kontakt din planlægger.")
             Exit Sub
@@ -1340,7 +1340,7 @@ Partial Public Class Plan_new
 
     ''' <summary>"Arbejdstidsplan": the PDF plan stored on the plan (Planpdf), as the read-only plans open it.</summary>
     Private Sub ToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem1.Click
-        Dim ds As DataSet = SQL_conV2("SELECT TOP 1 Planpdf FROM [plan] where Lnogle = @Lnogle and id = @id", "Plan", "Plan_new ToolStripMenuItem1_Click", {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@id", Val(plannr))})
+        Dim ds As DataSet = SQL_conV2("SELECT TOP 1 Planpdf FROM [plan] where Lnogle = @Lnogle and id = @id", "Plan", "Plan_new ToolStripMenuItem1_Click", {New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle), New SqlClient.SqlParameter("@id", plannr)})
         If ds.Tables("Plan").Rows.Count = 0 OrElse IsDBNull(ds.Tables("Plan").Rows(0)("Planpdf")) Then
             MsgBox("Der er ikke uploaded en arbejdstidsplan.")
             Exit Sub
