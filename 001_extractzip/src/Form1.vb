@@ -21,6 +21,10 @@ Public Class Form1
 
         IO.Directory.CreateDirectory(comm(2) + "\ZIP")
         DownloadFile(comm(0) + comm(1) + "/Nornetix_install.zip", comm(2) + "\ZIP\Nornetix_install.zip")
+        If comm(0) <> "" AndAlso comm(1) <> "" AndAlso Not File.Exists(comm(2) + "\ZIP\Nornetix_install.zip") Then
+            Me.Close()
+            Exit Sub
+        End If
 
 
         Dim p As Process = New Process()
@@ -121,6 +125,7 @@ Public Class Form1
             Next
         Catch ex As Exception
             role_back(sti)
+            Exit Sub
         End Try
         'Replace with new files
         Try
@@ -199,15 +204,18 @@ Public Class Form1
         Dim dblSpeed As Double = -1
         Dim iSpeedCounter As Integer = 0
 
-        Do
-            Dim bytes(4095) As Byte
-            readBytes = readStream.Read(bytes, 0, 4096)
-            totalDownloaded += readBytes
-            If readBytes = 0 Then Exit Do
-            writeStream.Write(bytes, 0, readBytes)
-        Loop
-
-        readStream.Close()
-        writeStream.Close()
+        Try
+            Do
+                Dim bytes(4095) As Byte
+                readBytes = readStream.Read(bytes, 0, 4096)
+                totalDownloaded += readBytes
+                If readBytes = 0 Then Exit Do
+                writeStream.Write(bytes, 0, readBytes)
+            Loop
+        Finally
+            readStream.Close()
+            writeStream.Close()
+            theResponse.Close()
+        End Try
     End Sub
 End Class
