@@ -19,7 +19,7 @@ Partial Public Class Admin
         ' width mirrors the left margin on the right, for example left 12 and width 800 give 824.
         Height = TabControl1.Top + TabControl1.Height + 80
         Width = TabControl1.Left * 2 + TabControl1.Width
-        Dim conn As SqlConnection = New SqlConnection
+        Using conn As SqlConnection = New SqlConnection
         conn.ConnectionString = DatoHelper.conn(0)
         conn.Open()
         Dim count As Integer
@@ -126,6 +126,7 @@ Partial Public Class Admin
         ds.Reset()
 
         conn.Close()
+        End Using
 
         LoadRobot()
 
