@@ -522,6 +522,7 @@ Partial Public Class Admin
             ' The connection is opened here and shared by Fill and Update. A data adapter leaves
             ' an already open connection open, so it stays open until the Close at the end.
             MyConnection.Open()
+            Try
 
             Dim MyDataSet As DataSet
             MyDataSet = New DataSet
@@ -546,12 +547,14 @@ Partial Public Class Admin
             ' a concurrency exception instead of being deleted.
             MySqlCommandBuilder = New SqlCommandBuilder(MySqlDataAdapter)
 
-            ' Only the first returned row is deleted. If no row matches the id and key, Rows(0)
-            ' throws, and the list cleared above stays empty.
-            MyDataSet.Tables("Rum").Rows(0).Delete()
+            ' Only the first returned row is deleted. If no row matches the id and key, nothing is
+            ' deleted and the list is still reloaded below.
+            If MyDataSet.Tables("Rum").Rows.Count > 0 Then
+                MyDataSet.Tables("Rum").Rows(0).Delete()
 
-            'create the update for the database.
-            MySqlDataAdapter.Update(MyDataSet, "Rum")
+                'create the update for the database.
+                MySqlDataAdapter.Update(MyDataSet, "Rum")
+            End If
 
             '################# Rum #################################################
             Dim stRum As String
@@ -573,8 +576,10 @@ Partial Public Class Admin
                 .ValueMember = "Id1"
             End With
 
-            ' The connection is closed only after the delete and the reload have both finished.
+            ' The connection is closed after the delete and the reload have finished, or when either fails.
+            Finally
             MyConnection.Close()
+            End Try
 
         End If
 
