@@ -370,6 +370,7 @@ Partial Public Class Admin
         sqlConOrg.ConnectionString = TripleDES.Decrypt(ConnectPersonWithImport.StringToByteArray("5e664f476460d2758060cd8684b6542c58db9d762c81cdee662ab90ba0d36a22f0214bbf2c462de833c321f940466a77729dd7fcee52d1db26399ee6f3e544ece195a5f5410c8d8c851a48fadb36200c89cf7237d28966e251a7f30a8e5aad33ff513d3c014fd4ac200afeb6cbd34409e12938de2a5239a984049de08e1b5de00846a4e19ce36679"))
 
         ' With an empty connection string no lookup runs, and the name box keeps its current text.
+        Try
         If sqlConOrg.ConnectionString <> "" Then
             sqlConOrg.Open()
             Dim sqlCmdOrg As New SqlClient.SqlDataAdapter(selectstring, sqlConOrg)
@@ -388,6 +389,9 @@ Partial Public Class Admin
             End If
 
         End If
+        Finally
+            sqlConOrg.Dispose()
+        End Try
 
     End Sub
 
