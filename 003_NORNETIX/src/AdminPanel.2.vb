@@ -7,7 +7,7 @@ Partial Public Class AdminPanel
     Inherits System.Windows.Forms.Form
 
     Private Sub SpeedTest()
-        Dim SqlConnection1 As New SqlClient.SqlConnection
+        Using SqlConnection1 As New SqlClient.SqlConnection
         SqlConnection1.ConnectionString = TripleDES.Decrypt(ConnectPersonWithImport.StringToByteArray("<ENCRYPTED_CONNECTION_STRING>"))
         SqlConnection1.Open()
         ' Needs a current row in DataGridView1; the department shown is the one the pass-2 filter
@@ -16,7 +16,7 @@ Partial Public Class AdminPanel
 
         Dim Minimum, Maximum As Integer
         Minimum = 0000
-        Maximum = 24 * 100
+        Maximum = 24 * 10000
 
         ' "07:30" becomes "0730" and then "073000", so the bounds compare with Time as a six-digit
         ' HHmmss number. Only a four-digit value after removing the colon is used; anything else
@@ -73,7 +73,7 @@ Partial Public Class AdminPanel
                             LicParam = Convert.ToString(DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells("Licensnogle").Value)
                             ' The plan filter is added only on top of the licence filter and only
                             ' while CheckBox1 is ticked.
-                            If DataGridView2.CurrentRow.Index > -1 AndAlso CheckBox1.Checked = True Then
+                            If CheckBox1.Checked = True AndAlso DataGridView2.CurrentRow IsNot Nothing AndAlso DataGridView2.CurrentRow.Index > -1 Then
                                 StrLic += " and Aplan = @Aplan"
                                 AplanParam = Convert.ToString(DataGridView2.Rows(DataGridView2.CurrentRow.Index).Cells("id").Value)
                             End If
@@ -207,7 +207,7 @@ Partial Public Class AdminPanel
                 Next
             Next
         Next
-        SqlConnection1.Close()
+        End Using
     End Sub
 
     ''' <summary>
