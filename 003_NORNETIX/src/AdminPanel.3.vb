@@ -5,7 +5,7 @@ Partial Public Class AdminPanel
 
     ''' <summary>
     ''' Loads the plan selected at the given DataGridView2 row into PropertyGrid1. A negative row
-    ''' does nothing, and the connection is closed only when no step throws.
+    ''' does nothing, and the connection is closed whether or not a step throws.
     ''' </summary>
     Private Sub Datagridview3_Fill(Row As Integer)
         Dim TLAdapter As SqlDataAdapter
@@ -15,6 +15,7 @@ Partial Public Class AdminPanel
             ConnX1.ConnectionString = Conn2
             Dim CommandTXTX As String
             ConnX1.Open()
+            Try
             TLTableX = New DataSet()
 
             CommandTXTX = "Select *  from  [Plan] where Lnogle = @Lnogle and id = @id"
@@ -156,7 +157,9 @@ Partial Public Class AdminPanel
 
                 PropertyGrid1.SelectedObject.GAMS = ErGams
             End If
-            ConnX1.Close()
+            Finally
+                ConnX1.Close()
+            End Try
 
 
         End If
@@ -213,6 +216,7 @@ Partial Public Class AdminPanel
         Dim ConnX1 As New SqlConnection
         ConnX1.ConnectionString = Conn2
         ConnX1.Open()
+        Try
         Dim cmd As New SqlCommand(SQLx, ConnX1)
         cmd.CommandType = CommandType.Text
         ' The ClosedUgeplan parameter is added only for the statement that uses it.
@@ -234,7 +238,9 @@ Partial Public Class AdminPanel
         cmd.Parameters.AddWithValue("@id", "" & PropertyGrid1.SelectedObject.id)
         cmd.Parameters.AddWithValue("@Lnogle", "" & PropertyGrid1.SelectedObject.Lnogle)
         cmd.ExecuteNonQuery()
-        ConnX1.Close()
+        Finally
+            ConnX1.Close()
+        End Try
 
         ' Reloads the plan list for the current DataGridView1 row, and does nothing when no cell
         ' is selected.
