@@ -45,7 +45,7 @@ Partial Public Class AdminPanel
             "  and SuperUser not like '%-ADMIN-%' " &
             "  and Aktive = 1 " &
             "order By Navn"
-        Dim con2 As New SqlConnection
+        Using con2 As New SqlConnection
         con2.ConnectionString = Conn2
         con2.Open()
 
@@ -75,13 +75,13 @@ Partial Public Class AdminPanel
                 ' with plans 12 "Nord" and 7 "Syd", "-12-7(2U)-" becomes "Nord (12)" and "Syd (7)
                 ' (2U)" on two lines.
                 SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & Chr(CInt("255")), Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ")" & Chr(CInt("255")))
-                SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(1U)", Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (1U)" & Chr(CInt("255")))
-                SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(2U)", Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (2U)" & Chr(CInt("255")))
-                SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(3U)", Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (3U)" & Chr(CInt("255")))
-                SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(4U)", Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (4U)" & Chr(CInt("255")))
-                SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(5U)", Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (5U)" & Chr(CInt("255")))
-                SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(6U)", Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (6U)" & Chr(CInt("255")))
-                SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(Ø)", Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (Ø)" & Chr(CInt("255")))
+                SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(1U)", Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (1U)")
+                SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(2U)", Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (2U)")
+                SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(3U)", Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (3U)")
+                SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(4U)", Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (4U)")
+                SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(5U)", Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (5U)")
+                SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(6U)", Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (6U)")
+                SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(Ø)", Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (Ø)")
 
             Next
             ' Trimming the outer markers first keeps the cell from starting or ending with an
@@ -117,6 +117,7 @@ Partial Public Class AdminPanel
 
         ds.Reset()
         con2.Close()
+        End Using
 
 
     End Sub
@@ -156,7 +157,7 @@ Partial Public Class AdminPanel
 
         da2 = New SqlDataAdapter(Sql, con2)
         da2.SelectCommand.Parameters.AddWithValue("@Lnogle", If(Me.Lnogle, ""))
-        ' Any query error is swallowed. The grids keep whatever rows were loaded before it, and
+        ' Any query error is shown in a message box. The grids keep whatever rows were loaded before it, and
         ' the connection is still closed below.
         Try
             da2.Fill(ds, "Bruger")
@@ -190,7 +191,7 @@ Partial Public Class AdminPanel
             Next
             ds.Reset()
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
 
@@ -215,15 +216,15 @@ Partial Public Class AdminPanel
         Longodkend.Columns.Add("SallaryApproveSee", "Afd.kode")
         Longodkend.Columns.Item("Id1").Visible = False
         Longodkend.Columns.Item("SallaryApprove").Visible = False
-        TextBox2.Text = ""
-        TextBox2.Refresh()
+        TextBox3.Text = ""
+        TextBox3.Refresh()
 
         Dim Sql As String = ""
         Sql = "SELECT Id1,Navn,SallaryApprove , AfdKode, id,FatherID,UserID FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = FatherID " &
             " where Lnogle = @Lnogle and SallaryApprove <> '' " &
             "    and Aktive = 1   " &
             "order By Navn"
-        Dim con2 As New SqlConnection
+        Using con2 As New SqlConnection
         con2.ConnectionString = Conn2
         con2.Open()
 
@@ -261,6 +262,7 @@ Partial Public Class AdminPanel
 
         ds.Reset()
         con2.Close()
+        End Using
 
 
     End Sub
