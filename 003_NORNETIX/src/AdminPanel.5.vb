@@ -11,7 +11,7 @@ Partial Public Class AdminPanel
             ' Moving the current cell to the clicked row lets the code below read that row through
             ' CurrentCell.
             AdgangDGV.CurrentCell = AdgangDGV.Rows(e.RowIndex).Cells("Navn")
-            contextMenuSuper.Items.Clear()
+            ClearSuperMenu()
 
             Dim LineHaveAllBeenRemoved As Boolean = False
             For a = 0 To DataGridView2.Rows.Count - 1
@@ -58,7 +58,7 @@ Partial Public Class AdminPanel
         End If
         If e.Button = Windows.Forms.MouseButtons.Right AndAlso e.RowIndex > -1 AndAlso e.ColumnIndex = 5 Then
             AdgangDGV.CurrentCell = AdgangDGV.Rows(e.RowIndex).Cells("Navn")
-            contextMenuSuper.Items.Clear()
+            ClearSuperMenu()
             Dim Navn As String = "Admin"
             ' A missing SuperUser value counts as not admin. "-1-" in the dashed list marks the
             ' admin role.
@@ -86,11 +86,18 @@ Partial Public Class AdminPanel
 
     End Sub
 
+    Private Sub ClearSuperMenu()
+        For Each it As ToolStripItem In contextMenuSuper.Items
+            If it.Image IsNot Nothing Then it.Image.Dispose()
+        Next
+        contextMenuSuper.Items.Clear()
+    End Sub
+
     Private Sub LonGodkend_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles LonGodkend.CellMouseDown
 
         If e.Button = Windows.Forms.MouseButtons.Right AndAlso e.RowIndex > -1 AndAlso e.ColumnIndex = 3 Then
             Longodkend.CurrentCell = Longodkend.Rows(e.RowIndex).Cells("Navn")
-            contextMenuSuper.Items.Clear()
+            ClearSuperMenu()
 
             Dim LineHaveAllBeenRemoved As Boolean = False
             Dim AllAddedValues As String = ""
@@ -156,7 +163,7 @@ Partial Public Class AdminPanel
         End If
         If e.Button = Windows.Forms.MouseButtons.Right AndAlso e.RowIndex > -1 AndAlso e.ColumnIndex = 5 Then
             AdgangDGV.CurrentCell = AdgangDGV.Rows(e.RowIndex).Cells("Navn")
-            contextMenuSuper.Items.Clear()
+            ClearSuperMenu()
             Dim Navn As String = "Admin"
             If AdgangDGV.Rows(AdgangDGV.CurrentCell.RowIndex).Cells("SuperUser").Value Is Nothing OrElse InStr(AdgangDGV.Rows(AdgangDGV.CurrentCell.RowIndex).Cells("SuperUser").Value.ToString, "-1-") = 0 Then
                 Navn = "Tilføj - " & Navn
@@ -185,7 +192,7 @@ Partial Public Class AdminPanel
 
         If e.Button = Windows.Forms.MouseButtons.Right AndAlso e.RowIndex > -1 AndAlso e.ColumnIndex = 3 Then
             DGVInfomodul.CurrentCell = DGVInfomodul.Rows(e.RowIndex).Cells("Navn")
-            contextMenuSuper.Items.Clear()
+            ClearSuperMenu()
 
             Dim LineHaveAllBeenRemoved As Boolean = False
             Dim AllAddedValues As String = ""
@@ -282,13 +289,16 @@ Partial Public Class AdminPanel
         conn.Open()
 
 
+        Try
         sqlComm = New SqlClient.SqlCommand(sqlQuery, conn)
         sqlComm.CommandType = System.Data.CommandType.Text
         sqlComm.Parameters.AddWithValue("@Super", Strong)
         sqlComm.Parameters.AddWithValue("@UserID", AdgangDGV.Rows(Ar(1)).Cells("Id1").Value.ToString)
         sqlComm.Parameters.AddWithValue("@Lnogle", If(Lnogle, ""))
         sqlComm.ExecuteNonQuery()
+        Finally
         conn.Close()
+        End Try
 
 
         ' Reloading replaces the rows, so row indexes stored in earlier menu tags no longer apply.
@@ -332,6 +342,7 @@ Partial Public Class AdminPanel
         conn.Open()
 
 
+        Try
         sqlComm = New SqlClient.SqlCommand(sqlQuery, conn)
         sqlComm.CommandType = System.Data.CommandType.Text
         ' Trimming here drops the trailing pipe left by an add.
@@ -339,7 +350,9 @@ Partial Public Class AdminPanel
         sqlComm.Parameters.AddWithValue("@UserID", Longodkend.Rows(Ar(1)).Cells("Id1").Value.ToString)
         sqlComm.Parameters.AddWithValue("@Lnogle", If(Lnogle, ""))
         sqlComm.ExecuteNonQuery()
+        Finally
         conn.Close()
+        End Try
 
 
         Udfyld_LonGodkend()
