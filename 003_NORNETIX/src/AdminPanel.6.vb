@@ -160,9 +160,9 @@ Partial Public Class AdminPanel
 
         If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
 
-            ' Both calls append, so choosing an existing file adds to its end rather than
-            ' replacing it.
-            My.Computer.FileSystem.WriteAllText(SaveFileDialog1.FileName, "", True)
+            ' The first call clears the file, so choosing an existing file replaces its
+            ' contents.
+            My.Computer.FileSystem.WriteAllText(SaveFileDialog1.FileName, "", False)
             My.Computer.FileSystem.WriteAllText(SaveFileDialog1.FileName, fordeling, True)
 
         End If
@@ -196,7 +196,7 @@ Partial Public Class AdminPanel
 
         If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
 
-            My.Computer.FileSystem.WriteAllText(SaveFileDialog1.FileName, "", True)
+            My.Computer.FileSystem.WriteAllText(SaveFileDialog1.FileName, "", False)
             My.Computer.FileSystem.WriteAllText(SaveFileDialog1.FileName, fordeling, True)
 
         End If
@@ -255,7 +255,7 @@ Partial Public Class AdminPanel
 
         If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
 
-            My.Computer.FileSystem.WriteAllText(SaveFileDialog1.FileName, "", True)
+            My.Computer.FileSystem.WriteAllText(SaveFileDialog1.FileName, "", False)
             My.Computer.FileSystem.WriteAllText(SaveFileDialog1.FileName, fordeling, True)
 
 
@@ -300,7 +300,7 @@ Partial Public Class AdminPanel
 
         If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
 
-            My.Computer.FileSystem.WriteAllText(SaveFileDialog1.FileName, "", True)
+            My.Computer.FileSystem.WriteAllText(SaveFileDialog1.FileName, "", False)
             My.Computer.FileSystem.WriteAllText(SaveFileDialog1.FileName, fordeling, True)
 
 
@@ -333,10 +333,11 @@ Partial Public Class AdminPanel
         End If
 
         ' The current row is skipped. A change is rejected if the new start or the new end falls
-        ' inside another row's period, with both bounds inclusive. The reported line is 1-based.
+        ' inside another row's period, or the new period encloses it, with both bounds
+        ' inclusive. The reported line is 1-based.
         For a = 0 To DataGridView5.Rows.Count - 1
             If DataGridView5.CurrentRow.Index <> a Then
-                If DateTimePickerAnsatFra.Value >= DataGridView5.Rows(a).Cells("Fra").Value.ToString AndAlso DateTimePickerAnsatFra.Value <= DataGridView5.Rows(a).Cells("Til").Value.ToString OrElse DateTimePickerAnsatTil.Value >= DataGridView5.Rows(a).Cells("Fra").Value.ToString AndAlso DateTimePickerAnsatTil.Value <= DataGridView5.Rows(a).Cells("Til").Value.ToString Then
+                If DateTimePickerAnsatFra.Value >= DataGridView5.Rows(a).Cells("Fra").Value.ToString AndAlso DateTimePickerAnsatFra.Value <= DataGridView5.Rows(a).Cells("Til").Value.ToString OrElse DateTimePickerAnsatTil.Value >= DataGridView5.Rows(a).Cells("Fra").Value.ToString AndAlso DateTimePickerAnsatTil.Value <= DataGridView5.Rows(a).Cells("Til").Value.ToString OrElse DateTimePickerAnsatFra.Value <= DataGridView5.Rows(a).Cells("Fra").Value.ToString AndAlso DateTimePickerAnsatTil.Value >= DataGridView5.Rows(a).Cells("Til").Value.ToString Then
                     MsgBox("Der er overlap af perioder, i linje: " & a + 1)
                     Exit Sub
                 End If
