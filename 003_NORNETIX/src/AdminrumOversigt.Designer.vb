@@ -138,7 +138,7 @@ Partial Class AdminrumOversigt
         Me.GroupBox2.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
         Me.GroupBox2.Name = "GroupBox2"
         Me.GroupBox2.Padding = New System.Windows.Forms.Padding(4, 5, 4, 5)
-        Me.GroupBox2.Size = New System.Drawing.Size(447, 78)
+        Me.GroupBox2.Size = New System.Drawing.Size(600, 125)
         Me.GroupBox2.TabIndex = 9
         Me.GroupBox2.TabStop = False
         Me.GroupBox2.Text = "Stregdag efter vagt"
@@ -146,7 +146,7 @@ Partial Class AdminrumOversigt
         'Label59
         '
         Me.Label59.AutoSize = True
-        Me.Label59.Location = New System.Drawing.Point(-4, 60)
+        Me.Label59.Location = New System.Drawing.Point(10, 60)
         Me.Label59.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
         Me.Label59.Name = "Label59"
         Me.Label59.Size = New System.Drawing.Size(556, 20)
@@ -155,7 +155,7 @@ Partial Class AdminrumOversigt
         '
         'NonCodesWeekendsHolydays
         '
-        Me.NonCodesWeekendsHolydays.Location = New System.Drawing.Point(-4, 89)
+        Me.NonCodesWeekendsHolydays.Location = New System.Drawing.Point(10, 89)
         Me.NonCodesWeekendsHolydays.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
         Me.NonCodesWeekendsHolydays.Name = "NonCodesWeekendsHolydays"
         Me.NonCodesWeekendsHolydays.Size = New System.Drawing.Size(385, 26)
