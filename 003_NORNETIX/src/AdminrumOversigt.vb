@@ -9,6 +9,7 @@ Public Class AdminrumOversigt
         Dim SQLconn As New SqlClient.SqlConnection
         SQLconn.ConnectionString = conn(0)
         SQLconn.Open()
+        Try
 
         Dim test As New DataSet
         Dim dato_min As New DataSet
@@ -229,7 +230,9 @@ Public Class AdminrumOversigt
         End If
         Plan_loops = 0
 
-        SQLconn.Close()
+        Finally
+            SQLconn.Close()
+        End Try
         Loader = False
     End Sub
     ''' <summary>
@@ -281,6 +284,7 @@ Public Class AdminrumOversigt
         Dim SQLconn As New SqlClient.SqlConnection
         SQLconn.ConnectionString = conn(0)
         SQLconn.Open()
+        Try
         Dim test As New DataSet
         Dim SQLquery As String
 
@@ -330,10 +334,8 @@ Public Class AdminrumOversigt
 
 
         test.Tables("Plan").Rows(0).Item("WorkRules") = ArbejdstidsreglerChecked.Checked
-        ' If trimming changes the text, the assignment raises TextChanged again. This handler then
-        ' runs once more, nested, before carrying on.
-        NonCodesWeekendsHolydays.Text = NonCodesWeekendsHolydays.Text.Trim.Trim(",").Trim
-        test.Tables("Plan").Rows(0).Item("NonCodesWeekendsHolydays") = NonCodesWeekendsHolydays.Text
+        ' Only the stored value is trimmed; the text box keeps what the user is typing.
+        test.Tables("Plan").Rows(0).Item("NonCodesWeekendsHolydays") = NonCodesWeekendsHolydays.Text.Trim.Trim(",").Trim
         test.Tables("Plan").Rows(0).Item("ForespoergselCantWishWeeksFromNow") = ForespoergselCantWishWeeksFromNow.Value
 
         'StregdagEfterVagt
@@ -364,7 +366,9 @@ Public Class AdminrumOversigt
         ' Writes the row only if a value differs from what was read. If another user changed the
         ' row in the meantime, the builder's concurrency check makes this fail.
         sqlammen.Update(test, "Plan")
-        SQLconn.Close()
+        Finally
+            SQLconn.Close()
+        End Try
     End Sub
 
     ''' <summary>
