@@ -281,6 +281,8 @@ Partial Public Class AfvigerSkema
                 If VSId1.Text <> "" Then
                     ds3.Tables("Vagtsedler").Rows(0).Item("Godkendt") = "Auto sendt: " & DateTime.Now
                 End If
+            ElseIf VSId1.Text = "" Then
+                ds3.Tables("Vagtsedler").Rows(0).Item("Godkendt") = "Afventer"
             End If
         End If
         connect_db.SQL_SaveDataset(ds3, da, "Vagtsedler", "Kalender Vagtgem_Click", Nothing, True, "", "", "")
@@ -437,7 +439,7 @@ Partial Public Class AfvigerSkema
         If MessageBox.Show(Me, msg, caption, MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
             Dim ds As New DataSet
             Dim da As SqlClient.SqlDataAdapter
-            Dim obj As Object() = connect_db.SQL_con("SELECT * FROM Vagtsedler where Id1 = " & Vagtdgv.Rows(Vagtdgv.CurrentCellAddress.Y).Cells(11).Value & " and Lnogle = '" & ParameterGrouddata.Lokalnogle & "'", "Vagtsedler", "Kalender VSslet_Click", Nothing, True, True, "", "")
+            Dim obj As Object() = connect_db.SQL_con("SELECT * FROM Vagtsedler where Id1 = " & CLng(VSId1.Text).ToString(Globalization.CultureInfo.InvariantCulture) & " and Lnogle = '" & ParameterGrouddata.Lokalnogle & "'", "Vagtsedler", "Kalender VSslet_Click", Nothing, True, True, "", "")
             ds = obj(0)
             da = obj(1)
             ds.Tables("Vagtsedler").Rows(0).Delete()
@@ -641,6 +643,7 @@ Partial Public Class AfvigerSkema
                 Exit Sub
             Else
                 Kodelabel.Text = ""
+                Kodelabel.Tag = ""
 
             End If
         End If
