@@ -59,9 +59,9 @@ Partial Public Class ArbejdsTidsRegler
                 If Not NeedKbr AndAlso IsNumeric(MMT_Koder(iKode, 1)) AndAlso CDbl(MMT_Koder(iKode, 1)) >= 831 AndAlso CDbl(MMT_Koder(iKode, 1)) <= 859 OrElse Not NeedKbr AndAlso InStr("-839-841-847-848-607-608-609-644-645-646-653-656-859-851-852-853-854-855-856-857-859-861-863-864-865-866-867-868-869-871-872-873-874-875-876-877-878-879-", "-" & MMT_Koder(iKode, 1) & "-") > 0 OrElse Not NeedKbr AndAlso MMT_Koder(iKode, 2).Length >= 3 AndAlso MMT_Koder(iKode, 2).ToLower.Substring(0, 3) = "fea" OrElse Not NeedKbr AndAlso MMT_Koder(iKode, 1) = "250" OrElse Not NeedKbr AndAlso MMT_Koder(iKode, 1) = "321" Then
                     Intervallerfea = Intervallerfea & MMT_Koder(iKode, 1) & "///,"
                 Else
-                    ' CInt rounds before the comparison, so "0.8" passes but "0.5" rounds to 0 and
-                    ' does not.
-                    If IsNumeric(MMT_Koder(iKode, 7)) AndAlso CInt(MMT_Koder(iKode, 7)) >= 0.75 AndAlso InStr("-380-001-002-003-099-430-", "-" & MMT_Koder(iKode, 1) & "-") = 0 OrElse MMT_Koder(iKode, 6) <> "" AndAlso IsNumeric(MMT_Koder(iKode, 6)) AndAlso CInt(MMT_Koder(iKode, 6)) > 0 AndAlso InStr("-380-001-002-003-099-430-", "-" & MMT_Koder(iKode, 1) & "-") = 0 Then
+                    ' The value is compared unrounded, so "0.8" passes but "0.5" does
+                    ' not.
+                    If IsNumeric(MMT_Koder(iKode, 7)) AndAlso CDbl(MMT_Koder(iKode, 7)) >= 0.75 AndAlso InStr("-380-001-002-003-099-430-", "-" & MMT_Koder(iKode, 1) & "-") = 0 OrElse MMT_Koder(iKode, 6) <> "" AndAlso IsNumeric(MMT_Koder(iKode, 6)) AndAlso CInt(MMT_Koder(iKode, 6)) > 0 AndAlso InStr("-380-001-002-003-099-430-", "-" & MMT_Koder(iKode, 1) & "-") = 0 Then
                         NotNattevagtKorsel = NotNattevagtKorsel & MMT_Koder(iKode, 1) & "///,"
                     End If
                     If MMT_Koder(iKode, 1) <> "640" Then
@@ -515,11 +515,11 @@ Partial Public Class ArbejdsTidsRegler
 
                                 For grp = 0 To Tester6.Count - 1
 
-                                    If Tester6(grp) = Items(j + 2) Then
+                                    If Tester6(grp).Split(",")(0) = Items(j + 2) Then
                                         Dim Tester7 As String() = Tester6(grp).Split(",")
-                                        Undtagelse = CInt(Tester7(0))
-                                        Undtagelse1 = CBool(Tester7(0))
-                                        Undtagelse2 = CBool(Tester7(0))
+                                        Undtagelse = CInt(Tester7(1))
+                                        Undtagelse1 = CBool(Tester7(2))
+                                        Undtagelse2 = CBool(Tester7(2))
                                         Exit For
                                     End If
                                 Next
@@ -583,7 +583,7 @@ Partial Public Class ArbejdsTidsRegler
                             PlanArray(Teller, 7) = ""
 
                             If InStr(Intervallerfea, "," & Items(j + 2) & "/") > 0 Then
-                                If InStr(Intervallerfea, "," & Items(j + 2) & "//,") > 0 Then
+                                If InStr(Intervallerfea, "," & Items(j + 2) & "///,") > 0 Then
                                     PlanArray(Teller, 7) = "FEA"
                                 End If
                                 If InStr(Intervallerfea, "," & Items(j + 2) & "//,") > 0 AndAlso InStr(Intervallerfea, "," & Items(j + 2) & "//") > 0 Then
