@@ -1634,7 +1634,7 @@ Partial Public Class ArbejdsTidsRegler
                                     If tekst5.Length = 1 Then
                                         tekst5 = "0" & tekst5
                                     End If
-                                    fejlkonkatenering = TimeSpans.TotalHours & ":" & tekst5
+                                    fejlkonkatenering = Int(TimeSpans.TotalHours) & ":" & tekst5
                                     antalFejl = antalFejl + 1
                                 End If
                             Next
