@@ -41,7 +41,7 @@ Partial Public Class ArbejdsTidsRegler
                     tmpdatostr2 = Datostart.AddDays(j)
                     If InStr(NedsatFriDøgn, tmpdatostr2) > 0 Then
                         If Not holdeslut Then
-                            i = j + 2
+                            i = j
                             Ferietal = j
                             TjkFerieCounter = 0
                             holdeslut = True
@@ -233,7 +233,7 @@ Partial Public Class ArbejdsTidsRegler
                             Dim tmpstarttimeMinusMon As Integer = 0
                             Dim tmpendTimeMinusMon As Integer = 0
                             Dim tmpCodeParts As String() = tmpcards.Split("|")
-                            If tmpCodeParts.Length >= 3 Then
+                            If tmpCodeParts.Length >= 4 Then
                                 ' Codes "001" are left out of the day's codes, but the card id
                                 ' still goes into the summary below.
                                 If tmpCodeParts(3) <> "001" Then
@@ -278,6 +278,7 @@ Partial Public Class ArbejdsTidsRegler
                             Dim sorttmpCards() As String = SortCodesWish(TmpstoreKode, tmpCodeParts).split("|")
                             tmpstarttimeMon = CInt(sorttmpCards(0))
                             tmpendTimeMon = CInt(sorttmpCards(1))
+                            Dim tmpIndsat As Integer = 0
                             For j2 = 3 To tmpCodeParts.Length - 1 Step 3
                                 If tmpCodeParts(j2) <> "001" Then
                                     If tmpendTimeMon >= tmpstarttimeMon Then
@@ -286,10 +287,17 @@ Partial Public Class ArbejdsTidsRegler
                                         End If
                                         TmpstoreKode = TmpstoreKode & tmpCodeParts(j2 - 2) & "|" & tmpCodeParts(j2 - 1) & "|" & tmpCodeParts(j2)
                                     Else
-                                        If TmpstoreKode <> "" Then
-                                            TmpstoreKode = "|" & TmpstoreKode
+                                        Dim tmpTriple As String = tmpCodeParts(j2 - 2) & "|" & tmpCodeParts(j2 - 1) & "|" & tmpCodeParts(j2)
+                                        If tmpIndsat > 0 Then
+                                            TmpstoreKode = TmpstoreKode.Insert(tmpIndsat, "|" & tmpTriple)
+                                            tmpIndsat += tmpTriple.Length + 1
+                                        Else
+                                            If TmpstoreKode <> "" Then
+                                                TmpstoreKode = "|" & TmpstoreKode
+                                            End If
+                                            TmpstoreKode = tmpTriple & TmpstoreKode
+                                            tmpIndsat = tmpTriple.Length
                                         End If
-                                        TmpstoreKode = tmpCodeParts(j2 - 2) & "|" & tmpCodeParts(j2 - 1) & "|" & tmpCodeParts(j2) & TmpstoreKode
                                     End If
 
                                 End If
