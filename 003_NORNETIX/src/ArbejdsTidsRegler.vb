@@ -40,9 +40,9 @@ Partial Public Class ArbejdsTidsRegler
     ''' <remarks></remarks>
     Private Sub FindAllCodes(ByVal Payrolesystem As String, ByVal OverenskomstSD As String, ByVal Dat As String)
 
-        ' Skips the rebuild when the list was last built for this payroll system. Only the
+        ' Skips the rebuild when the code-table list was last built for this payroll system. Only the
         ' code-table branch records the system, so the agreement branch rebuilds on every call.
-        If AllCoderPayrolsystem = Payrolesystem Then Exit Sub
+        If AllCoderPayrolsystem = Payrolesystem AndAlso (OverenskomstSD = "0" OrElse OverenskomstSD = "") Then Exit Sub
 
         Dim i, q As Integer
         If OverenskomstSD = "0" OrElse OverenskomstSD = "" Then
@@ -59,6 +59,7 @@ Partial Public Class ArbejdsTidsRegler
 
         ' CInt throws if Dat is not numeric.
         Dim dRowsSALARY() As DataRow = NORNETIX.NormClassSD.Find_Salarysort_Overenskomst(OverenskomstSD, CInt(Dat), "")
+        AllCoderPayrolsystem = ""
 
         ' Codes are dash-delimited with dashes at both ends, so a search for "-001-" matches a
         ' whole code only, never part of "1001".
