@@ -18,7 +18,7 @@ Module ArbejdstidsRegler_Modul
         ArbejdsTiderKonflikter = linie_U
         'Del 2 ArbejdsregelText
         Dim Ny_ArbejdsregelText As String = ""
-        Dim ArbejdsregelText_U() As String = ArbejdsregelText.Split(vbLf)
+        Dim ArbejdsregelText_U() As String = ArbejdsregelText.Replace(vbCrLf, vbLf).Split(vbLf)
         For i2 As Integer = 0 To ArbejdsregelText_U.Length - 1
             ' Lines of 10 characters or fewer are dropped, since the date is read from the first
             ' 10 characters.
