@@ -70,9 +70,11 @@ Partial Public Class AutoStart
             Dim NewCol As New DataGridViewTextBoxColumn
             NewCol.Width = 55
             NewCol.SortMode = DataGridViewColumnSortMode.NotSortable
-            ' Week numbers use the first-four-day rule with Monday as the first day, which matches
-            ' ISO numbering on the Gregorian calendar.
-            Dim dgvKalWeek As Integer = Globalization.CultureInfo.CurrentCulture.Calendar.GetWeekOfYear(CurrentDate, Globalization.CalendarWeekRule.FirstFourDayWeek, DayOfWeek.Monday)
+            ' Week numbers follow ISO numbering: Monday to Wednesday are moved to the same week's
+            ' Thursday before the first-four-day rule with Monday as the first day is applied.
+            Dim isoWeekDate As Date = CurrentDate
+            If CurrentDate.DayOfWeek >= DayOfWeek.Monday AndAlso CurrentDate.DayOfWeek <= DayOfWeek.Wednesday Then isoWeekDate = CurrentDate.AddDays(3)
+            Dim dgvKalWeek As Integer = Globalization.CultureInfo.CurrentCulture.Calendar.GetWeekOfYear(isoWeekDate, Globalization.CalendarWeekRule.FirstFourDayWeek, DayOfWeek.Monday)
             Dim dgvDayMonth As String = CurrentDate.Day & "/" & CurrentDate.Month
             NewCol.HeaderText = BuildHeaderText(DateValueInt, dgvKalWeek, DayNames(DateValueInt), dgvDayMonth, holidayName)
             ' Indexes 5 and 6 are Saturday and Sunday in DayNames.
@@ -241,8 +243,8 @@ Partial Public Class AutoStart
                             Dim optaDate As Date = _savedStartDate.AddDays(dayCounter)
                             Dim optaDayMonth As String = optaDate.Day & "/" & optaDate.Month
                             Dim optaDayOfWeek As Integer = pp
-                            Dim optaHolidayName As String = ""
                             Dim dayDateInt As Integer = CInt(optaDate.ToString("yyyyMMdd"))
+                            Dim optaHolidayName As String = GetHolidayName(dayDateInt)
                             DGVOptal.Columns(dayCounter).HeaderText = BuildHeaderText(optaDayOfWeek, kalWeek, DayNames(optaDayOfWeek), optaDayMonth, optaHolidayName)
                             If optaDayOfWeek = 5 OrElse optaDayOfWeek = 6 Then
                                 DGVOptal.Columns(dayCounter).HeaderCell.Style.BackColor = Color.FromArgb(180, 200, 230)
@@ -653,6 +655,7 @@ Partial Public Class AutoStart
                                                     pbarMod.Visible = pb.Visible
                                                     ' The timer runs only while ProgressBar1 is visible.
                                                     If pb.Visible AndAlso Not pbarTimer.Enabled Then
+                                                        pbarMod.Value = 0
                                                         pbarTimer.Start()
                                                     ElseIf Not pb.Visible AndAlso pbarTimer.Enabled Then
                                                         pbarTimer.Stop()
@@ -669,7 +672,7 @@ Partial Public Class AutoStart
     Private Function GetUgeText(d As Date) As String
         ' Uses the same week rule as the DGV headers, so the navigator and the grid show matching
         ' week numbers.
-        Dim kalWeek As Integer = Globalization.CultureInfo.CurrentCulture.Calendar.GetWeekOfYear(d, Globalization.CalendarWeekRule.FirstFourDayWeek, DayOfWeek.Monday)
+        Dim kalWeek As Integer = Globalization.CultureInfo.CurrentCulture.Calendar.GetWeekOfYear(If(d.DayOfWeek >= DayOfWeek.Monday AndAlso d.DayOfWeek <= DayOfWeek.Wednesday, d.AddDays(3), d), Globalization.CalendarWeekRule.FirstFourDayWeek, DayOfWeek.Monday)
         Return String.Format("Uge: {0} - {1:dd-MM-yyyy}", kalWeek, d)
     End Function
 
