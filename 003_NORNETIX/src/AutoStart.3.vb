@@ -113,7 +113,7 @@ Partial Public Class AutoStart
                     Else
                         ' FALLBACK: Læs fra gamle kolonner (bagudkompatibilitet)
                         If CBool(row("TransferFri")) Then
-                            Dim vagtkodeNavn As String = If(row("TransferFriKode")?.ToString(), "/")
+                            Dim vagtkodeNavn As String = If(IsDBNull(row("TransferFriKode")), "/", row("TransferFriKode").ToString())
                             ' Lookup koder fra navn (TransferFriKode kan være en kode-nøgle)
                             .TransferRules.Add(New TransferRule With {
                                 .ScheduleName = "Fri",
@@ -124,7 +124,7 @@ Partial Public Class AutoStart
                         End If
 
                         If CBool(row("TransferBF")) Then
-                            Dim vagtkodeNavn As String = If(row("TransferBFKode")?.ToString(), "BF")
+                            Dim vagtkodeNavn As String = If(IsDBNull(row("TransferBFKode")), "BF", row("TransferBFKode").ToString())
                             ' Lookup koder fra navn (TransferBFKode kan være en kode-nøgle)
                             .TransferRules.Add(New TransferRule With {
                                 .ScheduleName = "BF",
