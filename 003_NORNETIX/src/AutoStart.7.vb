@@ -320,6 +320,7 @@ Partial Public Class AutoStart
             UpdateUndoRedoButtons()
 
             RecalculateEmployeeHours(emp, rowIndex)
+            _planIsDirty = True
             _selectedCells.Clear()
             DGV.Invalidate()
             RefreshDGVOptal()
