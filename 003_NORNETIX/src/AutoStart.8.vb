@@ -122,6 +122,8 @@ Partial Public Class AutoStart
             StartNormCalculation()
         Catch ex As Exception
             Console.WriteLine($"[DND ERROR] RedoSwap: {ex.Message}")
+            UndoSwap(action)
+            Throw
         End Try
     End Sub
 
