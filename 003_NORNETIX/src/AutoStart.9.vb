@@ -124,12 +124,15 @@ Partial Public Class AutoStart
             Dim allExistingArbejdsTider(,) As String = Nothing
 
             Try
-                ' If this fails the array stays Nothing. HasExistingUserCode then always returns
-                ' False, so no work-time conflicts are reported and step 5 does not skip any day
-                ' for existing codes.
+                ' If this fails the transfer stops here, before anything is written to the
+                ' database.
                 allExistingArbejdsTider = CodeToFromDB.GetUserCodeFromDB(days, allUserIds, startDateInt, False, False)
             Catch ex As Exception
                 Console.WriteLine($"[OVERFØRSEL] Kunne ikke hente User_Codes: {ex.Message}")
+                HideProgress()
+                MessageBox.Show($"Kunne ikke hente eksisterende arbejdstider. Overførslen er afbrudt.{vbCrLf}{ex.Message}",
+                               "Fejl", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return
             End Try
 
             UpdateProgress(5, "Scanner for konflikter...")
@@ -222,7 +225,7 @@ Partial Public Class AutoStart
             If conflictList.Count > 0 Then
                 ' At most 30 lines are listed. Example: 45 conflicts shows 30 lines plus "... og
                 ' 15 flere".
-                Dim maxConflicts As Integer = BASE_ROW_HEIGHT
+                Dim maxConflicts As Integer = 30
                 Dim conflictMsg As String = $"Der blev fundet {conflictList.Count} konflikter med eksisterende data:" & vbCrLf & vbCrLf
                 ' The upper bound is the smaller of the last index and 29, so short lists are not
                 ' overrun.
