@@ -34,6 +34,7 @@ Public Class AutoroasterV2
                             Optional oversigtSort As String = "",
                             Optional useCustomSort As Boolean = False)
         AutoStart.ShowProgress(100, "Forbereder autorostering...")
+        Try
 
         ' --- STEP 1: Medarbejderliste ---
         Dim staff As New List(Of EmployeeInfo)
@@ -246,7 +247,9 @@ Public Class AutoroasterV2
             Next
 
         End If
-        AutoStart.HideProgress()
+        Finally
+            AutoStart.HideProgress()
+        End Try
     End Sub
 
     ''' <summary>
