@@ -7,9 +7,9 @@ Public Class Backup_Plans_Tlf
     ''' is written when no row matches or the column is NULL.
     ''' </summary>
     Public Shared Sub Make_OversigPlan(MainFolder As String)
+        Dim Cn As SqlConnection = New SqlConnection
         Try
 
-            Dim Cn As SqlConnection = New SqlConnection
             Cn.ConnectionString = conn(0)
             Cn.Open()
             Dim ds As DataSet = New DataSet
@@ -54,6 +54,8 @@ Public Class Backup_Plans_Tlf
 
         Catch ex As Exception
 
+        Finally
+            Cn.Close()
         End Try
 
     End Sub
@@ -119,13 +121,13 @@ Public Class Backup_Plans_Tlf
                         DSplantext = SQL_con("select TOP 1 Dato, Ugeplantxt from Ugeplan where Dato = " & datotodate(mandagdenne) & " and Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and Aplan = " & DSplan.Tables("Plan").Rows(0).Item("id").ToString, "Plantxt", "plantxt uge 1 HentBackupPlan_Tick", Nothing, False, True, "", "")
                         If DSplantext.Tables("Plantxt").Rows.Count > 0 Then
 
-                            If IO.File.Exists(MainFolder & PlanNvn.Replace("?", "").Replace("æ", "a").Replace("ø", "o").Replace("å", "a").Trim & "_" & mandagdenne.ToShortDateString & ".txt") Then
-                                IO.File.Delete(MainFolder & PlanNvn.Replace("æ", "a").Replace("ø", "o").Replace("å", "a") & "_" & mandagdenne.ToShortDateString & ".txt")
+                            If IO.File.Exists(MainFolder & PlanNvn.Replace("?", "").Replace("æ", "a").Replace("ø", "o").Replace("å", "a").Trim & "_" & mandagdenne.ToShortDateString.Replace("/", "-") & ".txt") Then
+                                IO.File.Delete(MainFolder & PlanNvn.Replace("?", "").Replace("æ", "a").Replace("ø", "o").Replace("å", "a").Trim & "_" & mandagdenne.ToShortDateString.Replace("/", "-") & ".txt")
                             End If
                             Dim sw As IO.StreamWriter = New IO.StreamWriter(MainFolder & PlanNvn.Replace("?", "").Replace("æ", "a").Replace("ø", "o").Replace("å", "a").Trim & "_" & mandagdenne.ToShortDateString.Replace("/", "-") & ".txt")
                             ' Only encrypted text is stored on disk.
                             sw.Write(TripleDES.EncryptAES(DSplantext.Tables("Plantxt").Rows(0).Item("Ugeplantxt").ToString))
-                            Filer = Filer + PlanNvn.Replace("æ", "a").Replace("ø", "o").Replace("å", "a") & "_" & mandagdenne.ToShortDateString & ".txt" & Chr(255)
+                            Filer = Filer + PlanNvn.Replace("?", "").Replace("æ", "a").Replace("ø", "o").Replace("å", "a").Trim & "_" & mandagdenne.ToShortDateString.Replace("/", "-") & ".txt" & Chr(255)
                             sw.Close()
                         End If
 
@@ -134,12 +136,12 @@ Public Class Backup_Plans_Tlf
                         DSplantext = SQL_con("select TOP 1 Dato, Ugeplantxt from Ugeplan where Dato = " & datotodate(mandagnaeste) & " and Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and Aplan = " & DSplan.Tables("Plan").Rows(0).Item("id").ToString, "Plantxt", "plantxt uge 2 HentBackupPlan_Tick", Nothing, False, False, "", "")
                         If DSplantext.Tables("Plantxt").Rows.Count > 0 Then
 
-                            If IO.File.Exists(MainFolder & PlanNvn.Replace("?", "").Replace("æ", "a").Replace("ø", "o").Replace("å", "a").Trim & "_" & mandagnaeste.ToShortDateString & ".txt") Then
-                                IO.File.Delete(MainFolder & PlanNvn.Replace("æ", "a").Replace("ø", "o").Replace("å", "a") & "_" & mandagnaeste.ToShortDateString & ".txt")
+                            If IO.File.Exists(MainFolder & PlanNvn.Replace("?", "").Replace("æ", "a").Replace("ø", "o").Replace("å", "a").Trim & "_" & mandagnaeste.ToShortDateString.Replace("/", "-") & ".txt") Then
+                                IO.File.Delete(MainFolder & PlanNvn.Replace("?", "").Replace("æ", "a").Replace("ø", "o").Replace("å", "a").Trim & "_" & mandagnaeste.ToShortDateString.Replace("/", "-") & ".txt")
                             End If
-                            Dim sw As IO.StreamWriter = New IO.StreamWriter(MainFolder & PlanNvn.Replace("æ", "a").Replace("ø", "o").Replace("å", "a") & "_" & mandagnaeste.ToShortDateString.Replace("/", "-") & ".txt")
+                            Dim sw As IO.StreamWriter = New IO.StreamWriter(MainFolder & PlanNvn.Replace("?", "").Replace("æ", "a").Replace("ø", "o").Replace("å", "a").Trim & "_" & mandagnaeste.ToShortDateString.Replace("/", "-") & ".txt")
                             sw.Write(TripleDES.EncryptAES(DSplantext.Tables("Plantxt").Rows(0).Item("Ugeplantxt").ToString))
-                            Filer = Filer + PlanNvn.Replace("æ", "a").Replace("ø", "o").Replace("å", "a") & "_" & mandagnaeste.ToShortDateString & ".txt" & Chr(255)
+                            Filer = Filer + PlanNvn.Replace("?", "").Replace("æ", "a").Replace("ø", "o").Replace("å", "a").Trim & "_" & mandagnaeste.ToShortDateString.Replace("/", "-") & ".txt" & Chr(255)
                             sw.Close()
                         End If
 
@@ -148,12 +150,12 @@ Public Class Backup_Plans_Tlf
                         DSplantext = SQL_con("select TOP 1 Dato, Ugeplantxt from Ugeplan where Dato = " & datotodate(mandagnaesten) & " and Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and Aplan = " & DSplan.Tables("Plan").Rows(0).Item("id").ToString, "Plantxt", "plantxt uge 3 HentBackupPlan_Tick", Nothing, False, False, "", "")
                         If DSplantext.Tables("Plantxt").Rows.Count > 0 Then
 
-                            If IO.File.Exists(MainFolder & PlanNvn.Replace("æ", "a").Replace("ø", "o").Replace("å", "a") & "_" & mandagnaesten.ToShortDateString & ".txt") Then
-                                IO.File.Delete(MainFolder & PlanNvn.Replace("æ", "a").Replace("ø", "o").Replace("å", "a") & "_" & mandagnaesten.ToShortDateString & ".txt")
+                            If IO.File.Exists(MainFolder & PlanNvn.Replace("?", "").Replace("æ", "a").Replace("ø", "o").Replace("å", "a").Trim & "_" & mandagnaesten.ToShortDateString.Replace("/", "-") & ".txt") Then
+                                IO.File.Delete(MainFolder & PlanNvn.Replace("?", "").Replace("æ", "a").Replace("ø", "o").Replace("å", "a").Trim & "_" & mandagnaesten.ToShortDateString.Replace("/", "-") & ".txt")
                             End If
-                            Dim sw As IO.StreamWriter = New IO.StreamWriter(MainFolder & PlanNvn.Replace("æ", "a").Replace("ø", "o").Replace("å", "a") & "_" & mandagnaesten.ToShortDateString.Replace("/", "-") & ".txt")
+                            Dim sw As IO.StreamWriter = New IO.StreamWriter(MainFolder & PlanNvn.Replace("?", "").Replace("æ", "a").Replace("ø", "o").Replace("å", "a").Trim & "_" & mandagnaesten.ToShortDateString.Replace("/", "-") & ".txt")
                             sw.Write(TripleDES.EncryptAES(DSplantext.Tables("Plantxt").Rows(0).Item("Ugeplantxt").ToString))
-                            Filer = Filer + PlanNvn.Replace("æ", "a").Replace("ø", "o").Replace("å", "a") & "_" & mandagnaesten.ToShortDateString & ".txt" & Chr(255)
+                            Filer = Filer + PlanNvn.Replace("?", "").Replace("æ", "a").Replace("ø", "o").Replace("å", "a").Trim & "_" & mandagnaesten.ToShortDateString.Replace("/", "-") & ".txt" & Chr(255)
                             sw.Close()
                         End If
 
