@@ -261,11 +261,12 @@ Public Class BlockPreferencesAdmin
         Try
             Konfigurationer.Clear()
 
-            ' Filtered on Lnogle only, so configurations of every plan under this key are listed.
-            ' Saving overwrites Plannr with this form's Plannr.
-            Dim sqlCmd As String = "SELECT * FROM Plan_Autoroaster_BlockConfigurations WHERE Lnogle = @Lnogle ORDER BY Navn"
+            ' Filtered on Lnogle and Plannr, so only this plan's configurations are listed.
+            ' Saving writes this form's Plannr.
+            Dim sqlCmd As String = "SELECT * FROM Plan_Autoroaster_BlockConfigurations WHERE Lnogle = @Lnogle AND Plannr = @Plannr ORDER BY Navn"
             Dim sqlParams As SqlClient.SqlParameter() = {
-                New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle)
+                New SqlClient.SqlParameter("@Lnogle", ParameterGrouddata.Lokalnogle),
+                New SqlClient.SqlParameter("@Plannr", Plannr)
             }
             Dim ds As Object = connect_db.SQL_conV2(sqlCmd, "Configs", "Henter blokeringskonfigurationer", sqlParams, False, True, "", "")
 
@@ -556,8 +557,8 @@ Public Class BlockPreferencesAdmin
         For Each selectedItems In ListBox_TilgaengeligeMedarbejdere.SelectedItems
             Dim empName As String = CStr(selectedItems)
             ' The list boxes hold names only, so the employee is found by name. With two employees
-            ' of the same name, the first one in AlleMedarbejdere is taken.
-            Dim emp As EmployeeInfo = AlleMedarbejdere.FirstOrDefault(Function(x) x.Navn = empName)
+            ' of the same name, the first one in AlleMedarbejdere not yet assigned is taken.
+            Dim emp As EmployeeInfo = AlleMedarbejdere.FirstOrDefault(Function(x) x.Navn = empName AndAlso Not AktuelKonfiguration.TildelteMedarbejdere.Contains(x.ID))
 
             If emp IsNot Nothing AndAlso Not AktuelKonfiguration.TildelteMedarbejdere.Contains(emp.ID) Then
                 AktuelKonfiguration.TildelteMedarbejdere.Add(emp.ID)
