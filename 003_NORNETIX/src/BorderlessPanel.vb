@@ -303,6 +303,7 @@ Public Class PillFordelButton
         Using lb As New SolidBrush(labelC)
             Dim sf As New StringFormat() With {.LineAlignment = StringAlignment.Center}
             g.DrawString("Alle", LabelFont, lb, labelX, h / 2, sf)
+            sf.Dispose()
         End Using
 
         ' ═════════════════════════════
@@ -330,6 +331,7 @@ Public Class PillFordelButton
             Dim sf2 As New StringFormat() With
         {.LineAlignment = StringAlignment.Center, .Trimming = StringTrimming.EllipsisCharacter, .FormatFlags = StringFormatFlags.NoWrap}
             g.DrawString(actText, ActionFont, ab, actionRectText, sf2)
+            sf2.Dispose()
         End Using
     End Sub
 
