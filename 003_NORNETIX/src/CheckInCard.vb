@@ -29,8 +29,9 @@ Public Class CheckInCard
             Threading.Thread.Sleep(50)
         End If
         ' Abort and Join make sure the thread has ended even while it is inside a wait.
-        If (Me.thread IsNot Nothing) Then Me.thread.Abort()
-        If (Me.thread IsNot Nothing) Then Me.thread.Join()
+        Dim t As System.Threading.Thread = Me.thread
+        If (t IsNot Nothing) Then t.Abort()
+        If (t IsNot Nothing) Then t.Join()
         Me.thread = Nothing
     End Sub
     Public ReadOnly Property ReaderCount As Integer
@@ -86,7 +87,17 @@ Public Class CheckInCard
                         ' This result code only repeats the wait, while any other failure rebuilds
                         ' the array from the outer loop.
                         If (rv = 2148532234) Then Continue While
-                        If (rv <> 0) Then Continue Do
+                        If (rv <> 0) Then
+                            ' A failed wait gets a new context after a pause; the reader list is
+                            ' emptied and dwState reset so the pseudo reader reports the list again.
+                            If (hContext <> IntPtr.Zero) Then SCARD.ReleaseContext(hContext)
+                            hContext = IntPtr.Zero
+                            Threading.Thread.Sleep(250)
+                            If (SCARD.EstablishContext(2, IntPtr.Zero, IntPtr.Zero, hContext) <> 0) Then hContext = IntPtr.Zero
+                            readerNames.Clear()
+                            dwState = 0
+                            Continue Do
+                        End If
                         Dim bChanged As Boolean = False
                         For i = 0 To rgReaderStates.Length - 1
                             If ((rgReaderStates(i).dwEventState And 2) <> 0) Then
@@ -206,6 +217,7 @@ Public Class CheckInCard
                 Loop
 
             Catch ef As Exception
+                If Not TypeOf ef Is Threading.ThreadAbortException Then System.Diagnostics.Trace.TraceError(ef.ToString())
                 Exit Sub
             Finally
                 ' This runs on every exit, including the early one above and after any exception.
