@@ -43,17 +43,18 @@ Public Class CheckInCardNew
             If InStr(ParameterGrouddata.LDAP, "corpnet.example") = 0 Then
 
                 Try
-                    Dim dse As New DirectoryEntry("LDAP://RootDSE")
+                    Using dse As New DirectoryEntry("LDAP://RootDSE")
                     SvrName = dse.Properties("DNSHostName").Value
                     DN = dse.Properties("defaultNamingContext").Value
                     ParameterGrouddata.LDAP = ("LDAP://" & SvrName & "/" & DN)
+                    End Using
                 Catch ex As Exception
                 End Try
             End If
 
 
             Try
-                Dim entry As New DirectoryEntry(ParameterGrouddata.LDAP)
+                Using entry As New DirectoryEntry(ParameterGrouddata.LDAP)
                 entry.AuthenticationType = AuthenticationTypes.Secure
                 If InStr(ParameterGrouddata.LDAP, "corpnet.example") > 0 Then
                     entry.Username = "corpnet\" & UsernameTextBox1.Text
@@ -70,7 +71,7 @@ Public Class CheckInCardNew
                 ' in the outer Catch.
                 Searcher.FindOne()
                 Dim results As New Hashtable
-                Dim searchresults As SearchResultCollection = Searcher.FindAll()
+                Using searchresults As SearchResultCollection = Searcher.FindAll()
 
 
 
@@ -87,6 +88,8 @@ Public Class CheckInCardNew
                         MsgBox(ex.Message.ToString)
                     End Try
                 Next
+                End Using
+                End Using
 
             Catch ex As Exception
                 MsgBox(ex.Message.ToString)
