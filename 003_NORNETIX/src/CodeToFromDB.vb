@@ -41,7 +41,8 @@ Public Class CodeToFromDB
         Try
             DeleteNorm(UserID, Dat, Dat, 0, One_user.Tjnr, One_user.AfsCode, DeleteNormOptaelling)
         Catch ex As Exception
-
+            MsgBox("Fejl ved sletning af norm - kan ikke gemme: " & ex.Message)
+            Return "Error"
         End Try
 
         If Dat < ParameterGrouddata.UserCodeTableFromDate Then
@@ -621,7 +622,7 @@ Public Class CodeToFromDB
         ' Set the method of the request to POST.
         request.Method = method
 
-        System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls
+        System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
         Dim username As String = "<rules-engine-user>"
         Dim password As String = "<rules-engine-password>"
 
