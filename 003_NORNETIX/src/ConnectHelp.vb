@@ -99,7 +99,7 @@ Public Class ConnectHelp
                     ' Days are marked sent only when the reply contains "addShiftsRequest". On any
                     ' other reply or an exception they stay '0' and are retried.
                     If InStr(CodeToFromDB.SendWorkHour(TopInst, userData.Inst, userData.AfsCode, userData.Tjnr, 0, allSvar), "addShiftsRequest") > 0 Then
-                        connect_db.SQL_command("Update User_Codes Set " & UpdateStr.Trim(",") & " where Inst ='" & CStr(userData.Inst).Replace("'", "''") & "' and Tjnr='" & CStr(userData.Tjnr).Replace("'", "''") & "' and  Week=" & all_usercode.Tables("User_Codes").Rows(ii)("Week").ToString & " and  Year=" & all_usercode.Tables("User_Codes").Rows(ii)("Year").ToString & " and Del = '0'")
+                        connect_db.SQL_command("Update User_Codes Set " & UpdateStr.Trim(",") & " where Inst ='" & CStr(userData.Inst).Replace("'", "''") & "' and Tjnr='" & CStr(userData.Tjnr).Replace("'", "''") & "' and  AfdCode = @AfdCode and  Week=" & all_usercode.Tables("User_Codes").Rows(ii)("Week").ToString & " and  Year=" & all_usercode.Tables("User_Codes").Rows(ii)("Year").ToString & " and Del = '0'", "", {New SqlClient.SqlParameter("@AfdCode", all_usercode.Tables("User_Codes").Rows(ii)("AfdCode").ToString)})
                     End If
                 Catch ex As Exception
                 End Try
