@@ -188,6 +188,7 @@ Public Class ConnectPersonWithImport
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles ParreUser.Click, ParreUserAdmin.Click
 
         If DGVNornetix.CurrentCell Is Nothing OrElse DGVNornetix.CurrentCell.RowIndex = -1 Then Exit Sub
+        If DGVPersonUpdate.CurrentCell Is Nothing OrElse DGVPersonUpdate.CurrentCell.RowIndex = -1 Then Exit Sub
         Dim UserID As String = DGVNornetix.Rows(DGVNornetix.CurrentCell.RowIndex).Cells("UserID").Value.ToString
         Dim brugernavn As String = DGVNornetix.Rows(DGVNornetix.CurrentCell.RowIndex).Cells("Brugernavn").Value.ToString
         Dim Tjnr As String = DGVNornetix.Rows(DGVNornetix.CurrentCell.RowIndex).Cells("Tjnr").Value.ToString
@@ -236,6 +237,10 @@ Public Class ConnectPersonWithImport
 
             ' Exactly one Bruger_a row is expected. The CPR is stored encrypted (CPRBI) and as
             ' lowercase hex (CPRSTR), the form other tables are matched on.
+            If Ds_byte.Tables("Bruger").Rows.Count <> 1 OrElse DS_old.Tables("UserID").Rows.Count <> 1 Then
+                MsgBox("Fejl i opdatering - ikke unik UserID - Kontakt support")
+                Exit Sub
+            End If
             If Ds_byte.Tables("Bruger").Rows.Count = 1 Then
 
                 Ds_byte.Tables("Bruger").Rows(0).Item("CPRBI") = Encrypt(User_CPR)
@@ -448,15 +453,16 @@ Public Class ConnectPersonWithImport
             ' fails, LDAP is left as it was.
             If InStr(LDAP, "corp.example") = 0 Then
                 Try
-                    Dim dse As New System.DirectoryServices.DirectoryEntry("LDAP://RootDSE")
-                    Dim dnsHostName As String = dse.Properties("DNSHostName").Value
-                    Dim defaultNamingContext As String = dse.Properties("defaultNamingContext").Value
-                    LDAP = "LDAP://" & dnsHostName & "/" & defaultNamingContext
+                    Using dse As New System.DirectoryServices.DirectoryEntry("LDAP://RootDSE")
+                        Dim dnsHostName As String = dse.Properties("DNSHostName").Value
+                        Dim defaultNamingContext As String = dse.Properties("defaultNamingContext").Value
+                        LDAP = "LDAP://" & dnsHostName & "/" & defaultNamingContext
+                    End Using
                 Catch ex As Exception
 
                 End Try
             End If
-            Dim entry As System.DirectoryServices.DirectoryEntry = New System.DirectoryServices.DirectoryEntry(LDAP)
+            Using entry As System.DirectoryServices.DirectoryEntry = New System.DirectoryServices.DirectoryEntry(LDAP)
             entry.AuthenticationType = AuthenticationTypes.Secure
             ' Explicit credentials are used only for TopInst "8S"; otherwise the bind uses the
             ' current Windows user.
@@ -468,7 +474,7 @@ Public Class ConnectPersonWithImport
             Dim User_name As String = ""
             Dim User_mail As String = ""
             For it = 0 To 1  'Søg med "-" og uden
-                Dim search As DirectorySearcher = New DirectorySearcher(entry)
+                Using search As DirectorySearcher = New DirectorySearcher(entry)
                 If FindUserWIthPara = "CPR" Then
                     ' The first pass searches the dashed form, e.g. 0101011234 as 010101-1234.
                     ' Para needs at least 10 characters or Substring throws into the outer Catch.
@@ -480,19 +486,23 @@ Public Class ConnectPersonWithImport
 
                 search.FindOne()
                 Dim props As New Hashtable
-                Dim results As SearchResultCollection = search.FindAll()
-                NumberfFound = 0
-                For Each result As SearchResult In results
-                    NumberfFound += 1
-                    ' With several matches, the values of the last one are kept.
-                    CPR_readFromAD = result.GetDirectoryEntry().Properties("RSD-CPRnr").Value.ToString
-                    User_name = result.GetDirectoryEntry().Properties("SAMAccountName").Value.ToString
-                    Try
-                        User_mail = result.GetDirectoryEntry().Properties("mail").Value.ToString
-                    Catch ex As Exception
+                Using results As SearchResultCollection = search.FindAll()
+                    NumberfFound = 0
+                    For Each result As SearchResult In results
+                        NumberfFound += 1
+                        Using resultEntry As DirectoryEntry = result.GetDirectoryEntry()
+                            ' With several matches, the values of the last one are kept.
+                            CPR_readFromAD = resultEntry.Properties("RSD-CPRnr").Value.ToString
+                            User_name = resultEntry.Properties("SAMAccountName").Value.ToString
+                            Try
+                                User_mail = resultEntry.Properties("mail").Value.ToString
+                            Catch ex As Exception
 
-                    End Try
-                Next
+                            End Try
+                        End Using
+                    Next
+                End Using
+                End Using
                 ' Stops after the first pass that found a CPR; a username search runs the same
                 ' filter on both passes.
                 If CPR_readFromAD <> "" Then Exit For
@@ -508,6 +518,7 @@ Public Class ConnectPersonWithImport
                 MsgBox("Du har mulighed for at oprette uden adgang til AD!")
                 Return "Fejl"
             End If
+            End Using
 
         Catch ex As Exception
             ' Any error whose text lacks "Ukendt brugernavn" also offers creation without AD; both
