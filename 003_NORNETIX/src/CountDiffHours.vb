@@ -254,7 +254,7 @@ Module CountDiffHours
                                         ' them as "-1|yyyymmdd|+hours", with entries separated by
                                         ' '¤'.
                                         OptjentFerie_ -= AddHourUse
-                                        GrafikCount += "-1|" & datotodate(CStr(DkDa_)) & "|+" & AddHourUse & "¤"
+                                        GrafikCount += "-1|" & datotodate(CStr(DkDa_)) & "|+" & FormatNumber(AddHourUse / 1000, 2) & "¤"
                                     ElseIf (_Split_(1) >= DkDa AndAlso _Split_(1) <= DkDa_slut) OrElse (_Split_(2) >= DkDa AndAlso _Split_(2) <= DkDa_slut) Then
                                         If _Split_(1) > DkDa AndAlso _Split_(1) <= DkDa_slut Then
                                             DkDa = CInt(_Split_(1))
