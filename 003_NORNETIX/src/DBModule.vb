@@ -21,7 +21,7 @@ Module DBModule
             Søg = InStr(Søg, txt.ToLower(), "www")
             Slut = InStr(Søg, txt, " ")
 
-            If Slut = 0 OrElse InStr(Søg, txt, vbCr) < Slut Then Slut = InStr(Søg, txt, vbCr)
+            If InStr(Søg, txt, vbCr) > 0 AndAlso (Slut = 0 OrElse InStr(Søg, txt, vbCr) < Slut) Then Slut = InStr(Søg, txt, vbCr)
             ' Slut = 0 here makes the link run to the end of the text.
             If Slut = 0 Then Slut = txt.Length + 1
 
@@ -72,7 +72,7 @@ Module DBModule
             Søg = InStr(Søg, txt.ToLower(), "http://")
             Slut = InStr(Søg + 1, txt, " ")
 
-            If Slut = 0 OrElse InStr(Søg, txt, vbCr) < Slut Then Slut = InStr(Søg, txt, vbCr)
+            If InStr(Søg, txt, vbCr) > 0 AndAlso (Slut = 0 OrElse InStr(Søg, txt, vbCr) < Slut) Then Slut = InStr(Søg, txt, vbCr)
             If Slut = 0 Then Slut = txt.Length + 1
 
             If InStr(Søg, txt, "<") < Slut AndAlso InStr(Søg, txt, "<") > 0 Then Slut = InStr(Søg, txt, "<")
@@ -91,9 +91,9 @@ Module DBModule
                             Vist_tekst = txt.Substring(Søg - 1, link.Length)
                         End If
                         txt = txt.Substring(0, Søg - 1) + "<a href='" + link + "' target='_blank'>" + Vist_tekst + "</a>" + txt.Substring(Søg - 1 + link.Length, txt.Length - Søg + 1 - link.Length)
-                        ' Søg is moved beyond the anchor just inserted, so the address in its href
-                        ' and shown text is not linked a second time.
-                        Søg += 34 + link.Length + Vist_tekst.Length
+                        ' Søg is moved onto the closing </a> of the anchor just inserted, so the
+                        ' address in its href and shown text is not linked a second time.
+                        Søg += 27 + link.Length + Vist_tekst.Length
                     Else
                         Søg = Søg + 1
                     End If
@@ -114,7 +114,7 @@ Module DBModule
             Søg = InStr(Søg, txt.ToLower(), "https://")
             Slut = InStr(Søg, txt, " ")
 
-            If Slut = 0 OrElse InStr(Søg, txt, vbCr) < Slut Then Slut = InStr(Søg, txt, vbCr)
+            If InStr(Søg, txt, vbCr) > 0 AndAlso (Slut = 0 OrElse InStr(Søg, txt, vbCr) < Slut) Then Slut = InStr(Søg, txt, vbCr)
             If Slut = 0 Then Slut = txt.Length + 1
 
             If InStr(Søg, txt, "<") < Slut AndAlso InStr(Søg, txt, "<") > 0 Then Slut = InStr(Søg, txt, "<")
@@ -131,9 +131,9 @@ Module DBModule
                         End If
 
                         txt = txt.Substring(0, Søg - 1) + "<a href='" + link + "' target='_blank'>" + Vist_tekst + "</a>" + txt.Substring(Søg - 1 + link.Length, txt.Length - Søg + 1 - link.Length)
-                        ' As in the HTTP pass, Søg is moved beyond the new anchor so it is not
-                        ' linked again.
-                        Søg += 34 + link.Length + Vist_tekst.Length
+                        ' As in the HTTP pass, Søg is moved onto the closing </a> of the new anchor
+                        ' so it is not linked again.
+                        Søg += 27 + link.Length + Vist_tekst.Length
                     Else
                         Søg = Søg + 1
                     End If
