@@ -50,7 +50,7 @@ Class DayOffValidator
                 ' Find the latest ending shift for this day
                 Dim dagensSidsteVagt As ShiftInfo = workDay.Shifts _
                     .Where(Function(s) s.IsActive) _
-                    .OrderByDescending(Function(s) s.EndTime) _
+                    .OrderByDescending(Function(s) ShiftEndDateTime(s)) _
                     .FirstOrDefault()
 
                 ' Days without an active shift are skipped: they neither count nor end a series,
@@ -105,6 +105,8 @@ Class DayOffValidator
                                 ' inside the current series is removed and re-added, so each
                                 ' series holds one entry.
                                 arbejdsDageListe.RemoveAll(Function(d) d < datoForEviggammelVagt.AddDays(-maxworkdaysextraNumberOfWeeksOverTime) OrElse d >= tilfaellesDatoVagt)
+                            Else
+                                arbejdsDageListe.RemoveAll(Function(d) d >= tilfaellesDatoVagt)
                             End If
                             ' While fewer uses are recorded than ADIT_Ekstra_Antal_Gange, today
                             ' gets the extra limit. Example: with ADIT 6, ADIT_Ekstra 8 and two
@@ -183,6 +185,15 @@ Class DayOffValidator
         End If
 
         Return baseDate.AddHours(hours).AddMinutes(minutes)
+    End Function
+
+    Private Function ShiftEndDateTime(s As ShiftInfo) As DateTime
+        Dim shiftStart As DateTime = ConvertToDateTime(s.DateValue, s.StartTime)
+        Dim shiftEnd As DateTime = ConvertToDateTime(s.DateValue, s.EndTime)
+        If shiftEnd <= shiftStart Then
+            shiftEnd = shiftEnd.AddDays(1)
+        End If
+        Return shiftEnd
     End Function
 
 End Class
