@@ -387,9 +387,9 @@ Public Class FerieMonsterBeregner
                 ' The 1..24 clamp means the total can stop short of the target.
                 If nyTimer < 1 Then nyTimer = 1
                 If nyTimer > 24 Then nyTimer = 24
+                ' An end past midnight wraps to the next day (MinutterTilTid), as a night shift's
+                ' does, so the end time always matches nyTimer.
                 Dim slutMinutter = ParseTidTilMinutter(vagt.StartTid) + CInt(nyTimer * 60)
-                ' The end time is capped at midnight, but TimerDecimal still records nyTimer.
-                If slutMinutter > 1440 Then slutMinutter = 1440 ' hold på samme dag
 
                 vagt.SlutTid = MinutterTilTid(slutMinutter)
                 vagt.TimerDecimal = nyTimer
