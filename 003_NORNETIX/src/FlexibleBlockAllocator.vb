@@ -198,7 +198,9 @@ Module FlexibleBlockAllocator
 
         ' Seed nuværende timer, mål-timer og max-timer pr. ansat
         For Each e In employees
-            currentDaysByEmp(e.ID) = 0
+            Dim existingBlocks As Integer = 0
+            If baseAllocation.BlocksByEmployeeByFunction.ContainsKey(e.ID) Then existingBlocks = baseAllocation.BlocksByEmployeeByFunction(e.ID).Values.Sum()
+            currentDaysByEmp(e.ID) = existingBlocks * 8
 
             ' Target TimerPerPeriode
             Dim targetHours = e.TargetHoursPerWeek * weeks
