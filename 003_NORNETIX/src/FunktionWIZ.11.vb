@@ -65,6 +65,7 @@ Partial Public Class FunktionWIZ
         Dim DsSpecial As DataSet
         Dim [Type] As New FunktionsType
         [Type].ShowDialog(Me)
+        [Type].Dispose()
         ' The types are refilled after the modal dialog closes, so types added there are in the
         ' list before the stored checks are restored.
         UdfyldTyper()
