@@ -11,13 +11,13 @@ Partial Public Class FunktionWIZ
 
     Private Sub udfyldDatagridview1()
         Dim comm3 As String
-        Dim tmpvar_conn3 As New SqlConnection
+        Using tmpvar_conn3 As New SqlConnection
         tmpvar_conn3.ConnectionString = DatoHelper.Conn(0)
         tmpvar_conn3.Open()
 
         Dim ds3 As DataSet = New DataSet
         If UdgaaetFunktioner.Checked = False Then
-            comm3 = "select * from Ugeplanadmin where Aplan = " & plan_new.Plannr & " and Lnogle = @Lnogle " & "and Funktions_Slut >= " & (DatoHelper.datotodate(Date.Now.ToShortDateString)) & " order by Gruppenr"
+            comm3 = "select * from Ugeplanadmin where Aplan = " & plan_new.Plannr & " and Lnogle = @Lnogle " & "and (Funktions_Slut >= " & (DatoHelper.datotodate(Date.Now.ToShortDateString)) & " or Funktions_Slut is null or Funktions_Slut = '') order by Gruppenr"
         Else
             comm3 = "select * from Ugeplanadmin where Aplan = " & plan_new.Plannr & " and Lnogle = @Lnogle " & "and Funktions_Slut <  " & (DatoHelper.datotodate(Date.Now.ToShortDateString)) & " order by Gruppenr"
 
@@ -61,6 +61,7 @@ Partial Public Class FunktionWIZ
         Next
 
         tmpvar_conn3.Close()
+        End Using
     End Sub
 
     Private Sub LokaleWizard_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -95,6 +96,8 @@ Partial Public Class FunktionWIZ
             Next
         Catch ex As Exception
 
+        Finally
+            client1.Abort()
         End Try
 
 
@@ -287,6 +290,8 @@ Partial Public Class FunktionWIZ
 
         Catch ex As Exception
 
+        Finally
+            ws3.Abort()
         End Try
         With ComboBoxVælgPlan
             .DataSource = lb5.Tables("Bruger")
