@@ -14,7 +14,7 @@ Partial Public Class FunktionWIZ
             ' Loading_Page stays True for every control change made below, until after Tjek_error
             ' runs.
             Loading_Page = True
-            Dim conn As New SqlConnection
+            Using conn As New SqlConnection
             conn.ConnectionString = DatoHelper.conn(0)
 
             conn.Open()
@@ -96,9 +96,9 @@ Partial Public Class FunktionWIZ
             If hasCurrentRow Then
                 ' This duty is excluded from the candidates, so it can never be ticked as counting
                 ' from, or inserting into, itself.
-                sqlstring = "select * from Ugeplanadmin where Aplan = @Aplan and Lnogle = @Lnogle and Nr <> @Nr and Funktions_Slut >= " & DatoHelper.datotodate(DateTime.Now) & " order by Gruppenr"
+                sqlstring = "select * from Ugeplanadmin where Aplan = @Aplan and Lnogle = @Lnogle and Nr <> @Nr and (Funktions_Slut >= " & DatoHelper.datotodate(DateTime.Now) & " or Funktions_Slut is null or Funktions_Slut = '') order by Gruppenr"
             Else
-                sqlstring = "select * from Ugeplanadmin where Aplan = @Aplan and Lnogle = @Lnogle" & "  and Funktions_Slut >= " & DatoHelper.datotodate(DateTime.Now) & "  order by Gruppenr"
+                sqlstring = "select * from Ugeplanadmin where Aplan = @Aplan and Lnogle = @Lnogle" & "  and (Funktions_Slut >= " & DatoHelper.datotodate(DateTime.Now) & " or Funktions_Slut is null or Funktions_Slut = '')  order by Gruppenr"
             End If
             Dim daList As SqlDataAdapter = New SqlDataAdapter(sqlstring, conn)
             daList.SelectCommand.Parameters.AddWithValue("@Aplan", plannr)
@@ -983,6 +983,7 @@ Partial Public Class FunktionWIZ
                 Tid2.Enabled = True
             End If
 
+            End Using
         End If
     End Sub
 
