@@ -29,6 +29,7 @@ Partial Public Class FunktionWIZ
             Dim sql As String
             Dim i As Integer = 0
             Dim funktionsid As Integer = 0
+            Try
             ' The save is logged with id, date range and name before any database write.
             FullLog("FunktionWiz", "Id1:" & AdminId1 & "/FromDate:" & datoToDate(datefra.Value.ToShortDateString) & "/ToDate" & datoToDate(datetil.Value.ToShortDateString), Navn.Text, "")
             ' For a new function, AdminId1 is 0 and the query returns no rows. It still gives the
@@ -61,7 +62,9 @@ Partial Public Class FunktionWIZ
                     ' Imported functions show a "* " prefix in all three grids.
                     DataGridView1.CurrentRow.Cells("Navn").Value = "* " & Navn.Text
                     Printdgv1.CurrentRow.Cells("Navn").Value = "* " & Navn.Text
-                    Printdgv2.CurrentRow.Cells("Navn").Value = "* " & Navn.Text
+                    If Printdgv2.CurrentRow IsNot Nothing Then
+                        Printdgv2.CurrentRow.Cells("Navn").Value = "* " & Navn.Text
+                    End If
                 Else
                     DataGridView1.CurrentRow.Cells("Navn").Value = Navn.Text
                     Printdgv1.CurrentRow.Cells("Navn").Value = Navn.Text
@@ -685,7 +688,7 @@ Partial Public Class FunktionWIZ
                     r("Hent_Fra_Anden_Plan") = ImportFunktion.Checked
                     If InStr(ComboBoxVælgPlan.SelectedValue, ";") = 0 Then r("Hent") = ComboBoxVælgPlan.SelectedValue Else r("Hent") = -1
                     r("Hent1") = ComboBoxVælgFunktion.SelectedValue
-                    r("Hentnavn") = ComboBoxVælgPlan.SelectedText
+                    r("Hentnavn") = ComboBoxVælgPlan.Text & " | " & ComboBoxVælgFunktion.Text
                     If ImporterVikar.Checked = True Then r("Import_vikar") = "4" Else r("Import_vikar") = ""
                     If ImporterVikar.Checked = True AndAlso OpretAutoTimeloennet.Checked = True Then r("AutoImportPerson") = "True" Else r("AutoImportPerson") = "False"
                     If ImporterVikar.Checked = True AndAlso ConvertImportCode.Checked = True Then r("ConvertImportCode") = "True" Else r("ConvertImportCode") = "False"
@@ -764,7 +767,7 @@ Partial Public Class FunktionWIZ
                 r("Kontrol") = "-"
                 r("Konf") = 0
                 r("Front") = 0
-                r("Hentnavn") = ""
+                If ImportFunktion.Checked = False Then r("Hentnavn") = ""
                 Dim s As String = ""
                 If Ej0.Checked = True Then s = s + "1-" Else s = s + "0-"
                 If Ej1.Checked = True Then s = s + "1-" Else s = s + "0-"
@@ -834,7 +837,7 @@ Partial Public Class FunktionWIZ
                     r("rum_StatRegnFraAntalDageInden") = ""
                     r("rum_StatRegnTilAntalDageEfter") = ""
                 End If
-                r("Funktions_regel") = Funktions_regler.SelectedValue
+                If Not Funktions_regler.SelectedValue Is Nothing Then r("Funktions_regel") = Funktions_regler.SelectedValue Else r("Funktions_regel") = DBNull.Value
                 ' The row is only inserted here. The rule is saved after it, so that it finds the
                 ' row.
                 objds.Tables("Admin").Rows.Add(r)
@@ -873,7 +876,10 @@ Partial Public Class FunktionWIZ
             End If
             ' The connection is closed before Adminrum's opdate button is clicked in code and the
             ' list is reloaded.
-            conn.Close()
+            Finally
+                conn.Close()
+                Me.Cursor = Cursors.Default
+            End Try
             Adminrum.opdate.PerformClick()
             ' After saving, editing is locked and Gem2 becomes a close button, with both Text and
             ' Tag set to "Luk".
