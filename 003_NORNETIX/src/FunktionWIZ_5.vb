@@ -175,9 +175,10 @@ Partial Public Class FunktionWIZ
                 mtt.Checked = True
                 mtt.Enabled = False
                 ' If mtt was already checked, the line above raises no event and
-                ' mtt_CheckedChanged does not run. The code box must therefore be disabled here
-                ' directly.
+                ' mtt_CheckedChanged does not run. The code box must therefore be disabled and
+                ' cleared here directly.
                 Kodebox.Enabled = False
+                Kodebox.Text = ""
             Else
                 mtt.Enabled = True
             End If
