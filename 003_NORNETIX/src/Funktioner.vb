@@ -46,20 +46,22 @@ Module Funktioner
         End While
 
         ' Each hour label gets an apostrophe drawn just above it as a tick mark.
-        g.DrawString("'", New Font("Verdana", 8, FontStyle.Bold), Brushes.Black, 21, 13)
-        g.DrawString("8", New Font("Verdana", 8, FontStyle.Bold), Brushes.Black, 19, 16)
+        Dim fnt As New Font("Verdana", 8, FontStyle.Bold)
+        g.DrawString("'", fnt, Brushes.Black, 21, 13)
+        g.DrawString("8", fnt, Brushes.Black, 19, 16)
 
 
-        g.DrawString("'", New Font("Verdana", 8, FontStyle.Bold), Brushes.Black, 117, 13)
-        g.DrawString("12", New Font("Verdana", 8, FontStyle.Bold), Brushes.Black, 110, 16)
+        g.DrawString("'", fnt, Brushes.Black, 117, 13)
+        g.DrawString("12", fnt, Brushes.Black, 110, 16)
 
-        g.DrawString("'", New Font("Verdana", 8, FontStyle.Bold), Brushes.Black, 141, 13)
-        g.DrawString("13", New Font("Verdana", 8, FontStyle.Bold), Brushes.Black, 135, 16)
+        g.DrawString("'", fnt, Brushes.Black, 141, 13)
+        g.DrawString("13", fnt, Brushes.Black, 135, 16)
 
-        g.DrawString("'", New Font("Verdana", 8, FontStyle.Bold), Brushes.Black, 213, 13)
-        g.DrawString("16", New Font("Verdana", 8, FontStyle.Bold), Brushes.Black, 207, 16)
+        g.DrawString("'", fnt, Brushes.Black, 213, 13)
+        g.DrawString("16", fnt, Brushes.Black, 207, 16)
 
         i = 0
+        fnt.Dispose()
         g.Dispose()
         Make_bmp_dayview_booking_for_room = bmp1
 
@@ -80,6 +82,7 @@ Module Funktioner
         Dim Conn As New SqlConnection
         Conn.ConnectionString = DatoHelper.conn(0)
         Conn.Open()
+        Try
         Dim Rumplandata As New DataSet
         Dim SQL As String
         Dim Lokaledata As New DataSet
@@ -92,6 +95,7 @@ Module Funktioner
         Dim fravar() As String
         Dim Lokale1 As String
         Dim planNr As Integer
+        Dim Planer As String = ""
         Dim i As Integer = 0
 
         Dim fravarende As String = Lokaledata.Tables("Lokaler").Rows(0)("Fravarende").ToString
@@ -110,15 +114,17 @@ Module Funktioner
                 While i < fravar.Count
                     Dim s As String() = fravar(i).Split(CChar("|"))
                     Lokale1 &= "r" & s(1) & ","
-                    ' planNr keeps the plan of the last pair only, so every column is read from
-                    ' that one plan's row.
+                    ' Planer collects the plan of each pair, so each column is read from its own
+                    ' plan's row.
                     planNr = CInt(s(0))
+                    Planer &= planNr & ","
                     i += 1
                 End While
                 ' Drops the trailing comma, e.g. "r3,r7," becomes "r3,r7".
                 Lokale1 = Lokale1.Substring(0, Lokale1.Length - 1)
+                Planer = Planer.Substring(0, Planer.Length - 1)
 
-                SQL = "SELECT TOP 1 " & Lokale1 & " FROM Ugeplan where Dato = " & DatoHelper.datotodate(LokaleBooking.Datepicker.SelectionStart.ToShortDateString) & " and Lnogle = @Lnogle and Aplan = " & planNr
+                SQL = "SELECT Aplan, " & Lokale1 & " FROM Ugeplan where Dato = " & DatoHelper.datotodate(LokaleBooking.Datepicker.SelectionStart.ToShortDateString) & " and Lnogle = @Lnogle and Aplan IN (" & Planer & ")"
 
                 Dim adapter1 As New SqlDataAdapter(SQL, Conn)
                 adapter1.SelectCommand.Parameters.AddWithValue("@Lnogle", If(Lokalnogle, ""))
@@ -136,7 +142,7 @@ Module Funktioner
                     While i < fravar.Count
                         Dim s As String() = fravar(i).Split(CChar("|"))
                         Lokale1 = "r" & s(1)
-                        Søgestreng &= Rumplandata.Tables("Plan").Rows(0)(Lokale1).ToString
+                        Søgestreng &= Rumplandata.Tables("Plan").Select("Aplan = " & CInt(s(0)))(0)(Lokale1).ToString
                         i += 1
                     End While
 
@@ -156,6 +162,10 @@ Module Funktioner
             End If
 
         End If
+
+        Finally
+            Conn.Close()
+        End Try
 
     End Function
 
@@ -181,7 +191,7 @@ Module Funktioner
         Try
             Dim Lokalerumnr As String = Lokaledata.Tables("Lokaler").Rows(0)("Lokalettilhorer").ToString
             ' With no owner the function returns Nothing, not an empty string.
-            If Lokalerumnr = "-" Or Lokalerumnr = "" Then GoTo hopper
+            If Lokalerumnr = "-" Or Lokalerumnr = "" Then Conn.Close() : GoTo hopper
             Lokalerumnr = Lokalerumnr.Replace("-", "")
 
             SQL = "SELECT top 1 Id1, Plan_Ansat FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = UserID  where Id1 = @Id1 and Lnogle = @Lnogle"
@@ -201,7 +211,7 @@ Module Funktioner
 
                 Dim s As String() = brugerplan1.Split(CChar("|"))
 
-                If s(0) = "" Then GoTo hopper
+                If s(0) = "" Then Continue For
 
                 ' Only plans whose from–to range covers the picked date are looked up.
                 If s(1) <= DatoHelper.datotodate(LokaleBooking.Datepicker.SelectionStart.ToShortDateString) And s(2) >= DatoHelper.datotodate(LokaleBooking.Datepicker.SelectionStart.ToShortDateString) Then
@@ -211,6 +221,7 @@ Module Funktioner
                     Dim adapter As New SqlDataAdapter(SQL, Conn)
                     adapter.SelectCommand.Parameters.AddWithValue("@Lnogle", If(Lokalnogle, ""))
                     adapter.SelectCommand.Parameters.AddWithValue("@Aplan", s(0))
+                    Rumplandata.Clear()
                     adapter.Fill(Rumplandata, "Plan")
 
                     If Rumplandata.Tables("Plan").Rows.Count = 0 Then
@@ -244,7 +255,7 @@ Module Funktioner
 
             Next
             ' Removes the last " / ", e.g. "12 Desk / Hall / " becomes "12 Desk / Hall".
-            If fravarende2.Length > 2 Then fravarende2 = fravarende2.Substring(0, fravarende2.Length - 3)
+            If fravarende2.EndsWith(" / ") Then fravarende2 = fravarende2.Substring(0, fravarende2.Length - 3)
 
         Catch ex As Exception
 
