@@ -113,9 +113,10 @@ Partial Module GetSaldi
             Søge = Søge.Substring(0, Søge.Length - 1)
             Søge += Environment.NewLine
             Dim SummerIalt(dgvSaldiBig.Columns.Count - 1) As Decimal
+            Dim HarTal(dgvSaldiBig.Columns.Count - 1) As Boolean
 
             For i2 As Int32 = 0 To dgvSaldiBig.Columns.Count - 1
-                ' -1 marks a column with no numeric cell, which gets a blank total instead of 0.
+                ' A column with no numeric cell gets a blank total instead of 0.
                 SummerIalt(i2) = -1
             Next
 
@@ -138,8 +139,9 @@ Partial Module GetSaldi
                     End If
 
                     If Cel.Value IsNot Nothing AndAlso IsNumeric(Cel.Value.ToString) Then
-                        If SummerIalt(Cel.ColumnIndex) = -1 Then
+                        If Not HarTal(Cel.ColumnIndex) Then
                             SummerIalt(Cel.ColumnIndex) = 0
+                            HarTal(Cel.ColumnIndex) = True
                         End If
                         SummerIalt(Cel.ColumnIndex) += Cel.Value
                     End If
@@ -154,7 +156,7 @@ Partial Module GetSaldi
                 ' Years and "Oms Opg." are never summed. The surrounding commas make only whole
                 ' header names match.
                 If InStr(",Oms Opg.,År,Ferieår,", "," + col.HeaderText + ",") = 0 Then
-                    If col.Index = 0 OrElse SummerIalt(col.Index).ToString = "-1" Then
+                    If col.Index = 0 OrElse Not HarTal(col.Index) Then
                         If col.Index = 0 Then
                             Søge += """" + "Ialt:" + """" + ";"
                         Else
