@@ -45,7 +45,7 @@ Partial Module GetSaldi
                             Dim temp = FormatNumber((BallancestringToPresent + sumMinutes) / 60, 2)
                             If BallancestringToPresent = -999999 Then
                                 temp = ""
-                            Else
+                            ElseIf e = .Count - 1 Then
                                 BallancestringToPresent += sumMinutes
                             End If
 
@@ -89,7 +89,7 @@ Partial Module GetSaldi
                             ' The balance text is never blanked here, but this branch does not
                             ' print it.
                             Dim temp = FormatNumber((BallancestringToPresent + sumMinutes) / 60, 2)
-                            If BallancestringToPresent <> -999999 Then
+                            If BallancestringToPresent <> -999999 AndAlso e = .Count - 1 Then
                                 BallancestringToPresent += sumMinutes
                             End If
 
