@@ -167,7 +167,7 @@ Module Get_Broken_Rules
         ' With a role plan, week plan, accepts and SHF days are not loaded. In that case dsAccept
         ' has no "Accept" table, and the accept filters below are skipped.
         If dsWorkCodesFromRolePlan Is Nothing Then
-            debugSB = "Select Id1, Dato, Koder_I_Nornetix, Aplan from Ugeplan where    Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and  Aplan = " & PlanId & " and  Dato>= " & CountDatoFrom & " And Dato < " & CountDatoTo & "   order by Dato"
+            debugSB = "Select Id1, Dato, Koder_I_Nornetix, Aplan from Ugeplan where    Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and  Aplan = " & PlanId & " and  Dato>= " & CountDatoFrom & " And Dato <= " & CountDatoTo & "   order by Dato"
             dsUgeplanKonflikt1 = SQL_con(debugSB, "Plan", "arbejdtidsregler_udfor", Nothing, False, False, "", "")
             debugSB = "select * from Ugeplan_Fejl_Accept where Dato >= " & CountDatoFrom & " and Dato <= " & CountDatoTo & " and Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and Aplan = " & PlanId
             dsAccept = SQL_con(debugSB, "Accept", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " " & System.Reflection.MethodBase.GetCurrentMethod().Name, Nothing, False, True, "", "")
