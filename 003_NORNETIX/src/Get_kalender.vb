@@ -124,6 +124,7 @@ Module Get_kalender
                 Dim Dato As Date = FraDato.AddDays(Nydag2) 'den dato vi står med nu
                 Dim start2 As Date = props(6).Value
                 Dim slut2 As Date = props(7).Value
+                If slut2 > start2 And slut2.TimeOfDay = TimeSpan.Zero Then slut2 = slut2.AddMinutes(-1)
 
                 ' The ToShortDateString round-trip drops the time of day, so only calendar days
                 ' are compared. It relies on the current culture reading its own short date format
@@ -276,6 +277,7 @@ Module Get_kalender
                         Dim slut2 As Date = props(5).Value
                         Dim starttime = start2.ToShortTimeString
                         Dim Slutday0 = slut2.ToShortTimeString
+                        If slut2 > start2 And slut2.TimeOfDay = TimeSpan.Zero Then slut2 = slut2.AddMinutes(-1)
                         start2 = start2.ToShortDateString
                         slut2 = slut2.ToShortDateString
 
@@ -300,7 +302,10 @@ Module Get_kalender
                             ' the wrapped text height.
                             NORNETIX.PlanPersonlig.RichTextBox1.Width = NORNETIX.PlanPersonlig.Monthview.Columns(NyDag).Width - 2
                             NORNETIX.PlanPersonlig.RichTextBox1.Height = NORNETIX.PlanPersonlig.Monthview.Rows(Nyuge).Height
-                            Dim tekstmaal As System.Drawing.SizeF = NORNETIX.PlanPersonlig.RichTextBox1.CreateGraphics.MeasureString(NORNETIX.PlanPersonlig.RichTextBox1.Text, NORNETIX.PlanPersonlig.RichTextBox1.Font, NORNETIX.PlanPersonlig.RichTextBox1.ClientSize.Width)
+                            Dim tekstmaal As System.Drawing.SizeF
+                            Using g As System.Drawing.Graphics = NORNETIX.PlanPersonlig.RichTextBox1.CreateGraphics
+                                tekstmaal = g.MeasureString(NORNETIX.PlanPersonlig.RichTextBox1.Text, NORNETIX.PlanPersonlig.RichTextBox1.Font, NORNETIX.PlanPersonlig.RichTextBox1.ClientSize.Width)
+                            End Using
                             NORNETIX.PlanPersonlig.RichTextBox1.Height = Convert.ToInt32(tekstmaal.Height + 1)
                             ' This runs after every added entry. A cell that stays too full gets "
                             ' ******" added to the row above once for each further entry.
