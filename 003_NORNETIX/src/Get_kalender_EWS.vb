@@ -76,8 +76,8 @@ Module Get_kalender_EWS
                     Dim dato As Date = FraDato.AddDays(datoi)
                     ' Both sides are compared as dates without time of day: the short date string
                     ' converts back to midnight. A day qualifies when it lies between the item's
-                    ' start date and end date, inclusive.
-                    If dato >= appointment.StartTime.ToShortDateString And dato <= appointment.EndTime.ToShortDateString Then
+                    ' start date and end date, inclusive; an item ending at 00:00 does not reach that day.
+                    If dato >= appointment.StartTime.ToShortDateString And dato <= appointment.EndTime.ToShortDateString And (dato < appointment.EndTime Or dato = appointment.StartTime) Then
                         Dim dtstart As Date = appointment.StartTime
                         ' A multi-day item is split into one piece per shown day. For example, Mon
                         ' 14:00 to Wed 10:00 becomes Mon 14:00–23:30, Tue 00:01–23:30 and Wed
@@ -142,7 +142,7 @@ Module Get_kalender_EWS
             ' Only items that start and end inside the grid's date range are returned. Items that
             ' cross either edge of the grid are not shown.
             Dim startCompare As New Exchange.IsGreaterThanOrEqualTo(Exchange.AppointmentPropertyPath.StartTime, StartDate)
-            Dim endCompare As New Exchange.IsLessThanOrEqualTo(Exchange.AppointmentPropertyPath.EndTime, Enddate)
+            Dim endCompare As New Exchange.IsLessThanOrEqualTo(Exchange.AppointmentPropertyPath.EndTime, Enddate.AddDays(1))
             Dim IsBetweenAnd As New Exchange.And(startCompare, endCompare)
 
             Try
@@ -195,11 +195,14 @@ Module Get_kalender_EWS
                                     PlanPersonlig.RichTextBox1.Text = PlanPersonlig.Monthview.Rows(i).Cells(e).Value.ToString
                                     PlanPersonlig.RichTextBox1.Width = PlanPersonlig.Monthview.Columns(e).Width - 2
                                     PlanPersonlig.RichTextBox1.Height = PlanPersonlig.Monthview.Rows(i).Height
-                                    Dim Totlinjer As SizeF = PlanPersonlig.RichTextBox1.CreateGraphics.MeasureString(PlanPersonlig.RichTextBox1.Text, PlanPersonlig.RichTextBox1.Font, PlanPersonlig.RichTextBox1.ClientSize.Width)
+                                    Dim Totlinjer As SizeF
+                                    Using g As Graphics = PlanPersonlig.RichTextBox1.CreateGraphics
+                                        Totlinjer = g.MeasureString(PlanPersonlig.RichTextBox1.Text, PlanPersonlig.RichTextBox1.Font, PlanPersonlig.RichTextBox1.ClientSize.Width)
+                                    End Using
                                     PlanPersonlig.RichTextBox1.Height = Convert.ToInt32(Totlinjer.Height + 1)
                                     ' When the wrapped text is taller than the row, the header
                                     ' cell of that day is flagged with "******".
-                                    If PlanPersonlig.RichTextBox1.Height > PlanPersonlig.Monthview.Rows(i).Height Then
+                                    If PlanPersonlig.RichTextBox1.Height > PlanPersonlig.Monthview.Rows(i).Height And InStr(CStr(PlanPersonlig.Monthview.Rows(i - 1).Cells(e).Value), "******") = 0 Then
                                         PlanPersonlig.Monthview.Rows(i - 1).Cells(e).Value += " " & "******"
                                     End If
                                 End If
@@ -209,6 +212,7 @@ Module Get_kalender_EWS
                     Loop Until e > 7
                 Next
             Catch ex As Exception
+                MsgBox(ex.Message)
             End Try
         End If
     End Sub
