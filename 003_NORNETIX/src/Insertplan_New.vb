@@ -668,6 +668,8 @@ Public Class Insertplan_New
         'Opdater Ugeplan database ved at fjerne og indsætte kode i Ugeplan database
         '  ==============================================================================================================     
         Dim Koderplanalle As String = ""
+        Dim conn As New SqlClient.SqlConnection
+        Dim conn2 As New SqlClient.SqlConnection
         Try
             If Plan_new.Afbryd_indsattelse = 1 Then
                 SQL_command("Update PDFplaner Set IndsatTj = 'Afbrudt' where Dato = " & datotodate(Date.Now.ToShortDateString) & " and Lnogle = '" & Lokalnogle & "' and [Plan] = " & Plan_new.plannr & " and Id1 IN ( SELECT TOP(1) Id1 FROM PDFplaner ORDER BY Id1 DESC) ", "Indsatplan_Update_from_to KnapEnkeltePersoner_Click", Nothing, True, "")
@@ -701,7 +703,6 @@ Public Class Insertplan_New
             Ugedgv.Rows(rakke).Cells(1).Value = img2
             orgtekst = RichTextBox1.Text ' Hele ugeplanen 7 dage
             g = 0
-            Dim conn As New SqlClient.SqlConnection
             conn.ConnectionString = DatoHelper.conn(0)
             conn.Open()
             Dim ds As New DataSet
@@ -742,7 +743,6 @@ Public Class Insertplan_New
                 If Workstring_Nornetix_koder(Currentindex) = "" Then Workstring_Nornetix_koder(Currentindex) = ","
                 Currentindex += 1
             Loop
-            Dim conn2 As New SqlClient.SqlConnection
             conn2.ConnectionString = DatoHelper.conn(0)
             conn2.Open()
             Dim ds2 As New DataSet
@@ -971,6 +971,9 @@ Public Class Insertplan_New
             MsgBox("Der er sket en fejl og ugen er ikke opdateret korrekt - Prøv igen")
             SQL_command("Update PDFplaner Set IndsatTj = 'Der er sket en fejl og ugen er ikke opdateret korrekt - Prøv igen' where Dato = " & datotodate(Date.Now.ToShortDateString) & " and Lnogle = '" & Lokalnogle & "' and [Plan] = " & Plan_new.plannr & " and Id1 IN ( SELECT TOP(1) Id1 FROM PDFplaner ORDER BY Id1 DESC) ", "Indsatplan_Update_from_to KnapEnkeltePersoner_Click", Nothing, True, "")
             Indsatplan_Update_from_to.Afbryd = "Ja"
+        Finally
+            conn.Close()
+            conn2.Close()
         End Try
     End Sub
 End Class
