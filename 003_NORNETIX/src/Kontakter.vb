@@ -9,6 +9,7 @@ Public Class Kontakter
 
     Private Sub Load_page(sender As Object, e As EventArgs) Handles Me.Load
         GroupBox.Items.Add("Private kontakter")
+        GroupBox.Items.Add("All users lists")
         GroupBox.SelectedIndex = 0
 
         ' Zero-width hidden column. The first value of each row's array becomes the item's Text
@@ -107,6 +108,7 @@ Public Class Kontakter
         Try
             ' Any failure from here on is swallowed, so the list keeps whatever rows were added
             ' before the error.
+            ListView1.Items.Clear()
             Dim request As Independentsoft.Webdav.Exchange.MultiStatus = myResource.Search(Contacts_maibox, sqlquery)
 
             Dim myResult As Independentsoft.Webdav.Exchange.SearchResult = New Independentsoft.Webdav.Exchange.SearchResult(request, propertyNamesArray)
@@ -161,23 +163,28 @@ Public Class Kontakter
             dirsearcher.PropertiesToLoad.Add("department")
             dirsearcher.PropertiesToLoad.Add("l")
             dirsearcher.PropertiesToLoad.Add("Title")
-            Dim myResults As DirectoryServices.SearchResultCollection = dirsearcher.FindAll()
+            Using myResults As DirectoryServices.SearchResultCollection = dirsearcher.FindAll()
             For Each srh As DirectoryServices.SearchResult In myResults
 
                 ' Values are read through a fresh DirectoryEntry per result rather than from the
-                ' loaded result properties, so telephoneNumber is available even though it is not
+                ' loaded result properties, so mail is available even though it is not
                 ' in PropertiesToLoad.
-                Dim oitem() As String = {srh.GetDirectoryEntry().Properties("telephoneNumber").Value,
-                                                             srh.GetDirectoryEntry().Properties("displayName").Value,
-                                                             srh.GetDirectoryEntry().Properties("department").Value,
-                                                             srh.GetDirectoryEntry().Properties("telephoneNumber").Value,
-                                                             srh.GetDirectoryEntry().Properties("l").Value,
-                                                             srh.GetDirectoryEntry().Properties("Title").Value}
+                Using de As DirectoryServices.DirectoryEntry = srh.GetDirectoryEntry()
+                Dim oitem() As String = {de.Properties("mail").Value,
+                                                             de.Properties("displayName").Value,
+                                                             de.Properties("Title").Value,
+                                                             de.Properties("department").Value,
+                                                             de.Properties("mail").Value,
+                                                             de.Properties("l").Value}
 
                 Dim lvitem As New ListViewItem(oitem)
                 ListView1.Items.Add(lvitem)
+                End Using
 
             Next
+            End Using
+            dirsearcher.Dispose()
+            searchRoot.Dispose()
 
 
         Catch ex As Exception
@@ -212,11 +219,13 @@ Public Class Kontakter
 
     Private Sub Til_Click(sender As Object, e As EventArgs) Handles Til.Click
         ' FocusedItem is Nothing until a row has been focused.
+        If ListView1.FocusedItem Is Nothing Then Return
         ListBox1.Items.Add(ListView1.Items.Item(ListView1.FocusedItem.Index).Text)
     End Sub
 
     Private Sub Cc_Click(sender As Object, e As EventArgs) Handles Cc.Click
 
+        If ListView1.FocusedItem Is Nothing Then Return
         ListBox2.Items.Add(ListView1.Items.Item(ListView1.FocusedItem.Index).Text)
 
     End Sub
@@ -246,13 +255,13 @@ Public Class Kontakter
         If Send_besked.Til_box.Text = "" Then
             Send_besked.Til_box.Text = til_str
         Else
-            Send_besked.Til_box.Text = Send_besked.Til_box.Text + ";" + til_str
+            Send_besked.Til_box.Text = Send_besked.Til_box.Text.TrimEnd(";"c) + ";" + til_str
         End If
 
         If Send_besked.CC_box.Text = "" Then
             Send_besked.CC_box.Text = cc_str
         Else
-            Send_besked.CC_box.Text = Send_besked.CC_box.Text + ";" + cc_str
+            Send_besked.CC_box.Text = Send_besked.CC_box.Text.TrimEnd(";"c) + ";" + cc_str
         End If
 
         ' Closing discards both pick lists. Only the text already copied into Send_besked remains.
