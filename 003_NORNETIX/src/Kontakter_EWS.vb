@@ -73,6 +73,7 @@ Public Class Kontakter_EWS
 
 
         Dim response As Exchange.FindItemResponse = service.FindItem(Exchange.StandardFolder.Contacts, Exchange.ContactPropertyPath.AllPropertyPaths)
+        ListView1.Items.Clear()
 
         For i As Integer = 0 To response.Items.Count - 1
             Dim contact As Exchange.Item = response.Items(i)
@@ -101,7 +102,7 @@ Public Class Kontakter_EWS
                 arr(1) = yourContact.DisplayName
                 arr(2) = yourContact.JobTitle
                 arr(3) = yourContact.Department
-                arr(4) = yourContact.PrimaryPhone
+                arr(4) = yourContact.Email1Address
                 arr(5) = yourContact.OfficeLocation
                 Dim itm As New ListViewItem(arr)
 
@@ -116,8 +117,8 @@ Public Class Kontakter_EWS
 
 
     Private Sub All_Users()
-        Dim dsLDAP As DirectoryEntry
-        Dim rootDSE As DirectoryEntry
+        Dim dsLDAP As DirectoryEntry = Nothing
+        Dim rootDSE As DirectoryEntry = Nothing
         Dim TxtRName As String
         Dim TxtRDN As String
         Try
@@ -132,6 +133,8 @@ Public Class Kontakter_EWS
                 ParameterGrouddata.LDAP = "LDAP://" & TxtRName & "/" & TxtRDN
 
             Catch ex As Exception
+            Finally
+                If rootDSE IsNot Nothing Then rootDSE.Dispose()
             End Try
             dsLDAP = New DirectoryEntry(ParameterGrouddata.LDAP)
             dsLDAP.AuthenticationType = AuthenticationTypes.Secure
@@ -145,21 +148,26 @@ Public Class Kontakter_EWS
             ' At most 30 matches are returned per search.
             sreach.SizeLimit = 30
             Dim alleuser As Hashtable = New Hashtable()
-            Dim saveResults As SearchResultCollection = sreach.FindAll()
-            For Each re As SearchResult In saveResults
-                Dim arr(5) As String
-                arr(0) = re.GetDirectoryEntry().Properties("mail").Value
-                arr(1) = re.GetDirectoryEntry().Properties("displayName").Value
-                arr(2) = re.GetDirectoryEntry().Properties("Title").Value
-                arr(3) = re.GetDirectoryEntry().Properties("displayName").Value
-                arr(4) = re.GetDirectoryEntry().Properties("mail").Value
-                arr(5) = re.GetDirectoryEntry().Properties("l").Value
-                Dim itm As New ListViewItem(arr)
-                ListView1.Items.Add(itm)
-            Next
+            Using saveResults As SearchResultCollection = sreach.FindAll()
+                For Each re As SearchResult In saveResults
+                    Using entry As DirectoryEntry = re.GetDirectoryEntry()
+                        Dim arr(5) As String
+                        arr(0) = entry.Properties("mail").Value
+                        arr(1) = entry.Properties("displayName").Value
+                        arr(2) = entry.Properties("Title").Value
+                        arr(3) = entry.Properties("department").Value
+                        arr(4) = entry.Properties("mail").Value
+                        arr(5) = entry.Properties("l").Value
+                        Dim itm As New ListViewItem(arr)
+                        ListView1.Items.Add(itm)
+                    End Using
+                Next
+            End Using
 
         Catch ex As System.Exception
             MsgBox(ex.Message.ToString)
+        Finally
+            If dsLDAP IsNot Nothing Then dsLDAP.Dispose()
         End Try
     End Sub
 
