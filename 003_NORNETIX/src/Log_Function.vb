@@ -74,15 +74,15 @@ Public Class Log_Function
                 If Linedel.Count >= 5 Then
 
                     Dim ID As String = Id1toID(Linedel(0), "")
-                    If Linedel.Count = 6 Then
-                        If Linedel(5).Trim <> "" Then
-                            ID = ID & " (" & Linedel(5).Trim & ")"
-                        End If
-                    End If
 
                     ' An empty search box shows every entry. Otherwise only a case-insensitive
                     ' exact match on the ID is shown.
                     If (SogText.Text.Trim <> "" AndAlso SogText.Text.Trim.ToLower = ID.ToLower) OrElse SogText.Text.Trim = "" Then
+                        If Linedel.Count = 6 Then
+                            If Linedel(5).Trim <> "" Then
+                                ID = ID & " (" & Linedel(5).Trim & ")"
+                            End If
+                        End If
 
                         ' An empty selected value means no function filter. Otherwise field 4 must
                         ' equal the selected ShortName as a string.
