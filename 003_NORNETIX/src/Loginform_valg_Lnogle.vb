@@ -35,12 +35,12 @@ Public Class Loginform_valg_Lnogle
     Private Sub ListView1_SelectedIndexChanged(sender As Object, e As MouseEventArgs) Handles ListView1.MouseDoubleClick
 
 
-        Me.Top = -200
         Try
 
             ' Double-clicking empty space gives no Item, and the dialog stays open.
             Dim member As Integer = ListView1.HitTest(e.X, e.Y).Item.Index ' The index of the selected row is set to variable 'member'
             svar = ListView1.Items(member).Text
+            Me.Top = -200
 
             Loginform.BringToFront()
             Loginform.Update()
