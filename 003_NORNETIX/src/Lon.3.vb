@@ -53,6 +53,9 @@ Partial Public Class Lon
                         If Endcolumn = -1 AndAlso startcolumn > -1 AndAlso DataGridView1.Rows(i).Cells(ii).Selected = False Then
                             Endcolumn = ii - 1
                             Exit For
+                        ElseIf Endcolumn = -1 AndAlso startcolumn > -1 AndAlso ii = DataGridView1.ColumnCount - 1 Then
+                            Endcolumn = ii
+                            Exit For
                         ElseIf startcolumn = DataGridView1.ColumnCount - 1 Then
                             Endcolumn = startcolumn
                             Exit For
