@@ -29,7 +29,7 @@ Partial Public Class Lon
                 y2 = DataGridView1.CurrentCell.RowIndex
                 ' On a normal row the range can only grow one row down, so at most two rows are
                 ' read.
-                If DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex + 1).Cells(DataGridView1.CurrentCell.ColumnIndex).Selected = True Then y2 = DataGridView1.CurrentCell.RowIndex + 1
+                If DataGridView1.CurrentCell.RowIndex + 1 < DataGridView1.RowCount AndAlso DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex + 1).Cells(DataGridView1.CurrentCell.ColumnIndex).Selected = True Then y2 = DataGridView1.CurrentCell.RowIndex + 1
             End If
 
             If DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Value = Chr(255) Then
