@@ -78,6 +78,9 @@ Partial Public Class Plan_new_OversigtLon
                 ' against the comment's Id11.
                 For A = 1 To DataGridView1.Rows.Count - 1 Step 3
                     If dsComment.Tables("Comment").Rows(i).Item("Id11").ToString = DataGridView1.Rows.Item(A).HeaderCell.Tag Then
+                        ' A comment without an end date is treated as covering only its
+                        ' start day.
+                        If dsComment.Tables("Comment").Rows(i).Item("EndDato").ToString = "" Then dsComment.Tables("Comment").Rows(i).Item("EndDato") = dsComment.Tables("Comment").Rows(i).Item("Dato")
                         For B = 0 To DataGridView1.Columns.Count - 1
                             If DataGridView1.Columns(B).Tag >= dsComment.Tables("Comment").Rows(i).Item("Dato").ToString _
                                 AndAlso DataGridView1.Columns(B).Tag <= dsComment.Tables("Comment").Rows(i).Item("EndDato").ToString _
@@ -100,9 +103,6 @@ Partial Public Class Plan_new_OversigtLon
                                 CommentParameter(A + 1, B, count, 1) = Id1toNavn(dsComment.Tables("Comment").Rows(i).Item("CreateId11"))
                                 CommentParameter(A + 1, B, count, 2) = dsComment.Tables("Comment").Rows(i).Item("Id1")
                                 CommentParameter(A + 1, B, count, 3) = dsComment.Tables("Comment").Rows(i).Item("Text")
-                                ' A comment without an end date is treated as covering only its
-                                ' start day.
-                                If dsComment.Tables("Comment").Rows(i).Item("EndDato").ToString = "" Then dsComment.Tables("Comment").Rows(i).Item("EndDato") = dsComment.Tables("Comment").Rows(i).Item("Dato")
                                 CommentParameter(A + 1, B, count, 4) = dsComment.Tables("Comment").Rows(i).Item("EndDato").ToString
                                 CommentParameter(A + 1, B, count, 5) = dsComment.Tables("Comment").Rows(i).Item("Color").ToString
                             End If
