@@ -49,7 +49,7 @@ Partial Public Class Lon
                 If parts.Length = 3 AndAlso parts_next.Length = 3 AndAlso parts(1) = parts_next(1) Then
                     Dim val = CDbl(parts(2))
                     Dim val_next = CDbl(parts_next(2))
-                    Dim newval = parts(0) & "|" & parts(1) & "|" & FormatNumber(val + val_next, 2)
+                    Dim newval = parts(0) & "|" & parts(1) & "|" & If(parts(2).StartsWith("+") AndAlso parts_next(2).StartsWith("+"), "+", "") & FormatNumber(val + val_next, 2)
                     values(i) = newval
                     values(i + 1) = ""
                 End If
@@ -229,8 +229,8 @@ Partial Public Class Lon
 
     Private Sub TypePanelHidde()
         If TypePanel.Visible Then
-            Dim x As Integer = MousePosition.X
-            Dim y As Integer = MousePosition.Y
+            Dim x As Integer = TypePanel.Parent.PointToClient(MousePosition).X
+            Dim y As Integer = TypePanel.Parent.PointToClient(MousePosition).Y
 
             ' Tjek om musen er uden for panelets grænser
             If ((x < TypePanel.Left) OrElse (x > TypePanel.Left + TypePanel.Width) OrElse (y < TypePanel.Top) OrElse (y > TypePanel.Top + TypePanel.Height)) Then
