@@ -494,7 +494,9 @@ Module Module2
             Next
 
             Return List_folder_online_string
-        Catch
+        Catch ex As Exception
+            listfolder_treenode.Nodes.Clear()
+            MsgBox(ex.Message.ToString)
         End Try
 
     End Function
@@ -669,6 +671,11 @@ Module Module2
                         Dim urlhref As String = results_folder(m).Address
                         Dim props As Independentsoft.Webdav.Exchange.Property() = results_folder(m).Property
                         Dim Vedha As Boolean = False
+                        Try
+                            Vedha = CBool(props(6).Value)
+                        Catch
+                            Vedha = False
+                        End Try
 
                         Dim read As String = ""
                         Try
@@ -783,6 +790,7 @@ Module Module2
 
 
                 Catch ex As Exception
+                    MsgBox(ex.Message.ToString)
                 End Try
 
                 Nyheder.Email_ProgressBar.Visible = False
@@ -859,8 +867,8 @@ Module Module2
                 End If
                 filename = Path.GetFileName(filename)
 
-                Dim filestream As New System.IO.FileStream(DatoHelper.DrevC("n") & "\Nornetix\HOStemp\TempFiler\emails\" & mappestring.Replace(":", "") & "\" & filename, IO.FileMode.Create)
-                Dim urlstream As System.IO.Stream = resource.GetInputStream(Attach(i3).Address)
+                Using filestream As New System.IO.FileStream(DatoHelper.DrevC("n") & "\Nornetix\HOStemp\TempFiler\emails\" & mappestring.Replace(":", "") & "\" & filename, IO.FileMode.Create)
+                Using urlstream As System.IO.Stream = resource.GetInputStream(Attach(i3).Address)
                 Dim T(2048) As Byte
                 Dim U As Integer = urlstream.Read(T, 0, T.Length)
 
@@ -871,6 +879,8 @@ Module Module2
 
                 filestream.Close()
                 urlstream.Close()
+                End Using
+                End Using
                 att1 = att1 & filename & "|cid:" & Attach(i3).ContentID & "|"
             Next
         Catch
@@ -1464,6 +1474,14 @@ Module Module2
                 where_folder.Add(condition_sogdatestart)
                 where_folder.Add(Independentsoft.Webdav.Exchange.Sql.LogicalOperator.And)
                 where_folder.Add(condition_sogdateslut)
+                where_folder.Add(Independentsoft.Webdav.Exchange.Sql.LogicalOperator.Or)
+                where_folder.Add(condition_folder)
+                where_folder.Add(Independentsoft.Webdav.Exchange.Sql.LogicalOperator.And)
+                where_folder.Add(Search_like1)
+                where_folder.Add(Independentsoft.Webdav.Exchange.Sql.LogicalOperator.And)
+                where_folder.Add(condition_sogdatestart)
+                where_folder.Add(Independentsoft.Webdav.Exchange.Sql.LogicalOperator.And)
+                where_folder.Add(condition_sogdateslut)
 
                 Dim query_folder As Independentsoft.Webdav.Exchange.Sql.SqlQuery = New Independentsoft.Webdav.Exchange.Sql.SqlQuery(select_folder, from_folder, where_folder)
                 Dim result_folder As Independentsoft.Webdav.Exchange.MultiStatus = resource.Search(query_folder)
@@ -1910,7 +1928,7 @@ Module Module2
 
             Dim Body1 As String = ("Navn: " & Contact.FriendlyName & "<br>")
             Body1 = Body1 & ("Title: " & Contact.JobTitle & "<br>")
-            Body1 = Body1 & ("Email: " & Contact.TelephoneNumber & "<br>")
+            Body1 = Body1 & ("Telefon: " & Contact.TelephoneNumber & "<br>")
             Nyheder.WebBrowser1.DocumentText = Body1
 
             Nyheder.Last.Visible = False
@@ -1942,7 +1960,7 @@ Module Module2
         resource.SaveItem(appointment)
 
         Try
-            Dim headernew = mailbox.Calendar & "/" & appointment.Subject & ".eml"
+            Dim headernew = mailbox.Calendar & "/" & Uri.EscapeDataString(appointment.Subject) & ".eml"
 
 
             resource.Move(header, headernew, False, True)
@@ -2276,7 +2294,7 @@ Module Module2
         Dim nyhed As New DataSet
         Dim Table4 As SqlDataAdapter
         Dim sql1 As String
-        Dim mycon4 As New SqlConnection()
+        Using mycon4 As New SqlConnection()
 
         Dim command_builder_4 As New SqlCommandBuilder
 
@@ -2315,7 +2333,7 @@ Module Module2
             frmMain.Encrypt_File_and_save(file, 0, ParameterGrouddata.Encrypted_vedhaftninger_placering & "InsideHTML\" & Nyhed_Besked & Id1 & "\image" & i & ".encrypt")
 
             FS = New FileStream(file, FileMode.OpenOrCreate, FileAccess.Read)
-            ReDim bytes(FS.Length)
+            ReDim bytes(FS.Length - 1)
             FS.Read(bytes, 0, FS.Length)
             FS.Close()
             dr = nyhed.Tables("pic").NewRow()
@@ -2332,6 +2350,7 @@ Module Module2
         If opendb = True Then
             Table4.Update(nyhed, "pic")
         End If
+        End Using
 
 
     End Sub
