@@ -396,6 +396,8 @@ sprunghop:
 
             Next
 
+            ReDim folder(Math.Max(folderTable.Count - 1, 200), 1)
+
             For Each folderId As String In folderTable.Keys
                 Dim mappe As Folder = DirectCast(folderTable(folderId), Folder)
 
@@ -927,7 +929,7 @@ sprunghop:
                         End If
 
 
-                        Dim tekst As String = mail1.Subject & Chr(255) & "Afsender: " & NAVN & " (" & AfsenderEmail & ") " & Chr(255) & Email.DisplayTo & ";" & Email.DisplayCc.ToString & Chr(255) & Email.ReceivedTime & Chr(255) & astr(0) & Chr(255) & Email.IsRead
+                        Dim tekst As String = mail1.Subject & Chr(255) & "Afsender: " & NAVN & " (" & AfsenderEmail & ") " & Chr(255) & Email.DisplayTo & ";" & Email.DisplayCc & Chr(255) & Email.ReceivedTime & Chr(255) & astr(0) & Chr(255) & Email.IsRead
                         Tw.Write(tekst)
                         Tw.Close()
                     End If
@@ -1032,6 +1034,7 @@ sprunghop:
 
                     Dim Tw1 As New StreamReader(doc1)
                     Dim split() As String = Tw1.ReadToEnd.Split(Chr(255))
+                    Tw1.Close()
                     Nyheder.EmneLabel.Text = split(0)
                     Nyheder.FraLabel.Text = split(1) & " modtaget: " & split(3)
                     Nyheder.TilLabel.Text = "Til: " & split(2)
@@ -1042,7 +1045,6 @@ sprunghop:
                     Else
                         Nyheder.Last.Visible = False
                     End If
-                    Tw1.Close()
 
                     Exit Sub
 
@@ -1390,7 +1392,8 @@ sprunghop:
 
             sett = True
 
-            Dim m As Message = response.Items(i)
+            Dim m As Message = TryCast(response.Items(i), Message)
+            If m Is Nothing Then Continue For
             Dim subject As String = m.Subject
             Dim itemId As String = m.ItemId.Id
 
@@ -1799,7 +1802,7 @@ sprunghop:
 
             Dim flag As Independentsoft.Exchange.Property = New Independentsoft.Exchange.Property(MessagePropertyPath.IsRead, True)
             email_reg.UpdateItem(message, flag)
-            Dim doc As String = NORNETIX.DatoHelper.DrevC("n") & "\Nornetix\HOStemp\TempFiler\emails\" & Get_folder_name(message.ToString, Id1) & "\doc.txt1"
+            Dim doc As String = Get_folder_name(message.ToString, Id1) & "\doc.txt1"
             doc = doc.Substring(InStrRev(doc, "/", -1), doc.Length - InStrRev(doc, "/", -1))
             If System.IO.File.Exists(NORNETIX.DatoHelper.DrevC("n") & "\Nornetix\HOStemp\TempFiler\emails\" & doc) = True Then
                 Dim Tw2 As New StreamReader(NORNETIX.DatoHelper.DrevC("n") & "\Nornetix\HOStemp\TempFiler\emails\" & doc)
@@ -1850,7 +1853,7 @@ sprunghop:
                 email_reg.UpdateItem(Nyheder.EmailDGV.Rows(i).Cells("FullEmail_adress").Value, flag)
                 Nyheder.EmailDGV.Rows(i).Cells("Set1").Value = "False"
 
-                Dim doc As String = NORNETIX.DatoHelper.DrevC("n") & "\Nornetix\HOStemp\TempFiler\emails\" & Get_folder_name(Nyheder.EmailDGV.Rows(i).Cells("FullEmail_adress").Value.ToString, i) & "\doc.txt1"
+                Dim doc As String = Get_folder_name(Nyheder.EmailDGV.Rows(i).Cells("FullEmail_adress").Value.ToString, i) & "\doc.txt1"
                 doc = doc.Substring(InStrRev(doc, "/", -1), doc.Length - InStrRev(doc, "/", -1))
                 If System.IO.File.Exists(NORNETIX.DatoHelper.DrevC("n") & "\Nornetix\HOStemp\TempFiler\emails\" & doc) = True Then
                     Dim Tw2 As New StreamReader(NORNETIX.DatoHelper.DrevC("n") & "\Nornetix\HOStemp\TempFiler\emails\" & doc)
@@ -2191,7 +2194,7 @@ sprunghop:
         With Email_kald
             .HTML_Title = "Email"
             .HTML_Colour = "white"
-            .RTF_Text = "{\rtf1\ansi\ansicpg1252\deff0\deflang1030{\fonttbl{\f0\fswiss\fcharset0 Arial;}}{\*\generator Riched20 5.50.99.2014;}\viewkind4\uc1\pard\f0\fs20 Test3 _________________________________________________\parppopopopopopopopop\objattph\'20\par}"
+            .RTF_Text = RTF
             .CleanRTF = "yes"
             .CleanHTML = "yes"
             .XHTMLOutput = "no"
@@ -2349,8 +2352,8 @@ sprunghop:
                     Dim len1 As String = Math.Round(foundFile.Length / 1024).ToString
                     Dim ext As String = foundFile.Name.Substring(foundFile.Name.LastIndexOf(".") + 1, foundFile.Name.Length - foundFile.Name.LastIndexOf(".") - 1)
                     Send_besked_Reply_Forward_EWS.imageListSmall.Images.Add(NORNETIX.IconHandler.IconFromExtension(ext, NORNETIX.IconSize.Small).ToBitmap)
-                    Send_besked_Reply_Forward_EWS.ListViewFiler.SmallImageList = Send_besked.imageListSmall
-                    Send_besked_Reply_Forward_EWS.ListViewFiler.Items.Add(foundFile.Name.Substring(foundFile.Name.LastIndexOf("\") + 1, foundFile.Name.Length - foundFile.Name.LastIndexOf("\") - 1), Send_besked.imageListSmall.Images.Count - 1).Tag = NORNETIX.DatoHelper.DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\" & foundFile.Name
+                    Send_besked_Reply_Forward_EWS.ListViewFiler.SmallImageList = Send_besked_Reply_Forward_EWS.imageListSmall
+                    Send_besked_Reply_Forward_EWS.ListViewFiler.Items.Add(foundFile.Name.Substring(foundFile.Name.LastIndexOf("\") + 1, foundFile.Name.Length - foundFile.Name.LastIndexOf("\") - 1), Send_besked_Reply_Forward_EWS.imageListSmall.Images.Count - 1).Tag = NORNETIX.DatoHelper.DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\" & foundFile.Name
                     Send_besked_Reply_Forward_EWS.ListViewFiler.Visible = True
                 End If
             Next
@@ -2391,7 +2394,7 @@ sprunghop:
             Dim property3 As Independentsoft.Exchange.Property = New Independentsoft.Exchange.Property(ItemPropertyPath.LastModifiedTime, "#9/28/2012 9:33:39 AM#")
             Dim property4 As Independentsoft.Exchange.Property = New Independentsoft.Exchange.Property(ItemPropertyPath.LastModifierName, Logon_user.Navn)
 
-            properties.Add(property3)
+            properties.Add(propertyVerb)
             properties.Add(property4)
 
             itemId = email_reg.UpdateItem(itemId, properties)
@@ -2476,7 +2479,7 @@ sprunghop:
             frmMain.Encrypt_File_and_save(sFilePath, 0, Encrypted_vedhaftninger_placering & "InsideHTML\" & Nyhed_Besked & Id1 & "\image" & i & ".encrypt")
 
             inStream = New FileStream(sFilePath, FileMode.OpenOrCreate, FileAccess.Read)
-            ReDim rowBuffer(inStream.Length)
+            ReDim rowBuffer(inStream.Length - 1)
             inStream.Read(rowBuffer, 0, inStream.Length)
             inStream.Close()
 
