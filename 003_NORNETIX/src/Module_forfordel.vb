@@ -87,11 +87,11 @@ Module Module_forfordel
 
             If InStr(ugedag, "-" & tempDato.DayOfWeek & "-") > 0 Then
                 Dim tempdate As Date = tempDato.AddDays(-tempDato.Day + 1)
-                ' Walks forward from the 1st and stops at the first day whose weekday is in
-                ' ugedag, so with several weekdays listed only the earliest of them in the month
-                ' matches; eight steps always reach every weekday.
+                ' Walks forward from the 1st and stops at the first day with the same weekday as
+                ' Dato, so each listed weekday matches on its own first occurrence in the month;
+                ' eight steps always reach every weekday.
                 For i As Integer = 1 To 8
-                    If InStr(ugedag, "-" & tempdate.AddDays(i - 1).DayOfWeek & "-") > 0 Then
+                    If tempdate.AddDays(i - 1).DayOfWeek = tempDato.DayOfWeek Then
                         If tempdate.AddDays(i - 1) = tempDato Then
                             ok = True
                         End If
@@ -399,8 +399,8 @@ Module Module_forfordel
                 Dim dagnr As Integer = CInt(startdate.DayOfWeek) - 1
                 If dagnr = -1 Then
                     dagnr = 6
-                    udledtdate = udledtdate.AddDays(-1)
                 End If
+                udledtdate = udledtdate.AddDays(-1)
                 startdate = startdate.AddDays(-dagnr)
 
                 ' DateDiff with WeekOfYear counts week boundaries crossed, not seven-day spans,
