@@ -33,7 +33,7 @@ Partial Public Class Norm
         Koder_antal += 1
 
         Norm_koder_V2(Koder_antal).Code = ParameterMttKoder_Helligdage.MTTKoder(i, 1)
-        Norm_koder_V2(Koder_antal).Dec = CDec(ParameterMttKoder_Helligdage.MTTKoder(i, 7))
+        Norm_koder_V2(Koder_antal).Dec = If(ParameterMttKoder_Helligdage.MTTKoder(i, 7) = "", 0D, CDec(ParameterMttKoder_Helligdage.MTTKoder(i, 7)))
         Norm_koder_V2(Koder_antal).Overenskomst = ParameterMttKoder_Helligdage.MTTKoder(i, 12)
         Norm_koder_V2(Koder_antal).AfdelingPlan = ParameterMttKoder_Helligdage.MTTKoder(i, 13)
         Norm_koder_V2(Koder_antal).RoundUp = ParameterMttKoder_Helligdage.MTTKoder(i, 14)
@@ -76,7 +76,15 @@ Partial Public Class Norm
     End If
 
     If SingleUser.FromDepNormP <> "" Then
-      Dim ngtparts() As String = SingleUser.PlanAnsat.ToString.Split("|")
+      Dim curRow As String = SingleUser.PlanAnsat.ToString.Trim(",").Split(",")(0)
+      For Each planRow As String In SingleUser.PlanAnsat.ToString.Split(",")
+        Dim rowParts() As String = planRow.Split("|")
+        If rowParts.Length >= 3 AndAlso rowParts(0) = Plannr AndAlso D7 >= rowParts(1) AndAlso D7 <= rowParts(2) Then
+          curRow = planRow
+          Exit For
+        End If
+      Next
+      Dim ngtparts() As String = curRow.Split("|")
       ' For a department norm the plan row is rebuilt as open-ended, from 19000101 to 30000101,
       ' with fraction 0. It keeps fields 4 to 8 of the current row, so that row must have at least
       ' nine parts.
@@ -136,10 +144,10 @@ Partial Public Class Norm
               Else
                 Dim tempstring5() As String = tempstring3(0).Split(":")
 
+                If CDbl(tempstring5(2)) < Normtimer_frem_til_dato AndAlso CDbl(tempstring5(2)) > D7 Then
+                  Normtimer_frem_til_dato = CInt(tempstring5(2))
+                End If
                 If D7 >= CInt(tempstring5(2)) AndAlso D7 <= CInt(tempstring5(3)) Then
-                  If CDbl(tempstring5(2)) > Normtimer_frem_til_dato AndAlso CDbl(tempstring5(2)) > D7 Then
-                    Normtimer_frem_til_dato = CInt(tempstring5(2))
-                  End If
                   If CDbl(tempstring5(3)) < Normtimer_frem_til_dato Then
                     Normtimer_frem_til_dato = CInt(tempstring5(3))
                   End If
