@@ -102,10 +102,10 @@ Partial Public Class Norm
                                 If OverenskomstArr(I) <> "" Then
 
                                     Dim ArrSplit() As String = OverenskomstArr2(0).Split(":")
+                                    If CInt(ArrSplit(2)) < Normtimer_frem_til_dato AndAlso CInt(ArrSplit(2)) > Dat Then
+                                        Normtimer_frem_til_dato = ArrSplit(2)
+                                    End If
                                     If Dat >= CInt(ArrSplit(2)) AndAlso Dat <= CInt(ArrSplit(3)) Then
-                                        If ArrSplit(2) > Normtimer_frem_til_dato AndAlso ArrSplit(2) > Dat Then
-                                            Normtimer_frem_til_dato = ArrSplit(2)
-                                        End If
                                         If ArrSplit(3) < Normtimer_frem_til_dato Then
                                             Normtimer_frem_til_dato = ArrSplit(3)
                                         End If
@@ -297,7 +297,7 @@ Partial Public Class Norm
         Next
         Dim ds As New DataSet
         ' Single quotes in the local key are doubled so it stays a valid SQL literal.
-        ds = connect_db.SQL_con("Select * From workRulesSaved Where UserID In (" & String.Join(",", IdList) & " ) And Lnogle = '" & Replace(ParameterGrouddata.Lokalnogle, "'", "''") & "' And aplan = " & Plannr & " And startPeriode <= " & DatFrom & " And endPeriode >= 20260630 And Dat >= " & datotodate(Date.Now.AddDays(Dayback)), "Rules", "workrules", Nothing, False, True, "", "")
+        ds = connect_db.SQL_con("Select * From workRulesSaved Where UserID In (" & String.Join(",", IdList) & " ) And Lnogle = '" & Replace(ParameterGrouddata.Lokalnogle, "'", "''") & "' And aplan = " & Plannr & " And startPeriode <= " & DatFrom & " And endPeriode >= " & DatTo & " And Dat >= " & datotodate(Date.Now.AddDays(Dayback)), "Rules", "workrules", Nothing, False, True, "", "")
         Dim AntalRecords As Integer = ds.Tables("Rules").Rows.Count
         Return ds
 
