@@ -944,10 +944,10 @@ Partial Public Class Norm
                         Dim WeekendUpdatetext As String = ""
                         Dim IsNotPlanned As Boolean = False
                         Dim ColUDBTIL As String = ""
-                        ' This reads six rows back from the last row, so the schedule needs at
-                        ' least seven rows here. Days later than that row are looked up in the
-                        ' database by Tjnr rather than in WorkSchedule.
-                        If FindSHFDays_return_array_s(SHf_R, 1) > WorkSchedule(AntalDageLoaded - 6, 0) Then  ' 17-04-2023 Kan være i en ny uge . Senest 2 dage inde i en ny uge er frist .
+                        ' This reads six rows back from the last row, or the first row when the
+                        ' schedule has fewer than seven rows. Days later than that row are looked
+                        ' up in the database by Tjnr rather than in WorkSchedule.
+                        If FindSHFDays_return_array_s(SHf_R, 1) > WorkSchedule(Math.Max(0, AntalDageLoaded - 6), 0) Then  ' 17-04-2023 Kan være i en ny uge . Senest 2 dage inde i en ny uge er frist .
                             Dim kolle As String(,) = CodeToFromDB.GetUserCodeFromDBFromTjnr(1, SingleUser.CPRSTR.ToString, SingleUser.Tjnr.ToString, CInt(FindSHFDays_return_array_s(SHf_R, 1)), ParameterGrouddata.TopInst, SingleUser.Inst.ToString, SingleUser.AfsCode.ToString, False, "")
                             ' If nothing is found, the lookup is repeated with the last flag set
                             ' to True.
