@@ -185,7 +185,7 @@ Partial Public Class Norm
 
 
             If InStr(ParameterGrouddata.MTT_Koder_Version, "V2") = 0 Then
-                If CodeIndex + 3 <= Koder.Length Then
+                If CodeIndex + 3 < Koder.Length Then
                     If InStr(",888,777,000,", "," & Koder(CodeIndex + 1) & ",") > 0 AndAlso InStr(nkoder, "-" & ConvertToNewCode(Koder(CodeIndex + 3)).ToString & "-") > 0 Then
                         Dim NewDec As Decimal
                         For yy = 0 To Koder_antal
@@ -242,7 +242,7 @@ Partial Public Class Norm
                 If RoundUpStr.Acount = "" Then
                     ' A minimum of 8 hours is applied before rounding and the 1.5 multiplier, so a
                     ' 5-hour span gives 12 hours.
-                    If tspan.Hours < 8 Then
+                    If tspan.TotalHours < 8 Then
                         tspan = New TimeSpan(0, 8, 0, 0)
 
                     End If
@@ -387,7 +387,7 @@ Partial Public Class Norm
 
                 If RoundUpStr.MinHour > 0 Then
                     Dim MedReg As String = Koder(CodeIndex)
-                    If Koder.Length >= CodeIndex + 3 Then
+                    If Koder.Length > CodeIndex + 3 Then
 
 
                         If InStr(",777,000,888,", "," & Koder(CodeIndex + 1) & ",") > 0 Then 'Sygdom MTT kode
@@ -544,7 +544,7 @@ Partial Public Class Norm
                     NormMttKoder = Norm_koder_V2(d)
                     lastcode = Norm_koder_V2(d).Code
 
-                    If InStr("-" & Norm_koder_V2(d).Overenskomst & "-", "-" & Overenskomst & "-") > 0 AndAlso Norm_koder_V2(d).AfdelingPlan = "" Then
+                    If InStr("-" & Norm_koder_V2(d).Overenskomst & "-", "-" & Overenskomst & "-") > 0 AndAlso Norm_koder_V2(d).AfdelingPlan.Trim("/") = "" Then
                         FandOvr1 = True
                     End If
                     If Norm_koder_V2(d).AfdelingPlan.Trim("/") <> "" Then
