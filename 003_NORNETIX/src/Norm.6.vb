@@ -20,12 +20,13 @@ Partial Public Class Norm
             Dim dagIMnd As Integer = CInt(Norm_dato_start.Substring(6, 2))
             Dim dagIMndAkt As Integer = CInt(DatoHelper.datotodate(AktuelDato).Substring(6, 2))
             Dim Normdato_org As Date = DatoHelper.datetodato(Norm_dato_start, "")
-            Dim MndNummer As Integer = Int(Math.Abs(Normdato_org.Month - AktuelDato.Month + 12 * (Normdato_org.Year - AktuelDato.Year)) / CInt(Norm_antal_uger.Replace("M", "")))
+            Dim MndNummer As Integer = AktuelDato.Month - Normdato_org.Month + 12 * (AktuelDato.Year - Normdato_org.Year)
 
             ' Before the start day of the month, the current period has not begun yet.
             If (dagIMndAkt < dagIMnd) Then
                 MndNummer = MndNummer - 1
             End If
+            MndNummer = Int(MndNummer / CInt(Norm_antal_uger.Replace("M", "")))
             Norm_dato_start_ny = DatoHelper.datetodato(Norm_dato_start, "").AddMonths(MndNummer * CInt(Norm_antal_uger.Replace("M", "")))
             Norm_dato_slut = Norm_dato_start_ny.AddMonths(CInt(Norm_antal_uger.Replace("M", ""))).AddDays(-1)
         End If
@@ -102,7 +103,7 @@ Partial Public Class Norm
                 End If
 
 
-                newcode = newcode & Code_Arr(Index) & "|" & Code_Arr(Index + 1) & "|" & Code_Arr(Index + 2)
+                newcode = newcode & Code_Arr(Index) & "|" & Code_Arr(Index + 1) & "|" & Trans_Codes(0)
                 newcode = newcode & "\"
                 If Trans_Codes.Length >= 2 Then
                     newcode = newcode & Trans_Codes(1)
