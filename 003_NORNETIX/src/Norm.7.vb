@@ -12,6 +12,7 @@ Partial Public Class Norm
     Public Shared Function ConvertToCode(Org As String, Code As String, Optional OpenAbcens As Boolean = False)
         Dim ret As String = ""
         Dim Secondary As String = ""
+        Dim Sep As String = ","
 
         If OpenAbcens Then
             Secondary = "A†"
@@ -38,6 +39,7 @@ Partial Public Class Norm
 
         If InStr(",rsyd,regionsyd,rm,onerm,regionh,aasnt,egdk,flex,", "," &
                  System.Environment.UserDomainName.ToLower & ",") > 0 OrElse ParameterGrouddata.TopInst.ToString <> "" Then
+            Sep = "|"
 
 
             Dim IsFoundRuleCode As Boolean = False
@@ -110,7 +112,7 @@ Partial Public Class Norm
                     If NewRel = -1 AndAlso Src <> "" AndAlso InStr(G2, Src) > 0 Then
                         NewRel = -1
                     End If
-                    If NewRel = -1 AndAlso Src <> "" AndAlso InStr(G3, Src) > 0 Then
+                    If NewRel = -1 AndAlso Src <> "" AndAlso InStr(G3, "," & Src & ",") > 0 Then
                         NewRel = 4
                     End If
 
@@ -164,7 +166,7 @@ Partial Public Class Norm
                             ' An existing 777 entry right after this one is merged with Code
                             ' instead of being repeated. K skips past it so it is not copied a
                             ' second time.
-                            If Ar.Length - 1 > K + 1 AndAlso Ar(K + 1) = "777" Then
+                            If Ar.Length - 1 >= K + 3 AndAlso Ar(K + 1) = "777" Then
                                 Dim BArr = Ar(K + 3).Split("\")
                                 If BArr.Length >= 4 AndAlso BArr(3) <> "" Then
                                     BArr(3) &= "^"
@@ -356,10 +358,10 @@ Partial Public Class Norm
             Next
         End If
         ' These day codes replace the whole result with a single untimed entry.
-        If Plan_funk.ConvertToNewCode(Code) = "700" Then ret = ",," & Code
-        If Plan_funk.ConvertToNewCode(Code) = "/" Then ret = ",," & Code
-        If Plan_funk.ConvertToNewCode(Code) = "000" Then ret = ",," & Code
-        If Plan_funk.ConvertToNewCode(Code) = "*" Then ret = ",," & Code
+        If Plan_funk.ConvertToNewCode(Code) = "700" Then ret = Sep & Sep & Code
+        If Plan_funk.ConvertToNewCode(Code) = "/" Then ret = Sep & Sep & Code
+        If Plan_funk.ConvertToNewCode(Code) = "000" Then ret = Sep & Sep & Code
+        If Plan_funk.ConvertToNewCode(Code) = "*" Then ret = Sep & Sep & Code
 
         ' When nothing was produced from a non-blank entry, the original entry is returned
         ' unchanged.
