@@ -137,9 +137,9 @@ Partial Public Class Norm
               ((ParameterMttKoder_Helligdage.MTTKoder(i, 7) <> "" AndAlso ParameterMttKoder_Helligdage.MTTKoder(i, 7) <> "0" AndAlso ParameterMttKoder_Helligdage.MTTKoder(i, 7) <> "1" AndAlso ParameterMttKoder_Helligdage.MTTKoder(i, 4) = Kat AndAlso Normbrok = "0.5") OrElse
               (ParameterMttKoder_Helligdage.MTTKoder(i, 7) <> "" AndAlso ParameterMttKoder_Helligdage.MTTKoder(i, 7) <> "0" AndAlso ParameterMttKoder_Helligdage.MTTKoder(i, 7) = "1" AndAlso Kat = "" AndAlso Normbrok = "1")) Then
                 ' AndAlso binds tighter than OrElse, so the code list only filters when not
-                ' converting. Converting, or category 3, accepts every matched code. InStr matches
-                ' substrings, so a code such as "52" also passes because it occurs inside "520".
-                If Not Converting AndAlso InStr("/,*,000,900,903,790,700,520,730,525,752,770,750,910,929,100,280,290,680,760", ParameterMttKoder_Helligdage.MTTKoder(i, 1)) > 0 OrElse Converting OrElse Kat = 3 Then
+                ' converting. Converting, or category 3, accepts every matched code. The code must
+                ' equal a whole entry of the list, so a code such as "52" does not pass.
+                If Not Converting AndAlso InStr(",/,*,000,900,903,790,700,520,730,525,752,770,750,910,929,100,280,290,680,760,", "," & ParameterMttKoder_Helligdage.MTTKoder(i, 1) & ",") > 0 OrElse Converting OrElse Kat = "3" Then
                     TMPStr = TMPStr & ParameterMttKoder_Helligdage.MTTKoder(i, 1) & ","
                 End If
 
@@ -156,7 +156,7 @@ Partial Public Class Norm
         End If
         ' Reached only when no row matched above, since category 3 skips the code list. It then
         ' takes category 3 codes whose column 7 is "1", whatever Normbrok is.
-        If TMPStr = "" AndAlso Kat = 3 Then
+        If TMPStr = "" AndAlso Kat = "3" Then
             For i As Integer = 0 To ParameterMttKoder_Helligdage.maxMTTKoder - 1
                 If ParameterMttKoder_Helligdage.MTTKoder(i, 1) = "752" Then
 
