@@ -352,7 +352,7 @@ Module NormClassSD
                         Beregn = ADDMIN
                     End If
                     'Session
-                    Dim TimeDiff As Integer = ((Int(Beregn) * 60) + ((Beregn - Int(Beregn)) / 100 * 60))
+                    Dim TimeDiff As Integer = ((Int(Beregn) * 60) + ((Beregn - Int(Beregn)) * 60))
 
                     ' The minutes paid by the minimum are recorded as the session. The covered
                     ' point moves to start plus those minutes, and never backwards.
