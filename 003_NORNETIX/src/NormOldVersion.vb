@@ -442,9 +442,11 @@ Public Class NormOldVersion
         ElseIf InStr(Norm_antal_uger, "M") > 0 AndAlso InStr(Norm_antal_uger, "M") > 0 Then
             Dim antaluger As Date = DatoHelper.datetodato(Norm_dato_start, "")
 
-            ' Only year and month are compared, not the day. Example: start 20240115, "M3", date
+            ' Whole cycles are floored from the month difference, and one cycle is taken off when
+            ' the date falls before that cycle's start day. Example: start 20240115, "M3", date
             ' 2024-05-10: 4 months, Int(4/3) = 1, so the period runs 2024-04-15 to 2024-07-14.
-            Dim months As Integer = Int(Math.Abs(antaluger.Month - AktuelDato.Month + 12 * (antaluger.Year - AktuelDato.Year)) / CInt(Norm_antal_uger.Replace("M", "")))
+            Dim months As Integer = Math.Floor((12 * (AktuelDato.Year - antaluger.Year) + AktuelDato.Month - antaluger.Month) / CInt(Norm_antal_uger.Replace("M", "")))
+            If antaluger.AddMonths(months * CInt(Norm_antal_uger.Replace("M", ""))) > AktuelDato.Date Then months -= 1
 
             NormStartDato = DatoHelper.datetodato(Norm_dato_start, "").AddMonths(months * CInt(Norm_antal_uger.Replace("M", "")))
             NormSlutDato = NormStartDato.AddMonths(Norm_antal_uger.Replace("M", "")).AddDays(-1)
@@ -538,7 +540,7 @@ Public Class NormOldVersion
                  MTTKoder(I, 7) <> "" AndAlso MTTKoder(I, 7) <> "0" AndAlso MTTKoder(I, 7) <> "1" AndAlso MTTKoder(I, 4) = Kat AndAlso Normbrok = "0.5" OrElse
                  MTTKoder(I, 7) <> "" AndAlso MTTKoder(I, 7) <> "0" AndAlso MTTKoder(I, 7) = "1" AndAlso Kat = "" AndAlso Normbrok = "1") Then
                 ' hvis det ved konvertering af gamle koder ikke det en norm kode eller ikke er en gammel redigeret på
-                If (Converting = False AndAlso (InStr("/,*,000,900,790,700,520,730,525,770,750,910,929,100,280,290,680,760", MTTKoder(I, 1)) > 0) OrElse Converting = True) Then
+                If (Converting = False AndAlso (InStr(",/,*,000,900,790,700,520,730,525,770,750,910,929,100,280,290,680,760,", "," & MTTKoder(I, 1) & ",") > 0) OrElse Converting = True) Then
                     Norm_koder = Norm_koder & MTTKoder(I, 1) & ","
                 End If
 
