@@ -123,7 +123,7 @@ Public Class NormPerioderV2
     ''' twice.
     ''' </summary>
     Private Sub DataGridView1_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellClick
-        FillDGV2(e.RowIndex)
+        If e.RowIndex >= 0 Then FillDGV2(e.RowIndex)
     End Sub
     Private Sub DataGridView1_CellEnter(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellEnter
         FillDGV2(e.RowIndex)
