@@ -94,6 +94,7 @@ Module NormSaldi
             CodesForFerie6 = ","
             CodesForAfsp = ","
             CodesForOmsorg = ","
+            CodesForSenior = ","
             For i As Integer = 0 To ParameterMttKoder_Helligdage.maxMTTKoder - 1
                 If ParameterMttKoder_Helligdage.MTTKoder(i, 11).ToLower = "fe" Then CodesForFerie = CodesForFerie & ParameterMttKoder_Helligdage.MTTKoder(i, 1) & ","
                 If ParameterMttKoder_Helligdage.MTTKoder(i, 11).ToLower = "fe6" Then CodesForFerie6 = CodesForFerie6 & ParameterMttKoder_Helligdage.MTTKoder(i, 1) & ","
