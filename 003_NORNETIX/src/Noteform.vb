@@ -104,6 +104,9 @@ Public Class Noteform
 
         da.Fill(ds, "Note")
         Dim Monthtablecommand As New SqlCommandBuilder(da)
+        da.InsertCommand = Monthtablecommand.GetInsertCommand()
+        da.InsertCommand.CommandText &= "; SELECT Id1 FROM Brugernote WHERE Id1 = SCOPE_IDENTITY()"
+        da.InsertCommand.UpdatedRowSource = UpdateRowSource.FirstReturnedRecord
 
         nyrække = ds.Tables("Note").NewRow
 
@@ -135,6 +138,7 @@ Public Class Noteform
                 nyrække("Nr") = NoteDGV.Rows(Teller).Cells("Nr").Value
 
                 ds.Tables("Note").Rows.Add(nyrække)
+                NoteDGV.Rows(Teller).Tag = nyrække
 
             End If
 
@@ -143,6 +147,13 @@ Public Class Noteform
         End While
 
         da.Update(ds, "Note")
+        For Each r As DataGridViewRow In NoteDGV.Rows
+            If r.Tag IsNot Nothing Then
+                r.Cells("Id1").Value = CType(r.Tag, DataRow)("Id1")
+                r.Tag = Nothing
+            End If
+        Next
+        Conn.Close()
 
     End Sub
     Private Sub Sletknap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Sletknap.Click
@@ -198,6 +209,7 @@ Public Class Noteform
         Dim rowHandle As Integer = NoteDGV.CurrentCellAddress.Y
         Dim nummer As Integer
 
+        If rowHandle < 0 Then Exit Sub
         nummer = NoteDGV.Rows(NoteDGV.CurrentCellAddress.Y).Cells("Nr").Value
 
         If rowHandle > 0 Then
@@ -214,6 +226,7 @@ Public Class Noteform
         Dim rowHandle As Integer = NoteDGV.CurrentCellAddress.Y
         Dim nummer As Integer
 
+        If rowHandle < 0 Then Exit Sub
         nummer = NoteDGV.Rows(NoteDGV.CurrentCellAddress.Y).Cells("Nr").Value
 
         If rowHandle < NoteDGV.Rows.Count - 1 Then
