@@ -11,22 +11,24 @@ Public Class NotificationCenter
 
         Dim SendN As New NotificationService.NotificationSoapClient
 
-        ' Padding with dashes lets each numeric id be swapped for its FatherID only as a whole
-        ' "-id-" token.
+        ' Each numeric id between dashes is swapped for its FatherID only as a whole
+        ' token.
         User = "-" & User.Trim("-") & "-"
         Dim ptr As String() = User.Trim("-").Split("-")
         For i = 0 To ptr.Length - 1
             If IsNumeric(ptr(i)) Then
                 Dim Single_User As Object = New SingleUser
                 Call All_Users.GetSingelUserFromId1(Single_User, ptr(i))
-                User = User.Replace("-" & ptr(i) & "-", "-" & Single_User.FatherID & "-")
+                ptr(i) = Single_User.FatherID & ""
             End If
         Next
+        User = "-" & String.Join("-", ptr) & "-"
         ' Service failures are swallowed, so the caller never learns of them.
         Try
             SendN.SendNotificaton(User.Trim("-"), Dep, HeadText.Replace("'", ""), Message.Replace("<br>", vbLf), Page, Dat, Id1)
+            SendN.Close()
         Catch ex As Exception
-
+            SendN.Abort()
         End Try
 
     End Sub
