@@ -50,6 +50,7 @@ Public Class NyPerson
         ' A ViewLog row must exist for this user and Lnogle, otherwise Rows(0) throws.
         Dim notshow As String = dr.Tables("Viewlog").Rows(0).Item("InterestGroup").ToString()
 
+        ListboxOptaget = 1
         For i = 0 To ds.Tables("Data").Rows.Count - 1
             ds.Tables("Data").Rows(i).Item("Navn") = ds.Tables("Data").Rows(i).Item("Navn").ToString & " / " & ds.Tables("Data").Rows(i).Item("LDAPTitle").ToString
             Listbox.Items.Add(New With {.Text = Id1toNavn(ds.Tables("Data").Rows(i).Item("Fatherid")) & " (" & ds.Tables("Data").Rows(i).Item("id") & ")", .Value = ds.Tables("Data").Rows(i).Item("Id1")})
@@ -63,6 +64,7 @@ Public Class NyPerson
         ' Sorting is turned on only after filling, so the Count - 1 index above pointed at the
         ' item just added.
         Listbox.Sorted = True
+        ListboxOptaget = 0
 
 
         ListBox2.DisplayMember = "Text"
@@ -93,8 +95,8 @@ Public Class NyPerson
 
     Private Sub CheckedListBox1_ItemCheck(sender As Object, e As ItemCheckEventArgs) Handles Listbox.ItemCheck
         ' ItemCheck fires before the check state changes, so CheckedItems still holds the old
-        ' state. SelectedIndex is -1 while Load checks items, so those checks save nothing.
-        If ListboxOptaget = 1 Or Listbox.SelectedIndex = -1 Then Exit Sub
+        ' state. ListboxOptaget is 1 while Load checks items, so those checks save nothing.
+        If ListboxOptaget = 1 Then Exit Sub
 
         Dim sql As String
         Dim line As String = "-"
@@ -105,8 +107,8 @@ Public Class NyPerson
                 line &= String.Format("{0}-", itemChecked.value.ToString)
             End If
         Next
-        If InStr(line, "-" & sender.selecteditem.value.ToString & "-") = 0 AndAlso e.NewValue = CheckState.Checked Then
-            line &= sender.selecteditem.value.ToString & "-"
+        If InStr(line, "-" & Me.Listbox.Items(e.Index).Value.ToString & "-") = 0 AndAlso e.NewValue = CheckState.Checked Then
+            line &= Me.Listbox.Items(e.Index).Value.ToString & "-"
         End If
 
         ' Checked items hidden by the name or plan filter stay in the saved list.
@@ -126,7 +128,7 @@ Public Class NyPerson
         Using daUpdate As SqlDataAdapter = New SqlDataAdapter(sql, conn(0))
             Dim cmd As SqlCommand = daUpdate.SelectCommand
             cmd.Parameters.AddWithValue("@InterestGroup", line)
-            cmd.Parameters.AddWithValue("@Selected", "-" & sender.selecteditem.value.ToString & "-")
+            cmd.Parameters.AddWithValue("@Selected", "-" & Me.Listbox.Items(e.Index).Value.ToString & "-")
             cmd.Parameters.AddWithValue("@UserID", Logon_user.Id1)
             cmd.Parameters.AddWithValue("@Lnogle", If(Lokalnogle, ""))
             ' The connection is opened only if it was closed and is returned to that state
@@ -141,6 +143,35 @@ Public Class NyPerson
         End Using
         UpdateUsers(line)
 
+    End Sub
+
+    Private Sub SaveCheckedItems(ByVal selected As String)
+        Dim line As String = "-"
+        For Each itemChecked In Me.Listbox.CheckedItems
+            line &= String.Format("{0}-", itemChecked.value.ToString)
+        Next
+        For Each itemChecked In Me.Listbox3.CheckedItems
+            line &= String.Format("{0}-", itemChecked.value.ToString)
+        Next
+        For Each itemChecked In Me.ListBox2.CheckedItems
+            line &= String.Format("{0}-", itemChecked.value.ToString)
+        Next
+        Dim sql As String = "Update ViewLog Set InterestGroup = @InterestGroup,NotShowGroup = REPLACE(NotShowGroup,@Selected, '-') " & _
+        " where UserID = @UserID and Lnogle = @Lnogle"
+        Using daUpdate As SqlDataAdapter = New SqlDataAdapter(sql, conn(0))
+            Dim cmd As SqlCommand = daUpdate.SelectCommand
+            cmd.Parameters.AddWithValue("@InterestGroup", line)
+            cmd.Parameters.AddWithValue("@Selected", "-" & selected & "-")
+            cmd.Parameters.AddWithValue("@UserID", Logon_user.Id1)
+            cmd.Parameters.AddWithValue("@Lnogle", If(Lokalnogle, ""))
+            Dim wasClosed As Boolean = cmd.Connection.State = ConnectionState.Closed
+            If wasClosed Then cmd.Connection.Open()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                If wasClosed Then cmd.Connection.Close()
+            End Try
+        End Using
     End Sub
 
     Private Sub UpdateUsers(ByVal CheckedItems As String)
@@ -199,10 +230,10 @@ Public Class NyPerson
     End Sub
 
     Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
-        ListboxOptaget = 1
-        Listbox.Sorted = False
         ' Clearing the name filter fires TextChanged, which moves all ListBox2 items back first.
         TextBox3.Text = ""
+        ListboxOptaget = 1
+        Listbox.Sorted = False
         For i = Me.Listbox3.Items.Count - 1 To 0 Step -1
             Dim checked As Boolean = Me.Listbox3.GetItemCheckState(i)
             Listbox.Items.Add(Me.Listbox3.Items(i))
@@ -262,8 +293,8 @@ Public Class NyPerson
             End If
         Next
 
-        ' ItemCheck is only wired to Listbox, so for the hidden lists the grid row is removed here
-        ' directly.
+        ' ItemCheck is only wired to Listbox, so for the hidden lists the change is saved and the
+        ' grid row is removed here directly.
         For Each itemCh In Me.ListBox2.Items
             If itemCh.value.ToString = MedlemmerDGV.Rows(e.RowIndex).Cells("Id1").Value.ToString Then
                 Dim i1 As Integer
@@ -272,6 +303,7 @@ Public Class NyPerson
                 If i1 > -1 Then
                     Me.ListBox2.SetItemChecked(i1, False)
                 End If
+                SaveCheckedItems(itemCh.value.ToString)
                 MedlemmerDGV.Rows.Remove(MedlemmerDGV.Rows(e.RowIndex))
                 Return
             End If
@@ -285,6 +317,7 @@ Public Class NyPerson
                 If i1 > -1 Then
                     Me.Listbox3.SetItemChecked(i1, False)
                 End If
+                SaveCheckedItems(itemCh.value.ToString)
                 MedlemmerDGV.Rows.Remove(MedlemmerDGV.Rows(e.RowIndex))
                 Exit For
             End If
