@@ -49,10 +49,6 @@ Partial Public Class Nyheder
                         If System.IO.File.Exists(DrevC() & "\Nornetix\HOStemp\TempFiler\Upload\" & vedhaeftning) = False Then
                             Try
                                 Dim attachmentnavn As String = DrevC() & "\Nornetix\HOStemp\TempFiler\Upload\" & vedhaeftning
-                                Dim objstreamreader As StreamReader = New StreamReader(attachmentnavn)
-
-                                Dim attachmentID As String = objstreamreader.ReadLine
-                                objstreamreader.Close()
                                 Dim service As Service = New Independentsoft.Exchange.Service()
                                 ' Windows authentication uses the logged-on user's credentials.
                                 ' Otherwise Office365 logs on with the Exchange address and other
@@ -72,6 +68,11 @@ Partial Public Class Nyheder
                                 If EWS_server_version <> "Office365" Then
                                     service.RequestServerVersion = GetEWSVersion(EWS_server_version)
                                 End If
+                                ' The attachment's id is found by its name among the attachments of the mail shown.
+                                Dim attachmentID As String = Nothing
+                                For Each info As AttachmentInfo In service.GetMessage(EmailDGV.Rows(i).Cells("FullEmail_adress").Value.ToString).Attachments
+                                    If Path.GetFileName(info.Name) = vedhaeftning Then attachmentID = info.Id
+                                Next
                                 Dim attachment As Independentsoft.Exchange.Attachment = service.GetAttachment(attachmentID)
                                 If TypeOf (attachment) Is FileAttachment Then
                                     Dim fileAttachment As FileAttachment = attachment
@@ -101,6 +102,8 @@ Partial Public Class Nyheder
 
                                 End If
                             Catch ex As System.Exception
+                                Me.Cursor = Cursors.Default
+                                Throw
                             End Try
                         End If
                     End If
