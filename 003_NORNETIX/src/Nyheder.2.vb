@@ -446,6 +446,7 @@ Partial Public Class Nyheder
         If betOrder.Tables("betOrder").Rows.Count = 0 Then TlfnrToolStripMenuItem.Visible = False
 
 
+        i = 0
         Do While i < Bet_antal
             Afd_data.Reset()
 
