@@ -247,7 +247,7 @@ Partial Public Class Nyheder
                     & " INNER JOIN dbo.Rum ON dbo.Nyheder.Lnogle = dbo.Rum.Lnogle AND dbo.Nyheder.Rumnr = dbo.Rum.Id1  " _
                     & " INNER JOIN dbo.Bet ON dbo.Nyheder.Lnogle = dbo.Bet.Lnogle AND dbo.Nyheder.Bet = dbo.Bet.Id1"
 
-                    SQLText = SQLText & " where Nyheder.Lnogle = '" & ParameterGrouddata.Lokalnogle & "' and Til is Null and " & RumTekst & RumText & " order by Id1 desc"
+                    SQLText = SQLText & " where Nyheder.Lnogle = '" & ParameterGrouddata.Lokalnogle & "' and Til is Null and (" & RumTekst & RumText & ") order by Id1 desc"
                 Else
                     SQLText = "SELECT  Nyheder.Id1, Nyheder.Dato, Nyheder.Tid, Nyheder.Overskrift, Nyheder.Nyheder, Nyheder.Set1, Rum.Rum, Bruger_a.Navn, Nyheder.Udlober, Nyheder.Tilfoj, Nyheder.Vis, Nyheder.Setgem, Bruger_a.Id1 AS Id11, Afd.ID, Bet.Bet, Nyheder.Oprettet, Nyheder.Afsender, Hoj_prioitet" _
                     & " FROM         dbo.Bruger_a INNER JOIN dbo.Nyheder ON dbo.Bruger_a.Id1 = dbo.Nyheder.Oprettet  " _
