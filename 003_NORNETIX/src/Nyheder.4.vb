@@ -148,7 +148,7 @@ Partial Public Class Nyheder
         Next t
 
         For t = 0 To ds.Tables("Rum").Rows.Count - 1
-            If (ds.Tables("Rum").Rows(t)("Afd").ToString <> Logon_user.Afd AndAlso ds.Tables("Rum").Rows(t)("Bet").ToString) OrElse Logon_user.Bet <> 0 AndAlso ds.Tables("Rum").Rows(t)("Afd").ToString <> "0" Then
+            If ((ds.Tables("Rum").Rows(t)("Afd").ToString <> Logon_user.Afd AndAlso ds.Tables("Rum").Rows(t)("Bet").ToString <> Logon_user.Bet.ToString) OrElse Logon_user.Bet <> 0) AndAlso ds.Tables("Rum").Rows(t)("Afd").ToString <> "0" AndAlso Not (ds.Tables("Rum").Rows(t)("Afd").ToString = Logon_user.Afd AndAlso ds.Tables("Rum").Rows(t)("Bet").ToString = Logon_user.Bet.ToString) Then
                 ' The title gets the BetId1toID result in parentheses, which tells these rooms
                 ' apart from the user's own.
                 Tab.TabPages.Add(ds.Tables("Rum").Rows(t)("Rum").ToString & "(" & BetId1toID(ds.Tables("Rum").Rows(t)("Bet").ToString) & ")")
