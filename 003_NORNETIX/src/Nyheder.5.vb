@@ -451,7 +451,7 @@ Partial Public Class Nyheder
                 Do
                     Try
                         For ii = My.Application.OpenForms.Count - 1 To 0 Step -1
-                            If My.Application.OpenForms.Item(i).Name = form.Name Then
+                            If My.Application.OpenForms.Item(ii).Name = form.Name Then
                                 Thread.Sleep(500)
                             End If
                         Next
