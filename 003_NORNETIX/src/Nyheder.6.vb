@@ -53,7 +53,8 @@ Partial Public Class Nyheder
 
                 Ds1ansat = connect_db.SQL_con(dt, "Bruger", "Henter alle navne under udfylder plan", Nothing, False, True, "", "")
 
-                Dim Set1 = "d-"
+                Dim Set1 As String = ds.Tables("Nyheder").Rows(0).Item("Set1").ToString
+                Dim Modtagere As New System.Collections.Generic.HashSet(Of String)
 
                 ' The recipient string is trimmed of dashes and split. Only parts containing "P"
                 ' are used, with the "P" removed. For example "-P3-P7-" gives "P3" and "P7",
@@ -62,16 +63,16 @@ Partial Public Class Nyheder
                     If InStr(Element2, "P") > 0 Then
 
 
-                        ' Runs once per selected part, so a user who passes the checks for two of
-                        ' them gets two mails and two notifications.
+                        ' Runs once per selected part, but a user who passes the checks for two of
+                        ' them gets only one mail and one notification.
                         For j As Integer = 0 To Ds1ansat.Tables("Bruger").Rows.Count - 1
                             ' Users are skipped unless SendToMail is "True" and the address
                             ' contains "@".
                             If Ds1ansat.Tables("Bruger").Rows(j).Item("SendToMail").ToString = "True" AndAlso InStr(Ds1ansat.Tables("Bruger").Rows(j).Item("Exchange_Email").ToString, "@") > 0 Then
-                                If Ansat_I_Fremtid(Element2.Replace("P", ""), Ds1ansat.Tables("Bruger").Rows(j).Item("Plan_Ansat").ToString, "", 0) = "Ja" Then 'Tjekker om personen er ansat
-                                    ' These users' Id1 values are appended to Set1, e.g. "d-"
+                                If Ansat_I_Fremtid(Element2.Replace("P", ""), Ds1ansat.Tables("Bruger").Rows(j).Item("Plan_Ansat").ToString, "", 0) = "Ja" AndAlso Modtagere.Add(Ds1ansat.Tables("Bruger").Rows(j).Item("Id1").ToString) Then 'Tjekker om personen er ansat
+                                    ' These users' Id1 values are added to the item's Set1, e.g. "d-12-"
                                     ' becomes "d-12-40-".
-                                    If Ds1ansat.Tables("Bruger").Rows(j).Item("SendToMailSetAsRead").ToString = "True" Then
+                                    If Ds1ansat.Tables("Bruger").Rows(j).Item("SendToMailSetAsRead").ToString = "True" AndAlso InStr(Set1, "-" & Ds1ansat.Tables("Bruger").Rows(j).Item("Id1").ToString & "-") = 0 Then
                                         Set1 = Set1 + Ds1ansat.Tables("Bruger").Rows(j).Item("Id1").ToString + "-"
                                     End If
                                     ' One slot per grid row. Non-local rows leave their slot
@@ -79,23 +80,25 @@ Partial Public Class Nyheder
                                     ' attachments are rebuilt for every recipient and disposed
                                     ' right after sending, so each file is opened once per mail.
                                     Dim attachments(Me.DGVFiler.RowCount - 1) As Net.Mail.Attachment
-                                    For i = 0 To Me.DGVFiler.RowCount - 1 Step +1
-                                        If Me.DGVFiler.Rows(i).Cells("Lokal").Value = "Ja" Then
-                                            Dim insertNewFile As New System.Net.Mail.Attachment(Me.DGVFiler.Rows(i).Cells("Filplacering").Value)
-                                            attachments(i) = insertNewFile
-                                        End If
-                                    Next
+                                    Try
+                                        For i = 0 To Me.DGVFiler.RowCount - 1 Step +1
+                                            If Me.DGVFiler.Rows(i).Cells("Lokal").Value = "Ja" Then
+                                                Dim insertNewFile As New System.Net.Mail.Attachment(Me.DGVFiler.Rows(i).Cells("Filplacering").Value)
+                                                attachments(i) = insertNewFile
+                                            End If
+                                        Next
 
-                                    SendBesked.SendEmail(Ds1ansat.Tables("Bruger").Rows(j).Item("Exchange_Email").ToString, "(Nyhed - Rettet) " + Overskrift.Text.Replace("åØå", ""), Send_besked.ConvertToHTML(Me.rtf1, True, "image"), attachments)
-                                    NotificationCenter.SendNotification1(Ds1ansat.Tables("Bruger").Rows(j).Item("Id1").ToString, ParameterGrouddata.AfdKode, "(Nyhed - Rettet) " + Overskrift.Text.Replace("åØå", ""), Send_besked.ConvertToHTML(Me.rtf1, True, "image"), "News", CInt(DatoHelper.datotodate(Date.Today.Date)), retteid1)
+                                        SendBesked.SendEmail(Ds1ansat.Tables("Bruger").Rows(j).Item("Exchange_Email").ToString, "(Nyhed - Rettet) " + Overskrift.Text.Replace("åØå", ""), Send_besked.ConvertToHTML(Me.rtf1, True, "image"), attachments)
+                                        NotificationCenter.SendNotification1(Ds1ansat.Tables("Bruger").Rows(j).Item("Id1").ToString, ParameterGrouddata.AfdKode, "(Nyhed - Rettet) " + Overskrift.Text.Replace("åØå", ""), Send_besked.ConvertToHTML(Me.rtf1, True, "image"), "News", CInt(DatoHelper.datotodate(Date.Today.Date)), retteid1)
 
+                                    Finally
+                                        For i = 0 To Me.DGVFiler.RowCount - 1 Step +1
 
-                                    For i = 0 To Me.DGVFiler.RowCount - 1 Step +1
-
-                                        If attachments(i) IsNot Nothing Then
-                                            attachments(i).Dispose()
-                                        End If
-                                    Next
+                                            If attachments(i) IsNot Nothing Then
+                                                attachments(i).Dispose()
+                                            End If
+                                        Next
+                                    End Try
                                 End If
                             End If
                         Next
@@ -111,6 +114,7 @@ Partial Public Class Nyheder
                 ' Andretdato is set to today on edit. New items get 0.
                 ds.Tables("Nyheder").Rows(0).Item("Andretdato") = DatoHelper.datotodate(Date.Today.Date)
                 ds.Tables("Nyheder").Rows(0).Item("Vis") = DatoHelper.vischecked("k")
+                ds.Tables("Nyheder").Rows(0).Item("Set1") = Set1
                 ' Stores the CheckState value, not a Boolean.
                 ds.Tables("Nyheder").Rows(0).Item("GivBesked") = Besked_Udløb.CheckState
                 ds.Tables("Nyheder").Rows(0).Item("ShowAsPopup") = ShowAsPopup.Checked
@@ -222,6 +226,7 @@ Partial Public Class Nyheder
 
                 Ds1ansat = connect_db.SQL_con(dt, "Bruger", "Henter alle navne under udfylder plan", Nothing, False, True, "", "")
                 Dim Set1 = "d-"
+                Dim Modtagere As New System.Collections.Generic.HashSet(Of String)
 
                 For Each Element2 As String In DatoHelper.vischecked("k").Trim("-").Split("-")
                     If InStr(Element2, "P") > 0 Then
@@ -229,29 +234,31 @@ Partial Public Class Nyheder
 
                         For j As Integer = 0 To Ds1ansat.Tables("Bruger").Rows.Count - 1
                             If Ds1ansat.Tables("Bruger").Rows(j).Item("SendToMail").ToString = "True" AndAlso InStr(Ds1ansat.Tables("Bruger").Rows(j).Item("Exchange_Email").ToString, "@") > 0 Then
-                                If Ansat_I_Fremtid(Element2.Replace("P", ""), Ds1ansat.Tables("Bruger").Rows(j).Item("Plan_Ansat").ToString, "", 0) = "Ja" Then 'Tjekker om personen er ansat
+                                If Ansat_I_Fremtid(Element2.Replace("P", ""), Ds1ansat.Tables("Bruger").Rows(j).Item("Plan_Ansat").ToString, "", 0) = "Ja" AndAlso Modtagere.Add(Ds1ansat.Tables("Bruger").Rows(j).Item("Id1").ToString) Then 'Tjekker om personen er ansat
                                     If Ds1ansat.Tables("Bruger").Rows(j).Item("SendToMailSetAsRead").ToString = "True" Then
                                         Set1 = Set1 + Ds1ansat.Tables("Bruger").Rows(j).Item("Id1").ToString + "-"
                                     End If
 
                                     Dim attachments(Me.DGVFiler.RowCount - 1) As Net.Mail.Attachment
-                                    For i = 0 To Me.DGVFiler.RowCount - 1 Step +1
-                                        If Me.DGVFiler.Rows(i).Cells("Lokal").Value = "Ja" Then
-                                            Dim insertNewFile As New System.Net.Mail.Attachment(Me.DGVFiler.Rows(i).Cells("Filplacering").Value)
-                                            attachments(i) = insertNewFile
-                                        End If
-                                    Next
-                                    SendBesked.SendEmail(Ds1ansat.Tables("Bruger").Rows(j).Item("Exchange_Email").ToString, "(Nyhed) " + Overskrift.Text.Replace("åØå", ""), Send_besked.ConvertToHTML(Me.rtf1, True, "image"), attachments)
-                                    ' Unlike the edit branch, the notification body has opening
-                                    ' and closing font and div tags stripped, e.g. "<div
-                                    ' style='x'>Hi</div>" becomes "Hi".
-                                    NotificationCenter.SendNotification1(Ds1ansat.Tables("Bruger").Rows(j).Item("Id1").ToString, ParameterGrouddata.AfdKode, "(Nyhed) " + Overskrift.Text.Replace("åØå", ""), Regex.Replace(Send_besked.ConvertToHTML(Me.rtf1, True, "image"), "</?(font|div)[^>]*>", String.Empty, RegexOptions.IgnoreCase), "News", CInt(DatoHelper.datotodate(Date.Today.Date)), ds.Tables("Nyheder").Rows(0).Item("Id1"))
-
-                                    For i = 0 To Me.DGVFiler.RowCount - 1 Step +1
-                                        If attachments(i) IsNot Nothing Then
-                                            attachments(i).Dispose()
-                                        End If
-                                    Next
+                                    Try
+                                        For i = 0 To Me.DGVFiler.RowCount - 1 Step +1
+                                            If Me.DGVFiler.Rows(i).Cells("Lokal").Value = "Ja" Then
+                                                Dim insertNewFile As New System.Net.Mail.Attachment(Me.DGVFiler.Rows(i).Cells("Filplacering").Value)
+                                                attachments(i) = insertNewFile
+                                            End If
+                                        Next
+                                        SendBesked.SendEmail(Ds1ansat.Tables("Bruger").Rows(j).Item("Exchange_Email").ToString, "(Nyhed) " + Overskrift.Text.Replace("åØå", ""), Send_besked.ConvertToHTML(Me.rtf1, True, "image"), attachments)
+                                        ' Unlike the edit branch, the notification body has opening
+                                        ' and closing font and div tags stripped, e.g. "<div
+                                        ' style='x'>Hi</div>" becomes "Hi".
+                                        NotificationCenter.SendNotification1(Ds1ansat.Tables("Bruger").Rows(j).Item("Id1").ToString, ParameterGrouddata.AfdKode, "(Nyhed) " + Overskrift.Text.Replace("åØå", ""), Regex.Replace(Send_besked.ConvertToHTML(Me.rtf1, True, "image"), "</?(font|div)[^>]*>", String.Empty, RegexOptions.IgnoreCase), "News", CInt(DatoHelper.datotodate(Date.Today.Date)), ds.Tables("Nyheder").Rows(0).Item("Id1"))
+                                    Finally
+                                        For i = 0 To Me.DGVFiler.RowCount - 1 Step +1
+                                            If attachments(i) IsNot Nothing Then
+                                                attachments(i).Dispose()
+                                            End If
+                                        Next
+                                    End Try
                                 End If
                             End If
                         Next
