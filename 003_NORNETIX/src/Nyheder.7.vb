@@ -20,6 +20,7 @@ Partial Public Class Nyheder
 
         ' Held at 1 for the whole handler and set back to 0 at its end.
         webbrowserbusy = 1
+        Try
         Dim dsn As New DataSet
         Dim da As SqlDataAdapter
         Dim result As Object()
@@ -113,6 +114,7 @@ Partial Public Class Nyheder
                 ' is already unticked in this branch, so setting it here does not run the handler
                 ' again.
                 If breaker = "Stop" Then
+                    row = -1
                     Id1nyhed = -1
                     Rowid1 = 0
                     WebBrowser1.DocumentText = ""
@@ -134,7 +136,9 @@ Partial Public Class Nyheder
             End Try
 
         End If
-        webbrowserbusy = 0
+        Finally
+            webbrowserbusy = 0
+        End Try
 
     End Sub
     Private Sub Tlf_Click(sender As Object, e As EventArgs) Handles Tlf.Click
@@ -367,7 +371,7 @@ Partial Public Class Nyheder
     End Sub
 
     Private Sub LinksToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LinksToolStripMenuItem.Click
-        If Link.Created Then
+        If If(ParameterGrouddata.Dokument_Version = "1", Dokumenter.Created, Link.Created) Then
             If ParameterGrouddata.Dokument_Version = "1" Then
                 Dokumenter.Close()
             Else
