@@ -63,12 +63,15 @@ Partial Public Class Nyheder
                         attachments(i1) = fil
                     End If
                 Next
-                SendBesked.SendEmail(bruger.ExchangeEmail, Overskrift.Text.Replace("åØå", ""), nyhedstekst, attachments)
-                For i2 = 0 To DGVFiler.RowCount - 1
-                    If attachments(i2) IsNot Nothing Then
-                        attachments(i2).Dispose()
-                    End If
-                Next
+                Try
+                    SendBesked.SendEmail(bruger.ExchangeEmail, Overskrift.Text.Replace("åØå", ""), nyhedstekst, attachments)
+                Finally
+                    For i2 = 0 To DGVFiler.RowCount - 1
+                        If attachments(i2) IsNot Nothing Then
+                            attachments(i2).Dispose()
+                        End If
+                    Next
+                End Try
 
                 If bruger.SendToMailSetAsRead.ToString = "True" Then
                     til += bruger.FatherId & "-(1)-"
