@@ -16,7 +16,7 @@ Public Class Nyt_Link
         ' dialog just closes.
         If Linknavn.Text = "" = False And Web.Text = "" = False Then
             Dim resu As Boolean = Dokumenter.CreateShortCut(Linknavn.Text, Dokumenter.Fullpath.Text, Web.Text, Application.StartupPath, "myAppExtensions.dll", 1)
-            Dim objConnection As New SqlClient.SqlConnection
+            Using objConnection As New SqlClient.SqlConnection
             objConnection.ConnectionString = DatoHelper.conn(0)
             objConnection.Open()
             Dim objAdapter1 As SqlClient.SqlDataAdapter
@@ -48,6 +48,7 @@ Public Class Nyt_Link
             ' depend on it.
             objAdapter1.Update(objDataSet1, "Dokumenter")
             objConnection.Close()
+            End Using
 
             If resu = True Then
                 Linknavn.Text = ""
