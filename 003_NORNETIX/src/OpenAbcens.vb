@@ -51,8 +51,8 @@ Public Class OpenAbcens
 
         For i As Integer = 0 To ds2.Tables(0).Rows.Count - 1
 
-            If FromDate >= ds2.Tables(0).Rows(i)("FromDate") AndAlso FromDate <= ds2.Tables(0).Rows(i)("ToDate") OrElse
-        ToDate >= ds2.Tables(0).Rows(i)("FromDate") AndAlso ToDate <= ds2.Tables(0).Rows(i)("ToDate") Then
+            If FromDate <= ds2.Tables(0).Rows(i)("ToDate") AndAlso
+        ToDate >= ds2.Tables(0).Rows(i)("FromDate") Then
                 Return False
             End If
         Next
@@ -64,13 +64,13 @@ Public Class OpenAbcens
         If Not Logon_user Is Nothing AndAlso InStr(Logon_user.Super, "-" & Aplan & "-") = 0 AndAlso Not Logon_user Is Nothing AndAlso InStr(Logon_user.Super, "-" & Aplan & "(") = 0 Then Return False
         Dim ResultID = "False"
         Dim Removed = False
-        If CheckNotOverlap(Aplan, UserID, FromDate, ToDate, Id1) = False Then
+        If Code.ToLower() <> "slet" AndAlso CheckNotOverlap(Aplan, UserID, FromDate, ToDate, Id1) = False Then
             MsgBox("Der er overlap af en anden åbenstående fravær!")
             Return "False"
         End If
         If Id1 = -1 Then
             SQL_command("INSERT INTO Plan_OpenAbsence (Lnogle,Aplan,UserID,CreatetDat,CreatetUserID,FromDate,DaysForward,ToDate,Code,Active) VALUES('" & Lokalnogle & "'," & Aplan & "," & UserID & "," & DatoHelper.datotodate(DateTime.Now) & "," & Logon_user.Id1 & "," & FromDate & "," & DaysForward & "," & ToDate & ",'" & Code.Replace("'", "''") & "','True')")
-            Dim ds As DataSet = SQL_con("SELECT * FROM Plan_OpenAbsence where Lnogle = '" & Lokalnogle & "' and UserID = " & UserID & " and FromDate = " & FromDate & " and DaysForward = " & DaysForward & " and ToDate = " & ToDate & " and Code = '" & Code.Replace("'", "''") & "'", "Abcens", "Abcensd")
+            Dim ds As DataSet = SQL_con("SELECT * FROM Plan_OpenAbsence where Lnogle = '" & Lokalnogle & "' and Aplan = " & Aplan & " and UserID = " & UserID & " and FromDate = " & FromDate & " and DaysForward = " & DaysForward & " and ToDate = " & ToDate & " and Code = '" & Code.Replace("'", "''") & "'", "Abcens", "Abcensd")
             If ds.Tables(0).Rows.Count = 1 Then
                 Id1 = ds.Tables(0).Rows(0)("Id1")
                 Removed = True
