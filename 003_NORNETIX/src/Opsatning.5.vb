@@ -548,7 +548,10 @@ Partial Public Class opsatning
         If Profiler.Count > 0 Then
             ' Keep the same position, or the new last one if that position is gone: deleting index
             ' 2 of 3 profiles selects index 1.
-            ComboBox_Profil.SelectedIndex = Math.Min(idx, Profiler.Count - 1)
+            Dim nyIdx As Integer = Math.Min(idx, Profiler.Count - 1)
+            AktuelProfil = Profiler(nyIdx)
+            ComboBox_Profil.SelectedIndex = nyIdx
+            UpdateVagterListForProfil()
         Else
             ' Ingen profiler tilbage - opdater UI
             UpdateUIForNoProfiles()
