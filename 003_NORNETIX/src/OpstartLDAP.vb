@@ -23,17 +23,18 @@ Public Class OpstartLDAP
             Try
                 Try
                     ' Connect to rootDSE to receive information about the current computer account(like controller, dn, ...)
-                    Dim rootDSE As DirectoryEntry = New DirectoryEntry("LDAP://RootDSE")
+                    Using rootDSE As DirectoryEntry = New DirectoryEntry("LDAP://RootDSE")
                     Dim dnsHostName As String = CStr(rootDSE.Properties("DNSHostName").Value)
                     Dim defaultNamingContext As String = CStr(rootDSE.Properties("defaultNamingContext").Value)
 
                     ' Set the new LDAP-path
                     ParameterGrouddata.LDAP = "LDAP://" & dnsHostName & "/" & defaultNamingContext
+                    End Using
                 Catch ex As Exception
-                    MsgBox(ex.InnerException.ToString)
+                    MsgBox(If(ex.InnerException, ex).ToString)
                 End Try
 
-                Dim myDirectoryEntry As New DirectoryEntry(ParameterGrouddata.LDAP)
+                Using myDirectoryEntry As New DirectoryEntry(ParameterGrouddata.LDAP)
                 If Debug.Checked Then MsgBox("1")
                 myDirectoryEntry.AuthenticationType = AuthenticationTypes.Secure
                 If InStr(ParameterGrouddata.LDAP, "garrenor.dk") > 0 Then
@@ -44,7 +45,7 @@ Public Class OpstartLDAP
                 'domain\user
                 myDirectoryEntry.Password = TextBox2.Text
                 If Debug.Checked Then MsgBox("2")
-                Dim Searcher As New DirectorySearcher(myDirectoryEntry)
+                Using Searcher As New DirectorySearcher(myDirectoryEntry)
                 Dim resultCol As SearchResultCollection
                 Dim result As SearchResult
                 Dim properties As New Hashtable()
@@ -57,20 +58,26 @@ Public Class OpstartLDAP
                 ' from here into the outer Catch.
                 Searcher.FindOne()
                 resultCol = Searcher.FindAll()
+                Using resultCol
                 If Debug.Checked Then MsgBox("4")
 
                 ' Only the first match is used. An empty result falls through to the "no AD
                 ' contact" message.
                 For Each result In resultCol
                     If Debug.Checked Then MsgBox("5")
-                    Dim FindDN As String = result.GetDirectoryEntry().Properties("distinguishedName").Value.ToString()
-                    Dim FindSam As String = result.GetDirectoryEntry().Properties("SAMAccountName").Value.ToString()
+                    Using resultEntry As DirectoryEntry = result.GetDirectoryEntry()
+                    Dim FindDN As String = resultEntry.Properties("distinguishedName").Value.ToString()
+                    Dim FindSam As String = resultEntry.Properties("SAMAccountName").Value.ToString()
                     If Debug.Checked Then MsgBox(FindDN & "/" & FindSam & "/" & Domain)
                     OpretLicensNogle(FindDN, TextBox1.Text, Domain)
                     ' The reset further down is skipped by Exit Sub, so it happens here.
                     Me.Cursor = Cursors.Default
                     Exit Sub
+                    End Using
                 Next
+                End Using
+                End Using
+                End Using
 
             Catch ex As Exception
                 ' Wrong credentials are recognised only by this text in the exception. Any other
