@@ -42,7 +42,7 @@ Public Function SkrivoverHtml(ByVal dat As String)
         ' The written file is read back as bytes and stored in OversigtPlan on the first
         ' Admin_afd row for this Lnogle.
         Dim stream As New System.IO.FileStream(DatoHelper.DrevC("PlanerTXT") & "\Nornetix\HOStemp\Planertxt\Planoversigt.txt", FileMode.OpenOrCreate, FileAccess.Read)
-        Dim filedata(stream.Length) As Byte
+        Dim filedata(stream.Length - 1) As Byte
 
         stream.Read(filedata, 0, stream.Length)
         stream.Close()
