@@ -406,7 +406,7 @@ Module OverenskomstModule
         ' This runs after the rule loop, so the fixed values below replace whatever the rules and
         ' the "02" override set.
         If HuskArbejdstidsaftaler <> "" Then
-            ' HasMatchingAftale is a prefix test on each ID. For example, code 64.11 also matches
+            ' HasMatchingAftale compares whole IDs. For example, code 64.11 does not match
             ' an ID 64.115.
             If HasMatchingAftale("|64.11|79.01|79.03|79.04|", HuskArbejdstidsaftaler) Then
                 Dim End_Date_Temp As Integer = 90000101
@@ -429,8 +429,8 @@ Module OverenskomstModule
                 UserOverenskostRegler.MAAT = 720
 
             End If
-            ' The code "33223 hold" includes a space. Wrapping the IDs in pipes only adds a
-            ' harmless "||" at the start.
+            ' The code "33223 hold" includes a space. Wrapping the IDs in pipes only adds
+            ' harmless empty fields.
             If HasMatchingAftale("|33223 hold|", "|" & HuskArbejdstidsaftaler & "|") Then
                 Dim End_Date_Temp As Integer = 90000101
 
@@ -586,7 +586,12 @@ Module OverenskomstModule
             client.InnerChannel.OperationTimeout = New TimeSpan(0, 0, tide)
 
 
-            Dim Data_Set1 As DataSet = client.Overenskomster("YOUR_SERVICE_KEY", "brarelix")
+            Dim Data_Set1 As DataSet = Nothing
+            Try
+                Data_Set1 = client.Overenskomster("YOUR_SERVICE_KEY", "brarelix")
+            Finally
+                If client.State = System.ServiceModel.CommunicationState.Faulted Then client.Abort() Else client.Close()
+            End Try
 
             Dim SQLstreng As String = "SELECT * FROM Overenskomster"
             Dim Data_Set As New DataSet
@@ -646,7 +651,12 @@ Module OverenskomstModule
             Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls12
             Dim client As New NORNETIX.Overenskomster.OverenskomsterSoapClient()
             client.InnerChannel.OperationTimeout = New TimeSpan(0, 0, tide)
-            Dim Data_Set1 As DataSet = client.OverenskomsterArbejdsTidsRegler("YOUR_SERVICE_KEY", "brarelix")
+            Dim Data_Set1 As DataSet = Nothing
+            Try
+                Data_Set1 = client.OverenskomsterArbejdsTidsRegler("YOUR_SERVICE_KEY", "brarelix")
+            Finally
+                If client.State = System.ServiceModel.CommunicationState.Faulted Then client.Abort() Else client.Close()
+            End Try
 
             Dim SQLstreng As String = "SELECT * FROM OverenskomstArbejdstidsRegler"
             Dim Data_Set As New DataSet
@@ -712,9 +722,9 @@ Module OverenskomstModule
         ' Split on pipe
         Dim codes = agreementLabel.Trim("|"c).Split("|"c)
         ' Prepare pipe-delimited lookup string
-        Dim lookup = "|" & arbejdstidsaftaler
+        Dim lookup = "|" & arbejdstidsaftaler & "|"
         ' Check each code for a match
-        Return codes.Any(Function(c) c <> "" AndAlso lookup.Contains("|" & c))
+        Return codes.Any(Function(c) c <> "" AndAlso lookup.Contains("|" & c & "|"))
     End Function
 
 End Module
