@@ -106,7 +106,7 @@ Module OverenskomstModule_old
         OverenskomstReglerStrukture_.NedsatHVTAktiv = False
         For i As Integer = 0 To OverenskomstMax
             If Overenskomst(i, 0) = Overenskomst_ Then
-                OverenskomstReglerStrukture_.OverenskomstHellidage = Overenskomst(i, 3) 'antal helligdage
+                If Overenskomst(i, 3) <> "" Then OverenskomstReglerStrukture_.OverenskomstHellidage = Overenskomst(i, 3) 'antal helligdage
                 Exit For
             End If
         Next
@@ -134,6 +134,7 @@ Module OverenskomstModule_old
             'ved alle øvrige regler tjekkes om brugere har den regel der er blevet tilrettet
             If InStr(tempreglerolduserOK, "," & Overenskomst_ & "|+HVT|", CompareMethod.Binary) > 0 Then 'hvis bruger har denne regel tildelt på en andre regel
                 If (OverenskomstRegler(i, 2) = "+HVT") AndAlso (OverenskomstRegler(i, 1) = Overenskomst_) AndAlso (DatoFrom >= OverenskomstRegler(i, 7)) AndAlso (DatoFrom <= OverenskomstRegler(i, 8)) Then
+                    OverenskomstReglerStrukture_.NedsatHVTAktiv = True
                     OverenskomstReglerStrukture_.NedsatHVTtimer = OverenskomstRegler(i, 4) * 60
                     OverenskomstReglerStrukture_.NedsatHVTantalGange = OverenskomstRegler(i, 5)
                     OverenskomstReglerStrukture_.NedsatHVToverTid = OverenskomstRegler(i, 6)
