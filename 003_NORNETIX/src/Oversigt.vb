@@ -110,6 +110,7 @@ Public Class Oversigt
             adapter5.SelectCommand.Parameters.AddWithValue("@Lnogle", If(ParameterGrouddata.Lokalnogle, ""))
             adapter5.Fill(ds5, "Oversigt")
         Catch ex As Exception
+            conn.Close()
             Me.Close()
             Exit Sub
         End Try
@@ -117,9 +118,11 @@ Public Class Oversigt
         ' With no settings row the form stays blank and the timers are never enabled. Neither the
         ' clock, the refresh nor the 18:01 shutdown then runs.
         If ds5.Tables("Oversigt").Rows.Count = 0 Then
+            conn.Close()
             Exit Sub
         End If
         If ds5.Tables("Oversigt").Rows(0).Item("Baggrund").ToString = "" Then
+            conn.Close()
             MsgBox("Grafik opsætning af oversigten er ikke foretaget")
             Me.Close()
             Exit Sub
@@ -288,7 +291,7 @@ Public Class Oversigt
                     If InStr(Users_via_id1, "[" & navne(t1, 0) & "]") > 0 Then
                         If Ansat_denne_dag(Lokalenumre(1), navne(t1, 7), Dato, "") = "Ja" Then
                             Dim Teks_tilfoejet_efter_navn As String = ""
-                            If Teks_tilfoejet_efter_navn <> "" Then
+                            If Teks_tilfoejet_efter_navn = "" Then
                                 Teks_tilfoejet_efter_navn = Get_text_after_userId1(ds.Tables("Ugeplan").Rows(0).Item("r" & ds2.Tables("UgeplanAdmin").Rows(0).Item("Nr").ToString).ToString, navne(t1, 0), True)
                                 If Teks_tilfoejet_efter_navn <> "" Then
                                     Teks_tilfoejet_efter_navn = vbCrLf & Teks_tilfoejet_efter_navn
@@ -539,7 +542,8 @@ Public Class Oversigt
                         ' % gives 65 / 1.333 = 48.75, stored as 49. The name starts at AfstandX +
                         ' 15.
                         AfstandX = ((H2 / my) * (Pic_correction_procent / 100))
-                        g.DrawImage(img1.Clone, 10, 46 + ((H2 + 7) * r), AfstandX, H2)
+                        g.DrawImage(img1, 10, 46 + ((H2 + 7) * r), AfstandX, H2)
+                        img1.Dispose()
                     Else
                         ' A blank 80 x 100 bitmap keeps the name indent the same as a 4:5 portrait
                         ' when the user has no picture.
@@ -592,7 +596,7 @@ Public Class Oversigt
             AntalLokaleRakker += 1
         End If
 
-        Frontgraphics.DrawImage(bmp.Clone, 10 + ((W1 + 10) * AntalLokalerKolonner), 10 + ((H1 + 10) * AntalLokaleRakker), W1, H1)
+        Frontgraphics.DrawImage(bmp, 10 + ((W1 + 10) * AntalLokalerKolonner), 10 + ((H1 + 10) * AntalLokaleRakker), W1, H1)
 
 
         Dim sf1 As StringFormat = New StringFormat
@@ -612,6 +616,9 @@ Public Class Oversigt
         PictureBox1.Image = Front
         AntalLokalerKolonner += 1
         conn.Close()
+        g.Dispose()
+        bmp.Dispose()
+        Solid.Dispose()
     End Sub
 
 
@@ -738,7 +745,7 @@ Public Class Oversigt
         afkast = W1 + 10
         g = Me.CreateGraphics
         ' A department title "line1|line2" is split over Afd and Afd1. Afd1 is set and shown only
-        ' when there are exactly two parts, and nothing here hides it again.
+        ' when there are exactly two parts, and is cleared and hidden otherwise.
         Dim Person() As String = Afd.Text.Split(New Char() {"|"c})
         Afd.Text = Person(0)
         textSize = g.MeasureString(Afd.Text, TextFont).Width
@@ -753,6 +760,9 @@ Public Class Oversigt
             Afd1.Top = Ur.Top - 90
             Afd1.Left = ((W1 + 10) * ak) - (W1 / 2) - (textSize / 2)
             Afd1.Visible = True
+        Else
+            Afd1.Text = ""
+            Afd1.Visible = False
         End If
 
 
@@ -774,13 +784,13 @@ Public Class Oversigt
     ''' </summary>
     Private Sub TimerOpdater_Tick(sender As Object, e As EventArgs) Handles TimerOpdater.Tick
 
+        Dim conn As New SqlConnection
         Try
             ' Minute > 0 and < 2 is true only at 18:01. With a 60 s interval about one tick lands
             ' in that minute, so the shutdown is normally started once.
             If Date.Now.Hour = 18 And Date.Now.Minute > 0 And Date.Now.Minute < 2 Then
                 Process.Start("ShutDown", "/s")
             End If
-            Dim conn As New SqlConnection
 
             conn.ConnectionString = DatoHelper.conn(0)
             conn.Open()
@@ -805,14 +815,20 @@ Public Class Oversigt
                 AntalLokalerKolonner = 0
                 AntalLokaleRakker = 0
                 dagens_dato_er_skrevet = False
+                Frontgraphics.Dispose()
+                Dim Gammel_front As Bitmap = Front
                 Front = New Bitmap(W, H)
                 Frontgraphics = Graphics.FromImage(Front)
                 Oversigt_Load()
+                If PictureBox1.Image IsNot Gammel_front Then
+                    Gammel_front.Dispose()
+                End If
             End If
 
 
             conn.Close()
         Catch
+            conn.Close()
             Opdateret_sidst = ""
         End Try
 
