@@ -57,6 +57,7 @@ Public Class PDFplaner_se_alle
 
             ds = Nothing
 
+            DataGridView1.Enabled = True
             Process.Start(DrevC("n") & "\Nornetix\HOStemp\Planpdf.pdf")
         Else
             MsgBox("Der er ikke uploaded arbejdsplan fra lønsystem")
