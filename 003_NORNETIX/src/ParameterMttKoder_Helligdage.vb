@@ -34,7 +34,14 @@ Public Class ParameterMttKoder_Helligdage
             Helligdage_Mttkoder_Ver.InnerChannel.OperationTimeout = New TimeSpan(0, 0, secondstimeout)
             ' Part 0 holds the duty codes and part 1 the holidays. If the reply has no "@",
             ' reading part 1 throws, and the holidays come from the database cache.
-            Dim SplitText() As String = Helligdage_Mttkoder_Ver.Helligdage_MTT_Ver4("MTT_Helligdage", MTT_Koder_Version).Split("@")
+            Dim SplitText() As String = Nothing
+            Try
+                SplitText = Helligdage_Mttkoder_Ver.Helligdage_MTT_Ver4("MTT_Helligdage", MTT_Koder_Version).Split("@")
+                Helligdage_Mttkoder_Ver.Close()
+            Catch ex As Exception
+                Helligdage_Mttkoder_Ver.Abort()
+                Throw
+            End Try
 
             Try
                 ' The text is decoded before it is stored, so the database cache holds decoded
@@ -71,6 +78,7 @@ Public Class ParameterMttKoder_Helligdage
     Private Shared Sub MTTkoder_insat(ByVal MTTKod As String)
         Dim plus As String = ""
         Dim minus As String = ""
+        Dim saveCache As Boolean = False
 
         Dim ds As New DataSet
         ' Quotes in Miljo are doubled to keep the literal intact. If there is no row for this
@@ -88,7 +96,7 @@ Public Class ParameterMttKoder_Helligdage
             ' The cache is written only when the text has changed.
             If ds.Tables("MTTKoder").Rows(0).Item("MTTKoder").ToString <> MTTKod Then
                 ds.Tables("MTTKoder").Rows(0).Item("MTTKoder") = MTTKod
-                SQL_SaveDataset(ds, da, "MTTKoder", "MTTkoder_insat", Nothing, True, "", "", "")
+                saveCache = True
             End If
         End If
 
@@ -113,8 +121,11 @@ Public Class ParameterMttKoder_Helligdage
             MTTKoder(i, 9) = SplitOne(8)
             MTTKoder(i, 10) = SplitOne(9)
             If MTTKoder(i, 10) = "" Then MTTKoder(i, 10) = "SD"
-            ' Optional columns are not cleared. A shorter record keeps whatever an earlier load
-            ' left in that row.
+            ' Optional columns are cleared first, so a shorter record does not keep what an
+            ' earlier load left in that row.
+            For c As Integer = 11 To 22
+                MTTKoder(i, c) = Nothing
+            Next
             If SplitOne.Length > 10 Then MTTKoder(i, 11) = SplitOne(10)
             If SplitOne.Length > 11 Then MTTKoder(i, 12) = SplitOne(11)
             If SplitOne.Length > 12 Then MTTKoder(i, 13) = SplitOne(12)
@@ -166,12 +177,15 @@ Public Class ParameterMttKoder_Helligdage
             i = i + 1
         Loop
         i = 0
+        If saveCache Then SQL_SaveDataset(ds, da, "MTTKoder", "MTTkoder_insat", Nothing, True, "", "", "")
 
     End Sub
 
     Private Shared Sub Helligdage_import(ByVal Helligd As String)
         ' Database errors are ignored. Web data is still parsed, but with no web data nothing is
         ' loaded and Helligdagemax becomes 0.
+        Dim saveDs As DataSet = Nothing
+        Dim saveDa As SqlDataAdapter = Nothing
         Try
             Dim ds As New DataSet
             Dim objects() As Object = SQL_con("SELECT TOP 1 Helligdage, Id1 FROM Admin_server where Miljo = '" & Replace(ParameterGrouddata.Miljo, "'", "''") & "'", "MTTKoder", "Helligdage_import", Nothing, True, True, "", "")
@@ -184,7 +198,8 @@ Public Class ParameterMttKoder_Helligdage
             Else
                 If ds.Tables("MTTKoder").Rows(0).Item("Helligdage").ToString <> Helligd Then
                     ds.Tables("MTTKoder").Rows(0).Item("Helligdage") = Helligd
-                    SQL_SaveDataset(ds, da, "MTTKoder", "Helligdage_import", Nothing, True, "", "", "")
+                    saveDs = ds
+                    saveDa = da
                 End If
             End If
 
@@ -196,14 +211,15 @@ Public Class ParameterMttKoder_Helligdage
 
         Dim i As Integer = 0
         Dim Helligdage_s() As String = Helligd.Split("|")
+        HelligdagePossible = ""
 
         Do Until i >= Helligdage_s.Count - 1
 
             Dim SplitOne() As String = Helligdage_s(i).Split("[")
             Helligdage(i, 0) = SplitOne(0)
             Helligdage(i, 1) = SplitOne(1)
-            ' This keeps appending and is never reset here, so each reload adds the field-1 values
-            ' again.
+            ' This appends to a string that is reset before the loop, so each load adds the
+            ' field-1 values once.
             HelligdagePossible = HelligdagePossible & SplitOne(1)
             Helligdage(i, 2) = SplitOne(2)
             Helligdage(i, 3) = SplitOne(3)
@@ -228,6 +244,14 @@ Public Class ParameterMttKoder_Helligdage
 
         ' Uses the same trailing-"|" count as maxMTTKoder.
         Helligdagemax = Helligdage_s.Count - 1
+
+        If saveDs IsNot Nothing Then
+            Try
+                SQL_SaveDataset(saveDs, saveDa, "MTTKoder", "Helligdage_import", Nothing, True, "", "", "")
+            Catch ex As Exception
+
+            End Try
+        End If
 
     End Sub
 End Class
