@@ -41,7 +41,11 @@ Public Class ParameterTitler
             Dim Titler_Ver As New Titler.TitlerSoapClient
 
             Titler_Ver.InnerChannel.OperationTimeout = New TimeSpan(0, 0, secondstimeout)
-            Titler_import_webservices(Titler_Ver.HelloWorld("Titler"))
+            Try
+                Titler_import_webservices(Titler_Ver.HelloWorld("Titler"))
+            Finally
+                Titler_Ver.Abort()
+            End Try
         Catch ex As Exception
             ' Loads from the cache. If that also throws, the exception leaves this method.
             Titler_import_webservices("")
@@ -100,6 +104,8 @@ Public Class ParameterTitler
 
         Catch ex As Exception
 
+        Finally
+            Rule_ShifttypeSoapClient.Abort()
         End Try
 
 
