@@ -17,6 +17,9 @@ Public Class PatternRulesAdmin
     ' Valgt regel i ListBox
     Dim _currentRule As PatternRule = Nothing
 
+    ' Sat til True når seneste gemning til databasen lykkedes
+    Dim _saveOk As Boolean = False
+
     ' Liste over vagtkoder til Actions dropdowns
     Private _vagtkodeList As New List(Of VagtkodeItem)
 
@@ -214,6 +217,7 @@ Public Class PatternRulesAdmin
     ''' Gemmer pattern rules til SQL database
     ''' </summary>
     Private Sub SaveReglerToDatabase()
+        _saveOk = False
         Try
             ' Slet alle eksisterende regler for denne lokation og plan
             Dim deletePars() As SqlParameter = {
@@ -240,19 +244,19 @@ Public Class PatternRulesAdmin
                         Dim jsonStr = regel.FuncName
                         ' The key text "Titel":" is 9 characters; when it is missing IndexOf gives
                         ' -1, so the start becomes 8, which the > 8 test rejects. The value ends
-                        ' at the next double quote.
+                        ' at the next double quote that is not doubled.
                         Dim titelStart = jsonStr.IndexOf("""Titel"":""") + 9
-                        Dim titelEnd = jsonStr.IndexOf("""", titelStart)
+                        Dim titelEnd = FindValueEnd(jsonStr, titelStart)
                         If titelStart > 8 AndAlso titelEnd > titelStart Then
-                            titel = jsonStr.Substring(titelStart, titelEnd - titelStart).Replace("\""", """")
+                            titel = jsonStr.Substring(titelStart, titelEnd - titelStart).Replace("""""", """")
                         End If
 
                         ' The key text "Beskrivelse":" is 15 characters; a missing key yields 14,
                         ' which the > 14 test rejects.
                         Dim beskrivStart = jsonStr.IndexOf("""Beskrivelse"":""") + 15
-                        Dim beskrivEnd = jsonStr.IndexOf("""", beskrivStart)
+                        Dim beskrivEnd = FindValueEnd(jsonStr, beskrivStart)
                         If beskrivStart > 14 AndAlso beskrivEnd > beskrivStart Then
-                            beskrivelse = jsonStr.Substring(beskrivStart, beskrivEnd - beskrivStart).Replace("\""", """")
+                            beskrivelse = jsonStr.Substring(beskrivStart, beskrivEnd - beskrivStart).Replace("""""", """")
                         End If
                     Catch
                         ' Hvis JSON parsing fejler, brug standard værdier
@@ -288,6 +292,7 @@ Public Class PatternRulesAdmin
             ' This is reached only if the delete and every insert completed without an exception;
             ' otherwise the planner's list is left unchanged.
             patternRules.AddRange(Regler)
+            _saveOk = True
         Catch ex As Exception
             MessageBox.Show($"Fejl ved gemning til database: {ex.Message}", "Database fejl", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -314,6 +319,17 @@ Public Class PatternRulesAdmin
         Next
 
         Return result.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Finder det afsluttende anførselstegn for en værdi, hvor "" står for et anførselstegn
+    ''' </summary>
+    Private Function FindValueEnd(jsonStr As String, start As Integer) As Integer
+        Dim idx = jsonStr.IndexOf("""", start)
+        While idx >= 0 AndAlso idx + 1 < jsonStr.Length AndAlso jsonStr(idx + 1) = """"c
+            idx = jsonStr.IndexOf("""", idx + 2)
+        End While
+        Return idx
     End Function
 
     ''' <summary>
@@ -401,9 +417,9 @@ Public Class PatternRulesAdmin
                 Try
                     Dim jsonStr = regel.FuncName
                     Dim titelStart = jsonStr.IndexOf("""Titel"":""") + 9
-                    Dim titelEnd = jsonStr.IndexOf("""", titelStart)
+                    Dim titelEnd = FindValueEnd(jsonStr, titelStart)
                     If titelStart > 8 AndAlso titelEnd > titelStart Then
-                        titel = jsonStr.Substring(titelStart, titelEnd - titelStart).Replace("\""", """")
+                        titel = jsonStr.Substring(titelStart, titelEnd - titelStart).Replace("""""", """")
                     End If
                 Catch
                     ' Standard titel ved fejl
@@ -456,15 +472,15 @@ Public Class PatternRulesAdmin
             Try
                 Dim jsonStr = regel.FuncName
                 Dim titelStart = jsonStr.IndexOf("""Titel"":""") + 9
-                Dim titelEnd = jsonStr.IndexOf("""", titelStart)
+                Dim titelEnd = FindValueEnd(jsonStr, titelStart)
                 If titelStart > 8 AndAlso titelEnd > titelStart Then
-                    titel = jsonStr.Substring(titelStart, titelEnd - titelStart).Replace("\""", """")
+                    titel = jsonStr.Substring(titelStart, titelEnd - titelStart).Replace("""""", """")
                 End If
 
                 Dim beskrivStart = jsonStr.IndexOf("""Beskrivelse"":""") + 15
-                Dim beskrivEnd = jsonStr.IndexOf("""", beskrivStart)
+                Dim beskrivEnd = FindValueEnd(jsonStr, beskrivStart)
                 If beskrivStart > 14 AndAlso beskrivEnd > beskrivStart Then
-                    beskrivelse = jsonStr.Substring(beskrivStart, beskrivEnd - beskrivStart).Replace("\""", """")
+                    beskrivelse = jsonStr.Substring(beskrivStart, beskrivEnd - beskrivStart).Replace("""""", """")
                 End If
             Catch
                 ' Standard værdier ved fejl
@@ -475,9 +491,10 @@ Public Class PatternRulesAdmin
         TextBox_Beskrivelse.Text = beskrivelse
 
         ' Vagt
+        ComboBox_Vagt.SelectedIndex = -1
         For i As Integer = 0 To ComboBox_Vagt.Items.Count - 1
-            ' When no shift matches, the combo keeps its previous selection; the next control
-            ' change then writes that shift's ID into the rule.
+            ' When no shift matches, the combo is left without a selection, so the rule keeps
+            ' its VagtID.
             If CType(ComboBox_Vagt.Items(i), FunctionSpec).ID = regel.VagtID Then
                 ComboBox_Vagt.SelectedIndex = i
                 Exit For
@@ -591,6 +608,7 @@ Public Class PatternRulesAdmin
                 ' suppressed.
                 Regler.RemoveAt(ListBox_Regler.SelectedIndex)
                 UpdateRegelListBox()
+                ListBox_Regler_SelectedIndexChanged(ListBox_Regler, EventArgs.Empty)
             End If
         End If
     End Sub
@@ -620,9 +638,9 @@ Public Class PatternRulesAdmin
             If updated IsNot Nothing Then
                 action.RelativeDay = updated.RelativeDay
                 action.SetCode = updated.SetCode
-                ' ShowActionDialog always returns ForceBF False, so editing an action sets ForceBF
-                ' to False even when it was True on load.
-                action.ForceBF = updated.ForceBF
+                ' ShowActionDialog always returns ForceBF False, so an edit keeps the ForceBF value
+                ' the action already had.
+                action.ForceBF = action.ForceBF OrElse updated.ForceBF
                 action.UgeplanKodeId = updated.UgeplanKodeId
                 UpdateActionsListBox(_currentRule)
             End If
@@ -787,7 +805,7 @@ Public Class PatternRulesAdmin
         End If
 
         SaveReglerToDatabase()
-        MessageBox.Show("Mønster regler er gemt.", "Gemt", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        If _saveOk Then MessageBox.Show("Mønster regler er gemt.", "Gemt", MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 
     ''' <summary>
