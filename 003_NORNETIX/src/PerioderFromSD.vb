@@ -89,6 +89,8 @@ Public Class PerioderFromSD
                 p = PersonStructure.UdfyldStructure(TripleDES.Decrypt(CType(dr(i).Item("DataBin"), Byte())))
                 AES = TripleDES.Decrypt(CType(dr(i).Item("DataBin"), Byte()))
             Catch ex As Exception
+                ' Without the Data column the row cannot be read and is not shown.
+                If Not dr(i).Table.Columns.Contains("Data") Then Continue For
                 p = PersonStructure.UdfyldStructure(CStr(dr(i).Item("Data")))
                 AES = CStr(dr(i).Item("Data"))
             End Try
