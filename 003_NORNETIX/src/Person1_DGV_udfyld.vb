@@ -277,7 +277,7 @@ Module Person1_DGV_udfyld
                 End If
             End If
 
-            Plan_new.contextMenuFor_dgvdata.Show(Plan_new, New Point(Control.MousePosition.X, Control.MousePosition.Y))
+            Plan_new.contextMenuFor_dgvdata.Show(Plan_new, Plan_new.PointToClient(New Point(Control.MousePosition.X, Control.MousePosition.Y)))
         End If
     End Sub
     Public Sub dgvdata_remove_code()
