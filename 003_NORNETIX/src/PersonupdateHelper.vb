@@ -2,7 +2,7 @@ Module PersonupdateHelper
 
 
     ''' <summary>
-    ''' Creates a Bruger_a row for an imported person unless a row already has the same encrypted
+    ''' Creates a Bruger_a row for an imported person unless a row already has the same stored
     ''' CPR string or the same login name. Returns the new Id1, or -2 after a message box when the
     ''' user exists or the read-back fails.
     ''' </summary>
@@ -11,7 +11,7 @@ Module PersonupdateHelper
         Dim Ds1 As DataSet, Da1 As SqlClient.SqlDataAdapter
         ' A match on either the CPR string or the login blocks creation, so neither can belong to
         ' a second profile.
-        Dim Res As Object() = SQL_con("SELECT * FROM Bruger_a   where CPRSTR='" & SqlText(CPRSTR) & "' or Bruger = '" & SqlText(FindRegionsBrugernavn) & "'", "Bruger", "", Nothing, True, True, anotherConn, "")
+        Dim Res As Object() = SQL_con("SELECT * FROM Bruger_a   where CPRSTR='" & SqlText(If(IsNumeric(PStructure.CPR_nummer), CPRSTR, PStructure.CPR_nummer)) & "' or Bruger = '" & SqlText(FindRegionsBrugernavn) & "'", "Bruger", "", Nothing, True, True, anotherConn, "")
         ' With the fifth argument True, the SQL_con result is indexed as data set then adapter,
         ' and the adapter is needed later to save the new row.
         Ds1 = Res(0) : Da1 = Res(1)
@@ -145,15 +145,16 @@ Module PersonupdateHelper
 
             If ErLokalbrugerUddat Then
                 Dim qrybruger As String = "INSERT INTO Bruger_a (CPRSTR,Bruger,Oprettet,Adr,Tlf,Tlfmob,Fnr,Postby,Mail,Log_Ud_Tid,LDAPTitle,Titel,Oprettet_af,Exchange_Email) VALUES(@CPR,'#Child#'," & datotodate(DateTime.Now) & ",'','','','','','',20,'',0,0,''); Select @@IDENTITY as identityvalue;"
-                Dim Scn1 As SqlClient.SqlConnection = New SqlClient.SqlConnection(conn(0))
+                Using Scn1 As SqlClient.SqlConnection = New SqlClient.SqlConnection(conn(0))
                 Scn1.Open()
                 Dim Cmd1 As SqlClient.SqlCommand = New SqlClient.SqlCommand("If col_length('Bruger_a','Oprettet_af') is null ALTER TABLE Bruger ADD Oprettet_af int", Scn1)
                 Dim Cmd2 As SqlClient.SqlCommand = New SqlClient.SqlCommand(qrybruger, Scn1)
                 Cmd2.CommandType = CommandType.Text
-                Cmd2.Parameters.AddWithValue("@CPR", If(PStructure.CPR_nummer, ""))
+                Cmd2.Parameters.AddWithValue("@CPR", If(IsNumeric(PStructure.CPR_nummer), ConnectPersonWithImport.ByteArrayToString(Encrypt(PStructure.CPR_nummer)), If(PStructure.CPR_nummer, "")))
                 'When an parent user has been identificated, register the child
                 UserID = Cmd2.ExecuteScalar()
                 Scn1.Close() : Scn1.Close()
+                End Using
             End If
 
             Dim DRBPlaner As DataRow = Ds1.Tables("Bruger_planer").NewRow
