@@ -259,7 +259,7 @@ Public Class PillDateNavigator
         ' Mondays before it.
         For i As Integer = 0 To totalCount - 1
             Dim mondayDate = startMonday.AddDays(i * 7)
-            Dim weekNum = cal.GetWeekOfYear(mondayDate, Globalization.CalendarWeekRule.FirstFourDayWeek, DayOfWeek.Monday)
+            Dim weekNum = cal.GetWeekOfYear(mondayDate.AddDays(3), Globalization.CalendarWeekRule.FirstFourDayWeek, DayOfWeek.Monday)
             ' The label uses the month of the week's Monday, so a week spanning two months shows
             ' the earlier one.
             Dim monthAbbr = mondayDate.ToString("MMM", DaCulture) & " '" & mondayDate.ToString("yy")
