@@ -183,14 +183,18 @@ Public Class PillDropdown
                 sf.Dispose()
             End Using
         ElseIf isHovered Then
-            g.FillRectangle(New SolidBrush(PillHoverBg), r)
+            Using bgBr As New SolidBrush(PillHoverBg)
+                g.FillRectangle(bgBr, r)
+            End Using
             Using br As New SolidBrush(TextPrimary)
                 Dim sf As New StringFormat() With {.LineAlignment = StringAlignment.Center, .FormatFlags = StringFormatFlags.NoWrap}
                 g.DrawString(item.DisplayText, listBox.Font, br, New RectangleF(r.X + 10, r.Y, r.Width - 14, r.Height), sf)
                 sf.Dispose()
             End Using
         Else
-            g.FillRectangle(New SolidBrush(Color.White), r)
+            Using bgBr As New SolidBrush(Color.White)
+                g.FillRectangle(bgBr, r)
+            End Using
             Using br As New SolidBrush(TextPrimary)
                 Dim sf As New StringFormat() With {.LineAlignment = StringAlignment.Center, .FormatFlags = StringFormatFlags.NoWrap}
                 g.DrawString(item.DisplayText, listBox.Font, br, New RectangleF(r.X + 10, r.Y, r.Width - 14, r.Height), sf)
