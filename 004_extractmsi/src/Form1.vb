@@ -118,6 +118,7 @@ Public Class Form1
             Next
         Catch ex As Exception
             role_back(sti)
+            Exit Sub
         End Try
 
         Try
