@@ -76,6 +76,7 @@ Module Update
         Dim previousMs As Double = -1
         Dim count As Integer = 0
 
+        Try
         Do
             Dim buffer = New Byte(4096 - 1) {}
             Dim read As Integer = response.GetResponseStream().Read(buffer, 0, 4096)
@@ -88,8 +89,10 @@ Module Update
             output.Write(buffer, 0, read)
         Loop While True
 
+        Finally
         response.GetResponseStream().Close()
         output.Close()
+        End Try
     End Sub
 
 End Module
