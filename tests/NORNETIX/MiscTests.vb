@@ -49,6 +49,12 @@ Public Class MiscTests
         Assert.Equal({"Link|True|Referater"}, Run("Mappe"))
     End Sub
 
+    ' The documents' "Omdøb" renames a file whose name has no extension to the name typed, with none.
+    <Fact>
+    Public Sub Omdoeb_renames_a_file_with_no_extension()
+        Assert.Equal({"Vagtplan"}, Run("Omdoeb"))
+    End Sub
+
     ' A room (a Rumplanoprettet row, as AdminPlaner's "Opret nyt lokale" would make it) is booked from 8 to 9
     ' in the week plan's "Lokaleplan › Lokale planlægning": the day's booking row is made, the slots show the
     ' booking's number, "Søg lokale" offers no free room for that hour, and booking it again is refused.
@@ -243,6 +249,25 @@ Public Class MiscJobs
                              End Sub
         Klik(l.Controls.OfType(Of ToolStrip).First.Items.Cast(Of ToolStripItem).First(Function(x) x.Text = "Ny mappe"))
         Dim r As New List(Of String) From {l.GetType.Name & "|" & Directory.Exists(Sti & "Dok/Referater") & "|" & String.Join(",", CType(l, Dokumenter).TREE_Folder.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(x) x.Text))}
+        LukAlle()
+        Directory.Delete(Sti, True)
+        Return r.ToArray
+    End Function
+
+    Public Function Omdoeb(k As String) As String()
+        Dim Sti = Path.Combine(Path.GetTempPath(), k) & "/"
+        Directory.CreateDirectory(Sti & "Dok")
+        File.WriteAllText(Sti & "Dok/Vagtliste", "uge 12")
+        Afdeling(k, "", Sti.Replace("/", "\"), "2")
+        Login("anne", "hemmelig")
+        Klik(Ctl(Vindue("Nyheder"), "LinksToolStripMenuItem"))
+        Dim l As Form = Application.OpenForms.Cast(Of Form).First(Function(x) TypeOf x Is Dokumenter)
+        Dialog("AndreFilNavn") = Sub(d)
+                                     CType(Ctl(d, "NytfilnavnBox"), TextBox).Text = "Vagtplan"
+                                     CType(Ctl(d, "Button1"), Button).PerformClick()
+                                 End Sub
+        Klik(l.Controls.OfType(Of ToolStrip).First.Items.Cast(Of ToolStripItem).First(Function(x) x.Text = "Omdøb"))
+        Dim r As New List(Of String) From {String.Join(",", Directory.GetFiles(Sti & "Dok").Select(Function(f) Path.GetFileName(f)).Concat(Shown.Where(Function(s) s.StartsWith("Fejl:"))))}
         LukAlle()
         Directory.Delete(Sti, True)
         Return r.ToArray
