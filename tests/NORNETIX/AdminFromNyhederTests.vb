@@ -22,6 +22,13 @@ Public Class AdminFromNyhederTests
         Assert.Equal({"Fællesrum|0|0", "1|0", "Er du sikker på at du vil slette?,Er du sikker på at du vil slette?", ""}, Run("Slet"))
     End Sub
 
+    ' Slet on a room that another user has deleted since the list was loaded leaves the list with the
+    ' rooms that are left.
+    <Fact>
+    Public Sub Slet_on_a_room_already_deleted_reloads_its_list()
+        Assert.Equal({"Fællesrum|0|0", "1", ""}, Run("SletSlettet"))
+    End Sub
+
     ' A member ticked with no watcher gives the message; Bo ticked on "Tilføj/fjern adgang" gets his
     ' ViewLog row and shows in the grid, and Carla ticked next is saved as his member.
     <Fact>
@@ -96,6 +103,21 @@ Public Class AdminFromNyhederJobs
         a.ListBox1.SelectedIndex = 0
         a.Slet01.PerformClick()
         Dim r As New List(Of String) From {Felt("SELECT Rum, Afd, Bet FROM Rum WHERE Lnogle = 'DEMO01'"), a.ListBox17.Items.Count & "|" & a.ListBox1.Items.Count, String.Join(",", Shown)}
+        Return Slut(r)
+    End Function
+
+    Public Function SletSlettet() As String()
+        Nyheder.AdminToolStripMenuItem.PerformClick()
+        Dim a = Application.OpenForms.OfType(Of Admin).First
+        a.TabControl1.SelectedTab = a.TabPage2
+        For Each Rum In {"Kontor", "Fællesrum"}
+            a.TexttoListbox.Text = Rum
+            a.IndsatFalles.PerformClick()
+        Next
+        a.ListBox17.SelectedIndex = 1
+        Sql("DELETE FROM Rum WHERE Rum = 'Kontor'")
+        a.SletFalles.PerformClick()
+        Dim r As New List(Of String) From {Felt("SELECT Rum, Afd, Bet FROM Rum WHERE Lnogle = 'DEMO01'"), a.ListBox17.Items.Count.ToString}
         Return Slut(r)
     End Function
 
