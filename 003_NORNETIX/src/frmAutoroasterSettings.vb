@@ -418,11 +418,11 @@ Partial Public Class frmAutoroasterSettings
             Else
                 If CBool(row("TransferFri")) Then
                     _settings.TransferRules.Add(New SchedulerModuleV2.TransferRule With {
-                        .ScheduleName = "Fri", .VagtkodeNavn = If(row("TransferFriKode")?.ToString(), "/"), .Enabled = True})
+                        .ScheduleName = "Fri", .VagtkodeNavn = If(IsDBNull(row("TransferFriKode")), "/", row("TransferFriKode").ToString()), .Enabled = True})
                 End If
                 If CBool(row("TransferBF")) Then
                     _settings.TransferRules.Add(New SchedulerModuleV2.TransferRule With {
-                        .ScheduleName = "BF", .VagtkodeNavn = If(row("TransferBFKode")?.ToString(), "BF"), .Enabled = True})
+                        .ScheduleName = "BF", .VagtkodeNavn = If(IsDBNull(row("TransferBFKode")), "BF", row("TransferBFKode").ToString()), .Enabled = True})
                 End If
                 If hasRulesColumn AndAlso row.Table.Columns.Contains("TransferSovnDag") AndAlso
                    CBool(row("TransferSovnDag")) Then
