@@ -169,7 +169,7 @@ Public Class PillWeekIndicator
             Dim cal = New Globalization.CultureInfo("da-DK").Calendar
             ' Week numbering starts on Monday, and week 1 is the first week with at least four
             ' days in the new year.
-            Return cal.GetWeekOfYear(dt, Globalization.CalendarWeekRule.FirstFourDayWeek, DayOfWeek.Monday).ToString()
+            Return cal.GetWeekOfYear(If(dt.DayOfWeek >= DayOfWeek.Monday AndAlso dt.DayOfWeek <= DayOfWeek.Wednesday, dt.AddDays(3), dt), Globalization.CalendarWeekRule.FirstFourDayWeek, DayOfWeek.Monday).ToString()
         Catch
             Return ""
         End Try
