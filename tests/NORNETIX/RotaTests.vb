@@ -70,6 +70,12 @@ Public Class RotaTests
     Public Sub The_rota_editor_checks_the_work_time_rules_of_each_track()
         Assert.Equal({"True", ""}, Run("Regler"))
     End Sub
+
+    ' Autoplan's date navigator names the week as the plans do: Monday 30-12-2024 begins week 1 of 2025.
+    <Fact>
+    Public Sub The_auto_rosters_date_navigator_shows_week_1_for_the_last_Monday_of_2024()
+        Assert.Equal({"Uge: 1 - 30-12-2024"}, Run("Uge"))
+    End Sub
 End Class
 
 Public Class RotaJobs
@@ -331,5 +337,17 @@ Public Class RotaJobs
         r.Add(CStr(Enumerable.Range(0, 10).Count(Function(w) a.currentStaff.All(Function(e) Enumerable.Range(w * 7, 5).Count(Function(d) e.Schedule(d) = "Dagvagt") >= 2))))
         a.Close()
         Return r.ToArray
+    End Function
+
+    Public Function Uge(k As String) As String()
+        Afdeling(k)
+        Dim a As AutoStart = Ctl(Forms(), "AutoStart")
+        a.Plannr = 1
+        a.Show()
+        Vent(500)
+        CType(Ctl(a, "DateTimePicker1"), DateTimePicker).Value = New Date(2024, 12, 30)
+        Dim r = {a.Controls.OfType(Of PillDateNavigator).Single.DisplayText}
+        a.Close()
+        Return r
     End Function
 End Class
