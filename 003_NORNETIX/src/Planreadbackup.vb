@@ -78,11 +78,11 @@ Public Class Planreadbackup
         Dim thisbackup As String = ""
         If Not File.Exists(thisbackup) Then
             thisbackup=""
-            ' The name is the folder, then Planbackup with æ, ø and å folded to a, o and a, then
-            ' "_", the Monday as a short date in the current culture, and ".txt". A different
-            ' culture date format gives a different name.
-            If File.Exists(Login_Offline.Newest_Folder() & Login_Offline.Planbackup.Replace("æ", "a").Replace("ø", "o").Replace("å", "a") & "_" & Datestart.Value.ToShortDateString & ".txt") Then
-                thisbackup = Login_Offline.Newest_Folder() & Login_Offline.Planbackup.Replace("æ", "a").Replace("ø", "o").Replace("å", "a") & "_" & Datestart.Value.ToShortDateString & ".txt"
+            ' The name is the folder, then Planbackup without "?" and outer spaces, with æ, ø and å
+            ' folded to a, o and a, then "_", the Monday as a short date in the current culture
+            ' with "/" as "-", and ".txt", as Backup_Plans_Tlf writes it.
+            If File.Exists(Login_Offline.Newest_Folder() & Login_Offline.Planbackup.Replace("?", "").Replace("æ", "a").Replace("ø", "o").Replace("å", "a").Trim & "_" & Datestart.Value.ToShortDateString.Replace("/", "-") & ".txt") Then
+                thisbackup = Login_Offline.Newest_Folder() & Login_Offline.Planbackup.Replace("?", "").Replace("æ", "a").Replace("ø", "o").Replace("å", "a").Trim & "_" & Datestart.Value.ToShortDateString.Replace("/", "-") & ".txt"
                 ' A folder path without "@Planertxt" is reported as the local PC. Any other path
                 ' is reported as the shared drive.
                 If InStr(Login_Offline.Newest_Folder(),"@Planertxt")=0 Then
