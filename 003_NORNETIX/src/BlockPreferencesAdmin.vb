@@ -578,8 +578,8 @@ Public Class BlockPreferencesAdmin
         ' Brug SelectedItems for at understotte multi-valg
         For Each selectedItems In ListBox_TildelteMedarbejdere.SelectedItems
             Dim empName As String = CStr(selectedItems)
-            ' Same name lookup as when adding, so the same first-match rule applies.
-            Dim emp As EmployeeInfo = AlleMedarbejdere.FirstOrDefault(Function(x) x.Navn = empName)
+            ' Same name lookup as when adding, among the employees assigned.
+            Dim emp As EmployeeInfo = AlleMedarbejdere.FirstOrDefault(Function(x) x.Navn = empName AndAlso AktuelKonfiguration.TildelteMedarbejdere.Contains(x.ID))
 
             If emp IsNot Nothing Then
                 AktuelKonfiguration.TildelteMedarbejdere.Remove(emp.ID)
