@@ -14,6 +14,13 @@ Public Class BlockPreferencesTests
         Assert.Equal({"Anne Andersen,Bo Berg,Carla Dam", "Konfiguration gemt", "Weekend|1|2|5|1", "Weekend|Bo Berg|5"},
                      CType(StandIn.InDomain(GetType(BlockPreferencesJobs), "NorneTix.exe.config", "NewConfiguration"), String()))
     End Sub
+
+    ' A configuration saved in one plan's window is not listed in another plan's, whose save would move it there.
+    <Fact>
+    Public Sub A_block_configuration_of_one_plan_is_not_listed_for_another_plan()
+        StandIn.SqlServer()
+        Assert.Equal({"Konfiguration gemt", ""}, CType(StandIn.InDomain(GetType(BlockPreferencesJobs), "NorneTix.exe.config", "OtherPlan"), String()))
+    End Sub
 End Class
 
 ''' <summary>The job, run inside its own AppDomain; message boxes are closed and kept as they show.</summary>
@@ -56,5 +63,24 @@ Public Class BlockPreferencesJobs
         f.Close()
         Closer.Stop()
         Return r.ToArray
+    End Function
+
+    Public Function OtherPlan() As String()
+        Closer.Start()
+        Forbind("BlockTests" & Guid.NewGuid.ToString("N"))
+        connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")), "BlockTests", Nothing, False)
+        ParameterGrouddata.Lokalnogle = "DEMO01"
+        Dim f As New BlockPreferencesAdmin With {.Plannr = 1}
+        f.Show()
+        f.Button_NyKonfiguration.PerformClick()
+        f.TextBox_Navn.Text = "Weekend"
+        f.Button_Gem.PerformClick()
+        f.Close()
+        f = New BlockPreferencesAdmin With {.Plannr = 2}
+        f.Show()
+        Dim r = {String.Join(",", Shown), String.Join(",", f.ListBox_Konfigurationer.Items.Cast(Of Object))}
+        f.Close()
+        Closer.Stop()
+        Return r
     End Function
 End Class
