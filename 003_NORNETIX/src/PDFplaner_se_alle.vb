@@ -76,7 +76,7 @@ Public Class PDFplaner_se_alle
         Dim TheWriter As New StreamWriter(fs)
         TheWriter.Write(ds.Tables("MyImages").Rows(0).Item("PDFtext").ToString)
         TheWriter.Close()
-        Process.Start(DrevC("n") & "\Nornetix\HOStemp\Planpdf.txt")
         DataGridView1.Enabled = True
+        Process.Start(DrevC("n") & "\Nornetix\HOStemp\Planpdf.txt")
     End Sub
 End Class
