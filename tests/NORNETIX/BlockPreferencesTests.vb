@@ -21,6 +21,13 @@ Public Class BlockPreferencesTests
         StandIn.SqlServer()
         Assert.Equal({"Konfiguration gemt", ""}, CType(StandIn.InDomain(GetType(BlockPreferencesJobs), "NorneTix.exe.config", "OtherPlan"), String()))
     End Sub
+
+    <Fact>
+    Public Sub A_pattern_rule_title_with_quotes_is_saved_whole()
+        StandIn.SqlServer()
+        Assert.Equal({"Mønster regler er gemt.", "Nat ""lang"""},
+                     CType(StandIn.InDomain(GetType(BlockPreferencesJobs), "NorneTix.exe.config", "PatternRuleTitle"), String()))
+    End Sub
 End Class
 
 ''' <summary>The job, run inside its own AppDomain; message boxes are closed and kept as they show.</summary>
@@ -82,5 +89,21 @@ Public Class BlockPreferencesJobs
         f.Close()
         Closer.Stop()
         Return r
+    End Function
+
+    Public Function PatternRuleTitle() As String()
+        Closer.Start()
+        Forbind("PatternTests" & Guid.NewGuid.ToString("N"))
+        connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")), "PatternTests", Nothing, False)
+        ParameterGrouddata.Lokalnogle = "DEMO01"
+        Dim f As New PatternRulesAdmin With {.Plannr = 1}
+        f.Show()
+        f.Button_NyRegel.PerformClick()
+        f.TextBox_Titel.Text = "Nat ""lang"""
+        f.Button_Gem.PerformClick()
+        Dim r As New List(Of String) From {String.Join(",", Shown), CStr(CType(connect_db.SQL_con("SELECT Titel FROM Plan_Autoroaster_PatternRules", "T", "PatternTests", Nothing), DataSet).Tables("T").Rows(0)(0))}
+        f.Close()
+        Closer.Stop()
+        Return r.ToArray
     End Function
 End Class
