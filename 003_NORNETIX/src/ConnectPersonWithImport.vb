@@ -376,7 +376,7 @@ Public Class ConnectPersonWithImport
             End If
 
             If Brugernavn <> "Fejl" AndAlso Brugernavn <> "" Then
-                Dim CPRSTR = ByteArrayToString(Encrypt(New_Person.CPR_nummer))
+                Dim CPRSTR = If(IsNumeric(New_Person.CPR_nummer), ByteArrayToString(Encrypt(New_Person.CPR_nummer)), New_Person.CPR_nummer)
                 ' Finds an existing non-'#Child#' profile with the same CPRSTR or the same
                 ' username; each AND pair binds before the OR.
                 Dim DS_test As DataSet = SQL_con("SELECT * FROM Bruger_a   where CPRSTR='" & SqlTekst(CPRSTR) & "' and Bruger <> '#Child#' or Bruger = '" & SqlTekst(Brugernavn) & "' and Bruger <> '#Child#'  ", "Bruger", "Plan_new_Oversigt Plan_new_Oversigt_Load_first")
