@@ -67,6 +67,9 @@ Partial Public Class Plan_new_OversigtLon
                     If DataGridView1.Rows(Row).Cells(kol).Selected = False Then
                         FR = kol - 1
                         Exit For
+                    ElseIf kol = DataGridView1.ColumnCount - 1 Then
+                        FR = kol
+                        Exit For
                     End If
                 End If
                 If FK = DataGridView1.ColumnCount - 1 Then
