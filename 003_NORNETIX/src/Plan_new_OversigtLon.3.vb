@@ -280,7 +280,7 @@ Fejl:
             If DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Value <> Chr(255) Then
                 FR = DataGridView1.CurrentCell.RowIndex
                 FR2 = DataGridView1.CurrentCell.RowIndex
-                If DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex + 1).Cells(DataGridView1.CurrentCell.ColumnIndex).Selected Then
+                If DataGridView1.CurrentCell.RowIndex + 1 < DataGridView1.RowCount AndAlso DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex + 1).Cells(DataGridView1.CurrentCell.ColumnIndex).Selected Then
                     FR2 = DataGridView1.CurrentCell.RowIndex + 1
                 End If
             End If
