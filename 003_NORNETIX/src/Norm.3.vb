@@ -39,10 +39,19 @@ Partial Public Class Norm
         Dim PlanAnsatList() As String
         Dim PlanAnsatSDList() As String
         If SingleUser.FromDepNormP <> "" Then
-            Dim PlanAnsatArr() As String = SingleUser.PlanAnsat.ToString.Split("|")
+            Dim PlanAnsatRow As String = SingleUser.PlanAnsat.ToString.Trim(",").Split(",")(0)
+            For Each Row As String In SingleUser.PlanAnsat.ToString.Split(",")
+                Dim RowData() As String = Row.Split("|")
+                If RowData.Length >= 3 AndAlso RowData(0) = Plannr AndAlso CurDato >= RowData(1) AndAlso CurDato <= RowData(2) Then
+                    PlanAnsatRow = Row
+                    Exit For
+                End If
+            Next
+            Dim PlanAnsatArr() As String = PlanAnsatRow.Split("|")
             ' With FromDepNormP set, the employment list is replaced by one entry for this plan
-            ' that spans the whole calendar and carries fields 4 to 8 of the current first entry.
-            ' PlanAnsat must therefore have at least nine "|" fields here.
+            ' that spans the whole calendar and carries fields 4 to 8 of the entry for this plan
+            ' on Dat, or of the first entry when none covers it.
+            ' That entry must therefore have at least nine "|" fields.
             SingleUser.PlanAnsat = Plan_funk.GetPlanAnsatFromPlanAnsatSD_Plustid(Plannr, Plannr & "|" & 19000101 & "|" & 30000101 & "|0|" & PlanAnsatArr(4) & "|" & PlanAnsatArr(5) & "|" & PlanAnsatArr(6) & "|" & PlanAnsatArr(7) & "|" & PlanAnsatArr(8) & "|M", SingleUser.PlanAnsatSD.ToString, SingleUser.TopInst.ToString, SingleUser.Inst.ToString, SingleUser.AfsCode.ToString, SingleUser.Plustid.ToString)
         Else
             SingleUser.PlanAnsat = Plan_funk.GetPlanAnsatFromPlanAnsatSD_Plustid(Plannr, SingleUser.PlanAnsat.ToString, SingleUser.PlanAnsatSD.ToString, SingleUser.TopInst.ToString, SingleUser.Inst.ToString, SingleUser.AfsCode.ToString, SingleUser.Plustid.ToString)
