@@ -25,6 +25,12 @@ Public Class OverviewTests
         Assert.Equal({"ANNE Anne Andersen|BO Bo Berg|CARLA Carla Dam", "|0700|1500|D", "07:00 - 15:00 D", "+7:", "0:07:00 - 15:00 D", ""}, Run("Oversigt"))
     End Sub
 
+    ' A swap of two people's codes over the last two days shown, Saturday and Sunday, swaps them with no message.
+    <Fact>
+    Public Sub A_swap_up_to_the_last_day_shown_swaps_the_codes()
+        Assert.Equal({"Aften|1500|2300|A", "Dag|0700|1500|D", ""}, Run("Byt"))
+    End Sub
+
     ' Nyheder's plan item opens Planread1_new, a second click Planread2_new; each shows the week's
     ' functions with their staff and moves on to the next week.
     <Fact>
@@ -101,6 +107,37 @@ Public Class OverviewJobs
         Kald(f, "Tilbage_Click", f.PictureBox1, Nothing)
         Vent(2000)
         r.Add((DatoHelper.datetodato(g.Columns(0).Tag) - Mandag).Days & ":" & CStr(g.Rows(1).Cells(0).Value))
+        r.Add(String.Join("|", Beskeder))
+        Return r.ToArray
+    End Function
+
+    Public Function Byt() As String()
+        Start()
+        ' Anne has the day shift and Bo the evening shift on the Sunday that ends the overview's four weeks.
+        Dim Mandag = DatoHelper.FindFirstDateInWeek(Today).AddDays(21)
+        Dim Uge = DatoHelper.Date2Weeknumber(Mandag)
+        Sql("INSERT INTO User_Codes (UserID, Lnogle, Aplan, CPRSTR, Tjnr, AfdCode, Inst, Week, Year, MondayDate, Del, Day7Nornetix) " &
+            "SELECT a.Id1, p.Lnogle, 1, a.CPRSTR, p.Tjnummer, p.AfdKode, p.Inst, @Uge, @Aar, @Mandag, 0, CASE a.Bruger WHEN 'anne' THEN 'Dag|0700|1500|D' ELSE 'Aften|1500|2300|A' END " &
+            "FROM Bruger_a a JOIN Bruger_planer p ON p.UserID = a.Id1 WHERE p.Lnogle = 'DEMO01' AND a.Bruger IN ('anne', 'bo')",
+            New SqlParameter("@Uge", Uge), New SqlParameter("@Aar", CInt(CodeToFromDB.FindYearOfWeek(Mandag, Uge))), New SqlParameter("@Mandag", CInt(DatoHelper.datotodate(Mandag))))
+        For d = 0 To 6
+            Sql("INSERT INTO Ugeplan (Lnogle, Aplan, Dato, r1, r2, Koder_I_Nornetix, Godkendt, Bruger) VALUES ('DEMO01', 1, @Dato, '', '', '', '', '')", New SqlParameter("@Dato", DatoHelper.datotodate(Mandag.AddDays(d))))
+        Next
+        Plan_new_Oversigt_Funk.OpenOverview(New ToolStripMenuItem With {.Tag = "1|"}, EventArgs.Empty)
+        Dim f = NORNETIX.My.MyProject.Forms.Plan_new_OversigtLon
+        Dim g = f.DataGridView1
+        ' Their code lines (rows 1 and 4) on Saturday and Sunday, the last two columns, are swapped.
+        g.CurrentCell = g(g.ColumnCount - 2, 1)
+        g.ClearSelection()
+        For Each c In {g(g.ColumnCount - 2, 1), g(g.ColumnCount - 1, 1), g(g.ColumnCount - 2, 4), g(g.ColumnCount - 1, 4)}
+            c.Selected = True
+        Next
+        f.BytKnap.PerformClick()
+        Vent(1000)
+        Dim r As New List(Of String)
+        For Each b In {"anne", "bo"}
+            r.Add(Sql("SELECT Day7Nornetix FROM User_Codes WHERE UserID = @Id1 AND MondayDate = @Mandag", New SqlParameter("@Id1", Id1(b)), New SqlParameter("@Mandag", CInt(DatoHelper.datotodate(Mandag)))).Rows.Cast(Of DataRow).Select(Function(x) x(0).ToString).LastOrDefault)
+        Next
         r.Add(String.Join("|", Beskeder))
         Return r.ToArray
     End Function
