@@ -31,6 +31,12 @@ Public Class OverviewTests
         Assert.Equal({"Aften|1500|2300|A", "Dag|0700|1500|D", ""}, Run("Byt"))
     End Sub
 
+    ' Kopier on the grid's last row copies that cell and offers the paste, with no message.
+    <Fact>
+    Public Sub Kopier_on_the_last_row_copies_the_cell()
+        Assert.Equal({"True", ""}, Run("Kopier"))
+    End Sub
+
     ' Nyheder's plan item opens Planread1_new, a second click Planread2_new; each shows the week's
     ' functions with their staff and moves on to the next week.
     <Fact>
@@ -140,6 +146,17 @@ Public Class OverviewJobs
         Next
         r.Add(String.Join("|", Beskeder))
         Return r.ToArray
+    End Function
+
+    Public Function Kopier() As String()
+        Start()
+        Plan_new_Oversigt_Funk.OpenOverview(New ToolStripMenuItem With {.Tag = "1|"}, EventArgs.Empty)
+        Dim f = NORNETIX.My.MyProject.Forms.Plan_new_OversigtLon
+        Dim g = f.DataGridView1
+        ' The last row is Carla's request line.
+        g.CurrentCell = g(0, g.RowCount - 1)
+        f.KopierToolStripMenuItem.PerformClick()
+        Return {CStr(f.PasteToolStripMenuItem.Enabled), String.Join("|", Beskeder)}
     End Function
 
     Public Function Laes() As String()
