@@ -70,6 +70,12 @@ Public Class MiscTests
         Assert.Equal({"Egne notes for: Anne Ask", "Vaqxøo|Zæyx", "Indkøb|Mælk"}, Run("Noter"))
     End Sub
 
+    ' A new note saved by Gem and then by the window's close is stored once.
+    <Fact>
+    Public Sub A_note_saved_by_Gem_and_again_on_close_is_stored_once()
+        Assert.Equal({"1"}, Run("NoterGem"))
+    End Sub
+
     ' The week plan's Hjælp › "Vejl. overførsel MTT -> Nornetix" opens the manual's topics.
     <Fact>
     Public Sub The_week_plans_help_item_opens_the_manual()
@@ -332,6 +338,20 @@ Public Class MiscJobs
         r.Add(String.Join(";", f.NoteDGV.Rows.Cast(Of DataGridViewRow).Select(Function(x) x.Cells("Overskrift").Value & "|" & x.Cells("Tekst").Value)))
         LukAlle()
         Return r.ToArray
+    End Function
+
+    Public Function NoterGem(k As String) As String()
+        Afdeling(k, "")
+        Login("anne", "hemmelig")
+        Klik(Ctl(Vindue("Nyheder"), "Noteknap"))
+        Dim f As Noteform = Vindue("Noteform")
+        Klik(f.Nyknap)
+        Skriv(f.NoteDGV, f.NoteDGV.Rows(0).Cells("Overskrift"), "Indkøb")
+        Klik(f.Gemknap)
+        f.Close()
+        Dim r = Sql("SELECT COUNT(*) FROM Brugernote WHERE Bruger = @Id1", New SqlParameter("@Id1", Plan_funk.Logon_user.Id1)).Rows(0)(0).ToString
+        LukAlle()
+        Return {r}
     End Function
 
     Public Function Manual(k As String) As String()
