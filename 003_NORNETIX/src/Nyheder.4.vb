@@ -141,7 +141,7 @@ Partial Public Class Nyheder
         For t = 0 To ds.Tables("Rum").Rows.Count - 1
             ' The user's own department and Bet come first, along with rooms whose Afd is "0", in
             ' the query's Afd-descending order.
-            If (ds.Tables("Rum").Rows(t)("Afd").ToString = Logon_user.Afd AndAlso ds.Tables("Rum").Rows(t)("Bet").ToString = Logon_user.Bet) OrElse ds.Tables("Rum").Rows(t)("Afd").ToString = "0" Then
+            If (ds.Tables("Rum").Rows(t)("Afd").ToString = Logon_user.Afd AndAlso ds.Tables("Rum").Rows(t)("Bet").ToString = Logon_user.Bet.ToString) OrElse ds.Tables("Rum").Rows(t)("Afd").ToString = "0" Then
                 Tab.TabPages.Add(ds.Tables("Rum").Rows(t)("Rum").ToString)
                 Tab.TabPages(Tab.TabPages.Count - 1).Tag = ds.Tables("Rum").Rows(t)("Id1").ToString
             End If
