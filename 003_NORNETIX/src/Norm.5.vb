@@ -258,7 +258,7 @@ Partial Public Class Norm
             If Overenskomst = 3 Then
                 If RoundUpStr.Acount = "" Then
                     ' Minimum of 6 hours, with no multiplier.
-                    If tspan.Hours < 6 Then
+                    If tspan.TotalHours < 6 Then
                         tspan = New TimeSpan(0, 6, 0, 0)
 
                     End If
@@ -295,7 +295,7 @@ Partial Public Class Norm
                 If RoundUpStr.Acount = "" Then
                     ' A minimum of 3 hours is applied before the 1.5 multiplier, so 2 hours
                     ' becomes 4h30.
-                    If tspan.Hours < 3 Then
+                    If tspan.TotalHours < 3 Then
                         tspan = New TimeSpan(0, 3, 0, 0)
 
                     End If
@@ -313,13 +313,13 @@ Partial Public Class Norm
                 If Koder(CodeIndex) = "370" AndAlso RoundUpStr.Acount = "" Then
 
                     If Overenskomst = 1 Then
-                        If tspan.Hours < 6 Then
+                        If tspan.TotalHours < 6 Then
 
                             tspan = New TimeSpan(0, 6, 0, 0)
                         End If
                     End If
                     If Overenskomst <> 1 AndAlso Overenskomst <> 2 Then 'Skal ikke have op til 3 timer.
-                        If tspan.Hours < 3 Then
+                        If tspan.TotalHours < 3 Then
                             tspan = New TimeSpan(0, 3, 0, 0)
                         End If
                     End If
