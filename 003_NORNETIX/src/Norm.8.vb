@@ -147,7 +147,7 @@ Partial Public Class Norm
         Next
         ' If the only code found for category 2 was "/", every category 2 code is appended
         ' unfiltered, which adds "/" a second time.
-        If TMPStr = "/," AndAlso Kat = 2 Then
+        If TMPStr = "/," AndAlso Kat = "2" Then
             For i As Integer = 0 To ParameterMttKoder_Helligdage.maxMTTKoder - 1
                 If ParameterMttKoder_Helligdage.MTTKoder(i, 4) = Kat Then
                     TMPStr = TMPStr & ParameterMttKoder_Helligdage.MTTKoder(i, 1) & ","
