@@ -68,7 +68,7 @@ Partial Module Plan_funk
             tempdato2 = tempDato1.AddDays(7 * Norm_antal_uger - 1)
         ElseIf InStr(Norm_antal_uger, "M") > 0 Then
             ' Characters 6-7 of both date strings are read as day numbers. When the current day is
-            ' before the start day, the count drops by one period.
+            ' before the start day, the count drops by one month.
             Dim StartDageTal As Integer = CInt(Norm_dato_start.Substring(6, 2))
             Dim DagTal As Integer = CInt(datotodate(AktuelDato).Substring(6, 2))
 
@@ -78,11 +78,11 @@ Partial Module Plan_funk
             Dim AktuelleMonth As Integer = AktuelDato.Month
             Dim AktuelYear As Integer = AktuelDato.Year
 
-            Dim tempdaysperiode As Integer = startDato - AktuelleMonth + 12 * (tempyearPeriode - AktuelYear)
-            Dim antalperioder As Integer = Int(Math.Abs(tempdaysperiode) / CInt(Norm_antal_uger.Replace("M", "")))
+            Dim tempdaysperiode As Integer = AktuelleMonth - startDato + 12 * (AktuelYear - tempyearPeriode)
             If DagTal < StartDageTal Then
-                antalperioder = antalperioder - 1
+                tempdaysperiode = tempdaysperiode - 1
             End If
+            Dim antalperioder As Integer = Int(tempdaysperiode / CInt(Norm_antal_uger.Replace("M", "")))
             ' Example: start day 15, "3M", seven months later on day 20. 7/3 → 2 periods, so the
             ' period runs from 6 months after the start to the day before 9 months after.
             tempDato1 = datetodato(Norm_dato_start, "").AddMonths(antalperioder * CInt(Norm_antal_uger.Replace("M", "")))
