@@ -212,11 +212,11 @@ Public Class LogViewAdmin
     Private Sub ComboBox1_SelectedIndexChanged() Handles ComboBox1.SelectedIndexChanged
         Dim a As Integer
         Dim User As Object = New SingleUser
-        ListboxOptaget = True
-        Listbox.Sorted = False
         ' Clearing the search text means the plan filter always starts from an unfiltered name
         ' list.
         Me.TextBox3.Text = ""
+        ListboxOptaget = True
+        Listbox.Sorted = False
 
         ' Loops run backwards so RemoveAt does not shift the indexes still to be visited.
         For a = Me.Listbox3.Items.Count - 1 To 0 Step -1
