@@ -18,6 +18,15 @@ Public Class PhoneBookTests
         StandIn.Soap()
         Assert.Equal({"Dorte Dahl|4242", "Dorte Dahl|4242"}, CType(StandIn.InDomain(GetType(PhoneBookJobs), "NorneTix.exe.config", "Telefon", "P" & Guid.NewGuid.ToString("N").Substring(0, 12)), String()))
     End Sub
+
+    ' With a past plan beside the front plan, the phone menu's department button names the department
+    ' (the sample's Bet given a Katastrofe_Order).
+    <Fact>
+    Public Sub The_phone_menus_department_button_is_filled_also_with_a_past_plan()
+        StandIn.SqlServer()
+        StandIn.Soap()
+        Assert.Equal({"Sengeafsnit"}, CType(StandIn.InDomain(GetType(PhoneBookJobs), "NorneTix.exe.config", "Beredskab", "P" & Guid.NewGuid.ToString("N").Substring(0, 12)), String()))
+    End Sub
 End Class
 
 ''' <summary>The job, run inside its own AppDomain; message boxes are closed and errors kept.</summary>
@@ -70,6 +79,22 @@ Public Class PhoneBookJobs
         Klik(Ctl(t, "opdatere"))
         Dim l As DataGridView = Ctl(t, "DataGridView1")
         r.Add(String.Join(";", l.Rows.Cast(Of DataGridViewRow).Where(Function(x) Not x.IsNewRow).Select(Function(x) x.Cells("Navn").Value & "|" & x.Cells("Tlf").Value)))
+        Closer.Stop()
+        For Each f In Application.OpenForms.Cast(Of Form).ToList
+            f.Dispose()
+        Next
+        Return r.Concat(Shown.Where(Function(s) s.StartsWith("Fejl:"))).ToArray
+    End Function
+
+    Public Function Beredskab(k As String) As String()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
+        Closer.Start()
+        AddHandler Application.ThreadException, Sub(s, e) Shown.Add("Fejl: " & e.Exception.ToString)
+        Eksempel("PhoneBookTests", k)
+        Sql("INSERT INTO [Plan] (id, Lnogle, Navn, Front) VALUES (2, @Lnogle, 'Gammel plan', 'Outdate')", New SqlClient.SqlParameter("@Lnogle", k))
+        Sql("UPDATE Bet SET Katastrofe_Order = 1 WHERE Lnogle = @Lnogle", New SqlClient.SqlParameter("@Lnogle", k))
+        LogInd(k)
+        Dim r As New List(Of String) From {NORNETIX.My.MyProject.Forms.Nyheder.BeredTlf1.Text}
         Closer.Stop()
         For Each f In Application.OpenForms.Cast(Of Form).ToList
             f.Dispose()
