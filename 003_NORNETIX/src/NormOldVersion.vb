@@ -290,8 +290,8 @@ Public Class NormOldVersion
                                 If FArr(i1) = "" Then Continue For
                                 Dim FTxt() As String = FArr(i1).Split("¤")
                                 Dim FVa() As String = FTxt(0).Split(":")
+                                If FVa(2) < Normtimer_frem_til_dato AndAlso FVa(2) > Dat Then Normtimer_frem_til_dato = FVa(2)
                                 If Dat >= FVa(2) AndAlso Dat <= FVa(3) Then
-                                    If FVa(2) > Normtimer_frem_til_dato AndAlso FVa(2) > Dat Then Normtimer_frem_til_dato = FVa(2)
                                     ' Caps the end date at the last day of the entry that covers
                                     ' Dat.
                                     If FVa(3) < Normtimer_frem_til_dato Then Normtimer_frem_til_dato = FVa(3)
