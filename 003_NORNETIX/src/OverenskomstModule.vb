@@ -222,11 +222,11 @@ Module OverenskomstModule
         Dim x As Integer = 0
         ' This scans all 101 rows, not just up to OverenskomstMax. Unloaded rows hold Nothing,
         ' which equals only an empty Overenskomst_. With no match, OverenskomstHellidage stays 0
-        ' and AfspParameterStandard stays Nothing. Helligdage must convert to Integer; the "" the
-        ' loader stores for a null value throws InvalidCastException.
+        ' and AfspParameterStandard stays Nothing. The "" the loader stores for a null Helligdage
+        ' also leaves OverenskomstHellidage at 0.
         Do While x <= 100
             If Overenskomster(x, 0) = Overenskomst_ Then
-                UserOverenskostRegler.OverenskomstHellidage = Overenskomster(x, 3)
+                If Overenskomster(x, 3) <> "" Then UserOverenskostRegler.OverenskomstHellidage = Overenskomster(x, 3)
                 UserOverenskostRegler.AfspParameterStandard = Overenskomster(x, 4)
                 Exit Do
             End If
