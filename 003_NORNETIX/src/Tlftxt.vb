@@ -31,7 +31,7 @@ Module Tlftxt
 
             Dim fs As New System.IO.FileStream(MainFolder & "tlf.org", System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.Read)
 
-            Dim binaryData(fs.Length) As Byte
+            Dim binaryData(fs.Length - 1) As Byte
             fs.Read(binaryData, 0, fs.Length)
             fs.Close()
             ' Rows(0) throws if this site has no Admin_afd row; the handler then removes tlf.org.
