@@ -87,6 +87,12 @@ Public Class MailTests
     Public Sub The_signature_saved_from_the_message_panel_signs_the_next_message()
         Assert.Equal({"True", "Mvh Anne"}, Run("Signatur", True))
     End Sub
+
+    ' Anne's news item for both plans is mailed once to Bo, who is on both and takes news by mail.
+    <Fact>
+    Public Sub A_news_item_for_two_plans_is_mailed_once_to_a_person_on_both()
+        Assert.Equal({"1"}, Run("ToPlaner", True))
+    End Sub
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain; message boxes are answered and kept as they show.</summary>
@@ -249,6 +255,24 @@ Public Class MailJobs
         r.Add(Rude(n).Substring(Rude(n).IndexOf("Anne Andersen")))
         Klik(n.Skriv)
         r.Add(n.GroupPanelskriv.Visible.ToString)
+        Return Slut(r)
+    End Function
+
+    Public Function ToPlaner(k As String, MedEws As Boolean) As String()
+        Afdeling(k, MedEws)
+        Sql("INSERT INTO [Plan] (id, Lnogle, Navn, Front, Inst, AfdCode) VALUES (2, @Lnogle, 'Nattevagt', 'ja', '110', 'A1')")
+        Sql("UPDATE Bruger_planer SET Super = '-1-2-', Plan_Ansat = Plan_Ansat + ',2|20240101|30000101|0|Tj: 37|1.0000|0|0|3|M' WHERE Lnogle = @Lnogle")
+        Sql("UPDATE Bruger_a SET SendToMail = 'True'")
+        Dim n = Login("anne")
+        n.NytIndlægToolStripMenuItem.PerformClick()
+        n.Overskrift.Text = "Personalemøde"
+        n.rtf1.Text = "Torsdag kl. 14"
+        n.RumBox.SelectedItem = "Alle"
+        n.CheckedListBoxAfdelinger.SetItemChecked(0, True)
+        n.CheckedListBoxAfdelinger.SetItemChecked(1, True)
+        n.DateTimePicker2.Value = Today.AddDays(7)
+        n.opdatere.PerformClick()
+        Dim r As New List(Of String) From {New Service("http://ews.test/EWS/Exchange.asmx", New Net.NetworkCredential("bo@test.dk", "")).FindItem(StandardFolder.Inbox).Items.Where(Function(m) m.Subject = "(Nyhed) Personalemøde").Count.ToString}
         Return Slut(r)
     End Function
 
