@@ -176,6 +176,7 @@ Module Get_kalender_EWS
                                 Dim dtslut As Date = appointment.EndTime
                                 Dim tidstart As String = dtstart.ToShortTimeString
                                 Dim tidslut As String = dtslut.ToShortTimeString
+                                If dtslut > dtstart And dtslut.TimeOfDay = TimeSpan.Zero Then dtslut = dtslut.AddMinutes(-1)
                                 dtstart = dtstart.ToShortDateString
                                 dtslut = dtslut.ToShortDateString
 
