@@ -307,9 +307,9 @@ Module Get_kalender
                                 tekstmaal = g.MeasureString(NORNETIX.PlanPersonlig.RichTextBox1.Text, NORNETIX.PlanPersonlig.RichTextBox1.Font, NORNETIX.PlanPersonlig.RichTextBox1.ClientSize.Width)
                             End Using
                             NORNETIX.PlanPersonlig.RichTextBox1.Height = Convert.ToInt32(tekstmaal.Height + 1)
-                            ' This runs after every added entry. A cell that stays too full gets "
-                            ' ******" added to the row above once for each further entry.
-                            If NORNETIX.PlanPersonlig.RichTextBox1.Height > NORNETIX.PlanPersonlig.Monthview.Rows(Nyuge).Height Then
+                            ' This runs after every added entry. A cell that is too full gets "
+                            ' ******" added to the row above once.
+                            If NORNETIX.PlanPersonlig.RichTextBox1.Height > NORNETIX.PlanPersonlig.Monthview.Rows(Nyuge).Height And InStr(CStr(NORNETIX.PlanPersonlig.Monthview.Rows(Nyuge - 1).Cells(NyDag).Value), "******") = 0 Then
                                 NORNETIX.PlanPersonlig.Monthview.Rows(Nyuge - 1).Cells(NyDag).Value += " ******"
                             End If
 
