@@ -73,7 +73,7 @@ Public Class Kontakter
         If ParameterGrouddata.Exchange_server_version = "2007" Then
             propertyNamesArray(0) = Independentsoft.Webdav.Exchange.Properties.ItemProperty.ContentClass
             propertyNamesArray(1) = Independentsoft.Webdav.Exchange.Properties.ContactProperty.FriendlyName
-            propertyNamesArray(2) = Independentsoft.Webdav.Exchange.Properties.ContactProperty.TelephoneNumber
+            propertyNamesArray(2) = Independentsoft.Webdav.Exchange.Properties.ContactProperty.Email1EmailAddress
             propertyNamesArray(3) = Independentsoft.Webdav.Exchange.Properties.ContactProperty.Organization
             propertyNamesArray(4) = Independentsoft.Webdav.Exchange.Properties.ContactProperty.Office
             propertyNamesArray(5) = Independentsoft.Webdav.Exchange.Properties.ContactProperty.Title
