@@ -680,7 +680,7 @@ Public Class Insertplan_New
             ' gives ",D,AF,".
             Dim Koder_Skal_Tjekkes As String = ","
             'Total antal èrsverk oplysning og genindlæs data bilæggende format.
-            Dim sSQL2 As String = "select * from Ugeplanadmin where Aplan = " & Plan_new.plannr & "" & " and Lnogle = '" & Lokalnogle & "' and Fremmode_kategori = 4" & " and Funktions_Start <= " & datotodate(ForsteDag) & " and Funktions_Slut >= " & datotodate(ForsteDag)
+            Dim sSQL2 As String = "select * from Ugeplanadmin where Aplan = " & Plan_new.plannr & "" & " and Lnogle = '" & Lokalnogle & "' and Fremmode_kategori = 4" & " and Funktions_Start <= " & datotodate(ForsteDag) & " and (Funktions_Slut >= " & datotodate(ForsteDag) & " or Funktions_Slut is null or Funktions_Slut = '')"
             Dim Ds23156 As New DataSet
             Ds23156 = SQL_con(sSQL2, "Koder", "Ugeplan ForvalgMTTkoder_SelectedIndexChanged", Nothing, False, True, "", "")
 

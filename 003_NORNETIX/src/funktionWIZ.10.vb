@@ -27,9 +27,9 @@ Partial Public Class FunktionWIZ
                 ' branches.
                 strMyQuery = "SELECT Nr,Navn FROM Ugeplanadmin " _
                 & "where Aplan = @Aplan and Lnogle = @Lnogle" _
-                & " and Funktions_Slut >= " & datotodate(Date.Now) & " and Hent_Fra_anden_Plan = 'False'   or " _
+                & " and (Funktions_Slut >= " & datotodate(Date.Now) & " or Funktions_Slut is null or Funktions_Slut = '') and Hent_Fra_anden_Plan = 'False'   or " _
                 & " Aplan = @Aplan and Lnogle = @Lnogle" _
-                & " and Funktions_Slut >= " & datotodate(Date.Now) & " and Hent_Fra_anden_Plan is null order by Gruppenr"
+                & " and (Funktions_Slut >= " & datotodate(Date.Now) & " or Funktions_Slut is null or Funktions_Slut = '') and Hent_Fra_anden_Plan is null order by Gruppenr"
                 Dim myAdapter As New SqlDataAdapter(strMyQuery, conn(0))
                 myAdapter.SelectCommand.Parameters.AddWithValue("@Aplan", ComboBoxVælgPlan.SelectedValue)
                 myAdapter.SelectCommand.Parameters.AddWithValue("@Lnogle", Lokalnogle)
