@@ -61,4 +61,26 @@ Public Class CodesCountsAndRulesTests
         Assert.Equal({"Overlap", "20240507"}, {v.RuleType, v.ViolationDate.ToString})
         Assert.Equal("5|20240507|19|AB* - Der er overlap af arbejdstid" & Chr(255), konflikter)
     End Sub
+
+    ' The plan's check of a period reads the week plan up to and with its last day, as the engine checks it.
+    <Fact>
+    Public Sub WorkBreaks_AreFoundOnThePeriodsLastDay()
+        Database()
+        Using con As New SqlConnection(DatoHelper.conn("")), cmd As New SqlCommand("DELETE FROM Ugeplan WHERE Lnogle = 'Rest'; INSERT INTO Ugeplan (Lnogle, Aplan, Dato, Koder_I_Nornetix) " &
+                                                                                  "VALUES ('Rest', 1, 20240512, ',[5]|A|0800|1600|100|1500|2000|100,')", con)
+            con.Open()
+            cmd.ExecuteNonQuery()
+        End Using
+        Dim koder(350, 14) As String
+        koder(0, 1) = "100" : koder(0, 2) = "Dagvagt" : koder(0, 4) = "0" : koder(0, 7) = "1"
+        Dim Ny = ParameterGrouddata.UseNewRuleEngine, Gemt = ParameterGrouddata.GetNormDB, Fra = ParameterGrouddata.UserCodeTableFromDate
+        ParameterGrouddata.UseNewRuleEngine = True : ParameterGrouddata.GetNormDB = False : ParameterGrouddata.UserCodeTableFromDate = 90000101
+        Try
+            Dim r = Get_Broken_Rules.GetWorkBreaks("[{""Id1"":5,""PlanAnsat"":"""",""LocalSingleRules"":"""",""SingleUser"":{""ID"":""AB""}}]", "Rest", "1", 20240506, 20240512, 20240506, 20240512,
+                                                   koder, OverenskomstModule.Overenskomst, OverenskomstModule.OverenskomstRegler)
+            Assert.Contains("5|20240512|19|AB* - Der er overlap af arbejdstid", CStr(r))
+        Finally
+            ParameterGrouddata.UseNewRuleEngine = Ny : ParameterGrouddata.GetNormDB = Gemt : ParameterGrouddata.UserCodeTableFromDate = Fra
+        End Try
+    End Sub
 End Class
