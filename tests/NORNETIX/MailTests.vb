@@ -62,6 +62,13 @@ Public Class MailTests
         Assert.Equal({"carla@test.dk", "carla@test.dk;", "Kursus|anne@test.dk|Husk bogen"}, Run("NyMail", False))
     End Sub
 
+    ' Over WebDAV the contacts searched twice are listed once; picked again on a second visit, an address
+    ' follows the first after one ";".
+    <Fact>
+    Public Sub Contacts_searched_twice_are_listed_once_and_picked_again_after_one_separator()
+        Assert.Equal({"carla@test.dk,bo@test.dk", "carla@test.dk,bo@test.dk", "carla@test.dk;bo@test.dk;"}, Run("Kontaktliste", False))
+    End Sub
+
     ' Over WebDAV a new mail reaches the addresses typed in both "Til" and "Cc".
     <Fact>
     Public Sub A_new_mail_over_WebDAV_reaches_its_Cc()
@@ -366,6 +373,30 @@ Public Class MailJobs
         s.rtf1.Text = "Husk bogen"
         s.Button1.PerformClick()
         r.AddRange(Mappe("carla", StandardFolder.Inbox).Select(Function(x) x.Subject & "|" & CType(x, Independentsoft.Exchange.Message).From.EmailAddress & "|" & x.BodyPlainText.Trim))
+        Return Slut(r)
+    End Function
+
+    Public Function Kontaktliste(k As String, MedEws As Boolean) As String()
+        Afdeling(k, MedEws)
+        For Each b In {"bo", "carla"}
+            Postkasse("anne").CreateItem(New Contact With {.DisplayName = b, .Email1Address = Adresse(b)})
+            Thread.Sleep(100)
+        Next
+        Klik(Login("anne").Ny_Email)
+        Dim s = NORNETIX.My.MyProject.Forms.Send_besked
+        Dim r As New List(Of String)
+        For i = 0 To 1
+            s.Til.PerformClick()
+            Dim c = NORNETIX.My.MyProject.Forms.Kontakter
+            Vent(Function() c.Visible)
+            c.Sog_knap.PerformClick()
+            c.Sog_knap.PerformClick()
+            r.Add(String.Join(",", c.ListView1.Items.Cast(Of ListViewItem).Select(Function(x) x.Text)))
+            c.ListView1.Items(i).Focused = True
+            c.Til.PerformClick()
+            c.OK.PerformClick()
+        Next
+        r.Add(s.Til_box.Text)
         Return Slut(r)
     End Function
 
