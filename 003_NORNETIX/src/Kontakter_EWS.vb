@@ -228,7 +228,7 @@ Public Class Kontakter_EWS
 
     ''' <summary>
     ''' Each list is joined with a trailing ";", so "a" and "b" give "a;b;". When the field already
-    ''' has text, ";" is put in front, giving "x;a;b;".
+    ''' has text, its trailing ";" is trimmed and one ";" put in front, giving "x;a;b;".
     ''' </summary>
     Private Sub OK_Click(sender As Object, e As EventArgs) Handles OK.Click
         Dim i As Integer = 0
@@ -243,12 +243,12 @@ Public Class Kontakter_EWS
         If Send_besked.Til_box.Text = "" Then
             Send_besked.Til_box.Text = tilTekst
         Else
-            Send_besked.Til_box.Text += ";" + tilTekst
+            Send_besked.Til_box.Text = Send_besked.Til_box.Text.TrimEnd(";"c) + ";" + tilTekst
         End If
         If Send_besked.CC_box.Text = "" Then
             Send_besked.CC_box.Text = ccTekst
         Else
-            Send_besked.CC_box.Text += ";" + ccTekst
+            Send_besked.CC_box.Text = Send_besked.CC_box.Text.TrimEnd(";"c) + ";" + ccTekst
         End If
 
         Me.Close()
