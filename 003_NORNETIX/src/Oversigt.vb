@@ -693,17 +693,19 @@ Public Class Oversigt
 
         ' Tick labels sit at fixed x positions and must move if the drawn slot range or column
         ' width changes.
-        g.DrawString("'", New Font("Verdana", 8, FontStyle.Bold), Timesep, 21, -1)
-        g.DrawString("8", New Font("Verdana", 8, FontStyle.Bold), Timesep, 19, 2)
+        Dim fnt As New Font("Verdana", 8, FontStyle.Bold)
+        g.DrawString("'", fnt, Timesep, 21, -1)
+        g.DrawString("8", fnt, Timesep, 19, 2)
 
-        g.DrawString("'", New Font("Verdana", 8, FontStyle.Bold), Timesep, 117, -1)
-        g.DrawString("12", New Font("Verdana", 8, FontStyle.Bold), Timesep, 110, 2)
+        g.DrawString("'", fnt, Timesep, 117, -1)
+        g.DrawString("12", fnt, Timesep, 110, 2)
 
-        g.DrawString("'", New Font("Verdana", 8, FontStyle.Bold), Timesep, 141, -1)
-        g.DrawString("13", New Font("Verdana", 8, FontStyle.Bold), Timesep, 135, 2)
-        g.DrawString("'", New Font("Verdana", 8, FontStyle.Bold), Timesep, 213, -1)
-        g.DrawString("16", New Font("Verdana", 8, FontStyle.Bold), Timesep, 207, 2)
+        g.DrawString("'", fnt, Timesep, 141, -1)
+        g.DrawString("13", fnt, Timesep, 135, 2)
+        g.DrawString("'", fnt, Timesep, 213, -1)
+        g.DrawString("16", fnt, Timesep, 207, 2)
         teller = 0
+        fnt.Dispose()
         g.Dispose()
         Return bmp1
     End Function
