@@ -1,4 +1,4 @@
-Imports System.Net.Sockets
+﻿Imports System.Net.Sockets
 Imports System.Xml
 
 ''' <summary>
@@ -42,10 +42,12 @@ Public Module StandIn
     ''' <summary>
     ''' Calls job, with args, on a new object of the class jobs in an AppDomain of its own, based in the
     ''' tests' folder with the config file named there, and unloads the domain when the job has returned.
-    ''' The program's images are copied beside the runner first, so that no job depends on an earlier one.
+    ''' The program's images are copied beside the runner first, so that no job depends on an earlier one, and
+    ''' the Desktop is made as a user's machine has it: Mono's file window opens there and refuses any file while it is missing.
     ''' </summary>
     Public Function InDomain(jobs As Type, config As String, job As String, ParamArray args As Object()) As Object
         Billeder()
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
         Dim bin = Path.GetDirectoryName(jobs.Assembly.Location)
         Dim d = AppDomain.CreateDomain(job, Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, config)})
         Try
