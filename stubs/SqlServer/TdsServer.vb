@@ -39,6 +39,7 @@ Module TdsServer
         Console.WriteLine("SQL Server stand-in listening on 127.0.0.1," & port & ", data in " & DataDir)
         Do
             Dim client = listener.AcceptTcpClient()
+            client.NoDelay = True ' a packet's header and body are written apart: no wait for the client's delayed ACK between them
             Dim t As New Thread(AddressOf New Session(client).Run) With {.IsBackground = True}
             t.Start()
         Loop
