@@ -53,6 +53,15 @@ Partial Public Class Norm
     Next
   End Sub
 
+  ''' <summary>The PlanAnsat row ("plan|from|to|...") of this plan that covers Dato, or the first row when none does.</summary>
+  Private Shared Function PlanAnsatRowAt(PlanAnsat As String, Plannr As String, Dato As Integer) As String
+    For Each planRow As String In PlanAnsat.Split(",")
+      Dim rowParts() As String = planRow.Split("|")
+      If rowParts.Length >= 3 AndAlso rowParts(0) = Plannr AndAlso Dato >= rowParts(1) AndAlso Dato <= rowParts(2) Then Return planRow
+    Next
+    Return PlanAnsat.Trim(",").Split(",")(0)
+  End Function
+
   ''' <summary>
   ''' Recomputes the period data for date Dat only once Dat reaches the cached period end
   ''' Normtimer_frem_til_dato. Every ByRef output keeps its old value between calls until then.
@@ -76,15 +85,7 @@ Partial Public Class Norm
     End If
 
     If SingleUser.FromDepNormP <> "" Then
-      Dim curRow As String = SingleUser.PlanAnsat.ToString.Trim(",").Split(",")(0)
-      For Each planRow As String In SingleUser.PlanAnsat.ToString.Split(",")
-        Dim rowParts() As String = planRow.Split("|")
-        If rowParts.Length >= 3 AndAlso rowParts(0) = Plannr AndAlso D7 >= rowParts(1) AndAlso D7 <= rowParts(2) Then
-          curRow = planRow
-          Exit For
-        End If
-      Next
-      Dim ngtparts() As String = curRow.Split("|")
+      Dim ngtparts() As String = PlanAnsatRowAt(SingleUser.PlanAnsat.ToString, Plannr, D7).Split("|")
       ' For a department norm the plan row is rebuilt as open-ended, from 19000101 to 30000101,
       ' with fraction 0. It keeps fields 4 to 8 of the current row, so that row must have at least
       ' nine parts.

@@ -39,15 +39,7 @@ Partial Public Class Norm
         Dim PlanAnsatList() As String
         Dim PlanAnsatSDList() As String
         If SingleUser.FromDepNormP <> "" Then
-            Dim PlanAnsatRow As String = SingleUser.PlanAnsat.ToString.Trim(",").Split(",")(0)
-            For Each Row As String In SingleUser.PlanAnsat.ToString.Split(",")
-                Dim RowData() As String = Row.Split("|")
-                If RowData.Length >= 3 AndAlso RowData(0) = Plannr AndAlso CurDato >= RowData(1) AndAlso CurDato <= RowData(2) Then
-                    PlanAnsatRow = Row
-                    Exit For
-                End If
-            Next
-            Dim PlanAnsatArr() As String = PlanAnsatRow.Split("|")
+            Dim PlanAnsatArr() As String = PlanAnsatRowAt(SingleUser.PlanAnsat.ToString, Plannr, CurDato).Split("|")
             ' With FromDepNormP set, the employment list is replaced by one entry for this plan
             ' that spans the whole calendar and carries fields 4 to 8 of the entry for this plan
             ' on Dat, or of the first entry when none covers it.
