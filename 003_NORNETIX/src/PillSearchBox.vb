@@ -15,6 +15,7 @@ Public Class PillSearchBox
     Private WithEvents txtSearch As New TextBox()
     Private _isFocused As Boolean = False
     Private _placeholderText As String = "Søg..."
+    Private WithEvents lblPlaceholder As New Label()
 
     Public Event SearchTextChanged As EventHandler
 
@@ -24,6 +25,7 @@ Public Class PillSearchBox
         End Get
         Set(ByVal value As String)
             _placeholderText = value
+            lblPlaceholder.Text = value
             Me.Invalidate()
         End Set
     End Property
@@ -47,11 +49,19 @@ Public Class PillSearchBox
         txtSearch.BackColor = VagtplanColors.SearchBg
         txtSearch.ForeColor = VagtplanColors.TextPrimary
         txtSearch.Font = New Font("Segoe UI", 8.5!)
-        ' Starts at x 24 to clear the magnifier painted at x 8 to 18. The placeholder is drawn at
-        ' the same 24,6 so it sits where typed text appears.
+        ' Starts at x 24 to clear the magnifier painted at x 8 to 18. The placeholder is a label
+        ' over the text box at the same 24,6, so it sits where typed text appears.
         txtSearch.Location = New Point(24, 6)
         txtSearch.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
         Me.Controls.Add(txtSearch)
+        lblPlaceholder.AutoSize = True
+        lblPlaceholder.BackColor = VagtplanColors.SearchBg
+        lblPlaceholder.ForeColor = VagtplanColors.SearchPlaceholder
+        lblPlaceholder.Font = txtSearch.Font
+        lblPlaceholder.Location = txtSearch.Location
+        lblPlaceholder.Text = _placeholderText
+        Me.Controls.Add(lblPlaceholder)
+        lblPlaceholder.BringToFront()
     End Sub
 
     Protected Overrides Sub OnResize(e As EventArgs)
@@ -69,6 +79,10 @@ Public Class PillSearchBox
     Private Sub txtSearch_LostFocus(sender As Object, e As EventArgs) Handles txtSearch.LostFocus
         _isFocused = False
         Me.Invalidate()
+    End Sub
+
+    Private Sub lblPlaceholder_Click(sender As Object, e As EventArgs) Handles lblPlaceholder.Click
+        txtSearch.Focus()
     End Sub
 
     Private Sub txtSearch_TextChanged(sender As Object, e As EventArgs) Handles txtSearch.TextChanged
@@ -113,11 +127,7 @@ Public Class PillSearchBox
         End Using
 
         ' Placeholder
-        If String.IsNullOrEmpty(txtSearch.Text) AndAlso Not _isFocused Then
-            Using brush As New SolidBrush(VagtplanColors.SearchPlaceholder)
-                g.DrawString(_placeholderText, txtSearch.Font, brush, 24, 6)
-            End Using
-        End If
+        lblPlaceholder.Visible = String.IsNullOrEmpty(txtSearch.Text) AndAlso Not _isFocused
     End Sub
 
 End Class
