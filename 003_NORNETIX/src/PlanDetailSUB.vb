@@ -237,11 +237,15 @@ Public Class PlanDetailSUB
                         If splitted(4) = "WhiteSmoke" Or splitted(4) = "White" Or splitted(4) = "" Then splitted(4) = "gray"
 
                         ' FromHtml accepts colour names such as lightblue as well as hex values.
-                        grf.FillRectangle(New SolidBrush(ColorTranslator.FromHtml(splitted(4))), fromtime, onerowofeach, totime - fromtime, fontsizeofstextofeach)
+                        Using barBrush As New SolidBrush(ColorTranslator.FromHtml(splitted(4)))
+                            grf.FillRectangle(barBrush, fromtime, onerowofeach, totime - fromtime, fontsizeofstextofeach)
+                        End Using
 
                         ' The label box is 600 px wide from the bar start, so text can run past a
                         ' short bar. Line breaks are flattened to keep one line.
-                        grf.DrawString(splitted(3).Replace(Chr(13) & Chr(10), " "), New Font("Ariel", 8, FontStyle.Regular), Brushes.Black, MyRectangleF, drawFormat)
+                        Using labelFont As New Font("Ariel", 8, FontStyle.Regular)
+                            grf.DrawString(splitted(3).Replace(Chr(13) & Chr(10), " "), labelFont, Brushes.Black, MyRectangleF, drawFormat)
+                        End Using
 
                     End If
                 End If
@@ -298,16 +302,21 @@ Public Class PlanDetailSUB
                 Dim mark() As String = AllHourMarks(t).Split("|")
                 ' The red line is 2 px wide at full height. The label sits 14 px left of it near
                 ' the bottom.
-                grf.FillRectangle(New SolidBrush(Color.Red), CInt(mark(0)), 0, 2, MyMinimumHight)
+                Using markBrush As New SolidBrush(Color.Red)
+                    grf.FillRectangle(markBrush, CInt(mark(0)), 0, 2, MyMinimumHight)
+                End Using
                 Dim mx As Single = CInt(mark(0)) - 14
                 Dim my As Single = MyMinimumHight - 18
                 Dim mw As Single = 40
                 Dim mh As Single = 20
                 Dim MarkRectangleF As New RectangleF(mx, my, mw, mh)
-                grf.DrawString(mark(1), New Font("Ariel", 8, FontStyle.Bold), Brushes.Black, MarkRectangleF, drawFormat)
+                Using markFont As New Font("Ariel", 8, FontStyle.Bold)
+                    grf.DrawString(mark(1), markFont, Brushes.Black, MarkRectangleF, drawFormat)
+                End Using
             End If
         Next
 
+        grf.Dispose()
         Return MyBitmap
 
     End Function
