@@ -135,6 +135,7 @@ Public Class PlanReleaseShow
 
 
         End If
+        If ds.Tables("Ugeplan").Rows.Count = 0 Then Exit Sub
         DataGridView10.Tag = ds.Tables("Ugeplan").Rows(0).Item("Dat").ToString
 
         ' UgeplanDat is the Monday of the plan. Each header shows Monday plus 0 to 6 days, and the
@@ -292,7 +293,7 @@ Public Class PlanReleaseShow
                     PrintDocument1.PrinterSettings = printDlg.PrinterSettings
                     ' Set after the dialog so the orientation from PrintOptions overrides the one
                     ' picked in the printer dialog.
-                    PrintDocument1.PrinterSettings.DefaultPageSettings.Landscape = PrintOptions.Landsacpe
+                    PrintDocument1.DefaultPageSettings.Landscape = PrintOptions.Landsacpe
                     ' Page tracking must start empty for each print job, or rows from the last job
                     ' would be skipped.
                     PrintdgvHidden = "-"
