@@ -174,6 +174,7 @@ Module Plan_AntalGangeIFunktion
                                 If Body(j) >= Body(j + 1) Then Body(j + 1) = Body(j + 1) + 2400
                                 Dim d_c_fra As String = "-1"
                                 Dim d_c_til As String = "-1"
+                                Dim TaelTimerTil_dag As String = TaelTimerTil
                                 If TaelTimerFra >= TaelTimerTil Then
                                     d_c_fra = "0000"
                                     d_c_til = TaelTimerTil
@@ -197,7 +198,7 @@ Module Plan_AntalGangeIFunktion
                                             next_day = True
                                         End If
                                         Dim Til_dt = CDate("1/1/2013 " & d_c_t.Substring(0, 2) & ":" & d_c_t.Substring(2, 2) & ":00")
-                                        If next_day Then Til_dt.AddDays(1)
+                                        If next_day Then Til_dt = Til_dt.AddDays(1)
                                         Dim Diff_t = Til_dt.Subtract(Fra_dt)
                                         new_minutes = Diff_t.TotalMinutes
                                     End If
@@ -212,14 +213,16 @@ Module Plan_AntalGangeIFunktion
                                         Dim ts = TimeSpan.FromMinutes(new_minutes)
                                         If Body(j) = "" Then Body(j) = "0000"
                                         If Body(j + 1) = "" Then Body(j + 1) = "0000"
+                                        Dim til_min As Integer = (CInt(Body(j + 1)) \ 100) * 60 + (CInt(Body(j + 1)) Mod 100) + (ts.Hours * 60) + ts.Minutes
                                         Body(j + 1) = ("0000" &
-                                        Int(Body(j + 1)) + (ts.Hours * 100) + ts.Minutes).ToString
+                                        ((til_min \ 60) * 100 + (til_min Mod 60))).ToString
                                         Body(j + 1) = Body(j + 1).Substring(Body(j + 1).Length - 4, 4)
                                     End If
                                 Else
                                     Body(j) = ""
                                     Body(j + 1) = ""
                                 End If
+                                TaelTimerTil = TaelTimerTil_dag
                             End If
                             If IsNumeric(Body(j)) AndAlso IsNumeric(Body(j + 1)) Then
                                 If Body(j + 1) > 2359 Then
@@ -528,7 +531,7 @@ Module Plan_AntalGangeIFunktion
                 End If
             Next
             Dim tag As String = Plan_new.LaesSavedListView.Items(index).Tag.ToString.Replace(Chr(&HFE) & Chr(&HFD) & "No", Chr(&HFE) & Chr(&HFD) & "Std")
-            dsBruger.Tables("Bruger").Rows(0)("CountInRoomsSet") = dsBruger.Tables("Bruger").Rows(0)("CountInRoomsSet").ToString.Replace(Plan_new.LaesSavedListView.Items(index).Tag, tag)
+            dsBruger.Tables("Bruger").Rows(0)("CountInRoomsSet") = dsBruger.Tables("Bruger").Rows(0)("CountInRoomsSet").ToString.Replace(Plan_new.LaesSavedListView.Items(index).Tag.ToString.Replace(Chr(&HFD) & "Std", Chr(&HFD) & "No"), tag)
             SQL_SaveDataset(dsBruger, daBruger, "Bruger", "Plan_AntalGangeIFunktion SaveSettings", Nothing, True, "", "", "")
             GetSettings()
             ValgSettings(tag)
