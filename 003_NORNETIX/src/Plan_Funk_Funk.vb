@@ -126,7 +126,7 @@ Module Plan_Funk_Funk
                 SlutOverlap = Slutvagt
             End If
             Dim Timer_funktion_tid As TimeSpan = SlutOverlap.Subtract(StartOverlap)
-            Total_minuter = Timer_funktion_tid.Hours * 60 + Timer_funktion_tid.Minutes
+            Total_minuter = Timer_funktion_tid.Days * 1440 + Timer_funktion_tid.Hours * 60 + Timer_funktion_tid.Minutes
         End If
 
         Return Total_minuter
@@ -286,18 +286,18 @@ Module Plan_Funk_Funk
                             End If
                             If Modekatsplit(n) = "2" Then
                                 ' An id already in an earlier list is left out of later ones. The
-                                ' test is a plain substring search.
-                                If InStr("," & newID_Led, Modekatsplit(0)) = 0 Then
+                                ' test matches whole comma-separated entries.
+                                If InStr("," & newID_Led, "," & Modekatsplit(0) & ",") = 0 Then
                                     newID_Arb = newID_Arb & Modekatsplit(0) & ","
                                 End If
                             End If
                             If Modekatsplit(n) = "3" Then
-                                If InStr("," & newID_Led, Modekatsplit(0)) = 0 And InStr("," & newID_Arb, Modekatsplit(0)) = 0 Then
+                                If InStr("," & newID_Led, "," & Modekatsplit(0) & ",") = 0 And InStr("," & newID_Arb, "," & Modekatsplit(0) & ",") = 0 Then
                                     newID_Alm = newID_Alm & Modekatsplit(0) & ","
                                 End If
                             End If
                             If Modekatsplit(n) = "" Then
-                                If InStr("," & newID_Led, Modekatsplit(0)) = 0 And InStr("," & newID_Arb, Modekatsplit(0)) = 0 And InStr("," & newID_Alm, Modekatsplit(0)) = 0 Then
+                                If InStr("," & newID_Led, "," & Modekatsplit(0) & ",") = 0 And InStr("," & newID_Arb, "," & Modekatsplit(0) & ",") = 0 And InStr("," & newID_Alm, "," & Modekatsplit(0) & ",") = 0 Then
                                     newID_Del = newID_Del & Modekatsplit(0) & ","
                                 End If
                             End If
@@ -690,7 +690,7 @@ Module Plan_Funk_Funk
                         End If
                     End If
                     If t > slut1 Then
-                        If matrix(t, 60) = "1" Or slut2 = 0 Then
+                        If matrix(t - 1, 60) = "1" Or slut2 = 0 Then
                             Exit For
                         Else
                             matrix(t - 1, 61) = "1"
@@ -713,7 +713,7 @@ Module Plan_Funk_Funk
         Dim RumFunkslut() As String = Funktionskode(1).Split("-")
 
         If CType(RumFunkstart(0), Integer) > CType(RumFunkslut(0), Integer) Then
-            RumFunkslut(1) = CType(RumFunkslut(1), Integer) + 2400
+            RumFunkslut(0) = CType(RumFunkslut(0), Integer) + 2400
         End If
 
         'Insert first check if start and slut can be swaped:
@@ -897,7 +897,7 @@ Module Plan_Funk_Funk
                 Difkoder(i) = ""
                 For w As Integer = 4 To Difkoder.Count - 1 Step 3
                     If Plan_funk.SplitCode1(Difkoder(w), "Code") = "853" Then
-                        Difkoder(w) = Difkoder(i)
+                        Difkoder(w) = cod
                     End If
                 Next
                 ' Find 853 - start adding in codes before
@@ -929,7 +929,7 @@ Module Plan_Funk_Funk
 
                 For w As Integer = 4 To Difkoder.Count - 1 Step 3
                     If Plan_funk.SplitCode1(Difkoder(w), "Code") = "853" Then
-                        Difkoder(w) = Difkoder(i)
+                        Difkoder(w) = Difkoder(i - 3)
                     End If
                 Next
 
@@ -941,7 +941,7 @@ Module Plan_Funk_Funk
                 Difkoder(i) = ""
                 For w As Integer = 4 To Difkoder.Count - 1 Step 3
                     If Plan_funk.SplitCode1(Difkoder(w), "Code") = "853" Then
-                        Difkoder(w) = Difkoder(i)
+                        Difkoder(w) = Difkoder(i - 3)
                     End If
                 Next
             End If
