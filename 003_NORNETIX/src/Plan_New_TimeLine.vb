@@ -499,8 +499,8 @@ Public Class Plan_New_TimeLine
     End Sub
     Private Sub Mouse_form() Handles MyBase.MouseMove, CheckedListBox1.MouseMove, Chart1.MouseMove
         If TypePanel.Visible Then
-            Dim x_ = MousePosition.X
-            Dim Y_ = MousePosition.Y
+            Dim x_ = TypePanel.Parent.PointToClient(MousePosition).X
+            Dim Y_ = TypePanel.Parent.PointToClient(MousePosition).Y
             If x_ < TypePanel.Left OrElse x_ > (TypePanel.Left + TypePanel.Width) OrElse Y_ < TypePanel.Top OrElse Y_ > (TypePanel.Top + TypePanel.Height) Then
                 TypePanel.Visible = False
 
