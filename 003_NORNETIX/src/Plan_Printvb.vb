@@ -97,10 +97,11 @@ Public Class Plan_Printvb
                 iLeftMargin += 100
                 For Each GridCol As DataGridViewColumn In dataGridView1.Columns
 
-                    ' r equals the column width, so this scales each column to the page. Example:
-                    ' width 200, total 1000, margin width 650 gives Floor(200 * 0.65) = 130.
+                    ' r equals the column width, so this scales each column into the page width left
+                    ' after the fixed 100-unit row-header slot. Example: width 200, total 1000,
+                    ' margin width 650 gives Floor(200 * 550 / 900) = 122.
                     Dim r As Double = GridCol.Width / CDbl(iTotalWidth) * CDbl(iTotalWidth)
-                    iTmpWidth = Math.Floor(CDbl(r * (e.MarginBounds.Width / CDbl(iTotalWidth))))
+                    iTmpWidth = Math.Floor(CDbl(r * ((e.MarginBounds.Width - 100) / CDbl(iTotalWidth - 100))))
 
 
                     ' Reassigned for every column, so the header row takes the height measured for
@@ -206,7 +207,7 @@ Public Class Plan_Printvb
 
                         If dataGridView1.Rows(iRow).HeaderCell.Value.ToString <> "ÿ" AndAlso dataGridView1.Rows(iRow).HeaderCell.Value.ToString <> "þ" Then
                             e.Graphics.DrawString(dataGridView1.Rows(iRow).HeaderCell.Value.ToString, eColFont,
-                                New SolidBrush(Drawing.Color.Black), New RectangleF(arrColumnLefts(iCount) + 2, iTopMargin + 2,
+                                Brushes.Black, New RectangleF(arrColumnLefts(iCount) + 2, iTopMargin + 2,
                                 arrColumnWidths(iCount), iCellHeight - 0), strFormat)
                         End If
 
@@ -214,7 +215,7 @@ Public Class Plan_Printvb
                         ' units tall.
                         If dataGridView1.Rows(iRow).HeaderCell.Value.ToString = "ÿ" AndAlso dataGridView1.Rows(iRow - 1).Height = 4 Then
                             e.Graphics.DrawString(dataGridView1.Rows(iRow - 1).HeaderCell.Value.ToString, eColFont,
-                                New SolidBrush(Drawing.Color.Black), New RectangleF(arrColumnLefts(iCount) + 2, iTopMargin + 2,
+                                Brushes.Black, New RectangleF(arrColumnLefts(iCount) + 2, iTopMargin + 2,
                                 arrColumnWidths(iCount), iCellHeight - 0), strFormat)
                         End If
 
@@ -277,15 +278,21 @@ Public Class Plan_Printvb
                                 New Rectangle(arrColumnLefts(iCount), iTopMargin,
                                 arrColumnWidths(iCount), iCellHeight))
 
+                                Dim cellForeColor As SolidBrush = New SolidBrush(oCell.InheritedStyle.ForeColor)
                                 e.Graphics.DrawString(oCell.Value.ToString, cellFont,
-                                    New SolidBrush(oCell.InheritedStyle.ForeColor),
+                                    cellForeColor,
                                     New RectangleF(arrColumnLefts(iCount) + 2, iTopMargin + 2,
                                     arrColumnWidths(iCount), iCellHeight - 0), strFormat)
+                                cellForeColor.Dispose()
+                                cellColor.Dispose()
+                                cellFont.Dispose()
                             End If
                             e.Graphics.DrawRectangle(Pens.Black, New Rectangle(arrColumnLefts(iCount),
                                 iTopMargin, arrColumnWidths(iCount), iCellHeight))
                             iCount += 1
                         Next
+                        cellBackColor.Dispose()
+                        eColFont.Dispose()
                         iTopMargin += iCellHeight
                     End If
                 End If
