@@ -97,10 +97,10 @@ Module Plan_Wish_Module
                 Dim NewCodes() As String = Norm.ConvertToCode(KoderFunk(i), ToTypes, False).Split("|")
                 If (NewCodes.Length > 1) Then
                     For j = 0 To NewCodes.Length - 1 Step 3
-                        If ShowCode <> "" Then ShowCode = ShowCode & "|"
                         ' When more than one group comes back, a group that is only "", "" and "/"
                         ' is skipped; a single such group is kept.
                         If Not (NewCodes.Length > 3 AndAlso NewCodes(j) = "" And NewCodes(j + 1) = "" And NewCodes(j + 2) = "/") Then
+                            If ShowCode <> "" Then ShowCode = ShowCode & "|"
                             ' Trim("\") removes the separators left by empty parts only at the
                             ' ends; an empty middle part still leaves "\\".
                             ShowCode += (NewCodes(j) & "|" & NewCodes(j + 1) & "|" & Plan_funk.SplitCode1(NewCodes(j + 2), "Code") & "\" & Plan_funk.SplitCode1(NewCodes(j + 2), "Tj.kode") & "\" & Plan_funk.SplitCode1(NewCodes(j + 2), "Afd")).Trim("\")
@@ -109,6 +109,7 @@ Module Plan_Wish_Module
                 Else
                     ' A one-element conversion result has no time groups, so the target code from
                     ' ToTypes is written with empty start and end.
+                    If ShowCode <> "" Then ShowCode = ShowCode & "|"
                     ShowCode += "||" & (Plan_funk.SplitCode1(ToTypes, "Code") & "\" & Plan_funk.SplitCode1(ToTypes, "Tj.kode") & "\" & Plan_funk.SplitCode1(ToTypes, "Afd")).Trim("\")
                 End If
 
@@ -676,7 +677,7 @@ Module Plan_Wish_Module
                 If FunkNr >= 0 AndAlso col + i - DagPakkenStartes <> col Then
                     Dim InsertCode As String = ""
                     If (Form = "Planner") Then
-                        If col + i < Plan_Wish_Planner_Overview.DataGridView1.Columns.Count Then
+                        If col + i - DagPakkenStartes >= 0 AndAlso col + i - DagPakkenStartes < Plan_Wish_Planner_Overview.DataGridView1.Columns.Count Then
                             Plan_Wish_Planner_Overview.InsertInCell(FunkNr, col + i - DagPakkenStartes, Id1, True, "")
                             InsertCode = Update_DGV_Planner(col + i - DagPakkenStartes, Id1)
                             Archived = True
@@ -735,7 +736,9 @@ Module Plan_Wish_Module
         Dim PakkeArray() As String = Pakke.Split(",")
         For i = 0 To PakkeArray.Count - 1
             Dim n As Integer = FindFunk(FunktionValue, PakkeArray(i))
-            If FunktionValue(n, 25) <> "" AndAlso FunktionValue(n, 25) <> "Ny" Then
+            If n < 0 Then
+                NewPakke += "|"
+            ElseIf FunktionValue(n, 25) <> "" AndAlso FunktionValue(n, 25) <> "Ny" Then
                 NewPakke += FunktionValue(n, 25) & "|"
             Else
                 NewPakke += FunktionValue(n, 3) & "|"
@@ -751,13 +754,12 @@ Module Plan_Wish_Module
 
     ''' <summary>
     ''' Returns the row whose id, prefixed with "F", equals the text before ";" in Pakke; for
-    ''' example "F12;" matches id 12. Up to 100 rows are searched, and no match returns 0, the first
-    ''' row.
+    ''' example "F12;" matches id 12. Every row is searched, and no match returns -1.
     ''' </summary>
     Private Function FindFunk(FunktionValue(,) As String, Pakke As String)
-        Dim FunkNr As Integer = 0
+        Dim FunkNr As Integer = -1
         Dim PakkeSplit() As String = Pakke.ToString.Split(";")
-        For i = 0 To 99
+        For i = 0 To FunktionValue.GetLength(0) - 1
             If "F" & FunktionValue(i, 0) = PakkeSplit(0) Then
                 FunkNr = i
                 Exit For
@@ -1636,7 +1638,7 @@ Module Plan_Wish_Module
                                                         Dim Found1 = False
                                                         For gruppcounter = 0 To Plan_Wish_Planner.ComboBoxGruppe.Items.Count - 1
                                                             Dim groupfunk1 = CType(Plan_Wish_Planner.ComboBoxGruppe.Items(gruppcounter), NORNETIX.GroupItem).ShortName.Split("-")
-                                                            If groupfunk1.Length > 1 AndAlso InStr("-" & Plan_Wish_Planner.FunktionValue(Row, 13).ToString, "-" & groupfunk1(1) & "-") > 0 AndAlso InStr(groupfunk1(2), SkabellonKoder(i10).Trim) > 0 Then Found1 = True : Exit For
+                                                            If groupfunk1.Length > 2 AndAlso InStr("-" & Plan_Wish_Planner.FunktionValue(Row, 13).ToString, "-" & groupfunk1(1) & "-") > 0 AndAlso InStr(groupfunk1(2), SkabellonKoder(i10).Trim) > 0 Then Found1 = True : Exit For
 
                                                         Next
                                                         If Found1 = False Then StandardInsert1 = False
