@@ -317,7 +317,9 @@ Partial Public Class Plan_Wish_Planner
                 Dim sql As String = "SELECT Top 1 Updated FROM WishPlan WHERE Dato = " & DataGridView1.Columns(Col).HeaderCell.Tag & "  and Lnogle = '" & Lokalnogle & "' and Aplan = " & plannr & " order by Dato"
                 Dim ds As New DataSet
                 ds = connect_db.SQL_con(sql, "Admin", System.Reflection.MethodInfo.GetCurrentMethod().DeclaringType.Name & " " & System.Reflection.MethodInfo.GetCurrentMethod().Name)
-                If Not Updated(Col).ToString = ds.Tables("Admin").Rows(0).Item("Updated").ToString Then
+                Dim StoredUpdated As String = ""
+                If ds.Tables("Admin").Rows.Count > 0 Then StoredUpdated = ds.Tables("Admin").Rows(0).Item("Updated").ToString
+                If Not Updated(Col).ToString = StoredUpdated Then
                     UpdatedDiff(Col) = True
                 Else
                     Exit Function
