@@ -82,13 +82,20 @@ Partial Public Class Plan_Wish_Planner
                 Dim text As String = DagNorm & "/" & Norm
                 Dim fontText As New Font("Verdana", 8, FontStyle.Italic)
                 'TEXT SIZE according zoom
-                Dim DpiScale As Single = 792 / Me.CreateGraphics().DpiX
+                Dim DpiScale As Single
+                Using g As Graphics = Me.CreateGraphics()
+                    DpiScale = 792 / g.DpiX
+                End Using
+                Dim fontOld As Font = fontText
                 fontText = New Font(fontText.Name, DpiScale, fontText.Style, fontText.Unit, fontText.GdiCharSet, fontText.GdiVerticalFont)
+                fontOld.Dispose()
                 'color
                 Dim textX As Single = e.CellBounds.X + (e.CellBounds.Width / 2) - ((text.ToString.Length * 7) / 2) - 5
                 Dim myBrush As New SolidBrush(Color.DarkGray)
+                Dim grayBrush As SolidBrush = myBrush
                 If DagNorm <> Norm Then myBrush = Brushes.Black
                 ' Below norm is red, above norm is yellow, and equal is green.
+                ColorRect.Dispose()
                 If Norm > DagNorm Then ColorRect = New SolidBrush(Color.Red)
                 If Norm < DagNorm Then ColorRect = New SolidBrush(Color.Yellow)
                 If Norm = DagNorm Then ColorRect = New SolidBrush(Color.Green)
@@ -102,8 +109,11 @@ Partial Public Class Plan_Wish_Planner
                 e.Graphics.FillRectangle(ColorRect, R)
                 ColorRect.Dispose()
                 myBrush = Brushes.Black
+                fontText.Dispose()
                 fontText = New Font("Verdana", 8, FontStyle.Bold)
+                fontOld = fontText
                 fontText = New Font(fontText.Name, DpiScale, fontText.Style, fontText.Unit, fontText.GdiCharSet, fontText.GdiVerticalFont)
+                fontOld.Dispose()
 
 
                 ' Text is placed 16 pixels above the cell's bottom edge.
@@ -115,6 +125,8 @@ Partial Public Class Plan_Wish_Planner
                 myStringFormatY.Alignment = StringAlignment.Near
 
                 e.Graphics.DrawString(text, fontText, myBrush, layoutRectangleY, myStringFormatY)
+                fontText.Dispose()
+                grayBrush.Dispose()
 
 
             ElseIf DataGridView3.Rows(e.RowIndex).Cells(e.ColumnIndex).Tag IsNot Nothing Then
@@ -146,6 +158,7 @@ Partial Public Class Plan_Wish_Planner
                     Dim fontVagter As New Font("Verdana", 8, FontStyle.Regular)
 
                     Dim VagterX As Single = e.CellBounds.X + (e.CellBounds.Width - (text.ToString.Length * 7)) / 2
+                    ColorRect.Dispose()
                     ColorRect = New SolidBrush(Color.Black)
                     Dim OffSet_Y As Single = e.CellBounds.Y + e.CellBounds.Height - 16
                     Dim widthY As Single = 100
@@ -154,12 +167,15 @@ Partial Public Class Plan_Wish_Planner
                     Dim myStringFormatY As New StringFormat
                     myStringFormatY.Alignment = StringAlignment.Near
                     e.Graphics.DrawString(text, fontVagter, ColorRect, layoutRectangleY, myStringFormatY)
+                    fontVagter.Dispose()
+                    ColorRect.Dispose()
                 Else
                     DataGridView3.Rows(e.RowIndex).Cells(e.ColumnIndex).Style.BackColor = Color.Black
                 End If
             End If
         End If
         e.PaintContent(e.CellBounds)
+        ColorRect.Dispose()
 
     End Sub
 
