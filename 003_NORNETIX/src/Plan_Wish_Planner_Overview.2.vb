@@ -93,7 +93,7 @@ Partial Public Class Plan_Wish_Planner_Overview
                     If FunktionValue(f, 8) <> "Text" AndAlso FunktionValue(f, 8) <> "Import" Then
                         If Not FunktionValue(f, 4).ToString = "" Then
 
-                            If funidag = 7 Then funidag = 0
+                            funidag = (funidag1 + i) Mod 7
 
                             FunktionCellValue(i, f, 0) = arraysatserSpl(funidag)
                             ' On a holiday column, the index-6 (Sunday) entry is used. The
@@ -311,15 +311,15 @@ Partial Public Class Plan_Wish_Planner_Overview
                                 End If
 
 
-                                ' After the last planner row, the text assembled for the last row
-                                ' is replaced by text built from that row's Tag. The Tag therefore
-                                ' has to contain every person, hidden ones included.
-                                If yy = Plan_Wish_Planner.DataGridView1.Rows.Count - 1 Then
+                            End If
 
-                                    DownAllDatesAtEndOfPage = GetTextForFunktionFromTag(TheDaysText(i), FunktionValue(DataGridView1.Rows.Count - 1, 0), DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(i).Tag, DataGridView1.Rows.Count - 1, i, DataGridView1.Columns(i).HeaderCell.Tag)
-                                    DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(i).Value = DownAllDatesAtEndOfPage
+                            ' After the last planner row, the text assembled for the last row
+                            ' is replaced by text built from that row's Tag. The Tag therefore
+                            ' has to contain every person, hidden ones included.
+                            If FunktionValue(f, 0) = "-1" AndAlso yy = Plan_Wish_Planner.DataGridView1.Rows.Count - 1 Then
 
-                                End If
+                                DownAllDatesAtEndOfPage = GetTextForFunktionFromTag(TheDaysText(i), FunktionValue(DataGridView1.Rows.Count - 1, 0), DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(i).Tag, DataGridView1.Rows.Count - 1, i, DataGridView1.Columns(i).HeaderCell.Tag)
+                                DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(i).Value = DownAllDatesAtEndOfPage
 
                             End If
                         Next
@@ -401,8 +401,9 @@ Partial Public Class Plan_Wish_Planner_Overview
                             Loop
                         End If
 
-
+                        g.Dispose()
                     End If
+                    box.Dispose()
                 End If
             Next
 
