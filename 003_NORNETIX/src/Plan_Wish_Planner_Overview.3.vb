@@ -21,7 +21,7 @@ Partial Public Class Plan_Wish_Planner_Overview
                             Dim Dataformat = DataGridView1.DefaultCellStyle.Font
 
                             For h As Integer = 0 To StrSplitList.Length - 1
-                                Dim gr0 = Me.CreateGraphics
+                                Using gr0 = Me.CreateGraphics
                                 Dim g = gr0.MeasureString(StrSplitList(h), Dataformat)
                                 Dim str1 As Integer = CInt(g.Width)
                                 ' Leaves 6 pixels of the column width as margin.
@@ -37,12 +37,13 @@ Partial Public Class Plan_Wish_Planner_Overview
                                         End If
                                     Next
                                 End If
+                                End Using
 
                             Next
 
                             Dim str = ""
                             For n As Integer = 0 To StrSplitList.Length - 1
-                                If str <> "" Then
+                                If n > 0 Then
                                     str += Chr(13)
                                 End If
                                 str += StrSplitList(n)
