@@ -25,11 +25,11 @@ Module Plan_arbejdtidsregler
         End If
         ' For example, with the plan week starting on the 10th and today being the 5th, the strip
         ' starts 14 days before the 10th.
-        If Date.Now > DateOnPlan_.AddDays(-7 * 1) AndAlso Date.Now < DateOnPlan_.AddDays(-1) Then
+        If Date.Now > DateOnPlan_.AddDays(-7 * 1) AndAlso Date.Now < DateOnPlan_.AddDays(0) Then
             PlanBaseDate = DateOnPlan_.AddDays(-7 * 2)
 
         End If
-        If Date.Now > DateOnPlan_.AddDays(-7 * 2) AndAlso Date.Now <= DateOnPlan_.AddDays(-7 * 1 - 1) Then
+        If Date.Now > DateOnPlan_.AddDays(-7 * 2) AndAlso Date.Now <= DateOnPlan_.AddDays(-7 * 1) Then
             PlanBaseDate = DateOnPlan_.AddDays(-7 * 3)
 
         End If
@@ -47,30 +47,30 @@ Module Plan_arbejdtidsregler
                 _img = New Bitmap(20, 20)
                 Dim lgraph As Graphics = Graphics.FromImage(_img)
                 ' Fills start at y 1, so the top pixel row stays transparent.
-                lgraph.FillRectangle(New SolidBrush(Color.LightGray), 0, 1, 20, 20)
+                lgraph.FillRectangle(Brushes.LightGray, 0, 1, 20, 20)
                 ' Red is decided by a substring test on the raw string, apart from the record
                 ' parsing at 62.
                 If InStr(Konflikter, "|" & lweeknumber & "|") > 0 Then
-                    lgraph.FillRectangle(New SolidBrush(Color.Red), 0, 1, 20, 20)
+                    lgraph.FillRectangle(Brushes.Red, 0, 1, 20, 20)
                 End If
                 If PlanBaseDate.AddDays(counter * 7).ToShortDateString = FindFirstDateInWeek(Date.Now).ToShortDateString Then
-                    lgraph.FillRectangle(New SolidBrush(Color.Yellow), 0, 1, 20, 3)
-                    lgraph.FillRectangle(New SolidBrush(Color.Yellow), 0, 17, 20, 3)
-                    lgraph.FillRectangle(New SolidBrush(Color.Yellow), 0, 1, 3, 20)
-                    lgraph.FillRectangle(New SolidBrush(Color.Yellow), 17, 1, 3, 20)
+                    lgraph.FillRectangle(Brushes.Yellow, 0, 1, 20, 3)
+                    lgraph.FillRectangle(Brushes.Yellow, 0, 17, 20, 3)
+                    lgraph.FillRectangle(Brushes.Yellow, 0, 1, 3, 20)
+                    lgraph.FillRectangle(Brushes.Yellow, 17, 1, 3, 20)
                 End If
                 ' This is an exact Date comparison, time included. It is drawn after yellow, so
                 ' the selected week's black frame covers today's frame.
                 If PlanBaseDate.AddDays(counter * 7) = DateOnPlan_ Then
-                    lgraph.FillRectangle(New SolidBrush(Color.Black), 0, 1, 20, 3)
-                    lgraph.FillRectangle(New SolidBrush(Color.Black), 0, 17, 20, 3)
-                    lgraph.FillRectangle(New SolidBrush(Color.Black), 0, 1, 3, 20)
-                    lgraph.FillRectangle(New SolidBrush(Color.Black), 17, 1, 3, 20)
+                    lgraph.FillRectangle(Brushes.Black, 0, 1, 20, 3)
+                    lgraph.FillRectangle(Brushes.Black, 0, 17, 20, 3)
+                    lgraph.FillRectangle(Brushes.Black, 0, 1, 3, 20)
+                    lgraph.FillRectangle(Brushes.Black, 17, 1, 3, 20)
                 Else
-                    lgraph.FillRectangle(New SolidBrush(Color.Gray), 0, 1, 20, 1)
-                    lgraph.FillRectangle(New SolidBrush(Color.Gray), 0, 19, 20, 1)
-                    lgraph.FillRectangle(New SolidBrush(Color.Gray), 0, 1, 1, 20)
-                    lgraph.FillRectangle(New SolidBrush(Color.Gray), 19, 1, 1, 20)
+                    lgraph.FillRectangle(Brushes.Gray, 0, 1, 20, 1)
+                    lgraph.FillRectangle(Brushes.Gray, 0, 19, 20, 1)
+                    lgraph.FillRectangle(Brushes.Gray, 0, 1, 1, 20)
+                    lgraph.FillRectangle(Brushes.Gray, 19, 1, 1, 20)
                 End If
 
                 For tcounter = 0 To Konflikter_.Count - 1
@@ -91,7 +91,11 @@ Module Plan_arbejdtidsregler
                 Dim width = 20.0F
                 Dim height = 20.0F
                 Dim drawRect As RectangleF = New RectangleF(x, y, width, height)
-                lgraph.DrawString(lweeknumber, New Font("Microsoft Sans Serif", 8, FontStyle.Regular), Brushes.Black, drawRect, strFormat)
+                Using lFont As New Font("Microsoft Sans Serif", 8, FontStyle.Regular)
+                    lgraph.DrawString(lweeknumber, lFont, Brushes.Black, drawRect, strFormat)
+                End Using
+                strFormat.Dispose()
+                lgraph.Dispose()
 
                 If counter = 0 Then
                     Sender.Uge0.Image = _img
