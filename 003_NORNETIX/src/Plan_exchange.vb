@@ -77,14 +77,14 @@ Module Plan_exchange
             Dim besked As String
             Dim titel As String
             hentedata = sender.tag.ToString.Split("|")(sender.selectedindex).split(";")
-            sel_Dat = sender.Outlookaftaler(hentedata(0)).ToString.Split(Chr(254))
+            sel_Dat = Plan_new.Outlookaftaler(hentedata(0)).ToString.Split(Chr(254))
             sel_Id1 = DatoHelper.Id1toNavn(sel_Dat(0))
             Startdato = sel_Dat(1) & " kl: " & sel_Dat(2) & "  Til: " & sel_Dat(3) & " kl: " & sel_Dat(4)
             Dim Exchange = sel_Dat(5)
             Dim oprettet = sel_Dat(6)
             besked = "Er du sikker på at du vil slette konflikten - Exchange? "
             titel = "Slette?"
-            If MessageBox.Show(Plan_new, besked, titel, MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button3, MessageBoxOptions.RightAlign) = DialogResult.Yes Then
+            If MessageBox.Show(Plan_new, besked, titel, MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2, MessageBoxOptions.RightAlign) = DialogResult.Yes Then
                 Dim ds As DataSet = New DataSet
                 ' The TOP 1 query is only there to get the table schema and an adapter. A new row
                 ' is always added and no existing row is edited.
@@ -120,18 +120,21 @@ Module Plan_exchange
                 connect_db.SQL_SaveDataset(ds, da, "Fejl_Accept", "Fejl22_SelectedIndexChanged", Nothing, True, "", "", "")
 
                 ' The item is removed before the tag is rewritten, and both use the indexes
-                ' already read into hentedata, so items and tag stay aligned.
-                sender.Items.RemoveAt(sender.selectedindex)
+                ' read before removal, so items and tag stay aligned.
+                Dim selIdx As Integer = sender.selectedindex
+                sender.Items.RemoveAt(selIdx)
 
                 Plan_new.exchange_textbox.visible = False
                 ' Removes only the exact "key;day;row|" segment of this entry.
-                sender.tag = sender.tag.ToString.Replace(hentedata(0) & ";" & hentedata(1) & ";" & hentedata(2) & "|", "")
+                Dim tagDele As New List(Of String)(sender.tag.ToString.Split("|"c))
+                tagDele.RemoveAt(selIdx)
+                sender.tag = String.Join("|", tagDele)
                 Plan_new.Tjek_DGV_med_traad(-1, -1)
 
             End If
 
         Catch ex As Exception
-
+            MessageBox.Show(Plan_new, ex.Message)
         End Try
         ' Sits outside the Try, so the flag is cleared even when the accept fails.
         Dobbelt_click_exchange_click = False
@@ -192,7 +195,7 @@ Module Plan_exchange
                             SQLstring = "   UPDATE Plan_ExchangeApp SET SidstOpdt = @Timenow, ExchangeApp = @Byte where Dato = @Dato  and Lnogle = @Lnogle and Aplan = @Aplan" &
                            "   IF @@ROWCOUNT=0 " &
                        "   INSERT INTO Plan_ExchangeApp (Lnogle,Aplan,Dato,SidstOpdt,ExchangeApp) VALUES(@Lnogle, @Aplan,@Dato, @Timenow, @Byte);"
-                            Dim editConn As New SqlClient.SqlConnection(DatoHelper.conn(0))
+                            Using editConn As New SqlClient.SqlConnection(DatoHelper.conn(0))
                             Dim editCmd As New SqlClient.SqlCommand(SQLstring, editConn)
                             editConn.Open()
                             editCmd.Parameters.AddWithValue("@Lnogle", ParameterGrouddata.Lokalnogle)
@@ -202,6 +205,7 @@ Module Plan_exchange
                             editCmd.Parameters.AddWithValue("@Byte", TripleDES.Encrypt(array(0) & Chr(253) & array(1)))
                             editCmd.ExecuteNonQuery()
                             editConn.Close()
+                            End Using
                         Catch ex As Exception
                         End Try
                     End If
