@@ -157,9 +157,10 @@ Partial Module Plan_funk
 
                     Try
                         ' Later steps read the position from CurrentCellAddress, not from row and
-                        ' col. If selecting fails, they use whatever cell was current.
+                        ' col. If selecting fails, no codes or dialogs are applied.
                         Plan_new.DataGridView1.CurrentCell = Plan_new.DataGridView1.Rows(row).Cells(col)
                     Catch ex As Exception
+                        Ids_tm = newinsert_ar.Count
                     End Try
                     While Ids_tm < newinsert_ar.Count
                         Dim DagensKoder As String = ""
