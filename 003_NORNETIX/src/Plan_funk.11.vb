@@ -457,7 +457,10 @@ Partial Module Plan_funk
 
                     If LinjelistePlanAnsat(m).Trim <> "" AndAlso linjepanr.Length > 4 Then
                         If linjepanr.Length <= 9 Then
-                            If linjepanr.Length = 6 Then
+                            If linjepanr.Length = 5 Then
+                                LinjelistePlanAnsat(m) += "|"
+                            End If
+                            If linjepanr.Length <= 6 Then
                                 LinjelistePlanAnsat(m) += "|"
                             End If
                             If linjepanr.Length <= 7 Then
@@ -573,6 +576,7 @@ Partial Module Plan_funk
             Days(DateCount, 0) = "0"
             Days(DateCount, 1) = "0"
             Days(DateCount, 2) = "0"
+            Days(DateCount, 3) = "M"
         Next
 
         ' An empty result splits into one empty line, which never matches Plan.
@@ -638,9 +642,8 @@ Partial Module Plan_funk
                     FromDate = FromDate.AddDays(AdddaysFromToday)
 
                     If DatoHelper.datotodate(FromDate.ToShortDateString()) <= Linie(2) Then
-                        ' AdddaysFromToday is not passed on, so the SD check is made against
-                        ' today.
-                        If Not AnsatSDTjek_I_Fremtiden(AnsatSD) Then
+                        ' The SD check is made against the same offset date.
+                        If Not AnsatSDTjek_I_Fremtiden(AnsatSD, AdddaysFromToday) Then
                             Exit For
                         Else
                             ReturnVal = "Ja"
