@@ -502,12 +502,12 @@ Partial Module Plan_funk
                     ' "Tj: " with nothing after it counts as no number, just like an empty field.
                     If ardato(4) <> "Tj: " AndAlso ardato(4) <> "" Then
 
-                        If InStr(pernrepeat, ardato(4)) = 0 Then
+                        If InStr(pernrepeat, "|" & ardato(4) & "|") = 0 Then
                             ' Numbers are joined with " / " in the order they are first seen, for
                             ' example "123 / 456".
                             If returneres <> "" Then returneres = returneres & " / "
                             returneres = returneres & ardato(4)
-                            pernrepeat = pernrepeat & ardato(4)
+                            pernrepeat = pernrepeat & "|" & ardato(4) & "|"
                         End If
                     End If
                 End If
