@@ -71,7 +71,7 @@ Partial Module Plan_funk
             Next
             If returnValue.Length > 2 Then returnValue = returnValue.Substring(0, returnValue.Length - 2)
         Catch ex As Exception
-
+            Throw
         End Try
 
         Return returnValue
@@ -264,7 +264,7 @@ Partial Module Plan_funk
     Public Function Get_Funktioner_as_ArrayList(ByVal Aplan As String, ByVal Dato As String, Optional ByVal Valg As String = "Vælg") As ArrayList
         Dim DS_Temp As New DataSet
 
-        DS_Temp = connect_db.SQL_con("SELECT * FROM Ugeplanadmin where Aplan = " & Plan_new.plannr & " and Lnogle = '" & ParameterGrouddata.Lokalnogle & "' and Funktions_Slut >= " & Dato & " order by Gruppenr", "Plan", "Get_Funktioner_as_ArrayList", Nothing, False, True, "", "")
+        DS_Temp = connect_db.SQL_con("SELECT * FROM Ugeplanadmin where Aplan = " & Aplan & " and Lnogle = '" & ParameterGrouddata.Lokalnogle & "' and Funktions_Slut >= " & Dato & " order by Gruppenr", "Plan", "Get_Funktioner_as_ArrayList", Nothing, False, True, "", "")
         Dim AL As New ArrayList
         AL.Add(New GroupItem(Valg, ""))
         For i = 0 To DS_Temp.Tables("Plan").Rows.Count - 1
