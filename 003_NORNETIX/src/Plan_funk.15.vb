@@ -325,9 +325,9 @@ Partial Module Plan_funk
 						If pos > -1 Then
 							Dim COl11 As String = linier(q).Substring(0, pos) & " "
 							If Sogtext Is Nothing Then Sogtext = ""
-							' Here matching is by prefix, so a line goes out under the first
-							' sorted ID it starts with. The Sogtext pattern has no leading "þ".
-							If testarr(Y).Length <= linier(q).Length AndAlso linier(q).ToString.Substring(0, testarr(Y).Length) = testarr(Y) AndAlso InStr(Sogtext.ToLower, COl11.ToLower.Trim & "þferie") = 0 Then
+							' Here matching is by the whole first word, so a line goes out under
+							' its own sorted ID. The Sogtext pattern has a leading "þ".
+							If COl11 = testarr(Y) & " " AndAlso InStr(Sogtext.ToLower, "þ" & COl11.ToLower.Trim & "þferie") = 0 Then
 								If Ret <> "" Then
 									Ret = Ret & vbCrLf
 								End If
@@ -452,7 +452,7 @@ Partial Module Plan_funk
 		Dim Ansat() As String = u.PlanAnsat.trim(",").ToString.Split(",")
 		For kk As Integer = 0 To Ansat.Count - 1
 			Dim tt() As String = Ansat(kk).Split("|")
-			If CDbl(tt(1)) <= Dato AndAlso CDbl(tt(2)) >= Dato AndAlso tt(0) = Plan Then
+			If tt.Length > 2 AndAlso CDbl(tt(1)) <= Dato AndAlso CDbl(tt(2)) >= Dato AndAlso tt(0) = Plan Then
 				If tt.Length >= 10 AndAlso tt(9) = "I" Then Return False
 				Return True
 			End If
@@ -471,7 +471,7 @@ Partial Module Plan_funk
 			Dim tt() As String = Ansat(kk).Split("|")
 			' Only entries with field 3 = 0 count, and the last one covering Dato wins. The result
 			' is "0" when none matches.
-			If tt(1) <= Dato AndAlso tt(2) >= Dato AndAlso tt(3) = 0 Then
+			If tt.Length > 2 AndAlso tt(1) <= Dato AndAlso tt(2) >= Dato AndAlso tt(3) = 0 Then
 				Return1 = tt(0) & "|"
 			End If
 		Next
