@@ -36,7 +36,7 @@ Partial Module Plan_funk
                 ' Entries with an empty institution or code are skipped, for example ",," or "X#".
                 If Inst <> "" And AfdCode <> "" Then
                     ' A pair is added only if "#Inst|AfdCode#" is not already in the string.
-                    If InStr(PlanInst, "#" & Inst & "|" & AfdCode & "#") = 0 Then
+                    If InStr(PlanInst & "#", "#" & Inst & "|" & AfdCode & "#") = 0 Then
                         If PlanInst <> "" Then PlanInst = PlanInst & "#"
                         PlanInst = PlanInst & Inst & "|" & AfdCode
                     End If
@@ -251,21 +251,25 @@ Partial Module Plan_funk
                 ' Trimming '#' removes the leading "##". With no pairs, PlanInst is "#" and trims
                 ' to "", which gives one empty entry that the check below skips.
                 Dim indholdNyt() As String = PlanInst.ToString.Trim("#").Split("#")
-                For i1 As Integer = 0 To indholdNyt.Length - 1
-                    Dim info2() As String = indholdNyt(i1).Split("|")
-                    If indholdNyt(i1) <> "" Then
-                        Dim StringInstAfdcode As String = gbf.SalaryCode(au, TopInst, info2(0), info2(1), "").ToString
-                        Dim StringInstAfdcode2() As String = StringInstAfdcode.Split("#")
-                        ' The answer is '#'-separated. Only a fifth field equal to "True" counts,
-                        ' and shorter answers are ignored.
-                        If StringInstAfdcode2.Length >= 5 Then
-                            If StringInstAfdcode2(4) = "True" Then
-                                If AllSendSalaryx <> "" Then AllSendSalaryx = AllSendSalaryx & ","
-                                AllSendSalaryx = AllSendSalaryx & indholdNyt(i1)
+                Try
+                    For i1 As Integer = 0 To indholdNyt.Length - 1
+                        Dim info2() As String = indholdNyt(i1).Split("|")
+                        If indholdNyt(i1) <> "" Then
+                            Dim StringInstAfdcode As String = gbf.SalaryCode(au, TopInst, info2(0), info2(1), "").ToString
+                            Dim StringInstAfdcode2() As String = StringInstAfdcode.Split("#")
+                            ' The answer is '#'-separated. Only a fifth field equal to "True" counts,
+                            ' and shorter answers are ignored.
+                            If StringInstAfdcode2.Length >= 5 Then
+                                If StringInstAfdcode2(4) = "True" Then
+                                    If AllSendSalaryx <> "" Then AllSendSalaryx = AllSendSalaryx & ","
+                                    AllSendSalaryx = AllSendSalaryx & indholdNyt(i1)
+                                End If
                             End If
                         End If
-                    End If
-                Next
+                    Next
+                Finally
+                    CloseClient(gbf)
+                End Try
 
                 If ds.Tables("Plan").Rows(AktivplanId).Item("ClosedUgeplan").ToString = "True" Then
                     Page.ClosedUgeplan = True
@@ -330,7 +334,12 @@ Partial Module Plan_funk
                 Dim AuthWebservice As GetParameterFromWebservice.GetParameterSoapClient = gbf
                 ' The whole '#'-joined PlanInst string, including its leading "##", is passed
                 ' unchanged.
-                Dim AllSendSalaryx As String = AuthWebservice.SalaryCodeBatch(au, TopInst, PlanInst).ToString
+                Dim AllSendSalaryx As String = ""
+                Try
+                    AllSendSalaryx = AuthWebservice.SalaryCodeBatch(au, TopInst, PlanInst).ToString
+                Finally
+                    CloseClient(gbf)
+                End Try
 
                 Page.AllSendSalary = AllSendSalaryx
 
@@ -463,5 +472,17 @@ Partial Module Plan_funk
 
         End If
 
+    End Sub
+
+    Private Sub CloseClient(ByVal client As GetParameterFromWebservice.GetParameterSoapClient)
+        Try
+            If client.State = System.ServiceModel.CommunicationState.Faulted Then
+                client.Abort()
+            Else
+                client.Close()
+            End If
+        Catch ex As Exception
+            client.Abort()
+        End Try
     End Sub
 End Module
