@@ -12,14 +12,14 @@ Partial Module Plan_funk
 
             For i As Integer = 0 To ds1.Tables("Farver").Rows.Count - 1
                 ' Delimiters stop plan 1 from matching "|12|" or "-12(".
-                If InStr(ds1.Tables("Farver").Rows(i)("Funktion_fra_Planadmin"), "|" & Plan_new.plannr & "|") > 0 _
+                If InStr(ds1.Tables("Farver").Rows(i)("Funktion_fra_Planadmin").ToString, "|" & Plan_new.plannr & "|") > 0 _
                     OrElse InStr(ds1.Tables("Farver").Rows(i)("Funktioner").ToString, "-" & Plan_new.plannr & "(") > 0 Then
                     ds1.Tables("Farver").Rows(i)("Opdater") = Date.Now
                 End If
             Next
             SQL_SaveDataset(ds1, da1, "Farver", "Update_oversigt_hvis_andret_i_dag", Nothing, False, "", "", "")
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
