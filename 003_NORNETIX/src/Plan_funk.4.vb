@@ -78,7 +78,7 @@ Partial Module Plan_funk
 
                         ' The week row has one column per function, named r followed by its Nr,
                         ' and the function counts as held when that cell contains Id1.
-                        If InStr(dsuge.Tables("Plan1").Rows(0).Item("r" & Ds_admin.Tables("Plan1").Rows(i)("Nr")).ToString, Id1) > 0 Then
+                        If dsuge.Tables("Plan1").Rows.Count > 0 AndAlso InStr(dsuge.Tables("Plan1").Rows(0).Item("r" & Ds_admin.Tables("Plan1").Rows(i)("Nr")).ToString, Id1) > 0 Then
                             RemoveOkUser += Ds_admin.Tables("Plan1").Rows(i)("Nr") & "-"
                             fullname += Ds_admin.Tables("Plan1").Rows(i)("Navn") & Chr(10) & Chr(13)
                         End If
