@@ -34,7 +34,7 @@ Partial Module Plan_funk
                     data.Tables("Plan").Rows(0).Item("r" + Nr) = data.Tables("Plan").Rows(0).Item("r" + Nr).replace("[" & Id1 & "]" & Stext, "").ToString.Replace(",,", ",").trim(",")
                 Else
                     Dim RemoveText As String = RemoveTimeInText(Stext, ShowCodeAndPay)
-                    data.Tables("Plan").Rows(0).Item("r" + Nr) = data.Tables("Plan").Rows(0).Item("r" + Nr).replace("[" & Id1 & "]" & Stext, "").ToString.Replace(",,", ",").trim(",")
+                    data.Tables("Plan").Rows(0).Item("r" + Nr) = data.Tables("Plan").Rows(0).Item("r" + Nr).replace("[" & Id1 & "]" & Stext, RemoveText).ToString.Replace(",,", ",").trim(",")
 
                 End If
                 Plan_log.Ugeplan_log_Function(Id1, "-", Nr, Dat, Plannr_, Logon_user.Id1, , "Ugeplan", "")
