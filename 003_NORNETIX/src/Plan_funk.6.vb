@@ -90,7 +90,7 @@ Partial Module Plan_funk
                     Dim Addd As String = ""
                     Dim v11 As String() = userId1(p).Split("|")
                     If Id1 <> "" Then
-                        If v11.Count > 0 AndAlso v11(0).Length > 1 AndAlso InStr(Id1, v11(0)) > 0 Then
+                        If v11.Count > 0 AndAlso v11(0).Length > 1 AndAlso (Id1 = "0" OrElse InStr(Id1, v11(0)) > 0) Then
                             Dim Fuld_nr As String = ""
                             Dim z As String() = Differencer_Koder(userId1(p), Plannr_, dt1.Tables("Plan").Rows(f).Item("Dato").ToString).ToString.Split("|")
                             If FromRulleplan Then
@@ -99,7 +99,7 @@ Partial Module Plan_funk
                                         If InStr("#" & KeepPersonDate, "#" & z(0).Replace("[", "").Replace("]", "") & "|" & dt1.Tables("Plan").Rows(f).Item("Dato").ToString & "#") = 0 Then
                                             Dim q As Integer = 0
                                             Do Until q >= ds.Tables("Admin").Rows.Count
-                                                If ds.Tables("Admin").Rows(q).Item("Fremmode_kategori").ToString <> "-1" Then
+                                                If ds.Tables("Admin").Rows(q).Item("Fremmode_kategori").ToString <> "-1" AndAlso Not (KeepAbsence AndAlso ds.Tables("Admin").Rows(q).Item("Fremmode_kategori").ToString = "2") Then
                                                     Dim Koderne As String = ds.Tables("Admin").Rows(q).Item("Navn").ToString
                                                     Dim Uge_Field As String = dt1.Tables("Plan").Rows(f).Item("r" & ds.Tables("Admin").Rows(q).Item("Nr").ToString).ToString
                                                     If InStr(dt1.Tables("Plan").Rows(f).Item("r" & ds.Tables("Admin").Rows(q).Item("Nr").ToString).ToString, z(0)) > 0 Then
@@ -267,7 +267,7 @@ Partial Module Plan_funk
                                                                 For u5 As Integer = 0 To ds.Tables("Admin").Rows.Count - 1
 
                                                                     Dim findctt As Boolean = False
-                                                                    If InStr(ds.Tables("Admin").Rows(u5).Item("Tilhorende_koder").ToString, "*") >= 0 Then
+                                                                    If InStr(ds.Tables("Admin").Rows(u5).Item("Tilhorende_koder").ToString, "*") > 0 Then
                                                                         If Emner(i) = ds.Tables("Admin").Rows(u5).Item("Nr").ToString Then
                                                                             Dim KoderCollect() As String = ds.Tables("Admin").Rows(u5).Item("Tilhorende_koder").ToString.Split(",")
 
@@ -284,7 +284,7 @@ Partial Module Plan_funk
                                                                                             findctt = True
                                                                                         End If
                                                                                     End If
-                                                                                Else
+                                                                                ElseIf KoderCollect(u4).Replace(" ", "").Replace("-", "").Replace("?", "").Trim = dw.Tables("Koder").Rows(u1).Item("KoderNavn").ToString.Replace(" ", "").Replace("-", "").Replace("?", "").Trim Then
                                                                                     findctt = True
                                                                                 End If
                                                                             Next
@@ -431,7 +431,7 @@ Partial Module Plan_funk
 
                                                 Dim indx2 As Integer = InStr(indx + 2, dt1.Tables("Plan").Rows(f).Item("r" & Nr_type).ToString, ",", CompareMethod.Binary)
                                                 '04-01-2024 INSERT AF NY TEXT -------------------
-                                                If InStr(indx + 2, dt1.Tables("Plan").Rows(f).Item("r" & Nr_type).ToString, "[", CompareMethod.Binary) < indx2 Then
+                                                If InStr(indx + 2, dt1.Tables("Plan").Rows(f).Item("r" & Nr_type).ToString, "[", CompareMethod.Binary) > 0 AndAlso InStr(indx + 2, dt1.Tables("Plan").Rows(f).Item("r" & Nr_type).ToString, "[", CompareMethod.Binary) < indx2 Then
                                                     indx2 = InStr(indx + 2, dt1.Tables("Plan").Rows(f).Item("r" & Nr_type).ToString, "[", CompareMethod.Binary)
                                                 End If
                                                 If indx2 = 0 Then
@@ -461,7 +461,7 @@ Partial Module Plan_funk
                                                 End If
 
                                                 Dim indx2 As Integer = InStr(indx + 2, dt1.Tables("Plan").Rows(f).Item("r" & Nr_type).ToString, ",", CompareMethod.Binary)
-                                                If InStr(indx + 2, dt1.Tables("Plan").Rows(f).Item("r" & Nr_type).ToString, "[", CompareMethod.Binary) < indx2 Then
+                                                If InStr(indx + 2, dt1.Tables("Plan").Rows(f).Item("r" & Nr_type).ToString, "[", CompareMethod.Binary) > 0 AndAlso InStr(indx + 2, dt1.Tables("Plan").Rows(f).Item("r" & Nr_type).ToString, "[", CompareMethod.Binary) < indx2 Then
                                                     indx2 = InStr(indx + 2, dt1.Tables("Plan").Rows(f).Item("r" & Nr_type).ToString, "[", CompareMethod.Binary)
                                                 End If
                                                 If indx2 = 0 Then
@@ -497,7 +497,7 @@ Partial Module Plan_funk
                                                 Dim v3 As Integer = 0
 
                                                 For u3 = 0 To Plan_new.DataGridView1.RowCount - 1
-                                                    If Plan_new.DGV1ST(u3).Nr = Nr.ToString Then
+                                                    If Plan_new.DGV1ST(u3).Nr = Nr_type.ToString Then
 
 
                                                         v3 = u3
@@ -518,7 +518,7 @@ Partial Module Plan_funk
                                                     Plan_new.DataGridView1.Rows(v3).Cells(wd * 2 + 1).Value = Plan_new.nr2bruger(txw2, wd, "0", False)
                                                 Else
                                                     Plan_new.DataGridView1.Rows(v3).Cells(wd * 2 + 2).Value = Plan_new.nr2(txw2, wd) & Chr(13) & Chr(10) & "SALG"
-                                                    Plan_new.DataGridView1.Rows(v3).Cells(wd * 2 + 1).Value = Plan_new.nr2bruger(txw2, 0, "0", False) & Chr(13) & Chr(10) & "SALG"
+                                                    Plan_new.DataGridView1.Rows(v3).Cells(wd * 2 + 1).Value = Plan_new.nr2bruger(txw2, wd, "0", False) & Chr(13) & Chr(10) & "SALG"
                                                 End If
 
                                             End If
