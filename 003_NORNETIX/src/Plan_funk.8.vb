@@ -15,11 +15,11 @@ Partial Module Plan_funk
     ''' </summary>
     Sub Se_efter_Personale_der_ikke_er_fordelt_new()
 
+        Dim br_brush1 As New SolidBrush(Color.LightBlue)
+        Dim br_brush2 As New SolidBrush(Color.Transparent)
+        Dim br_brush3 As New SolidBrush(Color.Yellow)
+        Dim br_brush4 As New SolidBrush(Color.PaleGreen)
         Try
-            Dim br_brush1 As New SolidBrush(Color.LightBlue)
-            Dim br_brush2 As New SolidBrush(Color.Transparent)
-            Dim br_brush3 As New SolidBrush(Color.Yellow)
-            Dim br_brush4 As New SolidBrush(Color.PaleGreen)
 
             Dim sb As New StringBuilder()
             Dim i As Integer
@@ -500,6 +500,7 @@ Partial Module Plan_funk
                         End If
                     Next
                 End Using
+                bmp_font.Dispose()
                 ' The bitmap stays in Har_til_brug_over_bmp and is not disposed here.
                 Har_til_brug_over_bmp(dagnr) = bmp
                 aktiv_I_agvagt_ikke_kommet = ""
@@ -525,6 +526,11 @@ Partial Module Plan_funk
             For dagnr = 0 To 6
                 Plan_rest_alle(dagnr) = "XXX"
             Next
+        Finally
+            br_brush1.Dispose()
+            br_brush2.Dispose()
+            br_brush3.Dispose()
+            br_brush4.Dispose()
         End Try
     End Sub
 End Module
