@@ -482,7 +482,7 @@ Partial Module Plan_funk
             If findstarttid AndAlso starttidstring < sluttidstring Then
                 For i As Integer = 1 To DateDiff(DateInterval.Minute, resulstat_slut.AddHours(-Efter_Først), resulstat_slut) + 1
                     Dim Temp6 As Date = resulstat_slut.AddMinutes(i)
-                    If Werk(Temp6.Hour, Temp6.Minute) = False Then
+                    If Werk(If(Temp6.Date > resulstat_slut.Date, 24, 0) + Temp6.Hour, Temp6.Minute) = False Then
                         result = True
                         Exit For
                     End If
