@@ -179,7 +179,7 @@ Partial Module Plan_funk
                                 ' From UserCodeTableFromDate onward, codes come from the shift
                                 ' table instead of other plans.
                                 Dim KO = CodeToFromDB.GetUserCodeFromDB(1, Ids(i).Split("-"), datotodate(Dat), False, False)
-                                Nornetix_denne_bruger_kode = Hent_Brugers_koder_i_dag(Id1, KO(0, 0))
+                                Nornetix_denne_bruger_kode = Hent_Brugers_koder_i_dag("[" & Ids(i) & "]", KO(0, 0))
                             Else
                                 Dim Fundet = ""
                                 ' Ids are wrapped as "-id-", so searching "-" & pl & "-" keeps
@@ -272,7 +272,7 @@ Partial Module Plan_funk
                 End If
                 If I1 > -1 AndAlso I2 > -1 Then
                     ' Continue after the closing parenthesis.
-                    a = I2 + 1
+                    a = I2
                     Dim TekstInParran = Tekst.Substring(I1 + 1, I2 - I1 - 1).ToLower
                     Dim tek = "1234567890 :-+d"
                     If ShowCodeAndPay Then tek += "abcdefghijklmanopqrstuvxyzæøå¤"
@@ -288,7 +288,7 @@ Partial Module Plan_funk
                         End If
                     Next
                     If kun_tiderog_komma Then
-                        Tekst = Tekst.Replace("(" & TekstInParran & ")", "")
+                        Tekst = Tekst.Replace(Tekst.Substring(I1, I2 - I1 + 1), "")
                         ' Step back by the removed length so the scan resumes at the text that
                         ' moved into place.
                         a -= ("(" & TekstInParran & ")").Length
