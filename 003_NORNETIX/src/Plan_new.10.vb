@@ -139,7 +139,7 @@ Partial Public Class Plan_new
 
                 Cell_before_change_NR = DGV1ST(dgv1_hittest.RowIndex).Nr
                 Dim Hoskoder_For_Id1_tmp = Hent_Brugers_koder_i_dag("[" & Id1_Over & "]", Nornetix_MTTKoder(ugedag_nr))
-                Er_der_tilføjelser_i_cellen(Cell_before_change, Cell_after_change, DGV1ST(DataGridView1.CurrentCellAddress.Y).Nr, plannr, datotodate(dato), dgv1_hittest.RowIndex, dgv1_hittest.ColumnIndex, x, y)
+                Er_der_tilføjelser_i_cellen(Cell_before_change, Cell_after_change, DGV1ST(dgv1_hittest.RowIndex).Nr, plannr, datotodate(dato), dgv1_hittest.RowIndex, dgv1_hittest.ColumnIndex, x, y)
                 Dim Hoskoder_For_Id1_DB = Hent_Brugers_koder_i_dag("[" & Id1_Over & "]", Nornetix_MTTKoder(ugedag_nr))
                 Cell_before_change_NR = ""
                 Cell_before_change = "-"
