@@ -60,10 +60,11 @@ foundit:
             Next
 
             ' EndOfData is the bottom of the rows already shown plus the candidate row's height.
-            ' The row joins this page only if that still fits below the column header. At the
-            ' start of a page nothing is visible, so the sum is just the row's own height.
+            ' The row joins this page if that still fits below the column header, or if the page
+            ' is still empty. At the start of a page nothing is visible, so the sum is just the
+            ' row's own height.
             Dim EndOfData As Integer = heightUsed + reminingHeight
-            If (EndOfData > 0 AndAlso (EndOfData + PrintDGV.ColumnHeadersHeight <= PrintDGV.Height)) Then
+            If (EndOfData > 0 AndAlso (EndOfData + PrintDGV.ColumnHeadersHeight <= PrintDGV.Height OrElse heightUsed = 0)) Then
                 For i3 As Integer = rowCount To rowCount
                     If InStr(PrintdgvHidden, "-" & i3 & "-") = 0 AndAlso InStr(PrintdgvHiddenUsed, "-" & i3 & "-") = 0 Then
                         PrintDGV.Rows(i3).Visible = True
@@ -285,7 +286,7 @@ foundit:
         TempDataGridView.DefaultCellStyle.Font = DefaultCellStyleDatagrid
 
         For i2 As Integer = 0 To TempDataGridView.Rows.Count - 1
-            TempDataGridView.Rows(i2).DefaultCellStyle.Font = DefaultCellStyleDatagridRow
+            TempDataGridView.Rows(i2).DefaultCellStyle.Font = DefaultCellStyleDatagrid
             TempDataGridView.AutoResizeRow(i2)
         Next
 
@@ -388,6 +389,9 @@ foundit:
             Dim sfmt As New StringFormat()
             sfmt.Alignment = StringAlignment.Near
             e.Graphics.DrawString(s, sf, b, rf, sfmt)
+            sfmt.Dispose()
+            b.Dispose()
+            sf.Dispose()
         End If
         e.PaintContent(e.CellBounds)
     End Sub
