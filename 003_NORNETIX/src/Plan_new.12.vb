@@ -233,7 +233,7 @@ Partial Public Class Plan_new
         Dim Antal As Integer = 0
         Try
             Dim RekPlace As Rectangle = DataGridView1.GetCellDisplayRectangle(X, Y, True)
-            Dim TextboxForMaling As New TextBox
+            Using TextboxForMaling As New TextBox
             TextboxForMaling.Multiline = True
             TextboxForMaling.Height = RekPlace.Height
             TextboxForMaling.Width = RekPlace.Width
@@ -244,6 +244,7 @@ Partial Public Class Plan_new
                 ekstraforhvisMereende = DataGridView1.Rows(Y).Cells(X).Value.ToString.Length
             End If
             Antal = TextboxForMaling.GetLineFromCharIndex(ekstraforhvisMereende)
+            End Using
         Catch ex As Exception
             Return Antal
         End Try
@@ -286,8 +287,8 @@ Partial Public Class Plan_new
         Dim vikarDialog As New Vikar
         rowx = DataGridView1.CurrentCellAddress.X
 
-        Dim individualvalue = VagterTilSalg(ReverseSplittedValue(Value1))
-        vikarDialog.VikarId1Function = VagterTilSalg(ReverseSplittedValue(Value1)).Id1
+        Dim individualvalue = VagterTilSalg(SplittedValue(Value1))
+        vikarDialog.VikarId1Function = VagterTilSalg(SplittedValue(Value1)).Id1
 
         vikarDialog.ShowDialog(Me)
         ' Sent after the modal dialog closes, so the End key goes to whichever control has focus
@@ -327,12 +328,18 @@ Partial Public Class Plan_new
                 ' Shifts that already have sign-ups are drawn yellow with black text; the others
                 ' stay red with white text.
                 If VagterTilSalg(SplittedValue(i)).AntalTilmeldte > 0 Then
+                    myBrushBag.Dispose()
+                    myBrushFor.Dispose()
                     myBrushBag = New SolidBrush(Color.Yellow)
                     myBrushFor = New SolidBrush(Color.Black)
                 End If
                 e.Graphics.FillRectangle(myBrushBag, rekGen)
-                e.Graphics.DrawString(Plan_Wish_Module.PresentCode("|" & VagterTilSalg(SplittedValue(i)).Coding, 1, DataGridView1.Columns(5).HeaderCell.Tag, True), New Font("Tamoha", 10, FontStyle.Regular), myBrushFor, 1, RekPlace.Height - 28 - (26 * i))
-                e.Graphics.DrawString(VagterTilSalg(SplittedValue(i)).Tekst, New Font("Tamoha", 8, FontStyle.Regular), myBrushFor, 1, RekPlace.Height - 14 - (26 * i))
+                Using fontCode As New Font("Tamoha", 10, FontStyle.Regular), fontTekst As New Font("Tamoha", 8, FontStyle.Regular)
+                e.Graphics.DrawString(Plan_Wish_Module.PresentCode("|" & VagterTilSalg(SplittedValue(i)).Coding, 1, DataGridView1.Columns(5).HeaderCell.Tag, True), fontCode, myBrushFor, 1, RekPlace.Height - 28 - (26 * i))
+                e.Graphics.DrawString(VagterTilSalg(SplittedValue(i)).Tekst, fontTekst, myBrushFor, 1, RekPlace.Height - 14 - (26 * i))
+                End Using
+                myBrushBag.Dispose()
+                myBrushFor.Dispose()
             Next
         Else
             ' An empty result means the current cell has no shifts for sale.
@@ -366,7 +373,7 @@ Partial Public Class Plan_new
             Catch ex As Exception
 
             End Try
-            TextInField = DataGridView1.Rows(DataGridView1.CurrentCellAddress.Y).Cells(DataGridView1.CurrentCellAddress.X).Value.ToString
+            TextInField = Convert.ToString(DataGridView1.Rows(DataGridView1.CurrentCellAddress.Y).Cells(DataGridView1.CurrentCellAddress.X).Value)
             ' This is the baseline line count; the key handler grows the row only when the wrapped
             ' text goes beyond it.
             NumberOfLines = GetNumberOfLines(TextInField, DataGridView1.CurrentCellAddress.X, DataGridView1.CurrentCellAddress.Y)
@@ -495,6 +502,7 @@ Partial Public Class Plan_new
             Frm.Inst = ParameterGrouddata.Inst
         End If
         If Frm.Inst = "" AndAlso Frm.AfsCodes = "" Then
+            TimerEndsession.Enabled = True
             Exit Sub
         End If
         Frm.ShowDialog(Me)
