@@ -404,7 +404,7 @@ Partial Public Class Plan_new
 
             While i <= 6
 
-                If dsPlanen.Tables("Ugeplan").Rows(i).Item("Dato").ToString <> datotodate(datetodato(Ugedato, "").AddDays(i)) Then MsgBox("Fejl - kontakt Support") : Exit Sub
+                If i >= dsPlanen.Tables("Ugeplan").Rows.Count OrElse dsPlanen.Tables("Ugeplan").Rows(i).Item("Dato").ToString <> datotodate(datetodato(Ugedato, "").AddDays(i)) Then MsgBox("Fejl - kontakt Support") : Exit Sub
 
                 i = i + 1
 
@@ -1195,6 +1195,7 @@ Partial Public Class Plan_new
                                     If InStr(onsd, "SALG", CompareMethod.Binary) = 0 AndAlso dsPlanen.Tables("Ugeplan").Rows(2).Item("Dato") = rowsalg.Item("Dato") AndAlso RumHoved = RumID Then
 
                                         If onsdag <> "" Then
+                                            onsdag = onsdag & vbCrLf
                                             onsd = onsd & vbCrLf
                                         End If
                                         onsdag = onsdag & "SALG"
