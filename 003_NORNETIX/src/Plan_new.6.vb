@@ -97,6 +97,7 @@ Partial Public Class Plan_new
             ' looks for the text anywhere in the lowercased path.
             If InStr(s.ToLower, ".pdf") > 0 OrElse (opimadep.Trim <> "" AndAlso opimadep.Trim = "gams" AndAlso InStr(s.ToLower, ".csv") > 0) Then
                 Me.Cursor = Cursors.WaitCursor
+                Try
 
                 If opimadep.Trim <> "" AndAlso opimadep.Trim = "gams" Then
                     Dim fs As New FileStream(DrevC("n") & "\Nornetix\HOStemp/" & plannr & ".csv", FileMode.OpenOrCreate, FileAccess.Read)
@@ -134,7 +135,9 @@ Partial Public Class Plan_new
 
                 ' Saldi are recalculated after a PDF or CSV import, both of which end here.
                 CountDiffHoursUI.UpdateSaldi(CountSaldi, plannr, "0")
-                Me.Cursor = Cursors.Default
+                Finally
+                    Me.Cursor = Cursors.Default
+                End Try
             Else
                 MsgBox("Dette er ikke en PDF fil")
             End If
