@@ -40,7 +40,7 @@ Partial Public Class Plan_new
 
                     ' This date pair marks an employee with no norm period; only the id and the
                     ' norm are filled in then.
-                    If Id1_Timer(i, 5).ToString <> "01-01-1900 / 01-01-1900" Then
+                    If Id1_Timer(i, 5).ToString <> "01-01-1900 / 01-01-1900" AndAlso Id1_Timer(i, 5).ToString <> "" Then
 
                         Lvi(1) = FormatNumber(Id1_Timer(i, 6), 2)
                         Lvi(2) = CInt(Id1_Timer(i, 8)) - CInt(Id1_Timer(i, 9))
