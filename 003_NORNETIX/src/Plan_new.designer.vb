@@ -3453,7 +3453,7 @@ Partial Class Plan_new
         Tirsdagrest.Name = "Tirsdagrest"
         Tirsdagrest.Size = New System.Drawing.Size(61, 20)
         Tirsdagrest.TabIndex = 100
-        Tirsdagrest.Tag = "2"
+        Tirsdagrest.Tag = "1"
         Tirsdagrest.Text = "Tirsdag"
         '
         'TimerForUpdates
