@@ -374,5 +374,5 @@ Partial Public Class Plan_new
     ''' only when called on the UI thread. It takes no string arguments, so Ansi has no effect
     ''' here.
     ''' </summary>
-    Public Declare Ansi Function GetInputState Lib "user32" () As Long
+    Public Declare Ansi Function GetInputState Lib "user32" () As Integer
 End Class
