@@ -126,9 +126,11 @@ Partial Public Class Plan_new_OversigtLon
                                     End With
                                     ' The updated values are written back to the Tag so the grid
                                     ' reads them.
-                                    DataGridView1.Rows(l).DefaultCellStyle.Tag = InfoStruc
-                                    DataGridView1.Rows(l).HeaderCell.ToolTipText = p.NormTekst
-                                    DataGridView1.Rows(l - 1).HeaderCell.ToolTipText = p.NormTekst
+                                    Me.Invoke(New System.Windows.Forms.MethodInvoker(Sub()
+                                                                                          DataGridView1.Rows(l).DefaultCellStyle.Tag = InfoStruc
+                                                                                          DataGridView1.Rows(l).HeaderCell.ToolTipText = p.NormTekst
+                                                                                          DataGridView1.Rows(l - 1).HeaderCell.ToolTipText = p.NormTekst
+                                                                                      End Sub))
                                     ' Id1s is a comma-wrapped list, so ",12,34," with 12 found
                                     ' becomes ",34,". An id without commas on both sides is not
                                     ' removed.
@@ -189,6 +191,7 @@ Partial Public Class Plan_new_OversigtLon
     ''' NormPeriodeClass and stored data set.
     ''' </summary>
     Private Sub BackgroundWorker1_CompletedStartNorm(sender As Object, e As RunWorkerCompletedEventArgs)
+        If e.Error IsNot Nothing Then Return
         Dim SingleBruger As New Plan_new_OversigtLon.ArgumentType
         SingleBruger = CType(e.Result, Plan_new_OversigtLon.ArgumentType)
 
@@ -326,6 +329,7 @@ Partial Public Class Plan_new_OversigtLon
         SingleBruger.sqlIsert &= JsonReturn2.SQLInsertUpdateSaldi
         ' The row may be gone by the time the worker finishes. e.Result then stays Nothing, and
         ' the completed handler returns without running the saldi SQL.
+        Me.Invoke(New System.Windows.Forms.MethodInvoker(Sub()
         If DataGridView1.Rows.Count - 1 >= SingleBruger.rowInDGV Then
             DataGridView1.Rows(SingleBruger.rowInDGV).HeaderCell.ToolTipText = JsonReturn2.NormTekst
             DataGridView1.Rows(SingleBruger.rowInDGV - 1).HeaderCell.ToolTipText = JsonReturn2.NormTekst
@@ -334,6 +338,7 @@ Partial Public Class Plan_new_OversigtLon
             DataGridView1.Rows(SingleBruger.rowInDGV).DefaultCellStyle.Tag = PersonVariable
             e.Result = SingleBruger
         End If
+                                                          End Sub))
     End Sub
     ''' <summary>
     ''' Skips any worker that failed or returned no result. Errors while saving are swallowed.
@@ -367,7 +372,7 @@ Partial Public Class Plan_new_OversigtLon
     End Sub
     Private Sub Timer_Normtimer_begin_dowork_Tick() Handles Timer_Normtimer_begin_dowork.Tick
         ' The queue is a Chr(255)-separated list, and a Tag already present is not queued again.
-        If InStr(NormId1ToDO, Timer_Normtimer_begin_dowork.Tag) = 0 Then NormId1ToDO += Chr(255) & Timer_Normtimer_begin_dowork.Tag
+        If InStr(NormId1ToDO & Chr(255), Chr(255) & Timer_Normtimer_begin_dowork.Tag & Chr(255)) = 0 Then NormId1ToDO += Chr(255) & Timer_Normtimer_begin_dowork.Tag
         ' Both statements after the inner Then run only when cancellation is supported. The timer
         ' stays on so the queued id is retried on the next tick once the worker is free.
         If BGWorker.IsBusy Then If BGWorker.WorkerSupportsCancellation Then BGWorker.CancelAsync() : Timer_Normtimer_begin_dowork.Enabled = True
@@ -376,7 +381,7 @@ Partial Public Class Plan_new_OversigtLon
 
                 Dim sp() As String = NormId1ToDO.Trim(Chr(255)).Split(Chr(255))
                 ' Starts the first queued id and removes every occurrence of it from the queue.
-                BGWorker.RunWorkerAsync(sp(0)) : NormId1ToDO = NormId1ToDO.Replace(Chr(255) & sp(0), "")
+                BGWorker.RunWorkerAsync(sp(0)) : NormId1ToDO = (NormId1ToDO & Chr(255)).Replace(Chr(255) & sp(0) & Chr(255), Chr(255)).TrimEnd(Chr(255))
             End If
             ' The timer stops once the queue is empty.
             If NormId1ToDO = "" Then Timer_Normtimer_begin_dowork.Enabled = False
