@@ -115,11 +115,14 @@ Partial Public Class Plan_new_OversigtLon
 
                                     ' Both rows of the employee carry the norm text as their
                                     ' header tooltip.
-                                    DataGridView1.Rows(row).HeaderCell.ToolTipText = StruktForecastFeriePerioder.NormTekst
-                                    DataGridView1.Rows(row - 1).HeaderCell.ToolTipText = StruktForecastFeriePerioder.NormTekst
-                                    ' Writes the updated values back into the Tag that later
-                                    ' readers of the row use.
-                                    DataGridView1.Rows(row).DefaultCellStyle.Tag = ID
+                                    Dim tipRow As Integer = row
+                                    Me.Invoke(New MethodInvoker(Sub()
+                                                                    DataGridView1.Rows(tipRow).HeaderCell.ToolTipText = StruktForecastFeriePerioder.NormTekst
+                                                                    DataGridView1.Rows(tipRow - 1).HeaderCell.ToolTipText = StruktForecastFeriePerioder.NormTekst
+                                                                    ' Writes the updated values back into the Tag that later
+                                                                    ' readers of the row use.
+                                                                    DataGridView1.Rows(tipRow).DefaultCellStyle.Tag = ID
+                                                                End Sub))
                                 End If
                             End If
                         End If
@@ -135,7 +138,7 @@ Partial Public Class Plan_new_OversigtLon
                     SQL_command(SQLText, "", Nothing, True, "")
                 End If
             Catch ex As Exception
-
+                Throw
             End Try
 
         End If
@@ -143,6 +146,9 @@ Partial Public Class Plan_new_OversigtLon
     End Sub
 
     Private Sub backWorker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BGWorker.RunWorkerCompleted
+        If e.Error IsNot Nothing Then
+            MessageBox.Show(e.Error.Message)
+        End If
 
         ' The norm transfer to the next period is filled in only for this Lokalnogle value.
         If Lokalnogle = "Ralvodor_055" Then
@@ -170,7 +176,7 @@ Partial Public Class Plan_new_OversigtLon
                 End If
                 ' Snaps horizontal scrolling to whole columns. A first column that is less than
                 ' half visible is scrolled past; otherwise +1 then -1 brings it fully into view.
-                If r.Width < DataGridView1.Columns(DataGridView1.FirstDisplayedScrollingColumnIndex).Width AndAlso r.Width > 0 AndAlso GetLastDisplayedScrollingColumnIndex(DataGridView1) <> DataGridView1.Rows.Count - 1 Then
+                If r.Width < DataGridView1.Columns(DataGridView1.FirstDisplayedScrollingColumnIndex).Width AndAlso r.Width > 0 AndAlso GetLastDisplayedScrollingColumnIndex(DataGridView1) <> DataGridView1.Columns.Count - 1 Then
                     If r.Width < (DataGridView1.Columns(DataGridView1.FirstDisplayedScrollingColumnIndex).Width / 2) Then
                         DataGridView1.FirstDisplayedScrollingColumnIndex += 1
                     Else
