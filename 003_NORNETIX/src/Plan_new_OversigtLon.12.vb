@@ -353,7 +353,7 @@ Partial Public Class Plan_new_OversigtLon
                                                 ' the end. Syg and Fravær follow the same rule.
                                                 DataGridView1.Rows(g).Tag = "X"
                                             End If
-                                            If _Text <> "" AndAlso DataGridView1.Rows(g).HeaderCell.Tag = "Fravær" Then
+                                            If u = 0 AndAlso _Text <> "" AndAlso DataGridView1.Rows(g).HeaderCell.Tag = "Fravær" Then
                                                 If DataGridView1.Rows(g).Cells(i).Value IsNot Nothing AndAlso DataGridView1.Rows(g).Cells(i).Value.ToString <> "" Then
                                                     DataGridView1.Rows(g).Cells(i).Value += vbCrLf
                                                 End If
@@ -361,7 +361,7 @@ Partial Public Class Plan_new_OversigtLon
                                                 DataGridView1.Rows(g).Cells(i).Value += Id1toID(code(0), "") & " " & _Text
                                                 DataGridView1.Rows(g).Tag = "X"
                                             End If
-                                            If Textsyg <> "" AndAlso DataGridView1.Rows(g).HeaderCell.Tag = "Syg" Then
+                                            If u = 0 AndAlso Textsyg <> "" AndAlso DataGridView1.Rows(g).HeaderCell.Tag = "Syg" Then
                                                 If DataGridView1.Rows(g).Cells(i).Value IsNot Nothing AndAlso DataGridView1.Rows(g).Cells(i).Value.ToString <> "" Then
                                                     DataGridView1.Rows(g).Cells(i).Value += vbCrLf
                                                 End If
