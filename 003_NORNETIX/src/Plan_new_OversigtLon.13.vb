@@ -103,6 +103,7 @@ Partial Public Class Plan_new_OversigtLon
                     ' With working times hidden, the balances are read from the row below the
                     ' hovered one, e.g. hovering row 4 reads row 5.
                     mplus = -1
+                    If hit.RowIndex + 1 >= DataGridView1.Rows.Count Then Exit Sub
                 End If
                 ' Hvis Afsp
                 If PPos.X >= 170 AndAlso PPos.X < 240 Then
@@ -117,7 +118,6 @@ Partial Public Class Plan_new_OversigtLon
                         Dim r As Norm.ReturnStruct = DataGridView1.Rows(hit.RowIndex - mplus).DefaultCellStyle.Tag
                         Dim ToolTipText As String = GetLogSaldi(r, "Omsg")
                         If ToolTipText <> "" Then ToolTip4.SetToolTip(sender, ToolTipText)
-                        ToolTip4.SetToolTip(sender, ToolTipText)
                         ShowToolTip = hit.RowIndex & "-Omsg"
                     End If
                 End If
@@ -197,9 +197,9 @@ Partial Public Class Plan_new_OversigtLon
                 Dim d1() As String = SaldoLogListe(i).Split("|")
                 Dim d2() As String = SaldoLogListe(i + 1).Split("|")
                 If d1.Length = 3 AndAlso d2.Length = 3 AndAlso d1(1) = d2(1) Then
-                    Dim v1 As Double = CDbl(d1(2))
-                    Dim v2 As Double = CDbl(d2(2))
-                    Dim d1d2 As String = d1(0) & "|" & d1(1) & "|" & FormatNumber(v1 + v2, 2)
+                    Dim v1 As Double = SignedLogValue(d1(2))
+                    Dim v2 As Double = SignedLogValue(d2(2))
+                    Dim d1d2 As String = d1(0) & "|" & d1(1) & "|" & If(v1 + v2 > 0, "+", "") & FormatNumber(Math.Abs(v1 + v2), 2)
                     SaldoLogListe(i) = d1d2
                     SaldoLogListe(i + 1) = ""
                 End If
@@ -370,6 +370,11 @@ ge:
         End If
 
         Return nysaldo
+    End Function
+
+    Private Function SignedLogValue(v As String) As Double
+        If InStr(v, "+") > 0 Then Return CDbl(v.Replace("+", ""))
+        Return -CDbl(v)
     End Function
     Private Sub Mouse_form(sender As Object, e As EventArgs) Handles DataGridView1.MouseMove
         If DirectCast(e, System.Windows.Forms.MouseEventArgs).Button <> MouseButtons.Left Then
