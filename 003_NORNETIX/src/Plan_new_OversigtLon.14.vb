@@ -510,7 +510,6 @@ Partial Public Class Plan_new_OversigtLon
         If Id1s = "0" Then Id1s = ""
 
         Panel4.Visible = False
-        BGWorkerRules = New BackgroundWorker()
 
 
         If BGWorkerRules.IsBusy Then
@@ -527,7 +526,6 @@ Partial Public Class Plan_new_OversigtLon
     End Sub
 
     Private Sub Timer_WorkinRules_begin_dowork_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer_WorkinRules_begin_dowork.Tick
-        BGWorkerRules = New BackgroundWorker()
         If BGWorkerRules.IsBusy Then
             If BGWorkerRules.WorkerSupportsCancellation Then
                 BGWorkerRules.CancelAsync()
@@ -537,6 +535,7 @@ Partial Public Class Plan_new_OversigtLon
             BGWorkerRules.RunWorkerAsync(Timer_WorkinRules_begin_dowork.Tag)
             ' The Tag is cleared once its ids are handed to the worker.
             Timer_WorkinRules_begin_dowork.Tag = ""
+            Timer_WorkinRules_begin_dowork.Enabled = False
         End If
     End Sub
 
