@@ -15,9 +15,11 @@ Partial Public Class Plan_new_OversigtLon
             ReDim allPersonWorkRules(DataGridView1.Rows.Count - 1, 1)
         End If
 
-        For ColNr = 0 To DataGridView1.Columns.Count - 1
-            DataGridView1.Columns(ColNr).HeaderCell.ToolTipText = ""
-        Next
+        Invoke(New Action(Sub()
+                              For ColNr = 0 To DataGridView1.Columns.Count - 1
+                                  DataGridView1.Columns(ColNr).HeaderCell.ToolTipText = ""
+                              Next
+                          End Sub))
 
         AlleArbejdsKonflikter = ""
 
@@ -61,7 +63,7 @@ Partial Public Class Plan_new_OversigtLon
         For j As Integer = 1 To DataGridView1.Rows.Count - 1 Step 3
             ' A filtered run clears the stored conflicts only for the listed people. Everyone else
             ' keeps the result of the previous run.
-            If InStr(MedarbejderEkstraFiltrering, "," & allPersonWorkRules(j, 0) & ",") > 0 Then
+            If MedarbejderEkstraFiltrering <> "" AndAlso InStr("," & MedarbejderEkstraFiltrering.Trim(","c) & ",", "," & allPersonWorkRules(j, 0) & ",") > 0 Then
                 allPersonWorkRules(j, 1) = ""
             End If
         Next
