@@ -179,7 +179,7 @@ Partial Public Class Plan_new_OversigtLon
             If startColumn = -1 AndAlso DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).Cells(addto).Selected Then startColumn = addto
             If startColumn > -1 AndAlso sluttColumn = -1 AndAlso (Not DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).Cells(addto).Selected) Then sluttColumn = addto - 1
             If startColumn > -1 AndAlso addto = DataGridView1.Columns.Count - 1 AndAlso sluttColumn = -1 AndAlso DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).Cells(addto).Selected Then sluttColumn = addto
-            If startColumn > -1 AndAlso sluttColumn > -1 AndAlso DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).Cells(addto).Selected AndAlso addto < DataGridView1.Columns.Count - 1 Then
+            If startColumn > -1 AndAlso sluttColumn > -1 AndAlso DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).Cells(addto).Selected AndAlso sluttColumn < addto Then
                 MsgBox("Forkert markering af felter")
                 Exit Sub
             End If
@@ -216,7 +216,7 @@ Partial Public Class Plan_new_OversigtLon
                         Dim SingleShift As New Norm.ReturnStruct
                         SingleShift = DataGridView1.Rows(RowsIdx + 1).DefaultCellStyle.Tag
 
-                        Personkode = FindAllCodeForFunktion_Person(funktionsnr(0), DataGridView1.Columns(DataGridView1.CurrentCell.ColumnIndex).Tag, SingleShift.SingleUser)
+                        Personkode = FindAllCodeForFunktion_Person(funktionsnr(0), DataGridView1.Columns(AddVto).Tag, SingleShift.SingleUser)
                         Dim PersonkodeSplit = Personkode.Trim("¤").Split("¤")
                         ' A code is pasted only when exactly one non-empty candidate is found, so
                         ' ambiguous cases are left to the planner.
