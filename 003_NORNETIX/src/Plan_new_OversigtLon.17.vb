@@ -131,11 +131,15 @@ Partial Public Class Plan_new_OversigtLon
 
     End Sub
     ''' <summary>
-    ''' Shows the norm hours and refills the small balance grid from the worker's result. Any
-    ''' exception is swallowed, which leaves the display partly updated.
+    ''' Shows the norm hours and refills the small balance grid from the worker's result. A failed
+    ''' worker leaves them as they are; an error here is shown in a message, and the balance grid
+    ''' is shown again.
     ''' </summary>
     Private Sub BackgroundWorker1_Completed(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
         Try
+            If e.Error IsNot Nothing Then
+                Exit Sub
+            End If
             Dim arg As Plan_new_OversigtLon.ArgumentTypeUserCode = e.Result
             If arg Is Nothing Then Exit Sub
             NormtimerLabel.Visible = False
@@ -163,7 +167,7 @@ Partial Public Class Plan_new_OversigtLon
             For a As Integer = 0 To all.Length - 1
                 If all(a) = "" Then Continue For
                 Dim saldi As String() = all(a).Split("|")
-                If saldi.Length > 1 Then
+                If saldi.Length > 2 Then
                     ' A row is shown only when it has a name and either earned or used is
                     ' non-zero. Used is shown without its minus sign.
                     If Not (saldi(0) = "" OrElse (saldi(1) = "0" OrElse saldi(1) = "0,00" OrElse saldi(1) = "")) OrElse
@@ -178,6 +182,8 @@ Partial Public Class Plan_new_OversigtLon
             Next
             DGVSaldi.Visible = True
         Catch ex As Exception
+            DGVSaldi.Visible = True
+            MsgBox(ex.Message)
         End Try
     End Sub
 
