@@ -16,7 +16,10 @@
                 e.SuppressKeyPress = True
                 If CurrentColumn < 7 Then
                     If CurrentColumn + 2 < MTTKoderRetteDGV.Columns.Count Then
-                        MTTKoderRetteDGV.CurrentCell = MTTKoderRetteDGV.Rows(CurrentRow).Cells(5)
+                        ' The hidden Forklaring column is stepped over.
+                        Dim NaesteKolonne As Integer = CurrentColumn + 1
+                        If Not MTTKoderRetteDGV.Columns(NaesteKolonne).Visible Then NaesteKolonne += 1
+                        MTTKoderRetteDGV.CurrentCell = MTTKoderRetteDGV.Rows(CurrentRow).Cells(NaesteKolonne)
                     ElseIf CurrentRow + 1 < MTTKoderRetteDGV.Rows.Count Then
                         MTTKoderRetteDGV.CurrentCell = MTTKoderRetteDGV.Rows(CurrentRow + 1).Cells(0)
                     End If
@@ -25,7 +28,12 @@
             If e.Shift Then
                 e.Handled = True
                 e.SuppressKeyPress = True
-                MTTKoderRetteDGV.CurrentCell = MTTKoderRetteDGV.Rows(CurrentRow).Cells(CurrentColumn - 1)
+                ' Hidden columns (ID, Forklaring) are stepped over; the first shown column stays.
+                Dim ForrigeKolonne As Integer = CurrentColumn - 1
+                If ForrigeKolonne > -1 AndAlso Not MTTKoderRetteDGV.Columns(ForrigeKolonne).Visible Then ForrigeKolonne -= 1
+                If ForrigeKolonne > -1 AndAlso MTTKoderRetteDGV.Columns(ForrigeKolonne).Visible Then
+                    MTTKoderRetteDGV.CurrentCell = MTTKoderRetteDGV.Rows(CurrentRow).Cells(ForrigeKolonne)
+                End If
             End If
             If CurrentColumn = 7 AndAlso Not e.Shift Then
                 e.Handled = True
@@ -40,6 +48,7 @@
     Private Sub DataGridViewProject_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridViewProject.CellMouseClick
     End Sub
     Private Sub DataGridViewProject_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridViewProject.CellClick
+        If e.RowIndex < 0 OrElse MTTKoderRetteDGV.CurrentCell Is Nothing Then Exit Sub
         MTTKoderRetteDGV.Rows(MTTKoderRetteDGV.CurrentCell.RowIndex).Cells(6).Value = DataGridViewProject.Rows(e.RowIndex).Cells(0).Value
     End Sub
     Private Sub DataGridViewProject_Click(sender As Object, e As EventArgs) Handles DataGridViewProject.Click
@@ -55,6 +64,7 @@
                 Dim ColIndex As Integer = hti.ColumnIndex
                 Dim RowIndex As Integer = hti.RowIndex
                 If ColIndex = -1 AndAlso RowIndex > -1 AndAlso e.Button = MouseButtons.Right Then
+                    DisposeMenuImages()
                     contextMenuForColumn1.items.clear()
                     Dim txt As String = "Rediger data (" & Id1toID(DataGridView1.Rows(RowIndex).HeaderCell.Tag, "") & ")"
                     Dim icon1 = Image.FromFile(Application.StartupPath & "/Resources/person.jpg")
@@ -71,6 +81,7 @@
                     contextMenuForColumn1.refresh()
                 End If
                 If ClosedUgeplan AndAlso ColIndex > -1 AndAlso RowIndex = -1 AndAlso e.Button = MouseButtons.Right Then
+                    DisposeMenuImages()
                     contextMenuForColumn1.items.clear()
                     Dim GodkendtVar As String = ""
                     Dim ugeDs As DataSet = SQL_con("SELECT TOP (1) Godkendt FROM Ugeplan where Dato = " & datotodate(FindFirstDateInWeek(datetodato(DataGridView1.Columns(ColIndex).Tag, ""))) & " and  Lnogle = '" & ParameterGrouddata.Lokalnogle & "' and Aplan = " & Plannr & "  ", "Ugeplan", "plan_new Load", Nothing, False, True, "", "")
@@ -88,6 +99,15 @@
                 End If
             End If
         End If
+    End Sub
+    Private Sub DisposeMenuImages()
+        For Each itm As ToolStripItem In contextMenuForColumn1.Items
+            If itm.Image IsNot Nothing Then
+                Dim img As Image = itm.Image
+                itm.Image = Nothing
+                img.Dispose()
+            End If
+        Next
     End Sub
     Private Sub RedigerPersonale(sender As System.Object, e As System.EventArgs)
         Dim RedigerData As New NORNETIX.RedigerData
