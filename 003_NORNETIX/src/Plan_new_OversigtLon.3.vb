@@ -72,8 +72,8 @@ Partial Public Class Plan_new_OversigtLon
                         Exit For
                     End If
                 End If
-                If FK = DataGridView1.ColumnCount - 1 Then
-                    FR = FK
+                If FR = -1 AndAlso FK > -1 AndAlso kol = DataGridView1.ColumnCount - 1 Then
+                    FR = kol
                     Exit For
                 End If
             Next
