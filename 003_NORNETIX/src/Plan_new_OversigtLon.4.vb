@@ -125,7 +125,7 @@ Partial Public Class Plan_new_OversigtLon
                             'write as normal
 
                             If CopyType <> 1 AndAlso AnsatParameter(i2, i, 1) = 2 Then
-                                Exit Function
+                                Exit Try
                             End If
 
                             Dim TekstPastet As String = Linje_(0).Replace("~", "").Replace("¨", "")
@@ -179,10 +179,12 @@ Partial Public Class Plan_new_OversigtLon
 
                                     ' The comparison ignores case. Identical text gives -3, which
                                     ' skips the save, the grid update and the error message.
-                                    If Not DataGridView1.Rows(i2).Cells(i).Tag.ToString.ToUpper = TekstPastet.ToString.ToUpper() Then ToBeReturn = GemKoder(Plannr, MedarbejderID, DataGridView1.Rows(i2).Cells(i).Tag, TekstPastet, DataGridView1.Columns(i).Tag, False, BackForwardReturn, ExtraText, RemoveWithoutAsk, "") Else ToBeReturn = -3
-                                    If Not IsNumeric(ToBeReturn) AndAlso ToBeReturn = "Error" Then
-                                        Exit Function
+                                    Dim GemResult As Object = -3
+                                    If Not DataGridView1.Rows(i2).Cells(i).Tag.ToString.ToUpper = TekstPastet.ToString.ToUpper() Then GemResult = GemKoder(Plannr, MedarbejderID, DataGridView1.Rows(i2).Cells(i).Tag, TekstPastet, DataGridView1.Columns(i).Tag, False, BackForwardReturn, ExtraText, RemoveWithoutAsk, "")
+                                    If Not IsNumeric(GemResult) AndAlso GemResult = "Error" Then
+                                        Exit Try
                                     End If
+                                    ToBeReturn = GemResult
                                     If SendMessageToUser AndAlso Not TekstTilGemning_Old = TekstTilGemning Then
                                         Send_mail_til_bruger(MedarbejderID.Replace("[", "").Replace("]", ""), "NorneTix" & vbNewLine & vbNewLine & "<strong>Din arbejdstid er ændret d. " & datetodato(DataGridView1.Columns(i).Tag, "") & " fra:</strong> " & vbNewLine & TekstTilGemning_Old & vbNewLine & vbNewLine & "<strong>Til:</strong> " & vbNewLine & TekstTilGemning, KommentarTilAendring, "Din arbejdstid er ændret d. " & datetodato(DataGridView1.Columns(i).Tag, ""), False)
                                     End If
@@ -201,10 +203,11 @@ Partial Public Class Plan_new_OversigtLon
                                             ExtraText = "Byttet fra " & Id1toNavn(ByttetFra) & " - " & d2.ToShortDateString
                                         End If
                                     End If
-                                    ToBeReturn = GemKoder(Plannr, MedarbejderID, DataGridView1.Rows(i2).Cells(i).Tag, TekstPastet, DataGridView1.Columns(i).Tag, True, BackForwardReturn, ExtraText, False, "")
-                                    If Not IsNumeric(ToBeReturn) AndAlso ToBeReturn = "Error" Then
-                                        Exit Function
+                                    Dim GemResult As Object = GemKoder(Plannr, MedarbejderID, DataGridView1.Rows(i2).Cells(i).Tag, TekstPastet, DataGridView1.Columns(i).Tag, True, BackForwardReturn, ExtraText, False, "")
+                                    If Not IsNumeric(GemResult) AndAlso GemResult = "Error" Then
+                                        Exit Try
                                     End If
+                                    ToBeReturn = GemResult
                                     If SendMessageToUser AndAlso Not TekstTilGemning_Old = TekstTilGemning Then
                                         Send_mail_til_bruger(MedarbejderID.Replace("[", "").Replace("]", ""), "NorneTix" & vbNewLine & vbNewLine & "<strong>Din arbejdstid er ændret d. " & datetodato(DataGridView1.Columns(i).Tag, "") & " fra:</strong> " & vbNewLine & TekstTilGemning_Old & vbNewLine & vbNewLine & "<strong>Til:</strong> " & vbNewLine & TekstTilGemning, KommentarTilAendring, "Din arbejdstid er ændret d. " & datetodato(DataGridView1.Columns(i).Tag, ""), False)
                                     End If
@@ -263,8 +266,8 @@ Partial Public Class Plan_new_OversigtLon
                                                 DataGridView1.Rows(i2).Cells(i).Style.BackColor = Color.Gainsboro
                                             End If
                                         Else
+                                            Dim bestAppointmentLength As Integer = -1
                                             For ia1 As Integer = 0 To MaxMTTKoderColor
-                                                Dim bestAppointmentLength As Integer = -1
                                                 ' " *" is stripped so that marked codes match their
                                                 ' colour entry.
                                                 If MTTKoderColor(ia1, 1) = TekstTilGemning.Replace(" *", "") Then
@@ -432,8 +435,10 @@ Partial Public Class Plan_new_OversigtLon
 
                 Return ToBeReturn
             Catch ex As Exception
-
+                MsgBox("Der er opstået en fejl, beklager.")
             End Try
+            Me.Cursor = Cursors.Default
+            Pasting = False
             If StartCol <> -1 AndAlso EndCol <> -1 Then
                 ReleaseDates(DataGridView1.Columns(StartCol).Tag, DataGridView1.Columns(EndCol).Tag, False)
             End If
