@@ -502,7 +502,7 @@ Partial Public Class Plan_new_OversigtLon
                                                     End If
                                                     If (Logon_user IsNot Nothing AndAlso InStr(Logon_user.Super, "-" & Plannr & "-") > 0) OrElse (Logon_user IsNot Nothing AndAlso Logon_user.Id1 = DataGridView1.Rows(p).HeaderCell.Tag) Then
                                                         TimeColor &= FormaterTid(TextParameter(tids + 0)) & " - " & FormaterTid(TextParameter(tids + 1)) & " " & TextParameter(tids + 3)
-                                                    ElseIf InStr("Kursus|*|/|bf|afsp|fri|sovedag|sh-dag|møde|tj.fri iht overenskomst|ferie|ferie 6.uge|vet", TextParameter(tids + 3).ToLower) > 0 Then
+                                                    ElseIf InStr("kursus|*|/|bf|afsp|fri|sovedag|sh-dag|møde|tj.fri iht overenskomst|ferie|ferie 6.uge|vet", TextParameter(tids + 3).ToLower) > 0 Then
                                                         TimeColor &= FormaterTid(TextParameter(tids + 0)) & " - " & FormaterTid(TextParameter(tids + 1)) & " " & TextParameter(tids + 3)
                                                     Else
                                                         TimeColor &= FormaterTid(TextParameter(tids + 0)) & " - " & FormaterTid(TextParameter(tids + 1)) & " " & "###"
@@ -753,11 +753,11 @@ Partial Public Class Plan_new_OversigtLon
                                                 DataGridView1.Rows(CellRow + 1).Cells(CellCol + k).Tag.GetType = GetType(DataTable) Then
                                                 currentDt2 = DataGridView1.Rows(CellRow + 1).Cells(CellCol + k).Tag
                                             End If
-                                            ' Later columns get the same DataTable object as the
-                                            ' start cell, replacing whatever they held, so a row
-                                            ' added to one shows in all of them. The span stops at
-                                            ' the last column.
-                                            DataGridView1.Rows(CellRow + 1).Cells(CellCol + k).Tag = currentDt
+                                            ' Later columns get the request row added to their
+                                            ' own DataTable, keeping what they already held. The
+                                            ' span stops at the last column.
+                                            currentDt2.Rows.Add(DsRow.ItemArray)
+                                            DataGridView1.Rows(CellRow + 1).Cells(CellCol + k).Tag = currentDt2
 
                                             For tmpind = 0 To 20
                                                 If ForesporgselParameter(CellRow + 1, CellCol + k, tmpind, 0) Is Nothing Then
