@@ -58,7 +58,8 @@ Partial Public Class Plan_new_OversigtLon
 
                 'hvis funktionen kører fejl 
                 If InStr(thostring, "A†") > 0 Then
-                    Return ""
+                    dept = ""
+                    Exit For
                 End If
 
                 If thostring.IndexOf("?") = -1 Then
@@ -74,6 +75,11 @@ Partial Public Class Plan_new_OversigtLon
                         End If
                     Next
                 End If
+                DataGridView1.ClearSelection()
+            Next
+            ' The run is selected again, as the user left it, for the menu's "Fjern" items.
+            For x = FirstCol To LastCol
+                DataGridView1.Rows(rowindex).Cells(x).Selected = 1
             Next
         End If
         CopyUp = oldcopyup
@@ -165,7 +171,7 @@ Partial Public Class Plan_new_OversigtLon
 
             ' Recalculates only this employee, passed as ",id,", starting from the first column of
             ' the run.
-            Normtimer(True, DataGridView1.Columns(FirstCol).Tag, "," & DataGridView1.Rows(rowindex).HeaderCell.Tag & ",", True)
+            If FirstCol > -1 Then Normtimer(True, DataGridView1.Columns(FirstCol).Tag, "," & DataGridView1.Rows(rowindex).HeaderCell.Tag & ",", True)
         End If
 
     End Sub
@@ -274,8 +280,8 @@ Partial Public Class Plan_new_OversigtLon
                                                 "|" & thoSqlKode.ToString.Replace(",", "|"), "", True, "", "")
 
 
-                    DataGridView1.ClearSelection()
                 End If
+                DataGridView1.ClearSelection()
             Next
         End If
 
@@ -290,6 +296,7 @@ Partial Public Class Plan_new_OversigtLon
         LogForm.Plannr = Plannr
         LogForm.OnskePlanActive = OnskePlanActive
         frm.ShowDialog(Me)
+        frm.Dispose()
     End Sub
 
 
@@ -387,11 +394,14 @@ Partial Public Class Plan_new_OversigtLon
                 NewStringFormat.Alignment = StringAlignment.Near
 
                 e.Graphics.DrawString(theGid, customFont, bgSolid, rect, NewStringFormat)
+                NewStringFormat.Dispose()
+                bgSolid.Dispose()
             Else
                 ' The background was already painted above, so this colour shows on a later
                 ' repaint.
                 DataGridView2.Rows(e.RowIndex).Cells(e.ColumnIndex).Style.BackColor = Color.Black
             End If
+            customFont.Dispose()
 
         End If
 
