@@ -84,7 +84,7 @@ Partial Public Class Plan_new_OversigtLon
         ' Each person takes three grid rows. Only the first carries the id in its header Tag, and
         ' the row below it is coloured.
         For r As Integer = 0 To DataGridView1.Rows.Count - 1 Step 3
-            If "[" & DataGridView1.Rows(r).HeaderCell.Tag & "]" = Id1 Then
+            If DataGridView1.Rows(r).HeaderCell.Tag & "" = Id1 Then
                 RowIndex = r
                 Exit For
             End If
@@ -240,12 +240,12 @@ Partial Public Class Plan_new_OversigtLon
     End Sub
 
     Private Sub BG_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
-        ' The one-minute timer is re-enabled only when changed dates were found.
+        ' The one-minute timer is re-enabled after every run.
         If OpdaterDates <> "" Then
             UpdateDataFromUgeplan(OpdaterDates)
             OpdaterDates = ""
-            TimerUpdateEvery1min.Enabled = True
         End If
+        TimerUpdateEvery1min.Enabled = True
     End Sub
 
     Public Sub UpdateDataFromUgeplan(Where As String)
@@ -310,6 +310,7 @@ Partial Public Class Plan_new_OversigtLon
             For r As Integer = 0 To ds.Tables("Ugeplan").Rows.Count - 1
                 For col As Integer = 0 To DataGridView1.Columns.Count - 1
                     If ds.Tables("Ugeplan").Rows(r)("Dato").ToString() = DataGridView1.Columns(col).Tag Then
+                        Me.Invoke(New System.Windows.Forms.MethodInvoker(Sub()
                         ' Marks columns changed in the database since they were last loaded.
                         If LastUpdate(col) <> ds.Tables("Ugeplan").Rows(r)("andret").ToString() Then
                             ChangeSinceLastUpdate(col) = "True"
@@ -329,6 +330,7 @@ Partial Public Class Plan_new_OversigtLon
                             DataGridView1.Columns(col).HeaderCell.Tag = ""
                             DataGridView1.Columns(col).HeaderCell.ToolTipText = ""
                         End If
+                        End Sub))
                         Exit For
                     End If
                 Next
@@ -337,7 +339,7 @@ Partial Public Class Plan_new_OversigtLon
     End Sub
 
     ''' <summary>
-    ''' Header tags and tooltips change in the worker, so the grid is repainted afterwards.
+    ''' Header tags and tooltips change while the worker runs, so the grid is repainted afterwards.
     ''' </summary>
     Private Sub BackgroundWorkerLockedCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorkerLocked.RunWorkerCompleted
         DataGridView1.Refresh()
