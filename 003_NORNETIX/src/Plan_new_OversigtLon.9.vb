@@ -28,15 +28,16 @@ Partial Public Class Plan_new_OversigtLon
             End If
         End If
 
-        ' A dated super right for this plan blocks dates before its end date. The "(Ø)" form of
+        ' A dated super right for this plan blocks dates after its end date. The "(Ø)" form of
         ' that right, and having no such right, go to the Else branch.
         If InStr(Logon_user.Super, "-" & Plannr & "(") > 0 _
             And InStr(Logon_user.Super, "-" & Plannr & "(Ø)") = 0 Then
-            If CInt(datotodate(FindUsersSuperPermitDateTo(Logon_user.Super, Plannr))) > Dat Then
+            If CInt(datotodate(FindUsersSuperPermitDateTo(Logon_user.Super, Plannr))) < Dat Then
                 MsgBox("Du har ikke rettighed til at ændre d. " & datetodato(Dat, ""))
                 TjekSuperPermission = False
                 Exit Function
             End If
+            TjekSuperPermission = True
         Else
             TjekSuperPermission = True
         End If
@@ -179,6 +180,7 @@ Partial Public Class Plan_new_OversigtLon
                     Else
                         ArrayListKeys = True
                     End If
+                    Exit For
                 End If
             Next
         Next
