@@ -560,10 +560,11 @@ Public Class Plan_new_Oversigt_Test
         ' First date navigator with full date display
         Dim nav1 As PillDateNavigator = VagtplanUI.MakeDateNavigator(250, VagtplanColors.PillBlue)
         ' Weeks start on Monday, and week 1 is the first week with at least four days in the new
-        ' year. The year shown beside it is the calendar year of today.
+        ' year. The week and the year shown beside it are taken from the Thursday of this week.
+        Dim weekThursday As Date = Date.Today.AddDays(3 - ((CInt(Date.Today.DayOfWeek) + 6) Mod 7))
         Dim currentWeek As Integer = System.Globalization.CultureInfo.CurrentCulture.Calendar.GetWeekOfYear(
-            Date.Today, System.Globalization.CalendarWeekRule.FirstFourDayWeek, DayOfWeek.Monday)
-        nav1.DisplayText = "Uge " & currentWeek & " - " & Date.Today.Year
+            weekThursday, System.Globalization.CalendarWeekRule.FirstFourDayWeek, DayOfWeek.Monday)
+        nav1.DisplayText = "Uge " & currentWeek & " - " & weekThursday.Year
         ' Only nav1 is given a calendar date and handlers. nav2 shows fixed text and reports
         ' nothing.
         nav1.CalendarDate = Date.Today
