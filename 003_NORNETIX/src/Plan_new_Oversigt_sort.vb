@@ -153,6 +153,7 @@ Public Class Plan_new_Oversigt_sort
         ' The dropped row takes the Nr of the row above it, or of the row below when dropped at
         ' the top. This keeps it beside that neighbour after the re-sort, ordered by initials
         ' within the tie.
+        If dragIndex < 0 Then Exit Sub
         Dim a1 As Integer = ClassFastDataGridView1.Rows(dragIndex).Cells("Nr").Value
         Dim a2 As Integer
         a2 = -1
@@ -315,6 +316,7 @@ Public Class Plan_new_Oversigt_sort
         If e.RowIndex = -1 Then Exit Sub
         ' Only heading rows can be edited; employee rows have a real id.
         If ClassFastDataGridView1.Rows(e.RowIndex).Cells("Id1").Value Is Nothing OrElse
+            ClassFastDataGridView1.Rows(e.RowIndex).Cells("Id1").Value.ToString = "" OrElse
             ClassFastDataGridView1.Rows(e.RowIndex).Cells("Id1").Value.ToString = "-1" Then
             TextBox1.Text = ClassFastDataGridView1.Rows(e.RowIndex).Cells("Navn").Value.ToString
             MF.BackColor = ClassFastDataGridView1.Rows(e.RowIndex).DefaultCellStyle.BackColor
