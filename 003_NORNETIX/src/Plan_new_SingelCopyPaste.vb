@@ -54,7 +54,7 @@ Module Plan_new_SingelCopyPaste
                         If Plan_new.dgvData.Rows(I).Cells(x).Selected = True Then
 
                             If tmp11 = Chr(255) Then
-                                tmp = tmp + tmp11
+                                If tmp <> "" Then tmp = tmp + tmp11
                                 tmp11 = ""
                             End If
                             If Plan_new.dgvData.Rows(I).Cells(x).Value IsNot Nothing Then
@@ -119,6 +119,10 @@ Module Plan_new_SingelCopyPaste
                         Exit For ' Er ikke False
                     End If
                 Next
+
+                If Plan_new_dgvData_Copyed() = False Then
+                    GoTo slut
+                End If
 
                 ' Every row from 1 down is cleared in the target columns, not only the selected
                 ' rows.
