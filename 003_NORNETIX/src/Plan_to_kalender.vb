@@ -13,6 +13,7 @@ Module Plan_to_kalender
         Dim cn1 As New Global.System.Data.SqlClient.SqlConnection()
         cn1.ConnectionString = conn(0)
         cn1.Open()
+        Try
 
         Dim ds As New DataSet
         webkode = ParameterGrouddata.webkode
@@ -36,7 +37,9 @@ Module Plan_to_kalender
         ' The builder derives the UPDATE from the SELECT, so the SELECT must return a primary key
         ' column.
         Dim cb4 As New SqlClient.SqlCommandBuilder(cmd4)
-        ds.Tables("Plan").Rows(0).Item("Kalender_opdt_sidst") = ""
+        If ds.Tables("Plan").Rows.Count > 0 AndAlso (Id1 = "" OrElse Id1 = ds.Tables("Plan").Rows(0).Item("UserID").ToString) Then
+            ds.Tables("Plan").Rows(0).Item("Kalender_opdt_sidst") = ""
+        End If
         cmd4.Update(ds, "Plan")
 
 
@@ -109,6 +112,9 @@ Module Plan_to_kalender
         ds.Dispose()
         ds21.Dispose()
         ds31.Dispose()
+        Finally
+            cn1.Close()
+        End Try
     End Sub
 
     Public Sub Skriv_Fil(ByVal Id1 As Integer, ByVal Plan As String, ByVal Brugernavn As String, ByVal ShowOnlyAcceptPlans As Boolean, ByVal ds As DataSet, ByVal dsplan As DataSet, ByVal ShowCodeAndPay As Boolean)
@@ -156,13 +162,13 @@ Module Plan_to_kalender
                     'relevante friaktiviteter til denne medarbejder og plan
                     While i8 < ds.Tables("Planadmin").Rows.Count
                         ' Blanks are replaced in the shared dataset, so later calls for other
-                        ' members see "20000101" instead of an empty value.
+                        ' members see the filled-in dates instead of an empty value.
                         If ds.Tables("Planadmin").Rows(i8).Item("Funktions_Start").ToString = "" Then
                             ds.Tables("Planadmin").Rows(i8).Item("Funktions_Start") = "20000101"
                         End If
 
                         If ds.Tables("Planadmin").Rows(i8).Item("Funktions_Slut").ToString = "" Then
-                            ds.Tables("Planadmin").Rows(i8).Item("Funktions_Slut") = "20000101"
+                            ds.Tables("Planadmin").Rows(i8).Item("Funktions_Slut") = Date.MaxValue.ToString("yyyyMMdd")
                         End If
 
                         ' Dates are compared as yyyyMMdd integers, e.g. 20240115 >= 20000101, so
@@ -289,7 +295,7 @@ Module Plan_to_kalender
 
         ' A calendar with no events gets one fixed placeholder event.
         If done_flag = False Then
-            CustTxtFile &= "BEGIN: VEVENT" & Chr(13) & Chr(10)
+            CustTxtFile &= "BEGIN:VEVENT" & Chr(13) & Chr(10)
             CustTxtFile &= "UID:" & "A2018030511451" & Chr(13) & Chr(10)
             CustTxtFile &= "DTSTAMP:20180301T070000Z" & Chr(13) & Chr(10)
             CustTxtFile &= "DTSTART:20180301T070000Z" & Chr(13) & Chr(10)
@@ -322,7 +328,14 @@ Module Plan_to_kalender
         Dim auth2 = New PDF_convert_V21.AuthenticationHeader
         auth2.UserName = ParameterGrouddata.WsAuthUsername
         auth2.Password = ParameterGrouddata.WsAuthPassword
-        Dim str2 As String() = ws.Calendar(auth2, Id1, webkode.Replace("Æ", "AE").Replace("Ø", "OE").Replace("Å", "Aa").Replace("æ", "ae").Replace("ø", "oe").Replace("å", "aa"), Brugernavn, CustTxtFile).ToString.Split("@")
+        Dim str2 As String() = Nothing
+        Try
+            str2 = ws.Calendar(auth2, Id1, webkode.Replace("Æ", "AE").Replace("Ø", "OE").Replace("Å", "Aa").Replace("æ", "ae").Replace("ø", "oe").Replace("å", "aa"), Brugernavn, CustTxtFile).ToString.Split("@")
+            ws.Close()
+        Catch ex As Exception
+            ws.Abort()
+            Throw
+        End Try
 
         ' The service replies "userId@OK". The timestamp is written for the user id in the reply,
         ' and only when the reply has exactly two parts and the id parses.
