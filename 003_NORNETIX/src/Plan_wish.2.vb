@@ -102,7 +102,7 @@ Partial Public Class Plan_wish
                                     For rk As Integer = StartRowFunktioner To DataGridView1.Rows.Count - 1
                                         If DataGridView1.Rows(rk).Cells(dgvColumn).Selected Then
                                             Dim decan As String = FunktionValue(rk, 1)
-                                            Dim Lokaledrpliste() As String = GetStandardCodeFromFunk2(FunktionValue(rk, 0), datetodato(DataGridView1.Columns(dgvColumn).HeaderCell.Tag, "").DayOfWeek, FunktionValue, CInt(DataGridView1.Columns(dgv.ColumnIndex).HeaderCell.Tag), Logon_user.PlanAnsat, Plannr).ToString.Split("|")
+                                            Dim Lokaledrpliste() As String = GetStandardCodeFromFunk2(FunktionValue(rk, 0), datetodato(DataGridView1.Columns(dgvColumn).HeaderCell.Tag, "").DayOfWeek, FunktionValue, CInt(DataGridView1.Columns(dgvColumn).HeaderCell.Tag), Logon_user.PlanAnsat, Plannr).ToString.Split("|")
 
 
                                             For r6 As Integer = 3 To Lokaledrpliste.Length Step 3
