@@ -423,13 +423,14 @@ Module PlanerHtml_new
                         UgeplanHTMLmd5 = UgeplanHTMLmd5.Replace("##**##**##", UserAnsatList)
                         UgeplanHTMLKoderMD5 = UgeplanHTMLKoderMD5.Replace("##**##**##", UserAnsatList)
 
+                        Dim server As Gem_arbejdsplanSoapClient = Nothing
                         Try
                             If UgeplanHTMLmd5 <> "" Then
                                 Dim ConTimeout As Integer = 14
                                 ' This TLS setting is process-wide and applies to every later
                                 ' ServicePointManager connection in the application.
                                 System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
-                                Dim server As New Gem_arbejdsplanSoapClient
+                                server = New Gem_arbejdsplanSoapClient
                                 ' The timeout is 14 seconds normally and 2 when
                                 ' WebservicesConnection is off, so a setup without the web
                                 ' connection fails fast and queues the week.
@@ -452,8 +453,10 @@ Module PlanerHtml_new
                                     ' transfere_lost_plans_to_web_new.
                                     Call Planer_udgive_vent_new(Ln.Substring(0, 3) & "_" & Lnogle, FirstDayOfUge, DatoHelper.Id2Plan(Plannr), UgeplanHTMLmd5, DatasetPlanDays.Tables("Ugeplan").Rows(0)("Koder_I_Nornetix").ToString, DatasetPlanDays.Tables("Ugeplan").Rows(1)("Koder_I_Nornetix").ToString, DatasetPlanDays.Tables("Ugeplan").Rows(2)("Koder_I_Nornetix").ToString, DatasetPlanDays.Tables("Ugeplan").Rows(3)("Koder_I_Nornetix").ToString, DatasetPlanDays.Tables("Ugeplan").Rows(4)("Koder_I_Nornetix").ToString, DatasetPlanDays.Tables("Ugeplan").Rows(5)("Koder_I_Nornetix").ToString, DatasetPlanDays.Tables("Ugeplan").Rows(6)("Koder_I_Nornetix").ToString, True, Plannr, StrAnsatfunk)
                                 End If
+                                CloseServer(server)
                             End If
                         Catch ex As Exception
+                            CloseServer(server)
                             ' A timeout or other exception also queues the week. If Ln is shorter
                             ' than 3 characters this call throws again, and the run ends in
                             ' MyBackgroundWorker_DoWork.
@@ -875,8 +878,8 @@ Module PlanerHtml_new
             UgeplanHTMLKoderMD5 = UgeplanHTMLKoderMD5.Replace("##**##**##", Brugeranvn1)
 
         Catch ex As Exception
-            ' On any error both texts become empty. With SaveToPlanRelease False, those empty
-            ' texts are what get stored and sent.
+            ' On any error both texts become empty. With SaveToPlanRelease False, nothing is then
+            ' stored or sent.
             UgeplanHTMLmd5 = ""
             UgeplanHTMLKoderMD5 = ""
         End Try
@@ -884,6 +887,7 @@ Module PlanerHtml_new
             Dim Dataset As New DataSet
             Dim Dataadap As SqlClient.SqlDataAdapter
             Dim SQLArray() As Object
+            If UgeplanHTMLmd5 = "" Then Return "g"
 
             ' The week's Ugeplan row must exist; Rows(0) throws otherwise.
             SQLArray = SQL_con("Select TOP 1 * from Ugeplan where Dato = " & Plan_new.Ugedato & " and Lnogle = '" & Replace(ParameterGrouddata.Lokalnogle, "'", "''") & "' and Aplan = " & Plan_new.plannr, "Plan", "SkrivUgeHtml_New", Nothing, True, True, "", "")
@@ -1065,9 +1069,10 @@ Module PlanerHtml_new
         Dataset = SQLArray(0)
         Dataadap = SQLArray(1)
         For x = 0 To Dataset.Tables("Plan").Rows.Count - 1 Step 1
+            Dim server As Gem_arbejdsplanSoapClient = Nothing
             Try
                 System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
-                Dim server As New Gem_arbejdsplanSoapClient
+                server = New Gem_arbejdsplanSoapClient
                 Dim ConTimeout As Integer = 8
                 If ParameterGrouddata.WebservicesConnection = False Then ConTimeout = 2
                 server.InnerChannel.OperationTimeout = New TimeSpan(0, 0, ConTimeout)
@@ -1094,6 +1099,8 @@ Module PlanerHtml_new
 
                 End If
             Catch ex As Exception
+            Finally
+                CloseServer(server)
             End Try
         Next
         SQL_SaveDataset(Dataset, Dataadap, "Plan", "transfere_lost_plans_to_web", Nothing, False, "", "", "")
@@ -1168,4 +1175,13 @@ Module PlanerHtml_new
         End Try
         Return Tekst
     End Function
+
+    Private Sub CloseServer(server As Gem_arbejdsplanSoapClient)
+        If server Is Nothing Then Return
+        Try
+            server.Close()
+        Catch ex As Exception
+            server.Abort()
+        End Try
+    End Sub
 End Module
