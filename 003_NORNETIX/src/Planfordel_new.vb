@@ -58,8 +58,8 @@ Public Class Planfordel_new
             Dim dagmin, dagmax As Int32
             dagmin = 0
             dagmax = 6
-            ' The range narrows only for Onlyday above 0, so Onlyday 0 still walks all seven days.
-            If Onlyday > 0 Then
+            ' The range narrows for any Onlyday of 0 or more, so Onlyday 0 walks day 0 only.
+            If Onlyday > -1 Then
                 dagmin = Onlyday
                 dagmax = Onlyday
             End If
@@ -154,9 +154,10 @@ Public Class Planfordel_new
                                         ' with Antal_gange_Fordeling 3 gives 2 days.
                                         If dag + AntalDage > 7 Then AntalDage = 7 - dag
                                         ' Any Onlyday of 0 or more sets the run length to dagmax +
-                                        ' 1. Onlyday 3 gives 4 and Onlyday 0 gives 7.
+                                        ' 1, still capped to end on day 6. Onlyday 3 gives 4 and
+                                        ' Onlyday 5 gives 2.
                                         If Onlyday > -1 Then
-                                            AntalDage = dagmax + 1
+                                            AntalDage = Math.Min(dagmax + 1, 7 - dag)
                                         End If
                                         ' Each pass fills the current dag, which the end of the
                                         ' pass may move on; it is not dag + Antaldageleft.
