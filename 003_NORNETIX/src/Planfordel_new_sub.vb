@@ -44,7 +44,7 @@ Module Planfordel_new_sub
 
                     ' Only ids that Ansat_denne_dag reports as "Ja" for Dat are collected.
                     If Plan_funk.Ansat_denne_dag(Plannr, SinBr.PlanAnsat, Dat, "") = "Ja" Then
-                        If InStr(ret, "[" & id1arrayCel(c) & "]") >= 0 Then
+                        If InStr(ret, "[" & id1arrayCel(c) & "]") = 0 Then
                             ret = ret & "[" & id1arrayCel(c) & "]"
                         End If
                     End If
@@ -319,7 +319,7 @@ Module Planfordel_new_sub
                     ' pdays is declared outside the per-person loop, so a change here carries over
                     ' to every person after this one.
                     If dagPaaUgen + pdays - 1 > 6 Then
-                        pdays = (pdays - 1) - dagPaaUgen
+                        pdays = 7 - dagPaaUgen
                     End If
 
                     For d = dagPaaUgen To dagPaaUgen + pdays - 1
@@ -344,7 +344,7 @@ Module Planfordel_new_sub
                     Dim myArray As String = Regel.Trim
                     Dim laast As Boolean = False
                     If dagPaaUgen + pdays - 1 > 6 Then
-                        pdays = (pdays - 1) - dagPaaUgen
+                        pdays = 7 - dagPaaUgen
                     End If
                     For d = dagPaaUgen To dagPaaUgen + pdays - 1
                         ' The day's codes are the part after the first "|", lowercased and split
@@ -376,7 +376,7 @@ Module Planfordel_new_sub
 
                     Dim laast As Boolean = False
                     If dagPaaUgen + pdays - 1 > 6 Then
-                        pdays = (pdays - 1) - dagPaaUgen
+                        pdays = 7 - dagPaaUgen
                     End If
                     For d = dagPaaUgen To dagPaaUgen + pdays - 1
                         If InStr(MedarbejderString, "[" & myArrayPersonale(m) & "]") = 0 AndAlso InStr(RegelDagPaaUgen, dagPaaUgen) > 0 Then
