@@ -79,9 +79,9 @@ Partial Public Class Planread1_new
 
             Dim printy As Integer
             printy = rowcount + Rowheight
-            ' The candidate row is placed only if it fits below the used height within the grid
-            ' height minus the header.
-            If printy > 0 AndAlso printy + PrintDGV.ColumnHeadersHeight <= PrintDGV.Height Then
+            ' The candidate row is placed if it fits below the used height within the grid
+            ' height minus the header, or if the page is still empty.
+            If (printy > 0 AndAlso printy + PrintDGV.ColumnHeadersHeight <= PrintDGV.Height) OrElse (rowcount = 0 AndAlso Rowheight > 0) Then
                 'HVIS OVEN ER OVER TOPPEN PÅ DATAGRIDVIEW - DENNE SKAL ÆNDRES TIL NÅR NAVN STARTER - ELLER OVER 22 CM PÅ SIDEN:
 
                 For j = tomrummestart To tomrummestart
@@ -130,7 +130,7 @@ Partial Public Class Planread1_new
 
                 ' The row that did not fit is not added to the used list, so the next page starts
                 ' with it. All rows are hidden again, and each page shows only its own rows.
-                If tomrummestart <= PrintDGV.Rows.Count - 1 Then
+                If tomrummestart <= PrintDGV.Rows.Count - 1 AndAlso Rowheight > 0 Then
                     e.HasMorePages = True
                     For y = 0 To PrintDGV.Rows.Count - 1
                         PrintDGV.Rows.Item(y).Visible = False
@@ -196,28 +196,31 @@ Partial Public Class Planread1_new
         'Denne del gør det muligt at udskrive en valgt ugedag:
 
         Dim ii As Integer
-        ' The odd columns 1 to 13 hold the weekdays Monday to Sunday, matching the option order.
+        ' The odd columns 1 to 13 hold the weekdays Monday to Sunday, matching the option order;
+        ' DataGridView2 holds them in columns 1 to 7.
         For ii = 1 To 13 Step 2
+            Dim c As Integer = ii
+            If dgv.Name = "DataGridView2" Then c = (ii + 1) \ 2
             If ii = 1 AndAlso PrintOptions.Mandag = False Then
-                dgv.Columns.Item(ii).Visible = False
+                dgv.Columns.Item(c).Visible = False
             End If
             If ii = 3 AndAlso PrintOptions.Tirsdag = False Then
-                dgv.Columns.Item(ii).Visible = False
+                dgv.Columns.Item(c).Visible = False
             End If
             If ii = 5 AndAlso PrintOptions.Onsdag = False Then
-                dgv.Columns.Item(ii).Visible = False
+                dgv.Columns.Item(c).Visible = False
             End If
             If ii = 7 AndAlso PrintOptions.Torsdag = False Then
-                dgv.Columns.Item(ii).Visible = False
+                dgv.Columns.Item(c).Visible = False
             End If
             If ii = 9 AndAlso PrintOptions.Fredag = False Then
-                dgv.Columns.Item(ii).Visible = False
+                dgv.Columns.Item(c).Visible = False
             End If
             If ii = 11 AndAlso PrintOptions.Lordag = False Then
-                dgv.Columns.Item(ii).Visible = False
+                dgv.Columns.Item(c).Visible = False
             End If
             If ii = 13 AndAlso PrintOptions.Sondag = False Then
-                dgv.Columns.Item(ii).Visible = False
+                dgv.Columns.Item(c).Visible = False
             End If
         Next ii
 
@@ -288,7 +291,7 @@ Partial Public Class Planread1_new
 
         For i = 0 To dgv.Rows.Count - 1
 
-            dgv.Rows(i).DefaultCellStyle.Font = rowheadersfonststorrelse
+            dgv.Rows(i).DefaultCellStyle.Font = columnsfonststorrelse
             dgv.AutoResizeRow(i)
         Next i
 
@@ -330,7 +333,7 @@ Partial Public Class Planread1_new
             PrintDocument1.Print()
         End If
         Me.Cursor = Cursors.Default
-        ' DataGridView2 gets columns 1 to 7 made visible again instead of the odd columns.
+        ' DataGridView2 gets its day columns 1 to 7 made visible again.
         If dgv.Name <> "DataGridView2" Then
 
             For ib = 1 To 13 Step 2
