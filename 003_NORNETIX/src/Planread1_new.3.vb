@@ -361,6 +361,7 @@ Partial Public Class Planread1_new
             AuthF.UserName = ParameterGrouddata.WsAuthUsername
             AuthF.Password = ParameterGrouddata.WsAuthPassword
 
+            Try
             Dim result As String() = ws_f.GetFunctionForAWeekV3(AuthF, Lokalnogle, sda, datotodate(Datestart.Value.Date), "Readonly").Split(Chr(253))
             For t = 0 To result.Length - 1
 
@@ -373,6 +374,9 @@ Partial Public Class Planread1_new
                     End If
                 Next
             Next
+            Finally
+                If ws_f.State = System.ServiceModel.CommunicationState.Faulted Then ws_f.Abort() Else ws_f.Close()
+            End Try
         End If
 
         '--------
@@ -1210,8 +1214,10 @@ End_no_By_Time:
 
             DataGridView1.Columns("Søndag").HeaderCell.Style.BackColor = fg1
 
-        Else
+        ElseIf Helligdage(6, 0) = "" Then
             DataGridView1.Columns("Søndag").HeaderCell.Style.BackColor = Color.Gainsboro
+        Else
+            DataGridView1.Columns("Søndag").HeaderCell.Style.BackColor = Color.LightGreen
         End If
 
         SogtextSymbolExchange = Planread1_funk.tjek(DataGridView1, PlanSymbol, navn, Maxnavnid1, NorneTix_Koder, NorneTix_Koder3uger).ToString
