@@ -106,12 +106,12 @@ Partial Public Class Planread1_new
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Me.Cursor = Cursors.WaitCursor
-        Maanedsplan.AabenDato = Datestart.Value.AddDays(0)
         ' An open month plan is closed before planid and ShowOnlyAcceptPlans are set and Show is
         ' called.
         If Maanedsplan.Created Then
             Maanedsplan.Close()
         End If
+        Maanedsplan.AabenDato = Datestart.Value.AddDays(0)
         Maanedsplan.planid = plannr
         Maanedsplan.ShowOnlyAcceptPlans = ShowOnlyAcceptPlans
         Maanedsplan.Show()
@@ -132,10 +132,9 @@ Partial Public Class Planread1_new
             Try
                 currentColumn = DataGridView1.CurrentCellAddress.X
                 ' DataGridView1 has two columns per weekday after Rum, and DataGridView2 has one,
-                ' so this maps one to the other. The division yields a Double that CInt rounds to
-                ' even. Column 3 gives 2 and column 5 gives 3, but column 4 gives 2.5 → 2 and
-                ' column 6 gives 3.5 → 4.
-                If currentColumn > 1 Then currentColumn = ((currentColumn - 1) / 2) + 1
+                ' so this maps one to the other. Integer division drops the remainder, so columns
+                ' 3 and 4 give 2 and columns 5 and 6 give 3.
+                If currentColumn > 1 Then currentColumn = ((currentColumn - 1) \ 2) + 1
                 currentRow = DataGridView1.CurrentCellAddress.Y
             Catch
 
@@ -184,7 +183,7 @@ Partial Public Class Planread1_new
             Dim DS As New DataSet
             ' plannr must be numeric or CInt throws. Single quotes in Lokalnogle are doubled so
             ' the value stays one string literal.
-            DS = SQL_con("select TOP 7 * from Ugeplan where Dato >= " & datotodate(Datestart.Value) & " and Dato <= " & datotodate(Dateslut.Value) & " and Lnogle = '" & Replace(ParameterGrouddata.Lokalnogle, "'", "''") & "' and Aplan = " & CInt(plannr), "Plan", "Planread1 Udfyld_Datagridview2_Koder", Nothing, False, True, "", "")
+            DS = SQL_con("select TOP 7 * from Ugeplan where Dato >= " & datotodate(Datestart.Value) & " and Dato <= " & datotodate(Dateslut.Value) & " and Lnogle = '" & Replace(ParameterGrouddata.Lokalnogle, "'", "''") & "' and Aplan = " & CInt(plannr) & " order by Dato", "Plan", "Planread1 Udfyld_Datagridview2_Koder", Nothing, False, True, "", "")
 
             For i As Integer = 0 To DataGridView1.Rows.Count - 1
                 DataGridView2.Rows.Add("", "", "", "", "", "", "", "")
