@@ -21,7 +21,7 @@ Partial Public Class Planread1_new
             If (TalAvtalt.Length > DenneDagsIndex AndAlso IsNumeric(TalAvtalt(DenneDagsIndex)) AndAlso CInt(TalAvtalt(DenneDagsIndex)) > 0) OrElse ((e.ColumnIndex > 0 AndAlso e.RowIndex > -1) AndAlso (DGV1ST(e.RowIndex).CountFromFunctions IsNot Nothing AndAlso DGV1ST(e.RowIndex).CountFromFunctions.ToString.Trim(CType("-", Char())).ToString() <> "")) Then
                 ' DataGridView1 holds the day's text one column to the right of the printed
                 ' column.
-                Dim NumberInRoom As Integer = CDbl(TalAvtalt(DenneDagsIndex)) + AntalEkstra_I_Funktion(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex + 1).Value.ToString)
+                Dim NumberInRoom As Integer = If(TalAvtalt.Length > DenneDagsIndex AndAlso IsNumeric(TalAvtalt(DenneDagsIndex)), CDbl(TalAvtalt(DenneDagsIndex)), 0.0) + AntalEkstra_I_Funktion(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex + 1).Value.ToString)
                 Dim AntalIRum As Integer = AntalIrumDenneDag(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex + 1).Value.ToString, Hvem_er_ansat_denne_dag(DenneDagsIndex) & Hvem_er_vikar_denne_dag(DenneDagsIndex), CInt(plannr), DataGridView1.Columns(e.ColumnIndex).HeaderCell.Tag)
 
                 If DataGridView1.Rows(e.RowIndex).Cells("Hent").Value.ToString <> "" Then
@@ -58,13 +58,16 @@ Partial Public Class Planread1_new
                 Dim myX As Single = e.CellBounds.X + e.CellBounds.Width - 7 - (myString.ToString().Length * 7)
                 Dim MinVejledBrush As New SolidBrush(Color.DarkGray)
                 If AntalIRum <> NumberInRoom Then
+                    MinVejledBrush.Dispose()
                     MinVejledBrush = DirectCast(Brushes.Black, SolidBrush)
                 End If
                 If DGV1ST(e.RowIndex).CountFromFunctions IsNot Nothing AndAlso DGV1ST(e.RowIndex).CountFromFunctions.ToString.Trim(CType("-", Char())).ToString() <> "" Then
                     myX = e.CellBounds.X + (e.CellBounds.Width / 2) - 7 - (myString.ToString().Length * 7)
+                    If MinVejledBrush IsNot Brushes.Black Then MinVejledBrush.Dispose()
                     MinVejledBrush = DirectCast(Brushes.Black, SolidBrush)
                     Dim fontContent As Font = PrintDGV.Rows(e.RowIndex).DefaultCellStyle.Font
                     ' decrease font size by 2
+                    noroNewFont.Dispose()
                     noroNewFont = New Font("Verdana", fontContent.Size - 2, FontStyle.Bold)
                 End If
                 Dim myY As Single = e.CellBounds.Y + e.CellBounds.Height - 16
@@ -72,6 +75,9 @@ Partial Public Class Planread1_new
                 Dim sf As New StringFormat()
                 sf.Alignment = StringAlignment.Near
                 e.Graphics.DrawString(myString, noroNewFont, MinVejledBrush, bounds, sf)
+                sf.Dispose()
+                noroNewFont.Dispose()
+                If MinVejledBrush IsNot Brushes.Black Then MinVejledBrush.Dispose()
             End If
         End If
         e.PaintContent(e.CellBounds)
