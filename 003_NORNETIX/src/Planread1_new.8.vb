@@ -12,6 +12,10 @@ Partial Public Class Planread1_new
         Dim dr As DataRow
         Dim ds As New DataSet
         ds = connect_db.SQL_con("SELECT  TOP 1 * FROM [plan] where Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and id = " & Val(plannr), "Plan", "Plan_new SeFeriesaldoToolStripMenuItem_Click", Nothing, False, True, "", "")
+        If ds.Tables("Plan").Rows.Count = 0 Then
+            MsgBox("Der er ikke uploaded en feriesaldo.")
+            Exit Sub
+        End If
         dr = ds.Tables("Plan").Rows(0)
         If dr.Item(feriesaldo_type).ToString <> "" Then
             Dim data() As Byte
@@ -193,7 +197,8 @@ Partial Public Class Planread1_new
                         End If
                     End If
                     ds2.Clear()
-                Catch
+                Catch ex As Exception
+                    MsgBox("Der opstod en fejl: " & ex.Message)
                 End Try
             End If
         End If
@@ -235,6 +240,7 @@ Partial Public Class Planread1_new
                                 Symbol_text.Text = Symbol_pos_array_sub(2)
                                 Dim e2 As Graphics = Me.CreateGraphics
                                 Symbol_text.Width = e2.MeasureString(Symbol_text.Text, Symbol_text.Font).Width
+                                e2.Dispose()
                                 If MousePosition.Y + Symbol_text.Height + 20 > Me.Height Then
                                     Symbol_text.Top = MousePosition.Y - Symbol_text.Height
                                 Else
@@ -381,6 +387,7 @@ Partial Public Class Planread1_new
                         End If
                         Exit Sub
                     End If
+                    Application.DoEvents()
                     Thread.Sleep(500)
                 Next
             End If
