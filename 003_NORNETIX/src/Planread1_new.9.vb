@@ -71,8 +71,7 @@ Partial Public Class Planread1_new
 
         bw.ReportProgress("1")
         ' OutlookUpdatePlanLock lets only one calendar fetch run at a time. If it is already set,
-        ' exchange keeps its previous contents, and the completed handler appends field 0 of those
-        ' contents again.
+        ' exchange is emptied, so the completed handler has nothing new to append.
         If OutlookUpdatePlanLock = False Then
             OutlookUpdatePlanLock = True
 
@@ -82,6 +81,8 @@ Partial Public Class Planread1_new
             exchange = Planread1_funk.Er_bruger_optaget_I_Exchange _
              (Me.DataGridView1, navn, Maxnavnid1, DatoHelper.datetodato(Ugedato, ""), plannr, Outlookaftaler).ToString.Split(Chr(253))
             OutlookUpdatePlanLock = False
+        Else
+            exchange = New String() {""}
         End If
 
 
@@ -91,9 +92,11 @@ Partial Public Class Planread1_new
     ''' </summary>
     Private Sub bw_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
         If CancelOutlookAftaler = False Then
-            ' This appends and never clears, so each completed run adds its field 0 to what is
-            ' already there.
-            SogtextSymbolExchange += exchange(0)
+            ' This appends and never clears, so each completed run adds its field 0 unless that
+            ' text is already there.
+            If InStr(SogtextSymbolExchange, exchange(0)) = 0 Then
+                SogtextSymbolExchange += exchange(0)
+            End If
             If exchange.Count > 1 Then
                 ExchangePIX.Tag = exchange(1)
                 ToolTip1.SetToolTip(ExchangePIX, exchange(1))
@@ -211,8 +214,8 @@ Partial Public Class Planread1_new
 
 
         ' This expects seven rows, one per day in date order, lined up with PlanAendret. Fewer
-        ' rows make Rows(i) throw, and no Try covers it here.
-        For i As Integer = 0 To 6
+        ' rows are checked only as far as they go.
+        For i As Integer = 0 To Math.Min(6, dsUgeplan2675.Tables("Plan").Rows.Count - 1)
             If dsUgeplan2675.Tables("Plan").Rows(i).Item("andret").ToString <> PlanAendret(i) Then
 
                 'Immediate update of last change in planned day
@@ -246,8 +249,8 @@ Partial Public Class Planread1_new
     Private Sub Mouse_form() Handles Me.MouseMove
 
         If TypePanel.Visible = True Then
-            Dim XPoint As Integer = System.Windows.Forms.Control.MousePosition.X
-            Dim YPoint As Integer = System.Windows.Forms.Control.MousePosition.Y
+            Dim XPoint As Integer = Me.PointToClient(System.Windows.Forms.Control.MousePosition).X
+            Dim YPoint As Integer = Me.PointToClient(System.Windows.Forms.Control.MousePosition).Y
 
             If XPoint < TypePanel.Left Or XPoint > TypePanel.Left + TypePanel.Width Or YPoint < TypePanel.Top Or YPoint > TypePanel.Top + TypePanel.Height Then
                 TypePanel.Visible = False
@@ -585,8 +588,8 @@ Partial Public Class Planread1_new
             End If
 
             Cursor = Cursors.WaitCursor
-            ' The array holds 401 entries, so the grid must not have more rows than that.
-            Dim DGV1 = New Plan_new.Datagridview1Structure(400) {}
+            ' The array holds at least 401 entries and at least one per grid row.
+            Dim DGV1 = New Plan_new.Datagridview1Structure(Math.Max(400, DataGridView1.Rows.Count - 1)) {}
 
             For i As Integer = 0 To DataGridView1.Rows.Count - 1
                 DGV1(i).Nr = DataGridView1.Rows(i).Cells("NR").Value.ToString
@@ -597,8 +600,8 @@ Partial Public Class Planread1_new
             Chart1.Width = 800
             Chart1.Top = DataGridView1.Top + 25
 
-            ' Row 1 is used only to get the hovered column's left edge on screen.
-            Dim rect As Rectangle = Me.DataGridView1.GetCellDisplayRectangle(e.ColumnIndex, 1, True)
+            ' The hovered header cell is used only to get the column's left edge on screen.
+            Dim rect As Rectangle = Me.DataGridView1.GetCellDisplayRectangle(e.ColumnIndex, -1, True)
             Dim linLeft As Integer = rect.Left + DataGridView1.Left
             ' The 800-wide chart starts at the column when it fits. Otherwise it is aligned to the
             ' form's right edge.
