@@ -155,6 +155,7 @@ Partial Public Class Planread2_new
             Hvem_er_ansat_denne_dag_ID(i) = ""
             Hvem_er_vikar_denne_dag(i) = ""
         Next
+        AllePaaPlan(i) = ""
 
         While i2 < Maxnavnid1
 
@@ -1343,8 +1344,10 @@ Partial Public Class Planread2_new
 
         If Helligdage(6, 1) = "Hel" Then
             DataGridView1.Columns("Søndag").HeaderCell.Style.BackColor = Goldd
-        Else
+        ElseIf Helligdage(6, 0) = "" Then
             DataGridView1.Columns("Søndag").HeaderCell.Style.BackColor = Color.Gainsboro
+        Else
+            DataGridView1.Columns("Søndag").HeaderCell.Style.BackColor = Color.LightGreen
         End If
 
         ' tjek runs only after every row exists, because it is given the whole grid and the
