@@ -19,7 +19,7 @@ Partial Public Class Planread2_new
             End If
             Dim antalIRum() As String = CType(Plan_new_Oversigt_Funk.NumberInRoomSettings(DataGridView1.Rows(e.RowIndex).Cells("Aben").Value.ToString(), CInt(sender.Columns(e.ColumnIndex).HeaderCell.Tag), Helligdage, TaelSomAndenDag), String())
             If antalIRum.Length > ugedag AndAlso IsNumeric(antalIRum(ugedag)) AndAlso CInt(antalIRum(ugedag)) > 0 OrElse e.ColumnIndex > 0 AndAlso e.RowIndex > -1 AndAlso DGV1ST(e.RowIndex).CountFromFunctions IsNot Nothing AndAlso DGV1ST(e.RowIndex).CountFromFunctions.ToString().Trim("-"c) <> "" Then
-                Dim normAntal As Integer = CInt(CDbl(antalIRum(ugedag)) + Plan_Funk_Funk.AntalEkstra_I_Funktion(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex + 1).Value.ToString()))
+                Dim normAntal As Integer = CInt(If(antalIRum.Length > ugedag AndAlso IsNumeric(antalIRum(ugedag)), CDbl(antalIRum(ugedag)), 0.0) + Plan_Funk_Funk.AntalEkstra_I_Funktion(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex + 1).Value.ToString()))
                 Dim antal As Integer = CInt(Planfordel_new_sub.AntalIrumDenneDag(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex + 1).Value.ToString(), Hvem_er_ansat_denne_dag(ugedag) & Hvem_er_vikar_denne_dag(ugedag), CInt(plannr), CInt(DataGridView1.Columns(e.ColumnIndex).HeaderCell.Tag)))
                 ' A row with a Hent plan number is counted from that plan with no staff filter,
                 ' and this replaces the count above.
@@ -62,7 +62,7 @@ Partial Public Class Planread2_new
                 ' This assumes about 7 pixels per character, which right-aligns the text with a
                 ' 7-pixel margin.
                 xPos = e.CellBounds.X + e.CellBounds.Width - 7 - tekst.ToString().Length * 7
-                pensel = New SolidBrush(Color.DarkGray)
+                pensel = DirectCast(Brushes.DarkGray, SolidBrush)
                 ' Black marks a cell whose staffing differs from the need. Rows that combine
                 ' functions are always black.
                 If antal <> normAntal Then
@@ -72,6 +72,7 @@ Partial Public Class Planread2_new
                     xPos = CSng(e.CellBounds.X + e.CellBounds.Width / 2 - 7 - tekst.ToString().Length * 7)
                     pensel = DirectCast(Brushes.Black, SolidBrush)
                     Dim rowFont As Font = PrintDGV.Rows(e.RowIndex).DefaultCellStyle.Font
+                    skrift.Dispose()
                     skrift = New Font("Verdana", rowFont.Size - 2.0F, FontStyle.Bold)
                 End If
                 yPos = e.CellBounds.Y + e.CellBounds.Height - 16
@@ -81,6 +82,8 @@ Partial Public Class Planread2_new
                 format = New StringFormat()
                 format.Alignment = StringAlignment.Near
                 e.Graphics.DrawString(tekst, skrift, pensel, rect, format)
+                skrift.Dispose()
+                format.Dispose()
             End If
         End If
         e.PaintContent(e.CellBounds)
