@@ -179,7 +179,7 @@ Partial Public Class Planread2_new
                     Söversigt.Clear()
 
                 Catch ex As Exception
-
+                    MsgBox("Der opstod en fejl: " & ex.Message)
                 End Try
             End If
         End If
@@ -223,16 +223,17 @@ Partial Public Class Planread2_new
                             Symbol_text.Text = Sym_element(2)
                             Dim g As Graphics = CreateGraphics()
                             Symbol_text.Width = g.MeasureString(Symbol_text.Text, Symbol_text.Font).Width
-                            If MousePosition.Y + Symbol_text.Height + 20 > Me.Height Then
-                                Symbol_text.Top = MousePosition.Y - Symbol_text.Height
+                            g.Dispose()
+                            If P.Y + Symbol_text.Height + 20 > Me.Height Then
+                                Symbol_text.Top = P.Y - Symbol_text.Height
                             Else
-                                Symbol_text.Top = MousePosition.Y - 30
+                                Symbol_text.Top = P.Y - 30
                             End If
 
-                            If MousePosition.X + Symbol_text.Width > Me.Width Then
-                                Symbol_text.Left = MousePosition.X - Symbol_text.Width
+                            If P.X + Symbol_text.Width > Me.Width Then
+                                Symbol_text.Left = P.X - Symbol_text.Width
                             Else
-                                Symbol_text.Left = MousePosition.X + 10
+                                Symbol_text.Left = P.X + 10
                             End If
                             Symbol_text.Visible = True
                             Symbol_text.BringToFront()
@@ -280,19 +281,19 @@ Partial Public Class Planread2_new
             If exchange_ListBox.Items.Count > 0 Then
                 If exchange_ListBox.Height = 67 Then exchange_ListBox.Height = exchange_ListBox.Height + 2
                 exchange_ListBox.HorizontalScrollbar = False
-                If MousePosition.Y + exchange_ListBox.Height + 20 > Me.Height Then
-                    exchange_ListBox.Top = MousePosition.Y - exchange_ListBox.Height + ((Me.Height - 30) - MousePosition.Y)
-                    If exchange_ListBox.Top > MousePosition.Y - 29 Then
-                        exchange_ListBox.Top = MousePosition.Y - 30
+                If P.Y + exchange_ListBox.Height + 20 > Me.Height Then
+                    exchange_ListBox.Top = P.Y - exchange_ListBox.Height + ((Me.Height - 30) - P.Y)
+                    If exchange_ListBox.Top > P.Y - 29 Then
+                        exchange_ListBox.Top = P.Y - 30
                     End If
                 Else
-                    exchange_ListBox.Top = MousePosition.Y - 30
+                    exchange_ListBox.Top = P.Y - 30
                 End If
 
-                If MousePosition.X + exchange_ListBox.Width > Me.Width Then
-                    exchange_ListBox.Left = MousePosition.X - exchange_ListBox.Width
+                If P.X + exchange_ListBox.Width > Me.Width Then
+                    exchange_ListBox.Left = P.X - exchange_ListBox.Width
                 Else
-                    exchange_ListBox.Left = MousePosition.X
+                    exchange_ListBox.Left = P.X
                 End If
                 exchange_ListBox.Visible = True
                 exchange_ListBox.BringToFront()
@@ -338,6 +339,7 @@ Partial Public Class Planread2_new
                             Exit Sub
                         End If
                     End If
+                    Application.DoEvents()
                     Threading.Thread.Sleep(500)
                 Next
             End If
