@@ -45,15 +45,15 @@ Partial Public Class Planread2_new
 
                 End If
             End If
+        End If
 
-            If CancelOutlookAftaler = True Then
-                If OutlookLabel.Text = "Henter aftaler i Outlook" Then
-                    OutlookLabel.Text = "Ikke muligt at hente Outlook aftaler"
-                Else
-                    OutlookLabel.Text = ""
-                End If
-
+        If CancelOutlookAftaler = True Then
+            If OutlookLabel.Text = "Henter aftaler i Outlook" Then
+                OutlookLabel.Text = "Ikke muligt at hente Outlook aftaler"
+            Else
+                OutlookLabel.Text = ""
             End If
+
         End If
     End Sub
 
@@ -119,7 +119,7 @@ Partial Public Class Planread2_new
                     Exit Do
                 End If
                 t = t + 1
-            Loop While t <= 6
+            Loop While t <= 6 AndAlso t < empDataSet.Tables("Plan").Rows.Count
 
         End If
     End Sub
