@@ -71,7 +71,7 @@ Partial Public Class Planread2_new
             Next
             Dim totalhh As Integer = hh + hh2
 
-            If totalhh > 0 AndAlso totalhh + PrintDGV.ColumnHeadersHeight <= PrintDGV.Height Then
+            If totalhh > 0 AndAlso (hh = 0 OrElse totalhh + PrintDGV.ColumnHeadersHeight <= PrintDGV.Height) Then
                 For ii As Integer = printrow To printrow
 
                     If InStr(PrintdgvHidden, "-" & ii & "-") = 0 AndAlso InStr(PrintdgvHiddenUsed, "-" & ii & "-") = 0 Then
@@ -114,7 +114,7 @@ Partial Public Class Planread2_new
                 GC.Collect()
                 GC.WaitForPendingFinalizers()
 
-                If printrow <= PrintDGV.Rows.Count - 1 Then
+                If printrow <= PrintDGV.Rows.Count - 1 AndAlso totalhh > 0 Then
                     e.HasMorePages = True
                     For ii As Integer = 0 To PrintDGV.Rows.Count - 1
                         PrintDGV.Rows(ii).Visible = False
@@ -158,33 +158,37 @@ Partial Public Class Planread2_new
         sourceGridView.ColumnHeadersDefaultCellStyle.Font = New Font("Arial Narrow", PrintOptions.FontSize * 2)
         sourceGridView.RowHeadersDefaultCellStyle.Font = New Font("Arial Narrow", PrintOptions.FontSize * 2)
         sourceGridView.DefaultCellStyle.Font = New Font("Arial Narrow", 16)
+        Dim rowFonts(sourceGridView.Rows.Count - 1) As Font
         For i As Integer = 0 To sourceGridView.Rows.Count - 1
+            rowFonts(i) = sourceGridView.Rows(i).DefaultCellStyle.Font
             sourceGridView.Rows(i).DefaultCellStyle.Font = New Font("Arial Narrow", PrintOptions.FontSize * 2)
             sourceGridView.AutoResizeRow(i)
         Next
 
         ' In DataGridView1 the weekdays Monday to Sunday are the odd columns 1 to 13.
         For r As Integer = 1 To 13 Step 2
+            Dim c As Integer = r
+            If sourceGridView.Name = "DataGridView2" Then c = (r + 1) \ 2
             If r = 1 AndAlso PrintOptions.Mandag = False Then
-                sourceGridView.Columns(r).Visible = False
+                sourceGridView.Columns(c).Visible = False
             End If
             If r = 3 AndAlso PrintOptions.Tirsdag = False Then
-                sourceGridView.Columns(r).Visible = False
+                sourceGridView.Columns(c).Visible = False
             End If
             If r = 5 AndAlso PrintOptions.Onsdag = False Then
-                sourceGridView.Columns(r).Visible = False
+                sourceGridView.Columns(c).Visible = False
             End If
             If r = 7 AndAlso PrintOptions.Torsdag = False Then
-                sourceGridView.Columns(r).Visible = False
+                sourceGridView.Columns(c).Visible = False
             End If
             If r = 9 AndAlso PrintOptions.Fredag = False Then
-                sourceGridView.Columns(r).Visible = False
+                sourceGridView.Columns(c).Visible = False
             End If
             If r = 11 AndAlso PrintOptions.Lordag = False Then
-                sourceGridView.Columns(r).Visible = False
+                sourceGridView.Columns(c).Visible = False
             End If
             If r = 13 AndAlso PrintOptions.Sondag = False Then
-                sourceGridView.Columns(r).Visible = False
+                sourceGridView.Columns(c).Visible = False
             End If
         Next
         sourceGridView.Refresh()
@@ -238,7 +242,7 @@ Partial Public Class Planread2_new
         sourceGridView.RowHeadersDefaultCellStyle.Font = tempfont2
         sourceGridView.DefaultCellStyle.Font = tempfont
         For i As Integer = 0 To sourceGridView.Rows.Count - 1
-            sourceGridView.Rows(i).DefaultCellStyle.Font = tempfont2
+            sourceGridView.Rows(i).DefaultCellStyle.Font = rowFonts(i)
             sourceGridView.AutoResizeRow(i)
         Next
         ' Needs a column named "Rum".
@@ -254,7 +258,7 @@ Partial Public Class Planread2_new
 
         If pd.ShowDialog = Windows.Forms.DialogResult.OK Then
             Me.PrintDocument1.PrinterSettings = pd.PrinterSettings
-            PrintDocument1.PrinterSettings.DefaultPageSettings.Landscape = PrintOptions.Landsacpe
+            PrintDocument1.DefaultPageSettings.Landscape = PrintOptions.Landsacpe
             ' Each index is appended as "n-", so a search for "-n-" matches whole numbers only:
             ' "-1-12-" contains "-12-" but not "-2-".
             PrintdgvHidden = "-"
