@@ -30,7 +30,7 @@ Public Class Planread_new_login
 
         Try
 
-            Dim entry As New System.DirectoryServices.DirectoryEntry(LDAP)
+            Using entry As New System.DirectoryServices.DirectoryEntry(LDAP)
 
             entry.AuthenticationType = DirectoryServices.AuthenticationTypes.Secure
             If InStr(LDAP, "corp.example") > 0 Then
@@ -47,7 +47,7 @@ Public Class Planread_new_login
 
             entry.Password = PasswordTextBox1.Text
 
-            Dim search As New DirectoryServices.DirectorySearcher(entry)
+            Using search As New DirectoryServices.DirectorySearcher(entry)
 
             search.Filter = "(SAMAccountName=" & EscapeLdapFilterValue(UsernameTextBox1.Text) & ")"
             ' FindOne makes the entry bind with the typed credentials, so a wrong password throws
@@ -58,7 +58,8 @@ Public Class Planread_new_login
 
             ' Søg i mapper
 
-            For Each result As DirectoryServices.SearchResult In search.FindAll
+            Using results As DirectoryServices.SearchResultCollection = search.FindAll
+            For Each result As DirectoryServices.SearchResult In results
                 ' The first directory match logs the user in with Id1 from the database row.
                 ' FormClosing then passes that value to the owner.
                 Try
@@ -69,6 +70,9 @@ Public Class Planread_new_login
                     MsgBox(ex.Message.ToString)
                 End Try
             Next
+            End Using
+            End Using
+            End Using
 
         Catch ex As Exception
             MsgBox("AD: " & ex.Message.ToString)
