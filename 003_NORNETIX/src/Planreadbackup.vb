@@ -99,12 +99,14 @@ Public Class Planreadbackup
             Try
                 ' Open the text file
                 Dim Fil_info As New FileInfo(thisbackup)
-                Dim reader As New StreamReader(thisbackup)
-                ' The whole file is decrypted before parsing. Any failure here goes to the Catch
-                ' below.
-                Dim fileContent As String = TripleDES.DecryptAES(reader.ReadToEnd())
+                Dim fileContent As String
+                Using reader As New StreamReader(thisbackup)
+                    ' The whole file is decrypted before parsing. Any failure here goes to the Catch
+                    ' below.
+                    fileContent = TripleDES.DecryptAES(reader.ReadToEnd())
 
-                reader.Close()
+                    reader.Close()
+                End Using
                 Dim filelength = fileContent.Length
 
                 Dim where As Integer
