@@ -243,14 +243,15 @@ Public Class PlustidForm
         dgv.Rows.Clear()
 
         Try
-            Dim params(2) As SqlParameter
+            Dim params(3) As SqlParameter
             params(0) = New SqlParameter("@TopInstitutionId", EmployeeTopInst)
             params(1) = New SqlParameter("@InstitutionId", EmployeeInst)
             params(2) = New SqlParameter("@EmployeeId", EmployeeTjnr)
+            params(3) = New SqlParameter("@Idag", Date.Today)
 
             Dim ds As DataSet = connect_db.SQL_conV2(
                 "SELECT Id, DateFrom, DateTo, Percentage, " &
-                "CASE WHEN DateTo IS NULL OR DateTo >= GETDATE() THEN 'Aktiv' ELSE 'Afsluttet' END AS Status " &
+                "CASE WHEN DateTo IS NULL OR DateTo >= @Idag THEN 'Aktiv' ELSE 'Afsluttet' END AS Status " &
                 "FROM PlusTime " &
                 "WHERE TopInstitutionId = @TopInstitutionId " &
                 "AND InstitutionId = @InstitutionId " &
@@ -699,17 +700,18 @@ Public Class PlustidForm
 
     Private Function GetAllActiveRecords() As List(Of HelperClass.RecordPlusTime)
         Dim records As New List(Of HelperClass.RecordPlusTime)
-        Dim params(2) As SqlParameter
+        Dim params(3) As SqlParameter
         params(0) = New SqlParameter("@TopInstitutionId", EmployeeTopInst)
         params(1) = New SqlParameter("@InstitutionId", EmployeeInst)
         params(2) = New SqlParameter("@EmployeeId", EmployeeTjnr)
+        params(3) = New SqlParameter("@Idag", Date.Today)
 
         Dim ds As DataSet = connect_db.SQL_conV2(
             "SELECT DateFrom, DateTo, Percentage FROM PlusTime " &
             "WHERE TopInstitutionId = @TopInstitutionId " &
             "AND InstitutionId = @InstitutionId " &
             "AND EmployeeId = @EmployeeId " &
-            "AND (DateTo IS NULL OR DateTo >= GETDATE()) " &
+            "AND (DateTo IS NULL OR DateTo >= @Idag) " &
             "ORDER BY DateFrom",
             "ActivePlusTime", "PlustidForm_ActiveRecords", params, False, True, "", "")
 
