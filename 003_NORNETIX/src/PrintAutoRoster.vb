@@ -68,7 +68,7 @@ Public Class PrintAutoRoster
             Next
 
             ' Vis print dialog
-            Dim printDlg As New PrintDialog()
+            Using printDlg As New PrintDialog()
             printDlg.Document = PrintDoc
             printDlg.UseEXDialog = True
 
@@ -91,6 +91,7 @@ Public Class PrintAutoRoster
                 ' Print dgvEmployee
                 PrintDoc.Print()
             End If
+            End Using
 
         Catch ex As Exception
             MessageBox.Show("Fejl ved print: " & ex.Message, "Print fejl", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -293,6 +294,7 @@ Public Class PrintAutoRoster
                 Dim cellColor As Color = If(cell.Style.BackColor <> Color.Empty, cell.Style.BackColor, Color.White)
                 Dim cellBrush As New SolidBrush(cellColor)
                 e.Graphics.FillRectangle(cellBrush, ColumnLefts(cellIndex), top, ColumnWidths(cellIndex), CellHeight)
+                cellBrush.Dispose()
                 e.Graphics.DrawRectangle(Pens.Black, ColumnLefts(cellIndex), top, ColumnWidths(cellIndex), CellHeight)
 
                 ' Tegn cell tekst
@@ -306,6 +308,7 @@ Public Class PrintAutoRoster
                     Dim textColor As Color = If(cell.Style.ForeColor <> Color.Empty, cell.Style.ForeColor, Color.Black)
                     Dim textBrush As New SolidBrush(textColor)
                     e.Graphics.DrawString(cellText, cellFont, textBrush, textX, textY)
+                    textBrush.Dispose()
                 End If
                 cellIndex += 1
             End If
