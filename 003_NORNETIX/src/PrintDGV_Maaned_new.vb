@@ -120,9 +120,10 @@ Public Class PrintDGV_Maaned_new
             PrintDoc.PrinterSettings = PrintDiag.PrinterSettings
             ' Landscape is set after the printer dialog returns, on top of the settings chosen
             ' there.
-            PrintDoc.PrinterSettings.DefaultPageSettings.Landscape = True
+            PrintDoc.DefaultPageSettings.Landscape = True
             PrintDoc.Print()
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -337,8 +338,8 @@ Public Class PrintDGV_Maaned_new
                             End If
 
                             ' ColNo counts only printed columns. The fill colour is taken from the
-                            ' grid cell at that position.
-                            Dim A As Color = Plan_new_OversigtLon.DataGridView1.Rows(RowPos).Cells(ColNo).Style.BackColor
+                            ' grid cell in the same column as the printed cell.
+                            Dim A As Color = Plan_new_OversigtLon.DataGridView1.Rows(RowPos).Cells(Cell.ColumnIndex).Style.BackColor
 
 
                             If A.A = 0 And A.B = 0 And A.G = 0 Then
@@ -353,10 +354,10 @@ Public Class PrintDGV_Maaned_new
 
                                 StrFormat.Alignment = StringAlignment.Near
                                 StrFormat.LineAlignment = StringAlignment.Near
-                                Dim Fonti As New Font("Segoe UI", 6)
+                                Using Fonti As New Font("Segoe UI", 6)
 
 
-                                If (Cell.Value = Nothing) Then
+                                If (Cell.Value Is Nothing) Then
                                     ' An empty value is written back into the live grid cell as
                                     ' "", so the ToString call below has a value.
                                     Cell.Value = ""
@@ -367,10 +368,11 @@ Public Class PrintDGV_Maaned_new
                                 If (i Mod 2 = 0) Then
                                     ' Opret en ny SolidBrush
                                     Dim backgroundRectangle As New Rectangle((ColumnLefts(ColNo) + ColumnWidths(ColNo)), Top, (ColumnWidths(ColNo) + 20), CellHeight)
-                                    Dim Backgrounddenne As New SolidBrush(Drawing.Color.WhiteSmoke)
+                                    Using Backgrounddenne As New SolidBrush(Drawing.Color.WhiteSmoke)
 
                                     ' Rediger rektanglen i 'e.Graphics' med denne nye SolidBrush
                                     e.Graphics.FillRectangle(Backgrounddenne, backgroundRectangle)
+                                    End Using
 
                                 End If
 
@@ -378,39 +380,42 @@ Public Class PrintDGV_Maaned_new
                                 ' Text boxes are 20 units wider than the column, so text can run
                                 ' into the next slot.
                                 e.Graphics.DrawString(Cell.Value.ToString(), Cell.InheritedStyle.Font, New SolidBrush(Cell.InheritedStyle.ForeColor), New RectangleF((ColumnLefts(ColNo) + ColumnWidths(ColNo)), Top, (ColumnWidths(ColNo) + 20), CellHeight), StrFormat)
+                                End Using
 
                             ElseIf ColumnTypes(ColNo) Is GetType(DataGridViewButtonColumn) Then
                                 CellButton.Text = (Cell.Value).ToString()
                                 CellButton.Size = New Size(CInt(ColumnWidths(ColNo)), CellHeight)
                                 Dim CellImage As New Bitmap(CellButton.Width, CellButton.Height)
                                 CellButton.DrawToBitmap(CellImage, New Rectangle(0, 0, CellImage.Width, CellImage.Height))
-                                e.Graphics.DrawImage(CellImage, New Point(ColumnLefts(ColNo), Top))
+                                e.Graphics.DrawImage(CellImage, New Point(ColumnLefts(ColNo) + ColumnWidths(ColNo), Top))
 
                             ElseIf ColumnTypes(ColNo) Is GetType(DataGridViewCheckBoxColumn) Then
                                 CellCheckBox.Size = New Size(14, 14)
                                 CellCheckBox.Checked = CType(Cell.Value, Boolean)
-                                Dim TempCellImage As New Bitmap(CInt(ColumnWidths(ColNo)), CellHeight)
-                                Dim CellImage As Graphics = Graphics.FromImage(TempCellImage)
+                                Using TempCellImage As New Bitmap(CInt(ColumnWidths(ColNo)), CellHeight)
+                                Using CellImage As Graphics = Graphics.FromImage(TempCellImage)
                                 CellImage.FillRectangle(Brushes.White, New Rectangle(0, 0, TempCellImage.Width, TempCellImage.Height))
                                 ' The 14 x 14 check box is centred in a white bitmap the size of
                                 ' the cell. A 40 x 20 cell puts it at (13, 3).
                                 CellCheckBox.DrawToBitmap(TempCellImage, New Rectangle(CInt((TempCellImage.Width - CellCheckBox.Width) / 2), CInt((TempCellImage.Height - CellCheckBox.Height) / 2), CellCheckBox.Width, CellCheckBox.Height))
-                                e.Graphics.DrawImage(TempCellImage, New Point(CInt(ColumnLefts(ColNo)), CInt(Top)))
+                                e.Graphics.DrawImage(TempCellImage, New Point(CInt(ColumnLefts(ColNo) + ColumnWidths(ColNo)), CInt(Top)))
+                                End Using
+                                End Using
                             ElseIf ColumnTypes(ColNo) Is GetType(DataGridViewComboBoxColumn) Then
                                 CellComboBox.Size = New Size(CInt(ColumnWidths(ColNo)), CellHeight)
                                 Dim CellImage As New Bitmap(CellComboBox.Width, CellComboBox.Height)
                                 CellComboBox.DrawToBitmap(CellImage, New Rectangle(0, 0, CellImage.Width, CellImage.Height))
-                                e.Graphics.DrawImage(CellImage, New Point(CInt(ColumnLefts(ColNo)), CInt(Top)))
+                                e.Graphics.DrawImage(CellImage, New Point(CInt(ColumnLefts(ColNo) + ColumnWidths(ColNo)), CInt(Top)))
                                 ' The text starts 1 unit in and stops 16 units short of the drawn
                                 ' combo box's right edge.
-                                e.Graphics.DrawString(Cell.Value.ToString(), Cell.InheritedStyle.Font, New SolidBrush(Cell.InheritedStyle.ForeColor), New RectangleF((ColumnLefts(ColNo) + 1),
+                                e.Graphics.DrawString(Cell.Value.ToString(), Cell.InheritedStyle.Font, New SolidBrush(Cell.InheritedStyle.ForeColor), New RectangleF((ColumnLefts(ColNo) + ColumnWidths(ColNo) + 1),
                                 Top, (ColumnWidths(ColNo) - 16), CellHeight), StrFormatComboBox)
                             ElseIf ColumnTypes(ColNo) Is GetType(DataGridViewImageColumn) Then
-                                Dim CellSize As Rectangle = New Rectangle(CInt(ColumnLefts(ColNo)), Top, CInt(ColumnWidths(ColNo)), CellHeight)
+                                Dim CellSize As Rectangle = New Rectangle(CInt(ColumnLefts(ColNo) + ColumnWidths(ColNo)), Top, CInt(ColumnWidths(ColNo)), CellHeight)
                                 ' FormattedValue must be an Image. The image is centred in the
                                 ' cell at its own size, not scaled.
                                 Dim ImageSize As Size = CType(Cell.FormattedValue, Image).Size
-                                e.Graphics.DrawImage(Cell.FormattedValue, New Rectangle(CInt(ColumnLefts(ColNo) + CInt((CellSize.Width - ImageSize.Width) / 2)), Top + CInt((CellSize.Height - ImageSize.Height) / 2), CType(Cell.FormattedValue, Image).Width, CType(Cell.FormattedValue, Image).Height))
+                                e.Graphics.DrawImage(Cell.FormattedValue, New Rectangle(CInt(CellSize.X + CInt((CellSize.Width - ImageSize.Width) / 2)), Top + CInt((CellSize.Height - ImageSize.Height) / 2), CType(Cell.FormattedValue, Image).Width, CType(Cell.FormattedValue, Image).Height))
 
                             End If
 
