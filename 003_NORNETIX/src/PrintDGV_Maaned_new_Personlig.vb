@@ -19,15 +19,16 @@ Public Class PrintDGV_Maaned_new_Personlig
                 End If
             Next
 
-            Dim optionsForm As New PrintOptions_Maaned_new(AvailableColumns)
-            If optionsForm.ShowDialog() <> DialogResult.OK Then
-                Return
-            End If
+            Using optionsForm As New PrintOptions_Maaned_new(AvailableColumns)
+                If optionsForm.ShowDialog() <> DialogResult.OK Then
+                    Return
+                End If
 
-            PrintTitle = optionsForm.PrintTitle
-            PrintAllRows = optionsForm.PrintAllRows
-            FitToPageWidth = optionsForm.FitToPageWidth
-            SelectedColumns = optionsForm.GetSelectedColumns()
+                PrintTitle = optionsForm.PrintTitle
+                PrintAllRows = optionsForm.PrintAllRows
+                FitToPageWidth = optionsForm.FitToPageWidth
+                SelectedColumns = optionsForm.GetSelectedColumns()
+            End Using
 
             ' Reset here as well as in BeginPrint, because the rows are counted on page 1 only.
             RowsPerPage = 0
@@ -44,7 +45,7 @@ Public Class PrintDGV_Maaned_new_Personlig
 
             ' Set after copying the dialog's settings, so landscape applies whatever orientation
             ' the user chose.
-            PrintDoc.PrinterSettings.DefaultPageSettings.Landscape = True
+            PrintDoc.DefaultPageSettings.Landscape = True
 
             PrintDoc.Print()
         Catch ex As Exception
@@ -284,9 +285,9 @@ Public Class PrintDGV_Maaned_new_Personlig
                         End If
 
                         Dim ParseddgvCell As DataGridView = Plan_new_OversigtLon.DataGridView1
-                        ' ColumnIndex counts only the selected visible columns, so this reads the
-                        ' cell at that position in Plan_new_OversigtLon.DataGridView1.
-                        Dim MyColumnDato = ParseddgvCell.Rows(RowPos).Cells(ColumnIndex).Style.BackColor
+                        ' Cel.ColumnIndex is the grid's own column index, so this reads the cell of
+                        ' the same column in Plan_new_OversigtLon.DataGridView1.
+                        Dim MyColumnDato = ParseddgvCell.Rows(RowPos).Cells(Cel.ColumnIndex).Style.BackColor
                         ' Access the background color of the cell at ColumnIndex and RowPos
                         Dim CellBackColor As Color = MyColumnDato
 
@@ -310,7 +311,7 @@ Public Class PrintDGV_Maaned_new_Personlig
 
                             ' This writes an empty string back into the grid itself, not only into
                             ' the printout.
-                            If Cel.Value = Nothing Then
+                            If Cel.Value Is Nothing Then
                                 Cel.Value = ""
                             End If
 
@@ -322,20 +323,25 @@ Public Class PrintDGV_Maaned_new_Personlig
                                                    CType(ColumnWidths(ColumnIndex) + 20, Integer), CellHeight)
                                 Dim brush As New SolidBrush(Color.WhiteSmoke)
                                 e.Graphics.FillRectangle(brush, rectBrush)
+                                brush.Dispose()
                             End If
 
-                            e.Graphics.DrawString(Cel.Value.ToString(), Cel.InheritedStyle.Font, _
-                                                                             New SolidBrush(Cel.InheritedStyle.ForeColor), _
-                                                  New RectangleF(CType(ColumnLefts(ColumnIndex), Integer) + CType(ColumnWidths(ColumnIndex), Integer), Top, _
-                                                                 CType(ColumnWidths(ColumnIndex) + 20, Integer), CellHeight), StrFormat)
+                            Using TextBrush As New SolidBrush(Cel.InheritedStyle.ForeColor)
+                                e.Graphics.DrawString(Cel.Value.ToString(), Cel.InheritedStyle.Font, _
+                                                                                 TextBrush, _
+                                                      New RectangleF(CType(ColumnLefts(ColumnIndex), Integer) + CType(ColumnWidths(ColumnIndex), Integer), Top, _
+                                                                     CType(ColumnWidths(ColumnIndex) + 20, Integer), CellHeight), StrFormat)
+                            End Using
+                            Font.Dispose()
 
                         ElseIf ColumnTypes(ColumnIndex) Is GetType(DataGridViewButtonColumn) Then
 
-                            CellButton.Text = Cel.Value.ToString()
+                            CellButton.Text = Convert.ToString(Cel.Value)
                             CellButton.Size = New Size(CType(ColumnWidths(ColumnIndex), Integer), CellHeight)
                             Dim ButtonBmp As New Bitmap(CellButton.Width, CellButton.Height)
                             CellButton.DrawToBitmap(ButtonBmp, New Rectangle(0, 0, ButtonBmp.Width, ButtonBmp.Height))
-                            e.Graphics.DrawImage(ButtonBmp, New Point(CType(ColumnLefts(ColumnIndex), Integer), Top))
+                            e.Graphics.DrawImage(ButtonBmp, New Point(CType(ColumnLefts(ColumnIndex), Integer) + CType(ColumnWidths(ColumnIndex), Integer), Top))
+                            ButtonBmp.Dispose()
 
                         ElseIf ColumnTypes(ColumnIndex) Is GetType(DataGridViewCheckBoxColumn) Then
 
@@ -347,15 +353,18 @@ Public Class PrintDGV_Maaned_new_Personlig
                             Dim TempGraphics As Graphics = Graphics.FromImage(ChkBoxBmp)
                             TempGraphics.FillRectangle(Brushes.White, New Rectangle(0, 0, ChkBoxBmp.Width, ChkBoxBmp.Height))
                             CellCheckBox.DrawToBitmap(ChkBoxBmp, New Rectangle(CType(((ChkBoxBmp.Width - CellCheckBox.Width) / 2), Integer), CType(((ChkBoxBmp.Height - CellCheckBox.Height) / 2), Integer), CellCheckBox.Width, CellCheckBox.Height))
-                            e.Graphics.DrawImage(ChkBoxBmp, New Point(CType(ColumnLefts(ColumnIndex), Integer), Top))
+                            e.Graphics.DrawImage(ChkBoxBmp, New Point(CType(ColumnLefts(ColumnIndex), Integer) + CType(ColumnWidths(ColumnIndex), Integer), Top))
+                            TempGraphics.Dispose()
+                            ChkBoxBmp.Dispose()
 
                         ElseIf ColumnTypes(ColumnIndex) Is GetType(DataGridViewComboBoxColumn) Then
 
                             CellComboBox.Size = New Size(CType(ColumnWidths(ColumnIndex), Integer), CellHeight)
                             Dim ComboBoxBmp As New Bitmap(CellComboBox.Width, CellComboBox.Height)
                             CellComboBox.DrawToBitmap(ComboBoxBmp, New Rectangle(0, 0, ComboBoxBmp.Width, ComboBoxBmp.Height))
-                            e.Graphics.DrawImage(ComboBoxBmp, New Point(CType(ColumnLefts(ColumnIndex), Integer), Top))
-                            e.Graphics.DrawString(Cel.Value.ToString(), Cel.InheritedStyle.Font, New SolidBrush(Cel.InheritedStyle.ForeColor), New RectangleF(CType((ColumnLefts(ColumnIndex) + 1), Integer), Top, CType(ColumnWidths(ColumnIndex) - 16, Integer), CellHeight), StrFormatComboBox)
+                            e.Graphics.DrawImage(ComboBoxBmp, New Point(CType(ColumnLefts(ColumnIndex), Integer) + CType(ColumnWidths(ColumnIndex), Integer), Top))
+                            ComboBoxBmp.Dispose()
+                            e.Graphics.DrawString(Convert.ToString(Cel.Value), Cel.InheritedStyle.Font, New SolidBrush(Cel.InheritedStyle.ForeColor), New RectangleF(CType((ColumnLefts(ColumnIndex) + ColumnWidths(ColumnIndex) + 1), Integer), Top, CType(ColumnWidths(ColumnIndex) - 16, Integer), CellHeight), StrFormatComboBox)
 
                         ElseIf ColumnTypes(ColumnIndex) Is GetType(DataGridViewImageColumn) Then
 
