@@ -63,14 +63,14 @@ Public Class PrintDGV_new
             ' Portrait is set by the caller before this call. When it is False the page prints
             ' landscape.
             If Portrait = True Then
-                PrintDoc.PrinterSettings.DefaultPageSettings.Landscape = False
+                PrintDoc.DefaultPageSettings.Landscape = False
             Else
-                PrintDoc.PrinterSettings.DefaultPageSettings.Landscape = True
+                PrintDoc.DefaultPageSettings.Landscape = True
             End If
 
             PrintDoc.Print()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -95,6 +95,7 @@ Public Class PrintDGV_new
             ColumnTypes.Clear()
             CellHeight = Nothing
             RowsPerPage = Nothing
+            HeaderHeight = 0
 
             CellButton = New Button
             CellCheckBox = New CheckBox
@@ -102,10 +103,10 @@ Public Class PrintDGV_new
 
             TotalWidth = Nothing
 
-            ' The sum of visible column widths is the basis for scaling columns when
+            ' The sum of selected visible column widths is the basis for scaling columns when
             ' FitToPageWidth is on.
             For Each GridCol As DataGridViewColumn In dgv.Columns
-                If GridCol.Visible = True Then
+                If GridCol.Visible = True AndAlso SelectedColumns.Contains(GridCol.HeaderText) Then
 
                     TotalWidth += GridCol.Width
                 End If
@@ -137,7 +138,7 @@ Public Class PrintDGV_new
             If PageNo = 1 Then
 
                 For Each GridCol As DataGridViewColumn In dgv.Columns
-                    If GridCol.Visible = True Then
+                    If GridCol.Visible = True AndAlso SelectedColumns.Contains(GridCol.HeaderText) Then
 
                         Dim ColWidth As Int16
                         If FitToPageWidth Then
@@ -151,7 +152,7 @@ Public Class PrintDGV_new
                         End If
 
                         Dim textSize As SizeF = e.Graphics.MeasureString(GridCol.HeaderText, GridCol.InheritedStyle.Font, ColWidth)
-                        HeaderHeight = textSize.Height + 11 ' max height of header
+                        HeaderHeight = Math.Max(HeaderHeight, textSize.Height + 11) ' max height of header
 
                         ColumnLefts.Add(Left)
                         ColumnWidths.Add(ColWidth)
@@ -221,7 +222,7 @@ Public Class PrintDGV_new
                         ColIndex = 0
 
                         For Each GridCol As DataGridViewColumn In dgv.Columns
-                            If GridCol.Visible = True Then
+                            If GridCol.Visible = True AndAlso SelectedColumns.Contains(GridCol.HeaderText) Then
                                 e.Graphics.FillRectangle(New SolidBrush(Drawing.Color.LightGray), New Rectangle(ColumnLefts(ColIndex), Top, ColumnWidths(ColIndex), HeaderHeight))
                                 e.Graphics.DrawRectangle(Pens.Gray, New Rectangle(ColumnLefts(ColIndex), Top, ColumnWidths(ColIndex), HeaderHeight))
 
@@ -241,7 +242,7 @@ Public Class PrintDGV_new
                     ColIndex = 0
 
                     For Each GridCell As DataGridViewCell In GridRow.Cells
-                        If (GridCell.OwningColumn.Visible = True) Then
+                        If (GridCell.OwningColumn.Visible = True AndAlso SelectedColumns.Contains(GridCell.OwningColumn.HeaderText)) Then
 
                             ' Column types are compared exactly, so a subclass of these column
                             ' types matches no branch and gets only its border.
@@ -250,13 +251,17 @@ Public Class PrintDGV_new
                                 StrFormat.Alignment = StringAlignment.Near
                                 StrFormat.LineAlignment = StringAlignment.Near
 
-                                e.Graphics.FillRectangle(New SolidBrush(GridCell.Style.BackColor), New Rectangle(ColumnLefts(ColIndex), Top, ColumnWidths(ColIndex), CellHeight))
+                                Using BackBrush As New SolidBrush(GridCell.Style.BackColor)
+                                    e.Graphics.FillRectangle(BackBrush, New Rectangle(ColumnLefts(ColIndex), Top, ColumnWidths(ColIndex), CellHeight))
+                                End Using
 
                                 ' A cell whose Value is Nothing throws on ToString. It is caught
                                 ' here, leaving just the background and border.
                                 Try
 
-                                    e.Graphics.DrawString(GridCell.Value.ToString, GridCell.InheritedStyle.Font, New SolidBrush(GridCell.InheritedStyle.ForeColor), New RectangleF(ColumnLefts(ColIndex) + 2, Top + 1 + 3, ColumnWidths(ColIndex), CellHeight), StrFormat)
+                                    Using ForeBrush As New SolidBrush(GridCell.InheritedStyle.ForeColor)
+                                        e.Graphics.DrawString(GridCell.Value.ToString, GridCell.InheritedStyle.Font, ForeBrush, New RectangleF(ColumnLefts(ColIndex) + 2, Top + 1 + 3, ColumnWidths(ColIndex), CellHeight), StrFormat)
+                                    End Using
 
                                 Catch
                                 End Try
@@ -266,9 +271,10 @@ Public Class PrintDGV_new
                                 CellButton.Text = GridCell.Value.ToString()
                                 CellButton.Size = New Size(ColumnWidths(ColIndex), CellHeight)
 
-                                Dim btnBMP As New Bitmap(CellButton.Width, CellButton.Height)
-                                CellButton.DrawToBitmap(btnBMP, New Rectangle(0, 0, btnBMP.Width, btnBMP.Height))
-                                e.Graphics.DrawImage(btnBMP, New Point(ColumnLefts(ColIndex), Top))
+                                Using btnBMP As New Bitmap(CellButton.Width, CellButton.Height)
+                                    CellButton.DrawToBitmap(btnBMP, New Rectangle(0, 0, btnBMP.Width, btnBMP.Height))
+                                    e.Graphics.DrawImage(btnBMP, New Point(ColumnLefts(ColIndex), Top))
+                                End Using
 
                             ElseIf ColumnTypes(ColIndex) Is GetType(DataGridViewCheckBoxColumn) Then
 
@@ -277,23 +283,28 @@ Public Class PrintDGV_new
                                 CellCheckBox.Size = New Size(14, 14)
                                 CellCheckBox.Checked = GridCell.Value
 
-                                Dim cbxBMP As New Bitmap(ColumnWidths(ColIndex), CellHeight)
-                                Dim tempGrphcs As Graphics = Graphics.FromImage(cbxBMP)
-                                tempGrphcs.FillRectangle(Brushes.White, New Rectangle(0, 0, cbxBMP.Width, cbxBMP.Height))
-                                CellCheckBox.DrawToBitmap(cbxBMP, New Rectangle(CInt((cbxBMP.Width - CellCheckBox.Width) / 2), CInt((cbxBMP.Height - CellCheckBox.Height) / 2), CellCheckBox.Width, CellCheckBox.Height))
-                                e.Graphics.DrawImage(cbxBMP, New Point(ColumnLefts(ColIndex), Top))
+                                Using cbxBMP As New Bitmap(ColumnWidths(ColIndex), CellHeight)
+                                    Using tempGrphcs As Graphics = Graphics.FromImage(cbxBMP)
+                                        tempGrphcs.FillRectangle(Brushes.White, New Rectangle(0, 0, cbxBMP.Width, cbxBMP.Height))
+                                    End Using
+                                    CellCheckBox.DrawToBitmap(cbxBMP, New Rectangle(CInt((cbxBMP.Width - CellCheckBox.Width) / 2), CInt((cbxBMP.Height - CellCheckBox.Height) / 2), CellCheckBox.Width, CellCheckBox.Height))
+                                    e.Graphics.DrawImage(cbxBMP, New Point(ColumnLefts(ColIndex), Top))
+                                End Using
 
                             ElseIf ColumnTypes(ColIndex) Is GetType(DataGridViewComboBoxColumn) Then
 
                                 CellComboBox.Size = New Size(ColumnWidths(ColIndex), CellHeight)
 
-                                Dim cbxBMP As New Bitmap(CellComboBox.Width, CellComboBox.Height)
-                                CellComboBox.DrawToBitmap(cbxBMP, New Rectangle(0, 0, cbxBMP.Width, cbxBMP.Height))
-                                e.Graphics.DrawImage(cbxBMP, New Point(ColumnLefts(ColIndex), Top))
+                                Using cbxBMP As New Bitmap(CellComboBox.Width, CellComboBox.Height)
+                                    CellComboBox.DrawToBitmap(cbxBMP, New Rectangle(0, 0, cbxBMP.Width, cbxBMP.Height))
+                                    e.Graphics.DrawImage(cbxBMP, New Point(ColumnLefts(ColIndex), Top))
+                                End Using
 
                                 ' The text is kept 16 units narrower than the column so it does
                                 ' not overlap the drop-down arrow in the drawn combo box bitmap.
-                                e.Graphics.DrawString(GridCell.Value.ToString, GridCell.InheritedStyle.Font, New SolidBrush(GridCell.InheritedStyle.ForeColor), New RectangleF(ColumnLefts(ColIndex) + 1, Top, ColumnWidths(ColIndex) - 16, CellHeight), StrFormatComboBox)
+                                Using ComboBrush As New SolidBrush(GridCell.InheritedStyle.ForeColor)
+                                    e.Graphics.DrawString(GridCell.Value.ToString, GridCell.InheritedStyle.Font, ComboBrush, New RectangleF(ColumnLefts(ColIndex) + 1, Top, ColumnWidths(ColIndex) - 16, CellHeight), StrFormatComboBox)
+                                End Using
 
                             ElseIf ColumnTypes(ColIndex) Is GetType(DataGridViewImageColumn) Then
 
