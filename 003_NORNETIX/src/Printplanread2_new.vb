@@ -127,10 +127,10 @@ Public Class Printplanread2_new
             End If
 
 
-            ' InStr is 1-based, so its result is the 0-based index just past the first colon. For
+            ' Mid is 1-based, so InStr plus one is the position just past the first colon. For
             ' example, "...:12" gives 12. A value outside 7–20 or a non-number throws, the Catch
             ' swallows it, and the day settings above remain.
-            Tekststr.Value = CDec(hep.Substring(InStr(hep, ":"), 2))
+            Tekststr.Value = CDec(Mid(hep, InStr(hep, ":") + 1, 2))
         Catch
 
         End Try
