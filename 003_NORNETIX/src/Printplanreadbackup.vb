@@ -82,8 +82,8 @@ Public Class Printplanreadbackup
         Try
 
             Dim PrintPlan As String = Write_to_file_txt.Get_value_from_txt("PrintPlan")
-            ' Clearing every box first makes the handlers reset the flags left by the designer
-            ' defaults before the saved days are applied.
+            ' Clearing every box and every flag first resets the state left by the designer
+            ' defaults or an earlier use before the saved days are applied.
             Mandag.Checked = False
             Tirsdag.Checked = False
             Onsdag.Checked = False
@@ -91,6 +91,13 @@ Public Class Printplanreadbackup
             Fredag.Checked = False
             Lørdag.Checked = False
             Søndag.Checked = False
+            PrintOptionsreadbackup.mandag = 0
+            PrintOptionsreadbackup.tirsdag = 0
+            PrintOptionsreadbackup.onsdag = 0
+            PrintOptionsreadbackup.torsdag = 0
+            PrintOptionsreadbackup.fredag = 0
+            PrintOptionsreadbackup.lørdag = 0
+            PrintOptionsreadbackup.søndag = 0
             ' Keys are matched as substrings anywhere in the saved text.
             If InStr(PrintPlan, "man") > 0 Then Mandag.Checked = True
             If InStr(PrintPlan, "tir") > 0 Then Tirsdag.Checked = True
