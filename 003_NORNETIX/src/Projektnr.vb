@@ -54,6 +54,9 @@ Public Class Projektnr
     End Sub
 
     Private Sub CenterVerticalButtons()
+        ' Extend DataGridView down to 100px from bottom
+        DataGridView1.Height = Me.Height - DataGridView1.Top - 100
+
         ' Calculate center position between form top and DataGridView bottom
         Dim dataGridCenter As Integer = DataGridView1.Top + (DataGridView1.Height \ 2)
 
@@ -67,9 +70,6 @@ Public Class Projektnr
 
         btnFlytOp.Top = startY
         btnFlytNed.Top = startY + btnFlytOp.Height + 4
-
-        ' Extend DataGridView down to 100px from bottom
-        DataGridView1.Height = Me.Height - DataGridView1.Top - 100
     End Sub
 
     Private Sub Projektnr_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
@@ -301,6 +301,8 @@ Public Class Projektnr
             newRow("Color") = ""
             newRow("OversigtColor") = ""
             newRow("SortOrder") = Integer.MaxValue  ' Put new rows at end
+            ' The search text is cleared so the empty new row is not hidden by the filter.
+            txtSoeg.Text = ""
             dt.Rows.Add(newRow)
 
             ' The new Added row counts as a change even before anything is typed.
@@ -392,6 +394,15 @@ Public Class Projektnr
                     ' ProjectNumberExistsInDatabase skip the Id1 filter. A Modified row excludes
                     ' its own id, so keeping its number is not reported as a duplicate.
                     Dim rowId As Integer = If(row.RowState = DataRowState.Added, -1, CInt(row("Id1")))
+
+                    ' Rows not yet saved are compared with the other rows in the table as well.
+                    For Each other As DataRow In dt.Rows
+                        If other IsNot row AndAlso other.RowState <> DataRowState.Deleted AndAlso
+                           String.Equals(other("ProjectNumber").ToString(), projectNumber, StringComparison.OrdinalIgnoreCase) Then
+                            MessageBox.Show("Projekt Nr '" & projectNumber & "' eksisterer allerede. Vælg et andet nummer.", "Duplikat", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                            Return
+                        End If
+                    Next
 
                     If ProjectNumberExistsInDatabase(projectNumber, rowId) Then
                         MessageBox.Show("Projekt Nr '" & projectNumber & "' eksisterer allerede. Vælg et andet nummer.", "Duplikat", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -547,6 +558,8 @@ Public Class Projektnr
 
             If result = DialogResult.Yes Then
                 btnGem_Click(sender, e)
+                ' A save that stopped leaves the changes unsaved, so the form stays open.
+                If hasChanges Then e.Cancel = True
             ElseIf result = DialogResult.Cancel Then
                 e.Cancel = True
             End If
@@ -667,6 +680,12 @@ Public Class Projektnr
                     End If
                     ' An existing number never reaches validRows. If its data is identical, the
                     ' line is dropped without any message.
+                    Continue For
+                End If
+
+                ' A number already taken by an earlier pasted line is not added twice.
+                If validRows.Any(Function(r) String.Equals(r(0), projectNumber, StringComparison.OrdinalIgnoreCase)) Then
+                    validationErrors.Add($"Række {i + 1}: Projekt Nr '{projectNumber}' findes flere gange i de indsatte data")
                     Continue For
                 End If
 
@@ -998,6 +1017,8 @@ Public Class Projektnr
                     ' Create date picker
                     dateTimePicker = New DateTimePicker()
                     dateTimePicker.Format = DateTimePickerFormat.Short
+                    ' The picker keeps its own cell, since the current cell may change before it is hidden.
+                    dateTimePicker.Tag = DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex)
 
                     ' Set current value from cell
                     Dim cellValue As Object = DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
@@ -1038,11 +1059,12 @@ Public Class Projektnr
         Try
             If dateTimePicker IsNot Nothing Then
                 ' Update cell value with date from picker
-                If DataGridView1.CurrentCell IsNot Nothing Then
-                    Dim colName As String = DataGridView1.Columns(DataGridView1.CurrentCell.ColumnIndex).Name
+                Dim pickerCell As DataGridViewCell = TryCast(dateTimePicker.Tag, DataGridViewCell)
+                If pickerCell IsNot Nothing AndAlso pickerCell.DataGridView Is DataGridView1 Then
+                    Dim colName As String = DataGridView1.Columns(pickerCell.ColumnIndex).Name
                     If colName = "DateFrom" OrElse colName = "DateTo" Then
                         Dim dateInt As Integer = DateToInt(dateTimePicker.Value)
-                        DataGridView1.CurrentCell.Value = dateInt
+                        pickerCell.Value = dateInt
                         hasChanges = True
                     End If
                 End If
@@ -1061,7 +1083,7 @@ Public Class Projektnr
     ''' <summary>
     ''' Each pick is written to the cell at once. The cell then holds the chosen date even when the
     ''' picker is removed without its own write in HideDateTimePicker taking effect, for example
-    ''' when the current cell is no longer a date column.
+    ''' when the picker's cell is no longer in the grid.
     ''' </summary>
     Private Sub DateTimePicker_ValueChanged(sender As Object, e As EventArgs)
         Try
@@ -1151,8 +1173,8 @@ Public Class Projektnr
         ' Sort DataTable by SortOrder
         dt.DefaultView.Sort = "SortOrder ASC"
         ' The sorted view is copied into a new table so that the physical order of dt.Rows matches
-        ' the order the grid shows. SwapRows and MoveRow index dt.Rows by the grid's row index, so
-        ' they depend on this. ToTable copies only the rows the view lets through.
+        ' the order the grid shows. SwapRows and MoveRow work on the order of dt.Rows, so they
+        ' depend on this. ToTable copies only the rows the view lets through.
         dt = dt.DefaultView.ToTable()
         ' AcceptChanges marks every row Unchanged. This method is only called from LoadData, right
         ' after loading, so no pending edit is lost. A row added or edited before a call here
@@ -1170,12 +1192,12 @@ Public Class Projektnr
         ' Without a plan number the projects are still saved, but their order is not stored.
         If Plannr <= 0 Then Return
 
-        ' Build order string from DataGridView current row order
+        ' Build order string from the current row order
         Dim orderList As New List(Of String)
-        ' The order is read from the grid rows, so what is stored is the order the grid shows.
-        ' Only positive Id1 values are written.
-        For Each gridRow As DataGridViewRow In DataGridView1.Rows
-            Dim projectId = gridRow.Cells("Id1").Value
+        ' The order is the one the grid shows, read without the search filter, so rows hidden by
+        ' it keep their places. Only positive Id1 values are written.
+        For Each tableRow As DataRowView In New DataView(dt, "", dt.DefaultView.Sort, DataViewRowState.CurrentRows)
+            Dim projectId = tableRow("Id1")
             If projectId IsNot Nothing AndAlso Not IsDBNull(projectId) AndAlso CInt(projectId) > 0 Then
                 orderList.Add(CInt(projectId).ToString())
             End If
@@ -1230,6 +1252,9 @@ Public Class Projektnr
     ''' Swap two rows in DataTable
     ''' </summary>
     Private Sub SwapRows(index1 As Integer, index2 As Integer)
+        ' The grid indices are turned into table indices, since a search filter may hide rows.
+        index1 = TableIndexOf(index1)
+        index2 = TableIndexOf(index2)
         If index1 < 0 OrElse index2 < 0 OrElse index1 >= dt.Rows.Count OrElse index2 >= dt.Rows.Count Then Return
 
         ' Use DataTable.Clone() to create empty table with same schema
@@ -1250,13 +1275,28 @@ Public Class Projektnr
         ' Rebinding resets the grid's position, so callers put the selection back on the moved row
         ' afterwards.
         DataGridView1.DataSource = dt
+        ApplySearchFilter()
     End Sub
+
+    ''' <summary>
+    ''' Table index of the row shown at a grid index, or -1 when no table row is bound there.
+    ''' </summary>
+    Private Function TableIndexOf(gridIndex As Integer) As Integer
+        If gridIndex < 0 OrElse gridIndex >= DataGridView1.Rows.Count Then Return -1
+        Dim view As DataRowView = TryCast(DataGridView1.Rows(gridIndex).DataBoundItem, DataRowView)
+        If view Is Nothing Then Return -1
+        Return dt.Rows.IndexOf(view.Row)
+    End Function
 
     ''' <summary>
     ''' Move row to a specific position (used for drag & drop)
     ''' </summary>
     Private Sub MoveRow(fromIndex As Integer, toIndex As Integer)
-        If fromIndex < 0 OrElse toIndex < 0 OrElse fromIndex >= dt.Rows.Count OrElse toIndex >= dt.Rows.Count Then Return
+        ' toIndex stays a grid index for the selection below; the table indices may differ when a
+        ' search filter hides rows.
+        Dim fromRow As Integer = TableIndexOf(fromIndex)
+        Dim toRow As Integer = TableIndexOf(toIndex)
+        If fromRow < 0 OrElse toRow < 0 OrElse fromRow >= dt.Rows.Count OrElse toRow >= dt.Rows.Count Then Return
 
         ' Use DataTable.Clone() to create empty table with same schema
         Dim newDt As DataTable = dt.Clone()
@@ -1265,11 +1305,11 @@ Public Class Projektnr
         Dim rowList As New List(Of DataRow)(dt.Rows.Cast(Of DataRow)())
 
         ' Move the row from fromIndex to toIndex
-        Dim rowToMove As DataRow = rowList(fromIndex)
+        Dim rowToMove As DataRow = rowList(fromRow)
         ' Removing first shifts later rows down by one, so the row still ends up at toIndex. For
         ' example, moving 0 to 2 in A,B,C,D gives B,C,D and then B,C,A,D.
-        rowList.RemoveAt(fromIndex)
-        rowList.Insert(toIndex, rowToMove)
+        rowList.RemoveAt(fromRow)
+        rowList.Insert(toRow, rowToMove)
 
         ' Import rows in new order (row states are kept so unsaved rows are still saved)
         For Each row As DataRow In rowList
@@ -1278,6 +1318,7 @@ Public Class Projektnr
 
         dt = newDt
         DataGridView1.DataSource = dt
+        ApplySearchFilter()
 
         ' Select the moved row
         DataGridView1.CurrentCell = DataGridView1.Rows(toIndex).Cells(0)
