@@ -50,7 +50,13 @@ Module KMDString
         Header.Password = ParameterGrouddata.WsAuthPassword
 
         ' Replaces the whole layout table with the one from the web service.
-        ReadFileKmd.DataTableKMD = client.GetDataTableKMD(Header)
+        Try
+            ReadFileKmd.DataTableKMD = client.GetDataTableKMD(Header)
+            client.Close()
+        Catch
+            client.Abort()
+            Throw
+        End Try
 
     End Sub
 
@@ -79,9 +85,9 @@ Public Class ReadFileKmd
         Dim Filen As String = "C:\dokumenter1\KMD_Tidsadm.txt"
         If File.Exists(Filen) Then
 
-            Dim objReader As New StreamReader(Filen)
-
             KMDString.LoadDataTableKMD()
+
+            Dim objReader As New StreamReader(Filen)
 
             Dim Los As String = "0797"
             Dim DemoArr(1000000) As String
@@ -105,6 +111,7 @@ Public Class ReadFileKmd
             ' without a trailer Rækker stays 0 and any non-empty file is rejected.
             If Not Linenr = Rækker Then
                 MsgBox("Fejl i antallet af rækker (1201)")
+                objReader.Close()
                 Exit Sub
             End If
 
@@ -146,7 +153,7 @@ Public Class ReadFileKmd
                             End If
 
                         Next
-                        WriteToDB(Individ, Los, SetAlarm & SetAlarm & SetAlarm & SetAlarm & SetAlarm)
+                        WriteToDB(Individ, Los, SetAlarm)
                         Mønster = Mønster & Individ & "-"
                     End If
                 End If
@@ -176,7 +183,6 @@ Public Class ReadFileKmd
                     ' Do not change the ParameterGrouddata.LDAP
                 End Try
             End If
-            MsgBox(Org.Length)
 
 
             Dim ldapConnection As DirectoryEntry = New DirectoryEntry(ParameterGrouddata.LDAP)
@@ -193,7 +199,7 @@ Public Class ReadFileKmd
 
             ' Create a Search Object......
 
-            Dim search As DirectorySearcher = New DirectorySearcher(ldapConnection)
+            Using search As DirectorySearcher = New DirectorySearcher(ldapConnection)
 
             search.Filter = "(employeeID=" & LdapTekst(CPR) & ")"
 
@@ -206,18 +212,22 @@ Public Class ReadFileKmd
 
             ' Every directory account with this employee ID gets its own row; with no match
             ' nothing is written.
-            Dim SearchResultCollection As SearchResultCollection = search.FindAll()
+            Using SearchResultCollection As SearchResultCollection = search.FindAll()
             For Each result As SearchResult In SearchResultCollection
                 ' UID or LogonName is not working
                 Dim Brugernavn As String = ""
-                Brugernavn = result.GetDirectoryEntry().Properties("SAMAccountName").Value.ToString()
                 Dim UserName As String = ""
-                UserName = result.GetDirectoryEntry().Properties("displayName").Value.ToString()
+                Using ResultEntry As DirectoryEntry = result.GetDirectoryEntry()
+                    Brugernavn = ResultEntry.Properties("SAMAccountName").Value.ToString()
+                    UserName = Convert.ToString(ResultEntry.Properties("displayName").Value)
+                End Using
 
                 connect_db.SQL_command("INSERT INTO ValuesPersonaleSystem (BrugernavnAD,Lnogle,DatoTid,Org,Parametre,NavnAD) " &
                                        "VALUES('" & SqlTekst(Brugernavn) & "','" &
                                  SqlTekst(ParameterGrouddata.Lokalnogle) & "','" & Date.Now() & "','" & SqlTekst(LOS) & "','" & SqlTekst(Tekst) & "','" & SqlTekst(UserName) & "')", "", Nothing, True, "")
             Next
+            End Using
+            End Using
 
         Catch ex As Exception
             ' Only unknown-user errors are shown as they are; all others get a general directory
