@@ -30,6 +30,7 @@ Public Class RemovePerson
             Dim conn As New SqlClient.SqlConnection
             conn.ConnectionString = DatoHelper.conn(0)
             conn.Open()
+            Try
 
             Dim ddus, dds, ds3 As New DataSet
 
@@ -74,9 +75,10 @@ Public Class RemovePerson
                 Dim SQLBruger As String = "SELECT Top 1 * FROM Bruger_a where Id1 = @Id1"
                 Dim bru As New SqlClient.SqlDataAdapter(SQLBruger, conn)
                 ' Each Bruger_planer row needs a Bruger_a row for its FatherID. If none exists,
-                ' Rows(0) fails and nothing is saved by the Update below.
+                ' the row is skipped.
                 bru.SelectCommand.Parameters.AddWithValue("@Id1", dds.Tables("Bruger").Rows(i).Item("FatherID"))
                 bru.Fill(ds3, "Bruger1")
+                If ds3.Tables("Bruger1").Rows.Count = 0 Then Continue For
 
                 ' An empty Log counts as an old creation date, so the user can be deactivated. The
                 ' value is only set in ds3, which is never saved.
@@ -146,8 +148,9 @@ Public Class RemovePerson
             ' primary key in the selected columns.
             da6.Update(dds, "Bruger")
 
-
+            Finally
             conn.Close()
+            End Try
         End If
     End Sub
     ''' <summary>
