@@ -109,7 +109,7 @@ Public Class SHFDaysFunctions
         Dim PlanDayLast As Integer = 19000101
         Dim dato3 As Integer = -1
 
-        Dim NormTidOpsaet As Integer = -1
+        Dim NormTidOpsaet As String = "-1"
         Dim dato2 As Integer = 19000101
         Dim timelønnet As String = "1"
         Dim ansfra As Integer = 30000101
