@@ -31,6 +31,7 @@ Module SMS_Module
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
         tegutseb = False
         EndedAt = "Ended   : " & Format(Now, "h:mm:ss") & "." & Now.Millisecond
+        If e.Error IsNot Nothing Then MsgBox(e.Error.Message, , "SMS")
 
         If Notifieonend = True Then MsgBox(Timestamp, , "Protsess Done")
 
@@ -84,6 +85,7 @@ Module SMS_Module
                 Dim con As New SqlClient.SqlConnection
                 con.ConnectionString = DatoHelper.conn(0)
                 con.Open()
+                Try
                 Dim ds As DataSet = New DataSet
                 Dim da As SqlDataAdapter
 
@@ -164,15 +166,19 @@ Module SMS_Module
                         End If
                     End If
                 Next
+                Finally
+                    con.Close()
+                End Try
             End If
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
     Public Sub Send_sms_to_server()
         Dim con As New SqlClient.SqlConnection
         con.ConnectionString = DatoHelper.conn(0)
         con.Open()
+        Try
 
         Dim ds As DataSet = New DataSet
         Dim selectsql1 As String
@@ -208,6 +214,9 @@ Module SMS_Module
             End If
         Next
 
+        Finally
+            con.Close()
+        End Try
     End Sub
 
     Public Function Webservices_sms_to_server(Phone As String, message As Byte(), Ln_Lnogle As String, Sent_by As String) As Object
