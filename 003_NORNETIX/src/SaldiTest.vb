@@ -290,9 +290,9 @@ Module SaldiTest
                     If TjekOK Then
                         tjeksaldo = 0
                         If InStr(KM_Codes, "," & kode & ",") = 0 Then
-                            ' tjek * 3 + 1 is the position of this row's fra in wcline split
-                            ' on "|" when every earlier row was appended.
-                            tjeksaldo = Helper.TilkaldDayAfterDag8(tempSalarySort, wcline, tjek * 3 + 1, Dat, tjeksaldoFirstTime, WeekStart, WeekSlut, fpartstart, Firstdaynumber)
+                            ' The position of this row's fra in wcline split on "|" is three
+                            ' before the end, since this row's triple was appended last.
+                            tjeksaldo = Helper.TilkaldDayAfterDag8(tempSalarySort, wcline, wcline.Split("|"c).Length - 3, Dat, tjeksaldoFirstTime, WeekStart, WeekSlut, fpartstart, Firstdaynumber)
                         End If
                         ' Each row's result becomes the starting day number for the next row,
                         ' and -1 marks a row that is left out of the records.
