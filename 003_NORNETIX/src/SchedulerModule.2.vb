@@ -294,11 +294,12 @@ Partial Module SchedulerModule
                 If gap >= 1 AndAlso gap < need Then
                     Dim placed = False
                     ' The first choice is moving the shift to another free day for the same
-                    ' employee anywhere in the period. A shift moved to a later day is examined
-                    ' again when the outer loop reaches it.
+                    ' employee in the period that still lacks this shift. A shift moved to a later
+                    ' day is examined again when the outer loop reaches it.
                     For alt = 0 To totalDays - 1
                         If alt = d Then Continue For
                         If Not IsFree(e, alt) Then Continue For
+                        If Missing(cov, code, alt) <= 0 Then Continue For
                         If CanAssign(specs, e, alt, code) AndAlso
                            Not ViolatesHardTransitionRule(specs, e, alt, code) Then
                             ' Unassign runs before Assign so coverage never counts the shift
