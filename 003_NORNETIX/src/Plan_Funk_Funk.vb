@@ -832,7 +832,7 @@ Module Plan_Funk_Funk
                 Difkoder(i) = ""
                 For w As Integer = 4 To Difkoder.Count - 1 Step 3
                     If Plan_funk.SplitCode1(Difkoder(w), "Code") = "853" Then
-                        Difkoder(w) = Difkoder(i)
+                        Difkoder(w) = cod
                     End If
                 Next
                 ' Find 853 - start adding in codes before
@@ -859,7 +859,7 @@ Module Plan_Funk_Funk
                 Difkoder(i) = ""
                 For w As Integer = 4 To Difkoder.Count - 1 Step 3
                     If Plan_funk.SplitCode1(Difkoder(w), "Code") = "853" Then
-                        Difkoder(w) = Difkoder(i)
+                        Difkoder(w) = Difkoder(i - 3)
                     End If
                 Next
 
@@ -871,7 +871,7 @@ Module Plan_Funk_Funk
                 Difkoder(i) = ""
                 For w As Integer = 4 To Difkoder.Count - 1 Step 3
                     If Plan_funk.SplitCode1(Difkoder(w), "Code") = "853" Then
-                        Difkoder(w) = Difkoder(i)
+                        Difkoder(w) = Difkoder(i - 3)
                     End If
                 Next
             End If
