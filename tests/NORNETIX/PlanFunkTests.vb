@@ -32,4 +32,11 @@ Public Class PlanFunkTests
         Assert.True(Tast("a"c))
         Assert.True(Tast("-"c))
     End Sub
+
+    <Fact>
+    Public Sub WorkTimeSort_KeepsAnIdThatIsPartOfAnIdBeforeIt()
+        ' Id 12 leads (category 1), id 2 works (category 2): 2 is no entry of the leaders' list.
+        Dim Sorter = GetType(ParameterGrouddata).Assembly.GetType("NORNETIX.Plan_Funk_Funk").GetMethod("Sorter_alfabetisk_arbejdstid")
+        Assert.Equal("12,2", Sorter.Invoke(Nothing, New Object() {"12,2", "12|1,2|2", ""}))
+    End Sub
 End Class
