@@ -685,9 +685,9 @@ Module Plan_Wish_Module
                             MsgBox("Kan ikke indsætte hele pakken ")
 
                         End If
-                    ElseIf _
+                    ElseIf col + i - DagPakkenStartes >= 0 AndAlso col + i - DagPakkenStartes < Plan_wish.DataGridView1.Columns.Count AndAlso (
                         (Plan_wish.Runde3 = False AndAlso Plan_wish.Runde2 = False AndAlso InStr(Plan_wish.Lock(col + i - DagPakkenStartes), "-0-") = 0 AndAlso InStr(Plan_wish.Lock(col + i - DagPakkenStartes), "-" & Plan_wish.FunktionValue(FunkNr, 0) & "-") = 0) OrElse
-                        (Plan_wish.Runde2 = True AndAlso (CInt(Plan_wish.DataGridView1.Rows(FunkNr).Cells(col + i - DagPakkenStartes).Tag.ToString) < CInt(Plan_wish.Bemanding(col + i - DagPakkenStartes, FunkNr).ToString)) AndAlso InStr(Plan_wish.Lock(col + i - DagPakkenStartes), "-0-") = 0 AndAlso InStr(Plan_wish.Lock(col + i - DagPakkenStartes), "-" & Plan_wish.FunktionValue(FunkNr, 0) & "-") = 0) Then
+                        (Plan_wish.Runde2 = True AndAlso (CInt(Plan_wish.DataGridView1.Rows(FunkNr).Cells(col + i - DagPakkenStartes).Tag.ToString) < CInt(Plan_wish.Bemanding(col + i - DagPakkenStartes, FunkNr).ToString)) AndAlso InStr(Plan_wish.Lock(col + i - DagPakkenStartes), "-0-") = 0 AndAlso InStr(Plan_wish.Lock(col + i - DagPakkenStartes), "-" & Plan_wish.FunktionValue(FunkNr, 0) & "-") = 0)) Then
                         Plan_wish.InsertInCell(FunkNr, col + i - DagPakkenStartes, Id1, "")
                         Dim Temp As String = ""
                         For i1 = Plan_wish.StartRowFunktioner To Plan_wish.DataGridView1.Rows.Count - 1
