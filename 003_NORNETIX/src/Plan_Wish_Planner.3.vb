@@ -598,7 +598,7 @@ Partial Public Class Plan_Wish_Planner
                                 ' This sets the point size to 792 / DpiX, which keeps the text at
                                 ' 11 px high on any screen. At 96 DPI that is 8.25 pt, and at 120
                                 ' DPI it is 6.6 pt.
-                                FontUsed = New Font(FontUsed.Name, 792 / (CreateGraphics.DpiX), FontUsed.Style, FontUsed.Unit, FontUsed.GdiCharSet, FontUsed.GdiVerticalFont)
+                                FontUsed = New Font(FontUsed.Name, 792 / (e.Graphics.DpiX), FontUsed.Style, FontUsed.Unit, FontUsed.GdiCharSet, FontUsed.GdiVerticalFont)
                                 e.Graphics.DrawString(Funktioner_Colors(0), FontUsed, b, NameRectTimeAften1, strFormat)
                                 If Not s = StringColors.Length - 1 Then  'omgår fejlen ved sidste kolonne
                                     Strcolor = New SolidBrush(ColorTranslator.FromHtml("Black"))
@@ -658,7 +658,7 @@ Partial Public Class Plan_Wish_Planner
                                             }
                                     Dim b As New SolidBrush(ColorTranslator.FromHtml("Black"))
                                     Dim FontUsed As Font = New Font("Verdana", 8, FontStyle.Italic)
-                                    FontUsed = New Font(FontUsed.Name, 792 / (CreateGraphics.DpiX), FontUsed.Style, FontUsed.Unit, FontUsed.GdiCharSet, FontUsed.GdiVerticalFont)
+                                    FontUsed = New Font(FontUsed.Name, 792 / (e.Graphics.DpiX), FontUsed.Style, FontUsed.Unit, FontUsed.GdiCharSet, FontUsed.GdiVerticalFont)
                                     e.Graphics.DrawString(Funktioner_Colors(0), FontUsed, b, NameRectTimeAften1, strFormat)
                                     If Not s = StringColorsUser.Length - 1 Then  'omgår fejlen ved sidste kolonne
                                         Strcolor = New SolidBrush(ColorTranslator.FromHtml("Black"))
