@@ -900,9 +900,10 @@ Module PlanerHtml_new
             Dataset.Tables("Plan").Rows(0)("Ugeplan_sendt_til_web") = 0
             If InStr(ParameterGrouddata.Serverstreng, "DBMSSOCN ") > 0 Then
 
+                Dim server As Gem_arbejdsplanSoapClient = Nothing
                 Try
                     System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
-                    Dim server As New Gem_arbejdsplanSoapClient
+                    server = New Gem_arbejdsplanSoapClient
                     ' The limit is a fixed 4 seconds; WebservicesConnection is not consulted here.
                     server.InnerChannel.OperationTimeout = New TimeSpan(0, 0, 4)
                     If server.Gem_arbjdsplanerWithId(ParameterGrouddata.Ln.Substring(0, 3) & "_" & ParameterGrouddata.Lokalnogle, Plan_new.Ugedato, DatoHelper.Id2Plan(Plan_new.plannr), UgeplanHTMLmd5, UgeplanHTMLKoderMD5, Plan_new.plannr) = "OK" Then
@@ -917,6 +918,8 @@ Module PlanerHtml_new
                 Catch ex As Exception
                     Planer_udgive_vent(ParameterGrouddata.Ln.Substring(0, 3) & "_" & ParameterGrouddata.Lokalnogle, Plan_new.Ugedato, DatoHelper.Id2Plan(Plan_new.plannr), UgeplanHTMLmd5, UgeplanHTMLKoderMD5, True, Plan_new.plannr)
                     Dataset.Tables("Plan").Rows(0)("Ugeplan_sendt_til_web") = -1
+                Finally
+                    CloseServer(server)
                 End Try
 
             End If
@@ -977,9 +980,10 @@ Module PlanerHtml_new
         Dataset = SQLArray(0)
         Dataadap = SQLArray(1)
         For x = 0 To Dataset.Tables("Plan").Rows.Count - 1 Step 1
+            Dim server As Gem_arbejdsplanSoapClient = Nothing
             Try
                 System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
-                Dim server As New Gem_arbejdsplanSoapClient
+                server = New Gem_arbejdsplanSoapClient
                 ' The timeout is 8 seconds per row, or 2 when WebservicesConnection is off.
                 Dim ConTimeout As Integer = 8
                 If ParameterGrouddata.WebservicesConnection = False Then ConTimeout = 2
@@ -989,6 +993,8 @@ Module PlanerHtml_new
 
                 End If
             Catch ex As Exception
+            Finally
+                CloseServer(server)
             End Try
         Next
         SQL_SaveDataset(Dataset, Dataadap, "Plan", "transfere_lost_plans_to_web", Nothing, False, "", "", "")
