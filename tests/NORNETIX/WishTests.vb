@@ -64,6 +64,13 @@ Public Class WishTests
     Public Sub A_wish_period_made_in_Admin_Perioder_is_the_one_the_wish_plan_opens()
         Assert.Equal({"0", "P", "29", "P|Skriv jeres ønsker|29", ""}, Run("Periode"))
     End Sub
+
+    ' Bo's third day holds wish function 11 and Dag (1), both at 08:00-16:00; Dag's standard day copied onto it sets
+    ' Dag's times back to 07:00-15:00 and leaves function 11's as they were.
+    <Fact>
+    Public Sub A_pasted_wish_changes_only_its_own_function_and_not_one_whose_number_ends_in_the_same_digit()
+        Assert.Equal({",bÿ1||,bÿ1þ11|0800|1600|D", ""}, Run("Samme"))
+    End Sub
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain; message boxes are answered Yes/OK and kept.</summary>
@@ -279,5 +286,17 @@ Public Class WishJobs
         r.Add(String.Join("|", o.Periode.Text.Replace(P, "P"), o.MeddelelseTextBox.Text, o.DataGridView1.ColumnCount))
         r.Add(Fejl())
         Return r.ToArray
+    End Function
+
+    Public Function Samme(k As String) As String()
+        Dim n = Login(k, "bo", True, ",bÿ1##,bÿ11|0800|1600|Dþ1|0800|1600|D")
+        Sql("INSERT INTO WishPlanOpsaetning (Id1, Lnogle, Aplan, Nr, WishNavn, ShortNametext, WishKoder, Color, Bemanding1, Bemanding2, Type, Sorter, Funktions_Start, Funktions_Slut) VALUES (11, @Lnogle, 1, 1, 'Dag 2', 'D2', '0700|1500|D,0700|1500|D,0700|1500|D,0700|1500|D,0700|1500|D,0700|1500|D,0700|1500|D', '#FFFF80', '-1-1-1-1-1-1-1-', '-1-1-1-1-1-1-1-', '', '3', 20240101, 30000101)")
+        Dim w = Oenskeplanen(n)
+        Dim g = w.DataGridView1
+        g.CurrentCell = g(0, 3)
+        w.CopyToolStripMenuItem.PerformClick()
+        g.CurrentCell = g(2, 3)
+        w.PasteToolStripMenuItem.PerformClick()
+        Return {Dage(3), Fejl()}
     End Function
 End Class
