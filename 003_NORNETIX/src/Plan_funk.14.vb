@@ -121,7 +121,7 @@ Partial Module Plan_funk
             For i As Integer = 2 To SeMødetider.Count - 1 Step 3
                 Dim visMøde As Boolean = False
                 For j As Integer = 0 To maxMTTKoder - 1
-                    If MTTKoder(j, 1).ToLower = SplitCode1(SeMødetider(i + 2), "Code") AndAlso MTTKoder(j, 4).ToLower = "1" Then
+                    If MTTKoder(j, 1).ToLower = SplitCode1(SeMødetider(i + 2), "Code").ToLower AndAlso MTTKoder(j, 4).ToLower = "1" Then
                         visMøde = True : Exit For
                     End If
                 Next
@@ -374,6 +374,7 @@ Partial Module Plan_funk
                 ' and 0 let the first part pass on any start below 3200 or any positive end.
                 If DelensPeriodeStart < InsertHHMM OrElse DelensPeriodeSlut > ValHHMM Then
                     If DelensPeriodeStart <> "-1" AndAlso DelensPeriodeSlut <> "-1" Then
+                        Dim SlutTal As Integer = CInt(DelensPeriodeSlut)
                         ' A part ending exactly at midnight is shown as 0000 rather than 2400.
                         If DelensPeriodeSlut = "2400" Then
                             DelensPeriodeSlut = "0000"
@@ -385,12 +386,12 @@ Partial Module Plan_funk
                         If InsertTime = "1" AndAlso CInt(DelensPeriodeStart) > Startwork Then
                             NewUserCodeFunction = NewUserCodeFunction & " (" & FormaterTid(DelensPeriodeStart) & textkodeFunction & ") "
                         End If
-                        If InsertTime = "2" AndAlso Endwork > CInt(DelensPeriodeSlut) Then
+                        If InsertTime = "2" AndAlso Endwork > SlutTal Then
                             NewUserCodeFunction = NewUserCodeFunction & " (" & FormaterTid(DelensPeriodeSlut) & textkodeFunction & ") "
                         End If
                         ' AndAlso binds tighter than OrElse, so this means mode 3 with either the
                         ' start or the end differing from the norm time.
-                        If (InsertTime = "3") AndAlso Startwork <> CInt(DelensPeriodeStart) OrElse InsertTime = "3" AndAlso Endwork <> CInt(DelensPeriodeSlut) Then
+                        If (InsertTime = "3") AndAlso Startwork <> CInt(DelensPeriodeStart) OrElse InsertTime = "3" AndAlso Endwork <> SlutTal Then
                             NewUserCodeFunction = NewUserCodeFunction & " (" & FormaterTid(DelensPeriodeStart) & " - " & FormaterTid(DelensPeriodeSlut) & textkodeFunction & ") "
                             ' Marks the end as next day only when it lies more than 2400 HHMM
                             ' units after the start, for example 0800 to 3300.
@@ -401,13 +402,13 @@ Partial Module Plan_funk
                         If InsertTime = "4" AndAlso Startwork <> CInt(DelensPeriodeStart) Then
                             NewUserCodeFunction = NewUserCodeFunction & " (" & FormaterTid(DelensPeriodeStart) & textkodeFunction & ") "
                         End If
-                        If InsertTime = "5" AndAlso Endwork <> CInt(DelensPeriodeSlut) Then
+                        If InsertTime = "5" AndAlso Endwork <> SlutTal Then
                             NewUserCodeFunction = NewUserCodeFunction & " (" & FormaterTid(DelensPeriodeSlut) & textkodeFunction & ") "
                         End If
                         If InsertTime = "6" AndAlso CInt(DelensPeriodeStart) < Startwork Then
                             NewUserCodeFunction = NewUserCodeFunction & " (" & FormaterTid(DelensPeriodeStart) & textkodeFunction & ") "
                         End If
-                        If InsertTime = "7" AndAlso Endwork < CInt(DelensPeriodeSlut) Then
+                        If InsertTime = "7" AndAlso Endwork < SlutTal Then
                             NewUserCodeFunction = NewUserCodeFunction & " (" & FormaterTid(DelensPeriodeSlut) & textkodeFunction & ") "
                         End If
                         If InsertTime = "8" AndAlso IsNumeric(DelensPeriodeSlut) AndAlso IsNumeric(DelensPeriodeStart) Then
