@@ -164,10 +164,13 @@ Partial Module Plan_funk
 
                         'gammel nok version der kun varer skiftets start og slut. ellers fortsætter linje med det den står for, går resten igennem. 
                         If linjepanr.Length <= 9 Then 'Den gamle 6 talsversion ligenu, starter med at opdateres 
-                            ' All four checks test the length before padding, so a line with 6 to
+                            ' All checks test the length before padding, so a line with 5 to
                             ' 9 fields always ends with 10, and the added last field is "M". With
                             ' 7 fields, for example, "|", "|" and "|M" are appended.
-                            If linjepanr.Length = 6 Then
+                            If linjepanr.Length = 5 Then
+                                LinjelistePlanAnsat(m) += "|"
+                            End If
+                            If linjepanr.Length <= 6 Then
                                 LinjelistePlanAnsat(m) += "|"
                             End If
                             If linjepanr.Length <= 7 Then
