@@ -10,14 +10,14 @@ Partial Module Plan_funk
 	Public Function FindUserCodeForFunctionOld(ByVal InsertTime As String, ByVal UserCode As String, ByVal Dat As Date, ByVal diffmodetid As String, ByVal StartInt As String, ByVal SlutInt As String, ByVal Fremmode_kategori As String) As Object
 
 		' UserCode holds start|end|code triples from index 2. The first entry whose code matches
-		' an MTT code with column 4 = "1" returns a meeting label. The codes are lowercased before
-		' comparing, so the plan code must already be lower-case to match.
+		' an MTT code with column 4 = "1" returns a meeting label. Both codes are lowercased before
+		' comparing.
 		If Fremmode_kategori = "1" Then
 			Dim Meetingmode() As String = UserCode.Split("|")
 			For mx As Integer = 2 To Meetingmode.Count - 1 Step 3
 				Dim Found As Boolean = False
 				For i = 0 To ParameterMttKoder_Helligdage.maxMTTKoder - 1
-					If ParameterMttKoder_Helligdage.MTTKoder(i, 1).ToLower = Meetingmode(mx + 2) AndAlso ParameterMttKoder_Helligdage.MTTKoder(i, 4).ToLower = "1" Then
+					If ParameterMttKoder_Helligdage.MTTKoder(i, 1).ToLower = Meetingmode(mx + 2).ToLower AndAlso ParameterMttKoder_Helligdage.MTTKoder(i, 4).ToLower = "1" Then
 						Found = True
 						Exit For
 					End If
