@@ -39,4 +39,20 @@ Public Class PlanFunkTests
         Dim Sorter = GetType(ParameterGrouddata).Assembly.GetType("NORNETIX.Plan_Funk_Funk").GetMethod("Sorter_alfabetisk_arbejdstid")
         Assert.Equal("12,2", Sorter.Invoke(Nothing, New Object() {"12,2", "12|1,2|2", ""}))
     End Sub
+
+    <Fact>
+    Public Sub RemoveTimeInText_RemovesTwoTimePartsSideBySide()
+        Assert.Equal("Kursus", Run("RemoveTimeInText", "Kursus (7:30-12:00)(13:00-15:30)", False))
+    End Sub
+
+    <Fact>
+    Public Sub PlanAnsat_FiveFieldLine_IsPaddedLikeATenFieldLine()
+        Dim SD As String = ",20240101|20241231|10001|10000|33305|M|01,"
+        Assert.Equal("1|20240101|20241231|0|Tj: 10001|1.0000|2||1|M|01|100|110|A1", Run("GetPlanAnsatFromPlanAnsatSD_Plustid", "1", ",1|20240101|30000101|0|Tj: 10001", SD, "100", "110", "A1", ""))
+    End Sub
+
+    <Fact>
+    Public Sub Lonnummer_KeepsANumberThatIsPartOfAnEarlierOne()
+        Assert.Equal("Tj: 12345 / Tj: 1234", Run("Find_lonnummer", New String() {"1|20240101|30000101|0|Tj: 12345", "2|20240101|30000101|0|Tj: 1234"}, 20240601, 20240601, "0"))
+    End Sub
 End Class
