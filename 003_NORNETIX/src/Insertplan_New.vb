@@ -38,7 +38,7 @@ Public Class Insertplan_New
     Public Shared uge As Integer
     Public Shared aar As Integer
 
-    Public Declare Function GetInputState Lib "user32" () As Long
+    Public Declare Function GetInputState Lib "user32" () As Integer
 
     ''' <summary>
     ''' Turns one plan line into "service number|day|day…" before handing it to Udfyld_Enkelte_Dag.

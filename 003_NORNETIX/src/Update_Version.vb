@@ -11,7 +11,7 @@ Module Update_Version
     ''' Returns nonzero when mouse or keyboard input is waiting. The updater wait loops use it so
     ''' they only pump messages when needed.
     ''' </summary>
-    Declare Function GetInputState Lib "user32" () As Long
+    Declare Function GetInputState Lib "user32" () As Integer
 
     ''' <summary>
     ''' Every early Exit Sub below ends the whole startup update pass. Only an exception that
