@@ -18,6 +18,15 @@ Public Class VikarTests
         StandIn.Soap()
         Assert.Equal({"1||0", "Panel: True", "3|Ring til Anne|0"}, CType(StandIn.InDomain(GetType(VikarJobs), "NorneTix.exe.config", "Salg", "V" & Guid.NewGuid.ToString("N").Substring(0, 12)), String()))
     End Sub
+
+    ' Two shifts for sale on Sunday's day shift show as two bands on the cell's sale panel, the first offer at the
+    ' top; a double-click on the top band opens that offer in Vikar, which saves 3 and a text to it.
+    <Fact>
+    Public Sub The_top_band_of_the_sale_panel_opens_the_first_offer()
+        StandIn.SqlServer()
+        StandIn.Soap()
+        Assert.Equal({"3|Ring til Anne;1|Anden"}, CType(StandIn.InDomain(GetType(VikarJobs), "NorneTix.exe.config", "ToTilbud", "V" & Guid.NewGuid.ToString("N").Substring(0, 12)), String()))
+    End Sub
 End Class
 
 ''' <summary>The job, run inside its own AppDomain: input boxes take their default, Vikar gets 3 and a text and Gem.</summary>
@@ -73,6 +82,42 @@ Public Class VikarJobs
             Hæv(Panel, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0))
             Vent(500)
             r.Add(Tilbud())
+        Catch ex As Exception
+            Fejl.Add("Fejl: " & ex.ToString)
+        Finally
+            Closer.Stop()
+            For Each f In Application.OpenForms.Cast(Of Form).ToList
+                f.Dispose()
+            Next
+        End Try
+        Return r.Concat(Fejl).ToArray
+    End Function
+
+    Public Function ToTilbud(k As String) As String()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
+        AddHandler Application.ThreadException, Sub(s, e) Fejl.Add("Fejl: " & e.Exception.ToString)
+        Eksempel("VikarTests", k)
+        Sql("UPDATE [Plan] SET Vikar = 'True' WHERE Lnogle = @Lnogle", New SqlParameter("@Lnogle", k))
+        Closer.Start()
+        Dim r As New List(Of String)
+        Try
+            LogInd(k)
+            Item(CType(Ctl(NORNETIX.My.MyProject.Forms.Nyheder, "RedigereToolStripMenuItem"), ToolStripMenuItem).DropDownItems, "Demoplan", "Demoplan").PerformClick()
+            Dim p = NORNETIX.My.MyProject.Forms.Plan_new
+            Dim Grid As DataGridView = Ctl(p, "DataGridView1")
+            Vent(Function() Grid.Rows.Count > 0)
+            For Each t In {"Første", "Anden"}
+                Sql("INSERT INTO Vagtersalgtilbyd (Antal, Dato, Datoudlob, Lnogle, [Plan], Rum, Rumtype, Tekst) VALUES (1, @Dato, '0', @Lnogle, 1, 1, 'Dagvagt', @Tekst)",
+                    New SqlParameter("@Dato", CInt(Grid.Columns(13).HeaderCell.Tag)), New SqlParameter("@Lnogle", k), New SqlParameter("@Tekst", t))
+            Next
+            CType(Ctl(p, "OK"), Button).PerformClick()
+            Vent(Function() Grid.Rows.Count > 0)
+            p.Left = -1000
+            Grid.CurrentCell = Grid(13, 0)
+            Vent(500)
+            Hæv(CType(Ctl(p, "LedigVagtPanel"), Panel), "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0))
+            Vent(500)
+            r.Add(String.Join(";", Sql("SELECT Antal, Tekst FROM Vagtersalgtilbyd WHERE Lnogle = @Lnogle ORDER BY Id1", New SqlParameter("@Lnogle", k)).Rows.Cast(Of DataRow).Select(Function(x) x(0) & "|" & x(1))))
         Catch ex As Exception
             Fejl.Add("Fejl: " & ex.ToString)
         Finally
