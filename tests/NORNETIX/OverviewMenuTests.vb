@@ -43,6 +43,12 @@ Public Class OverviewMenuTests
     Public Sub Vis_plan_for_opens_the_persons_plan()
         Assert.Equal({"Plan for 'ANNE'", ""}, Run("VisPlan"))
     End Sub
+
+    ' A heading made with "Opret" in "Sorter rækkefølge" is opened again by a double-click, to be renamed or deleted.
+    <Fact>
+    Public Sub Sorter_raekkefoelge_opens_a_new_heading_again()
+        Assert.Equal({"Nattevagter|Gem", ""}, Run("Overskrift"))
+    End Sub
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
@@ -226,5 +232,28 @@ Public Class OverviewMenuJobs
         Dim r = {If(v Is Nothing, "", v.Text), String.Join("|", Beskeder)}
         f.Close()
         Return r
+    End Function
+
+    Public Function Overskrift(k As String) As String()
+        Start(k, "anne")
+        Plan_new_Oversigt_Funk.OpenOverview(New ToolStripMenuItem With {.Tag = "1|"}, EventArgs.Empty)
+        Vent(500)
+        Dim f = NORNETIX.My.MyProject.Forms.Plan_new_OversigtLon
+        Dim r As String = ""
+        Dim s As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler s.Tick, Sub()
+                               Dim w = Application.OpenForms.OfType(Of Plan_new_Oversigt_sort).FirstOrDefault
+                               If w Is Nothing Then Exit Sub
+                               s.Stop()
+                               w.TextBox1.Text = "Nattevagter"
+                               w.Button3.PerformClick()
+                               Hæv(w.ClassFastDataGridView1, "OnCellMouseDoubleClick", New DataGridViewCellMouseEventArgs(0, 0, 0, 0, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)))
+                               r = w.TextBox1.Text & "|" & w.Button3.Text
+                               w.Button2.PerformClick()
+                           End Sub
+        s.Start()
+        f.SorterRækkefølgeToolStripMenuItem.PerformClick()
+        f.Close()
+        Return {r, String.Join("|", Beskeder)}
     End Function
 End Class
