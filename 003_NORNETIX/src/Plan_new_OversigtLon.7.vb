@@ -32,7 +32,7 @@ Partial Public Class Plan_new_OversigtLon
             End If
             ' A selected cell after the gap means the selection is not one run, so the user is
             ' warned and nothing is collected; Exit Function then returns Nothing.
-            If FirstCol > -1 AndAlso LastCol > -1 AndAlso DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).Cells(x).Selected AndAlso x < (DataGridView1.Columns.Count - 1) Then
+            If FirstCol > -1 AndAlso LastCol > -1 AndAlso DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).Cells(x).Selected AndAlso LastCol < x Then
                 MsgBox("Forkert markering af felter")
                 Exit Function
             End If
@@ -105,7 +105,7 @@ Partial Public Class Plan_new_OversigtLon
             If FirstCol > -1 AndAlso x = DataGridView1.Columns.Count - 1 AndAlso LastCol = -1 AndAlso DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).Cells(x).Selected Then
                 LastCol = x
             End If
-            If FirstCol > -1 AndAlso LastCol > -1 AndAlso DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).Cells(x).Selected AndAlso x < (DataGridView1.Columns.Count - 1) Then
+            If FirstCol > -1 AndAlso LastCol > -1 AndAlso DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).Cells(x).Selected AndAlso LastCol < x Then
                 MsgBox("Forkert markering af felter")
                 Exit Sub
             End If
@@ -192,7 +192,7 @@ Partial Public Class Plan_new_OversigtLon
             If FirstCol > -1 AndAlso x = DataGridView1.Columns.Count - 1 AndAlso LastCol = -1 AndAlso DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).Cells(x).Selected Then
                 LastCol = x
             End If
-            If FirstCol > -1 AndAlso LastCol > -1 AndAlso DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).Cells(x).Selected AndAlso x < (DataGridView1.Columns.Count - 1) Then
+            If FirstCol > -1 AndAlso LastCol > -1 AndAlso DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).Cells(x).Selected AndAlso LastCol < x Then
                 MsgBox("Forkert markering af felter")
                 Exit Sub
             End If
