@@ -47,9 +47,9 @@ Partial Public Class Lon
                 Dim parts = values(i).Split("|")
                 Dim parts_next = values(i + 1).Split("|")
                 If parts.Length = 3 AndAlso parts_next.Length = 3 AndAlso parts(1) = parts_next(1) Then
-                    Dim val = CDbl(parts(2))
-                    Dim val_next = CDbl(parts_next(2))
-                    Dim newval = parts(0) & "|" & parts(1) & "|" & If(parts(2).StartsWith("+") AndAlso parts_next(2).StartsWith("+"), "+", "") & FormatNumber(val + val_next, 2)
+                    Dim val = If(parts(2).StartsWith("+"), 1, -1) * CDbl(parts(2))
+                    Dim val_next = If(parts_next(2).StartsWith("+"), 1, -1) * CDbl(parts_next(2))
+                    Dim newval = parts(0) & "|" & parts(1) & "|" & If(val + val_next > 0, "+", "") & FormatNumber(Math.Abs(val + val_next), 2)
                     values(i) = newval
                     values(i + 1) = ""
                 End If
