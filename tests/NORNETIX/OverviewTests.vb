@@ -43,6 +43,12 @@ Public Class OverviewTests
     Public Sub The_read_only_views_show_the_week_and_the_next()
         Assert.Equal({"Planread1_new:Dagvagt|ANNE|ANNE", "Planread1_new:Dagvagt|CARLA|CARLA", "Planread2_new:Aftenvagt|BO|BO", "Planread2_new:Aftenvagt|ANNE|ANNE", ""}, Run("Laes"))
     End Sub
+
+    ' A planner whose right on the plan runs four weeks ahead swaps codes on days within them, with no message.
+    <Fact>
+    Public Sub A_swap_within_a_dated_right_swaps_the_codes()
+        Assert.Equal({"Aften|1500|2300|A", "Dag|0700|1500|D", ""}, Run("BytDateret"))
+    End Sub
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
@@ -51,6 +57,8 @@ Public Class OverviewJobs
 
     Private ReadOnly Beskeder As New List(Of String)
     Private Id1 As New Dictionary(Of String, Integer)
+    ' Anne's right on the plan: "-1-", or a dated right such as "-1(U4)-" (the plan's next four weeks).
+    Private Rettighed As String = "-1-"
 
     Private Shared Function Kald(f As Object, Navn As String, ParamArray Args() As Object) As Object
         Return f.GetType.GetMethod(Navn, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Args)
@@ -80,7 +88,7 @@ Public Class OverviewJobs
         Plan_funk.Alle_Users = New All_Users(True)
         Plan_funk.Logon_user = New SingleUser
         All_Users.GetSingelUserFromId1(Plan_funk.Logon_user, Id1("anne"))
-        Plan_funk.Logon_user.Super = "-1-"
+        Plan_funk.Logon_user.Super = Rettighed
         Dim Lukker As New Windows.Forms.Timer With {.Interval = 200}
         AddHandler Lukker.Tick, Sub()
                                     For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList
@@ -180,5 +188,10 @@ Public Class OverviewJobs
         Next
         r.Add(String.Join("|", Beskeder))
         Return r.ToArray
+    End Function
+
+    Public Function BytDateret() As String()
+        Rettighed = "-1(U4)-"
+        Return Byt()
     End Function
 End Class
