@@ -306,7 +306,7 @@ Partial Public Class Planread1_new
         If seite.ShowDialog() = DialogResult.OK Then
 
             PrintDocument1.PrinterSettings = seite.PrinterSettings
-            PrintDocument1.PrinterSettings.DefaultPageSettings.Landscape = PrintOptions.Landsacpe
+            PrintDocument1.DefaultPageSettings.Landscape = PrintOptions.Landsacpe
             If PrintOptions.A4_ = True Then
                 ' PaperSize is in hundredths of an inch, so 827 x 1169 means 8.27 x 11.69 inches.
                 Me.PrintDocument1.DefaultPageSettings.PaperSize = New System.Drawing.Printing.PaperSize("A4", 827, 1169)
