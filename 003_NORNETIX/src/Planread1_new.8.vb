@@ -50,6 +50,10 @@ Partial Public Class Planread1_new
         Dim dr As DataRow
         Dim ds As New DataSet
         ds = connect_db.SQL_con("SELECT TOP 1 Afsp_Saldo FROM [plan] where Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and id = " & Val(plannr), "Plan", "Planread1 SeAfspSaldoToolStripMenuItem_Click", Nothing, False, True, "", "")
+        If ds.Tables("Plan").Rows.Count = 0 Then
+            MsgBox("Der er ikke uploaded en feriesaldo. Kontakt din planlægger.")
+            Exit Sub
+        End If
         dr = ds.Tables("Plan").Rows(0)
         If dr.Item("Afsp_Saldo").ToString <> "" Then
             Dim data() As Byte
