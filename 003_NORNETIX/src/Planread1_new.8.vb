@@ -245,16 +245,16 @@ Partial Public Class Planread1_new
                                 Dim e2 As Graphics = Me.CreateGraphics
                                 Symbol_text.Width = e2.MeasureString(Symbol_text.Text, Symbol_text.Font).Width
                                 e2.Dispose()
-                                If MousePosition.Y + Symbol_text.Height + 20 > Me.Height Then
-                                    Symbol_text.Top = MousePosition.Y - Symbol_text.Height
+                                If mousepos.Y + Symbol_text.Height + 20 > Me.Height Then
+                                    Symbol_text.Top = mousepos.Y - Symbol_text.Height
                                 Else
-                                    Symbol_text.Top = MousePosition.Y - 30
+                                    Symbol_text.Top = mousepos.Y - 30
                                 End If
 
-                                If MousePosition.X + Symbol_text.Width > Me.Width Then
-                                    Symbol_text.Left = MousePosition.X - Symbol_text.Width
+                                If mousepos.X + Symbol_text.Width > Me.Width Then
+                                    Symbol_text.Left = mousepos.X - Symbol_text.Width
                                 Else
-                                    Symbol_text.Left = MousePosition.X + 10
+                                    Symbol_text.Left = mousepos.X + 10
                                 End If
                                 Symbol_text.Visible = True
                                 Symbol_text.BringToFront()
@@ -327,17 +327,17 @@ Partial Public Class Planread1_new
 
 
 
-                If MousePosition.Y + exchange_ListBox.Height + 20 > Me.Height Then
-                    exchange_ListBox.Top = MousePosition.Y - exchange_ListBox.Height + ((Me.Height - 30) - MousePosition.Y)
-                    If exchange_ListBox.Top > MousePosition.Y - 29 Then exchange_ListBox.Top = MousePosition.Y - 30 ' resultatet pga rod lodret streg kan være at listboxen kommer til at dække musemarkøren til at den peger med tippen
+                If mousepos.Y + exchange_ListBox.Height + 20 > Me.Height Then
+                    exchange_ListBox.Top = mousepos.Y - exchange_ListBox.Height + ((Me.Height - 30) - mousepos.Y)
+                    If exchange_ListBox.Top > mousepos.Y - 29 Then exchange_ListBox.Top = mousepos.Y - 30 ' resultatet pga rod lodret streg kan være at listboxen kommer til at dække musemarkøren til at den peger med tippen
                 Else
-                    exchange_ListBox.Top = MousePosition.Y - 30
+                    exchange_ListBox.Top = mousepos.Y - 30
                 End If
 
-                If MousePosition.X + exchange_ListBox.Width > Me.Width Then
-                    exchange_ListBox.Left = MousePosition.X - exchange_ListBox.Width
+                If mousepos.X + exchange_ListBox.Width > Me.Width Then
+                    exchange_ListBox.Left = mousepos.X - exchange_ListBox.Width
                 Else
-                    exchange_ListBox.Left = MousePosition.X
+                    exchange_ListBox.Left = mousepos.X
                 End If
 
                 Try
