@@ -413,6 +413,8 @@ Partial Public Class Planread2_new
             OutlookUpdatePlanLock = True
             exchange = Er_bruger_optaget_I_Exchange(DataGridView1, navn, Maxnavnid1, datetodato(Ugedato, ""), plannr, Outlookaftaler).ToString.Split(Chr(253))
             OutlookUpdatePlanLock = False
+        Else
+            exchange = New String() {""}
         End If
 
 

@@ -12,7 +12,7 @@ Partial Public Class Planread2_new
         If CancelOutlookAftaler = False Then
             ' exchange(0) is the calendar sync marker appended to the search text. The optional
             ' second entry is the status tooltip, and the optional third is the imported week.
-            SogtextSymbolExchange += exchange(0) 'f.eks.   e-1 / e-2 
+            If InStr(SogtextSymbolExchange, exchange(0)) = 0 Then SogtextSymbolExchange += exchange(0) 'f.eks.   e-1 / e-2 
             If exchange.Count > 1 Then
                 ExchangePIX.Tag = exchange(1)
                 ToolTip1.SetToolTip(ExchangePIX, exchange(1))
