@@ -290,7 +290,7 @@ Partial Public Class Planread2_new
                 If (AntalIrum.Length > ugedag AndAlso IsNumeric(AntalIrum(ugedag)) AndAlso CInt(AntalIrum(ugedag)) > 0) OrElse (e.ColumnIndex > 0 AndAlso e.RowIndex > -1 AndAlso DGV1ST(e.RowIndex).CountFromFunctions IsNot Nothing AndAlso DGV1ST(e.RowIndex).CountFromFunctions.ToString.Trim("-"c) <> "") Then
                     ' The maximum is the planned count for the weekday plus the extras found in
                     ' the cell.
-                    Dim talmax As Integer = CDbl(AntalIrum(ugedag)) + Plan_Funk_Funk.AntalEkstra_I_Funktion(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex + 1).Value.ToString)
+                    Dim talmax As Integer = If(AntalIrum.Length > ugedag AndAlso IsNumeric(AntalIrum(ugedag)), CDbl(AntalIrum(ugedag)), 0.0) + Plan_Funk_Funk.AntalEkstra_I_Funktion(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex + 1).Value.ToString)
                     Dim talatidag As Integer = Planfordel_new_sub.AntalIrumDenneDag(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex + 1).Value.ToString, Hvem_er_ansat_denne_dag(ugedag) & Hvem_er_vikar_denne_dag(ugedag), plannr, DataGridView1.Columns(e.ColumnIndex).HeaderCell.Tag)
                     If DataGridView1.Rows(e.RowIndex).Cells("Hent").Value.ToString <> "" Then
                         talatidag = Planfordel_new_sub.AntalIrumDenneDag(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex + 1).Value.ToString, "", DataGridView1.Rows(e.RowIndex).Cells("Hent").Value.ToString, DataGridView1.Columns(e.ColumnIndex).HeaderCell.Tag)

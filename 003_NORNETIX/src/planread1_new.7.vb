@@ -359,7 +359,7 @@ Partial Public Class Planread1_new
                     Dim omregnetTilat As Integer
 
                     ' Planned is the weekday capacity plus extras named in the booking cell.
-                    ifra11 = t11(x1) + Plan_Funk_Funk.AntalEkstra_I_Funktion(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex + 1).Value.ToString)
+                    ifra11 = If(t11.Length > x1 AndAlso IsNumeric(t11(x1)), CDbl(t11(x1)), 0.0) + Plan_Funk_Funk.AntalEkstra_I_Funktion(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex + 1).Value.ToString)
                     omregnetTilat = Planfordel_new_sub.AntalIrumDenneDag(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex + 1).Value.ToString, Hvem_er_ansat_denne_dag(x1) & Hvem_er_vikar_denne_dag(x1), plannr, DataGridView1.Columns(e.ColumnIndex).HeaderCell.Tag)
 
                     ' When Hent is set, the booked count is taken from that plan number instead,
