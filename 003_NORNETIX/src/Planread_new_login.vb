@@ -18,10 +18,11 @@ Public Class Planread_new_login
         ' previous value.
         If InStr(LDAP, "corp.example") = 0 Then
             Try
-                Dim entry As New System.DirectoryServices.DirectoryEntry("LDAP://RootDSE")
+                Using entry As New System.DirectoryServices.DirectoryEntry("LDAP://RootDSE")
                 Dim DNSHostName As String = entry.Properties("DNSHostName").Value
                 Dim rootDomainNamingContext As String = entry.Properties("defaultNamingContext").Value
                 LDAP = "LDAP://" & DNSHostName & "/" & rootDomainNamingContext
+                End Using
             Catch ex As Exception
 
             End Try
