@@ -156,8 +156,8 @@ Partial Public Class Plan_new
     ''' </summary>
     Private Sub ToolStripMenuItem3_Click(sender As Object, e As EventArgs) Handles Oversigt.Click, ToolStripMenuItem3.Click
         Me.Cursor = Cursors.WaitCursor
-        Maanedsplan.AabenDato = Datestart.Value.AddDays(0)
         If Maanedsplan.Created Then Maanedsplan.Close()
+        Maanedsplan.AabenDato = Datestart.Value.AddDays(0)
         Maanedsplan.planid = CStr(plannr)
         Maanedsplan.Show()
         Maanedsplan.BringToFront()

@@ -553,10 +553,10 @@ Partial Public Class Planread2_new
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Me.Cursor = Cursors.WaitCursor
-        Maanedsplan.AabenDato = Datestart.Value.AddDays(0)
         If Maanedsplan.Created Then
             Maanedsplan.Close()
         End If
+        Maanedsplan.AabenDato = Datestart.Value.AddDays(0)
         Maanedsplan.planid = plannr
         Maanedsplan.ShowOnlyAcceptPlans = ShowOnlyAcceptPlans
         Maanedsplan.Show()
