@@ -20,6 +20,16 @@ Public Class PlanViewsTests
         Assert.Equal({"Indsæt mig: [ANNE],[BO]|BO +(Indsat fra læseplan) 1", "Fjern mig: [ANNE]|BO +(Indsat fra læseplan) 1|BO -(Fjernet fra læseplan) 1"},
                      CType(StandIn.InDomain(GetType(PlanViewsJobs), "NorneTix.exe.config", "Mig", "P" & Guid.NewGuid.ToString("N").Substring(0, 12)), String()))
     End Sub
+
+    ' The codes view (F1) printed with every day but Friday, the printer dialog closed: no error, and its
+    ' seven day columns are shown again.
+    <Fact>
+    Public Sub Printing_the_codes_view_without_Friday_keeps_its_days()
+        StandIn.SqlServer()
+        StandIn.Soap()
+        Assert.Equal({"Mandag,Tirsdag,Onsdag,Torsdag,Fredag,Lørdag,Søndag"},
+                     CType(StandIn.InDomain(GetType(PlanViewsJobs), "NorneTix.exe.config", "Udskriv", "P" & Guid.NewGuid.ToString("N").Substring(0, 12)), String()))
+    End Sub
 End Class
 
 ''' <summary>The job, run inside its own AppDomain: message boxes are noted and closed.</summary>
@@ -76,6 +86,55 @@ Public Class PlanViewsJobs
         Catch ex As Exception
             Fejl.Add("Fejl: " & ex.ToString)
         Finally
+            Closer.Stop()
+            For Each f In Application.OpenForms.Cast(Of Form).ToList
+                f.Dispose()
+            Next
+        End Try
+        Return r.Concat(Fejl).ToArray
+    End Function
+
+    Public Function Udskriv(k As String) As String()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
+        AddHandler Application.ThreadException, Sub(s, e) Fejl.Add("Fejl: " & e.Exception.ToString)
+        Eksempel("PlanViewsTests", k)
+        For d = 0 To 6
+            Sql("INSERT INTO Ugeplan (Lnogle, Aplan, Dato, r1, r2, Koder_I_Nornetix, Godkendt, Bruger) SELECT @Lnogle, 1, @Dato, '[' + CAST(Id1 AS nvarchar) + ']', '', '', '', '' FROM Bruger_a WHERE Bruger = 'anne'",
+                New SqlParameter("@Lnogle", k), New SqlParameter("@Dato", DatoHelper.datotodate(DatoHelper.FindFirstDateInWeek(Today).AddDays(d))))
+        Next
+        ' The print options get every day but Friday and OK; the printer dialog is closed with its X.
+        Dim Svar As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler Svar.Tick, Sub()
+                                  For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+                                      If TypeOf f Is PrintOptions Then
+                                          For Each d In {"Man", "Tir", "Ons", "Tors", "Lor", "Son"}
+                                              CType(Ctl(f, d), CheckBox).Checked = True
+                                          Next
+                                          CType(Ctl(f, "Button1"), Button).PerformClick()
+                                      ElseIf f.GetType.Name = "DialogForm" Then
+                                          f.Close()
+                                      End If
+                                  Next
+                              End Sub
+        Closer.Start()
+        Dim r As New List(Of String)
+        Try
+            LogInd(k)
+            Item(CType(Ctl(NORNETIX.My.MyProject.Forms.Nyheder, "PlejeplanToolStripMenuItem"), ToolStripMenuItem).DropDownItems, "Demoplan", "Plan").PerformClick()
+            Dim v = NORNETIX.My.MyProject.Forms.Planread1_new
+            Dim Grid As DataGridView = Ctl(v, "DataGridView1")
+            Vent(Function() Grid.Rows.Count > 0 AndAlso CStr(Grid(1, 0).Value) <> "")
+            Fejl.Clear()
+            Hæv(v, "OnKeyDown", New KeyEventArgs(Keys.F1))
+            Dim Koder As DataGridView = Ctl(v, "DataGridView2")
+            Svar.Start()
+            CType(Ctl(v, "PrintDenneUgeToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+            Svar.Stop()
+            r.Add(String.Join(",", Enumerable.Range(1, 7).Where(Function(c) Koder.Columns(c).Visible).Select(Function(c) Koder.Columns(c).Name)))
+        Catch ex As Exception
+            Fejl.Add("Fejl: " & ex.ToString)
+        Finally
+            Svar.Stop()
             Closer.Stop()
             For Each f In Application.OpenForms.Cast(Of Form).ToList
                 f.Dispose()
