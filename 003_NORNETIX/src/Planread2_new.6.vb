@@ -324,7 +324,7 @@ Partial Public Class Planread2_new
                     ' The text is right-aligned by assuming about 7 px per character. For example,
                     ' "4/6" starts 7 + 21 px left of the right edge.
                     Dim rx As Single = e.CellBounds.X + e.CellBounds.Width - 7 - (tekst.ToString.Length * 7)
-                    Dim b As New SolidBrush(Color.DarkGray)
+                    Dim b As Brush = Brushes.DarkGray
                     ' Grey means the count equals the maximum; black means it differs.
                     If talatidag <> talmax Then
                         b = Brushes.Black
@@ -333,6 +333,7 @@ Partial Public Class Planread2_new
                         ' Rows that sum other rows are drawn bold, black and further left.
                         rx = e.CellBounds.X + ((e.CellBounds.Width / 2) - 7) - (tekst.ToString.Length * 7)
                         b = Brushes.Black
+                        f.Dispose()
                         f = New Font("Verdana", 8, FontStyle.Bold)
                     End If
                     Dim ry As Single = e.CellBounds.Y + e.CellBounds.Height - 16
@@ -341,7 +342,11 @@ Partial Public Class Planread2_new
                     Dim rf As New RectangleF(rx, ry, g1, g2)
                     Dim strft As New StringFormat
                     strft.Alignment = StringAlignment.Near
-                    e.Graphics.DrawString(tekst, New Font("Verdana", 8, FontStyle.Italic), b, rf, strft)
+                    Using Skrift As New Font("Verdana", 8, FontStyle.Italic)
+                        e.Graphics.DrawString(tekst, Skrift, b, rf, strft)
+                    End Using
+                    f.Dispose()
+                    strft.Dispose()
                 End If
             End If
         End If

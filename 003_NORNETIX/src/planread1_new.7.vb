@@ -404,7 +404,7 @@ Partial Public Class Planread1_new
                     ' The text is right-aligned at an estimated 7 px per character. For example,
                     ' "5 (2)/8" starts 56 px left of the right edge.
                     Dim x1a As Single = e.CellBounds.X + e.CellBounds.Width - 7 - (s1.ToString.Length * 7)
-                    Dim stringBrush1 As Brush = New SolidBrush(Color.DarkGray)
+                    Dim stringBrush1 As Brush = Brushes.DarkGray
                     ' The text is grey when booked equals planned and black otherwise.
                     If omregnetTilat <> ifra11 Then stringBrush1 = Brushes.Black
 
@@ -414,6 +414,7 @@ Partial Public Class Planread1_new
                         x1a = e.CellBounds.X + (e.CellBounds.Width / 2) - 7 - (s1.ToString.Length * 7)
                         stringBrush1 = Brushes.Black
 
+                        stringFont1.Dispose()
                         stringFont1 = New Font("Verdana", 8, FontStyle.Bold)
 
                     End If
@@ -426,7 +427,11 @@ Partial Public Class Planread1_new
                     Dim stringFormat1 As StringFormat = New StringFormat()
 
                     stringFormat1.Alignment = StringAlignment.Near
-                    e.Graphics.DrawString(s1, New Font("Verdana", 8, FontStyle.Italic), stringBrush1, rectan1, stringFormat1)
+                    Using Skrift As New Font("Verdana", 8, FontStyle.Italic)
+                        e.Graphics.DrawString(s1, Skrift, stringBrush1, rectan1, stringFormat1)
+                    End Using
+                    stringFont1.Dispose()
+                    stringFormat1.Dispose()
                 End If
             End If
         End If
