@@ -368,9 +368,9 @@ Public Class PrintDGV_Maaned_new_Personlig
 
                         ElseIf ColumnTypes(ColumnIndex) Is GetType(DataGridViewImageColumn) Then
 
-                            Dim CellSize As Rectangle = New Rectangle(CType(ColumnLefts(ColumnIndex), Integer), Top, CType(ColumnWidths(ColumnIndex), Integer), CellHeight)
+                            Dim CellSize As Rectangle = New Rectangle(CType(ColumnLefts(ColumnIndex) + ColumnWidths(ColumnIndex), Integer), Top, CType(ColumnWidths(ColumnIndex), Integer), CellHeight)
                             Dim ImageSize As Size = CType(Cel.FormattedValue, Image).Size
-                            e.Graphics.DrawImage(Cel.FormattedValue, New Rectangle(CType(ColumnLefts(ColumnIndex) + CInt((CellSize.Width - ImageSize.Width) / 2), Integer), Top + CInt((CellSize.Height - ImageSize.Height) / 2), CType(Cel.FormattedValue, Image).Width, CType(Cel.FormattedValue, Image).Height))
+                            e.Graphics.DrawImage(Cel.FormattedValue, New Rectangle(CType(CellSize.X + CInt((CellSize.Width - ImageSize.Width) / 2), Integer), Top + CInt((CellSize.Height - ImageSize.Height) / 2), CType(Cel.FormattedValue, Image).Width, CType(Cel.FormattedValue, Image).Height))
 
                         End If
 
