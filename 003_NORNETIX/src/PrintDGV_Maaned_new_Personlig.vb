@@ -4,7 +4,7 @@ Public Class PrintDGV_Maaned_new_Personlig
     ''' <summary>
     ''' Entry point. The grid and all print state live in shared fields, so only one print can run
     ''' at a time. Cancelling either dialog returns without printing, and any exception here is
-    ''' dropped silently.
+    ''' shown in a message box.
     ''' </summary>
     Public Shared Sub Print_DataGridView(ByVal dgv1 As DataGridView)
         Try
@@ -49,6 +49,7 @@ Public Class PrintDGV_Maaned_new_Personlig
 
             PrintDoc.Print()
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
