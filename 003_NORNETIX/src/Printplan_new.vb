@@ -108,10 +108,10 @@ Public Class Printplan_new
             If InStr(printstrname, "Portrait") > 0 Then Portrait.Checked = True
 
             If printstrname <> "" Then
-                ' InStr gives the 1-based position of ":", which as a 0-based Substring start
-                ' takes the two characters after the colon. For example, "man,fre:12" has ":" at
-                ' 8, giving "12". With no colon this takes the first two characters.
-                Dim newstr = printstrname.Substring(InStr(printstrname, ":"), 2)
+                ' InStr gives the 1-based position of ":", and Mid from the next position takes
+                ' the two characters after the colon. For example, "man,fre:12" has ":" at 8,
+                ' giving "12". With no colon this takes the first two characters.
+                Dim newstr = Mid(printstrname, InStr(printstrname, ":") + 1, 2)
                 ' Two characters over 20 make Tekststr.Value throw. The empty Catch swallows that
                 ' and keeps 7.
                 If (IsNumeric(newstr) AndAlso CDbl(newstr) > 7) Then

@@ -98,12 +98,11 @@ Public Class Printplanread1_new
 
             Try
                 If print.Length > 0 Then
-                    ' InStr is 1-based and Substring 0-based, so this reads the two characters
-                    ' after the colon: "man,tir:12" gives 8, reading "12". Without a colon it
-                    ' reads the first two.
-                    Dim strstr As String = print.Substring(InStr(print, ":"), 2)
-                    ' A size outside 7 to 20, or fewer than two characters to read, throws and is
-                    ' swallowed, keeping the current size.
+                    ' Mid is 1-based, so this reads the two characters after the colon:
+                    ' "man,tir:12" gives 8, reading "12" from 9. Without a colon it reads the
+                    ' first two.
+                    Dim strstr As String = Mid(print, InStr(print, ":") + 1, 2)
+                    ' A size outside 7 to 20 throws and is swallowed, keeping the current size.
                     If IsNumeric(strstr) Then Tekststr.Value = strstr
                 End If
             Catch ex As Exception

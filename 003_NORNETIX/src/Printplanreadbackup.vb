@@ -111,10 +111,10 @@ Public Class Printplanreadbackup
             ' This is checked after Landscape, so Portrait wins if both words are present.
             If InStr(PrintPlan, "Portrait") > 0 Then Portrait.Checked = True
 
-            ' InStr is 1-based, so using its result as the 0-based Substring start takes the two
-            ' characters after the first ":", e.g. "...:12" gives 12. A value outside 7 to 20
-            ' throws, and the empty Catch keeps the settings applied so far.
-            Tekststr.Value = PrintPlan.Substring(InStr(PrintPlan, ":"), 2)
+            ' Mid is 1-based, so InStr plus one is the position just past the first ":", e.g.
+            ' "...:12" gives 12. A value outside 7 to 20 throws, and the empty Catch keeps the
+            ' settings applied so far.
+            Tekststr.Value = Mid(PrintPlan, InStr(PrintPlan, ":") + 1, 2)
 
 
         Catch : End Try
