@@ -85,7 +85,7 @@ Public Class Printplan_new
 
             ' Clearing fires CheckedChanged only on boxes that were checked (Mandag to Fredag by
             ' design), which resets their PrintOptions_new flags before the saved days are
-            ' applied.
+            ' applied; the flags of Lørdag and Søndag are cleared here.
             Mandag.Checked = False
             Tirsdag.Checked = False
             Onsdag.Checked = False
@@ -93,6 +93,8 @@ Public Class Printplan_new
             Fredag.Checked = False
             Lørdag.Checked = False
             Søndag.Checked = False
+            PrintOptions_new.lørdag = 0
+            PrintOptions_new.søndag = 0
 
             If InStr(printstrname, "man") > 0 Then Mandag.Checked = True
             If InStr(printstrname, "tir") > 0 Then Tirsdag.Checked = True

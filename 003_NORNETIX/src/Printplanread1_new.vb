@@ -75,7 +75,8 @@ Public Class Printplanread1_new
             print = Write_to_file_txt.Get_value_from_txt("PrintPlan")
 
             ' Clearing first leaves checked only the days named in the saved text; each change
-            ' fires its handler, updating the flags.
+            ' fires its handler, updating the flags. Lørdag and Søndag start unchecked, so their
+            ' flags are cleared here.
             Mandag.Checked = False
             Tirsdag.Checked = False
             Onsdag.Checked = False
@@ -83,7 +84,8 @@ Public Class Printplanread1_new
             Fredag.Checked = False
             Lørdag.Checked = False
             Søndag.Checked = False
-
+            PrintOptionsread1_new.lørdag = 0
+            PrintOptionsread1_new.søndag = 0
 
             If InStr(print, "man") > 0 Then Mandag.Checked = True
             If InStr(print, "tir") > 0 Then Tirsdag.Checked = True

@@ -79,7 +79,8 @@ Public Class Printplanread2_new
         Try
             Dim hep As String = Write_to_file_txt.Get_value_from_txt("PrintPlan")
             ' Clearing every box first means only days named in the saved setting end up checked.
-            ' Each change fires its CheckedChanged handler, so the day flags follow.
+            ' Each change fires its CheckedChanged handler, so the day flags follow; Lørdag and
+            ' Søndag start unchecked, so their flags are cleared here.
             Mandag.Checked = False
             Tirsdag.Checked = False
             Onsdag.Checked = False
@@ -87,7 +88,8 @@ Public Class Printplanread2_new
             Fredag.Checked = False
             Lørdag.Checked = False
             Søndag.Checked = False
-
+            PrintOptionsread2_new.lørdag = 0
+            PrintOptionsread2_new.søndag = 0
 
             If InStr(hep, "man") > 0 Then
 
