@@ -155,6 +155,7 @@ Public Class PrintDGV_Maaned_new
             ColumnTypes.Clear()
             CellHeight = 0
             RowsPerPage = 0
+            HeaderHeight = 0
 
             ' These controls are never shown. They are sized per cell and drawn to bitmaps to
             ' picture button, check box and combo box cells.
@@ -207,9 +208,8 @@ Public Class PrintDGV_Maaned_new
                             ColumnWidth = dgvColumn.Width
                         End If
 
-                        ' HeaderHeight is overwritten for every selected column, so it ends as the
-                        ' last column's measured height plus 11.
-                        HeaderHeight = e.Graphics.MeasureString(dgvColumn.HeaderText, dgvColumn.InheritedStyle.Font, ColumnWidth).Height + 11
+                        ' HeaderHeight ends as the tallest selected column's measured height plus 11.
+                        HeaderHeight = Math.Max(HeaderHeight, e.Graphics.MeasureString(dgvColumn.HeaderText, dgvColumn.InheritedStyle.Font, ColumnWidth).Height + 11)
 
                         ColumnLefts.Add(Left)
                         ColumnWidths.Add(ColumnWidth)

@@ -111,6 +111,7 @@ Public Class PrintDGV_Maaned_new_Personlig
             ColumnTypes.Clear()
             CellHeight = 0
             RowsPerPage = 0
+            HeaderHeight = 0
 
             CellButton = New Button()
             CellCheckBox = New CheckBox()
@@ -160,9 +161,9 @@ Public Class PrintDGV_Maaned_new_Personlig
                             ColumnWidth = CType(GridCol.Width, Short)
                         End If
 
-                        ' Overwritten for each column, so the last selected column's measured
-                        ' header text sets the height. The extra 11 is padding.
-                        HeaderHeight = CType(e.Graphics.MeasureString(GridCol.HeaderText, GridCol.InheritedStyle.Font, ColumnWidth).Height + 11, Short)
+                        ' The tallest selected column's measured header text sets the height. The
+                        ' extra 11 is padding.
+                        HeaderHeight = CType(Math.Max(HeaderHeight, e.Graphics.MeasureString(GridCol.HeaderText, GridCol.InheritedStyle.Font, ColumnWidth).Height + 11), Short)
                         ColumnLefts.Add(Left)
                         ColumnWidths.Add(ColumnWidth)
                         ColumnTypes.Add(GridCol.GetType())
