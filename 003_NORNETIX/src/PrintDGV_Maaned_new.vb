@@ -93,7 +93,7 @@ Public Class PrintDGV_Maaned_new
             Next
 
             ' 2. Derefter viser vi printindstillingerne
-            Dim printOptionsForm As New PrintOptions_Maaned_new(AvailableColumns)
+            Using printOptionsForm As New PrintOptions_Maaned_new(AvailableColumns)
             If printOptionsForm.ShowDialog() <> DialogResult.OK Then
                 Exit Sub ' Brugeren annullerede, så vi stopper her
             End If
@@ -103,12 +103,13 @@ Public Class PrintDGV_Maaned_new
             PrintAllRows = printOptionsForm.PrintAllRows
             FitToPageWidth = printOptionsForm.FitToPageWidth
             SelectedColumns = printOptionsForm.GetSelectedColumns()
+            End Using
 
             ' 4. Sikrer at rækker pr. side bliver nulstillet
             RowsPerPage = 0
 
             ' 5. Indstillinger er gemt, så nu viser vi dialogen
-            Dim PrintDiag As New PrintDialog()
+            Using PrintDiag As New PrintDialog()
             PrintDiag.Document = PrintDoc
             PrintDiag.UseEXDialog = True
 
@@ -118,6 +119,7 @@ Public Class PrintDGV_Maaned_new
 
             ' 6. Indstillinger for PrintDoc
             PrintDoc.PrinterSettings = PrintDiag.PrinterSettings
+            End Using
             ' Landscape is set after the printer dialog returns, on top of the settings chosen
             ' there.
             PrintDoc.DefaultPageSettings.Landscape = True

@@ -33,7 +33,7 @@ Public Class PrintDGV_Maaned_new_Personlig
             ' Reset here as well as in BeginPrint, because the rows are counted on page 1 only.
             RowsPerPage = 0
 
-            Dim PrintForm As New System.Windows.Forms.PrintDialog()
+            Using PrintForm As New System.Windows.Forms.PrintDialog()
             PrintForm.Document = PrintDoc
             PrintForm.UseEXDialog = True
 
@@ -42,6 +42,7 @@ Public Class PrintDGV_Maaned_new_Personlig
             End If
 
             PrintDoc.PrinterSettings = PrintForm.PrinterSettings
+            End Using
 
             ' Set after copying the dialog's settings, so landscape applies whatever orientation
             ' the user chose.

@@ -45,20 +45,22 @@ Public Class PrintDGV_new
                     AvailableColumns.Add(c.HeaderText)
                 End If
             Next
-            Dim PrintOptions_new = New PrintOptions_new(AvailableColumns)
+            Using PrintOptions_new = New PrintOptions_new(AvailableColumns)
             If PrintOptions_new.ShowDialog() <> DialogResult.OK Then Exit Sub
             PrintTitle = PrintOptions_new.PrintTitle
             PrintAllRows = PrintOptions_new.PrintAllRows
             FitToPageWidth = PrintOptions_new.FitToPageWidth
             SelectedColumns = PrintOptions_new.GetSelectedColumns()
+            End Using
 
             RowsPerPage = Nothing
 
-            Dim PrintDialog As New PrintDialog
+            Using PrintDialog As New PrintDialog
             PrintDialog.Document = PrintDoc
             PrintDialog.UseEXDialog = True
             If PrintDialog.ShowDialog <> DialogResult.OK Then Exit Sub
             PrintDoc.PrinterSettings = PrintDialog.PrinterSettings
+            End Using
 
             ' Portrait is set by the caller before this call. When it is False the page prints
             ' landscape.
