@@ -39,6 +39,13 @@ Public Class WeekPlanRedigereTests
     Public Sub A_norm_group_of_the_plan_is_chosen_in_Normperiode_and_saved()
         Assert.Equal({"3", "3"}, Run.Job("Norm"))
     End Sub
+
+    ' Redigere › "Personale..." › Plustid: carla's period that ended yesterday shows as ended, the one that ends
+    ' today as still active.
+    <Fact>
+    Public Sub A_plustid_period_ending_today_shows_as_active()
+        Assert.Equal({Today.AddDays(-1).ToString("dd-MM-yyyy") & " Afsluttet," & Today.ToString("dd-MM-yyyy") & " Aktiv"}, Run.Job("Plustid"))
+    End Sub
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
@@ -141,6 +148,31 @@ Public Class WeekPlanRedigereJobs
                                 Item(Menu, "Personale...").PerformClick()
                                 Return {Gruppe, Sql("SELECT Plan_Ansat FROM Bruger_planer WHERE Lnogle = @Lnogle AND id = 'CARLA'").Rows(0)(0).ToString.Split("|"c)(7)}.Concat(Beskeder).ToArray
                             End Function)
+            Koer(r, "Plustid", Function()
+                                   Beskeder.Clear()
+                                   Sql("INSERT INTO PlusTime (TopInstitutionId, InstitutionId, EmployeeId, DateFrom, DateTo, Percentage, SendToRuleEngine) VALUES ('', '110', 10003, @Jan, @Igaar, 10, 0), ('', '110', 10003, @Feb, @Idag, 20, 0)",
+                                       New SqlParameter("@Jan", New Date(2024, 1, 1)), New SqlParameter("@Igaar", Today.AddDays(-1)), New SqlParameter("@Feb", New Date(2024, 2, 1)), New SqlParameter("@Idag", Today))
+                                   Dim Perioder = ""
+                                   Naar(GetType(RedigerData), Sub(f)
+                                                                  Dim d = CType(f, RedigerData)
+                                                                  Hæv(d.Personale, "OnCellClick", New DataGridViewCellEventArgs(1, d.Personale.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(x.Cells("ID").Value) = "CARLA").Index))
+                                                                  Try
+                                                                      Hæv(d.btnPlustid, "OnClick", EventArgs.Empty)
+                                                                  Finally
+                                                                      d.Close()
+                                                                  End Try
+                                                              End Sub)
+                                   Naar(GetType(PlustidForm), Sub(f)
+                                                                  Try
+                                                                      Dim g As DataGridView = f.GetType.GetField("dgv", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
+                                                                      Perioder = String.Join(",", g.Rows.Cast(Of DataGridViewRow).Select(Function(x) CStr(x.Cells("TilDato").Value) & " " & CStr(x.Cells("Status").Value)))
+                                                                  Finally
+                                                                      f.Close()
+                                                                  End Try
+                                                              End Sub)
+                                   Item(Menu, "Personale...").PerformClick()
+                                   Return {Perioder}.Concat(Beskeder).ToArray
+                               End Function)
             Return r
         Finally
             Closer.Stop()
