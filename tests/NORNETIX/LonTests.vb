@@ -31,6 +31,13 @@ Public Class LonTests
     Public Sub MTT_liste_rettelser_lists_the_days_that_differ()
         Assert.Equal({"1|Bo Berg||07:00-15:00 D"}, Run.Job("Rettelser"))
     End Sub
+
+    ' Rediger... › "Plan rediger->" › "Konterings admin": two new rows given the same project number are refused
+    ' by Gem, and neither is saved.
+    <Fact>
+    Public Sub Konterings_admin_saves_no_project_number_twice()
+        Assert.Equal({"2", "0"}, Run.Job("Konterings"))
+    End Sub
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
@@ -81,6 +88,31 @@ Public Class LonJobs
                                      Item(Aaben(Of Plan_new)().MenuStrip1.Items, "Løn / MTT-Liste", "MTT-Liste (Rettelser)").PerformClick()
                                      Return Aaben(Of MTTliste_New)().Controls.OfType(Of DataGridView).First.Rows.Cast(Of DataGridViewRow).Select(Function(x) (CDate(x.Cells(0).Value) - Mandag).Days & "|" & String.Join("|", {1, 2, 3}.Select(Function(c) CStr(x.Cells(c).Value)))).ToArray
                                  End Function)
+            Koer(r, "Konterings", Function()
+                                       Item(Redigere, "Demoplan", "Oversigt").PerformClick()
+                                       Dim f = Aaben(Of Plan_new_OversigtLon)()
+                                       Dim t As New Windows.Forms.Timer With {.Interval = 150}
+                                       Dim Aabnet = ""
+                                       AddHandler t.Tick, Sub()
+                                                              Dim p = Application.OpenForms.OfType(Of Projektnr).FirstOrDefault(Function(x) x.Visible)
+                                                              If p Is Nothing Then Return
+                                                              t.Stop()
+                                                              Try
+                                                                  For Each Ny In {"P1", "P1"}
+                                                                      p.btnOpret.PerformClick()
+                                                                      Skriv(p.DataGridView1, p.DataGridView1.Columns("ProjectNumber").Index, p.DataGridView1.RowCount - 1, Ny)
+                                                                      Skriv(p.DataGridView1, p.DataGridView1.Columns("ProjectName").Index, p.DataGridView1.RowCount - 1, "Projekt")
+                                                                  Next
+                                                                  Aabnet = p.DataGridView1.RowCount.ToString
+                                                                  p.btnGem.PerformClick()
+                                                              Finally
+                                                                  p.Close()
+                                                              End Try
+                                                          End Sub
+                                       t.Start()
+                                       Item(f.MenuStrip1.Items, "Rediger...", "Plan rediger->", "Konterings admin").PerformClick()
+                                       Return {Aabnet, Sql("SELECT COUNT(*) FROM ProjectNumbers WHERE Lnogle = @Lnogle", New SqlParameter("@Lnogle", Key)).Rows(0)(0).ToString}
+                                   End Function)
             Return r
         Finally
             Closer.Stop()
