@@ -302,7 +302,7 @@ foundit:
 
         If PrintDialog.ShowDialog() = DialogResult.OK Then
             PrintDocument1.PrinterSettings = PrintDialog.PrinterSettings
-            PrintDocument1.PrinterSettings.DefaultPageSettings.Landscape = PrintOptions.Landsacpe
+            PrintDocument1.DefaultPageSettings.Landscape = PrintOptions.Landsacpe
             ' Both lists start with "-" so that every entry, including the first, can be matched
             ' as "-n-".
             PrintdgvHidden = "-"

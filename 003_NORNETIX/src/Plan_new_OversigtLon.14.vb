@@ -403,14 +403,14 @@ Partial Public Class Plan_new_OversigtLon
             printDialog1.UseEXDialog = True
             If printDialog1.ShowDialog = DialogResult.OK Then
                 printDocument1.PrinterSettings = (printDialog1.PrinterSettings)
-                If Pwf.RadioButton1.Checked Then printDocument1.PrinterSettings.DefaultPageSettings.Landscape = True Else printDocument1.PrinterSettings.DefaultPageSettings.Landscape = False
+                If Pwf.RadioButton1.Checked Then printDocument1.DefaultPageSettings.Landscape = True Else printDocument1.DefaultPageSettings.Landscape = False
 
                 ' Markers start with "-" so that each appended "n-" forms "-n-".
                 PrintdgvHidden = "-"
                 PrintdgvHiddenUsed = "-"
 
                 If PrintOptions.A4_ Then
-                    If printDocument1.PrinterSettings.DefaultPageSettings.Landscape = True Then
+                    If printDocument1.DefaultPageSettings.Landscape = True Then
                         ' PaperSize uses hundredths of an inch, so 827 x 1169 is A4 portrait.
                         ' Landscape rotates it, so both branches use the same size.
                         printDocument1.DefaultPageSettings.PaperSize = New PaperSize("A4", 827, 1169)
@@ -418,7 +418,7 @@ Partial Public Class Plan_new_OversigtLon
                         printDocument1.DefaultPageSettings.PaperSize = New PaperSize("A4", 827, 1169)
                     End If
                 Else
-                    If printDocument1.PrinterSettings.DefaultPageSettings.Landscape = True Then
+                    If printDocument1.DefaultPageSettings.Landscape = True Then
                         printDocument1.DefaultPageSettings.PaperSize = New PaperSize("A3", 1169, 1654)
                     Else
                         printDocument1.DefaultPageSettings.PaperSize = New PaperSize("A3", 1169, 1654)
