@@ -164,7 +164,7 @@ Public Class WeekPlanRedigereJobs
                                                               End Sub)
                                    Naar(GetType(PlustidForm), Sub(f)
                                                                   Try
-                                                                      Dim g As DataGridView = f.GetType.GetField("dgv", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
+                                                                      Dim g As DataGridView = Ctl(f, "dgv")
                                                                       Perioder = String.Join(",", g.Rows.Cast(Of DataGridViewRow).Select(Function(x) CStr(x.Cells("TilDato").Value) & " " & CStr(x.Cells("Status").Value)))
                                                                   Finally
                                                                       f.Close()
