@@ -195,7 +195,6 @@ Partial Public Class Plan_new
     ''' </summary>
     Sub WorkingRules(Optional Id1s As String = "")
         Panel4.Visible = False
-        If BGWorkerRules Is Nothing Then BGWorkerRules = New System.ComponentModel.BackgroundWorker
         If ShowWorkRules = False Then
 
             ' With rules hidden, an empty conflict string is shown so the per-day display is
@@ -219,7 +218,6 @@ Partial Public Class Plan_new
     End Sub
 
     Private Sub Timer_WorkinRules_begin_dowork_Tick(sender As Object, e As EventArgs) Handles Timer_WorkinRules_begin_dowork.Tick
-        If BGWorkerRules Is Nothing Then BGWorkerRules = New System.ComponentModel.BackgroundWorker
         If BGWorkerRules.IsBusy Then
             If BGWorkerRules.WorkerSupportsCancellation Then
                 BGWorkerRules.CancelAsync()
