@@ -474,7 +474,11 @@ Partial Module Plan_funk
 
     End Sub
 
-    Private Sub CloseClient(ByVal client As GetParameterFromWebservice.GetParameterSoapClient)
+    ''' <summary>
+    ''' Closes a web-service client after use, or aborts it when it is faulted or the close fails.
+    ''' </summary>
+    Friend Sub CloseClient(ByVal client As System.ServiceModel.ICommunicationObject)
+        If client Is Nothing Then Return
         Try
             If client.State = System.ServiceModel.CommunicationState.Faulted Then
                 client.Abort()

@@ -453,14 +453,14 @@ Module PlanerHtml_new
                                     ' transfere_lost_plans_to_web_new.
                                     Call Planer_udgive_vent_new(Ln.Substring(0, 3) & "_" & Lnogle, FirstDayOfUge, DatoHelper.Id2Plan(Plannr), UgeplanHTMLmd5, DatasetPlanDays.Tables("Ugeplan").Rows(0)("Koder_I_Nornetix").ToString, DatasetPlanDays.Tables("Ugeplan").Rows(1)("Koder_I_Nornetix").ToString, DatasetPlanDays.Tables("Ugeplan").Rows(2)("Koder_I_Nornetix").ToString, DatasetPlanDays.Tables("Ugeplan").Rows(3)("Koder_I_Nornetix").ToString, DatasetPlanDays.Tables("Ugeplan").Rows(4)("Koder_I_Nornetix").ToString, DatasetPlanDays.Tables("Ugeplan").Rows(5)("Koder_I_Nornetix").ToString, DatasetPlanDays.Tables("Ugeplan").Rows(6)("Koder_I_Nornetix").ToString, True, Plannr, StrAnsatfunk)
                                 End If
-                                CloseServer(server)
                             End If
                         Catch ex As Exception
-                            CloseServer(server)
                             ' A timeout or other exception also queues the week. If Ln is shorter
                             ' than 3 characters this call throws again, and the run ends in
                             ' MyBackgroundWorker_DoWork.
                             Call Planer_udgive_vent_new(Ln.Substring(0, 3) & "_" & Lnogle, FirstDayOfUge, DatoHelper.Id2Plan(Plannr), UgeplanHTMLmd5, DatasetPlanDays.Tables("Ugeplan").Rows(0)("Koder_I_Nornetix").ToString, DatasetPlanDays.Tables("Ugeplan").Rows(1)("Koder_I_Nornetix").ToString, DatasetPlanDays.Tables("Ugeplan").Rows(2)("Koder_I_Nornetix").ToString, DatasetPlanDays.Tables("Ugeplan").Rows(3)("Koder_I_Nornetix").ToString, DatasetPlanDays.Tables("Ugeplan").Rows(4)("Koder_I_Nornetix").ToString, DatasetPlanDays.Tables("Ugeplan").Rows(5)("Koder_I_Nornetix").ToString, DatasetPlanDays.Tables("Ugeplan").Rows(6)("Koder_I_Nornetix").ToString, True, Plannr, StrAnsatfunk)
+                        Finally
+                            CloseClient(server)
                         End Try
                     End If
                 End If
@@ -919,7 +919,7 @@ Module PlanerHtml_new
                     Planer_udgive_vent(ParameterGrouddata.Ln.Substring(0, 3) & "_" & ParameterGrouddata.Lokalnogle, Plan_new.Ugedato, DatoHelper.Id2Plan(Plan_new.plannr), UgeplanHTMLmd5, UgeplanHTMLKoderMD5, True, Plan_new.plannr)
                     Dataset.Tables("Plan").Rows(0)("Ugeplan_sendt_til_web") = -1
                 Finally
-                    CloseServer(server)
+                    CloseClient(server)
                 End Try
 
             End If
@@ -994,7 +994,7 @@ Module PlanerHtml_new
                 End If
             Catch ex As Exception
             Finally
-                CloseServer(server)
+                CloseClient(server)
             End Try
         Next
         SQL_SaveDataset(Dataset, Dataadap, "Plan", "transfere_lost_plans_to_web", Nothing, False, "", "", "")
@@ -1106,7 +1106,7 @@ Module PlanerHtml_new
                 End If
             Catch ex As Exception
             Finally
-                CloseServer(server)
+                CloseClient(server)
             End Try
         Next
         SQL_SaveDataset(Dataset, Dataadap, "Plan", "transfere_lost_plans_to_web", Nothing, False, "", "", "")
@@ -1181,13 +1181,4 @@ Module PlanerHtml_new
         End Try
         Return Tekst
     End Function
-
-    Private Sub CloseServer(server As Gem_arbejdsplanSoapClient)
-        If server Is Nothing Then Return
-        Try
-            server.Close()
-        Catch ex As Exception
-            server.Abort()
-        End Try
-    End Sub
 End Module
