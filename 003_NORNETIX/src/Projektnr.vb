@@ -396,15 +396,9 @@ Public Class Projektnr
                     Dim rowId As Integer = If(row.RowState = DataRowState.Added, -1, CInt(row("Id1")))
 
                     ' Rows not yet saved are compared with the other rows in the table as well.
-                    For Each other As DataRow In dt.Rows
-                        If other IsNot row AndAlso other.RowState <> DataRowState.Deleted AndAlso
-                           String.Equals(other("ProjectNumber").ToString(), projectNumber, StringComparison.OrdinalIgnoreCase) Then
-                            MessageBox.Show("Projekt Nr '" & projectNumber & "' eksisterer allerede. Vælg et andet nummer.", "Duplikat", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                            Return
-                        End If
-                    Next
-
-                    If ProjectNumberExistsInDatabase(projectNumber, rowId) Then
+                    If dt.Rows.Cast(Of DataRow).Any(Function(other) other IsNot row AndAlso other.RowState <> DataRowState.Deleted AndAlso
+                           String.Equals(other("ProjectNumber").ToString(), projectNumber, StringComparison.OrdinalIgnoreCase)) OrElse
+                       ProjectNumberExistsInDatabase(projectNumber, rowId) Then
                         MessageBox.Show("Projekt Nr '" & projectNumber & "' eksisterer allerede. Vælg et andet nummer.", "Duplikat", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         Return
                     End If
