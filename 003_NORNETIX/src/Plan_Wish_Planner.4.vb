@@ -91,8 +91,7 @@ Partial Public Class Plan_Wish_Planner
                 fontOld.Dispose()
                 'color
                 Dim textX As Single = e.CellBounds.X + (e.CellBounds.Width / 2) - ((text.ToString.Length * 7) / 2) - 5
-                Dim myBrush As New SolidBrush(Color.DarkGray)
-                Dim grayBrush As SolidBrush = myBrush
+                Dim myBrush As Brush = Brushes.DarkGray
                 If DagNorm <> Norm Then myBrush = Brushes.Black
                 ' Below norm is red, above norm is yellow, and equal is green.
                 ColorRect.Dispose()
@@ -126,7 +125,6 @@ Partial Public Class Plan_Wish_Planner
 
                 e.Graphics.DrawString(text, fontText, myBrush, layoutRectangleY, myStringFormatY)
                 fontText.Dispose()
-                grayBrush.Dispose()
 
 
             ElseIf DataGridView3.Rows(e.RowIndex).Cells(e.ColumnIndex).Tag IsNot Nothing Then
