@@ -56,14 +56,12 @@ Partial Public Class Planread1_new
                 ' Assumes 7 px per character plus a 7 px margin. For example, "3/4" starts 28 px
                 ' left of the right edge.
                 Dim myX As Single = e.CellBounds.X + e.CellBounds.Width - 7 - (myString.ToString().Length * 7)
-                Dim MinVejledBrush As New SolidBrush(Color.DarkGray)
+                Dim MinVejledBrush As SolidBrush = DirectCast(Brushes.DarkGray, SolidBrush)
                 If AntalIRum <> NumberInRoom Then
-                    MinVejledBrush.Dispose()
                     MinVejledBrush = DirectCast(Brushes.Black, SolidBrush)
                 End If
                 If DGV1ST(e.RowIndex).CountFromFunctions IsNot Nothing AndAlso DGV1ST(e.RowIndex).CountFromFunctions.ToString.Trim(CType("-", Char())).ToString() <> "" Then
                     myX = e.CellBounds.X + (e.CellBounds.Width / 2) - 7 - (myString.ToString().Length * 7)
-                    If MinVejledBrush IsNot Brushes.Black Then MinVejledBrush.Dispose()
                     MinVejledBrush = DirectCast(Brushes.Black, SolidBrush)
                     Dim fontContent As Font = PrintDGV.Rows(e.RowIndex).DefaultCellStyle.Font
                     ' decrease font size by 2
@@ -77,7 +75,6 @@ Partial Public Class Planread1_new
                 e.Graphics.DrawString(myString, noroNewFont, MinVejledBrush, bounds, sf)
                 sf.Dispose()
                 noroNewFont.Dispose()
-                If MinVejledBrush IsNot Brushes.Black Then MinVejledBrush.Dispose()
             End If
         End If
         e.PaintContent(e.CellBounds)
