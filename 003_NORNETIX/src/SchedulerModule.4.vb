@@ -101,21 +101,15 @@ Partial Module SchedulerModule
                                 Continue For
                             End If
 
-                            ' Clear TentativeBF fra kandidatens behovsdage i denne uge
-                            For Each d In need
-                                If e.Schedule(d) = TentativeBF Then
-                                    e.Schedule(d) = "-"
-                                End If
-                            Next
-
                             ' One failing day rejects the whole pair, because a pair must go to
-                            ' one person on all need days.
+                            ' one person on all need days. A reserved TentativeBF day counts as free.
                             Dim canTakePair = True
+                            Dim addedSoFar = 0.0
                             For Each d In need
                                 Dim existingShift = e.Schedule(d)
 
                                 ' 1. Tjek at dagen er fri
-                                If existingShift <> "-" Then
+                                If existingShift <> "-" AndAlso existingShift <> TentativeBF Then
                                     canTakePair = False
                                     Exit For
                                 End If
@@ -135,18 +129,18 @@ Partial Module SchedulerModule
                                 ' 4. Tjek timer-cap
                                 Dim wk = DayIndexToWeek(d)
                                 Dim shiftWeight = ShiftHours(specs, fs.Name)
-                                If e.WeeklyAssignedHours(wk) + shiftWeight > e.MaxWeeklyHoursHard Then
+                                If e.WeeklyAssignedHours(wk) + addedSoFar + shiftWeight > e.MaxWeeklyHoursHard Then
                                     canTakePair = False
                                     Exit For
                                 End If
 
                                 ' Soft limits: the week may not exceed target plus slack, and the
                                 ' running total may not exceed total target plus slack.
-                                If e.WeeklyAssignedHours(wk) + shiftWeight > e.TargetHoursPerWeek + e.HourSlackPerWeek Then
+                                If e.WeeklyAssignedHours(wk) + addedSoFar + shiftWeight > e.TargetHoursPerWeek + e.HourSlackPerWeek Then
                                     canTakePair = False
                                     Exit For
                                 End If
-                                If e.TotalAssignedHours + shiftWeight > e.TargetHoursTotal + e.HourSlackTotal Then
+                                If e.TotalAssignedHours + addedSoFar + shiftWeight > e.TargetHoursTotal + e.HourSlackTotal Then
                                     canTakePair = False
                                     Exit For
                                 End If
@@ -163,6 +157,7 @@ Partial Module SchedulerModule
                                     Exit For
                                 End If
 
+                                addedSoFar += shiftWeight
                             Next
 
                             ' Weekend constraint for pair funktioner - soft restriction
@@ -175,6 +170,10 @@ Partial Module SchedulerModule
                                     Console.WriteLine($"      ✗ Over weekend quota: {e.WeekendBlocksAssigned} + 1 > {e.WeekendBlocksQuota * 1.5}")
                                     canTakePair = False
                                 End If
+                            End If
+
+                            If canTakePair AndAlso e.FunctionAssigned(fs.Name) + need.Count > e.FunctionQuota(fs.Name) * 1.5 Then
+                                canTakePair = False
                             End If
 
                             If canTakePair Then
@@ -200,8 +199,8 @@ Partial Module SchedulerModule
 
                                     Console.WriteLine($"        {dayNames2(dayOfWeek)} (dag {d}): '{existingShift}'")
 
-                                    ' TentativeBF counts as free here, but the candidate loop has
-                                    ' already cleared it on these days.
+                                    ' TentativeBF counts as free here, as it does in the candidate
+                                    ' loop.
                                     If existingShift <> "-" AndAlso existingShift <> TentativeBF Then
                                         Console.WriteLine($"          ✗ Ikke fri!")
                                         Continue For
@@ -247,7 +246,7 @@ Partial Module SchedulerModule
                         End If
 
                         ' Vælg kandidat med højeste need (højeste quota)
-                        Dim best = candidates.OrderByDescending(Function(e) e.FunctionQuota(fs.Name)).First
+                        Dim best = candidates.OrderByDescending(Function(e) e.FunctionQuota(fs.Name) - e.FunctionAssigned(fs.Name)).First
                         Console.WriteLine($"    Valgt: {best.ID}")
 
                         ' Tildel hele pairet for denne dag
@@ -275,8 +274,8 @@ Partial Module SchedulerModule
                             ForceBF(best, need.Max + 1, True)
                         End If
 
-                        ' One block is counted per pair, however many days it spans.
-                        best.WeekendBlocksAssigned += 1
+                        ' One block is counted per weekend pair, however many days it spans.
+                        If isWeekendFunction Then best.WeekendBlocksAssigned += 1
                         maxPairsThisWeek -= 1
                         placed += 1
 
@@ -306,7 +305,7 @@ Partial Module SchedulerModule
 
                             ' Find bedste kandidat
                             Dim bestCandidate As EmployeeInfo = staff.
-                                Where(Function(e) e.CanDoFS(fs.Name) AndAlso
+                                Where(Function(e) IsFree(e, dayIndex) AndAlso e.CanDoFS(fs.Name) AndAlso
                                       CanAssignWithout11hViolation(specs, e, dayIndex, fs.Name) AndAlso
                                       e.WeeklyAssignedHours(DayIndexToWeek(dayIndex)) + ShiftHours(specs, fs.Name) <= e.MaxWeeklyHoursHard AndAlso
                                       Not ViolatesHardTransitionRule(specs, e, dayIndex, fs.Name)).
