@@ -285,7 +285,7 @@ Partial Module SchedulerModule
                     ' This day index is counted from the same Monday anchor as in
                     ' Has24hRestPerWeek; changing one anchor without the other shifts the week
                     ' boundaries.
-                    Dim startAbs As Integer = CInt((iv(badIdx + 1).Start - New Date(2000, 1, 3)).TotalDays)
+                    Dim startAbs As Integer = CInt(Math.Floor((iv(badIdx + 1).Start - New Date(2000, 1, 3)).TotalDays))
                     Dim runSt = e.Schedule(startAbs)
 
 
