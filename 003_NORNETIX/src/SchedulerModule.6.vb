@@ -129,12 +129,12 @@ Partial Module SchedulerModule
             ' Start week index 0 gives remainder 0, so the block applies in week indexes 0, 2, 4
             ' and so on, i.e. weeks 1, 3, 5.
             person00002.AssignmentBlocks.Add(BlockEveryOtherWeek({"Aften", "Nat"}, 0))
-            person00002.AssignmentBlocks.Add(BlockEveryOtherWeekOnDOW({"WeekendDag"}, 5, 0))  ' hver anden søndag
+            person00002.AssignmentBlocks.Add(BlockEveryOtherWeekOnDOW({"WeekendDag"}, 6, 0))  ' hver anden søndag
         End If
         ' BF="00001": hver anden søndag (WeekendDag)
         Dim person00001 = staff.FirstOrDefault(Function(x) x.ID = "00001")
         If person00001 IsNot Nothing Then
-            person00001.AssignmentBlocks.Add(BlockEveryOtherWeekOnDOW({"WeekendDag"}, 5, 0))  ' hver anden søndag
+            person00001.AssignmentBlocks.Add(BlockEveryOtherWeekOnDOW({"WeekendDag"}, 6, 0))  ' hver anden søndag
         End If
 
         ' 3) Definér funktionskrav
