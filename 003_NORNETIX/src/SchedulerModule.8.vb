@@ -61,7 +61,7 @@ Partial Module SchedulerModule
             emp.LastAssignedDay(funcName) = day ' Always update to latest
 
             ' Update conservative consecutive-shift tracker
-            If day > 0 AndAlso emp.Schedule(day - 1) <> "-" AndAlso emp.Schedule(day - 1) <> "BF" AndAlso emp.Schedule(day - 1) <> "Fri" Then
+            If day > 0 AndAlso emp.Schedule(day - 1) <> "-" AndAlso emp.Schedule(day - 1) <> "BF" AndAlso emp.Schedule(day - 1) <> "Fri" AndAlso emp.Schedule(day - 1) <> TentativeBF Then
                 emp.ConsecutiveShiftsCount += 1
             Else
                 emp.ConsecutiveShiftsCount = 1
