@@ -257,10 +257,10 @@ Partial Module SchedulerModule
 
         Dim dw As Integer = DOW(day)
 
-        ' pair-shift guard: outside Fri(5) and Sat(6) the weekday must have a demand for the function
+        ' pair-shift guard: outside Fri(4) and Sat(5) the weekday must have a demand for the function
         If sp.PairShift Then
-            If dw <> 5 AndAlso dw <> 6 Then
-                ' On weekdays 0-4 a pair shift is refused when that weekday has no demand for it.
+            If dw <> 4 AndAlso dw <> 5 Then
+                ' On the other weekdays a pair shift is refused when that weekday has no demand for it.
                 If sp.CountsPerWeekday(dw) = 0 Then Return False
             End If
         End If
@@ -377,6 +377,12 @@ Partial Module SchedulerModule
                 If targetDay < 0 OrElse targetDay >= e.Schedule.Length Then Continue For
 
                 If act.SetCode.Equals("BF", StringComparison.OrdinalIgnoreCase) Then
+                    Dim tc As String = e.Schedule(targetDay)
+                    If tc <> "-" AndAlso tc <> "BF" AndAlso tc <> "Fri" AndAlso tc <> TentativeBF AndAlso
+                        (act.ForceBF OrElse e.WeeklyBFCount(DayIndexToWeek(targetDay)) < e.MaxBFPerWeek) Then
+                        ' A work shift on the target day is released before the BF is placed.
+                        Unassign(specs, cov, e, targetDay)
+                    End If
                     ForceBF(e, targetDay, act.ForceBF)
 
                 ElseIf act.SetCode.Equals("Fri", StringComparison.OrdinalIgnoreCase) Then
