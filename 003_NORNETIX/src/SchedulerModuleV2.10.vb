@@ -67,9 +67,11 @@ Partial Public Module SchedulerModuleV2
         If Not spec.Activ Then Return False
 
         Dim idx As Integer = dayIdx Mod 14
+        Dim minIdx As Integer = If(spec.MinCountsPerWeekday IsNot Nothing AndAlso idx >= spec.MinCountsPerWeekday.Length, dayIdx Mod 7, idx)
+        Dim maxIdx As Integer = If(spec.MaxCountsPerWeekday IsNot Nothing AndAlso idx >= spec.MaxCountsPerWeekday.Length, dayIdx Mod 7, idx)
         ' The function counts as active when the minimum or maximum for this day is above zero.
-        If spec.MinCountsPerWeekday IsNot Nothing AndAlso idx < spec.MinCountsPerWeekday.Length AndAlso spec.MinCountsPerWeekday(idx) > 0 Then Return True
-        If spec.MaxCountsPerWeekday IsNot Nothing AndAlso idx < spec.MaxCountsPerWeekday.Length AndAlso spec.MaxCountsPerWeekday(idx) > 0 Then Return True
+        If spec.MinCountsPerWeekday IsNot Nothing AndAlso minIdx < spec.MinCountsPerWeekday.Length AndAlso spec.MinCountsPerWeekday(minIdx) > 0 Then Return True
+        If spec.MaxCountsPerWeekday IsNot Nothing AndAlso maxIdx < spec.MaxCountsPerWeekday.Length AndAlso spec.MaxCountsPerWeekday(maxIdx) > 0 Then Return True
         Return False
     End Function
 
@@ -177,6 +179,8 @@ Partial Public Module SchedulerModuleV2
                 If shiftCrossesMidnight Then Return True
                 Return (shiftStartTime < ToTime.Value OrElse shiftEndTime > FromTime.Value)
             End If
+
+            If shiftCrossesMidnight Then Return (shiftStartTime < ToTime.Value OrElse shiftEndTime > FromTime.Value)
 
             ' The ends do not count as overlap, so a shift ending exactly at FromTime is not
             ' blocked.
