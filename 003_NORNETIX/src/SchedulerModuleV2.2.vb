@@ -133,7 +133,7 @@ Partial Public Module SchedulerModuleV2
     ''' Beregn funktionskvoter for alle aktive funktioner.
     ''' 1. Total behov = summen af MinCountsPerWeekday over alle dage i perioden
     ''' 2. For hver kompetent medarbejder: timer i perioden i forhold til en fuldtidsnorm (37t/uge)
-    ''' 3. Vægt = timemål × kompetence% × tidsandel; kvote = behov × vægt / sum af tidsandele
+    ''' 3. Vægt = timemål × kompetence% × tidsandel; kvote = behov × vægt / sum af vægte
     ''' 4. Afrundingsforskel fordeles på medarbejdere med flest timer
     ''' </summary>
     Public Sub ComputeFunctionQuotas(staff As List(Of EmployeeInfo), specs As List(Of FunctionSpec), weeks As Integer, Optional fromDate As Integer = 0)
@@ -214,6 +214,7 @@ Partial Public Module SchedulerModuleV2
 
             '' ━━━ STEP 5: SUM AF TIDSANDELE ━━━
             Dim sumProrataTime As Decimal = kompetenteStaff.Sum(Function(s) dailyNormByStaff(s.ID))
+            Dim sumWeightedTime As Decimal = kompetenteStaff.Where(Function(s) s.TargetHoursTotal <> 0).Sum(Function(s) s.TargetHoursTotal * (s.Competency(spec.Name) / 100D) * dailyNormByStaff(s.ID))
 
             '' ━━━ STEP 6: BEREGN KVOTER PER PERSON ━━━
             For Each s In kompetenteStaff
@@ -230,7 +231,7 @@ Partial Public Module SchedulerModuleV2
 
                     ' Vægt = timemål × kompetence% × tidsandel
                     Dim weightedTime As Decimal = s.TargetHoursTotal * (s.Competency(spec.Name) / 100D) * dailyNorm
-                    Dim share As Decimal = If(sumProrataTime > 0, weightedTime / sumProrataTime, 0D)
+                    Dim share As Decimal = If(sumWeightedTime > 0, weightedTime / sumWeightedTime, 0D)
                     Dim quota As Integer = CInt(Math.Round(totalBehov * share))
 
                     s.FunctionQuota(spec.ID) = quota
