@@ -1786,6 +1786,7 @@ Partial Public Module SchedulerModuleV2
         ' Index 0 of each week is shown as Monday and 5, 6 as the weekend, matching the Saturday
         ' and Sunday indexes w*7+5 and w*7+6 used above.
         Dim dayNames() = {"Man", "Tir", "Ons", "Tor", "Fre", "Lør", "Søn"}
+        Dim headerEmp As EmployeeInfo = Nothing
         For Each emp In staff
             ' Skjul importerede medarbejdere uden tilgængelige dage
             If emp.IsImportedEmployee Then
@@ -1796,6 +1797,7 @@ Partial Public Module SchedulerModuleV2
             End If
 
             Console.WriteLine($"--- {emp.ID} ---")
+            If headerEmp Is Nothing Then headerEmp = emp
             ' Rows are appended; only DGVOptal is cleared in this method, so DGV must already hold
             ' just the rows the caller wants kept.
             AutoStart.DGV.Rows.Add()
@@ -1855,9 +1857,9 @@ Partial Public Module SchedulerModuleV2
                         Next
                     End If
 
-                    ' Column headers and weekend column colours are written only during staff(0)'s
-                    ' pass.
-                    If emp Is staff(0) Then
+                    ' Column headers and weekend column colours are written only during the first
+                    ' shown employee's pass.
+                    If emp Is headerEmp Then
                         Dim weeknr = GetWeekNumber(w * 7)
                         Dim wktText As String = If(i = 0, $"Uge {weeknr,2}" & vbNewLine, "")
                         If (i = 5) OrElse (i = 6) Then
