@@ -268,7 +268,7 @@ Partial Public Module SchedulerModuleV2
 
                                                 ' Allow placement on any weekday while nothing has been moved this week
                                                 ' and for the first few attempts
-                                                Dim alreadyMovedAway = (shiftsMovedThisWeek = 0 AndAlso moveAttempts <= 5) OrElse emp.Name.Contains("Birgit")
+                                                Dim alreadyMovedAway = (shiftsMovedThisWeek = 0 AndAlso moveAttempts <= 5)
 
                                                 ' Try to assign to toDow instead (staying in same week)
                                                 If CanAssignShift(emp, spec, checkDay, alreadyMovedAway, isFirstPass, -1) Then
