@@ -106,9 +106,9 @@ Partial Public Module SchedulerModuleV2
 
         ' --- Ugentlige timer ---
         Dim dayOfWeekIdx As Integer = DOW(dayIdx)
-        ' CInt rounds half to even, so 7.5 hours counts as 8 and 6.5 counts as 6. This rounded
-        ' value is used for both the weekly and the total limit.
-        Dim shiftHours As Integer = CInt(GetNormHoursForEmployee(emp, spec, dayOfWeekIdx, dayIdx))
+        ' The exact hours, fractions included, are used for both the weekly and the total
+        ' limit.
+        Dim shiftHours As Decimal = CDec(GetNormHoursForEmployee(emp, spec, dayOfWeekIdx, dayIdx))
         Dim week As Integer = DayIndexToWeek(dayIdx)
         Dim weekAssigned As Decimal = emp.WeeklyAssignedHours(week)
         Dim maxWeekHours As Integer
@@ -316,6 +316,13 @@ Partial Public Module SchedulerModuleV2
             Dim overlapEnd As TimeSpan = If(shiftEnd < New TimeSpan(24, 0, 0), shiftEnd, New TimeSpan(23, 59, 59))
             If overlapEnd > overlapStart Then
                 heavyHours += CDec((overlapEnd - overlapStart).TotalHours)
+            End If
+        End If
+
+        If Not overnight AndAlso shiftStart < morningEnd Then
+            Dim morningOverlapEnd As TimeSpan = If(shiftEnd < morningEnd, shiftEnd, morningEnd)
+            If morningOverlapEnd > shiftStart Then
+                heavyHours += CDec((morningOverlapEnd - shiftStart).TotalHours)
             End If
         End If
 
