@@ -212,7 +212,7 @@ Partial Public Module SchedulerModuleV2
             Dim priorCode = emp.Schedule(backDay)
 
             ' Stop ved tomme dage eller fridage
-            If priorCode = "-" OrElse priorCode = "" OrElse priorCode = TentativeBF Then
+            If priorCode = "-" OrElse priorCode = "" OrElse priorCode = TentativeBF OrElse priorCode = WeekendCode OrElse priorCode = "Fri" Then
                 Exit For
             End If
 
@@ -229,7 +229,7 @@ Partial Public Module SchedulerModuleV2
                 Dim prePeriodCode As String = emp.PrePeriodSchedule(prePeriodDayIdx).Trim()
 
                 ' Stop ved tomme dage eller fridage
-                If prePeriodCode = "-" OrElse prePeriodCode = "" OrElse prePeriodCode = TentativeBF Then
+                If prePeriodCode = "-" OrElse prePeriodCode = "" OrElse prePeriodCode = TentativeBF OrElse prePeriodCode = WeekendCode OrElse prePeriodCode = "Fri" Then
                     Exit While
                 End If
 
@@ -242,7 +242,7 @@ Partial Public Module SchedulerModuleV2
         For forwardDay As Integer = dayIdx + 1 To emp.Schedule.Length - 1
             Dim nextCode = emp.Schedule(forwardDay)
             ' Stop ved tomme dage eller fridage
-            If nextCode = "-" OrElse nextCode = "" OrElse nextCode = TentativeBF Then
+            If nextCode = "-" OrElse nextCode = "" OrElse nextCode = TentativeBF OrElse nextCode = WeekendCode OrElse nextCode = "Fri" Then
                 Exit For
             End If
 
