@@ -146,7 +146,8 @@ Partial Public Module SchedulerModuleV2
                 ugeplanKoder = GetUserCodeFromDB(totalDaysForCodes, employeeIds, fromDate, False, False)
                 If EnableDebugLogging Then Console.WriteLine($"[PRESCHED] Hentet arbejdstidskoder for {employeeIds.Length} medarbejdere, {totalDaysForCodes} dage")
             Catch ex As Exception
-                If EnableDebugLogging Then Console.WriteLine($"[WARNING] Kunne ikke hente arbejdstidskoder: {ex.Message}")
+                WriteToLogFile($"[WARNING] Kunne ikke hente arbejdstidskoder: {ex.Message}")
+                Console.WriteLine($"[WARNING] Kunne ikke hente arbejdstidskoder: {ex.Message}")
             End Try
 
             ' Iterer gennem hver dag i ugeplanen
