@@ -126,6 +126,7 @@ Partial Public Module SchedulerModuleV2
             If countsByCompetency(lvl) >= canFill Then
                 ' Dette niveau kan fyldes
                 totalAvailable += canFill
+                countsByCompetency(lvl) -= canFill
             Else
                 ' Dette niveau kan kun delvist fyldes
                 totalAvailable += countsByCompetency(lvl)
@@ -134,6 +135,7 @@ Partial Public Module SchedulerModuleV2
 
                 ' Check om vi kan få fra de tidligere niveauer
                 Dim remainingNeeded As Integer = canFill - countsByCompetency(lvl)
+                countsByCompetency(lvl) = 0
 
                 ' Borrowing only looks at lower indexes, the same direction fallback allows in
                 ' GetRequiredCompetencyLevel. Taken employees are subtracted so a later level
