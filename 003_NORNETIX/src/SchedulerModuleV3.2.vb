@@ -206,8 +206,8 @@ Partial Public Module SchedulerModuleV3
                 eligibleEmp.FunctionQuota(spec.ID) = quota
             Next
 
-            ' This total is taken before redistribution, and the shortfall warning below
-            ' compares against it too.
+            ' This total is taken before redistribution, while the shortfall warning below
+            ' compares against the redistributed quotas.
             plan.TotalCapacityPerShiftType(spec.ID) = totalCapacity
 
             ' TRIN 6: Udskriv fordelingsdetaljer til log (MasterPlan Kapitel 4.2)
@@ -249,10 +249,11 @@ Partial Public Module SchedulerModuleV3
             GenerateSpreadingWindows(eligibleStaff, spec, weeks, plan)
 
             ' Advar hvis kapacitet < behov
-            If totalCapacity < totalShiftsNeeded Then
-                ' totalCapacity still holds the sum before redistribution, so this warning
-                ' reflects rounding and bonuses, not the corrected quotas.
-                Dim warning As String = $"ADVARSEL: {spec.Name} - Kapacitet ({totalCapacity}) < Behov ({totalShiftsNeeded}). Mangler {totalShiftsNeeded - totalCapacity} vagter."
+            Dim finalCapacity As Integer = eligibleStaff.Sum(Function(e) plan.Quotas(e.ID)(spec.ID))
+            If finalCapacity < totalShiftsNeeded Then
+                ' finalCapacity sums the quotas after redistribution, so this warning
+                ' reflects only the shortfall that remains after correction.
+                Dim warning As String = $"ADVARSEL: {spec.Name} - Kapacitet ({finalCapacity}) < Behov ({totalShiftsNeeded}). Mangler {totalShiftsNeeded - finalCapacity} vagter."
                 plan.Warnings.Add(warning)
                 Console.WriteLine($"  ⚠️ {warning}")
             End If
