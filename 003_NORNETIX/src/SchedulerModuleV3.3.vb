@@ -466,8 +466,8 @@ Partial Public Module SchedulerModuleV3
                     End If
 
                     ' Column headers are per day, not per employee, so they are written only while
-                    ' processing staff(0).
-                    If emp Is staff(0) Then
+                    ' processing the first employee that gets a row.
+                    If e = hiddenImportCount Then
                         Dim wNumH As Integer = GetWeekNumber(w * 7)
                         Dim cDateH As Date = IntToDate(DayToDate(cDay, _schedulingFromDate))
                         Dim cDateStrH = cDateH.Day & "/" & cDateH.Month
