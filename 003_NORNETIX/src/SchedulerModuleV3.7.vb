@@ -92,8 +92,8 @@ Partial Public Module SchedulerModuleV3
         Dim specList = specs
         WriteToLogFile($"  Staff count: {staff.Count}")
         WriteToLogFile($"  Specs count: {If(specList?.Count, 0)}")
-        ' specs may be Nothing here. Only the logging is guarded; the duplicate branch further
-        ' down still reads specList.
+        ' specs may be Nothing here. Only the logging is guarded here; the duplicate branch
+        ' further down treats a missing list as no matching spec.
         If specList IsNot Nothing Then
             WriteToLogFile("  === SPECS (VagtTyper) ===")
             For Each s In specList
@@ -223,7 +223,7 @@ Partial Public Module SchedulerModuleV3
                             ' from the spec with that ID. If no spec has that ID, Schedule and
                             ' hours are left unchanged.
                             anzahlAlreadySet += 1
-                            Dim matchedSpecDup = specList.FirstOrDefault(Function(s) s.ID = specId)
+                            Dim matchedSpecDup = specList?.FirstOrDefault(Function(s) s.ID = specId)
                             If matchedSpecDup IsNot Nothing Then
                                 emp.Schedule(dayIndex) = "*" & matchedSpecDup.Name
                                 Dim estHoursDup = EstimateHoursFromTimeCode(rawCode)
@@ -251,7 +251,7 @@ Partial Public Module SchedulerModuleV3
         WriteToLogFile("")
         WriteToLogFile("  === MEDARBEJDER TIMER EFTER PRE-SCHEDULED ===")
         For Each emp In staff
-            If emp.TotalAssignedHours > 0 OrElse emp.PreScheduledShifts.Count > 0 Then
+            If emp.TotalAssignedHours > 0 OrElse (emp.PreScheduledShifts IsNot Nothing AndAlso emp.PreScheduledShifts.Count > 0) Then
                 WriteToLogFile($"  {emp.Name}: TotalAssignedHours={emp.TotalAssignedHours:F1}, TargetHoursTotal={emp.TargetHoursTotal:F1}, HourSlackTotal={emp.HourSlackTotal:F1}, Diff={emp.TotalAssignedHours - emp.TargetHoursTotal:F1}")
             End If
         Next
@@ -419,8 +419,8 @@ Partial Public Module SchedulerModuleV3
         ' Statistik pr. spec
         For Each sp In specs
             If Not sp.Activ Then Continue For
-            ' The figure summed is each employee's Competency value for the spec name.
-            Dim antalTildelt = staff.Sum(Function(e) e.Competency(sp.Name))
+            ' The figure summed is the number of days each employee has the spec's ID assigned.
+            Dim antalTildelt = staff.Sum(Function(e) e.ScheduleVagtID.Values.Where(Function(v) v = sp.ID).Count())
             ' The need is looked up by spec ID. A missing entry counts as 0, which always shows
             ' the check mark.
             Dim slack = If(masterPlan.TotalNeedPerShiftType.ContainsKey(sp.ID), masterPlan.TotalNeedPerShiftType(sp.ID), 0)
