@@ -147,6 +147,7 @@ Public Class SeVagtSedler
                 OverDGV.Rows.Add(New Object() {vaktn.Tables("Bruger").Rows(m).Item("Id11"), DatoHelper.Date2Weeknumber(datetodato(vaktn.Tables("Bruger").Rows(m).Item("Dato"), "")) & " - " & vaktn.Tables("Bruger").Rows(m).Item("Dato").ToString.Substring(0, 4), datetodato(vaktn.Tables("Bruger").Rows(m).Item("Dato"), "").ToShortDateString, vaktn.Tables("Bruger").Rows(m).Item("Dato"), kdr, PresentCode(kdr2, 1, vaktn.Tables("Bruger").Rows(m).Item("Dato"), False)})
                 ditdato = vaktn.Tables("Bruger").Rows(m).Item("Dato")
                 kdr = ""
+                kdr2 = ""
             End If
             m += 1
         End While
