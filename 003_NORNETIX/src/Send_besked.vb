@@ -146,11 +146,11 @@ Public Class Send_besked
 
         Dim Mailadr() As String
         Dim Mailadr_memo() As String
-        ' Addresses are separated by ";". Only entries that are exactly "" are skipped, and that
-        ' test runs before trimming. Each kept entry is trimmed.
+        ' Addresses are separated by ";". In the To box, entries that are empty after trimming
+        ' are skipped. Each kept entry is trimmed.
         Mailadr = Til_box.Text.Split(";")
         For jusi = 0 To Mailadr.Count - 1
-            If Mailadr(jusi) <> "" Then
+            If Mailadr(jusi).Trim <> "" Then
                 item.ToRecipients.Add(New Mailbox(Mailadr(jusi).Trim))
             End If
         Next
@@ -164,6 +164,7 @@ Public Class Send_besked
 
         ' The message is saved on the server first, because attachments are added to it by item
         ' id. The same id is sent at the end.
+        If ListViewFiler.Items.Count > 0 Then item.HideAttachments = False
         Dim elm As ItemId = Exchange_service.CreateItem(item)
 
         Dim attachment As FileAttachment = New FileAttachment()
@@ -177,7 +178,6 @@ Public Class Send_besked
             ' Each attachment upload changes the item's change key. The id is updated here so the
             ' next upload and the final Send use the current key.
             elm.ChangeKey = id.RootItemChangeKey
-            item.HideAttachments = False
         Next
 
         ' The inline images are uploaded with the same index order and file names as the earlier
@@ -238,23 +238,24 @@ Public Class Send_besked
                 message.HtmlDescription = message.HtmlDescription.Replace("file:///" & DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & "image" & jusi & ".jpeg", "cid:" & "image" & jusi & ".jpeg")
                 message.AddAttachment(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & "image" & jusi & ".jpeg")
 
-                ' The item is created once per inline image, and href keeps the last one. The two
-                ' properties then set the attachment's cid name and its MIME type "image/jpeg".
-                href = resource.CreateItem(message).Response(0).HRef
-                resource.SetProperty(href & "/" & "image" & jusi & ".jpeg", "x3712001f", "http://schemas.microsoft.com/mapi/proptag/", "image" & jusi & ".jpeg")
-                resource.SetProperty(href & "/" & "image" & jusi & ".jpeg", "x370e001f", "http://schemas.microsoft.com/mapi/proptag/", "image/jpeg")
-
-
             Else
                 Exit For
             End If
 
         Next
 
-        ' With no inline images the loop never created the item, so it is created here.
+        ' The item is created once, after all inline images are attached. jusi is now the number
+        ' of inline images.
         If href = "" Then
             href = resource.CreateItem(message).Response(0).HRef
         End If
+
+        ' The two properties set each inline attachment's cid name and its MIME type "image/jpeg".
+        Dim imageIndex As Int32
+        For imageIndex = 0 To jusi - 1
+            resource.SetProperty(href & "/" & "image" & imageIndex & ".jpeg", "x3712001f", "http://schemas.microsoft.com/mapi/proptag/", "image" & imageIndex & ".jpeg")
+            resource.SetProperty(href & "/" & "image" & imageIndex & ".jpeg", "x370e001f", "http://schemas.microsoft.com/mapi/proptag/", "image/jpeg")
+        Next
 
         ' Ordinary attachments come from each list item's Tag, which holds the full file path.
         For jusi = 0 To ListViewFiler.Items.Count() - 1
@@ -713,6 +714,7 @@ Public Class Send_besked
         ' Dropped files are added to the attachment list the same way as files chosen in the
         ' dialog.
         Dim droppedFileList() As String = e.Data.GetData(DataFormats.FileDrop)
+        If droppedFileList Is Nothing Then Exit Sub
 
         For Each fileItem As String In droppedFileList
             Dim di As New IO.FileInfo(fileItem)
@@ -831,7 +833,10 @@ Public Class Send_besked
 
                 ' The text width places the list near the end of the typed text, 15 pixels back.
                 ' It is then kept inside the form and not left of the box.
-                stringSize = Graphics.FromImage(New Bitmap(1, 1)).MeasureString(sender.Text, font)
+                Using bmp As New Bitmap(1, 1), g As Graphics = Graphics.FromImage(bmp)
+                    stringSize = g.MeasureString(sender.Text, font)
+                End Using
+                font.Dispose()
                 ListView2.Left = (sender.Left + stringSize.Width) - 15
                 If ListView2.Left + ListView2.Width > Me.Width Then
                     ListView2.Left = Me.Width - ListView2.Width
@@ -863,7 +868,7 @@ Public Class Send_besked
                 Panel1.Visible = False
             End If
 
-            For i = 0 To ListView2.Items.Count - 1
+            For i = 1 To ListView2.Items.Count - 1
                 bogstav = ListView2.Items(i).Text
                 pos = sender.Text.LastIndexOf(";") + 1
                 If pos = sender.Text.Length Then Exit For
