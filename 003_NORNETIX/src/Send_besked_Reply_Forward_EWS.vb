@@ -137,7 +137,15 @@ Public Class Send_besked_Reply_Forward_EWS
 
         ' header must hold the Exchange item id of the received message. It is read once in
         ' Send_Load from Nyheder.Email_Address.Text.
-        Dim itemId As Independentsoft.Exchange.ItemId = CType((service.GetMessage(header)), Independentsoft.Exchange.Item).ItemId
+        Dim failed As Boolean = False
+        Dim itemId As Independentsoft.Exchange.ItemId = Nothing
+        Try
+            itemId = CType((service.GetMessage(header)), Independentsoft.Exchange.Item).ItemId
+        Catch ex As Exception
+            Me.Cursor = Cursors.Default
+            MsgBox("Der opstod en fejl og mailen blev ikke sendt!! " & ex.Message.ToString)
+            Exit Sub
+        End Try
 
         ' This stamp prefixes every inline image name, so one send's images stay apart from
         ' another's. For example, short time 14:05 at second 7 adds "14057" after the date part.
@@ -155,23 +163,6 @@ Public Class Send_besked_Reply_Forward_EWS
 
         Next
 
-        For i = 0 To 100
-            If System.IO.File.Exists(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & folder & i & ".jpeg") = False Then Exit For
-            Dim attachment As New Independentsoft.Exchange.FileAttachment(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & folder & i & ".jpeg")
-            attachment.ContentId = folder & i & ".jpeg@123456"
-
-            ' The inline images are attached to the received message named by header, before the
-            ' reply or forward item is built from itemId.
-            Dim attachmentId As Independentsoft.Exchange.AttachmentId = service.CreateAttachment(attachment, itemId)
-            ' CreateAttachment changes the parent item's change key. Copying RootItemChangeKey
-            ' back keeps the next CreateAttachment, and the later Reply, Forward or Send, from
-            ' using a stale key.
-            itemId.ChangeKey = attachmentId.RootItemChangeKey
-            If System.IO.File.Exists(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & folder & i & ".jpeg") Then
-                System.IO.File.Delete(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & folder & i & ".jpeg")
-            End If
-        Next
-
         ' Forward is matched by substring ("Forward|..."), while the reply modes need an exact
         ' Tag. Forward sends no ListViewFiler files, and Send_Load disables attaching in this
         ' mode.
@@ -179,22 +170,29 @@ Public Class Send_besked_Reply_Forward_EWS
             Try
 
 
+                ' Forward carries the received message's attachments, so the inline images are
+                ' attached to it.
+                AttachInlineImages(service, folder, itemId)
                 Dim forwardItem As New Independentsoft.Exchange.ForwardItem(itemId)
                 forwardItem.NewBody = New Independentsoft.Exchange.Body(html, Independentsoft.Exchange.BodyType.HTML)
 
                 If Til_box.Text <> "" Then
 
-                    ' The whole box text becomes one Mailbox, so several ";"-separated addresses
-                    ' are passed as a single address.
-                    forwardItem.ToRecipients.Add(New Independentsoft.Exchange.Mailbox(Til_box.Text))
+                    ' Each ";"-separated entry becomes its own Mailbox; empty entries are skipped.
+                    For Each adr As String In Til_box.Text.Split(";"c)
+                        If adr.Trim() <> "" Then forwardItem.ToRecipients.Add(New Independentsoft.Exchange.Mailbox(adr.Trim()))
+                    Next
                 End If
                 If CC_box.Text <> "" Then
-                    forwardItem.CcRecipients.Add(New Independentsoft.Exchange.Mailbox(CC_box.Text))
+                    For Each adr As String In CC_box.Text.Split(";"c)
+                        If adr.Trim() <> "" Then forwardItem.CcRecipients.Add(New Independentsoft.Exchange.Mailbox(adr.Trim()))
+                    Next
                 End If
 
                 service.Forward(forwardItem)
 
             Catch ex As Exception
+                failed = True
                 MsgBox("Der opstod en fejl og mailen blev ikke sendt!! " & ex.Message.ToString)
             End Try
         End If
@@ -208,6 +206,7 @@ Public Class Send_besked_Reply_Forward_EWS
                 ' CreateItem saves the reply first so file attachments can be added to it before
                 ' Send. Til_box and CC_box are not read in this branch.
                 Dim itemid_attachment As Independentsoft.Exchange.ItemId = service.CreateItem(replydItem)
+                AttachInlineImages(service, folder, itemid_attachment)
 
                 For i = 0 To ListViewFiler.Items.Count - 1
 
@@ -220,6 +219,7 @@ Public Class Send_besked_Reply_Forward_EWS
 
                 service.Send(itemid_attachment)
             Catch ex As Exception
+                failed = True
                 MsgBox("Der opstod en fejl og mailen blev ikke sendt!! " & ex.Message.ToString)
             End Try
         End If
@@ -231,6 +231,7 @@ Public Class Send_besked_Reply_Forward_EWS
                 Dim replydItem As New Independentsoft.Exchange.ReplyAllItem(itemId)
                 replydItem.NewBody = New Independentsoft.Exchange.Body(html, Independentsoft.Exchange.BodyType.HTML)
                 Dim itemid_attachment As Independentsoft.Exchange.ItemId = service.CreateItem(replydItem)
+                AttachInlineImages(service, folder, itemid_attachment)
 
                 For i = 0 To ListViewFiler.Items.Count - 1
 
@@ -243,16 +244,36 @@ Public Class Send_besked_Reply_Forward_EWS
 
                 service.Send(itemid_attachment)
             Catch ex As Exception
+                failed = True
                 MsgBox("Der opstod en fejl og mailen blev ikke sendt!! " & ex.Message.ToString)
             End Try
         End If
 
         Me.Cursor = Cursors.Default
 
-        ' The form closes whether or not the send succeeded. An error only shows a message box
-        ' first.
-        Me.Close()
+        ' The form closes only when the send succeeded. An error shows a message box and keeps
+        ' the form open.
+        If Not failed Then Me.Close()
 
+    End Sub
+
+    Private Sub AttachInlineImages(ByVal service As Independentsoft.Exchange.Service, ByVal folder As String, ByVal parentId As Independentsoft.Exchange.ItemId)
+        Dim i As Integer
+        For i = 0 To 100
+            If System.IO.File.Exists(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & folder & i & ".jpeg") = False Then Exit For
+            Dim attachment As New Independentsoft.Exchange.FileAttachment(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & folder & i & ".jpeg")
+            attachment.ContentId = folder & i & ".jpeg@123456"
+
+            ' The inline images are attached to the item named by parentId.
+            Dim attachmentId As Independentsoft.Exchange.AttachmentId = service.CreateAttachment(attachment, parentId)
+            ' CreateAttachment changes the parent item's change key. Copying RootItemChangeKey
+            ' back keeps the next CreateAttachment, and the later Reply, Forward or Send, from
+            ' using a stale key.
+            parentId.ChangeKey = attachmentId.RootItemChangeKey
+            If System.IO.File.Exists(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & folder & i & ".jpeg") Then
+                System.IO.File.Delete(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & folder & i & ".jpeg")
+            End If
+        Next
     End Sub
 
     Function ConvertToHTML(ByVal rtf As RichTextBox, ByRef Only_Body As Boolean, Optional Imagename As String = "image") As String
@@ -658,7 +679,8 @@ Public Class Send_besked_Reply_Forward_EWS
         Dim draggedLabel As Label = CType(e.Data.GetData(GetType(Label)), Label)
 
 
-        ' Only file-list drops carry data here. Other data gives Nothing and the loop throws.
+        ' Only file-list drops are taken, and none while forwarding, which sends no listed files.
+        If InStr(Me.Tag, "Forward") > 0 OrElse Not e.Data.GetDataPresent(DataFormats.FileDrop) Then Exit Sub
         For Each FileName As String In CType(e.Data.GetData(DataFormats.FileDrop), String())
 
             ' create a FileInfo object for the file
@@ -774,9 +796,9 @@ Public Class Send_besked_Reply_Forward_EWS
                 If idx = sender.Text.Length Then Exit For
 
 
-                ' A name shorter than the typed fragment throws here. That ends the search, and
-                ' later names are not checked.
-                Dim tekst1 As String = y.Substring(0, sender.Text.Length - idx)
+                ' A name shorter than the typed fragment is taken whole here and so does not
+                ' match.
+                Dim tekst1 As String = Microsoft.VisualBasic.Left(y, sender.Text.Length - idx)
 
                 Dim tekst2 As String = sender.Text.Substring(idx, sender.Text.Length - idx)
                 If String.Compare(tekst1, tekst2, True) = 0 Then
@@ -835,7 +857,7 @@ Public Class Send_besked_Reply_Forward_EWS
                 Dim idx As Integer = (sender.Text.LastIndexOf(";") + 1)
                 If idx = sender.Text.Length Then Exit For
 
-                Dim tekst1 As String = x_1.Substring(0, sender.Text.Length - idx)
+                Dim tekst1 As String = Microsoft.VisualBasic.Left(x_1, sender.Text.Length - idx)
                 Dim tekst2 As String = sender.Text.Substring(idx, sender.Text.Length - idx)
                 If String.Compare(tekst1, tekst2, True) = 0 Then
                     ListView2.Items(i).Selected = True
