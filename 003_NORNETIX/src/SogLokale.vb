@@ -122,9 +122,9 @@ Public Class SogLokale
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click, VisAlleCheckbox.CheckedChanged
         ' This also handles the checkbox, whose change event can fire while the form is still
-        ' being built; with no rows yet it returns at once. After a date with no bookings the list
-        ' stays empty, and neither the button nor the checkbox refills it.
-        If LokaleDGV.Rows.Count = 0 Then
+        ' being built; with no columns yet it returns at once. After a date with no bookings the
+        ' list keeps its columns, so the button or the checkbox refills it.
+        If LokaleDGV.Columns.Count = 0 Then
             Exit Sub
         End If
         Udfyld_DGV()
@@ -135,6 +135,9 @@ Public Class SogLokale
         Dim arrShow As Integer
         Me.Cursor = Cursors.WaitCursor
 
+        For Each r As DataGridViewRow In LokaleDGV.Rows
+            If Not r.IsNewRow AndAlso LokaleDGV.Columns.Count > 3 AndAlso TypeOf r.Cells(3).Value Is Image Then DirectCast(r.Cells(3).Value, Image).Dispose()
+        Next
         LokaleDGV.Columns.Clear()
         LokaleDGV.Rows.Clear()
         bmp1 = New Bitmap(20, 20)
@@ -182,7 +185,7 @@ Public Class SogLokale
         LokaleDGV.Columns.Add("Ledigt", " ")
         LokaleDGV.Columns("Ledigt").Width = 140
         LokaleDGV.Columns.Add(New DataGridViewImageColumn)
-        LokaleDGV.Columns(2).Width = 600
+        LokaleDGV.Columns(3).Width = 600
         LokaleDGV.Columns.Add("Kommentar", "Kommentar")
         LokaleDGV.Columns("Kommentar").Width = 160
 
@@ -221,6 +224,7 @@ Public Class SogLokale
         Dim Datacmd1 As New SqlDataAdapter(txtSQL, Connection)
         Datacmd1.SelectCommand.Parameters.AddWithValue("@Lnogle", If(ParameterGrouddata.Lokalnogle, ""))
         Datacmd1.Fill(dsBooking, "Booking")
+        Connection.Close()
         ' With no booking row for the date, the list is left with its columns but no rooms.
         If dsBooking.Tables("Booking").Rows.Count = 0 Then
             MsgBox("Der er ikke oprettet noget for datoen!!!")
@@ -279,14 +283,16 @@ Public Class SogLokale
             Loop
             ' The hour labels sit at fixed pixels a little left of the 08, 12, 13 and 16 slot
             ' lines and must move if the drawn slot range changes.
-            findnav1.DrawString("'", New Font("Verdana", 8, FontStyle.Bold), Brushes.Black, 45, 13)
-            findnav1.DrawString("8", New Font("Verdana", 8, FontStyle.Bold), Brushes.Black, 43, 16)
-            findnav1.DrawString("'", New Font("Verdana", 8, FontStyle.Bold), Brushes.Black, 237, 13)
-            findnav1.DrawString("12", New Font("Verdana", 8, FontStyle.Bold), Brushes.Black, 230, 16)
-            findnav1.DrawString("'", New Font("Verdana", 8, FontStyle.Bold), Brushes.Black, 285, 13)
-            findnav1.DrawString("13", New Font("Verdana", 8, FontStyle.Bold), Brushes.Black, 278, 16)
-            findnav1.DrawString("'", New Font("Verdana", 8, FontStyle.Bold), Brushes.Black, 429, 13)
-            findnav1.DrawString("16", New Font("Verdana", 8, FontStyle.Bold), Brushes.Black, 422, 16)
+            Dim timeFont As New Font("Verdana", 8, FontStyle.Bold)
+            findnav1.DrawString("'", timeFont, Brushes.Black, 45, 13)
+            findnav1.DrawString("8", timeFont, Brushes.Black, 43, 16)
+            findnav1.DrawString("'", timeFont, Brushes.Black, 237, 13)
+            findnav1.DrawString("12", timeFont, Brushes.Black, 230, 16)
+            findnav1.DrawString("'", timeFont, Brushes.Black, 285, 13)
+            findnav1.DrawString("13", timeFont, Brushes.Black, 278, 16)
+            findnav1.DrawString("'", timeFont, Brushes.Black, 429, 13)
+            findnav1.DrawString("16", timeFont, Brushes.Black, 422, 16)
+            timeFont.Dispose()
 
             findnav1.Dispose()
 
@@ -300,6 +306,8 @@ Public Class SogLokale
                 LokaleDGV.Rows(LokaleDGV.Rows.Count - 1).Cells(1).Style.Font = New Font("Verdana", 9, FontStyle.Bold)
 
                 LokaleDGV.AutoResizeRow(LokaleDGV.RowCount - 1)
+            Else
+                bmp1.Dispose()
             End If
             ' The scan counter is shared across rooms, so it is reset before the next one.
             arrShow = 0
