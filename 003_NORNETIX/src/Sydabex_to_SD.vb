@@ -37,8 +37,15 @@ Public Class Sydabex_to_SD
         ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
         Dim Hoved As New Helligdage_Mttkoder_Ver2.Helligdage_Mttkoder_Ver2SoapClient
         Hoved.InnerChannel.OperationTimeout = New TimeSpan(0, 0, 30)
-        ' Throws if no Admin_afd row matches Lnogle, because Rows(0) is read unchecked.
-        Dim Helligdage_Mttkoder As String = Hoved.Helligdage_MTT_Ver4("MTT_Helligdage", CStr(ds.Tables("Afd").Rows(0).Item("MTT_Koder_Version")))
+        Dim Helligdage_Mttkoder As String = ""
+        Try
+            ' Throws if no Admin_afd row matches Lnogle, because Rows(0) is read unchecked.
+            Helligdage_Mttkoder = Hoved.Helligdage_MTT_Ver4("MTT_Helligdage", CStr(ds.Tables("Afd").Rows(0).Item("MTT_Koder_Version")))
+            Hoved.Close()
+        Catch
+            Hoved.Abort()
+            Throw
+        End Try
         Dim MTT_Koder = Helligdage_Mttkoder.Split("@")
         Dim MTTKoder(1, 20) As String
         ' Placeholder sequences from the service are turned back into Danish letters and § before
@@ -91,7 +98,7 @@ Public Class Sydabex_to_SD
                         For tjen = 1 To 10
                             If Not MedarbejderUge(indexbruger, tjen, 0) Is Nothing Then
                                 If Plan_funk.Ansat_denne_dag(CStr(plannr), "," & MedarbejderUge(indexbruger, tjen, 0), CInt(dsU.Tables("Ugeplan").Rows(t).Item("Dato")), "") = "Ja" Then
-                                    Dim TjDele As String() = MedarbejderUge(indexbruger, 1, 0).Split("|")
+                                    Dim TjDele As String() = MedarbejderUge(indexbruger, tjen, 0).Split("|")
                                     Tjx = tjen
                                     Tj = TjDele(4).Replace("Tj:", "").Trim
                                     If IsNumeric(Tj) Then
@@ -136,7 +143,7 @@ Public Class Sydabex_to_SD
                                     DagFraTilLønart = DagFraTilLønart & DagFraDB.ToString
 
                                 End If
-                                If koders.Length >= i + 3 Then
+                                If koders.Length > i + 3 Then
                                     ' When the end time is "000" and the code maps to blank, the
                                     ' start time is taken from the next triple's first field.
                                     If (koders(i + 1) = "000" AndAlso Plan_funk.ConvertToNewCode(koders(i + 2)) = "") OrElse (Plan_funk.ConvertToNewCode(koders(i + 2)) = "" AndAlso koders(i + 1) = "000") Then
@@ -187,8 +194,8 @@ Public Class Sydabex_to_SD
         If SaveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
 
             Dim file As String = SaveFileDialog1.FileName
+            Dim writer As System.IO.StreamWriter = Nothing
             Try
-                Dim writer As System.IO.StreamWriter
                 writer = My.Computer.FileSystem.OpenTextFileWriter(file, False)
                 ' Output order is user (sorted by Navn), then slot, then sequence.
                 For g = 0 To dsbruger.Tables("Bruger").Rows.Count - 1
@@ -206,6 +213,12 @@ Public Class Sydabex_to_SD
                 writer.Close()
                 MsgBox("Filen er gemt: " & file)
             Catch ex As Exception
+                If writer IsNot Nothing Then
+                    Try
+                        writer.Dispose()
+                    Catch
+                    End Try
+                End If
                 MsgBox(ex.Message)
             End Try
 
