@@ -109,8 +109,8 @@ Partial Public Class Systrayform
             If CurrentDateShow <> System.DateTime.Now.AddDays(Showdatoadd).ToShortDateString() Then Indlast_data_ja = True
             If Indlast_data_ja = False Then Exit Try
 
-            ' The person and date are stored before loading, so a later call for the same pair
-            ' skips the queries even if this load fails.
+            ' The person and date are stored before loading, and the Catch clears them again, so a
+            ' failed load is retried on the next call for the same pair.
             CurrentUserShow = NavnGridview.CurrentRow.Cells("Id1").Value
             CurrentDateShow = System.DateTime.Now.AddDays(Showdatoadd).ToShortDateString()
 
@@ -282,13 +282,14 @@ Partial Public Class Systrayform
             End If
             Rum.Refresh()
         Catch ex As Exception
-
+            CurrentUserShow = Nothing
+            CurrentDateShow = Nothing
         End Try
-        ' This is reached from the end of the Try, from Exit Try and from the empty Catch, so the
+        ' This is reached from the end of the Try, from Exit Try and from the Catch, so the
         ' flag is always cleared on those paths.
         navnegrid_udfylder = False
     End Sub
-    Private CurrentUserShow As Integer
+    Private CurrentUserShow As String
     Private CurrentDateShow As Date
     Private Sub getExchange()
         If ExchangeAppointmentShow = True Then
@@ -313,12 +314,12 @@ Partial Public Class Systrayform
                 ' (about 10.5 s) and restarts only after the worker has finished for a different
                 ' person than the current row.
                 If bw.IsBusy <> True Then
-                    bw.RunWorkerAsync()
+                    bw.RunWorkerAsync(NavnGridview.CurrentRow.Cells("Id1").Value)
                 Else
                     For short2 As Integer = 0 To 20
                         If bw.IsBusy = False AndAlso HentetId1Exchange <> NavnGridview.CurrentRow.Cells("Id1").Value Then
                             ExchangeAppLabel.Text = "Henter..."
-                            bw.RunWorkerAsync()
+                            bw.RunWorkerAsync(NavnGridview.CurrentRow.Cells("Id1").Value)
                             Exit Sub
                         End If
                         ' DoEvents lets queued UI messages, including the worker's completion, run
@@ -341,15 +342,15 @@ Partial Public Class Systrayform
     Private Sub bw_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
         Try
 
-            If NavnGridview.CurrentRow Is Nothing Then Exit Sub
+            If e.Argument Is Nothing Then Exit Sub
             ' Records whose appointments are being fetched, so getExchange can tell whether a
             ' rerun is needed for a newly selected row.
-            HentetId1Exchange = NavnGridview.CurrentRow.Cells("Id1").Value
+            HentetId1Exchange = CStr(e.Argument)
             ExchangeApp = ""
             ' Live lookup. Chr(253) separates the appointment text from the status text shown in
             ' the tooltip.
             If EWS = True Then
-                ExchangeApp = Outlook_Aftaler_EWS(NavnGridview.CurrentRow.Cells("Id1").Value, DatoHelper.datotodate(System.DateTime.Now.AddDays(Showdatoadd).ToShortDateString)) & "" & Chr(253) & "" & "Hentet fra outlook"
+                ExchangeApp = Outlook_Aftaler_EWS(HentetId1Exchange, DatoHelper.datotodate(System.DateTime.Now.AddDays(Showdatoadd).ToShortDateString)) & "" & Chr(253) & "" & "Hentet fra outlook"
             Else
 
                 Dim Visdato As Date = DateTime.Now.AddDays(Showdatoadd).ToShortDateString()
@@ -381,8 +382,8 @@ Partial Public Class Systrayform
                         Dim udd() As String = emails(Emailid).Split(Chr(254))
                         ' An entry is kept only for the selected person, only when its range
                         ' udd(1)..udd(3) covers the shown day, and only if the same seven fields
-                        ' were not already appended. Dates are compared as strings.
-                        If udd(0) = NavnGridview.CurrentRow.Cells("Id1").Value AndAlso udd(1) <= Visdato.ToShortDateString AndAlso udd(3) >= Visdato.ToShortDateString AndAlso InStr(ExchangeApp, udd(0) & Chr(254) & udd(1) & Chr(254) & udd(2) & Chr(254) & udd(3) & Chr(254) & udd(4) & Chr(254) & udd(5) & Chr(254) & udd(6)) = 0 Then
+                        ' were not already appended. Dates are compared as dates.
+                        If udd(0) = HentetId1Exchange AndAlso CDate(udd(1)).Date <= Visdato AndAlso CDate(udd(3)).Date >= Visdato AndAlso InStr(ExchangeApp, udd(0) & Chr(254) & udd(1) & Chr(254) & udd(2) & Chr(254) & udd(3) & Chr(254) & udd(4) & Chr(254) & udd(5) & Chr(254) & udd(6)) = 0 Then
                             ExchangeApp &= udd(0) & Chr(254) & udd(1) & Chr(254) & udd(2) & Chr(254) & udd(3) & Chr(254) & udd(4) & Chr(254) & udd(5) & Chr(254) & udd(6) & Chr(255)
                         End If
                     Next
