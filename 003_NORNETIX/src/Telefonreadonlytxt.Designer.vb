@@ -101,6 +101,7 @@ Partial Class Telefonreadonlytxt
         Me.PersonGridView.Location = New System.Drawing.Point(12, 372)
         Me.PersonGridView.MultiSelect = False
         Me.PersonGridView.Name = "PersonGridView"
+        Me.PersonGridView.ReadOnly = True
         Me.PersonGridView.RowHeadersVisible = False
         Me.PersonGridView.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
         Me.PersonGridView.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
