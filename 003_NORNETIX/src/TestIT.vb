@@ -78,6 +78,7 @@ Public Class TestIT
                     Email = "???"
                 End Try
             Next
+            userColl.Dispose()
             ' No match leaves both strings empty, while any match sets Displayname to at least
             ' "???".
             If Displayname <> "" OrElse CPR <> "" Then
@@ -93,8 +94,9 @@ Public Class TestIT
         Catch ex As Exception
             If InStr(ex.Message.ToString, "Ukendt brugernavn") > 0 Then
                 MsgBox(ex.Message.ToString)
+            Else
+                MsgBox("Fejl ved kontakt til AD: " & ex.Message.ToString)
             End If
-            MsgBox("Fejl ved kontakt til AD: " & ex.Message.ToString)
         End Try
 
     End Sub
