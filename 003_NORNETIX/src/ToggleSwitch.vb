@@ -38,7 +38,9 @@ Public Class ToggleSwitch
             Return _labelFont.Size
         End Get
         Set(value As Single)
+            Dim oldFont = _labelFont
             _labelFont = New Font("Segoe UI", value)
+            oldFont.Dispose()
             Me.Invalidate()
         End Set
     End Property
@@ -150,6 +152,11 @@ Public Class ToggleSwitch
                 sf.Dispose()
             End Using
         End If
+    End Sub
+
+    Protected Overrides Sub Dispose(disposing As Boolean)
+        If disposing Then _labelFont.Dispose()
+        MyBase.Dispose(disposing)
     End Sub
 
 End Class
