@@ -659,6 +659,7 @@ Module UdrulModul
         For i1 = 0 To dsVagtkoder.Tables("Koder").Rows.Count - 1
             If InStr(VagtkodeNavn, Chr(254) & dsVagtkoder.Tables("Koder").Rows(i1).Item("KoderNavn") & Chr(254)) > 0 Then
                 VagtkodeNavn = VagtkodeNavn.Replace(Chr(254) & dsVagtkoder.Tables("Koder").Rows(i1).Item("KoderNavn") & Chr(254), Chr(254) & "{" & dsVagtkoder.Tables("Koder").Rows(i1).Item("Id1") & "}" & Chr(254))
+                VagtkodeNavn = VagtkodeNavn.Replace(Chr(254) & dsVagtkoder.Tables("Koder").Rows(i1).Item("KoderNavn") & Chr(254), Chr(254) & "{" & dsVagtkoder.Tables("Koder").Rows(i1).Item("Id1") & "}" & Chr(254))
             End If
             If InStr(VagtkodeNavn, Chr(254) & dsVagtkoder.Tables("Koder").Rows(i1).Item("KoderNavn") & "|") > 0 Then
                 VagtkodeNavn = VagtkodeNavn.Replace(Chr(254) & dsVagtkoder.Tables("Koder").Rows(i1).Item("KoderNavn") & "|", Chr(254) & "{" & dsVagtkoder.Tables("Koder").Rows(i1).Item("Id1") & "}" & "|")
