@@ -27,8 +27,10 @@ Partial Public Class Udrul_Admin
                     Dim d = 0
                     While True
                         SingleberegnRegel = findBeregningsRegel(datotodate(datetodato(DatStart, "").AddDays(d)), SingleUser.PlanAnsatSD)
-                        DatStart = datotodate(FindFirstDateInWeek(datetodato(DatStart, "").AddDays(d + 7)))
-                        If SingleberegnRegel <> "" Then Exit While
+                        If SingleberegnRegel <> "" Then
+                            DatStart = datotodate(FindFirstDateInWeek(datetodato(DatStart, "").AddDays(d + 7)))
+                            Exit While
+                        End If
                         d += 1
                         If d > 300 Then Exit While
                     End While
