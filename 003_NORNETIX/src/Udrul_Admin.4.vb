@@ -332,7 +332,9 @@ Partial Public Class Udrul_Admin
                                        pd.DefaultPageSettings.Landscape = True
                                        Dim currentRow As Integer = 0
                                        AddHandler pd.PrintPage, Sub(s2, ev)
-                                                                    ev.Graphics.DrawString("Hello, World!", New Font("Arial", 12), Brushes.Black, 100, 100)
+                                                                    Using pageFont As New Font("Arial", 12)
+                                                                        ev.Graphics.DrawString("Hello, World!", pageFont, Brushes.Black, 100, 100)
+                                                                    End Using
                                                                 End Sub
                                        Dim ppvd As New PrintPreviewDialog()
                                        ppvd.Document = pd
@@ -344,6 +346,7 @@ Partial Public Class Udrul_Admin
                                        ppvd.ShowDialog(popup)
                                        isPrintDialogOpen = False
                                        pd.Dispose()
+                                       ppvd.Dispose()
                                    End Sub
 
         ' Send rulleplan på mail button
