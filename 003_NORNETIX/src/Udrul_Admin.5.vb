@@ -48,7 +48,9 @@ Partial Public Class Udrul_Admin
                     ' Shading goes by position, so columns 5 and 6 are tinted whatever their
                     ' heading text says.
                     If col = 5 OrElse col = 6 Then
-                        gfx.FillRectangle(New SolidBrush(Color.LightBlue), rect)
+                        Using headerBrush As New SolidBrush(Color.LightBlue)
+                            gfx.FillRectangle(headerBrush, rect)
+                        End Using
                     End If
                     gfx.DrawRectangle(Pens.Gray, rect.X, rect.Y, rect.Width, rect.Height)
                     gfx.DrawString(byn.bya.Columns(col).HeaderText, headerFont, Brushes.Black, rect.X + 2.0F, rect.Y + 4.0F)
@@ -67,7 +69,9 @@ Partial Public Class Udrul_Admin
                     Return
                 End If
                 Dim rowHeaderRect As New RectangleF(left, top, headerWidth, rowHeight)
-                gfx.FillRectangle(New SolidBrush(Color.FromArgb(240, 240, 240)), rowHeaderRect)
+                Using rowHeaderBrush As New SolidBrush(Color.FromArgb(240, 240, 240))
+                    gfx.FillRectangle(rowHeaderBrush, rowHeaderRect)
+                End Using
                 gfx.DrawRectangle(Pens.Gray, rowHeaderRect.X, rowHeaderRect.Y, rowHeaderRect.Width, rowHeaderRect.Height)
                 If byn.bya.Rows(bym).HeaderCell.Value IsNot Nothing Then
                     gfx.DrawString(byn.bya.Rows(bym).HeaderCell.Value.ToString(), cellFont, Brushes.Black, New RectangleF(rowHeaderRect.X + 2.0F, rowHeaderRect.Y + 2.0F, rowHeaderRect.Width - 4.0F, rowHeaderRect.Height - 4.0F))
@@ -77,7 +81,9 @@ Partial Public Class Udrul_Admin
                     Dim backColor As Color = byn.bya.Rows(bym).Cells(cell).Style.BackColor
                     ' Cells without their own style back colour stay unfilled.
                     If backColor <> Color.Empty Then
-                        gfx.FillRectangle(New SolidBrush(backColor), cellRect)
+                        Using cellBrush As New SolidBrush(backColor)
+                            gfx.FillRectangle(cellBrush, cellRect)
+                        End Using
                     End If
                     gfx.DrawRectangle(Pens.Gray, cellRect.X, cellRect.Y, cellRect.Width, cellRect.Height)
                     If byn.bya.Rows(bym).Cells(cell).Value IsNot Nothing Then
