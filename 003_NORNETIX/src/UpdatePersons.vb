@@ -80,7 +80,7 @@ Public Class UpdatePersons
         .Regel_søndagstimer = PersonDat.Substring(193, 1).Trim,   '  1 Regel søndagstimer 193 1” 0 446 1 48, Fejl ved læsning af rekord: TJREKORD
         .Regel_særlig_aften_nat = PersonDat.Substring(194, 1).Trim,'  1 Regel særlig aften-nat 194 1” 0731 249, Fejl ved læsning af rekord: TJREKORD
         .Regel_SH_timer = PersonDat.Substring(195, 1).Trim,       '  1 Regel særlig hensyn timer 195 1” 0 149 7 52, Fejl ved læsning af rekord: TJREKORD
-        .Regel_SH_tillæg = PersonDat.Substring(196, 1).Trim,      '  6 Regel særlig hensyn tillæg g 196 6”0,0001,30,0011,5511952, Fejl ved læsning af rekord: TJREKORD
+        .Regel_SH_tillæg = PersonDat.Substring(196, 6).Trim,      '  6 Regel særlig hensyn tillæg g 196 6”0,0001,30,0011,5511952, Fejl ved læsning af rekord: TJREKORD
         .Kode_for_SH_regel = PersonDat.Substring(202, 2).Trim,    '  2 Kode for særlig hensyn regel 202 2” 512 311, Fejl ved læsning af rekord: TJREKORD
         .Afviklingsperiode = PersonDat.Substring(204, 2).Trim,    '  2 Afviklingsperiode i dage 204 2” 5 444 22, Fejl ved læsning af rekord: TJREKORD
         .Tillad_udbetaling = PersonDat.Substring(206, 1).Trim     '  ”1” for tillad udbetal., Fejl ved læsning af rekord: TJREKORD
@@ -139,7 +139,7 @@ Public Class UpdatePersons
 
             ' AND binds tighter than OR, so this reads as (key, Front and exact AfdCode) or (key,
             ' Front and AfdCode LIKE pattern).
-            temp = "SELECT  * FROM [Plan] where Lnogle = '" & SqlText(Lokalnogle) & "' and Front = 'Ja' and AfdCode = '" & SqlText(AfdCode) & "' or Lnogle = '" & SqlText(Lokalnogle) & "' and Front = 'Ja' and AfdCode like  '%," & SqlText(AfdCode) & "%,'"
+            temp = "SELECT  * FROM [Plan] where Lnogle = '" & SqlText(Lokalnogle) & "' and Front = 'Ja' and AfdCode = '" & SqlText(AfdCode) & "' or Lnogle = '" & SqlText(Lokalnogle) & "' and Front = 'Ja' and AfdCode like  '%," & SqlText(AfdCode) & ",%'"
             Dim PlanDataset As DataSet = SQL_con(temp, "Plan", "Bruger_Planer_Data_Planer", Nothing, False, True, "", "")
             Dim DatasetPlantype = 0
             If PlanDataset.Tables("Plan").Rows.Count = 0 Then
@@ -222,7 +222,7 @@ Public Class UpdatePersons
                 temp2 = SQL_con("SELECT Top 1 * FROM Bruger_a where CPR = '" & SqlText(CPRnr) & "'", "Bruger", "", Nothing, True, True, "", "")
                 Dim BrugerDataset As DataSet = CType(temp2(0), DataSet)
                 Dim Daa = CType(temp2(1), SqlClient.SqlDataAdapter)
-                Dim Id1 As DataSet = CType(SQL_con(temp, "Id1", "Bruger_Planer_Data_Planer", Nothing, False, True, "", ""), DataSet)
+                Dim Id1 As DataSet = CType(SQL_con("SELECT ISNULL(MAX(Id1), 0) AS Id1 FROM Bruger_a", "Id1", "Bruger_Planer_Data_Planer", Nothing, False, True, "", ""), DataSet)
                 If BrugerDataset.Tables("Bruger").Rows.Count = 0 Then
                     Dim nyBrugerRow As DataRow = BrugerDataset.Tables("Bruger").NewRow
                     nyBrugerRow("CPR") = CPRnr
