@@ -23,6 +23,7 @@ Public Class UploadUserFileToFTP
             FilePath1 = DatoHelper.DrevC("n") & "\Nornetix\HOStemp\Users.csv"
             Dim filewrite1 As StreamWriter
             filewrite1 = My.Computer.FileSystem.OpenTextFileWriter(FilePath1, False)
+            Try
             ' The first line is a timestamp, not a data row.
             filewrite1.WriteLine("Update: " & DateTime.Now.ToString())
             Dim cr As Integer
@@ -72,6 +73,7 @@ Public Class UploadUserFileToFTP
             Next
 
             sftp = New SftpClient(ftpserver, Username, Pass)
+            Try
             sftp.Connect()
 
             ' Closing flushes the buffered lines and releases the write handle before the file
@@ -83,6 +85,13 @@ Public Class UploadUserFileToFTP
             End Using
             ' Runs only after a successful upload. A failure leaves the local file.
             My.Computer.FileSystem.DeleteFile(FilePath1)
+            Finally
+                If sftp.IsConnected Then sftp.Disconnect()
+                sftp.Dispose()
+            End Try
+            Finally
+                filewrite1.Close()
+            End Try
 
         End If
     End Sub
@@ -232,7 +241,7 @@ Public Class UploadUserFileToFTP
                             If Fundetlønart = True Then
                                 HeleDagen = HeleDagen & kalDageIdag.ToString
 
-                                If MTTKode.Length >= (w + 3) Then
+                                If MTTKode.Length > (w + 3) Then
                                     ' A triple ending "000" with no code borrows the next
                                     ' triple's start.
                                     If MTTKode(w + 1) = "000" AndAlso Plan_funk.ConvertToNewCode(MTTKode(w + 2)) = "" OrElse (Plan_funk.ConvertToNewCode(MTTKode(w + 2)) = "" AndAlso MTTKode(w + 1) = "000") Then
