@@ -140,6 +140,7 @@ Public Class Vagtsalg
                 Else
                     MsgBox("Du kan ikke tage vagter på denne plan")
                     Me.Close()
+                    Exit Sub
                 End If
             End If
             If InStr(Plannr.Text, "-") > 0 Then
@@ -300,6 +301,8 @@ Public Class Vagtsalg
             VTSdgv_CellContentClick()
             Me.BringToFront()
             Me.Cursor = Cursors.Default
+        Else
+            Me.Cursor = Cursors.Default
         End If
     End Sub
 
@@ -339,6 +342,7 @@ Public Class Vagtsalg
             Dim sqlcon As New SqlConnection
             sqlcon.ConnectionString = conn(0)
             sqlcon.Open()
+            Try
 
             Dim ds1 As New DataSet
             Dim ds3 As New DataSet
@@ -347,14 +351,14 @@ Public Class Vagtsalg
             Dim Vis(21) As String
             Dim r As Integer = 0
 
-            If ds3.Tables("Ugeplan").Rows.Count < 21 Then
+            If ds3.Tables("Ugeplan").Rows.Count > 0 AndAlso ds3.Tables("Ugeplan").Rows.Count < 21 Then
                 If ds3.Tables("Ugeplan").Rows(0)("Dato") <> Dateman.Text Then
                     r = 7
                 End If
             End If
             Dim god As Boolean = False
             Dim i As Integer
-            While i < ds3.Tables("Ugeplan").Rows.Count
+            While i < ds3.Tables("Ugeplan").Rows.Count AndAlso r < Vis.Length
 
 
                 Select Case r
@@ -484,7 +488,9 @@ Public Class Vagtsalg
             dgv1.Rows.Add(Vis(14), Vis(15), Vis(16), Vis(17), Vis(18), Vis(19), Vis(20))
             dgv1.AutoResizeRow(0)
 
-            sqlcon.Close()
+            Finally
+                sqlcon.Close()
+            End Try
         End If
         Me.BringToFront()
 
