@@ -70,7 +70,7 @@ Public Class VeryfiDataFromLoen
         Dim service As PDF_convert_V21.pdf_V2SoapClient
         service = New PDF_convert_V21.pdf_V2SoapClient
         Dim fs1 As New System.IO.FileStream(DrevC("n") & "\Nornetix\HOStemp/" & Plan_new.plannr & ".pdf", IO.FileMode.OpenOrCreate, IO.FileAccess.Read)
-        Dim bt1(fs1.Length) As Byte
+        Dim bt1(fs1.Length - 1) As Byte
         fs1.Read(bt1, 0, fs1.Length)
         fs1.Close()
         service.InnerChannel.OperationTimeout = New TimeSpan(0, 0, 60)
@@ -80,7 +80,7 @@ Public Class VeryfiDataFromLoen
             Dim streng1split() As String
             streng1split = streng1.Split("|")
             If streng1split(0) = "Fejl" Then
-                If streng1split(1).Length > 5 And streng1split(0).Length < 100 Then
+                If streng1split.Length > 1 AndAlso streng1split(1).Length > 5 AndAlso streng1split(1).Length < 100 Then
                     MsgBox(streng1split(1) & " -  Der er opstået en fejl på webservicen - afbryder")
                 Else
                     MsgBox("Der er opstået en fejl på webservicen - afbryder")
@@ -117,7 +117,7 @@ Public Class VeryfiDataFromLoen
             If strengcodearray.Length = 1 Then
                 Dim semicolon As String() = strengcodearray(0).Split(" ")
                 If weekstart = "" Then
-                    If semicolon.Length > 1 Then
+                    If semicolon.Length > 3 Then
 
                         weekstart = GetWeekStartDate(semicolon(3), semicolon(2).Replace(",", ""))
                     End If
@@ -125,7 +125,7 @@ Public Class VeryfiDataFromLoen
                 End If
 
 
-                If semicolon.Length > 1 Then
+                If semicolon.Length > 3 Then
                     weekend = datotodate(datetodato(GetWeekStartDate(semicolon(3), semicolon(2).Replace(",", "")), "").AddDays(+7))
                 End If
 
@@ -159,7 +159,7 @@ Public Class VeryfiDataFromLoen
                 Dim eescontinue As Boolean = False
                 If strengcodearray2.Length = 1 Then
                     Dim semicolon As String() = strengcodearray2(0).Split(" ")
-                    If semicolon.Length > 1 Then
+                    If semicolon.Length > 3 Then
                         uge = GetWeekStartDate(semicolon(3), semicolon(2).Replace(",", ""))
                     End If
                     If uge > 0 Then
