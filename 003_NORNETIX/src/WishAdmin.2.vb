@@ -73,13 +73,13 @@ Partial Public Class WishAdmin
                     If AntalAdmin(4) <> dag5.Value Then GoTo opdater
                     If AntalAdmin(5) <> dag6.Value Then GoTo opdater
                     If AntalAdmin(6) <> dag7.Value Then GoTo opdater
-                    If AntalAdmin(0) <> Uge2Dag1.Value Then GoTo opdater
-                    If AntalAdmin(1) <> Uge2Dag2.Value Then GoTo opdater
-                    If AntalAdmin(2) <> Uge2Dag3.Value Then GoTo opdater
-                    If AntalAdmin(3) <> Uge2Dag4.Value Then GoTo opdater
-                    If AntalAdmin(4) <> Uge2Dag5.Value Then GoTo opdater
-                    If AntalAdmin(5) <> Uge2Dag6.Value Then GoTo opdater
-                    If AntalAdmin(6) <> Uge2Dag7.Value Then GoTo opdater
+                    If Uge2AntalAdmin(0) <> Uge2Dag1.Value Then GoTo opdater
+                    If Uge2AntalAdmin(1) <> Uge2Dag2.Value Then GoTo opdater
+                    If Uge2AntalAdmin(2) <> Uge2Dag3.Value Then GoTo opdater
+                    If Uge2AntalAdmin(3) <> Uge2Dag4.Value Then GoTo opdater
+                    If Uge2AntalAdmin(4) <> Uge2Dag5.Value Then GoTo opdater
+                    If Uge2AntalAdmin(5) <> Uge2Dag6.Value Then GoTo opdater
+                    If Uge2AntalAdmin(6) <> Uge2Dag7.Value Then GoTo opdater
                     GoTo efteropdater
 opdater:
                     If CheckBoxAntal.Checked = True Then
