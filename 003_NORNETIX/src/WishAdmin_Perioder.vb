@@ -108,25 +108,25 @@ Public Class WishAdmin_Perioder
             Slut.Tag = datotodate(Slut1.ToShortDateString)
 
 
-            ' Round dates are moved forward by the same DiffDays as the end date.
-            Runde1.Text = "Uge: " & Date2Weeknumber(CDate(datetodato(Ds11.Tables("Ugeplanadmin").Rows(0).Item("Runde1").ToString, "")).AddDays(DiffDays)) & " - " & datetodato(Ds11.Tables("Ugeplanadmin").Rows(0).Item("Runde1").ToString, "").AddDays(DiffDays)
-            Runde1.Tag = datotodate(datetodato(Ds11.Tables("Ugeplanadmin").Rows(0).Item("Runde1").ToString, "").AddDays(DiffDays))
-            Runde2.Text = "Uge: " & Date2Weeknumber(CDate(datetodato(Ds11.Tables("Ugeplanadmin").Rows(0).Item("Runde2").ToString, "")).AddDays(DiffDays)) & " - " & datetodato(Ds11.Tables("Ugeplanadmin").Rows(0).Item("Runde2").ToString, "").AddDays(DiffDays)
-            Runde2.Tag = datotodate(datetodato(Ds11.Tables("Ugeplanadmin").Rows(0).Item("Runde2").ToString, "").AddDays(DiffDays))
+            ' Round dates are moved forward by DiffDays + 1, the same shift as the start date.
+            Runde1.Text = "Uge: " & Date2Weeknumber(CDate(datetodato(Ds11.Tables("Ugeplanadmin").Rows(0).Item("Runde1").ToString, "")).AddDays(DiffDays + 1)) & " - " & datetodato(Ds11.Tables("Ugeplanadmin").Rows(0).Item("Runde1").ToString, "").AddDays(DiffDays + 1)
+            Runde1.Tag = datotodate(datetodato(Ds11.Tables("Ugeplanadmin").Rows(0).Item("Runde1").ToString, "").AddDays(DiffDays + 1))
+            Runde2.Text = "Uge: " & Date2Weeknumber(CDate(datetodato(Ds11.Tables("Ugeplanadmin").Rows(0).Item("Runde2").ToString, "")).AddDays(DiffDays + 1)) & " - " & datetodato(Ds11.Tables("Ugeplanadmin").Rows(0).Item("Runde2").ToString, "").AddDays(DiffDays + 1)
+            Runde2.Tag = datotodate(datetodato(Ds11.Tables("Ugeplanadmin").Rows(0).Item("Runde2").ToString, "").AddDays(DiffDays + 1))
 
-            Runde3.Text = "Uge: " & Date2Weeknumber(CDate(datetodato(Ds11.Tables("Ugeplanadmin").Rows(0).Item("Runde_Lukke3").ToString, "")).AddDays(DiffDays)) & " - " & datetodato(Ds11.Tables("Ugeplanadmin").Rows(0).Item("Runde_Lukke3").ToString, "").AddDays(DiffDays)
-            Runde3.Tag = datotodate(datetodato(Ds11.Tables("Ugeplanadmin").Rows(0).Item("Runde_Lukke3").ToString, "").AddDays(DiffDays))
+            Runde3.Text = "Uge: " & Date2Weeknumber(CDate(datetodato(Ds11.Tables("Ugeplanadmin").Rows(0).Item("Runde_Lukke3").ToString, "")).AddDays(DiffDays + 1)) & " - " & datetodato(Ds11.Tables("Ugeplanadmin").Rows(0).Item("Runde_Lukke3").ToString, "").AddDays(DiffDays + 1)
+            Runde3.Tag = datotodate(datetodato(Ds11.Tables("Ugeplanadmin").Rows(0).Item("Runde_Lukke3").ToString, "").AddDays(DiffDays + 1))
 
         Else
             Tekst.Text = ""
             NumericUpDown1.Value = -8
             NumericUpDown2.Value = 8
-            ' With no earlier period, Start is the first day of the current week. Slut is 28 days
-            ' later, so CountWeeks shows 29/7 rounded, which is 4 uger.
+            ' With no earlier period, Start is the first day of the current week. Slut is 27 days
+            ' later, so CountWeeks shows 28/7, which is 4 uger.
             Start.Text = "Uge: " & Date2Weeknumber(FindFirstDateInWeek(Date.Now)) & " - " & FindFirstDateInWeek(Date.Now)
             Start.Tag = datotodate(FindFirstDateInWeek(Date.Now))
 
-            Dim dayToAdd As Integer = 4 * 7
+            Dim dayToAdd As Integer = 4 * 7 - 1
             Dim Slut1 As Date = datetodato(Start.Tag, "").AddDays(dayToAdd)
             Slut.Text = "Uge: " & Date2Weeknumber(Slut1) & " - " + Slut1.ToShortDateString
             Slut.Tag = datotodate(Slut1.ToShortDateString)
@@ -339,14 +339,17 @@ Public Class WishAdmin_Perioder
             Ses = Ses + "2. interval skal ligge før 3. interval! " + vbNewLine
         End If
 
-        ' AndAlso binds tighter than OrElse, so these are four alternatives. Start or Slut inside
-        ' a listed period counts, and when editing the period's own Id1 is excluded. Only rows
+        ' AndAlso binds tighter than OrElse, so these are six alternatives. Start or Slut inside
+        ' a listed period counts, as does enclosing a listed period, and when editing the period's
+        ' own Id1 is excluded. Only rows
         ' currently listed are checked, which depends on CheckBox1.
         For i As Integer = 0 To PeriodeDGV.Rows.Count - 1
             If Start.Tag >= datotodate(PeriodeDGV.Rows(i).Cells("Start").Value.ToString) AndAlso Start.Tag <= datotodate(PeriodeDGV.Rows(i).Cells("Slut").Value.ToString) AndAlso AdminId1 = 0 OrElse
             Start.Tag >= datotodate(PeriodeDGV.Rows(i).Cells("Start").Value.ToString) AndAlso Start.Tag <= datotodate(PeriodeDGV.Rows(i).Cells("Slut").Value.ToString) AndAlso PeriodeDGV.Rows(i).Cells("Id1").Value.ToString <> AdminId1 AndAlso AdminId1 > 0 OrElse
             Slut.Tag <= datotodate(PeriodeDGV.Rows(i).Cells("Slut").Value.ToString) AndAlso Slut.Tag >= datotodate(PeriodeDGV.Rows(i).Cells("Start").Value.ToString) AndAlso AdminId1 = 0 OrElse
-            Slut.Tag <= datotodate(PeriodeDGV.Rows(i).Cells("Slut").Value.ToString) AndAlso Slut.Tag >= datotodate(PeriodeDGV.Rows(i).Cells("Start").Value.ToString) AndAlso PeriodeDGV.Rows(i).Cells("Id1").Value.ToString <> AdminId1 AndAlso AdminId1 > 0 Then
+            Slut.Tag <= datotodate(PeriodeDGV.Rows(i).Cells("Slut").Value.ToString) AndAlso Slut.Tag >= datotodate(PeriodeDGV.Rows(i).Cells("Start").Value.ToString) AndAlso PeriodeDGV.Rows(i).Cells("Id1").Value.ToString <> AdminId1 AndAlso AdminId1 > 0 OrElse
+            Start.Tag <= datotodate(PeriodeDGV.Rows(i).Cells("Start").Value.ToString) AndAlso Slut.Tag >= datotodate(PeriodeDGV.Rows(i).Cells("Slut").Value.ToString) AndAlso AdminId1 = 0 OrElse
+            Start.Tag <= datotodate(PeriodeDGV.Rows(i).Cells("Start").Value.ToString) AndAlso Slut.Tag >= datotodate(PeriodeDGV.Rows(i).Cells("Slut").Value.ToString) AndAlso PeriodeDGV.Rows(i).Cells("Id1").Value.ToString <> AdminId1 AndAlso AdminId1 > 0 Then
                 Ses = Ses + "Perioden ligger inden for en allerede oprettet periode! " + vbNewLine
                 Exit For
             End If

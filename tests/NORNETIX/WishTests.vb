@@ -62,7 +62,7 @@ Public Class WishTests
     ' the staff member's wish plan opens on it with its text.
     <Fact>
     Public Sub A_wish_period_made_in_Admin_Perioder_is_the_one_the_wish_plan_opens()
-        Assert.Equal({"0", "P", "29", "P|Skriv jeres ønsker|29", ""}, Run("Periode"))
+        Assert.Equal({"0", "P", "28", "P|Skriv jeres ønsker|28", ""}, Run("Periode"))
     End Sub
 
     ' Bo's third day holds wish function 11 and Dag (1), both at 08:00-16:00; Dag's standard day copied onto it sets
@@ -279,7 +279,7 @@ Public Class WishJobs
         Menu(w.MenuStrip1.Items, "Fil", "Admin Perioder").PerformClick()
         Vent(500)
         Dim Fra = DatoHelper.FindFirstDateInWeek(Today)
-        Dim P = Fra.ToShortDateString & " - " & Fra.AddDays(28).ToShortDateString
+        Dim P = Fra.ToShortDateString & " - " & Fra.AddDays(27).ToShortDateString
         r.Add(w.Periode.Text.Replace(P, "P"))
         r.Add(Sql("SELECT COUNT(*) FROM WishPlan WHERE Lnogle = @Lnogle").Rows(0)(0).ToString)
         Dim o = Oenskeplanen(n)
