@@ -4,7 +4,8 @@ Imports System.Text
 ''' <summary>
 ''' All methods work on the WorkRuleViolations table, scoped by Lnogle and Aplan and mostly by
 ''' UserID, StartPeriode and EndPeriode. Rows with IsAccepted = 1 survive every delete except
-''' DeleteAllViolationsForPlan. A cache hit depends on a matching InputHash.
+''' DeleteAllViolationsForPlan, or are replaced by an accepted new copy in SaveViolations. A
+''' cache hit depends on a matching InputHash.
 ''' </summary>
 Public Class WorkRuleViolationRepository
 
@@ -262,7 +263,8 @@ Public Class WorkRuleViolationRepository
             If Not IsDBNull(row("AcceptedBy")) Then v.AcceptedBy = row("AcceptedBy").ToString()
             If Not IsDBNull(row("AcceptedDate")) Then v.AcceptedDate = CInt(row("AcceptedDate"))
             If Not IsDBNull(row("AcceptedTime")) Then v.AcceptedTime = row("AcceptedTime").ToString()
-            result(uid).Add(v)
+            ' Ekskludér cache-marker rækker fra resultatet
+            If v.RuleType <> "__CACHE__" Then result(uid).Add(v)
         Next
 
         Return result
@@ -457,10 +459,10 @@ Public Class WorkRuleViolationRepository
             Dim desc As String = If(Not IsDBNull(row("Description")), row("Description").ToString().Trim().ToLowerInvariant(), "")
 
             ' Text matches in both directions: the stored text contains the input, or the input
-            ' contains the stored text. Description is checked only when non-empty, because an
-            ' empty string is contained in any text.
+            ' contains the stored text. A stored text is checked in the second direction only when
+            ' non-empty, because an empty string is contained in any text.
             If legacyKonflikt.Contains(fejlLower) OrElse legacyRegel.Contains(fejlLower) OrElse
-               fejlLower.Contains(legacyKonflikt) OrElse fejlLower.Contains(legacyRegel) OrElse
+               (legacyKonflikt <> "" AndAlso fejlLower.Contains(legacyKonflikt)) OrElse (legacyRegel <> "" AndAlso fejlLower.Contains(legacyRegel)) OrElse
                (desc <> "" AndAlso fejlLower.Contains(desc)) Then
                 Dim violationId As Integer = CInt(row("Id"))
                 Dim cnow As Integer = CInt(DatoHelper.datotodate(CStr(DateTime.Now)))
@@ -555,13 +557,16 @@ Public Class WorkRuleViolationRepository
                 parms(8) = New SqlClient.SqlParameter("@StartPeriode", StartPeriode)
                 parms(9) = New SqlClient.SqlParameter("@EndPeriode", EndPeriode)
 
-                ' The WHERE has no IsAccepted filter. It therefore updates the kept accepted row
-                ' and every newly inserted row with the same UserID, ViolationDate and RuleType in
-                ' this period.
+                ' When newly inserted rows with the same UserID, ViolationDate and RuleType exist in
+                ' this period, the kept accepted row is removed and those rows are marked accepted.
+                ' Otherwise the kept accepted row stays as it is.
+                Dim keyWhere As String = "WHERE Lnogle = @Lnogle AND Aplan = @Aplan AND UserID = @UserID AND ViolationDate = @ViolationDate AND RuleType = @RuleType " &
+                    "AND StartPeriode = @StartPeriode AND EndPeriode = @EndPeriode"
                 connect_db.SQL_commandV2(
+                    "BEGIN TRAN; IF EXISTS (SELECT 1 FROM WorkRuleViolations " & keyWhere & " AND IsAccepted = 0) BEGIN " &
+                    "DELETE FROM WorkRuleViolations " & keyWhere & " AND IsAccepted = 1; " &
                     "UPDATE WorkRuleViolations SET IsAccepted = 1, AcceptedBy = @AcceptedBy, AcceptedDate = @AcceptedDate, AcceptedTime = @AcceptedTime " &
-                    "WHERE Lnogle = @Lnogle AND Aplan = @Aplan AND UserID = @UserID AND ViolationDate = @ViolationDate AND RuleType = @RuleType " &
-                    "AND StartPeriode = @StartPeriode AND EndPeriode = @EndPeriode",
+                    keyWhere & " AND IsAccepted = 0; END; COMMIT TRAN",
                     "RestoreAcceptedStatus", parms, False, "")
             End If
         Next
