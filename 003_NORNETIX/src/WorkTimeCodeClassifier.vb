@@ -25,8 +25,9 @@ Public Class WorkTimeCodeClassifier
         ' Store context
         Me.IsOverlage = overlage
         ' The sets are cleared before the Overlage codes are added, so reusing an instance for
-        ' another employee does not keep old codes. BFText is not reset here.
+        ' another employee does not keep old codes. BFText is reset to its starting value here.
         ClearAllClassifications()
+        BFText = "BF."
 
         ' Overlage has special active presence codes
         If overlage Then
