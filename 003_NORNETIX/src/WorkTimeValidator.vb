@@ -35,7 +35,7 @@ Public Class WorkTimeValidator
         ' Only a single selected employee with a non-blank ID can be validated; otherwise one
         ' Error violation is returned and no rule runs.
         If config Is Nothing OrElse config.SingleUser Is Nothing OrElse String.IsNullOrWhiteSpace(config.SingleUser.ID) Then
-            violations.Add(New WorkTimeRuleViolation(config.Id1, config.SingleUser?.ID, config.Dato, 0, "Valideringsfejl", "Konfigurationsfejl: Der skal vælges en enkelt ansat") With {
+            violations.Add(New WorkTimeRuleViolation(If(config IsNot Nothing, config.Id1, Nothing), config?.SingleUser?.ID, If(config IsNot Nothing, config.Dato, Nothing), 0, "Valideringsfejl", "Konfigurationsfejl: Der skal vælges en enkelt ansat") With {
                 .Severity = ViolationSeverity.Error
             })
             Return violations
