@@ -46,10 +46,10 @@ Module Write_to_file_txt
                 Dim strMul() As String = str.Split(Chr(255))
                 For i As Integer = 0 To strMul.Length - 1
 
-                    ' This is a substring test, so the first entry containing "key=" anywhere
-                    ' wins. Only the text between the first and second "=" is returned.
-                    If InStr(strMul(i), parameter & "=") > 0 Then
-                        Return strMul(i).Split("=")(1)
+                    ' The first entry starting with "key=" wins. All text after that first "="
+                    ' is returned.
+                    If strMul(i).StartsWith(parameter & "=", StringComparison.Ordinal) Then
+                        Return strMul(i).Substring(parameter.Length + 1)
                     End If
                 Next
 
@@ -114,8 +114,8 @@ Module Write_to_file_txt
 
             ' The trailing ÿ on both sides forces an exact pair match. "A=10ÿ" does not contain
             ' "A=1ÿ", so writing A=1 over A=10 still updates.
-            If InStr(original_txt + "ÿ", parameter & "=" & value & "ÿ") = 0 Then
-                If InStr(original_txt, parameter & "=") = 0 Then
+            If InStr("ÿ" + original_txt + "ÿ", "ÿ" & parameter & "=" & value & "ÿ") = 0 Then
+                If InStr(Chr(255) & original_txt, Chr(255) & parameter & "=") = 0 Then
                     Dim temp As String = original_txt
                     If temp <> "" Then
                         temp = temp & Chr(255)
@@ -123,14 +123,14 @@ Module Write_to_file_txt
                     temp = temp & parameter & "=" & value
                     ds.Tables("Parametre").Rows(0).Item("Parametre") = temp
                 Else
-                    ' Every entry containing "key=" is overwritten, empty entries are dropped, and
+                    ' Every entry starting with "key=" is overwritten, empty entries are dropped, and
                     ' the trailing separator is trimmed.
                     Dim str() As String = original_txt.Split(Chr(255))
                     Dim temp As String = ""
 
                     For i As Integer = 0 To str.Count - 1
 
-                        If InStr(str(i), parameter & "=") > 0 Then
+                        If str(i).StartsWith(parameter & "=", StringComparison.Ordinal) Then
                             str(i) = parameter & "=" & value
                         End If
                         If str(i) <> "" Then
