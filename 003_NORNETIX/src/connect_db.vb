@@ -440,11 +440,11 @@ Module connect_db
 
                 For ret As Integer = 0 To 4
                     If Login_Offline.offline = False Then
-                        ' Each attempt resets the connection string from DatoHelper.conn(0).
-                        If ret = 0 Then Conn.ConnectionString = DatoHelper.conn(0)
+                        ' Each attempt resets the connection string from Connstr.
+                        If ret = 0 Then Conn.ConnectionString = Connstr
                         If ret > 0 Then
                             ' forbindelsen er måske ikke aktiveret fra terminalserver
-                            Conn.ConnectionString = DatoHelper.conn(0) & ";Pooling=false"
+                            Conn.ConnectionString = Connstr & ";Pooling=false"
                         End If
                         Try
                             If Conn.State <> ConnectionState.Open Then Conn.Open()
@@ -511,7 +511,7 @@ Module connect_db
                 Else
                     If StopAtError = False Then Exit Function
                     MsgBox("Kan ikke kontakte database")
-                    If Plan_funk.Logon_user.Navn.ToString.ToLower.IndexOf("admin") = 0 Then MsgBox(Brw)
+                    If Plan_funk.Logon_user IsNot Nothing AndAlso Plan_funk.Logon_user.Navn.ToString.ToLower.IndexOf("admin") = 0 Then MsgBox(Brw)
                     Dim msg As String = "Vil du prøve igen?"
                     Dim title As String = "Prøv igen"
                     If MessageBox.Show(msg, title, MessageBoxButtons.YesNo) = DialogResult.No Then
@@ -577,10 +577,10 @@ Module connect_db
                 For ret As Integer = 0 To 4
                     If Login_Offline.offline = False Then
                         Try
-                            If ret = 0 Then Conn.ConnectionString = DatoHelper.conn(0)
+                            If ret = 0 Then Conn.ConnectionString = Connstr
                             If ret > 0 Then
                                 ' forbindelsen er måske ikke aktiveret fra terminalserver
-                                Conn.ConnectionString = DatoHelper.conn(0) & ";Pooling=false"
+                                Conn.ConnectionString = Connstr & ";Pooling=false"
                             End If
                             If Conn.State <> ConnectionState.Open Then Conn.Open()
                             If SQLParm IsNot Nothing Then
@@ -638,7 +638,7 @@ Module connect_db
                 Else
                     If StopAtError = False Then Exit Function
                     MsgBox("Kan ikke kontakte database")
-                    If Plan_funk.Logon_user.Navn.ToString.ToLower.IndexOf("admin") = 0 Then MsgBox(Brw)
+                    If Plan_funk.Logon_user IsNot Nothing AndAlso Plan_funk.Logon_user.Navn.ToString.ToLower.IndexOf("admin") = 0 Then MsgBox(Brw)
                     Dim msg As String = "Vil du prøve igen?"
                     Dim title As String = "Prøv igen"
                     If MessageBox.Show(msg, title, MessageBoxButtons.YesNo) = DialogResult.No Then
@@ -705,7 +705,7 @@ Module connect_db
                 For ret As Integer = 0 To 4
                     Try
                         If ret = 0 Then Conn.ConnectionString = Connstr
-                        If ret = 4 Then Conn.ConnectionString = Connstr.Replace(";Connect Timeout=15", ";Connect Timeout=25") ' Connetion timeout
+                        If ret = 4 Then Connstr = Connstr.Replace(";Connect Timeout=15", ";Connect Timeout=25") ' Connetion timeout
 
                         If ret > 0 Then
                             ' forbindelsen er måske ikke aktiveret fra terminalserver
@@ -761,14 +761,14 @@ Module connect_db
                     Exit Function
                 Next
                 ' After five failed attempts the dialog is shown. Neither answer sets
-                ' Login_Offline.offline, so the next pass runs unless the flag is set elsewhere.
+                ' Login_Offline.offline. No returns at once; Yes runs the next pass.
                 If Completed = False Then
                     If StopAtError = False Then
                         SQL_commandV2 = Resultat
                         Exit Function
                     End If
                     MsgBox("Kan ikke kontakte databasen. Handling ikke gemt")
-                    If Plan_funk.Logon_user.Navn.ToString.ToLower.IndexOf("admin") = 0 Then MsgBox(er)
+                    If Plan_funk.Logon_user IsNot Nothing AndAlso Plan_funk.Logon_user.Navn.ToString.ToLower.IndexOf("admin") = 0 Then MsgBox(er)
                     Dim msg As String = "Vil du prøve igen?"
                     Dim title As String = "Prøv igen"
 
@@ -776,6 +776,8 @@ Module connect_db
                         MsgBox("NorneTix går i offline - beklager fejlen")
                         If Login_Offline.Created = False Then Login_Offline.Show()
                         Login_Offline.BringToFront()
+                        SQL_commandV2 = Resultat
+                        Exit Function
 
                     End If
                 End If
@@ -840,7 +842,7 @@ Module connect_db
                 For ret As Integer = 0 To 4
                     Try
                         If ret = 0 Then Conn.ConnectionString = Connstr
-                        If ret = 4 Then Conn.ConnectionString = Connstr.Replace(";Connect Timeout=15", ";Connect Timeout=25")
+                        If ret = 4 Then Connstr = Connstr.Replace(";Connect Timeout=15", ";Connect Timeout=25")
                         If ret > 0 Then
                             Conn.ConnectionString = Connstr & ";Pooling=false"
                         End If
@@ -926,13 +928,15 @@ Module connect_db
                         Exit Function
                     End If
                     MsgBox("Kan ikke kontakte databasen. Handling ikke gemt")
-                    If Plan_funk.Logon_user.Navn.ToString.ToLower.IndexOf("admin") = 0 Then MsgBox(er)
+                    If Plan_funk.Logon_user IsNot Nothing AndAlso Plan_funk.Logon_user.Navn.ToString.ToLower.IndexOf("admin") = 0 Then MsgBox(er)
                     Dim msg As String = "Vil du prøve igen?"
                     Dim title As String = "Prøv igen"
                     If MessageBox.Show(msg, title, MessageBoxButtons.YesNo) = DialogResult.No Then
                         MsgBox("NorneTix går i offline - beklager fejlen")
                         If Login_Offline.Created = False Then Login_Offline.Show()
                         Login_Offline.BringToFront()
+                        SQL_command = Resultat
+                        Exit Function
 
                     End If
                 End If
