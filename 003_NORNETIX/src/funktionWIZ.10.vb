@@ -20,6 +20,7 @@ Partial Public Class FunktionWIZ
             Dim SQLConn As New SqlConnection
             SQLConn.ConnectionString = conn(0)
             SQLConn.Open()
+            Try
             Dim myDatasetBruger As New DataSet
             Dim strMyQuery As String = ""
             If RadioImportFunktion.Checked Then ' vis kun de funktioner som skal være i planen i dag.
@@ -105,7 +106,9 @@ Partial Public Class FunktionWIZ
                 ImporterVikar.Visible = True
             End If
 
+            Finally
             SQLConn.Close()
+            End Try
         Else
 
             ' Only functions can be imported from a remote plan.
@@ -145,7 +148,12 @@ Partial Public Class FunktionWIZ
 
                 ' Records are split by Chr(255) and fields by Chr(254). Each non-empty record
                 ' needs at least two fields.
-                Dim RetRevisions() As String = client_.GetFunctionName(client__AuthenticationHeader, S0(2), S0(0), DepCol(0)).Split(Chr(255))
+                Dim RetRevisions() As String
+                Try
+                    RetRevisions = client_.GetFunctionName(client__AuthenticationHeader, S0(2), S0(0), DepCol(0)).Split(Chr(255))
+                Finally
+                    If client_.State = System.ServiceModel.CommunicationState.Faulted Then client_.Abort() Else client_.Close()
+                End Try
 
                 For b As Integer = 0 To RetRevisions.Count - 1
                     ' A trailing separator leaves an empty last record, which is skipped here.
@@ -256,6 +264,7 @@ Partial Public Class FunktionWIZ
             GemRegel.Tag = "NyRegel"
         Else
 
+            If AutofordelRegelDGV.CurrentRow Is Nothing OrElse AutofordelRegelDGV.CurrentCell Is Nothing Then Return
             If AutofordelRegelDGV.CurrentRow.Index > -1 And AutofordelRegelDGV.CurrentCell.ColumnIndex = 5 Then
                 Dim MyMessage As String = "Er du sikker på at du vil slette?"
                 Dim MyTitle As String = "Slette?"
@@ -435,6 +444,10 @@ DoubleClickEnding:
             End If
         End If
 
+        If ComboBox1.Text = "Først fra gruppe" AndAlso Gruppebox.SelectedIndex = 0 Then
+            MsgBox("Vælg en gruppe!")
+            Exit Sub
+        End If
         If GemRegel.Tag = "NyRegel" Then
             ' The delete image is loaded from the Resources folder next to the program.
             AutofordelRegelDGV.Rows.Add("", "", "", "", "", System.Drawing.Image.FromFile(Application.StartupPath & "/Resources/minus.jpg"))
@@ -454,14 +467,8 @@ DoubleClickEnding:
         End If
 
         If ComboBox1.Text = "Først fra gruppe" Then
-            If Gruppebox.SelectedIndex = 0 Then
-                MsgBox("Vælg en gruppe!")
-                Exit Sub
-            Else
-                AutofordelRegelDGV.CurrentRow.Cells(0).Value = "Først fra gruppe"
-                AutofordelRegelDGV.CurrentRow.Cells(1).Value = Gruppebox.SelectedValue
-            End If
-
+            AutofordelRegelDGV.CurrentRow.Cells(0).Value = "Først fra gruppe"
+            AutofordelRegelDGV.CurrentRow.Cells(1).Value = Gruppebox.SelectedValue
         End If
         AutofordelRegelDGV.CurrentRow.Cells(2).Value = NumericUpDown5.Value
         AutofordelRegelDGV.CurrentRow.Cells(3).Value = StrRegel.Trim(",")
