@@ -365,7 +365,7 @@ Partial Public Class opsatning
                 .SortOrder = sortOrder,
                 .FunktionId = If(spec.FunktionId IsNot Nothing, spec.FunktionId, ""),
                 .UgeplanKodeId = If(spec.UgeplanKodeId IsNot Nothing, spec.UgeplanKodeId, ""),
-                .SammeKodeAlleDage = If(spec.SammeKodeAlleDage, spec.SammeKodeAlleDage, True),
+                .SammeKodeAlleDage = spec.SammeKodeAlleDage,
                 .UgeplanKodeIds = spec.UgeplanKodeIds,
                 .GetCountsperWeekFromUA = If(spec.GetCountsperWeekFromUA, spec.GetCountsperWeekFromUA, False),
                 .MinCountsPerWeekday = If(spec.MinCountsPerWeekday IsNot Nothing, CType(spec.MinCountsPerWeekday.Clone(), Integer()), New Integer(13) {}),
