@@ -41,26 +41,27 @@ Partial Public Class opsatning
             End If
 
             ' A new requirement starts with no competency chosen and a count of 1.
-            Dim dialog As New KompetenceNiveauDialog(table, "", 1)
-            If dialog.ShowDialog() = DialogResult.OK Then
-                Dim kompetenceId As String = dialog.SelectedKompetenceId
-                Dim antal As Integer = dialog.SelectedAntal
+            Using dialog As New KompetenceNiveauDialog(table, "", 1)
+                If dialog.ShowDialog() = DialogResult.OK Then
+                    Dim kompetenceId As String = dialog.SelectedKompetenceId
+                    Dim antal As Integer = dialog.SelectedAntal
 
-                ' An empty or whitespace id from the dialog adds nothing and saves nothing.
-                If Not String.IsNullOrWhiteSpace(kompetenceId) Then
-                    If vagt.CompetencyLevelRequirements Is Nothing Then
-                        vagt.CompetencyLevelRequirements = New List(Of CompetencyLevelRequirement)()
+                    ' An empty or whitespace id from the dialog adds nothing and saves nothing.
+                    If Not String.IsNullOrWhiteSpace(kompetenceId) Then
+                        If vagt.CompetencyLevelRequirements Is Nothing Then
+                            vagt.CompetencyLevelRequirements = New List(Of CompetencyLevelRequirement)()
+                        End If
+
+                        ' The new requirement goes at the end, so its level is the current count. With
+                        ' 2 existing entries it gets level 2 and shows as "Niveau 3".
+                        Dim req As New CompetencyLevelRequirement(kompetenceId, antal, vagt.CompetencyLevelRequirements.Count)
+                        vagt.CompetencyLevelRequirements.Add(req)
+                        LoadKompetenceNiveauToListBox()
+                        SaveControlsToVagt(vagt)
+                        SaveVagterToDatabase()
                     End If
-
-                    ' The new requirement goes at the end, so its level is the current count. With
-                    ' 2 existing entries it gets level 2 and shows as "Niveau 3".
-                    Dim req As New CompetencyLevelRequirement(kompetenceId, antal, vagt.CompetencyLevelRequirements.Count)
-                    vagt.CompetencyLevelRequirements.Add(req)
-                    LoadKompetenceNiveauToListBox()
-                    SaveControlsToVagt(vagt)
-                    SaveVagterToDatabase()
                 End If
-            End If
+            End Using
         End If
     End Sub
 
@@ -78,21 +79,22 @@ Partial Public Class opsatning
                     Exit Sub
                 End If
 
-                Dim dialog As New KompetenceNiveauDialog(table, req.CompetencyId, req.RequiredCount)
-                If dialog.ShowDialog() = DialogResult.OK Then
-                    Dim kompetenceId As String = dialog.SelectedKompetenceId
-                    Dim antal As Integer = dialog.SelectedAntal
+                Using dialog As New KompetenceNiveauDialog(table, req.CompetencyId, req.RequiredCount)
+                    If dialog.ShowDialog() = DialogResult.OK Then
+                        Dim kompetenceId As String = dialog.SelectedKompetenceId
+                        Dim antal As Integer = dialog.SelectedAntal
 
-                    If Not String.IsNullOrWhiteSpace(kompetenceId) Then
-                        ' The requirement is edited in place, so its position and level do not
-                        ' change.
-                        req.CompetencyId = kompetenceId
-                        req.RequiredCount = antal
-                        LoadKompetenceNiveauToListBox()
-                        SaveControlsToVagt(vagt)
-                        SaveVagterToDatabase()
+                        If Not String.IsNullOrWhiteSpace(kompetenceId) Then
+                            ' The requirement is edited in place, so its position and level do not
+                            ' change.
+                            req.CompetencyId = kompetenceId
+                            req.RequiredCount = antal
+                            LoadKompetenceNiveauToListBox()
+                            SaveControlsToVagt(vagt)
+                            SaveVagterToDatabase()
+                        End If
                     End If
-                End If
+                End Using
             End If
         End If
     End Sub
