@@ -108,6 +108,8 @@ Public Class planDetaljeSorter
                 Exit Sub
             End If
             DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(2).Value = TextBox2.Text & "-" & TextBox3.Text
+        Else
+            DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(2).Value = ""
         End If
         Dim save As String = ""
         ' The row order in DataGridView2 becomes the stored function order, e.g. Nr 3 then 7 gives
