@@ -49,6 +49,7 @@ Module Module1
             p = Process.GetProcessesByName("NorneTix")
             For Each pp As Process In p
                 pp.Kill()
+                pp.WaitForExit()
             Next pp
             Try
                 Dim i As Integer
