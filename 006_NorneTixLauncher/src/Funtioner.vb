@@ -94,7 +94,7 @@ Module Funtioner
                 Try
                     ' The first attempt uses a short timeout. Later attempts bypass the connection
                     ' pool to get a fresh connection.
-                    If i = 0 Then conn.ConnectionString = Funtioner.conn(0).Replace(";Connect Timeout=66", ";Connect Timeout=3")
+                    If i = 0 Then conn.ConnectionString = Funtioner.conn(0).Replace(";Connect Timeout=65", ";Connect Timeout=3")
                     If i > 0 Then conn.ConnectionString = Funtioner.conn(0) + ";Pooling=false"
                     If conn.State <> ConnectionState.Open Then conn.Open()
                     DA1 = New SqlDataAdapter(sqls, conn)
