@@ -90,8 +90,9 @@ Module Update
         Loop While True
 
         Finally
-        response.GetResponseStream().Close()
         output.Close()
+        response.GetResponseStream().Close()
+        response.Close()
         End Try
     End Sub
 
