@@ -14,9 +14,9 @@ Module Write_to_file_txt
 
                 Do Until NorneTixEXE.Peek = -1
                     Dim strLine As String = NorneTixEXE.ReadLine
-                    If InStr(strLine, parameter & "=") > 0 Then
+                    If strLine.StartsWith(parameter & "=") Then
                         Dim strArray() As String
-                        strArray = strLine.Split("=")
+                        strArray = strLine.Split(New Char() {"="c}, 2)
                         NorneTixEXE.Close()
                         Return strArray(1)
                     End If
@@ -46,8 +46,8 @@ Module Write_to_file_txt
             sLine = objReader.ReadToEnd()
 
             objReader.Close()
-            If InStr(sLine & vbCr, parameter & "=" & value & vbCr) = 0 Then
-                If InStr(sLine, parameter & "=") = 0 Then
+            If InStr(vbLf & sLine.Replace(vbCr, vbLf) & vbLf, vbLf & parameter & "=" & value & vbLf) = 0 Then
+                If InStr(vbLf & sLine.Replace(vbCr, vbLf), vbLf & parameter & "=") = 0 Then
                     'Create a new line at end
                     Dim Lines() As String = sLine.Split(vbCrLf)
                     Dim newText As String = ""
@@ -71,7 +71,7 @@ Module Write_to_file_txt
                     Dim Lines() As String = sLine.Split(vbCrLf)
                     Dim newText As String = ""
                     For i = 0 To Lines.Count - 1
-                        If InStr(Lines(i), parameter & "=") > 0 Then
+                        If Lines(i).Replace(vbLf, "").StartsWith(parameter & "=") Then
                             Lines(i) = parameter & "=" & value 'replace value
                         End If
 
