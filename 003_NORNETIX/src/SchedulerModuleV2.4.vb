@@ -246,12 +246,12 @@ Partial Public Module SchedulerModuleV2
                                                 ' Could swap: emp works toDow instead of fromDow (same week)
                                                 ' Remove from fromDow
                                                 Dim oldFunc = emp.Schedule(dayIdx)
-                                                ' CInt rounds the norm hours. The same rounded value
-                                                ' is subtracted here and added back, either on the
+                                                ' The exact norm hours, fractions included, are
+                                                ' subtracted here and added back, either on the
                                                 ' new day or on restore, so the weekly and total
                                                 ' hours stay consistent. The same weekNum is reused
                                                 ' for the new day.
-                                                Dim shiftHours = CInt(GetNormHoursForEmployee(emp, spec, DOW(dayIdx), dayIdx))
+                                                Dim shiftHours = GetNormHoursForEmployee(emp, spec, DOW(dayIdx), dayIdx)
                                                 Dim weekNum = DayIndexToWeek(dayIdx)
 
                                                 ' Save ugeplan kode ID before removing (for transfer to new shift)
