@@ -76,6 +76,16 @@ Public Class RotaTests
     Public Sub The_auto_rosters_date_navigator_shows_week_1_for_the_last_Monday_of_2024()
         Assert.Equal({"Uge: 1 - 30-12-2024"}, Run("Uge"))
     End Sub
+
+    ' "Opret plan" (V3) with a shift from midnight to 08:00, whose seven hours before 07:00 make it heavy:
+    ' with the settings' three free days after a heavy shift, neither Anne nor Bo gets it again within
+    ' three days, and the shift is still given out.
+    <Fact>
+    Public Sub The_V3_roster_keeps_three_days_between_heavy_shifts_that_end_in_the_morning()
+        Dim r = Run("Tung")
+        Assert.Equal("0", r(0))
+        Assert.InRange(CInt(r(1)), 1, 14)
+    End Sub
 End Class
 
 Public Class RotaJobs
@@ -347,6 +357,28 @@ Public Class RotaJobs
         Vent(500)
         CType(Ctl(a, "DateTimePicker1"), DateTimePicker).Value = New Date(2024, 12, 30)
         Dim r = {a.Controls.OfType(Of PillDateNavigator).Single.DisplayText}
+        a.Close()
+        Return r
+    End Function
+
+    Public Function Tung(k As String) As String()
+        Afdeling(k)
+        Sql("INSERT INTO Plan_Autoroaster_Vagter (VagtID, Lnogle, Aplan, Name, FunktionId, UgeplanKodeId, SammeKodeAlleDage, UgeplanKodeIds, GetCountsperWeekFromUA, ColorARGB, Activ, MinCountsPerWeekday, MaxCountsPerWeekday, PairShift, StartTime, EndTime, RequiresNextDayOff, RequireBFFriBefore, RequireBFMonAfter, DayGroups, SortOrder, BalanceDay, CompetencyLevelRequirements, AllowCompetencyFallback, HeavyDuty) " &
+            "VALUES ('D1', @Lnogle, 1, 'Dagvagt', '1', '', 0, '', 0, -1, 1, '1,1,1,1,1,1,1', '1,1,1,1,1,1,1', 0, '00:00:00', '08:00:00', 0, 0, 0, '', 0, 0, '', 0, 0)")
+        Using New frmAutoroasterSettings(k, 1, SchedulerModuleV2.CurrentSettings)
+        End Using
+        Sql("INSERT INTO Plan_Autoroaster_Settings (Lnogle, Aplan, WeekendBlockBeforeAfter) VALUES (@Lnogle, 1, 1)")
+        Dim a As AutoStart = Ctl(Forms(), "AutoStart")
+        a.Plannr = 1
+        a.Show()
+        Vent(500)
+        CType(Ctl(a, "Weeks"), NumericUpDown).Value = 2
+        CType(Ctl(a, "DateTimePicker1"), DateTimePicker).Value = DatoHelper.FindFirstDateInWeek(Today.AddDays(14))
+        CType(Ctl(a, "ButtonV3"), Button).PerformClick()
+        Vent(500)
+        Dim Vagt As Func(Of SchedulerModuleV2.EmployeeInfo, Integer, Boolean) = Function(e, d) d < 14 AndAlso If(e.Schedule(d), "").TrimStart("*"c) = "Dagvagt"
+        Dim r = {CStr(a.currentStaff.Sum(Function(e) Enumerable.Range(0, 14).Count(Function(d) Vagt(e, d) AndAlso Enumerable.Range(d + 1, 3).Any(Function(n) Vagt(e, n))))),
+                 CStr(a.currentStaff.Sum(Function(e) Enumerable.Range(0, 14).Count(Function(d) Vagt(e, d))))}
         a.Close()
         Return r
     End Function
