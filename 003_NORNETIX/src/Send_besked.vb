@@ -146,8 +146,8 @@ Public Class Send_besked
 
         Dim Mailadr() As String
         Dim Mailadr_memo() As String
-        ' Addresses are separated by ";". In the To box, entries that are empty after trimming
-        ' are skipped. Each kept entry is trimmed.
+        ' Addresses are separated by ";". Entries that are empty after trimming are skipped. Each
+        ' kept entry is trimmed.
         Mailadr = Til_box.Text.Split(";")
         For jusi = 0 To Mailadr.Count - 1
             If Mailadr(jusi).Trim <> "" Then
@@ -157,7 +157,7 @@ Public Class Send_besked
 
         Mailadr_memo = CC_box.Text.Split(";")
         For jusi = 0 To Mailadr_memo.Count - 1
-            If Mailadr_memo(jusi) <> "" Then
+            If Mailadr_memo(jusi).Trim <> "" Then
                 item.CcRecipients.Add(New Mailbox(Mailadr_memo(jusi).Trim))
             End If
         Next
@@ -819,7 +819,7 @@ Public Class Send_besked
                 If pos = sender.Text.Length Then Exit For
 
                 ' This is a case-insensitive prefix match of the current entry against each name.
-                If String.Compare(bogstav.Substring(0, sender.Text.Length - pos), sender.Text.Substring(pos, sender.Text.Length - pos), True) = 0 Then
+                If String.Compare(Microsoft.VisualBasic.Left(bogstav, sender.Text.Length - pos), sender.Text.Substring(pos, sender.Text.Length - pos), True) = 0 Then
                     ListView2.Items.Add(Navne_Send(i))
                 End If
 

@@ -810,7 +810,10 @@ Public Class Send_besked_Reply_Forward_EWS
                 ListView2.Items(0).Selected = True
                 Dim fnt As New Font("Microsoft Sans Serif", 8, FontStyle.Regular)
                 Dim size As SizeF = New SizeF
-                size = System.Drawing.Graphics.FromImage(New Bitmap(1, 1)).MeasureString(sender.Text, fnt)
+                Using bmp As New Bitmap(1, 1), g As Graphics = System.Drawing.Graphics.FromImage(bmp)
+                    size = g.MeasureString(sender.Text, fnt)
+                End Using
+                fnt.Dispose()
 
                 ' Places the popup after the typed text, measured in 8pt Microsoft Sans Serif, and
                 ' keeps it inside the form and not left of the box.
