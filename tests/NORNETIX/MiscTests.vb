@@ -81,6 +81,12 @@ Public Class MiscTests
     Public Sub The_week_plans_help_item_opens_the_manual()
         Assert.Equal({"Manual Nornetix|Arbjedsplaner"}, Run("Manual"))
     End Sub
+
+    ' "Søg lokale" offers no room for the booked hour; another hour chosen there and searched offers it.
+    <Fact>
+    Public Sub Soeg_lokale_offers_the_room_for_another_hour_after_none_was_free()
+        Assert.Equal({"0", "1"}, Run("LokaleIgen"))
+    End Sub
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain; message boxes are answered and kept as they show.</summary>
@@ -365,6 +371,33 @@ Public Class MiscJobs
         Klik(Ctl(p, "ManualToolStripMenuItem"))
         Dim t As TreeView = Ctl(Vindue("ManualOnline"), "TreeView1")
         Dim r As New List(Of String) From {Vindue("ManualOnline").Visible.ToString.Replace("True", "") & t.Nodes(0).Text & "|" & t.Nodes(0).Nodes(0).Text}
+        LukAlle()
+        Return r.ToArray
+    End Function
+
+    Public Function LokaleIgen(k As String) As String()
+        Afdeling("testdb999", "", Db:="MiscTests" & k)
+        Sql("INSERT INTO Rumplanoprettet (Lnogle, RumNavn, Kommentar, Lokalettilhorer, Fravarende) VALUES (@Lnogle, 'Mødelokale 1', 'ved kantinen', '', '')")
+        Login("anne", "hemmelig")
+        Plan_new.plannr = 1
+        Plan_new.planDat = DatoHelper.datotodate(DatoHelper.FindFirstDateInWeek(Today))
+        Dim p As Form = Vindue("Plan_new")
+        p.Show()
+        Vent(1000)
+        Klik(Ctl(p, "LokalePlanlægningToolStripMenuItem"))
+        Dim l As LokaleBooking = Vindue("LokaleBooking")
+        Dialog("Bookmode") = Sub(d)
+                                 d.Controls.OfType(Of TextBox).First.Text = "Personalemøde"
+                                 d.Controls.OfType(Of Button).First.PerformClick()
+                             End Sub
+        Velg(l.BookingDGV, 96, 107)
+        Klik(l.KnapPanel.Controls.OfType(Of Button).First(Function(x) x.Text = "Book"))
+        Klik(l.KnapPanel.Controls.OfType(Of Button).First(Function(x) x.Text = "Søg lokale"))
+        Dim s As Form = Vindue("SogLokale")
+        Dim r As New List(Of String) From {CType(Ctl(s, "LokaleDGV"), DataGridView).Rows.Count.ToString}
+        Velg(CType(Ctl(s, "SogDGV"), DataGridView), 120, 131)
+        Klik(Ctl(s, "Button1"))
+        r.Add(CType(Ctl(s, "LokaleDGV"), DataGridView).Rows.Count.ToString)
         LukAlle()
         Return r.ToArray
     End Function
