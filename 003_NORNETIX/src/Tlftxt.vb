@@ -8,9 +8,9 @@ Module Tlftxt
     ''' a separator, so it must end with one.
     ''' </summary>
     Public Sub SkrivTlftxt(MainFolder As String)
+        Dim con As New SqlConnection
         Try
 
-            Dim con As New SqlConnection
             Dim Ds As New DataSet
             Dim Da As SqlDataAdapter
             Dim Sqlq As String
@@ -49,6 +49,7 @@ Module Tlftxt
             Backup_Plans_Tlf.Backup_Plans(MainFolder)
 
         Catch ex As Exception
+            con.Close()
             ' Any failure deletes tlf.org so the unencrypted list is not left in the folder.
             If IO.File.Exists(MainFolder & "tlf.org") = True Then
                 Try
@@ -75,9 +76,11 @@ Module Tlftxt
 
         con.ConnectionString = DatoHelper.conn(0)
 
+        Dim sw As IO.StreamWriter = Nothing
+        Try
         con.Open()
 
-        Dim sw As New IO.StreamWriter(dir & "tlf.org")
+        sw = New IO.StreamWriter(dir & "tlf.org")
         sw.WriteLine("Opdatere: " & DateTime.Now.Date.ToShortDateString & " " & DateTime.Now.Hour & ":" & DateTime.Now.Minute & "<br>")
 
         Dim I As Integer
@@ -220,10 +223,10 @@ Module Tlftxt
         End While
 
 
-        sw.Close()
-
-
-        con.Close()
+        Finally
+            If sw IsNot Nothing Then sw.Close()
+            con.Close()
+        End Try
 
 
         Return "ok"
@@ -272,10 +275,10 @@ Module Tlftxt
     ''' to MainFolder. An empty tlf.bin writes nothing, and every error is swallowed.
     ''' </summary>
     Public Sub create_txtorg_from_txtbin(MainFolder As String)
+        Dim fs As System.IO.FileStream = Nothing
         Try
             Dim txtd As String
             Dim fi As New System.IO.FileInfo(MainFolder & "tlf.bin")
-            Dim fs As System.IO.FileStream
 
             fs = fi.OpenRead()
             Dim filelength As Long
@@ -295,6 +298,8 @@ Module Tlftxt
 
         Catch ex As Exception
 
+        Finally
+            If fs IsNot Nothing Then fs.Close()
         End Try
 
     End Sub
