@@ -39,6 +39,7 @@ Public Class Form1
 
             For Each pro In Process.GetProcessesByName("NorneTix")
                 pro.Kill()
+                pro.WaitForExit()
             Next
 
             OpdateIcon.Visible = True

@@ -28,6 +28,7 @@ Public Class Form1
 
             For Each proc In proc_list
                 proc.Kill()
+                proc.WaitForExit()
             Next
 
             OpdateIcon.Visible = True
