@@ -123,9 +123,16 @@ Public Class UploadUserFileToFTP
         System.Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls12
         Dim HMKODEWS As New Helligdage_Mttkoder_Ver2.Helligdage_Mttkoder_Ver2SoapClient
         HMKODEWS.InnerChannel.OperationTimeout = New TimeSpan(0, 0, 30)
-        ' Throws if Admin_afd has no row for this key. Only the part before the first "@" is
-        ' used.
-        Dim Tempstr As String() = HMKODEWS.Helligdage_MTT_Ver4("MTT_Helligdage", CStr(result.Tables("Afd").Rows(0)("MTT_Koder_Version"))).Split("@")
+        Dim Tempstr As String() = Nothing
+        Try
+            ' Throws if Admin_afd has no row for this key. Only the part before the first "@" is
+            ' used.
+            Tempstr = HMKODEWS.Helligdage_MTT_Ver4("MTT_Helligdage", CStr(result.Tables("Afd").Rows(0)("MTT_Koder_Version"))).Split("@")
+            HMKODEWS.Close()
+        Catch
+            HMKODEWS.Abort()
+            Throw
+        End Try
 
         Dim MTTKoder(1, 20) As String
         Call MttArts(MTTKoder, Tempstr(0).Replace("a_a", "å").Replace("A_A", "Ø").Replace("a_e", "æ").Replace("A_e", "æ").Replace("o_e", "ø").Replace("O_E", "Ø").Replace("__", "§"))
@@ -301,9 +308,9 @@ Public Class UploadUserFileToFTP
         Lovliger.Filter = "TXT Files (*.txt*)|*.txt"
         If Lovliger.ShowDialog() = DialogResult.OK Then
             Tempfilename = Lovliger.FileName
+            Dim filewrite As StreamWriter = Nothing
             Try
 
-                Dim filewrite As StreamWriter
                 ' Encoding.ASCII writes "?" for characters such as æ, ø and å.
                 filewrite = My.Computer.FileSystem.OpenTextFileWriter(Tempfilename, False, System.Text.Encoding.ASCII)
 
@@ -319,6 +326,12 @@ Public Class UploadUserFileToFTP
                 filewrite.Close()
                 MsgBox("Filen er gemt: " & Tempfilename)
             Catch ex As Exception
+                If filewrite IsNot Nothing Then
+                    Try
+                        filewrite.Dispose()
+                    Catch
+                    End Try
+                End If
                 MsgBox(ex.Message)
             End Try
         End If
