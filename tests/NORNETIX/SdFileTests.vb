@@ -20,6 +20,14 @@ Public Class SdFileTests
         StandIn.SqlServer()
         Assert.Equal({"True", "10002|107001500D", "10003|207001500D", "Filen er gemt"}, CType(StandIn.InDomain(GetType(SdFileJobs), "NorneTix.exe.config", "SdFil"), String()))
     End Sub
+
+    ' Carla changes job from Tuesday on: her Tuesday line carries the Tj number of her new employment.
+    <Fact>
+    Public Sub Integration_to_SD_loen_writes_the_Tj_number_of_the_employment_of_that_day()
+        StandIn.Soap()
+        StandIn.SqlServer()
+        Assert.Equal({"True", "10002|107001500D", "10009|207001500D", "Filen er gemt"}, CType(StandIn.InDomain(GetType(SdFileJobs), "NorneTix.exe.config", "SdFilJobskifte"), String()))
+    End Sub
 End Class
 
 ''' <summary>The job, run inside its own AppDomain with the program's config.</summary>
@@ -31,6 +39,7 @@ Public Class SdFileJobs
     Private ReadOnly Beskeder As New List(Of String)
     Private ReadOnly Koder As New Queue(Of String)
     Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 150}
+    Private Jobskifte As Boolean
 
     ''' <summary>
     ''' Message boxes are noted and answered OK; the code window takes the next code of Koder; the save
@@ -50,6 +59,11 @@ Public Class SdFileJobs
         Next
     End Sub
 
+    Public Function SdFilJobskifte() As String()
+        Jobskifte = True
+        Return SdFil()
+    End Function
+
     Public Function SdFil() As String()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
         Closer.Start()
@@ -59,6 +73,8 @@ Public Class SdFileJobs
             Sql("DELETE FROM " & t)
         Next
         Sql(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")).Replace("DEMO01", Key).Replace("'Demo'", "'" & Key & "'"))
+        Dim Mandag = DatoHelper.FindFirstDateInWeek(Today.AddDays(14))
+        If Jobskifte Then Sql("UPDATE Bruger_planer SET Plan_Ansat = @p WHERE UserID = (SELECT Id1 FROM Bruger_a WHERE Bruger = 'carla')", New SqlParameter("@p", ",1|20240101|" & DatoHelper.datotodate(Mandag) & "|0|Tj: 10003|1.0000|0|0|3|M,1|" & DatoHelper.datotodate(Mandag.AddDays(1)) & "|30000101|0|Tj: 10009|1.0000|0|0|3|M"))
         ' The state after the licence and Anne's log-in.
         ParameterGrouddata.Lokalnogle = Key
         ParameterGrouddata.Afsnit = Sql("SELECT Id1 FROM Afd WHERE Lnogle = @k", New SqlParameter("@k", Key)).Rows(0)(0).ToString
@@ -70,7 +86,6 @@ Public Class SdFileJobs
         All_Users.GetSingelUserFromId1(Plan_funk.Logon_user, Sql("SELECT Id1 FROM Bruger_a WHERE Bruger = 'anne'").Rows(0)(0))
         ' Nyheder's plan menu: the week plan of a coming week, made when asked; Bo on Monday's and Carla on
         ' Tuesday's day shift, each with the day code 7-15.
-        Dim Mandag = DatoHelper.FindFirstDateInWeek(Today.AddDays(14))
         Plan_new.plannr = 1
         Plan_new.planDat = DatoHelper.datotodate(Mandag)
         Dim p = NORNETIX.My.MyProject.Forms.Plan_new
