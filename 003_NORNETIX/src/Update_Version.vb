@@ -401,7 +401,7 @@ Module Update_Version
                 If System.IO.File.Exists(DatoHelper.DrevC("AppInstallFolder") & "\autoupdate.exe") Then
                     ' This checks the assembly version, not the file ProductVersion used by the
                     ' other helpers.
-                    If Assembly.LoadFrom(DatoHelper.DrevC("AppInstallFolder") & "\autoupdate.exe").GetName().Version.ToString <> "1.0.0.4" Then
+                    If AssemblyName.GetAssemblyName(DatoHelper.DrevC("AppInstallFolder") & "\autoupdate.exe").Version.ToString <> "1.0.0.4" Then
                         System.IO.File.Delete(DatoHelper.DrevC("AppInstallFolder") & "\autoupdate.exe")
                     End If
                 End If
@@ -444,10 +444,12 @@ Module Update_Version
             Loginform.UpdateText.Text = "Fejl under opdatering til version: & " & mUpdateVersion
             Loginform.UpdateText.Visible = True
 
-            Dim webClient As New Net.WebClient
-            Dim reader As New IO.StreamReader(webClient.OpenRead(updateFolder & mUpdateVersion & "/" & updateFileName))
-            Dim currentUpdateNr = reader.ReadToEnd
-            reader.Close()
+            Dim currentUpdateNr As String
+            Using webClient As New Net.WebClient
+                Using reader As New IO.StreamReader(webClient.OpenRead(updateFolder & mUpdateVersion & "/" & updateFileName))
+                    currentUpdateNr = reader.ReadToEnd
+                End Using
+            End Using
             ' An empty update.txt means autoupdate is not started.
             If currentUpdateNr <> "" Then
                 Dim arrText() As String
