@@ -86,6 +86,13 @@ Public Class RotaTests
         Assert.Equal("0", r(0))
         Assert.InRange(CInt(r(1)), 1, 14)
     End Sub
+
+    ' A shift for sale on a day whose weeks have no rows in the plan yet: Vagtsalg lists it, and the three
+    ' weeks around it show empty.
+    <Fact>
+    Public Sub A_shift_for_sale_in_weeks_without_plan_rows_is_shown()
+        Assert.Equal({"Dagvagt ( 0 / 1 )|Ekstra", "||||||"}, Run("VagtsalgUdenUger"))
+    End Sub
 End Class
 
 Public Class RotaJobs
@@ -380,6 +387,21 @@ Public Class RotaJobs
         Dim r = {CStr(a.currentStaff.Sum(Function(e) Enumerable.Range(0, 14).Count(Function(d) Vagt(e, d) AndAlso Enumerable.Range(d + 1, 3).Any(Function(n) Vagt(e, n))))),
                  CStr(a.currentStaff.Sum(Function(e) Enumerable.Range(0, 14).Count(Function(d) Vagt(e, d))))}
         a.Close()
+        Return r
+    End Function
+
+    Public Function VagtsalgUdenUger(k As String) As String()
+        Dim n = Nyheder(k, "BO")
+        Sql("INSERT INTO Vagtersalgtilbyd ([Plan], Lnogle, Dato, Datoudlob, Rum, Rumtype, Tekst, Antal, Kompetence, Overenskomst, GroupMember, Codning, FirstUserGetFunktion, OnlyUsers) VALUES (1, @Lnogle, " & DatoHelper.datotodate(Today.AddDays(3)) & ", 0, 1, 'Dagvagt', 'Ekstra', 1, '', '', '', '', 'False', '')")
+        Plan_new.plannr = 1
+        PlanMenu(n, "Vagter til salg...").PerformClick()
+        Vent(500)
+        Dim v = NORNETIX.My.MyProject.Forms.Vagtsalg
+        Dim g As DataGridView = Ctl(v, "VTSdgv")
+        Dim m As DataGridView = Ctl(v, "dgvm1")
+        Dim r As String() = {g.Rows(0).Cells("Type").Value & "|" & g.Rows(0).Cells("Tekst").Value, String.Join("|", m.Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(c) Convert.ToString(c.Value)))}
+        v.Close()
+        n.Close()
         Return r
     End Function
 End Class
