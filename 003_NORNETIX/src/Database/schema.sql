@@ -1466,7 +1466,7 @@ CREATE TABLE [WorkRuleViolations] (
   [EmployeeName] nvarchar(max) NULL,
   [EndPeriode] int NULL,
   [InputHash] nvarchar(max) NULL,
-  [IsAccepted] bit NULL,
+  [IsAccepted] bit NOT NULL DEFAULT 0,
   [LegacyKonflikt] nvarchar(max) NULL,
   [LegacyRegelText] nvarchar(max) NULL,
   [Lnogle] nvarchar(max) NULL,
