@@ -83,4 +83,16 @@ Public Class CodesCountsAndRulesTests
             ParameterGrouddata.UseNewRuleEngine = Ny : ParameterGrouddata.GetNormDB = Gemt : ParameterGrouddata.UserCodeTableFromDate = Fra
         End Try
     End Sub
+
+    ' A violation accepted by its text and found again at the next check stays one accepted row.
+    <Fact>
+    Public Sub AnAcceptedViolation_StaysOneRowWhenItsCheckIsSavedAgain()
+        Database()
+        connect_db.SQL_command("DELETE FROM WorkRuleViolations", "CodesCountsAndRulesTests")
+        Dim v As New List(Of WorkTimeRuleViolation) From {New WorkTimeRuleViolation(5, "AB", 20240507, 19, "Overlap", "Der er overlap af arbejdstid")}
+        WorkRuleViolationRepository.SaveViolations(v, "Rest", 1, 5, "", "", "AB", 20240506, 20240512, "h1")
+        WorkRuleViolationRepository.AcceptViolationByText("Rest", 1, 5, 20240507, "AB* - Der er overlap af arbejdstid", "anne")
+        WorkRuleViolationRepository.SaveViolations(v, "Rest", 1, 5, "", "", "AB", 20240506, 20240512, "h2")
+        Assert.Equal({"True|anne|h2"}, Sql("SELECT IsAccepted, AcceptedBy, InputHash FROM WorkRuleViolations").Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
+    End Sub
 End Class
