@@ -23,6 +23,13 @@ Public Class DataAccessTests
     Public Sub The_day_log_appends_its_entries()
         Assert.Equal({"7", "Sat ind", "1", "8", "Taget ud", "1"}, Run("DayLog"))
     End Sub
+
+    ' A save given another connection string (another installation's database) is made there, whether or
+    ' not the program's own database can be reached.
+    <Fact>
+    Public Sub A_save_on_another_connection_does_not_need_the_programs_own_database()
+        Assert.Equal({"True", "Anne Berg|12345678"}, Run("AnotherConn"))
+    End Sub
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
@@ -52,6 +59,17 @@ Public Class DataAccessJobs
         r.Add(Rows(CType(connect_db.SQL_conV2("SELECT Navn, Tlf FROM Tlf WHERE Lnogle = @Lnogle ORDER BY Id1", "Tlf", "DataAccessTests", P(key), False, False), DataSet).Tables("Tlf")))
         ' With StopAtError off a failing statement hands back the DataSet without the table, at once.
         r.Add(CType(connect_db.SQL_conV2("SELECT * FROM NoSuchTable WHERE Lnogle = @Lnogle", "Tlf", "DataAccessTests", P(key), False, False), DataSet).Tables.Contains("Tlf").ToString)
+        Return r.ToArray
+    End Function
+
+    Public Function AnotherConn(key As String) As String()
+        connect_db.SQL_command("INSERT INTO Tlf (Lnogle, Navn, Tlf) VALUES (@Lnogle, 'Anne', '12345678')", "DataAccessTests", P(key), False)
+        Dim o = CType(connect_db.SQL_conV2("SELECT * FROM Tlf WHERE Lnogle = @Lnogle", "Tlf", "DataAccessTests", P(key), True, False), Object())
+        CType(o(0), DataSet).Tables("Tlf").Rows(0)("Navn") = "Anne Berg"
+        Dim Anden As String = DatoHelper.conn(0)
+        ParameterGrouddata.Serverstreng = "127.0.0.1,1"
+        Dim r As New List(Of String) From {(connect_db.SQL_SaveDatasetV2(CType(o(0), DataSet), CType(o(1), SqlDataAdapter), "Tlf", "DataAccessTests", {New SqlParameter("@Lnogle", key)}, False, Anden) Is Nothing).ToString}
+        r.Add(Rows(CType(connect_db.SQL_conV2("SELECT Navn, Tlf FROM Tlf WHERE Lnogle = @Lnogle", "Tlf", "DataAccessTests", P(key), False, False), DataSet).Tables("Tlf")))
         Return r.ToArray
     End Function
 
