@@ -101,7 +101,7 @@ Partial Public Class Plan_new
 
                 If opimadep.Trim <> "" AndAlso opimadep.Trim = "gams" Then
                     Dim fs As New FileStream(DrevC("n") & "\Nornetix\HOStemp/" & plannr & ".csv", FileMode.OpenOrCreate, FileAccess.Read)
-                    Dim bytan(fs.Length) As Byte
+                    Dim bytan(fs.Length - 1) As Byte
                     fs.Read(bytan, 0, fs.Length)
                     fs.Close()
 
