@@ -489,4 +489,18 @@ Partial Module Plan_funk
             client.Abort()
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Writes "" into a row's empty Fra, Til and Kode cells on the grid's own thread, so that a
+    ''' background worker's Replace calls and comparisons on them have a value to work on.
+    ''' </summary>
+    Friend Sub TommeCellerSomTekst(ByVal DGV As DataGridView, ByVal Raekke As Integer)
+        DGV.Invoke(New MethodInvoker(Sub()
+                                         For Each Kolonne In {"Fra", "Til", "Kode"}
+                                             If DGV.Rows(Raekke).Cells(Kolonne).Value Is Nothing Then
+                                                 DGV.Rows(Raekke).Cells(Kolonne).Value = ""
+                                             End If
+                                         Next
+                                     End Sub))
+    End Sub
 End Module

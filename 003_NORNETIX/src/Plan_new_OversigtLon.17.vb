@@ -46,15 +46,7 @@ Partial Public Class Plan_new_OversigtLon
             End If
             ' Empty cells are written back as "" so the Replace and comparison calls below never
             ' run on Nothing.
-            If arg.DGV.Rows(d1).Cells("Fra").Value Is Nothing Then
-                arg.DGV.Rows(d1).Cells("Fra").Value = ""
-            End If
-            If arg.DGV.Rows(d1).Cells("Til").Value Is Nothing Then
-                arg.DGV.Rows(d1).Cells("Til").Value = ""
-            End If
-            If arg.DGV.Rows(d1).Cells("Kode").Value Is Nothing Then
-                arg.DGV.Rows(d1).Cells("Kode").Value = ""
-            End If
+            TommeCellerSomTekst(arg.DGV, d1)
             ' AndAlso binds tighter than OrElse, so three row shapes pass. The first is numeric
             ' Fra and Til with a code. The second is empty Fra and Til with a code. The third is a
             ' numeric three-character Fra, empty Til and a code.

@@ -40,18 +40,7 @@ Partial Public Class Udrul_Admin
             End If
             ' Nothing is written back into the grid as "" so that the Replace calls and string
             ' comparisons below have a value to work on.
-            Dim rk As Integer = Linie
-            gArgument.DGV.Invoke(New MethodInvoker(Sub()
-                                                       If gArgument.DGV.Rows(rk).Cells("Fra").Value Is Nothing Then
-                                                           gArgument.DGV.Rows(rk).Cells("Fra").Value = ""
-                                                       End If
-                                                       If gArgument.DGV.Rows(rk).Cells("Til").Value Is Nothing Then
-                                                           gArgument.DGV.Rows(rk).Cells("Til").Value = ""
-                                                       End If
-                                                       If gArgument.DGV.Rows(rk).Cells("Kode").Value Is Nothing Then
-                                                           gArgument.DGV.Rows(rk).Cells("Kode").Value = ""
-                                                       End If
-                                                   End Sub))
+            TommeCellerSomTekst(gArgument.DGV, Linie)
 
             ' A row is accepted in three shapes, each with a code: both times numeric, both times
             ' empty, or a three-character numeric Fra with an empty Til. The length check applies
