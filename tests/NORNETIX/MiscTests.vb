@@ -292,24 +292,8 @@ Public Class MiscJobs
     End Sub
 
     Public Function Lokale(k As String) As String()
-        ' The room plan shows for the departments whose key Plan_new names (testdb999), on a database of its own.
-        Afdeling("testdb999", "", Db:="MiscTests" & k)
-        Sql("INSERT INTO Rumplanoprettet (Lnogle, RumNavn, Kommentar, Lokalettilhorer, Fravarende) VALUES (@Lnogle, 'Mødelokale 1', 'ved kantinen', '', '')")
-        Login("anne", "hemmelig")
-        Plan_new.plannr = 1
-        Plan_new.planDat = DatoHelper.datotodate(DatoHelper.FindFirstDateInWeek(Today))
-        Dim p As Form = Vindue("Plan_new")
-        p.Show()
-        Vent(1000)
-        Klik(Ctl(p, "LokalePlanlægningToolStripMenuItem"))
-        Dim l As LokaleBooking = Vindue("LokaleBooking")
-        Dim r As New List(Of String) From {l.LokaleBox.Text}
-        Dialog("Bookmode") = Sub(d)
-                                 d.Controls.OfType(Of TextBox).First.Text = "Personalemøde"
-                                 d.Controls.OfType(Of Button).First.PerformClick()
-                             End Sub
-        Velg(l.BookingDGV, 96, 107)
-        Klik(l.KnapPanel.Controls.OfType(Of Button).First(Function(x) x.Text = "Book"))
+        Dim r As New List(Of String)
+        Dim l = Booket(k, r)
         r.Add(String.Join(",", Enumerable.Range(96, 12).Select(Function(c) l.BookingDGV.Rows(2).Cells(c).Value).Distinct) & "x" & Enumerable.Range(0, 288).Count(Function(c) l.BookingDGV.Rows(2).Cells(c).Value.ToString <> "|0|") & "|" & Sql("SELECT Tekst FROM RumBookNr WHERE Lnogle = @Lnogle").Rows(0)(0).ToString)
         Klik(l.KnapPanel.Controls.OfType(Of Button).First(Function(x) x.Text = "Søg lokale"))
         r.Add(CType(Ctl(Vindue("SogLokale"), "LokaleDGV"), DataGridView).Rows.Count.ToString)
@@ -375,7 +359,12 @@ Public Class MiscJobs
         Return r.ToArray
     End Function
 
-    Public Function LokaleIgen(k As String) As String()
+    ''' <summary>
+    ''' Anne's room plan, opened from the week plan's menu, with "Personalemøde" booked in cells 96-107 of Mødelokale 1;
+    ''' the room box's text, as the plan opens, is added to r.
+    ''' </summary>
+    Private Function Booket(k As String, r As List(Of String)) As LokaleBooking
+        ' The room plan shows for the departments whose key Plan_new names (testdb999), on a database of its own.
         Afdeling("testdb999", "", Db:="MiscTests" & k)
         Sql("INSERT INTO Rumplanoprettet (Lnogle, RumNavn, Kommentar, Lokalettilhorer, Fravarende) VALUES (@Lnogle, 'Mødelokale 1', 'ved kantinen', '', '')")
         Login("anne", "hemmelig")
@@ -386,12 +375,18 @@ Public Class MiscJobs
         Vent(1000)
         Klik(Ctl(p, "LokalePlanlægningToolStripMenuItem"))
         Dim l As LokaleBooking = Vindue("LokaleBooking")
+        r.Add(l.LokaleBox.Text)
         Dialog("Bookmode") = Sub(d)
                                  d.Controls.OfType(Of TextBox).First.Text = "Personalemøde"
                                  d.Controls.OfType(Of Button).First.PerformClick()
                              End Sub
         Velg(l.BookingDGV, 96, 107)
         Klik(l.KnapPanel.Controls.OfType(Of Button).First(Function(x) x.Text = "Book"))
+        Return l
+    End Function
+
+    Public Function LokaleIgen(k As String) As String()
+        Dim l = Booket(k, New List(Of String))
         Klik(l.KnapPanel.Controls.OfType(Of Button).First(Function(x) x.Text = "Søg lokale"))
         Dim s As Form = Vindue("SogLokale")
         Dim r As New List(Of String) From {CType(Ctl(s, "LokaleDGV"), DataGridView).Rows.Count.ToString}
