@@ -93,8 +93,9 @@ Public Class LonJobs
                                        Dim f = Aaben(Of Plan_new_OversigtLon)()
                                        Dim t As New Windows.Forms.Timer With {.Interval = 150}
                                        Dim Aabnet = ""
+                                       Dim p As Projektnr = Nothing
                                        AddHandler t.Tick, Sub()
-                                                              Dim p = Application.OpenForms.OfType(Of Projektnr).FirstOrDefault(Function(x) x.Visible)
+                                                              p = Application.OpenForms.OfType(Of Projektnr).FirstOrDefault(Function(x) x.Visible)
                                                               If p Is Nothing Then Return
                                                               t.Stop()
                                                               Try
@@ -111,6 +112,8 @@ Public Class LonJobs
                                                           End Sub
                                        t.Start()
                                        Item(f.MenuStrip1.Items, "Rediger...", "Plan rediger->", "Konterings admin").PerformClick()
+                                       ' The closed dialog is let go of here: Mono's finalizer would take its owner on another thread.
+                                       p?.Dispose()
                                        Return {Aabnet, Sql("SELECT COUNT(*) FROM ProjectNumbers WHERE Lnogle = @Lnogle", New SqlParameter("@Lnogle", Key)).Rows(0)(0).ToString}
                                    End Function)
             Return r
