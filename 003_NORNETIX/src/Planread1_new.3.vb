@@ -375,7 +375,7 @@ Partial Public Class Planread1_new
                 Next
             Next
             Finally
-                If ws_f.State = System.ServiceModel.CommunicationState.Faulted Then ws_f.Abort() Else ws_f.Close()
+                CloseClient(ws_f)
             End Try
         End If
 
