@@ -17,10 +17,6 @@ Partial Public Class FunktionWIZ
         ' database.
         If InStr(ComboBoxVælgPlan.SelectedValue.ToString, ";") = 0 Then
 
-            Dim SQLConn As New SqlConnection
-            SQLConn.ConnectionString = conn(0)
-            SQLConn.Open()
-            Try
             Dim myDatasetBruger As New DataSet
             Dim strMyQuery As String = ""
             If RadioImportFunktion.Checked Then ' vis kun de funktioner som skal være i planen i dag.
@@ -105,10 +101,6 @@ Partial Public Class FunktionWIZ
             Else
                 ImporterVikar.Visible = True
             End If
-
-            Finally
-            SQLConn.Close()
-            End Try
         Else
 
             ' Only functions can be imported from a remote plan.
@@ -152,7 +144,7 @@ Partial Public Class FunktionWIZ
                 Try
                     RetRevisions = client_.GetFunctionName(client__AuthenticationHeader, S0(2), S0(0), DepCol(0)).Split(Chr(255))
                 Finally
-                    If client_.State = System.ServiceModel.CommunicationState.Faulted Then client_.Abort() Else client_.Close()
+                    CloseClient(client_)
                 End Try
 
                 For b As Integer = 0 To RetRevisions.Count - 1
