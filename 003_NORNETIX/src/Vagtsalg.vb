@@ -300,10 +300,8 @@ Public Class Vagtsalg
             Loading = False
             VTSdgv_CellContentClick()
             Me.BringToFront()
-            Me.Cursor = Cursors.Default
-        Else
-            Me.Cursor = Cursors.Default
         End If
+        Me.Cursor = Cursors.Default
     End Sub
 
     Private Sub VTSdgv_CellContentClick() Handles VTSdgv.CellEnter
@@ -338,11 +336,6 @@ Public Class Vagtsalg
             dgv0.Rows.Clear()
             dgv1.Rows.Clear()
 
-
-            Dim sqlcon As New SqlConnection
-            sqlcon.ConnectionString = conn(0)
-            sqlcon.Open()
-            Try
 
             Dim ds1 As New DataSet
             Dim ds3 As New DataSet
@@ -487,10 +480,6 @@ Public Class Vagtsalg
 
             dgv1.Rows.Add(Vis(14), Vis(15), Vis(16), Vis(17), Vis(18), Vis(19), Vis(20))
             dgv1.AutoResizeRow(0)
-
-            Finally
-                sqlcon.Close()
-            End Try
         End If
         Me.BringToFront()
 
