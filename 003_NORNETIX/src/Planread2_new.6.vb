@@ -330,11 +330,9 @@ Partial Public Class Planread2_new
                         b = Brushes.Black
                     End If
                     If DGV1ST(e.RowIndex).CountFromFunctions IsNot Nothing AndAlso DGV1ST(e.RowIndex).CountFromFunctions.ToString.Trim("-"c) <> "" Then
-                        ' Rows that sum other rows are drawn bold, black and further left.
+                        ' Rows that sum other rows are drawn black and further left.
                         rx = e.CellBounds.X + ((e.CellBounds.Width / 2) - 7) - (tekst.ToString.Length * 7)
                         b = Brushes.Black
-                        f.Dispose()
-                        f = New Font("Verdana", 8, FontStyle.Bold)
                     End If
                     Dim ry As Single = e.CellBounds.Y + e.CellBounds.Height - 16
                     Dim g1 As Single = 100
@@ -342,9 +340,7 @@ Partial Public Class Planread2_new
                     Dim rf As New RectangleF(rx, ry, g1, g2)
                     Dim strft As New StringFormat
                     strft.Alignment = StringAlignment.Near
-                    Using Skrift As New Font("Verdana", 8, FontStyle.Italic)
-                        e.Graphics.DrawString(tekst, Skrift, b, rf, strft)
-                    End Using
+                    e.Graphics.DrawString(tekst, f, b, rf, strft)
                     f.Dispose()
                     strft.Dispose()
                 End If

@@ -356,8 +356,6 @@ Public Class PrintDGV_Maaned_new
 
                                 StrFormat.Alignment = StringAlignment.Near
                                 StrFormat.LineAlignment = StringAlignment.Near
-                                Using Fonti As New Font("Segoe UI", 6)
-
 
                                 If (Cell.Value Is Nothing) Then
                                     ' An empty value is written back into the live grid cell as
@@ -382,7 +380,6 @@ Public Class PrintDGV_Maaned_new
                                 ' Text boxes are 20 units wider than the column, so text can run
                                 ' into the next slot.
                                 e.Graphics.DrawString(Cell.Value.ToString(), Cell.InheritedStyle.Font, New SolidBrush(Cell.InheritedStyle.ForeColor), New RectangleF((ColumnLefts(ColNo) + ColumnWidths(ColNo)), Top, (ColumnWidths(ColNo) + 20), CellHeight), StrFormat)
-                                End Using
 
                             ElseIf ColumnTypes(ColNo) Is GetType(DataGridViewButtonColumn) Then
                                 CellButton.Text = (Cell.Value).ToString()

@@ -310,8 +310,6 @@ Public Class PrintDGV_Maaned_new_Personlig
                             StrFormat.Alignment = StringAlignment.Near
                             StrFormat.LineAlignment = StringAlignment.Near
 
-                            Dim Font As New Font("Segoe UI", 6) ' Skriftstørrelse i print i (6)
-
                             ' This writes an empty string back into the grid itself, not only into
                             ' the printout.
                             If Cel.Value Is Nothing Then
@@ -335,7 +333,6 @@ Public Class PrintDGV_Maaned_new_Personlig
                                                       New RectangleF(CType(ColumnLefts(ColumnIndex), Integer) + CType(ColumnWidths(ColumnIndex), Integer), Top, _
                                                                      CType(ColumnWidths(ColumnIndex) + 20, Integer), CellHeight), StrFormat)
                             End Using
-                            Font.Dispose()
 
                         ElseIf ColumnTypes(ColumnIndex) Is GetType(DataGridViewButtonColumn) Then
 

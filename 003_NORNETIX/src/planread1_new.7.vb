@@ -413,10 +413,6 @@ Partial Public Class Planread1_new
                         ' always drawn in black.
                         x1a = e.CellBounds.X + (e.CellBounds.Width / 2) - 7 - (s1.ToString.Length * 7)
                         stringBrush1 = Brushes.Black
-
-                        stringFont1.Dispose()
-                        stringFont1 = New Font("Verdana", 8, FontStyle.Bold)
-
                     End If
 
                     ' The count sits 16 px above the cell bottom.
@@ -427,9 +423,7 @@ Partial Public Class Planread1_new
                     Dim stringFormat1 As StringFormat = New StringFormat()
 
                     stringFormat1.Alignment = StringAlignment.Near
-                    Using Skrift As New Font("Verdana", 8, FontStyle.Italic)
-                        e.Graphics.DrawString(s1, Skrift, stringBrush1, rectan1, stringFormat1)
-                    End Using
+                    e.Graphics.DrawString(s1, stringFont1, stringBrush1, rectan1, stringFormat1)
                     stringFont1.Dispose()
                     stringFormat1.Dispose()
                 End If
