@@ -104,8 +104,6 @@ Public Class Planreadbackup
                     ' The whole file is decrypted before parsing. Any failure here goes to the Catch
                     ' below.
                     fileContent = TripleDES.DecryptAES(reader.ReadToEnd())
-
-                    reader.Close()
                 End Using
                 Dim filelength = fileContent.Length
 
