@@ -249,8 +249,9 @@ Partial Public Class Planread1_new
     Private Sub Mouse_form() Handles Me.MouseMove
 
         If TypePanel.Visible = True Then
-            Dim XPoint As Integer = Me.PointToClient(System.Windows.Forms.Control.MousePosition).X
-            Dim YPoint As Integer = Me.PointToClient(System.Windows.Forms.Control.MousePosition).Y
+            Dim MusPunkt As Point = Me.PointToClient(System.Windows.Forms.Control.MousePosition)
+            Dim XPoint As Integer = MusPunkt.X
+            Dim YPoint As Integer = MusPunkt.Y
 
             If XPoint < TypePanel.Left Or XPoint > TypePanel.Left + TypePanel.Width Or YPoint < TypePanel.Top Or YPoint > TypePanel.Top + TypePanel.Height Then
                 TypePanel.Visible = False

@@ -133,8 +133,9 @@ Partial Public Class Planread2_new
     End Sub
     Private Sub Mouse_form() Handles DataGridView1.MouseMove, Me.MouseMove
         If TypePanel.Visible = True Then
-            Dim x As Integer = Me.PointToClient(Windows.Forms.Control.MousePosition).X
-            Dim y As Integer = Me.PointToClient(Windows.Forms.Control.MousePosition).Y
+            Dim MusPunkt As Point = Me.PointToClient(Windows.Forms.Control.MousePosition)
+            Dim x As Integer = MusPunkt.X
+            Dim y As Integer = MusPunkt.Y
             If x < TypePanel.Left OrElse x > TypePanel.Left + TypePanel.Width OrElse y < TypePanel.Top OrElse y > TypePanel.Top + TypePanel.Height Then
                 TypePanel.Visible = False
             End If
