@@ -574,7 +574,10 @@ Partial Public Class Planread2_new
         Else
             Try
                 currentColumn = DataGridView1.CurrentCellAddress.X
-                If currentColumn > 1 Then currentColumn = ((currentColumn - 1) / 2) + 1
+                ' DataGridView1 has two columns per weekday after Rum, and DataGridView2 has one,
+                ' so this maps one to the other. Integer division drops the remainder, so columns
+                ' 3 and 4 give 2 and columns 5 and 6 give 3.
+                If currentColumn > 1 Then currentColumn = ((currentColumn - 1) \ 2) + 1
                 currentRow = DataGridView1.CurrentCellAddress.Y
             Catch
 
@@ -621,7 +624,7 @@ Partial Public Class Planread2_new
             DataGridView2.Columns("Søndag").HeaderCell.Tag = DataGridView1.Columns("Søndag").HeaderCell.Tag
 
             Dim DS As New DataSet
-            DS = SQL_con("select TOP 7 * from Ugeplan where Dato >= " & datotodate(Datestart.Value) & " and Dato <= " & datotodate(Dateslut.Value) & " and Lnogle = '" & Replace(ParameterGrouddata.Lokalnogle, "'", "''") & "' and Aplan = " & CInt(plannr), "Plan", "Planread2 Udfyld_Datagridview2_Koder", Nothing, False, True, "", "")
+            DS = SQL_con("select TOP 7 * from Ugeplan where Dato >= " & datotodate(Datestart.Value) & " and Dato <= " & datotodate(Dateslut.Value) & " and Lnogle = '" & Replace(ParameterGrouddata.Lokalnogle, "'", "''") & "' and Aplan = " & CInt(plannr) & " order by Dato", "Plan", "Planread2 Udfyld_Datagridview2_Koder", Nothing, False, True, "", "")
 
             For i As Integer = 0 To DataGridView1.Rows.Count - 1
                 DataGridView2.Rows.Add("", "", "", "", "", "", "", "")
