@@ -264,14 +264,14 @@ Partial Module SchedulerModule
                         ' Sæt forced BFs efter første assignment
                         If fs.RequireBFFriBefore AndAlso need.Min > 0 Then
                             ' Sæt forced BF dagen før de først assignende dage
-                            ForceBF(best, need.Min - 1, True)
+                            ForceBF(specs, cov, best, need.Min - 1, True)
                         End If
 
                         ' This bound keeps the day after inside the rota. For example, need {5,6}
                         ' forces BF on day 7 (next Monday), but not if the rota is one week long.
                         If fs.RequireBFMonAfter AndAlso need.Max + 1 < totalDays Then
                             ' Sæt forced BF dagen efter de seneste assignende dage
-                            ForceBF(best, need.Max + 1, True)
+                            ForceBF(specs, cov, best, need.Max + 1, True)
                         End If
 
                         ' One block is counted per weekend pair, however many days it spans.

@@ -44,10 +44,10 @@ Partial Module SchedulerModule
                         If cand Is Nothing Then Continue For
 
                         ' Respektér weekend-plan: BF før FR og BF efter MAN
-                        If sp.RequireBFFriBefore AndAlso weekday14.Min() > 0 Then ForceBF(cand, weekday14.Min() - 1, True)
+                        If sp.RequireBFFriBefore AndAlso weekday14.Min() > 0 Then ForceBF(specs, cov, cand, weekday14.Min() - 1, True)
                         ' BF is forced only on days inside the planning horizon, i.e. not before
                         ' day 0 and not at or past weeks * 7.
-                        If sp.RequireBFMonAfter AndAlso weekday14.Max() + 1 < weeks * 7 Then ForceBF(cand, weekday14.Max() + 1, True)
+                        If sp.RequireBFMonAfter AndAlso weekday14.Max() + 1 < weeks * 7 Then ForceBF(specs, cov, cand, weekday14.Max() + 1, True)
 
                         ' Tilføj personen til blokkens dage (Assign opdaterer coverage)
                         For Each w14 In weekday14

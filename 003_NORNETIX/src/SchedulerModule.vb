@@ -337,7 +337,7 @@ Partial Module SchedulerModule
         End If
         e.Schedule(day) = "Fri"
     End Sub
-    Private Sub ForceBF(e As EmployeeInfo, day As Integer, Optional force As Boolean = False)
+    Private Sub ForceBF(specs As List(Of FunctionSpec), cov As Coverage, e As EmployeeInfo, day As Integer, Optional force As Boolean = False)
         Dim w = DayIndexToWeek(day)
         Dim cur = e.Schedule(day)
         If cur = "BF" Then
@@ -348,6 +348,9 @@ Partial Module SchedulerModule
         ' Without force the weekly BF cap applies. Forcing may exceed it and records the day as
         ' protected.
         If (force OrElse e.WeeklyBFCount(w) < e.MaxBFPerWeek) Then
+            ' A work shift on the day is released (hours, function count, cover) before the BF is
+            ' placed.
+            Unassign(specs, cov, e, day)
             e.Schedule(day) = "BF"
             e.WeeklyBFCount(w) += 1
             If force Then e.ProtectedBF.Add(day)
@@ -377,13 +380,7 @@ Partial Module SchedulerModule
                 If targetDay < 0 OrElse targetDay >= e.Schedule.Length Then Continue For
 
                 If act.SetCode.Equals("BF", StringComparison.OrdinalIgnoreCase) Then
-                    Dim tc As String = e.Schedule(targetDay)
-                    If tc <> "-" AndAlso tc <> "BF" AndAlso tc <> "Fri" AndAlso tc <> TentativeBF AndAlso
-                        (act.ForceBF OrElse e.WeeklyBFCount(DayIndexToWeek(targetDay)) < e.MaxBFPerWeek) Then
-                        ' A work shift on the target day is released before the BF is placed.
-                        Unassign(specs, cov, e, targetDay)
-                    End If
-                    ForceBF(e, targetDay, act.ForceBF)
+                    ForceBF(specs, cov, e, targetDay, act.ForceBF)
 
                 ElseIf act.SetCode.Equals("Fri", StringComparison.OrdinalIgnoreCase) Then
                     ' SetFri can unassign an existing shift on the target day, so coverage can
