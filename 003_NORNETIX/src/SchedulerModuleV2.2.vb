@@ -212,8 +212,7 @@ Partial Public Module SchedulerModuleV2
                 totalTimeByStaff(s.ID) = (personTotalTime, maxPossibleTimeTotal, personDaysActive)
             Next
 
-            '' ━━━ STEP 5: SUM AF TIDSANDELE ━━━
-            Dim sumProrataTime As Decimal = kompetenteStaff.Sum(Function(s) dailyNormByStaff(s.ID))
+            '' ━━━ STEP 5: SUM AF VÆGTE ━━━
             Dim sumWeightedTime As Decimal = kompetenteStaff.Where(Function(s) s.TargetHoursTotal <> 0).Sum(Function(s) s.TargetHoursTotal * (s.Competency(spec.Name) / 100D) * dailyNormByStaff(s.ID))
 
             '' ━━━ STEP 6: BEREGN KVOTER PER PERSON ━━━
