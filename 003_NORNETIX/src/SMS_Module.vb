@@ -61,7 +61,6 @@ Module SMS_Module
 
 
     Private Sub BackgroundWorker1_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
-        Try
             ' _Id1 holds user ids joined by "-". Empty pieces, as in "5--7" or a trailing dash,
             ' are skipped. The index i stays unchanged, so the parameter names here (@Id0, @Id2)
             ' match the ones added in the second loop.
@@ -170,9 +169,6 @@ Module SMS_Module
                     con.Close()
                 End Try
             End If
-        Catch ex As Exception
-            Throw
-        End Try
     End Sub
     Public Sub Send_sms_to_server()
         Dim con As New SqlClient.SqlConnection
