@@ -24,7 +24,7 @@ Partial Public Module SchedulerModuleV2
 
             Dim prevCode As String = emp.Schedule(prevIdx)
             ' Skip hvis prevCode er tom, "-", WeekendCode, "Fri" eller TentativeBF
-            If String.IsNullOrEmpty(prevCode) OrElse prevCode = "-" OrElse prevCode = WeekendCode OrElse prevCode = "Fri" OrElse prevCode = TentativeBF Then
+            If IsEmptyOrDayOff(prevCode) Then
                 Continue For
             End If
 
@@ -51,7 +51,7 @@ Partial Public Module SchedulerModuleV2
 
             Dim nextCode As String = emp.Schedule(nextIdx)
             ' Skip hvis nextCode er tom, "-", WeekendCode, "Fri" eller TentativeBF
-            If String.IsNullOrEmpty(nextCode) OrElse nextCode = "-" OrElse nextCode = WeekendCode OrElse nextCode = "Fri" OrElse nextCode = TentativeBF Then
+            If IsEmptyOrDayOff(nextCode) Then
                 Continue For
             End If
 
@@ -212,7 +212,7 @@ Partial Public Module SchedulerModuleV2
             Dim priorCode = emp.Schedule(backDay)
 
             ' Stop ved tomme dage eller fridage
-            If priorCode = "-" OrElse priorCode = "" OrElse priorCode = TentativeBF OrElse priorCode = WeekendCode OrElse priorCode = "Fri" Then
+            If IsEmptyOrDayOff(priorCode) Then
                 Exit For
             End If
 
@@ -229,7 +229,7 @@ Partial Public Module SchedulerModuleV2
                 Dim prePeriodCode As String = emp.PrePeriodSchedule(prePeriodDayIdx).Trim()
 
                 ' Stop ved tomme dage eller fridage
-                If prePeriodCode = "-" OrElse prePeriodCode = "" OrElse prePeriodCode = TentativeBF OrElse prePeriodCode = WeekendCode OrElse prePeriodCode = "Fri" Then
+                If IsEmptyOrDayOff(prePeriodCode) Then
                     Exit While
                 End If
 
@@ -242,7 +242,7 @@ Partial Public Module SchedulerModuleV2
         For forwardDay As Integer = dayIdx + 1 To emp.Schedule.Length - 1
             Dim nextCode = emp.Schedule(forwardDay)
             ' Stop ved tomme dage eller fridage
-            If nextCode = "-" OrElse nextCode = "" OrElse nextCode = TentativeBF OrElse nextCode = WeekendCode OrElse nextCode = "Fri" Then
+            If IsEmptyOrDayOff(nextCode) Then
                 Exit For
             End If
 
@@ -254,5 +254,10 @@ Partial Public Module SchedulerModuleV2
         End If
 
         Return consecutiveCount
+    End Function
+
+    ''' <summary>Tom dag eller fridag: tom (Nothing/""), "-", WeekendCode, "Fri" eller TentativeBF.</summary>
+    Private Function IsEmptyOrDayOff(code As String) As Boolean
+        Return String.IsNullOrEmpty(code) OrElse code = "-" OrElse code = WeekendCode OrElse code = "Fri" OrElse code = TentativeBF
     End Function
 End Module
