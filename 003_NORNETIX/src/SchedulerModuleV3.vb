@@ -144,25 +144,23 @@ Partial Public Module SchedulerModuleV3
                             ' An entry is kept only if its date part splits into exactly two
                             ' numbers on "-". For example,
                             ' "20250101-20251231,37.5" gives 20250101, 20251231 and 37.5 hours.
-                            If parts.Length >= 1 Then
-                                Dim dateParts = parts(0).Split("-"c)
-                                If dateParts.Length = 2 Then
-                                    ' CInt throws on a non-numeric date. That aborts the whole run
-                                    ' through the outer Catch with Success False.
-                                    Dim fromDate As Integer = CInt(dateParts(0))
-                                    Dim toDate As Integer = CInt(dateParts(1))
-                                    Dim hoursPerWeek As Decimal = 0D
-                                    ' Any parse failure leaves hoursPerWeek at 0. A comma decimal
-                                    ' cannot reach here because commas already split the entry.
-                                    If parts.Length >= 2 Then Decimal.TryParse(parts(1), NumberStyles.Any, CultureInfo.InvariantCulture, hoursPerWeek)
-                                    ' IsHourly comes from the optional third field; HoursPerWeek = 0
-                                    ' also counts as hourly.
-                                    Dim isHourlyFlag As Boolean = False
-                                    If parts.Length >= 3 Then isHourlyFlag = (parts(2).Trim() = "1")
-                                    Dim periodEmp As New SchedulerModuleV2.EmploymentPeriod(fromDate, toDate, hoursPerWeek, isHourlyFlag)
-                                    emp.EmploymentPeriods.Add(periodEmp)
-                                    Console.WriteLine($"[V3] Employment period: {fromDate}-{toDate}, {hoursPerWeek}t/uge")
-                                End If
+                            Dim dateParts = parts(0).Split("-"c)
+                            If dateParts.Length = 2 Then
+                                ' CInt throws on a non-numeric date. That aborts the whole run
+                                ' through the outer Catch with Success False.
+                                Dim fromDate As Integer = CInt(dateParts(0))
+                                Dim toDate As Integer = CInt(dateParts(1))
+                                Dim hoursPerWeek As Decimal = 0D
+                                ' Any parse failure leaves hoursPerWeek at 0. A comma decimal
+                                ' cannot reach here because commas already split the entry.
+                                If parts.Length >= 2 Then Decimal.TryParse(parts(1), NumberStyles.Any, CultureInfo.InvariantCulture, hoursPerWeek)
+                                ' IsHourly comes from the optional third field; HoursPerWeek = 0
+                                ' also counts as hourly.
+                                Dim isHourlyFlag As Boolean = False
+                                If parts.Length >= 3 Then isHourlyFlag = (parts(2).Trim() = "1")
+                                Dim periodEmp As New SchedulerModuleV2.EmploymentPeriod(fromDate, toDate, hoursPerWeek, isHourlyFlag)
+                                emp.EmploymentPeriods.Add(periodEmp)
+                                Console.WriteLine($"[V3] Employment period: {fromDate}-{toDate}, {hoursPerWeek}t/uge")
                             End If
                         End If
                     Next
