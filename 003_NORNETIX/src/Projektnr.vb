@@ -396,9 +396,7 @@ Public Class Projektnr
                     Dim rowId As Integer = If(row.RowState = DataRowState.Added, -1, CInt(row("Id1")))
 
                     ' Rows not yet saved are compared with the other rows in the table as well.
-                    If dt.Rows.Cast(Of DataRow).Any(Function(other) other IsNot row AndAlso other.RowState <> DataRowState.Deleted AndAlso
-                           String.Equals(other("ProjectNumber").ToString(), projectNumber, StringComparison.OrdinalIgnoreCase)) OrElse
-                       ProjectNumberExistsInDatabase(projectNumber, rowId) Then
+                    If ProjectNumberExists(projectNumber, row) OrElse ProjectNumberExistsInDatabase(projectNumber, rowId) Then
                         MessageBox.Show("Projekt Nr '" & projectNumber & "' eksisterer allerede. Vælg et andet nummer.", "Duplikat", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         Return
                     End If
@@ -806,12 +804,12 @@ Public Class Projektnr
         Return Nothing
     End Function
 
-    Private Function ProjectNumberExists(projectNumber As String) As Boolean
-        ' Check if a row with the given ProjectNumber exists in the DataTable (excluding deleted rows)
+    Private Function ProjectNumberExists(projectNumber As String, Optional exceptRow As DataRow = Nothing) As Boolean
+        ' Check if a row with the given ProjectNumber exists in the DataTable (excluding deleted rows and exceptRow)
         If dt Is Nothing Then Return False
 
         For Each row As DataRow In dt.Rows
-            If row.RowState <> DataRowState.Deleted AndAlso
+            If row IsNot exceptRow AndAlso row.RowState <> DataRowState.Deleted AndAlso
                String.Equals(row("ProjectNumber").ToString(), projectNumber, StringComparison.OrdinalIgnoreCase) Then
                 Return True
             End If
