@@ -227,7 +227,6 @@ Public Class Send_besked
         message.Cc = CC_box.Text
         message.Subject = Me.Emne.Text
         message.HtmlDescription = ConvertToHTML(Me.rtf1, False, "image")
-        Dim href As String = ""
 
         Dim jusi As Int32 = 0
 
@@ -246,9 +245,7 @@ Public Class Send_besked
 
         ' The item is created once, after all inline images are attached. jusi is now the number
         ' of inline images.
-        If href = "" Then
-            href = resource.CreateItem(message).Response(0).HRef
-        End If
+        Dim href As String = resource.CreateItem(message).Response(0).HRef
 
         ' The two properties set each inline attachment's cid name and its MIME type "image/jpeg".
         Dim imageIndex As Int32
