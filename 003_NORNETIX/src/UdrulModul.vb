@@ -658,8 +658,11 @@ Module UdrulModul
         VagtkodeNavn = Chr(254) & VagtkodeNavn & Chr(254)
         For i1 = 0 To dsVagtkoder.Tables("Koder").Rows.Count - 1
             If InStr(VagtkodeNavn, Chr(254) & dsVagtkoder.Tables("Koder").Rows(i1).Item("KoderNavn") & Chr(254)) > 0 Then
-                VagtkodeNavn = VagtkodeNavn.Replace(Chr(254) & dsVagtkoder.Tables("Koder").Rows(i1).Item("KoderNavn") & Chr(254), Chr(254) & "{" & dsVagtkoder.Tables("Koder").Rows(i1).Item("Id1") & "}" & Chr(254))
-                VagtkodeNavn = VagtkodeNavn.Replace(Chr(254) & dsVagtkoder.Tables("Koder").Rows(i1).Item("KoderNavn") & Chr(254), Chr(254) & "{" & dsVagtkoder.Tables("Koder").Rows(i1).Item("Id1") & "}" & Chr(254))
+                Dim Fra As String = Chr(254) & dsVagtkoder.Tables("Koder").Rows(i1).Item("KoderNavn") & Chr(254)
+                Dim Til As String = Chr(254) & "{" & dsVagtkoder.Tables("Koder").Rows(i1).Item("Id1") & "}" & Chr(254)
+                ' Twice, because neighbouring entries with the same name share one Chr(254), and one
+                ' Replace pass skips every second of them.
+                VagtkodeNavn = VagtkodeNavn.Replace(Fra, Til).Replace(Fra, Til)
             End If
             If InStr(VagtkodeNavn, Chr(254) & dsVagtkoder.Tables("Koder").Rows(i1).Item("KoderNavn") & "|") > 0 Then
                 VagtkodeNavn = VagtkodeNavn.Replace(Chr(254) & dsVagtkoder.Tables("Koder").Rows(i1).Item("KoderNavn") & "|", Chr(254) & "{" & dsVagtkoder.Tables("Koder").Rows(i1).Item("Id1") & "}" & "|")
