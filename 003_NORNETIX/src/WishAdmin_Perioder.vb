@@ -339,17 +339,16 @@ Public Class WishAdmin_Perioder
             Ses = Ses + "2. interval skal ligge før 3. interval! " + vbNewLine
         End If
 
-        ' AndAlso binds tighter than OrElse, so these are six alternatives. Start or Slut inside
-        ' a listed period counts, as does enclosing a listed period, and when editing the period's
-        ' own Id1 is excluded. Only rows
-        ' currently listed are checked, which depends on CheckBox1.
+        ' A listed period counts when Start or Slut lies inside it or the period encloses it, and
+        ' when editing the period's own Id1 is excluded. Only rows currently listed are checked,
+        ' which depends on CheckBox1.
         For i As Integer = 0 To PeriodeDGV.Rows.Count - 1
-            If Start.Tag >= datotodate(PeriodeDGV.Rows(i).Cells("Start").Value.ToString) AndAlso Start.Tag <= datotodate(PeriodeDGV.Rows(i).Cells("Slut").Value.ToString) AndAlso AdminId1 = 0 OrElse
-            Start.Tag >= datotodate(PeriodeDGV.Rows(i).Cells("Start").Value.ToString) AndAlso Start.Tag <= datotodate(PeriodeDGV.Rows(i).Cells("Slut").Value.ToString) AndAlso PeriodeDGV.Rows(i).Cells("Id1").Value.ToString <> AdminId1 AndAlso AdminId1 > 0 OrElse
-            Slut.Tag <= datotodate(PeriodeDGV.Rows(i).Cells("Slut").Value.ToString) AndAlso Slut.Tag >= datotodate(PeriodeDGV.Rows(i).Cells("Start").Value.ToString) AndAlso AdminId1 = 0 OrElse
-            Slut.Tag <= datotodate(PeriodeDGV.Rows(i).Cells("Slut").Value.ToString) AndAlso Slut.Tag >= datotodate(PeriodeDGV.Rows(i).Cells("Start").Value.ToString) AndAlso PeriodeDGV.Rows(i).Cells("Id1").Value.ToString <> AdminId1 AndAlso AdminId1 > 0 OrElse
-            Start.Tag <= datotodate(PeriodeDGV.Rows(i).Cells("Start").Value.ToString) AndAlso Slut.Tag >= datotodate(PeriodeDGV.Rows(i).Cells("Slut").Value.ToString) AndAlso AdminId1 = 0 OrElse
-            Start.Tag <= datotodate(PeriodeDGV.Rows(i).Cells("Start").Value.ToString) AndAlso Slut.Tag >= datotodate(PeriodeDGV.Rows(i).Cells("Slut").Value.ToString) AndAlso PeriodeDGV.Rows(i).Cells("Id1").Value.ToString <> AdminId1 AndAlso AdminId1 > 0 Then
+            Dim RaekkeStart As String = datotodate(PeriodeDGV.Rows(i).Cells("Start").Value.ToString)
+            Dim RaekkeSlut As String = datotodate(PeriodeDGV.Rows(i).Cells("Slut").Value.ToString)
+            If ((Start.Tag >= RaekkeStart AndAlso Start.Tag <= RaekkeSlut) OrElse
+                (Slut.Tag <= RaekkeSlut AndAlso Slut.Tag >= RaekkeStart) OrElse
+                (Start.Tag <= RaekkeStart AndAlso Slut.Tag >= RaekkeSlut)) AndAlso
+               (AdminId1 = 0 OrElse (PeriodeDGV.Rows(i).Cells("Id1").Value.ToString <> AdminId1 AndAlso AdminId1 > 0)) Then
                 Ses = Ses + "Perioden ligger inden for en allerede oprettet periode! " + vbNewLine
                 Exit For
             End If
