@@ -50,8 +50,6 @@ Partial Public Class Plan_Wish_Planner_Overview
             Dim funidag1 As Integer = dato.DayOfWeek - 1
             If funidag1 = -1 Then funidag1 = 6
 
-            Dim funidag As Integer = funidag1
-
             For i = 0 To DataGridView1.Columns.Count - 1
 
                 Dim arraysatserSpl() As String
@@ -93,7 +91,7 @@ Partial Public Class Plan_Wish_Planner_Overview
                     If FunktionValue(f, 8) <> "Text" AndAlso FunktionValue(f, 8) <> "Import" Then
                         If Not FunktionValue(f, 4).ToString = "" Then
 
-                            funidag = (funidag1 + i) Mod 7
+                            Dim funidag As Integer = (funidag1 + i) Mod 7
 
                             FunktionCellValue(i, f, 0) = arraysatserSpl(funidag)
                             ' On a holiday column, the index-6 (Sunday) entry is used. The
@@ -119,8 +117,6 @@ Partial Public Class Plan_Wish_Planner_Overview
                                 FunktionCellValue(i, f, 0) = arraysatserSpl(6)
                             End If
                         End If
-
-                        funidag = funidag + 1
 
                         Dim hasdelwindow As Boolean = False
                         Dim DataTextS As String = TheDaysText(i)
