@@ -80,19 +80,10 @@ Partial Public Class Plan_Wish_Planner
                 Dim Norm As Integer = Plan_Wish_Planner_Overview.FunktionCellValue(e.ColumnIndex, WishFunktionRow, 0)
 
                 Dim text As String = DagNorm & "/" & Norm
-                Dim fontText As New Font("Verdana", 8, FontStyle.Italic)
                 'TEXT SIZE according zoom
-                Dim DpiScale As Single
-                Using g As Graphics = Me.CreateGraphics()
-                    DpiScale = 792 / g.DpiX
-                End Using
-                Dim fontOld As Font = fontText
-                fontText = New Font(fontText.Name, DpiScale, fontText.Style, fontText.Unit, fontText.GdiCharSet, fontText.GdiVerticalFont)
-                fontOld.Dispose()
+                Dim DpiScale As Single = 792 / e.Graphics.DpiX
                 'color
                 Dim textX As Single = e.CellBounds.X + (e.CellBounds.Width / 2) - ((text.ToString.Length * 7) / 2) - 5
-                Dim myBrush As Brush = Brushes.DarkGray
-                If DagNorm <> Norm Then myBrush = Brushes.Black
                 ' Below norm is red, above norm is yellow, and equal is green.
                 ColorRect.Dispose()
                 If Norm > DagNorm Then ColorRect = New SolidBrush(Color.Red)
@@ -107,10 +98,9 @@ Partial Public Class Plan_Wish_Planner
                 R.Width = e.CellBounds.Width - 5
                 e.Graphics.FillRectangle(ColorRect, R)
                 ColorRect.Dispose()
-                myBrush = Brushes.Black
-                fontText.Dispose()
-                fontText = New Font("Verdana", 8, FontStyle.Bold)
-                fontOld = fontText
+                Dim myBrush As Brush = Brushes.Black
+                Dim fontText As New Font("Verdana", 8, FontStyle.Bold)
+                Dim fontOld As Font = fontText
                 fontText = New Font(fontText.Name, DpiScale, fontText.Style, fontText.Unit, fontText.GdiCharSet, fontText.GdiVerticalFont)
                 fontOld.Dispose()
 
@@ -166,7 +156,6 @@ Partial Public Class Plan_Wish_Planner
                     myStringFormatY.Alignment = StringAlignment.Near
                     e.Graphics.DrawString(text, fontVagter, ColorRect, layoutRectangleY, myStringFormatY)
                     fontVagter.Dispose()
-                    ColorRect.Dispose()
                 Else
                     DataGridView3.Rows(e.RowIndex).Cells(e.ColumnIndex).Style.BackColor = Color.Black
                 End If
