@@ -88,14 +88,12 @@ Partial Public Class Plan_wish
                                         Dim ind As Integer = Alle.IndexOf(Chr(254), fun)
                                         ShortKode1 = Alle.Substring(fun, ind - fun)
                                         If FunktionValue(row, 8) <> "FreeCode" Then
-                                            Dim Ny As String = Alle.Replace(Chr(254) & ShortKode1 & Chr(254), Chr(254) & FunktionValue(row, 0) & "|" & ShortKode & Chr(254))
-                                            DataGridView1.Rows(0).Cells(col).Value = Ny.Substring(1, Ny.Length - 2)
                                             KodeTmp5 = ShortKode
                                         Else
-                                            Dim Ny As String = Alle.Replace(Chr(254) & ShortKode1 & Chr(254), Chr(254) & FunktionValue(row, 0) & "|" & FreeCode & Chr(254))
-                                            DataGridView1.Rows(0).Cells(col).Value = Ny.Substring(1, Ny.Length - 2)
                                             KodeTmp5 = FreeCode
                                         End If
+                                        Dim Ny As String = Alle.Replace(Chr(254) & ShortKode1 & Chr(254), Chr(254) & FunktionValue(row, 0) & "|" & KodeTmp5 & Chr(254))
+                                        DataGridView1.Rows(0).Cells(col).Value = Ny.Substring(1, Ny.Length - 2)
 
                                         DataGridView1.Rows(2).Cells(col).Value = Plan_Wish_Module.PresentCode(DataGridView1.Rows(0).Cells(col).Value.ToString(), NormSats(col, 0), DataGridView1.Columns(col).HeaderCell.Tag, False)
 
