@@ -20,36 +20,28 @@ Partial Public Class Plan_Wish_Planner_Overview
                             Dim DataWidth = DataGridView1.Columns(j).Width
                             Dim Dataformat = DataGridView1.DefaultCellStyle.Font
 
-                            For h As Integer = 0 To StrSplitList.Length - 1
-                                Using gr0 = Me.CreateGraphics
-                                Dim g = gr0.MeasureString(StrSplitList(h), Dataformat)
-                                Dim str1 As Integer = CInt(g.Width)
-                                ' Leaves 6 pixels of the column width as margin.
-                                If str1 > DataWidth - 6 Then
-                                    ' Tries ever shorter prefixes, longest first. If no single
-                                    ' character fits, k reaches 0 and the line becomes empty. If
-                                    ' the column is 6 pixels wide or less, nothing fits and the
-                                    ' line stays whole.
-                                    For k As Integer = StrSplitList(h).Length - 1 To 0 Step -1
-                                        If CInt(gr0.MeasureString(StrSplitList(h).Substring(0, k).Trim(Chr(160)), Dataformat).Width) < DataWidth - 6 Then
-                                            StrSplitList(h) = StrSplitList(h).Substring(0, k).Trim(Chr(160))
-                                            Exit For
-                                        End If
-                                    Next
-                                End If
-                                End Using
+                            Using gr0 = Me.CreateGraphics
+                                For h As Integer = 0 To StrSplitList.Length - 1
+                                    Dim g = gr0.MeasureString(StrSplitList(h), Dataformat)
+                                    Dim str1 As Integer = CInt(g.Width)
+                                    ' Leaves 6 pixels of the column width as margin.
+                                    If str1 > DataWidth - 6 Then
+                                        ' Tries ever shorter prefixes, longest first. If no single
+                                        ' character fits, k reaches 0 and the line becomes empty. If
+                                        ' the column is 6 pixels wide or less, nothing fits and the
+                                        ' line stays whole.
+                                        For k As Integer = StrSplitList(h).Length - 1 To 0 Step -1
+                                            If CInt(gr0.MeasureString(StrSplitList(h).Substring(0, k).Trim(Chr(160)), Dataformat).Width) < DataWidth - 6 Then
+                                                StrSplitList(h) = StrSplitList(h).Substring(0, k).Trim(Chr(160))
+                                                Exit For
+                                            End If
+                                        Next
+                                    End If
 
-                            Next
+                                Next
+                            End Using
 
-                            Dim str = ""
-                            For n As Integer = 0 To StrSplitList.Length - 1
-                                If n > 0 Then
-                                    str += Chr(13)
-                                End If
-                                str += StrSplitList(n)
-
-                            Next
-                            DataGridView1.Rows(i).Cells(j).Value = str
+                            DataGridView1.Rows(i).Cells(j).Value = String.Join(vbCr, StrSplitList)
                         End If
                     End If
                 Next
