@@ -302,9 +302,7 @@ Public Class PlanDetailSUB
                 Dim mark() As String = AllHourMarks(t).Split("|")
                 ' The red line is 2 px wide at full height. The label sits 14 px left of it near
                 ' the bottom.
-                Using markBrush As New SolidBrush(Color.Red)
-                    grf.FillRectangle(markBrush, CInt(mark(0)), 0, 2, MyMinimumHight)
-                End Using
+                grf.FillRectangle(Brushes.Red, CInt(mark(0)), 0, 2, MyMinimumHight)
                 Dim mx As Single = CInt(mark(0)) - 14
                 Dim my As Single = MyMinimumHight - 18
                 Dim mw As Single = 40
