@@ -431,8 +431,9 @@ Partial Module Plan_funk
 
                                                 Dim indx2 As Integer = InStr(indx + 2, dt1.Tables("Plan").Rows(f).Item("r" & Nr_type).ToString, ",", CompareMethod.Binary)
                                                 '04-01-2024 INSERT AF NY TEXT -------------------
-                                                If InStr(indx + 2, dt1.Tables("Plan").Rows(f).Item("r" & Nr_type).ToString, "[", CompareMethod.Binary) > 0 AndAlso InStr(indx + 2, dt1.Tables("Plan").Rows(f).Item("r" & Nr_type).ToString, "[", CompareMethod.Binary) < indx2 Then
-                                                    indx2 = InStr(indx + 2, dt1.Tables("Plan").Rows(f).Item("r" & Nr_type).ToString, "[", CompareMethod.Binary)
+                                                Dim indxKlamme As Integer = InStr(indx + 2, dt1.Tables("Plan").Rows(f).Item("r" & Nr_type).ToString, "[", CompareMethod.Binary)
+                                                If indxKlamme > 0 AndAlso indxKlamme < indx2 Then
+                                                    indx2 = indxKlamme
                                                 End If
                                                 If indx2 = 0 Then
                                                     indx2 = dt1.Tables("Plan").Rows(f).Item("r" & Nr_type).ToString.Length + 1
@@ -461,8 +462,9 @@ Partial Module Plan_funk
                                                 End If
 
                                                 Dim indx2 As Integer = InStr(indx + 2, dt1.Tables("Plan").Rows(f).Item("r" & Nr_type).ToString, ",", CompareMethod.Binary)
-                                                If InStr(indx + 2, dt1.Tables("Plan").Rows(f).Item("r" & Nr_type).ToString, "[", CompareMethod.Binary) > 0 AndAlso InStr(indx + 2, dt1.Tables("Plan").Rows(f).Item("r" & Nr_type).ToString, "[", CompareMethod.Binary) < indx2 Then
-                                                    indx2 = InStr(indx + 2, dt1.Tables("Plan").Rows(f).Item("r" & Nr_type).ToString, "[", CompareMethod.Binary)
+                                                Dim indxKlamme As Integer = InStr(indx + 2, dt1.Tables("Plan").Rows(f).Item("r" & Nr_type).ToString, "[", CompareMethod.Binary)
+                                                If indxKlamme > 0 AndAlso indxKlamme < indx2 Then
+                                                    indx2 = indxKlamme
                                                 End If
                                                 If indx2 = 0 Then
                                                     indx2 = dt1.Tables("Plan").Rows(f).Item("r" & Nr_type).ToString.Length + 1
