@@ -320,27 +320,20 @@ Partial Public Class Plan_new
             LedigVagtPanel.Top = RekPlace.Y + DataGridView1.Top + totalHeight + CInt(LedigVagtPanel.Tag)
             RekPlace.Height = LedigVagtPanel.Height
 
-            For i = 0 To SplittedValue.Length - 1
-                ' Each band is 25 px inside a 26 px step, which leaves a 1 px gap between shifts.
-                Dim rekGen = New Rectangle(1, RekPlace.Height - 26 - (26 * i), RekPlace.Width - 1, 25)
-                Dim myBrushBag As New SolidBrush(ColorTranslator.FromHtml("#D90000"))
-                Dim myBrushFor As New SolidBrush(Color.White)
-                ' Shifts that already have sign-ups are drawn yellow with black text; the others
-                ' stay red with white text.
-                If VagterTilSalg(SplittedValue(i)).AntalTilmeldte > 0 Then
-                    myBrushBag.Dispose()
-                    myBrushFor.Dispose()
-                    myBrushBag = New SolidBrush(Color.Yellow)
-                    myBrushFor = New SolidBrush(Color.Black)
-                End If
-                e.Graphics.FillRectangle(myBrushBag, rekGen)
-                Using fontCode As New Font("Tamoha", 10, FontStyle.Regular), fontTekst As New Font("Tamoha", 8, FontStyle.Regular)
-                e.Graphics.DrawString(Plan_Wish_Module.PresentCode("|" & VagterTilSalg(SplittedValue(i)).Coding, 1, DataGridView1.Columns(5).HeaderCell.Tag, True), fontCode, myBrushFor, 1, RekPlace.Height - 28 - (26 * i))
-                e.Graphics.DrawString(VagterTilSalg(SplittedValue(i)).Tekst, fontTekst, myBrushFor, 1, RekPlace.Height - 14 - (26 * i))
-                End Using
-                myBrushBag.Dispose()
-                myBrushFor.Dispose()
-            Next
+            Using fontCode As New Font("Tamoha", 10, FontStyle.Regular), fontTekst As New Font("Tamoha", 8, FontStyle.Regular)
+                For i = 0 To SplittedValue.Length - 1
+                    ' Each band is 25 px inside a 26 px step, which leaves a 1 px gap between shifts.
+                    Dim rekGen = New Rectangle(1, RekPlace.Height - 26 - (26 * i), RekPlace.Width - 1, 25)
+                    ' Shifts that already have sign-ups are drawn yellow with black text; the others
+                    ' stay red with white text.
+                    Dim tilmeldt As Boolean = VagterTilSalg(SplittedValue(i)).AntalTilmeldte > 0
+                    Using myBrushBag As New SolidBrush(If(tilmeldt, Color.Yellow, ColorTranslator.FromHtml("#D90000"))), myBrushFor As New SolidBrush(If(tilmeldt, Color.Black, Color.White))
+                        e.Graphics.FillRectangle(myBrushBag, rekGen)
+                        e.Graphics.DrawString(Plan_Wish_Module.PresentCode("|" & VagterTilSalg(SplittedValue(i)).Coding, 1, DataGridView1.Columns(5).HeaderCell.Tag, True), fontCode, myBrushFor, 1, RekPlace.Height - 28 - (26 * i))
+                        e.Graphics.DrawString(VagterTilSalg(SplittedValue(i)).Tekst, fontTekst, myBrushFor, 1, RekPlace.Height - 14 - (26 * i))
+                    End Using
+                Next
+            End Using
         Else
             ' An empty result means the current cell has no shifts for sale.
             LedigVagtPanel.Visible = False
