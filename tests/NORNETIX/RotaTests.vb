@@ -176,6 +176,15 @@ Public Class RotaJobs
         Return CType(n.ArbejdsplanerMenu.Items(0), ToolStripMenuItem).DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = Tekst)
     End Function
 
+    ''' <summary>Dagvagt on Dag offered for sale without a deadline, as Plan_new saves it; Nyheder's "Vagter til salg..." opened on it.</summary>
+    Private Function TilSalg(n As Nyheder, Dag As Integer) As Vagtsalg
+        Sql("INSERT INTO Vagtersalgtilbyd ([Plan], Lnogle, Dato, Datoudlob, Rum, Rumtype, Tekst, Antal, Kompetence, Overenskomst, GroupMember, Codning, FirstUserGetFunktion, OnlyUsers) VALUES (1, @Lnogle, " & Dag & ", 0, 1, 'Dagvagt', 'Ekstra', 1, '', '', '', '', 'False', '')")
+        Plan_new.plannr = 1
+        PlanMenu(n, "Vagter til salg...").PerformClick()
+        Vent(500)
+        Return NORNETIX.My.MyProject.Forms.Vagtsalg
+    End Function
+
     Public Function Vagtsalg(k As String) As String()
         Dim n = Nyheder(k, "BO")
         Dim Dag = CInt(DatoHelper.datotodate(Today.AddDays(3)))
@@ -184,11 +193,7 @@ Public Class RotaJobs
             Sql("INSERT INTO Ugeplan (Lnogle, Aplan, Dato, r1) VALUES (@Lnogle, 1, " & DatoHelper.datotodate(Mandag.AddDays(d)) & ", '')")
         Next
         ' The plan's weeks around the day, and the offer as Plan_new's "Opret vagt 'til salg'" saves it (VikarHelper.SaveFreeFunction).
-        Sql("INSERT INTO Vagtersalgtilbyd ([Plan], Lnogle, Dato, Datoudlob, Rum, Rumtype, Tekst, Antal, Kompetence, Overenskomst, GroupMember, Codning, FirstUserGetFunktion, OnlyUsers) VALUES (1, @Lnogle, " & Dag & ", 0, 1, 'Dagvagt', 'Ekstra', 1, '', '', '', '', 'False', '')")
-        Plan_new.plannr = 1
-        PlanMenu(n, "Vagter til salg...").PerformClick()
-        Vent(500)
-        Dim v = NORNETIX.My.MyProject.Forms.Vagtsalg
+        Dim v = TilSalg(n, Dag)
         Dim g As DataGridView = Ctl(v, "VTSdgv")
         Dim r As New List(Of String) From {g.Rows(0).Cells("Type").Value & "|" & g.Rows(0).Cells("Tekst").Value}
         g.CurrentCell = g.Rows(0).Cells(3)
@@ -332,23 +337,34 @@ Public Class RotaJobs
         Return r
     End Function
 
-    Public Function V3(k As String) As String()
-        Afdeling(k)
+    ''' <summary>The auto roster's shift D1, Dagvagt from Fra to Til once every day, its settings window opened and closed, and one free weekend before and after a worked one.</summary>
+    Private Sub Autovagt(k As String, Fra As String, Til As String)
         Sql("INSERT INTO Plan_Autoroaster_Vagter (VagtID, Lnogle, Aplan, Name, FunktionId, UgeplanKodeId, SammeKodeAlleDage, UgeplanKodeIds, GetCountsperWeekFromUA, ColorARGB, Activ, MinCountsPerWeekday, MaxCountsPerWeekday, PairShift, StartTime, EndTime, RequiresNextDayOff, RequireBFFriBefore, RequireBFMonAfter, DayGroups, SortOrder, BalanceDay, CompetencyLevelRequirements, AllowCompetencyFallback, HeavyDuty) " &
-            "VALUES ('D1', @Lnogle, 1, 'Dagvagt', '1', '', 0, '', 0, -1, 1, '1,1,1,1,1,1,1', '1,1,1,1,1,1,1', 0, '07:00:00', '15:00:00', 0, 0, 0, '', 0, 0, '', 0, 0)")
+            "VALUES ('D1', @Lnogle, 1, 'Dagvagt', '1', '', 0, '', 0, -1, 1, '1,1,1,1,1,1,1', '1,1,1,1,1,1,1', 0, '" & Fra & "', '" & Til & "', 0, 0, 0, '', 0, 0, '', 0, 0)")
         Using New frmAutoroasterSettings(k, 1, SchedulerModuleV2.CurrentSettings)
         End Using
         Sql("INSERT INTO Plan_Autoroaster_Settings (Lnogle, Aplan, WeekendBlockBeforeAfter) VALUES (@Lnogle, 1, 1)")
-        Sql("IF NOT EXISTS (SELECT * FROM sysobjects WHERE name='Plan_Autoroaster_Profiler' AND xtype='U') CREATE TABLE Plan_Autoroaster_Profiler (ID INT IDENTITY(1,1) PRIMARY KEY, Lnogle VARCHAR(50) NOT NULL, Aplan INT NOT NULL, Name VARCHAR(100) NOT NULL, VagtIDs VARCHAR(MAX))")
-        Sql("INSERT INTO Plan_Autoroaster_Profiler (Lnogle, Aplan, Name, VagtIDs) VALUES (@Lnogle, 1, 'Alle', 'D1')")
+    End Sub
+
+    ''' <summary>AutoStart on plan 1: "Opret plan" (V3) for Uger weeks from the Monday two weeks ahead.</summary>
+    Private Function V3Plan(Uger As Integer) As AutoStart
         Dim a As AutoStart = Ctl(Forms(), "AutoStart")
         a.Plannr = 1
         a.Show()
         Vent(500)
-        CType(Ctl(a, "Weeks"), NumericUpDown).Value = 10
+        CType(Ctl(a, "Weeks"), NumericUpDown).Value = Uger
         CType(Ctl(a, "DateTimePicker1"), DateTimePicker).Value = DatoHelper.FindFirstDateInWeek(Today.AddDays(14))
         CType(Ctl(a, "ButtonV3"), Button).PerformClick()
         Vent(500)
+        Return a
+    End Function
+
+    Public Function V3(k As String) As String()
+        Afdeling(k)
+        Autovagt(k, "07:00:00", "15:00:00")
+        Sql("IF NOT EXISTS (SELECT * FROM sysobjects WHERE name='Plan_Autoroaster_Profiler' AND xtype='U') CREATE TABLE Plan_Autoroaster_Profiler (ID INT IDENTITY(1,1) PRIMARY KEY, Lnogle VARCHAR(50) NOT NULL, Aplan INT NOT NULL, Name VARCHAR(100) NOT NULL, VagtIDs VARCHAR(MAX))")
+        Sql("INSERT INTO Plan_Autoroaster_Profiler (Lnogle, Aplan, Name, VagtIDs) VALUES (@Lnogle, 1, 'Alle', 'D1')")
+        Dim a = V3Plan(10)
         Dim r = a.currentStaff.Select(Function(e) e.Name & " " & e.Schedule.Count(Function(v) v = "Dagvagt")).ToList
         r.Add(CStr(Enumerable.Range(0, 70).Count(Function(d) d Mod 7 < 5 AndAlso a.currentStaff.Where(Function(e) e.Schedule(d) = "Dagvagt").Count = 1)))
         r.Add(CStr(Enumerable.Range(0, 10).Count(Function(w) a.currentStaff.All(Function(e) Enumerable.Range(w * 7, 5).Count(Function(d) e.Schedule(d) = "Dagvagt") >= 2))))
@@ -370,19 +386,8 @@ Public Class RotaJobs
 
     Public Function Tung(k As String) As String()
         Afdeling(k)
-        Sql("INSERT INTO Plan_Autoroaster_Vagter (VagtID, Lnogle, Aplan, Name, FunktionId, UgeplanKodeId, SammeKodeAlleDage, UgeplanKodeIds, GetCountsperWeekFromUA, ColorARGB, Activ, MinCountsPerWeekday, MaxCountsPerWeekday, PairShift, StartTime, EndTime, RequiresNextDayOff, RequireBFFriBefore, RequireBFMonAfter, DayGroups, SortOrder, BalanceDay, CompetencyLevelRequirements, AllowCompetencyFallback, HeavyDuty) " &
-            "VALUES ('D1', @Lnogle, 1, 'Dagvagt', '1', '', 0, '', 0, -1, 1, '1,1,1,1,1,1,1', '1,1,1,1,1,1,1', 0, '00:00:00', '08:00:00', 0, 0, 0, '', 0, 0, '', 0, 0)")
-        Using New frmAutoroasterSettings(k, 1, SchedulerModuleV2.CurrentSettings)
-        End Using
-        Sql("INSERT INTO Plan_Autoroaster_Settings (Lnogle, Aplan, WeekendBlockBeforeAfter) VALUES (@Lnogle, 1, 1)")
-        Dim a As AutoStart = Ctl(Forms(), "AutoStart")
-        a.Plannr = 1
-        a.Show()
-        Vent(500)
-        CType(Ctl(a, "Weeks"), NumericUpDown).Value = 2
-        CType(Ctl(a, "DateTimePicker1"), DateTimePicker).Value = DatoHelper.FindFirstDateInWeek(Today.AddDays(14))
-        CType(Ctl(a, "ButtonV3"), Button).PerformClick()
-        Vent(500)
+        Autovagt(k, "00:00:00", "08:00:00")
+        Dim a = V3Plan(2)
         Dim Vagt As Func(Of SchedulerModuleV2.EmployeeInfo, Integer, Boolean) = Function(e, d) d < 14 AndAlso If(e.Schedule(d), "").TrimStart("*"c) = "Dagvagt"
         Dim r = {CStr(a.currentStaff.Sum(Function(e) Enumerable.Range(0, 14).Count(Function(d) Vagt(e, d) AndAlso Enumerable.Range(d + 1, 3).Any(Function(n) Vagt(e, n))))),
                  CStr(a.currentStaff.Sum(Function(e) Enumerable.Range(0, 14).Count(Function(d) Vagt(e, d))))}
@@ -392,11 +397,7 @@ Public Class RotaJobs
 
     Public Function VagtsalgUdenUger(k As String) As String()
         Dim n = Nyheder(k, "BO")
-        Sql("INSERT INTO Vagtersalgtilbyd ([Plan], Lnogle, Dato, Datoudlob, Rum, Rumtype, Tekst, Antal, Kompetence, Overenskomst, GroupMember, Codning, FirstUserGetFunktion, OnlyUsers) VALUES (1, @Lnogle, " & DatoHelper.datotodate(Today.AddDays(3)) & ", 0, 1, 'Dagvagt', 'Ekstra', 1, '', '', '', '', 'False', '')")
-        Plan_new.plannr = 1
-        PlanMenu(n, "Vagter til salg...").PerformClick()
-        Vent(500)
-        Dim v = NORNETIX.My.MyProject.Forms.Vagtsalg
+        Dim v = TilSalg(n, CInt(DatoHelper.datotodate(Today.AddDays(3))))
         Dim g As DataGridView = Ctl(v, "VTSdgv")
         Dim m As DataGridView = Ctl(v, "dgvm1")
         Dim r As String() = {g.Rows(0).Cells("Type").Value & "|" & g.Rows(0).Cells("Tekst").Value, String.Join("|", m.Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(c) Convert.ToString(c.Value)))}
