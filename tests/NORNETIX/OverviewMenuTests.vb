@@ -198,22 +198,30 @@ Public Class OverviewMenuJobs
         Return r.ToArray
     End Function
 
-    Public Function Sorter(k As String) As String()
+    ''' <summary>Anne's overview of plan 1 and its "Sorter rækkefølge", whose window Handling works once it shows.</summary>
+    Private Function Sortering(k As String, Handling As Action(Of Plan_new_Oversigt_sort)) As Plan_new_OversigtLon
         Start(k, "anne")
         Plan_new_Oversigt_Funk.OpenOverview(New ToolStripMenuItem With {.Tag = "1|"}, EventArgs.Empty)
         Vent(500)
         Dim f = NORNETIX.My.MyProject.Forms.Plan_new_OversigtLon
-        Dim Id1 As New List(Of String)
         Dim s As New Windows.Forms.Timer With {.Interval = 300}
         AddHandler s.Tick, Sub()
                                Dim w = Application.OpenForms.OfType(Of Plan_new_Oversigt_sort).FirstOrDefault
                                If w Is Nothing Then Exit Sub
                                s.Stop()
-                               Id1.AddRange(w.ClassFastDataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(x) CStr(x.Cells("Id1").Value)).Where(Function(x) IsNumeric(x) AndAlso x <> "-1"))
-                               w.Button1.PerformClick()
+                               Handling(w)
                            End Sub
         s.Start()
         f.SorterRækkefølgeToolStripMenuItem.PerformClick()
+        Return f
+    End Function
+
+    Public Function Sorter(k As String) As String()
+        Dim Id1 As New List(Of String)
+        Dim f = Sortering(k, Sub(w)
+                                 Id1.AddRange(w.ClassFastDataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(x) CStr(x.Cells("Id1").Value)).Where(Function(x) IsNumeric(x) AndAlso x <> "-1"))
+                                 w.Button1.PerformClick()
+                             End Sub)
         Dim Gemt = Sql("SELECT OversigtSort FROM [Plan] WHERE Lnogle = @k AND id = 1", New SqlParameter("@k", k)).Rows(0)(0).ToString
         f.Close()
         Return {Id1.Count.ToString, Id1.Where(Function(x) Gemt.Contains(x & "¤")).Count.ToString, String.Join("|", Beskeder)}
@@ -235,24 +243,14 @@ Public Class OverviewMenuJobs
     End Function
 
     Public Function Overskrift(k As String) As String()
-        Start(k, "anne")
-        Plan_new_Oversigt_Funk.OpenOverview(New ToolStripMenuItem With {.Tag = "1|"}, EventArgs.Empty)
-        Vent(500)
-        Dim f = NORNETIX.My.MyProject.Forms.Plan_new_OversigtLon
         Dim r As String = ""
-        Dim s As New Windows.Forms.Timer With {.Interval = 300}
-        AddHandler s.Tick, Sub()
-                               Dim w = Application.OpenForms.OfType(Of Plan_new_Oversigt_sort).FirstOrDefault
-                               If w Is Nothing Then Exit Sub
-                               s.Stop()
-                               w.TextBox1.Text = "Nattevagter"
-                               w.Button3.PerformClick()
-                               Hæv(w.ClassFastDataGridView1, "OnCellMouseDoubleClick", New DataGridViewCellMouseEventArgs(0, 0, 0, 0, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)))
-                               r = w.TextBox1.Text & "|" & w.Button3.Text
-                               w.Button2.PerformClick()
-                           End Sub
-        s.Start()
-        f.SorterRækkefølgeToolStripMenuItem.PerformClick()
+        Dim f = Sortering(k, Sub(w)
+                                 w.TextBox1.Text = "Nattevagter"
+                                 w.Button3.PerformClick()
+                                 Hæv(w.ClassFastDataGridView1, "OnCellMouseDoubleClick", New DataGridViewCellMouseEventArgs(0, 0, 0, 0, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)))
+                                 r = w.TextBox1.Text & "|" & w.Button3.Text
+                                 w.Button2.PerformClick()
+                             End Sub)
         f.Close()
         Return {r, String.Join("|", Beskeder)}
     End Function
