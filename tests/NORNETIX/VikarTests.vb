@@ -51,7 +51,8 @@ Public Class VikarJobs
         Next
     End Sub
 
-    Public Function Salg(k As String) As String()
+    ''' <summary>Anne logged in on the sample department under k with Vikar on, and Demoplan opened from Nyheder; Trin adds its results to the list; what goes wrong is added after them.</summary>
+    Private Function Demoplan(k As String, Trin As Action(Of Plan_new, DataGridView, List(Of String))) As String()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
         AddHandler Application.ThreadException, Sub(s, e) Fejl.Add("Fejl: " & e.Exception.ToString)
         Eksempel("VikarTests", k)
@@ -64,24 +65,7 @@ Public Class VikarJobs
             Dim p = NORNETIX.My.MyProject.Forms.Plan_new
             Dim Grid As DataGridView = Ctl(p, "DataGridView1")
             Vent(Function() Grid.Rows.Count > 0)
-            Dim Tilbud = Function() String.Join(";", Sql("SELECT Antal, Tekst, Datoudlob FROM Vagtersalgtilbyd WHERE Lnogle = @Lnogle", New SqlParameter("@Lnogle", k)).Rows.Cast(Of DataRow).Select(Function(x) x(0) & "|" & x(1) & "|" & x(2)))
-            ' A right-click on Sunday's day shift, with the pointer on it, as the grid's menu reads it; the window,
-            ' wider than Xvfb's screen, is moved left to bring Sunday onto it.
-            p.Left = -1000
-            Vent(300)
-            Dim rc = Grid.GetCellDisplayRectangle(13, 0, False)
-            Cursor.Position = Grid.PointToScreen(New Drawing.Point(rc.X + 5, rc.Y + 5))
-            Hæv(Grid, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, rc.X + 5, rc.Y + 5, 0))
-            CType(Ctl(p, "contextMenuForColumn2"), ContextMenuStrip).Items.Cast(Of ToolStripItem).First(Function(x) x.Text = "Opret vagt i 'til salg' Vikar").PerformClick()
-            Vent(500)
-            r.Add(Tilbud())
-            Grid.CurrentCell = Grid(13, 0)
-            Vent(500)
-            Dim Panel As Panel = Ctl(p, "LedigVagtPanel")
-            r.Add("Panel: " & Panel.Visible)
-            Hæv(Panel, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0))
-            Vent(500)
-            r.Add(Tilbud())
+            Trin(p, Grid, r)
         Catch ex As Exception
             Fejl.Add("Fejl: " & ex.ToString)
         Finally
@@ -93,39 +77,43 @@ Public Class VikarJobs
         Return r.Concat(Fejl).ToArray
     End Function
 
+    Public Function Salg(k As String) As String()
+        Return Demoplan(k, Sub(p, Grid, r)
+                               Dim Tilbud = Function() String.Join(";", Sql("SELECT Antal, Tekst, Datoudlob FROM Vagtersalgtilbyd WHERE Lnogle = @Lnogle", New SqlParameter("@Lnogle", k)).Rows.Cast(Of DataRow).Select(Function(x) x(0) & "|" & x(1) & "|" & x(2)))
+                               ' A right-click on Sunday's day shift, with the pointer on it, as the grid's menu reads it; the window,
+                               ' wider than Xvfb's screen, is moved left to bring Sunday onto it.
+                               p.Left = -1000
+                               Vent(300)
+                               Dim rc = Grid.GetCellDisplayRectangle(13, 0, False)
+                               Cursor.Position = Grid.PointToScreen(New Drawing.Point(rc.X + 5, rc.Y + 5))
+                               Hæv(Grid, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, rc.X + 5, rc.Y + 5, 0))
+                               CType(Ctl(p, "contextMenuForColumn2"), ContextMenuStrip).Items.Cast(Of ToolStripItem).First(Function(x) x.Text = "Opret vagt i 'til salg' Vikar").PerformClick()
+                               Vent(500)
+                               r.Add(Tilbud())
+                               Grid.CurrentCell = Grid(13, 0)
+                               Vent(500)
+                               Dim Panel As Panel = Ctl(p, "LedigVagtPanel")
+                               r.Add("Panel: " & Panel.Visible)
+                               Hæv(Panel, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0))
+                               Vent(500)
+                               r.Add(Tilbud())
+                           End Sub)
+    End Function
+
     Public Function ToTilbud(k As String) As String()
-        Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
-        AddHandler Application.ThreadException, Sub(s, e) Fejl.Add("Fejl: " & e.Exception.ToString)
-        Eksempel("VikarTests", k)
-        Sql("UPDATE [Plan] SET Vikar = 'True' WHERE Lnogle = @Lnogle", New SqlParameter("@Lnogle", k))
-        Closer.Start()
-        Dim r As New List(Of String)
-        Try
-            LogInd(k)
-            Item(CType(Ctl(NORNETIX.My.MyProject.Forms.Nyheder, "RedigereToolStripMenuItem"), ToolStripMenuItem).DropDownItems, "Demoplan", "Demoplan").PerformClick()
-            Dim p = NORNETIX.My.MyProject.Forms.Plan_new
-            Dim Grid As DataGridView = Ctl(p, "DataGridView1")
-            Vent(Function() Grid.Rows.Count > 0)
-            For Each t In {"Første", "Anden"}
-                Sql("INSERT INTO Vagtersalgtilbyd (Antal, Dato, Datoudlob, Lnogle, [Plan], Rum, Rumtype, Tekst) VALUES (1, @Dato, '0', @Lnogle, 1, 1, 'Dagvagt', @Tekst)",
-                    New SqlParameter("@Dato", CInt(Grid.Columns(13).HeaderCell.Tag)), New SqlParameter("@Lnogle", k), New SqlParameter("@Tekst", t))
-            Next
-            CType(Ctl(p, "OK"), Button).PerformClick()
-            Vent(Function() Grid.Rows.Count > 0)
-            p.Left = -1000
-            Grid.CurrentCell = Grid(13, 0)
-            Vent(500)
-            Hæv(CType(Ctl(p, "LedigVagtPanel"), Panel), "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0))
-            Vent(500)
-            r.Add(String.Join(";", Sql("SELECT Antal, Tekst FROM Vagtersalgtilbyd WHERE Lnogle = @Lnogle ORDER BY Id1", New SqlParameter("@Lnogle", k)).Rows.Cast(Of DataRow).Select(Function(x) x(0) & "|" & x(1))))
-        Catch ex As Exception
-            Fejl.Add("Fejl: " & ex.ToString)
-        Finally
-            Closer.Stop()
-            For Each f In Application.OpenForms.Cast(Of Form).ToList
-                f.Dispose()
-            Next
-        End Try
-        Return r.Concat(Fejl).ToArray
+        Return Demoplan(k, Sub(p, Grid, r)
+                               For Each t In {"Første", "Anden"}
+                                   Sql("INSERT INTO Vagtersalgtilbyd (Antal, Dato, Datoudlob, Lnogle, [Plan], Rum, Rumtype, Tekst) VALUES (1, @Dato, '0', @Lnogle, 1, 1, 'Dagvagt', @Tekst)",
+                                       New SqlParameter("@Dato", CInt(Grid.Columns(13).HeaderCell.Tag)), New SqlParameter("@Lnogle", k), New SqlParameter("@Tekst", t))
+                               Next
+                               CType(Ctl(p, "OK"), Button).PerformClick()
+                               Vent(Function() Grid.Rows.Count > 0)
+                               p.Left = -1000
+                               Grid.CurrentCell = Grid(13, 0)
+                               Vent(500)
+                               Hæv(CType(Ctl(p, "LedigVagtPanel"), Panel), "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0))
+                               Vent(500)
+                               r.Add(String.Join(";", Sql("SELECT Antal, Tekst FROM Vagtersalgtilbyd WHERE Lnogle = @Lnogle ORDER BY Id1", New SqlParameter("@Lnogle", k)).Rows.Cast(Of DataRow).Select(Function(x) x(0) & "|" & x(1))))
+                           End Sub)
     End Function
 End Class
