@@ -192,7 +192,7 @@ Public Class Form1
             theResponse = theRequest.GetResponse
         Catch E As Exception
             MessageBox.Show("An error occurred while downloading file. Possible causes:" _
-& ControlChars.CrLf & "1) File doesn't exist: " & E.Message.ToString & ControlChars.CrLf & "2) Remote server error", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+& ControlChars.CrLf & "1) File doesn't exist: " & E.Message & ControlChars.CrLf & "2) Remote server error", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End Try
 
