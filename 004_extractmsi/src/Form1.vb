@@ -123,13 +123,13 @@ Public Class Form1
         End Try
 
         Try
-            Dim filessssss As System.Collections.ObjectModel.ReadOnlyCollection(Of String)
+            Dim filer As System.Collections.ObjectModel.ReadOnlyCollection(Of String)
 
-            filessssss = My.Computer.FileSystem.GetFiles(sti & "\upgrade", FileIO.SearchOption.SearchAllSubDirectories)
+            filer = My.Computer.FileSystem.GetFiles(sti & "\upgrade", FileIO.SearchOption.SearchAllSubDirectories)
 
 
             Dim temp_i As Integer = 0
-            For Each foundFile As String In filessssss
+            For Each foundFile As String In filer
                 temp_i += 1
                 Dim file_name As String = foundFile.Replace("/", "\")
                 file_name = file_name.Replace(sti & "\upgrade", "")
@@ -155,13 +155,13 @@ Public Class Form1
 
     Private Sub role_back(ByVal sti As String)
         Try
-            Dim filessssss As System.Collections.ObjectModel.ReadOnlyCollection(Of String)
+            Dim filer As System.Collections.ObjectModel.ReadOnlyCollection(Of String)
 
-            filessssss = My.Computer.FileSystem.GetFiles(sti & "\old", FileIO.SearchOption.SearchAllSubDirectories)
+            filer = My.Computer.FileSystem.GetFiles(sti & "\old", FileIO.SearchOption.SearchAllSubDirectories)
 
 
             Dim temp_i As Integer = 0
-            For Each foundFile As String In filessssss
+            For Each foundFile As String In filer
                 Dim file_name As String = foundFile.Replace("/", "\")
                 file_name = file_name.Replace(sti, "")
 
