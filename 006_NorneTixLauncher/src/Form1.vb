@@ -17,10 +17,10 @@ Public Class Form1
     'public Variable
     Public Ln As String = ""
     'GUI Variables
-    Public Serverstreng As String = Str(3).ToString.Replace(vbLf, "")
-    Public Databasenavn As String = Str(4).ToString.Replace(vbLf, "")
-    Public Username As String = Str(5).ToString.Replace(vbLf, "")
-    Public Password As String = Str(6).ToString.Replace(vbLf, "")
+    Public Serverstreng As String = Str(3).Replace(vbLf, "")
+    Public Databasenavn As String = Str(4).Replace(vbLf, "")
+    Public Username As String = Str(5).Replace(vbLf, "")
+    Public Password As String = Str(6).Replace(vbLf, "")
 
     Private Sub OpstartLDAP_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
 
@@ -160,7 +160,7 @@ Public Class Form1
             serviceDN2Lkey = New DN2Lkey.DN2LkeySoapClient
             Servicestring = serviceDN2Lkey.FindLDAP(UserWesrvice).ToString.Split("|")
         Catch ex As Exception
-            MsgBox("Fejl: " & ex.Message.ToString)
+            MsgBox("Fejl: " & ex.Message)
             Servicestring = "LDAP://regiona.example/DC=regiona,DC=example#True|LDAP://regionb.example/DC=regionb,DC=example#|LDAP://regionc.top.example/dc=regionc,dc=top,dc=example#|LDAP://regiond.example/DC=regiond,DC=example#".Split("|")
         End Try
 
@@ -239,7 +239,7 @@ Public Class Form1
                 If ex.HResult = &H8007052E OrElse ex.GetType.Name = "LdapException" AndAlso CObj(ex).ResultCode = 49 Then
                     ADFail = True
                 Else
-                    ADerror = ex.Message.ToString
+                    ADerror = ex.Message
                 End If
 
             End Try
@@ -317,7 +317,7 @@ Public Class Form1
         Try
             Version = FindCitrixVersion(Lnnogle)
         Catch ex As Exception
-            MsgBox("Fejl 1288: " & ex.Message.ToString)
+            MsgBox("Fejl 1288: " & ex.Message)
         End Try
 
         Try
@@ -359,7 +359,7 @@ Public Class Form1
                 End If
             End If
         Catch ex As Exception
-            MsgBox("Fejl 1289: " & ex.Message.ToString)
+            MsgBox("Fejl 1289: " & ex.Message)
         End Try
 
 
