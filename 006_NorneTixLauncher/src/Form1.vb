@@ -408,31 +408,22 @@ Public Class Form1
     End Sub
 
     Private Function FindUpdatefolder(ByVal Ln As String)
-        Dim ReturStreng
-
         Dim SQL_Lnnogle As String = "SELECT TOP 1 Version, Admin_server.Opdaterings_Folder FROM Admin_afd INNER JOIN Admin_server ON Admin_afd.Miljo = Admin_server.Miljo where LicensNogle = '" & If(Ln, "").Replace("'", "''") & "'"
         Dim Citrix_info As DataSet = Funtioner.SQL_con(SQL_Lnnogle, "Admin", "", False, True)
-        ReturStreng = Citrix_info.Tables("Admin").Rows(0)("Opdaterings_Folder").ToString
-        Return ReturStreng
+        Return Citrix_info.Tables("Admin").Rows(0)("Opdaterings_Folder").ToString
 
     End Function
 
     Private Function FindCitrixVersion(ByVal Ln As String)
-        Dim ReturStreng
-
         Dim SQL_Lnnogle As String = "SELECT TOP 1 * from Admin_afd WHERE   LicensNogle ='" & If(Ln, "").Replace("'", "''") & "' "
         Dim Citrix_info As DataSet = Funtioner.SQL_con(SQL_Lnnogle, "Admin", "", False, True)
-        ReturStreng = Citrix_info.Tables("Admin").Rows(0)("Version").ToString
-        Return ReturStreng
+        Return Citrix_info.Tables("Admin").Rows(0)("Version").ToString
     End Function
 
     Private Function FindSafeCitrixVersion(ByVal Ln As String)
-        Dim ReturStreng
-
         Dim SQL_Lnnogle As String = "SELECT TOP 1 * from Admin_afd WHERE   LicensNogle ='" & If(Ln, "").Replace("'", "''") & "' "
         Dim Citrix_info As DataSet = Funtioner.SQL_con(SQL_Lnnogle, "Admin", "", False, True)
-        ReturStreng = Citrix_info.Tables("Admin").Rows(0)("SafeVersionCitrix").ToString
-        Return ReturStreng
+        Return Citrix_info.Tables("Admin").Rows(0)("SafeVersionCitrix").ToString
     End Function
 
     Private Function FindLicensFraDN(ByVal Users As String, ByVal Domaene As String)
