@@ -71,8 +71,8 @@ Module Funtioner
         If c = "C" Then retur = (System.Environment.GetFolderPath(Environment.SpecialFolder.System)).Substring(0, 1) + ":"
         If c = "n" Then retur = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
         ' Only these two exact casings of the subpath are removed.
-        If c = "app" Then retur = System.IO.Path.GetDirectoryName(Application.ExecutablePath).ToString.Replace("\Nornetix\Sydabex\Nornetix", "").Replace("\nornetix\sydabex\nornetix", "")
-        If c = "AppInstallFolder" Then retur = System.IO.Path.GetDirectoryName(Application.ExecutablePath).ToString
+        If c = "app" Then retur = System.IO.Path.GetDirectoryName(Application.ExecutablePath).Replace("\Nornetix\Sydabex\Nornetix", "").Replace("\nornetix\sydabex\nornetix", "")
+        If c = "AppInstallFolder" Then retur = System.IO.Path.GetDirectoryName(Application.ExecutablePath)
         If retur = "" Then MsgBox("Fejl i DrevC")
 
         Return retur
@@ -106,14 +106,14 @@ Module Funtioner
                     conn.Close()
                     OK = True
                 Catch ex As Exception
-                    fejltekst = ex.Message.ToString
+                    fejltekst = ex.Message
                     If conn.State <> ConnectionState.Closed Then conn.Close()
                     ' With StopAtError off, the first failure returns whatever was filled so far.
                     If StopAtError = False Then Return DS3
                     If i > 1 Then
                         ' This matches only the Danish SqlClient message. From the third attempt
                         ' on, it ends the current round early.
-                        If InStr(ex.Message.ToString, "Der opstod en netværksrelateret eller forekomstspecifik fejl") > 0 Then
+                        If InStr(ex.Message, "Der opstod en netværksrelateret eller forekomstspecifik fejl") > 0 Then
                             i = 4
                         End If
                     End If
