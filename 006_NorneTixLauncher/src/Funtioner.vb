@@ -161,8 +161,7 @@ Module Funtioner
     ''' Reorders "dd?mm?yyyy" to "yyyymmdd". Input shorter than 10 characters throws.
     ''' </summary>
     Public Function datotodate(ByVal dat As String)
-        Dim retur As String = dat.Substring(6, 4) + dat.Substring(3, 2) + dat.Substring(0, 2)
-        Return retur
+        Return dat.Substring(6, 4) + dat.Substring(3, 2) + dat.Substring(0, 2)
     End Function
 
 End Module
