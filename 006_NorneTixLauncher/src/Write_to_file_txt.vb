@@ -6,22 +6,22 @@ Module Write_to_file_txt
         Dim path As String = DrevC("n") & "\Nornetix\Sydabex\Nornetix\info.txt"
         If File.Exists(path) Then
             ' Create a StreamReader object
-            Dim NorneTixEXE As New StreamReader(path)
+            Dim objReader As New StreamReader(path)
             Try
 
                 Dim strRead As String = ""
                 Dim strWrite As String = ""
 
-                Do Until NorneTixEXE.Peek = -1
-                    Dim strLine As String = NorneTixEXE.ReadLine
+                Do Until objReader.Peek = -1
+                    Dim strLine As String = objReader.ReadLine
                     If strLine.StartsWith(parameter & "=") Then
                         Dim strArray() As String
                         strArray = strLine.Split(New Char() {"="c}, 2)
-                        NorneTixEXE.Close()
+                        objReader.Close()
                         Return strArray(1)
                     End If
                 Loop
-                NorneTixEXE.Close()
+                objReader.Close()
                 Return strRead
             Catch exp As Exception
                 Return ""
