@@ -24,8 +24,8 @@ Module Update
 
         'Unzip filen
         Try
-            Dim Filer As New FastZip()
-            Filer.ExtractZip(DrevC("AppInstallFolder") & "\ZIP\Nornetix_Install.zip", DrevC("AppInstallFolder") & "\" & Version & "\", "")
+            Dim fz As New FastZip()
+            fz.ExtractZip(DrevC("AppInstallFolder") & "\ZIP\Nornetix_Install.zip", DrevC("AppInstallFolder") & "\" & Version & "\", "")
         Catch ex As Exception
 
         End Try
