@@ -169,9 +169,7 @@ Public Class Form1
             Dim Domeneinfo() As String = Servicestring(U).Split("#")
 
             'Search ldap for users initals - as defined in text box 1
-            Dim progresslabtxt As String = "Kontakter regionskartotek...." & " (" & U + 1 & ")"
-
-            ProgressLabel.Text = progresslabtxt
+            ProgressLabel.Text = "Kontakter regionskartotek...." & " (" & U + 1 & ")"
             ProgressLabel.Visible = True
             ProgressLabel.Refresh()
 
