@@ -81,17 +81,17 @@ Public Class CodeToFromDB
         comma_place = ThisDate.DayOfWeek
         If comma_place = 0 Then comma_place = 7
 
-        Dim apa() = Codes.Split("|"c)
-        Dim hest As Decimal = ((apa.Length - 1) / 3)
-        If ((apa.Length - 1) / 3) <> hest Then
+        Dim kodeDele() = Codes.Split("|"c)
+        Dim antalTripler As Decimal = ((kodeDele.Length - 1) / 3)
+        If ((kodeDele.Length - 1) / 3) <> antalTripler Then
             MsgBox("Fejl i Koder: " & Codes & " / " & UserID & " / " & Dat & " Kan ikke gemmes")
             Return "Error"
         Else
 
-            For i1 = 1 To apa.Length - 1 Step 3
-                If apa(i1).Replace(":", "").Length <> 4 Or apa(i1 + 1).Replace(":", "").Length <> 4 Then
-                    If apa(i1).Length <> 0 Or apa(i1 + 1).Length <> 0 Then
-                        If InStr(",000,777,888,", "," & apa(i1) & ",") > 0 And apa(i1 + 1) = "" Then
+            For i1 = 1 To kodeDele.Length - 1 Step 3
+                If kodeDele(i1).Replace(":", "").Length <> 4 Or kodeDele(i1 + 1).Replace(":", "").Length <> 4 Then
+                    If kodeDele(i1).Length <> 0 Or kodeDele(i1 + 1).Length <> 0 Then
+                        If InStr(",000,777,888,", "," & kodeDele(i1) & ",") > 0 And kodeDele(i1 + 1) = "" Then
 
                         Else
                             MsgBox("Fejl i koder!! - kan ikke gemme")
@@ -247,9 +247,9 @@ Public Class CodeToFromDB
         MakeSDDGV(RuleDataGridV)
         RuleDataGridV.AllowUserToAddRows = False
 
-        Dim apa() = Codes.Split("|"c)
-        For i1 = 1 To apa.Length - 1 Step 3
-            RuleDataGridV.Rows.Add(1, apa(i1), apa(i1 + 1), apa(i1 + 2))
+        Dim kodeDele() = Codes.Split("|"c)
+        For i1 = 1 To kodeDele.Length - 1 Step 3
+            RuleDataGridV.Rows.Add(1, kodeDele(i1), kodeDele(i1 + 1), kodeDele(i1 + 2))
         Next
 
         records = SaldiTest.MakeRecords(RuleDataGridV, ThisArgument.Dat, One_user.Inst, One_user.AfsCode, One_user.Tjnr, findBeregningsRegel(ThisArgument.Dat, One_user.PlanAnsatSD), "", ThisArgument.created)
