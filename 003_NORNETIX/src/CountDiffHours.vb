@@ -182,17 +182,17 @@ Module CountDiffHours
             ' The window starts on 1 September of the year before Dat (Dat 20210315 gives
             ' 20200901). It moves to the day after SaldoOpgorelseDate if that is later, but never
             ' before 20200901.
-            Dim menu As Integer = CInt(Dato_.AddYears(-1).Year & "0901")
-            Dim meue As Integer = 20211231
+            Dim vinduesStart As Integer = CInt(Dato_.AddYears(-1).Year & "0901")
+            Dim vinduesSlut As Integer = 20211231
 
-            If datotodate(CStr(datetodato(SaldoOpgorelseDate, "").AddDays(1))) > menu Then
-                menu = datotodate(CStr(datetodato(SaldoOpgorelseDate, "").AddDays(1)))
+            If datotodate(CStr(datetodato(SaldoOpgorelseDate, "").AddDays(1))) > vinduesStart Then
+                vinduesStart = datotodate(CStr(datetodato(SaldoOpgorelseDate, "").AddDays(1)))
             End If
-            If menu < 20200901 Then
-                menu = 20200901
+            If vinduesStart < 20200901 Then
+                vinduesStart = 20200901
             End If
             ' The window ends on the last day of Dat's month, for example 20210331.
-            meue = CInt(Dato_.Year & mnd_ & DateTime.DaysInMonth(Dato_.Year, mnd_))
+            vinduesSlut = CInt(Dato_.Year & mnd_ & DateTime.DaysInMonth(Dato_.Year, mnd_))
 
             Dim arr_split() As String = Plan_Ansat.Trim(",").Split(",")
 
@@ -203,9 +203,9 @@ Module CountDiffHours
                 ' that overlap the window are counted.
                 If _Split_(0) = Aplan Then
 
-                    If _Split_(1) <= meue Then
+                    If _Split_(1) <= vinduesSlut Then
 
-                        If _Split_(2) >= menu Then
+                        If _Split_(2) >= vinduesStart Then
 
                             ' The "." becomes "," before the implicit conversion, so under a
                             ' comma-decimal culture "0.5" gives 0,5*1000 = 500.
@@ -214,7 +214,7 @@ Module CountDiffHours
                             ' December of Dat's year.
                             For MndCount As Integer = 0 To 15
 
-                                Dim DkDa_ As Date = datetodato(menu, "").AddMonths(MndCount)
+                                Dim DkDa_ As Date = datetodato(vinduesStart, "").AddMonths(MndCount)
                                 Dim DkDa As Integer = datotodate(CStr(DkDa_))
                                 Dim optjent_skal_traekkes As Integer = 0
                                 ' This is the last day of DkDa_'s month: 2020-09-15 plus one month
@@ -225,13 +225,13 @@ Module CountDiffHours
                                     mnd_01 = "0" & mnd_01
                                 End If
                                 If MndCount = 0 Then
-                                    ' On the first month, menu moves back to day 1 of its month,
+                                    ' On the first month, vinduesStart moves back to day 1 of its month,
                                     ' so a start mid-month still passes the test below. For
-                                    ' example, menu 20201115 gives a month end of 20201130 and
+                                    ' example, vinduesStart 20201115 gives a month end of 20201130 and
                                     ' becomes 20201101.
-                                    menu = datotodate(CStr(datetodato(DkDa_slut, "").AddDays(1).AddMonths(-1)))
+                                    vinduesStart = datotodate(CStr(datetodato(DkDa_slut, "").AddDays(1).AddMonths(-1)))
                                 End If
-                                If DkDa >= menu AndAlso DkDa_slut <= meue Then
+                                If DkDa >= vinduesStart AndAlso DkDa_slut <= vinduesSlut Then
 
                                     If DkDa >= _Split_(1) AndAlso DkDa_slut <= _Split_(2) Then
 
