@@ -1366,15 +1366,15 @@ Partial Public Class ArbejdsTidsRegler
                                     End If
 
                                 Next
-                                Dim rmx As Integer = 0
+                                Dim naesteIndex As Integer = 0
                                 For f As Integer = 0 To 9
                                     If arr11dage(f) <> "" Then
-                                        If rmx <> f Then
-                                            arr11dage(rmx) = arr11dage(f)
+                                        If naesteIndex <> f Then
+                                            arr11dage(naesteIndex) = arr11dage(f)
                                             arr11dage(f) = ""
 
                                         End If
-                                        rmx += 1
+                                        naesteIndex += 1
                                     End If
                                 Next
 
