@@ -185,15 +185,15 @@ Partial Public Class FunktionWIZ
                         ' Hent "-1" means the plan is found from Hent1 read as "Person;Plantype",
                         ' so Hent1 needs at least one ";". A failure anywhere in this block leaves
                         ' the plan combo at the 0 set earlier.
-                        Dim foo As String() = ds2.Tables("Ugeplanadmin").Rows(0).Item("Hent1").ToString.Split(";")
-                        Dim Person As String = foo(0)
-                        Dim Plantype As String = foo(1)
+                        Dim hent1Dele As String() = ds2.Tables("Ugeplanadmin").Rows(0).Item("Hent1").ToString.Split(";")
+                        Dim Person As String = hent1Dele(0)
+                        Dim Plantype As String = hent1Dele(1)
                         For i1 = 0 To ComboBoxVælgPlan.Items.Count - 1
-                            Dim ddd = ComboBoxVælgPlan.Items(i1).row.itemarray
+                            Dim planVaerdier = ComboBoxVælgPlan.Items(i1).row.itemarray
                             ' The third column must contain "Plantype;" at its start or after a
                             ' "#", and also ";Person;". The loop does not stop at a hit, so the
                             ' last matching plan wins.
-                            If InStr("#" & ddd(2), "#" & Plantype & ";") > 0 AndAlso InStr(ddd(2), ";" & Person & ";") > 0 Then
+                            If InStr("#" & planVaerdier(2), "#" & Plantype & ";") > 0 AndAlso InStr(planVaerdier(2), ";" & Person & ";") > 0 Then
                                 ComboBoxVælgPlan.SelectedIndex = i1
                             End If
                         Next
@@ -272,47 +272,47 @@ Partial Public Class FunktionWIZ
                 ' Sunday of week 1, and 7-13 are the same days of week 2. Each entry is "from"
                 ' Chr(254) "to". With any other count the day fields keep whatever they held
                 ' before.
-                Dim foo As String() = ds2.Tables("Ugeplanadmin").Rows(0).Item("Modetid_avanceret").ToString.Split(Chr(255))
-                If foo.Count = 14 Then
+                Dim modetidDage As String() = ds2.Tables("Ugeplanadmin").Rows(0).Item("Modetid_avanceret").ToString.Split(Chr(255))
+                If modetidDage.Count = 14 Then
                     Dim foundOne As Boolean = False
                     Nextmodetid = 0
-                    Dim bar As String()
+                    Dim fraTil As String()
 
                     Do
-                        ' Every entry needs a Chr(254), or bar(1) throws.
-                        bar = foo(Nextmodetid).Split(Chr(254))
-                        If Nextmodetid = 0 Then man_fra_1.Text = DatoHelper.FormaterTid(bar(0))
-                        If Nextmodetid = 0 Then man_til_1.Text = DatoHelper.FormaterTid(bar(1))
-                        If Nextmodetid = 1 Then tir_fra_1.Text = DatoHelper.FormaterTid(bar(0))
-                        If Nextmodetid = 1 Then tir_til_1.Text = DatoHelper.FormaterTid(bar(1))
-                        If Nextmodetid = 2 Then ons_fra_1.Text = DatoHelper.FormaterTid(bar(0))
-                        If Nextmodetid = 2 Then ons_til_1.Text = DatoHelper.FormaterTid(bar(1))
-                        If Nextmodetid = 3 Then tor_fra_1.Text = DatoHelper.FormaterTid(bar(0))
-                        If Nextmodetid = 3 Then tor_til_1.Text = DatoHelper.FormaterTid(bar(1))
-                        If Nextmodetid = 4 Then fre_fra_1.Text = DatoHelper.FormaterTid(bar(0))
-                        If Nextmodetid = 4 Then fre_til_1.Text = DatoHelper.FormaterTid(bar(1))
-                        If Nextmodetid = 5 Then lor_fra_1.Text = DatoHelper.FormaterTid(bar(0))
-                        If Nextmodetid = 5 Then lor_til_1.Text = DatoHelper.FormaterTid(bar(1))
-                        If Nextmodetid = 6 Then son_fra_1.Text = DatoHelper.FormaterTid(bar(0))
-                        If Nextmodetid = 6 Then son_til_1.Text = DatoHelper.FormaterTid(bar(1))
+                        ' Every entry needs a Chr(254), or fraTil(1) throws.
+                        fraTil = modetidDage(Nextmodetid).Split(Chr(254))
+                        If Nextmodetid = 0 Then man_fra_1.Text = DatoHelper.FormaterTid(fraTil(0))
+                        If Nextmodetid = 0 Then man_til_1.Text = DatoHelper.FormaterTid(fraTil(1))
+                        If Nextmodetid = 1 Then tir_fra_1.Text = DatoHelper.FormaterTid(fraTil(0))
+                        If Nextmodetid = 1 Then tir_til_1.Text = DatoHelper.FormaterTid(fraTil(1))
+                        If Nextmodetid = 2 Then ons_fra_1.Text = DatoHelper.FormaterTid(fraTil(0))
+                        If Nextmodetid = 2 Then ons_til_1.Text = DatoHelper.FormaterTid(fraTil(1))
+                        If Nextmodetid = 3 Then tor_fra_1.Text = DatoHelper.FormaterTid(fraTil(0))
+                        If Nextmodetid = 3 Then tor_til_1.Text = DatoHelper.FormaterTid(fraTil(1))
+                        If Nextmodetid = 4 Then fre_fra_1.Text = DatoHelper.FormaterTid(fraTil(0))
+                        If Nextmodetid = 4 Then fre_til_1.Text = DatoHelper.FormaterTid(fraTil(1))
+                        If Nextmodetid = 5 Then lor_fra_1.Text = DatoHelper.FormaterTid(fraTil(0))
+                        If Nextmodetid = 5 Then lor_til_1.Text = DatoHelper.FormaterTid(fraTil(1))
+                        If Nextmodetid = 6 Then son_fra_1.Text = DatoHelper.FormaterTid(fraTil(0))
+                        If Nextmodetid = 6 Then son_til_1.Text = DatoHelper.FormaterTid(fraTil(1))
 
-                        If Nextmodetid = 7 Then man_fra_2.Text = DatoHelper.FormaterTid(bar(0))
-                        If Nextmodetid = 7 Then man_til_2.Text = DatoHelper.FormaterTid(bar(1))
-                        If Nextmodetid = 8 Then tir_fra_2.Text = DatoHelper.FormaterTid(bar(0))
-                        If Nextmodetid = 8 Then tir_til_2.Text = DatoHelper.FormaterTid(bar(1))
-                        If Nextmodetid = 9 Then ons_fra_2.Text = DatoHelper.FormaterTid(bar(0))
-                        If Nextmodetid = 9 Then ons_til_2.Text = DatoHelper.FormaterTid(bar(1))
-                        If Nextmodetid = 10 Then tor_fra_2.Text = DatoHelper.FormaterTid(bar(0))
-                        If Nextmodetid = 10 Then tor_til_2.Text = DatoHelper.FormaterTid(bar(1))
-                        If Nextmodetid = 11 Then fre_fra_2.Text = DatoHelper.FormaterTid(bar(0))
-                        If Nextmodetid = 11 Then fre_til_2.Text = DatoHelper.FormaterTid(bar(1))
-                        If Nextmodetid = 12 Then lor_fra_2.Text = DatoHelper.FormaterTid(bar(0))
-                        If Nextmodetid = 12 Then lor_til_2.Text = DatoHelper.FormaterTid(bar(1))
-                        If Nextmodetid = 13 Then son_fra_2.Text = DatoHelper.FormaterTid(bar(0))
-                        If Nextmodetid = 13 Then son_til_2.Text = DatoHelper.FormaterTid(bar(1))
+                        If Nextmodetid = 7 Then man_fra_2.Text = DatoHelper.FormaterTid(fraTil(0))
+                        If Nextmodetid = 7 Then man_til_2.Text = DatoHelper.FormaterTid(fraTil(1))
+                        If Nextmodetid = 8 Then tir_fra_2.Text = DatoHelper.FormaterTid(fraTil(0))
+                        If Nextmodetid = 8 Then tir_til_2.Text = DatoHelper.FormaterTid(fraTil(1))
+                        If Nextmodetid = 9 Then ons_fra_2.Text = DatoHelper.FormaterTid(fraTil(0))
+                        If Nextmodetid = 9 Then ons_til_2.Text = DatoHelper.FormaterTid(fraTil(1))
+                        If Nextmodetid = 10 Then tor_fra_2.Text = DatoHelper.FormaterTid(fraTil(0))
+                        If Nextmodetid = 10 Then tor_til_2.Text = DatoHelper.FormaterTid(fraTil(1))
+                        If Nextmodetid = 11 Then fre_fra_2.Text = DatoHelper.FormaterTid(fraTil(0))
+                        If Nextmodetid = 11 Then fre_til_2.Text = DatoHelper.FormaterTid(fraTil(1))
+                        If Nextmodetid = 12 Then lor_fra_2.Text = DatoHelper.FormaterTid(fraTil(0))
+                        If Nextmodetid = 12 Then lor_til_2.Text = DatoHelper.FormaterTid(fraTil(1))
+                        If Nextmodetid = 13 Then son_fra_2.Text = DatoHelper.FormaterTid(fraTil(0))
+                        If Nextmodetid = 13 Then son_til_2.Text = DatoHelper.FormaterTid(fraTil(1))
                         ' Dif_modetider starts checked and is cleared only after entry 13, and
                         ' only when all 14 pairs equal Tid1/Tid2.
-                        If DatoHelper.FormaterTid(bar(0)) <> Tid1.Text Or DatoHelper.FormaterTid(bar(1)) <> Tid2.Text Then
+                        If DatoHelper.FormaterTid(fraTil(0)) <> Tid1.Text Or DatoHelper.FormaterTid(fraTil(1)) <> Tid2.Text Then
                             foundOne = True
                         End If
                         If Nextmodetid = 13 And foundOne = False Then
@@ -609,25 +609,25 @@ Partial Public Class FunktionWIZ
             ' "-"-separated values, even if only one week differs.
             If (ds2.Tables("Ugeplanadmin").Rows(0).Item("Bemanding1").ToString <> ds2.Tables("Ugeplanadmin").Rows(0).Item("Bemanding1max").ToString AndAlso ds2.Tables("Ugeplanadmin").Rows(0).Item("Bemanding1max").ToString <> "") OrElse (ds2.Tables("Ugeplanadmin").Rows(0).Item("Bemanding2").ToString <> ds2.Tables("Ugeplanadmin").Rows(0).Item("Bemanding2max").ToString AndAlso ds2.Tables("Ugeplanadmin").Rows(0).Item("Bemanding2max").ToString <> "") Then
                 DifAntal.Checked = True
-                Dim foo As String() = ds2.Tables("Ugeplanadmin").Rows(0).Item("Bemanding1max").ToString.Trim(CChar("-")).Split(CChar("-"))
+                Dim uge1Max As String() = ds2.Tables("Ugeplanadmin").Rows(0).Item("Bemanding1max").ToString.Trim(CChar("-")).Split(CChar("-"))
 
-                dag1Max.Value = foo(0)
-                dag2Max.Value = foo(1)
-                dag3Max.Value = foo(2)
-                dag4Max.Value = foo(3)
-                dag5Max.Value = foo(4)
-                dag6Max.Value = foo(5)
-                dag7Max.Value = foo(6)
+                dag1Max.Value = uge1Max(0)
+                dag2Max.Value = uge1Max(1)
+                dag3Max.Value = uge1Max(2)
+                dag4Max.Value = uge1Max(3)
+                dag5Max.Value = uge1Max(4)
+                dag6Max.Value = uge1Max(5)
+                dag7Max.Value = uge1Max(6)
 
 
-                Dim bar As String() = ds2.Tables("Ugeplanadmin").Rows(0).Item("Bemanding2max").ToString.Trim(CChar("-")).Split(CChar("-"))
-                Uge2Dag1max.Value = bar(0)
-                Uge2Dag2max.Value = bar(1)
-                Uge2Dag3Max.Value = bar(2)
-                Uge2Dag4Max.Value = bar(3)
-                Uge2Dag5Max.Value = bar(4)
-                Uge2Dag6Max.Value = bar(5)
-                Uge2Dag7Max.Value = bar(6)
+                Dim uge2Max As String() = ds2.Tables("Ugeplanadmin").Rows(0).Item("Bemanding2max").ToString.Trim(CChar("-")).Split(CChar("-"))
+                Uge2Dag1max.Value = uge2Max(0)
+                Uge2Dag2max.Value = uge2Max(1)
+                Uge2Dag3Max.Value = uge2Max(2)
+                Uge2Dag4Max.Value = uge2Max(3)
+                Uge2Dag5Max.Value = uge2Max(4)
+                Uge2Dag6Max.Value = uge2Max(5)
+                Uge2Dag7Max.Value = uge2Max(6)
 
             Else
                 DifAntal.Checked = False
@@ -719,13 +719,13 @@ Partial Public Class FunktionWIZ
                 ' SpecialKompetencer must split into at least 14 "-"-separated entries, or the
                 ' loop below runs past the array. Each entry may carry a "prefix|" part, and only
                 ' the text after the first "|" is kept.
-                Dim foo As String() = ds2.Tables("Ugeplanadmin").Rows(0).Item("SpecialKompetencer").ToString.Trim(CChar("-")).Split(CChar("-"))
-                For pj = 0 To foo.Length - 1
-                    Dim tmp = foo(pj).IndexOf("|")
+                Dim kompetenceNr As String() = ds2.Tables("Ugeplanadmin").Rows(0).Item("SpecialKompetencer").ToString.Trim(CChar("-")).Split(CChar("-"))
+                For pj = 0 To kompetenceNr.Length - 1
+                    Dim tmp = kompetenceNr(pj).IndexOf("|")
                     If tmp >= 0 Then
-                        foo(pj) = foo(pj).Substring(tmp + 1, foo(pj).Length - tmp - 1)
+                        kompetenceNr(pj) = kompetenceNr(pj).Substring(tmp + 1, kompetenceNr(pj).Length - tmp - 1)
                     End If
-                    If IsNothing(foo(pj)) Then foo(pj) = ""
+                    If IsNothing(kompetenceNr(pj)) Then kompetenceNr(pj) = ""
                 Next
 
                 Nextmodetid = 0
@@ -734,32 +734,32 @@ Partial Public Class FunktionWIZ
                 Do
                     Dim found As Boolean = False
                     For Each comboItem In ComboFL0.Items
-                        If comboItem("Nr").ToString = foo(Nextmodetid) Then
+                        If comboItem("Nr").ToString = kompetenceNr(Nextmodetid) Then
                             found = True
                         End If
                     Next
-                    If found = False Then foo(Nextmodetid) = ""
+                    If found = False Then kompetenceNr(Nextmodetid) = ""
 
                     Nextmodetid += 1
                 Loop Until Nextmodetid > 13
 
                 ' Entries 0-6 go to the ComboFL boxes and entries 7-13 to the ComboFU boxes, in
                 ' the same day order.
-                ComboFL0.SelectedValue = foo(0)
-                ComboFL1.SelectedValue = foo(1)
-                ComboFL2.SelectedValue = foo(2)
-                ComboFL3.SelectedValue = foo(3)
-                ComboFL4.SelectedValue = foo(4)
-                ComboFL5.SelectedValue = foo(5)
-                ComboFL6.SelectedValue = foo(6)
+                ComboFL0.SelectedValue = kompetenceNr(0)
+                ComboFL1.SelectedValue = kompetenceNr(1)
+                ComboFL2.SelectedValue = kompetenceNr(2)
+                ComboFL3.SelectedValue = kompetenceNr(3)
+                ComboFL4.SelectedValue = kompetenceNr(4)
+                ComboFL5.SelectedValue = kompetenceNr(5)
+                ComboFL6.SelectedValue = kompetenceNr(6)
 
-                ComboFU0.SelectedValue = foo(7)
-                ComboFU1.SelectedValue = foo(8)
-                ComboFU2.SelectedValue = foo(9)
-                ComboFU3.SelectedValue = foo(10)
-                ComboFU4.SelectedValue = foo(11)
-                ComboFU5.SelectedValue = foo(12)
-                ComboFU6.SelectedValue = foo(13)
+                ComboFU0.SelectedValue = kompetenceNr(7)
+                ComboFU1.SelectedValue = kompetenceNr(8)
+                ComboFU2.SelectedValue = kompetenceNr(9)
+                ComboFU3.SelectedValue = kompetenceNr(10)
+                ComboFU4.SelectedValue = kompetenceNr(11)
+                ComboFU5.SelectedValue = kompetenceNr(12)
+                ComboFU6.SelectedValue = kompetenceNr(13)
             End If
 
             Nextmodetid = 0
@@ -844,12 +844,12 @@ Partial Public Class FunktionWIZ
             Dim ugedag As String = ds2.Tables("Ugeplanadmin").Rows(0).Item("Start_interval").ToString
             ' interval returns four "|"-separated numbers. Each is divided by 100 and truncated,
             ' so 1545 gives 15.
-            Dim foo2 As String() = Plan_Funk_Funk.interval(ugedag, ds2.Tables("Ugeplanadmin").Rows(0).Item("Slut_interval").ToString).ToString.Split(CChar("|"))
+            Dim intervalDele As String() = Plan_Funk_Funk.interval(ugedag, ds2.Tables("Ugeplanadmin").Rows(0).Item("Slut_interval").ToString).ToString.Split(CChar("|"))
 
-            StartFra1.Value = Int(foo2(0) / 100)
-            StartTil1.Value = Int(foo2(1) / 100)
-            SlutFra1.Value = Int(foo2(2) / 100)
-            SlutTil1.Value = Int(foo2(3) / 100)
+            StartFra1.Value = Int(intervalDele(0) / 100)
+            StartTil1.Value = Int(intervalDele(1) / 100)
+            SlutFra1.Value = Int(intervalDele(2) / 100)
+            SlutTil1.Value = Int(intervalDele(3) / 100)
 
             If ds2.Tables("Ugeplanadmin").Rows(0).Item("Alle_rette").ToString = "True" Then
                 Kan_rettes_af_alle_checkbox.Checked = True
@@ -908,9 +908,9 @@ Partial Public Class FunktionWIZ
             ' Every read from ds2's row must come before this Clear. After it, Rows(0) no longer
             ' exists.
             ds2.Clear()
-            Dim bbb = AntalRows - 1
+            Dim sidsteRaekke1 = AntalRows - 1
             Nextmodetid = 0
-            Do While Nextmodetid <= bbb
+            Do While Nextmodetid <= sidsteRaekke1
                 If Printdgv1.Rows(Nextmodetid).Cells("Id1").Value = Nr Then
                     Printdgv1.Rows(Nextmodetid).Cells("Navn").Selected = True
                     ' The grid scrolls so that five rows stay visible above the selected one.
@@ -919,11 +919,11 @@ Partial Public Class FunktionWIZ
                 Nextmodetid += 1
             Loop
             Try
-                Dim bbb1 = Printdgv2.Rows.Count - 1
+                Dim sidsteRaekke2 = Printdgv2.Rows.Count - 1
                 Nextmodetid = 0
                 ' Printdgv2 never holds the appended expired row, so its own row count bounds this
                 ' loop.
-                Do While Nextmodetid <= bbb1
+                Do While Nextmodetid <= sidsteRaekke2
                     If Printdgv2.Rows(Nextmodetid).Cells("Id1").Value = Nr Then
                         Printdgv2.Rows(Nextmodetid).Cells("Navn").Selected = True
                         If Nextmodetid > 5 Then Printdgv2.FirstDisplayedScrollingRowIndex = Nextmodetid - 5
