@@ -105,7 +105,7 @@ Public Class CodeToFromDB
             If WishPlan Then
                 Suffix = "Wish"
             End If
-            If CPRSTR IsNot Nothing AndAlso CPRSTR.ToString.Length <> 0 And CPRSTR <> "b3a924cdc16c6859" Then
+            If CPRSTR IsNot Nothing AndAlso CPRSTR.Length <> 0 And CPRSTR <> "b3a924cdc16c6859" Then
 
                 Dim SQLtxt As String = ""
                 If WishPlan = False Then
@@ -391,7 +391,7 @@ Public Class CodeToFromDB
                         If WishPlan = False Then
                             LoenString = row1(0)("Day" & DayInWeek + 1 & "Lonsystem").ToString
                         End If
-                        If LoenString IsNot Nothing AndAlso LoenString.ToString <> "" Then
+                        If LoenString IsNot Nothing AndAlso LoenString <> "" Then
                             returnarray(days, 2) = "SentToLoen"
                         Else
                             returnarray(days, 2) = ""
@@ -404,7 +404,7 @@ Public Class CodeToFromDB
                         End If
 
                         Dim LoenString2 As String = row1(0)("Day" & DayInWeek + 1 & "Sent").ToString
-                        If LoenString2.ToString = "" Then
+                        If LoenString2 = "" Then
                             LoenString2 = "Ikke sendt"
                         End If
                         If LoenString2 <> CodeString Then
@@ -515,7 +515,7 @@ Public Class CodeToFromDB
                                 LoenString = row1(0)("Day" & DayInWeek + 1 & "Lonsystem").ToString
                             End If
 
-                            If LoenString IsNot Nothing AndAlso LoenString.ToString <> "" Then
+                            If LoenString IsNot Nothing AndAlso LoenString <> "" Then
                                 returnarray(days, 2) = "SentToLoen"
                             Else
                                 returnarray(days, 2) = ""
@@ -528,7 +528,7 @@ Public Class CodeToFromDB
                             End If
 
                             Dim LoenString2 As String = row1(0)("Day" & DayInWeek + 1 & "Sent").ToString
-                            If LoenString2.ToString = "" Then
+                            If LoenString2 = "" Then
                                 LoenString2 = "Ikke sendt"
 
                             End If
