@@ -255,9 +255,9 @@ Partial Public Class AfvigerSkema
             End If
 
             If Radio101.Checked Then
-                SortKoder0 = Vagtsedler.IndsertCodeFromUser(StartTid.Text.ToString.Replace(":", ""), SlutTid.Text.ToString.Replace(":", ""), SortKoder0, "101")
+                SortKoder0 = Vagtsedler.IndsertCodeFromUser(StartTid.Text.Replace(":", ""), SlutTid.Text.Replace(":", ""), SortKoder0, "101")
             Else
-                SortKoder0 = Vagtsedler.IndsertCodeFromUser(StartTid.Text.ToString.Replace(":", ""), SlutTid.Text.ToString.Replace(":", ""), SortKoder0, "102")
+                SortKoder0 = Vagtsedler.IndsertCodeFromUser(StartTid.Text.Replace(":", ""), SlutTid.Text.Replace(":", ""), SortKoder0, "102")
             End If
 
             SortKoder0 = SortKoder0.Replace("[" & Plan_funk.Logon_user.Id1 & "]|", "")
