@@ -489,7 +489,7 @@ Partial Public Class ArbejdsTidsRegler
                     ' looks at the same weekday up to 15 weeks back, limited to the last 3 months
                     ' and to dates from the result of
                     ' Ansat_Find_First_Date_as_Fast_Ansat_In_Period onward.
-                    If Plan_funk.Logon_user IsNot Nothing AndAlso Plan_funk.Logon_user.Navn.ToString.ToLower.IndexOf("admin") = 0 Then
+                    If Plan_funk.Logon_user IsNot Nothing AndAlso Plan_funk.Logon_user.Navn.ToLower.IndexOf("admin") = 0 Then
                         If InStr(",640,", "," & enkelts_plan(t, 3) & ",") > 0 AndAlso CDec(stni(0)) < 1 AndAlso stni(1) = "1" Then
                             ' Start af check for fast Ansat tjek
 
