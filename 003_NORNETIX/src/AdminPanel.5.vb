@@ -124,7 +124,7 @@ Partial Public Class AdminPanel
                         End If
                         ' SallaryApprove is a pipe-separated list of Inst\code entries, such as
                         ' "A\10|B\20". Wrapping it in pipes makes the search exact.
-                        If InStr("|" & Longodkend.Rows(Longodkend.CurrentCell.RowIndex).Cells("SallaryApprove").Value.ToString & "|", "|" & DataGridView2.Rows(a).Cells("Inst").Value.ToString & "\" & afs(z).ToString & "|") = 0 Then
+                        If InStr("|" & Longodkend.Rows(Longodkend.CurrentCell.RowIndex).Cells("SallaryApprove").Value.ToString & "|", "|" & DataGridView2.Rows(a).Cells("Inst").Value.ToString & "\" & afs(z) & "|") = 0 Then
                             AfsT = "Tilføj - " & AfsT
 
                         Else
@@ -136,11 +136,11 @@ Partial Public Class AdminPanel
                         If InStr(AfsT, "Fjern - ") > 0 Then
                             ' The entry uses "\" between Inst and code, so it stays one part when
                             ' the handler splits on "|".
-                            item.Tag = "F|" & Longodkend.CurrentCell.RowIndex & "|" & DataGridView2.Rows(a).Cells("Inst").Value.ToString & "\" & afs(z).ToString
+                            item.Tag = "F|" & Longodkend.CurrentCell.RowIndex & "|" & DataGridView2.Rows(a).Cells("Inst").Value.ToString & "\" & afs(z)
                             item.Image = Image.FromFile(Application.StartupPath & "/Resources/Minus.jpg")
 
                         Else
-                            item.Tag = "T|" & Longodkend.CurrentCell.RowIndex & "|" & DataGridView2.Rows(a).Cells("Inst").Value.ToString & "\" & afs(z).ToString
+                            item.Tag = "T|" & Longodkend.CurrentCell.RowIndex & "|" & DataGridView2.Rows(a).Cells("Inst").Value.ToString & "\" & afs(z)
                             item.Image = Image.FromFile(Application.StartupPath & "/Resources/ok.jpg")
 
                         End If
@@ -208,7 +208,7 @@ Partial Public Class AdminPanel
                     AllAddedValues &= afs(z) & ","
                     Dim AfsT As String = afs(z)
                     ' This list holds plain codes separated by pipes.
-                    If InStr("|" & DGVInfomodul.Rows(DGVInfomodul.CurrentCell.RowIndex).Cells("SallaryApprove").Value.ToString & "|", "|" & afs(z).ToString & "|") = 0 Then
+                    If InStr("|" & DGVInfomodul.Rows(DGVInfomodul.CurrentCell.RowIndex).Cells("SallaryApprove").Value.ToString & "|", "|" & afs(z) & "|") = 0 Then
                         AfsT = "Tilføj - " & AfsT
 
                     Else
@@ -218,11 +218,11 @@ Partial Public Class AdminPanel
                     Dim item = New ToolStripMenuItem(AfsT)
                     AddHandler item.Click, AddressOf AddRemovePersonFromInfo
                     If InStr(AfsT, "Fjern - ") > 0 Then
-                        item.Tag = "F|" & DGVInfomodul.CurrentCell.RowIndex & "|" & afs(z).ToString
+                        item.Tag = "F|" & DGVInfomodul.CurrentCell.RowIndex & "|" & afs(z)
                         item.Image = Image.FromFile(Application.StartupPath & "/Resources/Minus.jpg")
 
                     Else
-                        item.Tag = "T|" & DGVInfomodul.CurrentCell.RowIndex & "|" & afs(z).ToString
+                        item.Tag = "T|" & DGVInfomodul.CurrentCell.RowIndex & "|" & afs(z)
                         item.Image = Image.FromFile(Application.StartupPath & "/Resources/ok.jpg")
 
                     End If
