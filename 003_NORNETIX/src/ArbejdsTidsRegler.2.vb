@@ -297,7 +297,7 @@ Partial Public Class ArbejdsTidsRegler
                             ' splits to "", "a", "b", "c" and becomes "|b|c". From
                             ' ParameterGrouddata.UserCodeTableFromDate onward, this second plan's
                             ' published codes are dropped entirely.
-                            If tmp(1) IsNot Nothing AndAlso tmp(1).ToString <> "" Then
+                            If tmp(1) IsNot Nothing AndAlso tmp(1) <> "" Then
 
                                 Dim tmpsplt As String() = tmpvagtKoder(1).Split("|")
                                 tmpvagtKoder(1) = ""

@@ -173,7 +173,7 @@ Partial Public Class ArbejdsTidsRegler
 
                 ' An entry older than dato11 is dropped only when the next entry is more than one
                 ' day later. It is removed from the returned string too.
-                If Not Under11timer(i1 + 1) Is Nothing AndAlso Under11timer(i1 + 1).ToString <> "" AndAlso u11 < dato11 AndAlso CDate(Under11timer(i1 + 1)) > u11.AddDays(1) Then
+                If Not Under11timer(i1 + 1) Is Nothing AndAlso Under11timer(i1 + 1) <> "" AndAlso u11 < dato11 AndAlso CDate(Under11timer(i1 + 1)) > u11.AddDays(1) Then
                     tmpsUnder11ToT = tmpsUnder11ToT.Replace(Under11timer(i1), "").Replace("//", "/").Trim("/")
                     Under11timer(i1) = ""  ' hvis 11 timers dato er mindre en 11 timers datoen framme.
 
