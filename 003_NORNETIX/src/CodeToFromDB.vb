@@ -642,8 +642,7 @@ Public Class CodeToFromDB
                 ' Get the response.
                 Using responseStream As Stream = request.GetResponse.GetResponseStream()
                     Using responseStreamReader = New StreamReader(responseStream)
-                        Dim communicationResult As String = responseStreamReader.ReadToEnd
-                        Return communicationResult
+                        Return responseStreamReader.ReadToEnd
                     End Using
                 End Using
 
