@@ -368,7 +368,7 @@ Partial Public Class AutoStart
     Function TilfaeldigtTal() As Integer
         ' Høje tal hænger med oftere i lister end lave tal, lav tilfældig liste
 
-        Dim HojeTal() As Integer = {20, 25, BASE_ROW_HEIGHT, 35, 37, 37, 37, 37} 'tilføj tal der ønskes er ting af
+        Dim HojeTal() As Integer = {20, 25, 30, 35, 37, 37, 37, 37} 'tilføj tal der ønskes er ting af
 
         ' The upper bound is exclusive, so the index runs from 0 to Length-1. With 37 filling four
         ' of the eight entries, it comes back about half the time.
@@ -466,7 +466,7 @@ Partial Public Class AutoStart
                 .LabelFontSize = 8,
                 .LabelText = chk.Text,
                 .Location = chk.Location,
-                .Size = New Size(Math.Max(chk.Width + BASE_ROW_HEIGHT, 200), 16),
+                .Size = New Size(Math.Max(chk.Width + 30, 200), 16),
                 .Anchor = chk.Anchor,
                 .Tag = chk,
                 .AccentColor = cd.Item2,
