@@ -4,9 +4,7 @@ Partial Public Class ArbejdsTidsRegler
     ''' </summary>
     Function Find_Helligdage(OverenskomstSD As String, Fromdato As Integer, ToDato As Integer, SingleUser As SingleUser, Normtimer_ansat As Decimal)
 
-        Dim Helligdage As Object = ""
-
-        Return Helligdage
+        Return ""
 
     End Function
 
