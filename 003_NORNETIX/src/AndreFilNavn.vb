@@ -38,7 +38,7 @@ Public Class AndreFilNavn
             ' record is left as it was.
             filrename.MoveTo(Dokumenter.senderDGV.Rows(Dokumenter.senderDGV_currentrow).Cells("Sti").Value.ToString.Replace(Dokumenter.senderDGV.Rows(currentrow).Cells("Folder").Value.ToString, "") & nytfilnavn)
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
             Exit Sub
         End Try
 

@@ -85,14 +85,14 @@ Public Class CheckInCardNew
                         Close()
                         Exit Sub
                     Catch ex As Exception
-                        MsgBox(ex.Message.ToString)
+                        MsgBox(ex.Message)
                     End Try
                 Next
                 End Using
                 End Using
 
             Catch ex As Exception
-                MsgBox(ex.Message.ToString)
+                MsgBox(ex.Message)
             End Try
 
             ' Also shown after a caught directory error or an empty search.

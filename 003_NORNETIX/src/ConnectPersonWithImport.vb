@@ -523,11 +523,11 @@ Public Class ConnectPersonWithImport
         Catch ex As Exception
             ' Any error whose text lacks "Ukendt brugernavn" also offers creation without AD; both
             ' paths end in "Fejl".
-            If InStr(ex.Message.ToString, "Ukendt brugernavn") > 0 Then
-                MsgBox(ex.Message.ToString)
+            If InStr(ex.Message, "Ukendt brugernavn") > 0 Then
+                MsgBox(ex.Message)
                 Return "Fejl"
             Else
-                MsgBox("Fejl ved kontakt til AD: " & ex.Message.ToString)
+                MsgBox("Fejl ved kontakt til AD: " & ex.Message)
                 CreateWithoutAD.Visible = True
                 MsgBox("Du har mulighed for at oprette uden adgang til AD!")
             End If
