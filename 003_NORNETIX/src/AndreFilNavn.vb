@@ -12,7 +12,7 @@ Public Class AndreFilNavn
 
     Dim filtype As String = ""
     Dim currentrow As Integer = 0
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub AndreFilNavn_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Top = MousePosition.Y - 90
         Me.Left = MousePosition.X - 50
 
