@@ -56,16 +56,16 @@ Public Class ConnectHelp
                         ' ID, dato, pausetid, StartTid, Slut
                         xx_sd_Plan_DGV.Rows.Add(1, arr(nn), arr(nn + 1), arr(nn + 2))
                     Next
-                    Dim cpr As String = ""
+                    Dim created As String = ""
 
                     ' Only days before today get a timestamp. Today and later days pass an empty
                     ' string.
                     If dagensDato < datotodate(Date.Now) Then
                         ' Klokken brugt dengang
-                        cpr = datetodato(dagensDato, "").ToString("yyyy-MM-ddTHH:mm:ss.fffZ") ' 2017-06-17T22:29:00.000Z
+                        created = datetodato(dagensDato, "").ToString("yyyy-MM-ddTHH:mm:ss.fffZ") ' 2017-06-17T22:29:00.000Z
                     End If
 
-                    Svar = SaldiTest.MakeRecords(xx_sd_Plan_DGV, dagensDato, userData.Inst, userData.AfsCode, userData.Tjnr, Plan_funk.findBeregningsRegel(dagensDato, userData.PlanAnsatSD), "", cpr)
+                    Svar = SaldiTest.MakeRecords(xx_sd_Plan_DGV, dagensDato, userData.Inst, userData.AfsCode, userData.Tjnr, Plan_funk.findBeregningsRegel(dagensDato, userData.PlanAnsatSD), "", created)
                     For ak = 0 To Svar.Count - 1
                         allSvar.Add(Svar(ak))
                     Next
