@@ -13,7 +13,7 @@ Public Class CheckInCardNew
 
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles OK.Click
+    Private Sub OK_Click(sender As Object, e As EventArgs) Handles OK.Click
 
         ' Doubling single quotes keeps the typed name inside the SQL string literal. Top 1 means
         ' at most one row comes back.
@@ -125,7 +125,7 @@ Public Class CheckInCardNew
         Close()
     End Sub
 
-    Private Sub TextBox1_Keydown(sender As Object, e As KeyEventArgs) Handles PasswordTextBox1.KeyDown, UsernameTextBox1.KeyDown
+    Private Sub UsernamePassword_KeyDown(sender As Object, e As KeyEventArgs) Handles PasswordTextBox1.KeyDown, UsernameTextBox1.KeyDown
         If e.KeyCode = Keys.Enter Then
             OK.PerformClick()
         End If
