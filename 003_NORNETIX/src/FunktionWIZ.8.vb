@@ -26,7 +26,7 @@ Partial Public Class FunktionWIZ
 
     End Sub
 
-    Private Sub RadioButton2_CheckedChanged(sender As Object, e As EventArgs) Handles ToUger.CheckedChanged
+    Private Sub ToUger_CheckedChanged(sender As Object, e As EventArgs) Handles ToUger.CheckedChanged
         Bemanding2box.Visible = True
         Bemanding1box.Text = "Lige uger"
         Bemanding2box.Text = "Ulige uger"
