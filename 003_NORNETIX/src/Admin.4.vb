@@ -4,12 +4,12 @@ Partial Public Class Admin
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Runs on form Load despite its name. It fills seventeen room lists from Rum. ListBox1-4 get
+    ''' Runs on form Load. It fills seventeen room lists from Rum. ListBox1-4 get
     ''' Afd 1 with Bet 1-4, ListBox5-8 get Afd 2, ListBox9-12 get Afd 3, ListBox13-16 get Afd 4, and
     ''' ListBox17 gets the shared rooms (Afd 0, Bet 0). Every query is also limited to the current
     ''' Lnogle.
     ''' </summary>
-    Private Sub TabPage2_Click(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Rumlister_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         '################# RUM #################################################
         Dim stRum As String

@@ -79,7 +79,7 @@ Partial Public Class Admin
     ''' Cancelling the grid's data error stops Windows Forms from showing its default error dialog
     ''' for a cell value it cannot format or parse.
     ''' </summary>
-    Private Sub UlastDGV_DataError(ByVal sender As Object, ByVal e As DataGridViewDataErrorEventArgs) Handles UdstilDGV.DataError
+    Private Sub UdstilDGV_DataError(ByVal sender As Object, ByVal e As DataGridViewDataErrorEventArgs) Handles UdstilDGV.DataError
         e.Cancel = True
 
     End Sub
@@ -206,7 +206,7 @@ Partial Public Class Admin
         GroupBox1.Enabled = True
     End Sub
 
-    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles AfbrydRobot.Click
+    Private Sub AfbrydRobot_Click(sender As Object, e As EventArgs) Handles AfbrydRobot.Click
         ClearRobotGroup()
         LoadRobot()
 
@@ -225,7 +225,7 @@ Partial Public Class Admin
         GroupBox1.Enabled = False
         Button3.Enabled = True
     End Sub
-    Private Sub Button3_Click(ByVal sender As Object, ByVal e As EventArgs) Handles GemRobot.Click
+    Private Sub GemRobot_Click(ByVal sender As Object, ByVal e As EventArgs) Handles GemRobot.Click
 
 
         ' AndAlso binds tighter than OrElse. Emails 1 and 2 are required and must contain both "."
@@ -398,7 +398,7 @@ Partial Public Class Admin
     ''' <summary>
     ''' Id1 "-1" from NedlukLicensNy makes the save handler insert instead of update.
     ''' </summary>
-    Private Sub Button6_Click(sender As Object, e As EventArgs) Handles NyNedluk.Click
+    Private Sub NyNedluk_Click(sender As Object, e As EventArgs) Handles NyNedluk.Click
         NedlukLicensNy()
         Dim message As String = "Vil du bruge denne computers navn? " & SystemInformation.ComputerName
         Dim caption As String = "Computernavn?"
@@ -439,7 +439,7 @@ Partial Public Class Admin
 
     End Sub
 
-    Private Sub Button5_Click(sender As Object, e As EventArgs) Handles GemNedluk.Click
+    Private Sub GemNedluk_Click(sender As Object, e As EventArgs) Handles GemNedluk.Click
         ' valgtpc starts as "-" and gains "value-" per checked plan, so "-" alone means nothing
         ' was checked. Two checked plans with values 3 and 7 give "-3-7-".
         Dim valgtpc As String = "-"
