@@ -8,7 +8,7 @@ Partial Public Class AutoStart
     ''' Håndterer overførsel af plan til databasen
     ''' - Validerer at der er en plan at overføre
     ''' </summary>
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles C.Click
+    Private Sub C_Click(sender As Object, e As EventArgs) Handles C.Click
         ' Validér at der er en plan at overføre
         If currentStaff Is Nothing OrElse currentStaff.Count = 0 Then
             MessageBox.Show("Ingen plan at overføre. Kør 'Opret plan' først.",
