@@ -430,7 +430,7 @@ Public Class ConnectPersonWithImport
     ''' Shows only plan profiles with the selected import Tjnr and makes the last such row current,
     ''' so a pair click uses it. Rows stay hidden until CheckBox1 is checked.
     ''' </summary>
-    Private Sub DGVNornetix_RowEnter(sender As Object, e As DataGridViewCellEventArgs) Handles DGVPersonUpdate.RowEnter
+    Private Sub DGVPersonUpdate_RowEnter(sender As Object, e As DataGridViewCellEventArgs) Handles DGVPersonUpdate.RowEnter
         Dim Tjnr As String = DGVPersonUpdate.Rows(e.RowIndex).Cells("tjnr").Value
         For I = 0 To DGVNornetix.Rows.Count - 1
             If DGVNornetix.Rows(I).Cells("tjnr").Value = Tjnr Then
