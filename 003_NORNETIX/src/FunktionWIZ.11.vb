@@ -299,7 +299,7 @@ Partial Public Class FunktionWIZ
         End If
     End Sub
 
-    Private Sub Form1_MouseMove(sender As Object, e As MouseEventArgs) Handles Me.MouseMove
+    Private Sub FunktionWIZ_MouseMove(sender As Object, e As MouseEventArgs) Handles Me.MouseMove
     End Sub
 
 
@@ -348,7 +348,7 @@ Partial Public Class FunktionWIZ
         End If
     End Sub
 
-    Private Sub CheckBox3_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CheckedboxSammentael.CheckedChanged
+    Private Sub CheckedboxSammentael_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CheckedboxSammentael.CheckedChanged
         If CheckedboxSammentael.Checked = True Then
             Bemanding1box.Left = 21
             ' Bemanding2box is placed 5 pixels right of Bemanding1box. It is recomputed after

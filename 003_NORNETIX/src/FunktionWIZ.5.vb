@@ -64,7 +64,7 @@ Partial Public Class FunktionWIZ
         End Using
     End Sub
 
-    Private Sub LokaleWizard_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FunktionWIZ_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Cursor = Cursors.WaitCursor
         Me.Width = TabControl1.Left + TabControl1.Width + 40
         ' The timers belong to components, so they are disposed together with the form. They drive
