@@ -510,26 +510,26 @@ Partial Public Class ArbejdsTidsRegler
                             Dim RevAntalFælles As Integer = 0
                             Dim RevAntalFællesF As Integer = 0
                             Dim RevAntalFællesM As Integer = 0
-                            Dim Revgh As Integer = 0
+                            Dim RevUge As Integer = 0
 
                             ' This collects the same weekday as Fra for 0 to 15 weeks back, Fra
                             ' itself included, but only dates inside the window. They are stored
                             ' as ",date" items for substring tests.
                             Do
-                                If DatoHelper.datotodate(CStr(Fra.AddDays(0 - (Revgh * 7)))) >= RevStartMonth AndAlso DatoHelper.datotodate(CStr(Fra.AddDays(0 - (Revgh * 7)))) >= DatoHelper.datotodate(CStr(Fra.AddMonths(-3))) Then
+                                If DatoHelper.datotodate(CStr(Fra.AddDays(0 - (RevUge * 7)))) >= RevStartMonth AndAlso DatoHelper.datotodate(CStr(Fra.AddDays(0 - (RevUge * 7)))) >= DatoHelper.datotodate(CStr(Fra.AddMonths(-3))) Then
 
-                                    RevDageAsString &= "," & Fra.AddDays(0 - (Revgh * 7)).ToShortDateString
+                                    RevDageAsString &= "," & Fra.AddDays(0 - (RevUge * 7)).ToShortDateString
 
                                     RevAntalSlet += 1
 
                                 End If
-                                Revgh += 1
-                            Loop Until Revgh > 15
+                                RevUge += 1
+                            Loop Until RevUge > 15
 
-                            Dim Revcgi As Integer = 3
+                            Dim RevUgeInterval As Integer = 3
 
-                            ' The every-third-week pattern (Revcgi 3) is tried first, then every
-                            ' second week (Revcgi 2); once RevHverDag is above 0 the search ends.
+                            ' The every-third-week pattern (RevUgeInterval 3) is tried first, then every
+                            ' second week (RevUgeInterval 2); once RevHverDag is above 0 the search ends.
                             ' RevAntalAlleSlet counts the step dates (0, 3, 6 ... or 0, 2, 4 ...
                             ' weeks back) that lie in the window. RevAntalFælles counts working
                             ' rows on those step dates. RevAntalFællesF and RevAntalFællesM count
@@ -542,11 +542,11 @@ Partial Public Class ArbejdsTidsRegler
                                 RevDageAsStringAlle = ""
                                 RevAntalFællesM = 0
 
-                                If Revcgi = 2 Then
+                                If RevUgeInterval = 2 Then
                                     RevStep = 2
                                 End If
 
-                                If Revcgi = 3 Then
+                                If RevUgeInterval = 3 Then
                                     RevStep = 3
                                 End If
 
@@ -564,7 +564,7 @@ Partial Public Class ArbejdsTidsRegler
                                             RevAntalFælles += 1
                                         End If
                                     Else
-                                        If Revcgi = 2 Then
+                                        If RevUgeInterval = 2 Then
                                             If InStr("," & RevDageAsString & ",", "," & CDate(enkelts_plan(RevD, 0)).ToShortDateString & ",") > 0 AndAlso InStr(",730,760,752,790,900,903,,680,550,950,100,851,853,866,853,370,", "," & enkelts_plan(RevD, 3) & ",") > 0 AndAlso enkelts_plan(RevD, 2) <> "UdenTider" Then
                                                 RevAntalFællesF += 1
                                             End If
@@ -597,19 +597,19 @@ Partial Public Class ArbejdsTidsRegler
                                 ' count, rounded by CInt with banker's rounding, in one offset set
                                 ' and none in the other. Example: 6 step dates need 3, and 5 step
                                 ' dates need CInt(2.5) = 2.
-                                If Revcgi = 3 AndAlso RevAntalAlleSlet >= 3 AndAlso RevAntalFællesF >= CInt(RevAntalAlleSlet * 0.5) AndAlso RevAntalFælles = 0 AndAlso RevAntalFællesM = 0 OrElse Revcgi = 3 AndAlso RevAntalAlleSlet >= 3 AndAlso RevAntalFællesM >= CInt(RevAntalAlleSlet * 0.5) AndAlso RevAntalFælles = 0 AndAlso RevAntalFællesF = 0 Then
+                                If RevUgeInterval = 3 AndAlso RevAntalAlleSlet >= 3 AndAlso RevAntalFællesF >= CInt(RevAntalAlleSlet * 0.5) AndAlso RevAntalFælles = 0 AndAlso RevAntalFællesM = 0 OrElse RevUgeInterval = 3 AndAlso RevAntalAlleSlet >= 3 AndAlso RevAntalFællesM >= CInt(RevAntalAlleSlet * 0.5) AndAlso RevAntalFælles = 0 AndAlso RevAntalFællesF = 0 Then
                                     RevHverDag = 3
                                 End If
                                 ' The every-second-week pattern needs at least 4 step dates, none
                                 ' of them worked, and work on at least CInt(count × 0.6) of the
                                 ' other weeks. Example: 8 step dates need CInt(4.8) = 5.
-                                If Revcgi = 2 AndAlso RevAntalAlleSlet >= 4 AndAlso RevAntalFællesF >= CInt(RevAntalAlleSlet * 0.6) AndAlso RevAntalFælles = 0 Then
+                                If RevUgeInterval = 2 AndAlso RevAntalAlleSlet >= 4 AndAlso RevAntalFællesF >= CInt(RevAntalAlleSlet * 0.6) AndAlso RevAntalFælles = 0 Then
                                     RevHverDag = 2
                                 End If
                                 ' This is only tried in the step-3 pass. If no work is found on
                                 ' any counted date, RevHverDag becomes 1, which gives a conflict
                                 ' without the "(Hver ...)" note.
-                                If Revcgi = 3 AndAlso RevHverDag = 0 AndAlso RevAntalFællesF = 0 AndAlso RevAntalFælles = 0 AndAlso RevAntalFællesM = 0 Then
+                                If RevUgeInterval = 3 AndAlso RevHverDag = 0 AndAlso RevAntalFællesF = 0 AndAlso RevAntalFælles = 0 AndAlso RevAntalFællesM = 0 Then
                                     RevHverDag = 1
                                 End If
 
@@ -617,8 +617,8 @@ Partial Public Class ArbejdsTidsRegler
                                     Exit Do
                                 End If
 
-                                Revcgi -= 1
-                            Loop Until Revcgi < 2
+                                RevUgeInterval -= 1
+                            Loop Until RevUgeInterval < 2
                             If RevHverDag > 0 Then
                                 Dim hver3Dag As String = ""
                                 If RevHverDag >= 2 Then
@@ -1072,18 +1072,18 @@ Partial Public Class ArbejdsTidsRegler
 
                                 For xw As Integer = t + 1 To (enkelts_plan.Length / 8 - 1)
 
-                                    Dim dsa As Date = CDate(enkelts_plan(xw, 0))
-                                    Dim dsaDag As Date = CDate(dsa.ToShortDateString)
+                                    Dim vagtStart As Date = CDate(enkelts_plan(xw, 0))
+                                    Dim vagtDag As Date = CDate(vagtStart.ToShortDateString)
                                     Dim naesteDag As Date = CDate(Fra.AddDays(1).ToShortDateString)
 
                                     ' The next day is fine if any of its rows has "*", "/", "000",
                                     ' "AD" or a BF code. Otherwise the first row past the next day
                                     ' produces the conflict.
-                                    If dsaDag = naesteDag AndAlso (Plan_funk.ConvertToNewCode(enkelts_plan(xw, 3)) = "*" OrElse Plan_funk.ConvertToNewCode(enkelts_plan(xw, 3)) = "/" OrElse Plan_funk.ConvertToNewCode(enkelts_plan(xw, 3)) = "000" OrElse Plan_funk.ConvertToNewCode(enkelts_plan(xw, 3)) = "AD" OrElse InStr("," & BF.ToLower & ",", "," & Plan_funk.ConvertToNewCode(enkelts_plan(xw, 3)).ToString.ToLower & ",") > 0) Then
+                                    If vagtDag = naesteDag AndAlso (Plan_funk.ConvertToNewCode(enkelts_plan(xw, 3)) = "*" OrElse Plan_funk.ConvertToNewCode(enkelts_plan(xw, 3)) = "/" OrElse Plan_funk.ConvertToNewCode(enkelts_plan(xw, 3)) = "000" OrElse Plan_funk.ConvertToNewCode(enkelts_plan(xw, 3)) = "AD" OrElse InStr("," & BF.ToLower & ",", "," & Plan_funk.ConvertToNewCode(enkelts_plan(xw, 3)).ToString.ToLower & ",") > 0) Then
                                         Exit For
                                     End If
 
-                                    If dsaDag > naesteDag Then
+                                    If vagtDag > naesteDag Then
 
                                         Dim ErrorTekst3 As String = Fra.AddDays(1).ToShortDateString & " - " & DatoHelper.Id1toID(Id11, "") & FraCellString & " Burde have en streg/sove dag"
                                         Dim ErrorTekst4 As String = Id11 & "|" & DatoHelper.datotodate(Fra.AddDays(1).ToShortDateString) & "|" & DatoHelper.Date2Weeknumber(CDate(Fra.AddDays(1).ToShortDateString)) & "|" & DatoHelper.Id1toID(Id11, "") & " - Burde have en streg/sove dag"
