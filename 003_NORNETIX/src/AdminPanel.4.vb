@@ -69,25 +69,25 @@ Partial Public Class AdminPanel
             ' The "-" separators become Chr(255) markers so each id is matched whole between
             ' markers. A hyphen inside a plan name is then kept, and only the markers become line
             ' breaks.
-            Dim SuperPlan As String = ds.Tables("Bruger").Rows(i).Item("Super").ToString.Replace("-", Chr(CInt("255")))
+            Dim SuperPlan As String = ds.Tables("Bruger").Rows(i).Item("Super").ToString.Replace("-", Chr(255))
             For k As Integer = 0 To DataGridView2.Rows.Count - 1
                 ' An id may end at a marker or carry a suffix from (1U) to (6U), or (Ø). Example:
                 ' with plans 12 "Nord" and 7 "Syd", "-12-7(2U)-" becomes "Nord (12)" and "Syd (7)
                 ' (2U)" on two lines.
-                SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & Chr(CInt("255")), Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ")" & Chr(CInt("255")))
-                SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(1U)", Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (1U)")
-                SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(2U)", Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (2U)")
-                SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(3U)", Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (3U)")
-                SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(4U)", Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (4U)")
-                SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(5U)", Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (5U)")
-                SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(6U)", Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (6U)")
-                SuperPlan = SuperPlan.Replace(Chr(CInt("255")) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(Ø)", Chr(CInt("255")) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (Ø)")
+                SuperPlan = SuperPlan.Replace(Chr(255) & DataGridView2.Rows(k).Cells("id").Value.ToString & Chr(255), Chr(255) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ")" & Chr(255))
+                SuperPlan = SuperPlan.Replace(Chr(255) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(1U)", Chr(255) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (1U)")
+                SuperPlan = SuperPlan.Replace(Chr(255) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(2U)", Chr(255) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (2U)")
+                SuperPlan = SuperPlan.Replace(Chr(255) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(3U)", Chr(255) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (3U)")
+                SuperPlan = SuperPlan.Replace(Chr(255) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(4U)", Chr(255) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (4U)")
+                SuperPlan = SuperPlan.Replace(Chr(255) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(5U)", Chr(255) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (5U)")
+                SuperPlan = SuperPlan.Replace(Chr(255) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(6U)", Chr(255) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (6U)")
+                SuperPlan = SuperPlan.Replace(Chr(255) & DataGridView2.Rows(k).Cells("id").Value.ToString & "(Ø)", Chr(255) & DataGridView2.Rows(k).Cells("Navn").Value.ToString & " (" & DataGridView2.Rows(k).Cells("id").Value.ToString & ") (Ø)")
 
             Next
             ' Trimming the outer markers first keeps the cell from starting or ending with an
             ' empty line.
-            SuperPlan = SuperPlan.Trim(Chr(CInt("255"))).ToString
-            SuperPlan = SuperPlan.Replace(Chr(CInt("255")), vbNewLine)
+            SuperPlan = SuperPlan.Trim(Chr(255))
+            SuperPlan = SuperPlan.Replace(Chr(255), vbNewLine)
 
             ' The hidden Id1 cell holds UserID, not Id1. The click handlers compare these cells.
             ' Super and SuperUser keep their raw values in hidden columns next to the readable
@@ -167,7 +167,7 @@ Partial Public Class AdminPanel
                 Dim InfomodulApprove As String = ds.Tables("Bruger").Rows(i).Item("InfoModulApprove").ToString
                 ' Stored values are pipe-separated, e.g. "|A|B|" is shown as A and B on two lines.
                 ' The raw string stays in the hidden column.
-                InfomodulApprove = InfomodulApprove.Trim("|").ToString
+                InfomodulApprove = InfomodulApprove.Trim("|")
                 InfomodulApprove = InfomodulApprove.Replace("|", vbNewLine)
 
                 DGVInfomodul.Rows.Add(ds.Tables("Bruger").Rows(i).Item("UserID"), ds.Tables("Bruger").Rows(i).Item("Navn") & " (" & ds.Tables("Bruger").Rows(i).Item("id") & ")", ds.Tables("Bruger").Rows(i).Item("InfoModulApprove").ToString, InfomodulApprove)
@@ -239,7 +239,7 @@ Partial Public Class AdminPanel
         For i As Integer = 0 To ds.Tables("Bruger").Rows.Count - 1
 
             Dim SallaryApprove As String = ds.Tables("Bruger").Rows(i).Item("SallaryApprove").ToString
-            SallaryApprove = SallaryApprove.Trim("|").ToString
+            SallaryApprove = SallaryApprove.Trim("|")
             SallaryApprove = SallaryApprove.Replace("|", vbNewLine)
 
             Longodkend.Rows.Add(ds.Tables("Bruger").Rows(i).Item("UserID"), ds.Tables("Bruger").Rows(i).Item("Navn") & " (" & ds.Tables("Bruger").Rows(i).Item("id") & ")", ds.Tables("Bruger").Rows(i).Item("SallaryApprove").ToString, SallaryApprove)
