@@ -245,10 +245,10 @@ Partial Public Class AutoStart
             Console.WriteLine($"[NORM] Beregner for periode: {startDate:yyyy-MM-dd} til {endDate:yyyy-MM-dd} ({createNumberOfDays} dage)")
 
             Dim NParameter As New Norm.NormParameter
-            NParameter.Plannr = CInt(Plannr.ToString())
-            NParameter.WeekendCountFromDay = CInt("5")
+            NParameter.Plannr = Plannr
+            NParameter.WeekendCountFromDay = 5
             NParameter.WeekendCountFromTime = "15:00"
-            NParameter.WeekendCountToDay = CInt("1")
+            NParameter.WeekendCountToDay = 1
             NParameter.WeekendCountToTime = "07:00"
 
             Dim normObj As Norm = Nothing
