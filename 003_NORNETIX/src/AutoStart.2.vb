@@ -393,13 +393,13 @@ Partial Public Class AutoStart
         ' Create PillButtons positioned on the real buttons' locations,
         ' move the real buttons out of sight, show the PillButtons instead.
         Dim pillBtnDefs As New List(Of Tuple(Of Button, Color)) From {
-            Tuple.Create(DirectCast(ButtonV3, Button), VagtplanColors.PillGreen),
-            Tuple.Create(DirectCast(Button3, Button), VagtplanColors.PillBlue),
-            Tuple.Create(DirectCast(C, Button), VagtplanColors.PillOrange),
-            Tuple.Create(DirectCast(ButtonPrint, Button), VagtplanColors.PillBlue),
-            Tuple.Create(DirectCast(ButtonUndo, Button), VagtplanColors.PillBlue),
-            Tuple.Create(DirectCast(ButtonRedo, Button), VagtplanColors.PillBlue),
-            Tuple.Create(DirectCast(ButtonSavedSchedules, Button), VagtplanColors.PillBlue)
+            Tuple.Create(ButtonV3, VagtplanColors.PillGreen),
+            Tuple.Create(Button3, VagtplanColors.PillBlue),
+            Tuple.Create(C, VagtplanColors.PillOrange),
+            Tuple.Create(ButtonPrint, VagtplanColors.PillBlue),
+            Tuple.Create(ButtonUndo, VagtplanColors.PillBlue),
+            Tuple.Create(ButtonRedo, VagtplanColors.PillBlue),
+            Tuple.Create(ButtonSavedSchedules, VagtplanColors.PillBlue)
         }
 
         Dim topPillButtons As New Dictionary(Of Button, PillButton)
