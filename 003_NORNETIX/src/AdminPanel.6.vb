@@ -59,7 +59,7 @@ Partial Public Class AdminPanel
         ' ParameterGrouddata.Inst. Otherwise connStr1 stays empty.
         If ParameterGrouddata.Inst <> Inst1 Then
 
-            ServicePointManager.SecurityProtocol = CType(3072, SecurityProtocolType)
+            ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
 
             Dim objWSAUTH As Licensnogle_webservices.LnSoapClient = New Licensnogle_webservices.LnSoapClient()
             objWSAUTH.InnerChannel.OperationTimeout = New System.TimeSpan(0, 0, 60)
@@ -131,7 +131,7 @@ Partial Public Class AdminPanel
     End Sub
 
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
-        ServicePointManager.SecurityProtocol = CType(3072, SecurityProtocolType)
+        ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
 
         Dim client As WebClient = New WebClient()
         Dim username As String = ""
@@ -170,7 +170,7 @@ Partial Public Class AdminPanel
     End Sub
 
     Private Sub Button10Longodkender_Click(sender As Object, e As EventArgs)
-        ServicePointManager.SecurityProtocol = CType(3072, SecurityProtocolType)
+        ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
 
         Dim client As WebClient = New WebClient()
         Dim username As String = ""
@@ -225,7 +225,7 @@ Partial Public Class AdminPanel
             Exit Sub
         End If
 
-        ServicePointManager.SecurityProtocol = CType(3072, SecurityProtocolType)
+        ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
 
 
         Dim client As WebClient = New WebClient()
@@ -272,7 +272,7 @@ Partial Public Class AdminPanel
             Exit Sub
         End If
 
-        ServicePointManager.SecurityProtocol = CType(3072, SecurityProtocolType)
+        ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
 
 
         Dim client As WebClient = New WebClient()
@@ -425,7 +425,7 @@ Partial Public Class AdminPanel
     ''' response is not read.
     ''' </summary>
     Private Sub Employee(TopInst As String, Inst As String, Afsnit As String, employeeid As String, Records As List(Of Data))
-        ServicePointManager.SecurityProtocol = CType(3072, SecurityProtocolType)
+        ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
         Dim myuri As New Uri("https://rules.staffing.example/rulesengine/api/rulesengine/v1/employees/add")
 
         'POST
