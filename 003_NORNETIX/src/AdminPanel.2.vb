@@ -31,7 +31,7 @@ Partial Public Class AdminPanel
 
         ' Pass 1 fills the H and HC labels from all licences; pass 2 fills the LH and LHC labels
         ' filtered to the selected licence.
-        For Todro = 1 To 2
+        For gennemloeb = 1 To 2
             ' 1 label1 og label3 
             ' 2 label2 og label4
 
@@ -46,19 +46,19 @@ Partial Public Class AdminPanel
                     LaveCitrix = "CON"
                 End If
                 For Plan = 1 To 3
-                    Dim Fome As String = ""
+                    Dim formNavn As String = ""
 
                     If Plan = 1 Then
 
-                        Fome = "Plan_new"
+                        formNavn = "Plan_new"
                     End If
                     If Plan = 2 Then
 
-                        Fome = "Plan_new_OversigtLon"
+                        formNavn = "Plan_new_OversigtLon"
                     End If
                     If Plan = 3 Then
 
-                        Fome = "Plan_Wish_Planner"
+                        formNavn = "Plan_Wish_Planner"
 
                     End If
                     Dim DsSpeed As New DataSet
@@ -67,7 +67,7 @@ Partial Public Class AdminPanel
                     Dim AplanParam As String = Nothing
                     ' The placeholders in StrLic and the parameters added below must stay in step;
                     ' a placeholder without its parameter makes the query fail.
-                    If Todro = 2 Then
+                    If gennemloeb = 2 Then
                         If DataGridView1.CurrentRow.Index > -1 Then
                             StrLic = " and Lnogle = @Lnogle"
                             LicParam = Convert.ToString(DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells("Licensnogle").Value)
@@ -80,7 +80,7 @@ Partial Public Class AdminPanel
                         End If
                     End If
 
-                    Dim SQL = "select Time, LoadForm,LoadNorm, LoadWorkRules,LoadAvCount  FROM HastigshedsTest  WHERE  Dat = " & DatoHelper.datotodate(DateTimePicker1.Value) & " and Citrix = '" & LaveCitrix & "' and Form = '" & Fome & "' " & StrLic
+                    Dim SQL = "select Time, LoadForm,LoadNorm, LoadWorkRules,LoadAvCount  FROM HastigshedsTest  WHERE  Dat = " & DatoHelper.datotodate(DateTimePicker1.Value) & " and Citrix = '" & LaveCitrix & "' and Form = '" & formNavn & "' " & StrLic
 
                     Dim da As New SqlClient.SqlDataAdapter(SQL, SqlConnection1)
                     If LicParam IsNot Nothing Then da.SelectCommand.Parameters.AddWithValue("@Lnogle", LicParam)
@@ -96,14 +96,14 @@ Partial Public Class AdminPanel
                     For Ro = 0 To DsSpeed.Tables("Speed").Rows.Count - 1
                         ' Each row counts as the largest of its four load columns. Empty strings
                         ' are skipped, and values at or below zero leave it at 0.
-                        Dim width As Decimal = 0
+                        Dim stoersteLoad As Decimal = 0
                         If DsSpeed.Tables("Speed").Rows(Ro)("Time") >= Minimum AndAlso DsSpeed.Tables("Speed").Rows(Ro)("Time") <= Maximum Then
-                            If DsSpeed.Tables("Speed").Rows(Ro)("LoadForm") <> "" AndAlso CDec(DsSpeed.Tables("Speed").Rows(Ro)("LoadForm")) > width Then width = DsSpeed.Tables("Speed").Rows(Ro)("LoadForm")
-                            If DsSpeed.Tables("Speed").Rows(Ro)("LoadNorm") <> "" AndAlso CDec(DsSpeed.Tables("Speed").Rows(Ro)("LoadNorm")) > width Then width = DsSpeed.Tables("Speed").Rows(Ro)("LoadNorm")
-                            If DsSpeed.Tables("Speed").Rows(Ro)("LoadWorkRules") <> "" AndAlso CDec(DsSpeed.Tables("Speed").Rows(Ro)("LoadWorkRules")) > width Then width = DsSpeed.Tables("Speed").Rows(Ro)("LoadWorkRules")
-                            If DsSpeed.Tables("Speed").Rows(Ro)("LoadAvCount") <> "" AndAlso CDec(DsSpeed.Tables("Speed").Rows(Ro)("LoadAvCount")) > width Then width = DsSpeed.Tables("Speed").Rows(Ro)("LoadAvCount")
+                            If DsSpeed.Tables("Speed").Rows(Ro)("LoadForm") <> "" AndAlso CDec(DsSpeed.Tables("Speed").Rows(Ro)("LoadForm")) > stoersteLoad Then stoersteLoad = DsSpeed.Tables("Speed").Rows(Ro)("LoadForm")
+                            If DsSpeed.Tables("Speed").Rows(Ro)("LoadNorm") <> "" AndAlso CDec(DsSpeed.Tables("Speed").Rows(Ro)("LoadNorm")) > stoersteLoad Then stoersteLoad = DsSpeed.Tables("Speed").Rows(Ro)("LoadNorm")
+                            If DsSpeed.Tables("Speed").Rows(Ro)("LoadWorkRules") <> "" AndAlso CDec(DsSpeed.Tables("Speed").Rows(Ro)("LoadWorkRules")) > stoersteLoad Then stoersteLoad = DsSpeed.Tables("Speed").Rows(Ro)("LoadWorkRules")
+                            If DsSpeed.Tables("Speed").Rows(Ro)("LoadAvCount") <> "" AndAlso CDec(DsSpeed.Tables("Speed").Rows(Ro)("LoadAvCount")) > stoersteLoad Then stoersteLoad = DsSpeed.Tables("Speed").Rows(Ro)("LoadAvCount")
 
-                            All(Counti) = width
+                            All(Counti) = stoersteLoad
                             Counti += 1
                         End If
                     Next
@@ -126,7 +126,7 @@ Partial Public Class AdminPanel
                     ' Keeps the division defined when no samples remain; the result then shows
                     ' 0,0000 sec and is coloured green.
                     If IntervaletCount = 0 Then IntervaletCount = 1
-                    If Todro = 1 Then
+                    If gennemloeb = 1 Then
 
                         If Plan = 1 AndAlso CitrixLoadOrPc = 1 Then
                             H1.Text = "PC Load ugeplan    : " & FormatNumber(Ialt / IntervaletCount, 4) & " sec"
