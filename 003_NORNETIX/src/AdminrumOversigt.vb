@@ -11,7 +11,7 @@ Public Class AdminrumOversigt
         SQLconn.Open()
         Try
 
-        Dim test As New DataSet
+        Dim planDs As New DataSet
         Dim dato_min As New DataSet
         Dim dato_max As New DataSet
         Dim Plan_CheckGruppe_tjk As New DataSet
@@ -25,26 +25,26 @@ Public Class AdminrumOversigt
         Dim sqlammen As New SqlClient.SqlDataAdapter(SQLquery, SQLconn)
         sqlammen.SelectCommand.Parameters.AddWithValue("@Lnogle", Lokalnogle)
         sqlammen.SelectCommand.Parameters.AddWithValue("@Plannr", Plan_new_OversigtLon.Plannr)
-        sqlammen.Fill(test, "Plan")
+        sqlammen.Fill(planDs, "Plan")
 
-        Dim AllowAnotherPlanMemberToSee As String = test.Tables("Plan").Rows(0).Item("AllowAnotherPlanMemberToSee").ToString
+        Dim AllowAnotherPlanMemberToSee As String = planDs.Tables("Plan").Rows(0).Item("AllowAnotherPlanMemberToSee").ToString
 
         ' An empty or null value shows as 0. A stored value outside the control's Maximum (365
         ' here, 24 for VagsedlerNorm, 53 for the wish weeks) throws when assigned.
-        If test.Tables("Plan").Rows(0).Item("Besked_antal_dage").ToString = "" Then
+        If planDs.Tables("Plan").Rows(0).Item("Besked_antal_dage").ToString = "" Then
             Besked_antal_dage.Value = 0
         Else
-            Besked_antal_dage.Value = test.Tables("Plan").Rows(0).Item("Besked_antal_dage")
+            Besked_antal_dage.Value = planDs.Tables("Plan").Rows(0).Item("Besked_antal_dage")
         End If
 
-        If test.Tables("Plan").Rows(0).Item("AllowCodeUserChangeNorm").ToString = "" Then
+        If planDs.Tables("Plan").Rows(0).Item("AllowCodeUserChangeNorm").ToString = "" Then
             VagsedlerNorm.Value = 0
         Else
-            VagsedlerNorm.Value = test.Tables("Plan").Rows(0).Item("AllowCodeUserChangeNorm")
+            VagsedlerNorm.Value = planDs.Tables("Plan").Rows(0).Item("AllowCodeUserChangeNorm")
         End If
 
 
-        VagsedlerLoad(VagsedlerDGV, test.Tables("Plan").Rows(0).Item("AllowCodeUserChange").ToString)
+        VagsedlerLoad(VagsedlerDGV, planDs.Tables("Plan").Rows(0).Item("AllowCodeUserChange").ToString)
 
         Dim authentication = New DN2Lkey.AuthenticationHeader()
         authentication.UserName = WsAuthUsername
@@ -59,13 +59,13 @@ Public Class AdminrumOversigt
 
         ' A Boolean column gives "True" from ToString, and a null column gives "", so null reads
         ' as unchecked.
-        If test.Tables("Plan").Rows(0).Item("SendMessageOnlyAccepted").ToString = "True" Then
+        If planDs.Tables("Plan").Rows(0).Item("SendMessageOnlyAccepted").ToString = "True" Then
             SendMessageOnlyAccepted.Checked = True
         Else
             SendMessageOnlyAccepted.Checked = False
         End If
 
-        If test.Tables("Plan").Rows(0).Item("ShowOnlyAcceptPlans").ToString = "True" Then
+        If planDs.Tables("Plan").Rows(0).Item("ShowOnlyAcceptPlans").ToString = "True" Then
             ShowOnlyAcceptPlans.Checked = True
         Else
             ShowOnlyAcceptPlans.Checked = False
@@ -73,17 +73,17 @@ Public Class AdminrumOversigt
 
         'arbejdstidsregler
 
-        If test.Tables("Plan").Rows(0).Item("WorkRules").ToString = "True" Then
+        If planDs.Tables("Plan").Rows(0).Item("WorkRules").ToString = "True" Then
             ArbejdstidsreglerChecked.Checked = True
         Else
             ArbejdstidsreglerChecked.Checked = False
         End If
 
-        NonCodesWeekendsHolydays.Text = test.Tables("Plan").Rows(0).Item("NonCodesWeekendsHolydays").ToString.Trim(",")
+        NonCodesWeekendsHolydays.Text = planDs.Tables("Plan").Rows(0).Item("NonCodesWeekendsHolydays").ToString.Trim(",")
         ' WeekendCountFromTo is stored as "fromDay|fromTime|toDay|toTime". Any other field count
         ' falls back to day 5 at 15:00 through day 1 at 07:00. Day values follow the combo lists
         ' below, where Sunday is 0, not the 0 = Monday numbering of StregdagEfterVagt.
-        Dim WeekendCountFromToString() As String = test.Tables("Plan").Rows(0).Item("WeekendCountFromTo").ToString.Split("|")
+        Dim WeekendCountFromToString() As String = planDs.Tables("Plan").Rows(0).Item("WeekendCountFromTo").ToString.Split("|")
         If WeekendCountFromToString.Length <> 4 Then
             WeekendCountFromToString = "5|15:00|1|07:00".Split("|")
         End If
@@ -94,13 +94,13 @@ Public Class AdminrumOversigt
         ComboBoxCountToDay.SelectedValue = WeekendCountFromToString(2)
         TextBoxCountToDayTime.Text = WeekendCountFromToString(3)
 
-        If IsNumeric(test.Tables("Plan").Rows(0).Item("ForespoergselCantWishWeeksFromNow")) Then
-            ForespoergselCantWishWeeksFromNow.Value = test.Tables("Plan").Rows(0).Item("ForespoergselCantWishWeeksFromNow")
+        If IsNumeric(planDs.Tables("Plan").Rows(0).Item("ForespoergselCantWishWeeksFromNow")) Then
+            ForespoergselCantWishWeeksFromNow.Value = planDs.Tables("Plan").Rows(0).Item("ForespoergselCantWishWeeksFromNow")
         End If
 
         'StregdagEfterVagt
 
-        Dim StregdagEfterVagt As String = test.Tables("Plan").Rows(0).Item("StregdagEfterVagt").ToString
+        Dim StregdagEfterVagt As String = planDs.Tables("Plan").Rows(0).Item("StregdagEfterVagt").ToString
         ' Boxes are only ticked here, never cleared, so this relies on the boxes starting
         ' unchecked.
         If InStr(StregdagEfterVagt, "-0-", CompareMethod.Binary) > 0 Then
@@ -193,19 +193,19 @@ Public Class AdminrumOversigt
         Loop
 
         ' Clears the dataset so "Plan" can be filled again with the other plans.
-        test.Reset()
+        planDs.Reset()
 
         ' Lists only plans with Front = 'Ja' under the same Lnogle, excluding this plan.
         SQLquery = "SELECT  * FROM [Plan] where Front = 'Ja' and Lnogle = @Lnogle and id <> @Plannr"
         Dim sqlammen2 As New SqlClient.SqlDataAdapter(SQLquery, SQLconn)
         sqlammen2.SelectCommand.Parameters.AddWithValue("@Lnogle", Lokalnogle)
         sqlammen2.SelectCommand.Parameters.AddWithValue("@Plannr", Plan_new_OversigtLon.Plannr)
-        sqlammen2.Fill(test, "Plan")
+        sqlammen2.Fill(planDs, "Plan")
 
         Dim kope_people_Autofill As New ArrayList
 
-        For i = 0 To test.Tables("Plan").Rows.Count - 1
-            kope_people_Autofill.Add(New GroupItem(test.Tables("Plan").Rows(i).Item("Navn"), test.Tables("Plan").Rows(i).Item("id")))
+        For i = 0 To planDs.Tables("Plan").Rows.Count - 1
+            kope_people_Autofill.Add(New GroupItem(planDs.Tables("Plan").Rows(i).Item("Navn"), planDs.Tables("Plan").Rows(i).Item("id")))
         Next
 
         If kope_people_Autofill.Count > 0 Then
@@ -285,14 +285,14 @@ Public Class AdminrumOversigt
         SQLconn.ConnectionString = conn(0)
         SQLconn.Open()
         Try
-        Dim test As New DataSet
+        Dim planDs As New DataSet
         Dim SQLquery As String
 
         SQLquery = "SELECT TOP 1   AllowAnotherPlanMemberToSee,AllowCodeUserChangeNorm,SeeOtherChoise,WeekendCountFromTo,ForespoergselCantWishWeeksFromNow, NonCodesWeekendsHolydays,StregdagEfterVagt,NoBlockUserRulesWishPlan,VisAntalICelleBruger, VisAntalICelle, TimerPrUgeNorm,LogoutTime,FaaKompetencerEjIndsaette,WorkRules,ShowOnlyAcceptPlans,FaaKompetencer,ErrorColorFerie,ErrorColorOffTime,ErrorColorUnknow,ErrorColorWrongTime,ErrorColorVikar,ErrorColorSearch,ErrorColorConflikt, ShowNonKompetence,Indsaet_ved_blank_dag,Id1,Besked_antal_dage,Rest_timer_vises,Lukket_rum_farve,SendMessageOnlyAccepted FROM [Plan] where Lnogle = @Lnogle and id = @Plannr"
         Dim sqlammen As New SqlClient.SqlDataAdapter(SQLquery, SQLconn)
         sqlammen.SelectCommand.Parameters.AddWithValue("@Lnogle", Lokalnogle)
         sqlammen.SelectCommand.Parameters.AddWithValue("@Plannr", Plan_new_OversigtLon.Plannr)
-        sqlammen.Fill(test, "Plan")
+        sqlammen.Fill(planDs, "Plan")
         ' SqlCommandBuilder builds the UPDATE from this SELECT. That only works when the selected
         ' columns include the table's primary key or a unique column.
         Dim cb As New SqlClient.SqlCommandBuilder(sqlammen)
@@ -304,7 +304,7 @@ Public Class AdminrumOversigt
         Dim ToTime As String = FormaterTid(TextBoxCountToDayTime.Text)
 
         ' Written in the same four-part form that opdate_Click reads back.
-        test.Tables("Plan").Rows(0).Item("WeekendCountFromTo") = ComboBoxCountFromDay.SelectedValue & "|" & FromTime & "|" & ComboBoxCountToDay.SelectedValue & "|" & ToTime
+        planDs.Tables("Plan").Rows(0).Item("WeekendCountFromTo") = ComboBoxCountFromDay.SelectedValue & "|" & FromTime & "|" & ComboBoxCountToDay.SelectedValue & "|" & ToTime
 
 
         Dim AllowAnotherPlanMemberToSee As String = "-"
@@ -315,28 +315,28 @@ Public Class AdminrumOversigt
             End If
         Next
         ' With nothing checked this stays "-"; with ids 4 and 9 checked it becomes "-4-9-".
-        test.Tables("Plan").Rows(0).Item("AllowAnotherPlanMemberToSee") = AllowAnotherPlanMemberToSee
+        planDs.Tables("Plan").Rows(0).Item("AllowAnotherPlanMemberToSee") = AllowAnotherPlanMemberToSee
 
-        test.Tables("Plan").Rows(0).Item("Besked_antal_dage") = Besked_antal_dage.Value
+        planDs.Tables("Plan").Rows(0).Item("Besked_antal_dage") = Besked_antal_dage.Value
 
         ' Also pushed onto Plan_new_OversigtLon so the open plan uses the new value without
         ' reloading.
         Plan_new_OversigtLon.Send_besked_til_bruger_ved_andring_dage_for = Besked_antal_dage.Value
 
-        test.Tables("Plan").Rows(0).Item("AllowCodeUserChangeNorm") = VagsedlerNorm.Value
+        planDs.Tables("Plan").Rows(0).Item("AllowCodeUserChangeNorm") = VagsedlerNorm.Value
         Try
-            test.Tables("Plan").Rows(0).Item("SendMessageOnlyAccepted") = SendMessageOnlyAccepted.Checked
+            planDs.Tables("Plan").Rows(0).Item("SendMessageOnlyAccepted") = SendMessageOnlyAccepted.Checked
             Plan_new_OversigtLon.SendMessageOnlyAccepted = SendMessageOnlyAccepted.Checked
         Catch ex As Exception
 
         End Try
-        test.Tables("Plan").Rows(0).Item("ShowOnlyAcceptPlans") = ShowOnlyAcceptPlans.Checked
+        planDs.Tables("Plan").Rows(0).Item("ShowOnlyAcceptPlans") = ShowOnlyAcceptPlans.Checked
 
 
-        test.Tables("Plan").Rows(0).Item("WorkRules") = ArbejdstidsreglerChecked.Checked
+        planDs.Tables("Plan").Rows(0).Item("WorkRules") = ArbejdstidsreglerChecked.Checked
         ' Only the stored value is trimmed; the text box keeps what the user is typing.
-        test.Tables("Plan").Rows(0).Item("NonCodesWeekendsHolydays") = NonCodesWeekendsHolydays.Text.Trim.Trim(",").Trim
-        test.Tables("Plan").Rows(0).Item("ForespoergselCantWishWeeksFromNow") = ForespoergselCantWishWeeksFromNow.Value
+        planDs.Tables("Plan").Rows(0).Item("NonCodesWeekendsHolydays") = NonCodesWeekendsHolydays.Text.Trim.Trim(",").Trim
+        planDs.Tables("Plan").Rows(0).Item("ForespoergselCantWishWeeksFromNow") = ForespoergselCantWishWeeksFromNow.Value
 
         'StregdagEfterVagt
         Dim StregdagEfterVagt As String = "-"
@@ -361,11 +361,11 @@ Public Class AdminrumOversigt
         If StregSunday.Checked = True Then
             StregdagEfterVagt = StregdagEfterVagt & "6-"
         End If
-        test.Tables("Plan").Rows(0).Item("StregdagEfterVagt") = StregdagEfterVagt
+        planDs.Tables("Plan").Rows(0).Item("StregdagEfterVagt") = StregdagEfterVagt
 
         ' Writes the row only if a value differs from what was read. If another user changed the
         ' row in the meantime, the builder's concurrency check makes this fail.
-        sqlammen.Update(test, "Plan")
+        sqlammen.Update(planDs, "Plan")
         Finally
             SQLconn.Close()
         End Try
