@@ -152,23 +152,23 @@ Public Class CodeToFromDB
     Public Shared Sub DeleteNorm(UserID As Integer, FromDat As Integer, ToDat As Integer, Plannr As Integer, Tjnr As String, AfdCode As String, Optional DeleteNormOptaelling As Boolean = True, Optional deleteOnlyWorkRules As Boolean = False, Optional deleteOnlyNorm As Boolean = False, Optional OnlyWishPlan As Boolean = False)
         If DeleteNormOptaelling Then
             If Not deleteOnlyWorkRules Then
-                Dim SQLTest As String = ""
+                Dim SQLWhere As String = ""
                 If UserID > 0 Then
-                    SQLTest = " UserID = " & UserID
+                    SQLWhere = " UserID = " & UserID
                 End If
                 If FromDat = 0 And ToDat = 0 Then
-                    Dim num_row As Integer = connect_db.SQL_command("Delete FROM normTimer where " & SQLTest & "  ")
+                    Dim num_row As Integer = connect_db.SQL_command("Delete FROM normTimer where " & SQLWhere & "  ")
 
                 Else
                     If Plannr > 0 Then
-                        If SQLTest <> "" Then SQLTest &= " and "
-                        SQLTest &= " Aplan = " & Plannr & " and  Lnogle =  '" & ParameterGrouddata.Lokalnogle & "' "
-                        If OnlyWishPlan Then SQLTest &= " and Result like '%(W)%' "
+                        If SQLWhere <> "" Then SQLWhere &= " and "
+                        SQLWhere &= " Aplan = " & Plannr & " and  Lnogle =  '" & ParameterGrouddata.Lokalnogle & "' "
+                        If OnlyWishPlan Then SQLWhere &= " and Result like '%(W)%' "
                     End If
 
                     If FromDat = ToDat Then
                         If Plannr > 0 Then
-                            Dim num_row As Integer = connect_db.SQL_command("Delete FROM normTimer where " & SQLTest & " and startPeriode <= " & FromDat & " and endPeriode >= " & FromDat & " ")
+                            Dim num_row As Integer = connect_db.SQL_command("Delete FROM normTimer where " & SQLWhere & " and startPeriode <= " & FromDat & " and endPeriode >= " & FromDat & " ")
                         Else
                             If Tjnr <> "" Then
                                 Dim num_row As Integer = connect_db.SQL_command("Delete FROM normTimer where UserID = " & UserID & " and Lnogle =  '" & ParameterGrouddata.Lokalnogle & "'  and startPeriode <= " & FromDat & " and endPeriode >= " & FromDat & " or   Tjnr = '" & Tjnr & "' and AfdCode = '" & AfdCode & "' and  startPeriode <= " & FromDat & " and endPeriode >= " & FromDat & "")
@@ -177,7 +177,7 @@ Public Class CodeToFromDB
                             End If
                         End If
                     Else
-                        connect_db.SQL_command("Delete FROM normTimer where " & SQLTest & " and " & FromDat & " <= endPeriode  and " & ToDat & " >= startPeriode ")
+                        connect_db.SQL_command("Delete FROM normTimer where " & SQLWhere & " and " & FromDat & " <= endPeriode  and " & ToDat & " >= startPeriode ")
                     End If
 
                 End If
@@ -187,17 +187,17 @@ Public Class CodeToFromDB
 
         If DeleteNormOptaelling Then
             If Not deleteOnlyNorm Then
-                Dim SQLTest As String = ""
+                Dim SQLWhere As String = ""
                 If UserID > 0 Then
-                    SQLTest = " UserID = " & UserID
+                    SQLWhere = " UserID = " & UserID
                 End If
                 If Plannr > 0 Then
-                    If SQLTest <> "" Then SQLTest &= " and "
-                    SQLTest &= " Aplan = " & Plannr & " and Lnogle = '" & ParameterGrouddata.Lokalnogle & "'"
+                    If SQLWhere <> "" Then SQLWhere &= " and "
+                    SQLWhere &= " Aplan = " & Plannr & " and Lnogle = '" & ParameterGrouddata.Lokalnogle & "'"
                 End If
                 If FromDat = ToDat Then
                     If Plannr > 0 Then
-                        connect_db.SQL_command("Delete FROM workRulesSaved where " & SQLTest & " and " & FromDat & " <= endPeriode  and " & ToDat & " >= startPeriode ")
+                        connect_db.SQL_command("Delete FROM workRulesSaved where " & SQLWhere & " and " & FromDat & " <= endPeriode  and " & ToDat & " >= startPeriode ")
                     Else
                         If Tjnr <> "" Then
                             connect_db.SQL_command("Delete FROM workRulesSaved where UserID = " & UserID & " and Lnogle =  '" & ParameterGrouddata.Lokalnogle & "'  and " & FromDat & " <= endPeriode  and " & FromDat & " >= startPeriode or   Tjnr = '" & Tjnr & "' and AfdCode = '" & AfdCode & "' and  startPeriode <= " & FromDat & " and endPeriode >= " & FromDat & "")
@@ -206,7 +206,7 @@ Public Class CodeToFromDB
                         End If
                     End If
                 Else
-                    connect_db.SQL_command("Delete FROM workRulesSaved where " & SQLTest & " and " & FromDat & " <= endPeriode  and " & ToDat & " >= startPeriode ")
+                    connect_db.SQL_command("Delete FROM workRulesSaved where " & SQLWhere & " and " & FromDat & " <= endPeriode  and " & ToDat & " >= startPeriode ")
                 End If
             End If
         End If
@@ -305,14 +305,14 @@ Public Class CodeToFromDB
 
         Dim serviceUri As Uri = New Uri("https://rulesengine.example/api/rulesengine/v1/shifts/add")
 
-        Dim garbage = New Helper.CB1
-        garbage.topInstitutionId = TopInst
-        garbage.institutionId = Inst
-        garbage.departmentId = AfdCode
-        garbage.employeeId = employeeid
-        garbage.shifts = Records
+        Dim shiftsRequest = New Helper.CB1
+        shiftsRequest.topInstitutionId = TopInst
+        shiftsRequest.institutionId = Inst
+        shiftsRequest.departmentId = AfdCode
+        shiftsRequest.employeeId = employeeid
+        shiftsRequest.shifts = Records
 
-        Dim jsonData As Object = JsonConvert.SerializeObject(garbage)
+        Dim jsonData As Object = JsonConvert.SerializeObject(shiftsRequest)
         Dim jsonDataBytes = System.Text.Encoding.UTF8.GetBytes(jsonData)
 
         Return SendRequest(serviceUri, jsonDataBytes, "application/json", "POST")
