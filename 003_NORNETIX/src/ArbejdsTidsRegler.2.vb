@@ -510,16 +510,16 @@ Partial Public Class ArbejdsTidsRegler
                             If InStr(Undtagelser, "|" & Items(j + 2) & ",") > 0 Then
 
                                 VagtType = "Undtagelse"
-                                Dim Tester6 As String() = Undtagelser.Trim(","c).Split("|")
+                                Dim undtagelsesPoster As String() = Undtagelser.Trim(","c).Split("|")
 
 
-                                For grp = 0 To Tester6.Count - 1
+                                For grp = 0 To undtagelsesPoster.Count - 1
 
-                                    If Tester6(grp).Split(",")(0) = Items(j + 2) Then
-                                        Dim Tester7 As String() = Tester6(grp).Split(",")
-                                        Undtagelse = CInt(Tester7(1))
-                                        Undtagelse1 = CBool(Tester7(2))
-                                        Undtagelse2 = CBool(Tester7(2))
+                                    If undtagelsesPoster(grp).Split(",")(0) = Items(j + 2) Then
+                                        Dim undtagelsesFelter As String() = undtagelsesPoster(grp).Split(",")
+                                        Undtagelse = CInt(undtagelsesFelter(1))
+                                        Undtagelse1 = CBool(undtagelsesFelter(2))
+                                        Undtagelse2 = CBool(undtagelsesFelter(2))
                                         Exit For
                                     End If
                                 Next
