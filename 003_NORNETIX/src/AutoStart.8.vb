@@ -291,14 +291,14 @@ Partial Public Class AutoStart
 
                     SchedulerModuleV2.WriteToLogFile($"[NORM-WORKER STATE] {emp.Name} (ID={emp.ID}): KodeId.Count={emp.ScheduleUgeplanKodeId.Count}, VagtID.Count={emp.ScheduleVagtID.Count}")
                     For dbg As Integer = 0 To createNumberOfDays - 1
-                        Dim hasSched = emp.Schedule(dbg)
+                        Dim schedVal = emp.Schedule(dbg)
                         Dim hasKodeId = emp.ScheduleUgeplanKodeId.ContainsKey(dbg)
                         Dim hasVagtId = emp.ScheduleVagtID.ContainsKey(dbg)
                         Dim kodeIdVal = If(hasKodeId, emp.ScheduleUgeplanKodeId(dbg), "")
                         Dim vagtIdVal = If(hasVagtId, emp.ScheduleVagtID(dbg), "")
                         Dim normKoder = demoFilterOmsKoder(dbg, 1)
-                        If hasSched <> "-" OrElse hasKodeId OrElse hasVagtId OrElse normKoder <> "" Then
-                            SchedulerModuleV2.WriteToLogFile($"[NORM-WORKER] {emp.Name} dag{dbg} dato={demoFilterOmsKoder(dbg, 0)} sched='{hasSched}' kodeId='{kodeIdVal}' vagtId='{If(vagtIdVal.Length > 8, vagtIdVal.Substring(0, 8), vagtIdVal)}' wsKoder='{If(normKoder.Length > 50, normKoder.Substring(0, 50), normKoder)}'")
+                        If schedVal <> "-" OrElse hasKodeId OrElse hasVagtId OrElse normKoder <> "" Then
+                            SchedulerModuleV2.WriteToLogFile($"[NORM-WORKER] {emp.Name} dag{dbg} dato={demoFilterOmsKoder(dbg, 0)} sched='{schedVal}' kodeId='{kodeIdVal}' vagtId='{If(vagtIdVal.Length > 8, vagtIdVal.Substring(0, 8), vagtIdVal)}' wsKoder='{If(normKoder.Length > 50, normKoder.Substring(0, 50), normKoder)}'")
                         End If
                     Next
 
