@@ -14,12 +14,12 @@ Public Class Backup_Plans_Tlf
             Cn.Open()
             Dim ds As DataSet = New DataSet
             Dim da As SqlDataAdapter
-            Dim DnoBedst As String
+            Dim sql As String
             ds.Reset()
 
-            DnoBedst = "Select TOP 1 Id1, OversigtPlan from Admin_afd where Lnogle = @Lnogle "
+            sql = "Select TOP 1 Id1, OversigtPlan from Admin_afd where Lnogle = @Lnogle "
 
-            da = New SqlDataAdapter(DnoBedst, Cn)
+            da = New SqlDataAdapter(sql, Cn)
             da.SelectCommand.Parameters.AddWithValue("@Lnogle", Lokalnogle & "")
             da.Fill(ds, "Admin")
 
