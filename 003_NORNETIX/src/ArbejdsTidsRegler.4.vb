@@ -405,17 +405,17 @@ Partial Public Class ArbejdsTidsRegler
                                 Next
 
                                 If Sameday = False Then
-                                    Dim temp78 As String = ""
+                                    Dim RegelTekst As String = ""
                                     Dim ErrorTekst As String = ""
 
-                                    temp78 = CDate(enkelts_plan(t, 0)) & " - " & DatoHelper.Id1toID(Id11, "") & " * Kan ikke have kode " & Plan_funk.ConvertToNewCode(enkelts_plan(t, 3)) & " - Afviklet/udbetalt for meget SHF!!!"
+                                    RegelTekst = CDate(enkelts_plan(t, 0)) & " - " & DatoHelper.Id1toID(Id11, "") & " * Kan ikke have kode " & Plan_funk.ConvertToNewCode(enkelts_plan(t, 3)) & " - Afviklet/udbetalt for meget SHF!!!"
                                     ErrorTekst = Id11 & "|" & DatoHelper.datotodate(CStr(CDate(enkelts_plan(t, 0)))) & "|" & DatoHelper.Date2Weeknumber(CDate(enkelts_plan(t, 0))) & "|" & DatoHelper.Id1toID(Id11, "") & "* - Kan ikke have kode " & Plan_funk.ConvertToNewCode(enkelts_plan(t, 3)) & " Afviklet/udbetalt for meget SHF!!!"
 
                                     If InStr(ArbejdsTiderKonflikter, ErrorTekst) = 0 Then
-                                        If FejlAcceptCheck(AcceptDataset, temp78) Then
+                                        If FejlAcceptCheck(AcceptDataset, RegelTekst) Then
                                         Else
                                             ArbejdsTiderKonflikter = ArbejdsTiderKonflikter & ErrorTekst & Chr(255)
-                                            ArbejdsregelText = ArbejdsregelText & temp78 & vbCrLf
+                                            ArbejdsregelText = ArbejdsregelText & RegelTekst & vbCrLf
                                         End If
                                     End If
                                 End If
@@ -1162,18 +1162,18 @@ Partial Public Class ArbejdsTidsRegler
                                     End If
                                 End If
                             End If
-                            Dim temp1 As String = ""
-                            Dim temp77 As String = ""
+                            Dim RegelTekst As String = ""
+                            Dim KonfliktTekst As String = ""
 
-                            temp1 = Fra2.ToShortDateString & " - " & DatoHelper.Id1toID(Id11, "") & FraCellString & " Der er overlap af arbejdstid"
-                            temp77 = Id11 & "|" & DatoHelper.datotodate(Fra2.ToShortDateString()) & "|" & DatoHelper.Date2Weeknumber(CDate(Fra2.ToShortDateString)) & "|" & DatoHelper.Id1toID(Id11, "") & " - Der er overlap af arbejdstid"
+                            RegelTekst = Fra2.ToShortDateString & " - " & DatoHelper.Id1toID(Id11, "") & FraCellString & " Der er overlap af arbejdstid"
+                            KonfliktTekst = Id11 & "|" & DatoHelper.datotodate(Fra2.ToShortDateString()) & "|" & DatoHelper.Date2Weeknumber(CDate(Fra2.ToShortDateString)) & "|" & DatoHelper.Id1toID(Id11, "") & " - Der er overlap af arbejdstid"
 
-                            If InStr(ArbejdsTiderKonflikter, temp77) = 0 Then
-                                If FejlAcceptCheck(AcceptDataset, temp1) Then
+                            If InStr(ArbejdsTiderKonflikter, KonfliktTekst) = 0 Then
+                                If FejlAcceptCheck(AcceptDataset, RegelTekst) Then
                                 Else
 
-                                    ArbejdsTiderKonflikter = ArbejdsTiderKonflikter & temp77 & Chr(255)
-                                    ArbejdsregelText = ArbejdsregelText & temp1 & vbCrLf
+                                    ArbejdsTiderKonflikter = ArbejdsTiderKonflikter & KonfliktTekst & Chr(255)
+                                    ArbejdsregelText = ArbejdsregelText & RegelTekst & vbCrLf
 
                                 End If
                             End If
@@ -1210,14 +1210,14 @@ Partial Public Class ArbejdsTidsRegler
 
                                 For f As Integer = 0 To ts.Days
                                     If periodeFra.AddDays(f).ToShortDateString = Fra2.ToShortDateString AndAlso enkelts_plan(t, 2) = "Normal" AndAlso enkelts_plan(t + 1, 2) = "Normal" Then
-                                        Dim temp1 As String = Fra2.ToShortDateString & " - " & DatoHelper.Id1toID(Id11, "") & FraCellString & " Der er overlap af arbejdstid"
-                                        Dim temp77 As String = Id11 & "|" & DatoHelper.datotodate(Fra2.ToShortDateString) & "|" & DatoHelper.Date2Weeknumber(CDate(Fra2.ToShortDateString)) & "|" & DatoHelper.Id1toID(Id11, "") & " - Der er overlap af arbejdstid"
+                                        Dim RegelTekst As String = Fra2.ToShortDateString & " - " & DatoHelper.Id1toID(Id11, "") & FraCellString & " Der er overlap af arbejdstid"
+                                        Dim KonfliktTekst As String = Id11 & "|" & DatoHelper.datotodate(Fra2.ToShortDateString) & "|" & DatoHelper.Date2Weeknumber(CDate(Fra2.ToShortDateString)) & "|" & DatoHelper.Id1toID(Id11, "") & " - Der er overlap af arbejdstid"
 
-                                        If InStr(ArbejdsTiderKonflikter, temp77) = 0 Then
-                                            If FejlAcceptCheck(AcceptDataset, temp1) Then
+                                        If InStr(ArbejdsTiderKonflikter, KonfliktTekst) = 0 Then
+                                            If FejlAcceptCheck(AcceptDataset, RegelTekst) Then
                                             Else
-                                                ArbejdsTiderKonflikter = ArbejdsTiderKonflikter & temp77 & Chr(255)
-                                                ArbejdsregelText = ArbejdsregelText & temp1 & vbCrLf
+                                                ArbejdsTiderKonflikter = ArbejdsTiderKonflikter & KonfliktTekst & Chr(255)
+                                                ArbejdsregelText = ArbejdsregelText & RegelTekst & vbCrLf
                                             End If
                                         End If
                                         Exit For
