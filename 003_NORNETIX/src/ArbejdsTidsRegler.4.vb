@@ -1551,27 +1551,27 @@ Partial Public Class ArbejdsTidsRegler
                                 ' Only future shifts are reported, and code 577 (ArbejdsCodes) is
                                 ' left out.
                                 If DiffCheck = False AndAlso Fra > Now AndAlso InStr(ArbejdsCodes, "," & enkelts_plan(t, 3) & ",") = 0 Then
-                                    Dim tmp1 As String = samletMAAT / 60
-                                    If InStr(tmp1, ",") > 0 Then
-                                        tmp1 = tmp1.Substring(0, InStr(tmp1, ",") - 1)
+                                    Dim timerSamlet As String = samletMAAT / 60
+                                    If InStr(timerSamlet, ",") > 0 Then
+                                        timerSamlet = timerSamlet.Substring(0, InStr(timerSamlet, ",") - 1)
                                     End If
-                                    Dim tmp6 As String = samletMAAT - (CInt(tmp1) * 60)
+                                    Dim minutterSamlet As String = samletMAAT - (CInt(timerSamlet) * 60)
 
-                                    If tmp6.Length = 1 Then
-                                        tmp6 = "0" & tmp6
+                                    If minutterSamlet.Length = 1 Then
+                                        minutterSamlet = "0" & minutterSamlet
                                     End If
-                                    Dim tmp2 As String = ArbejdsTid.MIAT / 60
-                                    If InStr(tmp2, ",") > 0 Then
-                                        tmp2 = tmp2.Substring(0, InStr(tmp2, ",") - 1)
+                                    Dim timerMIAT As String = ArbejdsTid.MIAT / 60
+                                    If InStr(timerMIAT, ",") > 0 Then
+                                        timerMIAT = timerMIAT.Substring(0, InStr(timerMIAT, ",") - 1)
                                     End If
-                                    Dim tmp7 As String = ArbejdsTid.MIAT - (CInt(tmp2) * 60)
+                                    Dim minutterMIAT As String = ArbejdsTid.MIAT - (CInt(timerMIAT) * 60)
 
-                                    If tmp7.Length = 1 Then
-                                        tmp7 = "0" & tmp7
+                                    If minutterMIAT.Length = 1 Then
+                                        minutterMIAT = "0" & minutterMIAT
                                     End If
 
-                                    Dim ErrorTekst1 As String = Fra.ToShortDateString & " - " & DatoHelper.Id1toID(Id11, "") & FraCellString & " For kort arbejdstid: " & tmp1 & ":" & tmp6 & " timer. Skal min. være: " & tmp2 & ":" & tmp7
-                                    Dim ErrorTekst2 As String = Id11 & "|" & DatoHelper.datotodate(Fra.ToShortDateString()) & "|" & DatoHelper.Date2Weeknumber(CDate(Fra.ToShortDateString)) & "|" & DatoHelper.Id1toID(Id11, "") & " - For kort arbejdstid: " & tmp1 & ":" & tmp6 & " timer. Skal min. være: " & tmp2 & ":" & tmp7
+                                    Dim ErrorTekst1 As String = Fra.ToShortDateString & " - " & DatoHelper.Id1toID(Id11, "") & FraCellString & " For kort arbejdstid: " & timerSamlet & ":" & minutterSamlet & " timer. Skal min. være: " & timerMIAT & ":" & minutterMIAT
+                                    Dim ErrorTekst2 As String = Id11 & "|" & DatoHelper.datotodate(Fra.ToShortDateString()) & "|" & DatoHelper.Date2Weeknumber(CDate(Fra.ToShortDateString)) & "|" & DatoHelper.Id1toID(Id11, "") & " - For kort arbejdstid: " & timerSamlet & ":" & minutterSamlet & " timer. Skal min. være: " & timerMIAT & ":" & minutterMIAT
 
                                     If FejlAcceptCheck(AcceptDataset, ErrorTekst1) Then
                                     Else
