@@ -1626,10 +1626,10 @@ Partial Public Class ArbejdsTidsRegler
                         ' whatever was set so far.
                         Try
                             For h As Integer = 0 To holdpå11timer.Length - 1
-                                Dim temp33 As String() = holdpå11timer(h).Split("|")
-                                If CDate(temp33(0)).ToShortDateString = periodeFra.AddDays(i11timer).ToShortDateString Then
-                                    fejlkonkatenering = CInt(temp33(1))
-                                    Dim TimeSpans = TimeSpan.FromMinutes(CInt(temp33(1)))
+                                Dim hvileDele As String() = holdpå11timer(h).Split("|")
+                                If CDate(hvileDele(0)).ToShortDateString = periodeFra.AddDays(i11timer).ToShortDateString Then
+                                    fejlkonkatenering = CInt(hvileDele(1))
+                                    Dim TimeSpans = TimeSpan.FromMinutes(CInt(hvileDele(1)))
                                     Dim tekst5 As String = TimeSpans.Minutes
                                     If tekst5.Length = 1 Then
                                         tekst5 = "0" & tekst5
