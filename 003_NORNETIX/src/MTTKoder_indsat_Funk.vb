@@ -520,7 +520,6 @@ Module MTTKoder_indsat_Funk
     ''' exception is swallowed, and the result reached so far is returned.
     ''' </summary>
     Function AdjustTimeGrid(ByRef Sender As DataGridView, RowEdit As Integer, Optional DoChange As Boolean = True)
-        Dim AAA As Integer = RowEdit
         Dim Changed As Boolean = False
         Try
             ' Only rows whose code appears in this comma-wrapped list, and whose times are
@@ -533,31 +532,31 @@ Module MTTKoder_indsat_Funk
 
 
             If Sender.Rows.Count > 1 Then
-                If AAA > 0 AndAlso Sender.Rows.Item(AAA - 1).Cells(1).Value IsNot Nothing AndAlso Sender.Rows.Item(AAA - 1).Cells(2).Value IsNot Nothing AndAlso Sender.Rows.Item(AAA).Cells(1).Value IsNot Nothing AndAlso Sender.Rows.Item(AAA).Cells(2).Value IsNot Nothing AndAlso IsNumeric(Sender.Rows.Item(AAA - 1).Cells(1).Value.ToString.Replace(":", "")) AndAlso IsNumeric(Sender.Rows.Item(AAA - 1).Cells(2).Value.ToString.Replace(":", "")) AndAlso InStr(TjekKoder, "," & Sender.Rows.Item(AAA - 1).Cells(3).Value & ",") > 0 Then
-                    If IsNumeric(Sender.Rows.Item(AAA).Cells(1).Value.ToString.Replace(":", "")) AndAlso IsNumeric(Sender.Rows.Item(AAA).Cells(2).Value.ToString.Replace(":", "")) AndAlso InStr(TjekKoder, "," & Sender.Rows.Item(AAA).Cells(3).Value & ",") > 0 Then
+                If RowEdit > 0 AndAlso Sender.Rows.Item(RowEdit - 1).Cells(1).Value IsNot Nothing AndAlso Sender.Rows.Item(RowEdit - 1).Cells(2).Value IsNot Nothing AndAlso Sender.Rows.Item(RowEdit).Cells(1).Value IsNot Nothing AndAlso Sender.Rows.Item(RowEdit).Cells(2).Value IsNot Nothing AndAlso IsNumeric(Sender.Rows.Item(RowEdit - 1).Cells(1).Value.ToString.Replace(":", "")) AndAlso IsNumeric(Sender.Rows.Item(RowEdit - 1).Cells(2).Value.ToString.Replace(":", "")) AndAlso InStr(TjekKoder, "," & Sender.Rows.Item(RowEdit - 1).Cells(3).Value & ",") > 0 Then
+                    If IsNumeric(Sender.Rows.Item(RowEdit).Cells(1).Value.ToString.Replace(":", "")) AndAlso IsNumeric(Sender.Rows.Item(RowEdit).Cells(2).Value.ToString.Replace(":", "")) AndAlso InStr(TjekKoder, "," & Sender.Rows.Item(RowEdit).Cells(3).Value & ",") > 0 Then
 
                         ' A pair is left alone when the upper code is in DontJustifDown and the
                         ' lower code in DontJustifUP, or the other way round.
-                        If InStr(DontJustifDown, "," & Sender.Rows.Item(AAA - 1).Cells(3).Value & ",") > 0 AndAlso InStr(DontJustifUP, "," & Sender.Rows.Item(AAA).Cells(3).Value & ",") > 0 Then
+                        If InStr(DontJustifDown, "," & Sender.Rows.Item(RowEdit - 1).Cells(3).Value & ",") > 0 AndAlso InStr(DontJustifUP, "," & Sender.Rows.Item(RowEdit).Cells(3).Value & ",") > 0 Then
                         Else
-                            If InStr(DontJustifUP, "," & Sender.Rows.Item(AAA - 1).Cells(3).Value & ",") > 0 AndAlso InStr(DontJustifDown, "," & Sender.Rows.Item(AAA).Cells(3).Value & ",") > 0 Then
+                            If InStr(DontJustifUP, "," & Sender.Rows.Item(RowEdit - 1).Cells(3).Value & ",") > 0 AndAlso InStr(DontJustifDown, "," & Sender.Rows.Item(RowEdit).Cells(3).Value & ",") > 0 Then
                             Else
                                 ' When 640 and 100 sit next to each other they are left alone. The
                                 ' same code twice is still adjusted.
-                                If InStr(",640,100,", "," & Sender.Rows.Item(AAA - 1).Cells(3).Value & ",") > 0 AndAlso InStr(",640,100,", "," & Sender.Rows.Item(AAA).Cells(3).Value & ",") > 0 AndAlso Sender.Rows.Item(AAA - 1).Cells(3).Value <> Sender.Rows.Item(AAA).Cells(3).Value Then
+                                If InStr(",640,100,", "," & Sender.Rows.Item(RowEdit - 1).Cells(3).Value & ",") > 0 AndAlso InStr(",640,100,", "," & Sender.Rows.Item(RowEdit).Cells(3).Value & ",") > 0 AndAlso Sender.Rows.Item(RowEdit - 1).Cells(3).Value <> Sender.Rows.Item(RowEdit).Cells(3).Value Then
                                 Else
 
 
-                                    Dim TimeUpStart As Integer = Sender.Rows.Item(AAA - 1).Cells(1).Value.ToString.Replace(":", "")
-                                    Dim TimeUpEnd As Integer = Sender.Rows.Item(AAA - 1).Cells(2).Value.ToString.Replace(":", "")
+                                    Dim TimeUpStart As Integer = Sender.Rows.Item(RowEdit - 1).Cells(1).Value.ToString.Replace(":", "")
+                                    Dim TimeUpEnd As Integer = Sender.Rows.Item(RowEdit - 1).Cells(2).Value.ToString.Replace(":", "")
                                     ' Here the upper row's start is moved back a day instead of
                                     ' its end forward. For example, 2200-0600 becomes -200-600,
                                     ' and a lower row 0400-0800 then trims the upper end to 0400.
                                     If TimeUpStart >= TimeUpEnd Then
                                         TimeUpStart = TimeUpStart - 2400
                                     End If
-                                    Dim TimeDownStart As Integer = Sender.Rows.Item(AAA).Cells(1).Value.ToString.Replace(":", "")
-                                    Dim TimeDownEnd As Integer = Sender.Rows.Item(AAA).Cells(2).Value.ToString.Replace(":", "")
+                                    Dim TimeDownStart As Integer = Sender.Rows.Item(RowEdit).Cells(1).Value.ToString.Replace(":", "")
+                                    Dim TimeDownEnd As Integer = Sender.Rows.Item(RowEdit).Cells(2).Value.ToString.Replace(":", "")
                                     If TimeDownStart >= TimeDownEnd Then
                                         TimeDownEnd = TimeDownEnd + 2400
                                     End If
@@ -567,7 +566,7 @@ Module MTTKoder_indsat_Funk
                                     If TimeDownStart > TimeUpStart AndAlso TimeDownStart < TimeUpEnd Then
 
                                         If DoChange = True Then
-                                            Sender.Rows.Item(AAA - 1).Cells(2).Value = FormaterTid(TimeDownStart)
+                                            Sender.Rows.Item(RowEdit - 1).Cells(2).Value = FormaterTid(TimeDownStart)
                                         End If
 
                                         Changed = True
@@ -579,22 +578,22 @@ Module MTTKoder_indsat_Funk
                     End If
                 End If
 
-                If Sender.Rows.Count > AAA + 1 AndAlso Sender.Rows.Item(AAA + 1).Cells(1).Value IsNot Nothing AndAlso Sender.Rows.Item(AAA + 1).Cells(2).Value IsNot Nothing AndAlso Sender.Rows.Item(AAA).Cells(1).Value IsNot Nothing AndAlso Sender.Rows.Item(AAA).Cells(2).Value IsNot Nothing AndAlso IsNumeric(Sender.Rows.Item(AAA + 1).Cells(1).Value.ToString.Replace(":", "")) AndAlso IsNumeric(Sender.Rows.Item(AAA + 1).Cells(2).Value.ToString.Replace(":", "")) AndAlso InStr(TjekKoder, "," & Sender.Rows.Item(AAA + 1).Cells(3).Value & ",") > 0 Then
-                    If IsNumeric(Sender.Rows.Item(AAA).Cells(1).Value.ToString.Replace(":", "")) AndAlso IsNumeric(Sender.Rows.Item(AAA).Cells(2).Value.ToString.Replace(":", "")) AndAlso InStr(TjekKoder, "," & Sender.Rows.Item(AAA).Cells(3).Value & ",") > 0 Then
+                If Sender.Rows.Count > RowEdit + 1 AndAlso Sender.Rows.Item(RowEdit + 1).Cells(1).Value IsNot Nothing AndAlso Sender.Rows.Item(RowEdit + 1).Cells(2).Value IsNot Nothing AndAlso Sender.Rows.Item(RowEdit).Cells(1).Value IsNot Nothing AndAlso Sender.Rows.Item(RowEdit).Cells(2).Value IsNot Nothing AndAlso IsNumeric(Sender.Rows.Item(RowEdit + 1).Cells(1).Value.ToString.Replace(":", "")) AndAlso IsNumeric(Sender.Rows.Item(RowEdit + 1).Cells(2).Value.ToString.Replace(":", "")) AndAlso InStr(TjekKoder, "," & Sender.Rows.Item(RowEdit + 1).Cells(3).Value & ",") > 0 Then
+                    If IsNumeric(Sender.Rows.Item(RowEdit).Cells(1).Value.ToString.Replace(":", "")) AndAlso IsNumeric(Sender.Rows.Item(RowEdit).Cells(2).Value.ToString.Replace(":", "")) AndAlso InStr(TjekKoder, "," & Sender.Rows.Item(RowEdit).Cells(3).Value & ",") > 0 Then
 
-                        If InStr(DontJustifDown, "," & Sender.Rows.Item(AAA).Cells(3).Value & ",") > 0 AndAlso InStr(DontJustifUP, "," & Sender.Rows.Item(AAA + 1).Cells(3).Value & ",") > 0 Then
+                        If InStr(DontJustifDown, "," & Sender.Rows.Item(RowEdit).Cells(3).Value & ",") > 0 AndAlso InStr(DontJustifUP, "," & Sender.Rows.Item(RowEdit + 1).Cells(3).Value & ",") > 0 Then
                         Else
-                            If InStr(DontJustifUP, "," & Sender.Rows.Item(AAA).Cells(3).Value & ",") > 0 AndAlso InStr(DontJustifDown, "," & Sender.Rows.Item(AAA + 1).Cells(3).Value & ",") > 0 Then
+                            If InStr(DontJustifUP, "," & Sender.Rows.Item(RowEdit).Cells(3).Value & ",") > 0 AndAlso InStr(DontJustifDown, "," & Sender.Rows.Item(RowEdit + 1).Cells(3).Value & ",") > 0 Then
                             Else
-                                If InStr(",640,100,", "," & Sender.Rows.Item(AAA).Cells(3).Value & ",") > 0 AndAlso InStr(",640,100,", "," & Sender.Rows.Item(AAA + 1).Cells(3).Value & ",") > 0 AndAlso Sender.Rows.Item(AAA).Cells(3).Value <> Sender.Rows.Item(AAA + 1).Cells(3).Value Then
+                                If InStr(",640,100,", "," & Sender.Rows.Item(RowEdit).Cells(3).Value & ",") > 0 AndAlso InStr(",640,100,", "," & Sender.Rows.Item(RowEdit + 1).Cells(3).Value & ",") > 0 AndAlso Sender.Rows.Item(RowEdit).Cells(3).Value <> Sender.Rows.Item(RowEdit + 1).Cells(3).Value Then
                                 Else
-                                    Dim TimeDownStart As Integer = Sender.Rows.Item(AAA + 1).Cells(1).Value.ToString.Replace(":", "")
-                                    Dim TimeDownEnd As Integer = Sender.Rows.Item(AAA + 1).Cells(2).Value.ToString.Replace(":", "")
+                                    Dim TimeDownStart As Integer = Sender.Rows.Item(RowEdit + 1).Cells(1).Value.ToString.Replace(":", "")
+                                    Dim TimeDownEnd As Integer = Sender.Rows.Item(RowEdit + 1).Cells(2).Value.ToString.Replace(":", "")
                                     If TimeDownStart >= TimeDownEnd Then
                                         TimeDownEnd = TimeDownEnd + 2400
                                     End If
-                                    Dim TimeUpStart As Integer = Sender.Rows.Item(AAA).Cells(1).Value.ToString.Replace(":", "")
-                                    Dim TimeUpEnd As Integer = Sender.Rows.Item(AAA).Cells(2).Value.ToString.Replace(":", "")
+                                    Dim TimeUpStart As Integer = Sender.Rows.Item(RowEdit).Cells(1).Value.ToString.Replace(":", "")
+                                    Dim TimeUpEnd As Integer = Sender.Rows.Item(RowEdit).Cells(2).Value.ToString.Replace(":", "")
                                     If TimeUpStart >= TimeUpEnd Then
                                         TimeUpEnd = TimeUpEnd + 2400
                                     End If
@@ -603,7 +602,7 @@ Module MTTKoder_indsat_Funk
                                     If TimeUpEnd > TimeDownStart AndAlso TimeUpStart < TimeDownEnd Then
 
                                         If DoChange = True Then
-                                            Sender.Rows.Item(AAA + 1).Cells(1).Value = FormaterTid(TimeUpEnd)
+                                            Sender.Rows.Item(RowEdit + 1).Cells(1).Value = FormaterTid(TimeUpEnd)
                                         End If
 
                                         Changed = True
@@ -629,7 +628,6 @@ Module MTTKoder_indsat_Funk
     ''' midnight. The next row is changed only when both rows start together.
     ''' </summary>
     Function AdjustTimeGridVagsedler(ByRef Sender As DataGridView, RowEdit As Integer, Optional DoChange As Boolean = True)
-        Dim AAA As Integer = RowEdit
         Dim Changed As Boolean = False
         Try
             Dim TjekKoder As String = ",100,110,200,210,220,225,250,270,278,280,290,300,310,317,320,321,322,370,531,550,"
@@ -640,21 +638,21 @@ Module MTTKoder_indsat_Funk
 
 
             If Sender.Rows.Count > 1 Then
-                If AAA > 0 AndAlso Sender.Rows.Item(AAA - 1).Cells(1).Value IsNot Nothing AndAlso Sender.Rows.Item(AAA - 1).Cells(2).Value IsNot Nothing AndAlso Sender.Rows.Item(AAA).Cells(1).Value IsNot Nothing AndAlso Sender.Rows.Item(AAA).Cells(2).Value IsNot Nothing AndAlso IsNumeric(Sender.Rows.Item(AAA - 1).Cells(1).Value.ToString.Replace(":", "")) AndAlso IsNumeric(Sender.Rows.Item(AAA - 1).Cells(2).Value.ToString.Replace(":", "")) AndAlso InStr(TjekKoder, "," & Sender.Rows.Item(AAA - 1).Cells(3).Value & ",") > 0 Then
-                    If IsNumeric(Sender.Rows.Item(AAA).Cells(1).Value.ToString.Replace(":", "")) AndAlso IsNumeric(Sender.Rows.Item(AAA).Cells(2).Value.ToString.Replace(":", "")) AndAlso InStr(TjekKoder, "," & Sender.Rows.Item(AAA).Cells(3).Value & ",") > 0 Then
+                If RowEdit > 0 AndAlso Sender.Rows.Item(RowEdit - 1).Cells(1).Value IsNot Nothing AndAlso Sender.Rows.Item(RowEdit - 1).Cells(2).Value IsNot Nothing AndAlso Sender.Rows.Item(RowEdit).Cells(1).Value IsNot Nothing AndAlso Sender.Rows.Item(RowEdit).Cells(2).Value IsNot Nothing AndAlso IsNumeric(Sender.Rows.Item(RowEdit - 1).Cells(1).Value.ToString.Replace(":", "")) AndAlso IsNumeric(Sender.Rows.Item(RowEdit - 1).Cells(2).Value.ToString.Replace(":", "")) AndAlso InStr(TjekKoder, "," & Sender.Rows.Item(RowEdit - 1).Cells(3).Value & ",") > 0 Then
+                    If IsNumeric(Sender.Rows.Item(RowEdit).Cells(1).Value.ToString.Replace(":", "")) AndAlso IsNumeric(Sender.Rows.Item(RowEdit).Cells(2).Value.ToString.Replace(":", "")) AndAlso InStr(TjekKoder, "," & Sender.Rows.Item(RowEdit).Cells(3).Value & ",") > 0 Then
 
-                        If InStr(DontJustifDown, "," & Sender.Rows.Item(AAA - 1).Cells(3).Value & ",") > 0 AndAlso InStr(DontJustifUP, "," & Sender.Rows.Item(AAA).Cells(3).Value & ",") > 0 Then
+                        If InStr(DontJustifDown, "," & Sender.Rows.Item(RowEdit - 1).Cells(3).Value & ",") > 0 AndAlso InStr(DontJustifUP, "," & Sender.Rows.Item(RowEdit).Cells(3).Value & ",") > 0 Then
                         Else
-                            If InStr(DontJustifUP, "," & Sender.Rows.Item(AAA - 1).Cells(3).Value & ",") > 0 AndAlso InStr(DontJustifDown, "," & Sender.Rows.Item(AAA).Cells(3).Value & ",") > 0 Then
+                            If InStr(DontJustifUP, "," & Sender.Rows.Item(RowEdit - 1).Cells(3).Value & ",") > 0 AndAlso InStr(DontJustifDown, "," & Sender.Rows.Item(RowEdit).Cells(3).Value & ",") > 0 Then
                             Else
 
-                                Dim TimeUpStart As Integer = Sender.Rows.Item(AAA - 1).Cells(1).Value.ToString.Replace(":", "")
-                                Dim TimeUpEnd As Integer = Sender.Rows.Item(AAA - 1).Cells(2).Value.ToString.Replace(":", "")
+                                Dim TimeUpStart As Integer = Sender.Rows.Item(RowEdit - 1).Cells(1).Value.ToString.Replace(":", "")
+                                Dim TimeUpEnd As Integer = Sender.Rows.Item(RowEdit - 1).Cells(2).Value.ToString.Replace(":", "")
                                 If TimeUpStart >= TimeUpEnd Then
                                     TimeUpEnd = TimeUpEnd + 2400
                                 End If
-                                Dim TimeDownStart As Integer = Sender.Rows.Item(AAA).Cells(1).Value.ToString.Replace(":", "")
-                                Dim TimeDownEnd As Integer = Sender.Rows.Item(AAA).Cells(2).Value.ToString.Replace(":", "")
+                                Dim TimeDownStart As Integer = Sender.Rows.Item(RowEdit).Cells(1).Value.ToString.Replace(":", "")
+                                Dim TimeDownEnd As Integer = Sender.Rows.Item(RowEdit).Cells(2).Value.ToString.Replace(":", "")
 
                                 ' If the upper row crosses midnight, a lower row that does not is
                                 ' moved to the next day. For example, 2200-0600 becomes 2200-3000
@@ -670,14 +668,14 @@ Module MTTKoder_indsat_Funk
                                 If TimeDownStart > TimeUpStart AndAlso TimeDownStart < TimeUpEnd Then
 
 
-                                    If Sender.Rows.Item(AAA - 1).Cells(1).Value.ToString <> FormaterTid(TimeDownStart) Then
+                                    If Sender.Rows.Item(RowEdit - 1).Cells(1).Value.ToString <> FormaterTid(TimeDownStart) Then
                                         ' The start is brought back into the 0000-2400 range
                                         ' before it is formatted.
                                         If TimeDownStart > 2400 Then
                                             TimeDownStart = TimeDownStart - 2400
                                         End If
                                         If DoChange = True Then
-                                            Sender.Rows.Item(AAA - 1).Cells(2).Value = FormaterTid(TimeDownStart)
+                                            Sender.Rows.Item(RowEdit - 1).Cells(2).Value = FormaterTid(TimeDownStart)
                                         End If
 
                                         Changed = True
@@ -688,34 +686,34 @@ Module MTTKoder_indsat_Funk
                     End If
                 End If
 
-                If Sender.Rows.Count > AAA + 1 AndAlso Sender.Rows.Item(AAA + 1).Cells(1).Value IsNot Nothing AndAlso Sender.Rows.Item(AAA + 1).Cells(2).Value IsNot Nothing AndAlso Sender.Rows.Item(AAA).Cells(1).Value IsNot Nothing AndAlso Sender.Rows.Item(AAA).Cells(2).Value IsNot Nothing AndAlso IsNumeric(Sender.Rows.Item(AAA + 1).Cells(1).Value.ToString.Replace(":", "")) AndAlso IsNumeric(Sender.Rows.Item(AAA + 1).Cells(2).Value.ToString.Replace(":", "")) AndAlso InStr(TjekKoder, "," & Sender.Rows.Item(AAA + 1).Cells(3).Value & ",") > 0 Then
-                    If IsNumeric(Sender.Rows.Item(AAA).Cells(1).Value.ToString.Replace(":", "")) AndAlso IsNumeric(Sender.Rows.Item(AAA).Cells(2).Value.ToString.Replace(":", "")) AndAlso InStr(TjekKoder, "," & Sender.Rows.Item(AAA).Cells(3).Value & ",") > 0 Then
+                If Sender.Rows.Count > RowEdit + 1 AndAlso Sender.Rows.Item(RowEdit + 1).Cells(1).Value IsNot Nothing AndAlso Sender.Rows.Item(RowEdit + 1).Cells(2).Value IsNot Nothing AndAlso Sender.Rows.Item(RowEdit).Cells(1).Value IsNot Nothing AndAlso Sender.Rows.Item(RowEdit).Cells(2).Value IsNot Nothing AndAlso IsNumeric(Sender.Rows.Item(RowEdit + 1).Cells(1).Value.ToString.Replace(":", "")) AndAlso IsNumeric(Sender.Rows.Item(RowEdit + 1).Cells(2).Value.ToString.Replace(":", "")) AndAlso InStr(TjekKoder, "," & Sender.Rows.Item(RowEdit + 1).Cells(3).Value & ",") > 0 Then
+                    If IsNumeric(Sender.Rows.Item(RowEdit).Cells(1).Value.ToString.Replace(":", "")) AndAlso IsNumeric(Sender.Rows.Item(RowEdit).Cells(2).Value.ToString.Replace(":", "")) AndAlso InStr(TjekKoder, "," & Sender.Rows.Item(RowEdit).Cells(3).Value & ",") > 0 Then
 
-                        If InStr(DontJustifDown, "," & Sender.Rows.Item(AAA).Cells(3).Value & ",") > 0 AndAlso InStr(DontJustifUP, "," & Sender.Rows.Item(AAA + 1).Cells(3).Value & ",") > 0 Then
+                        If InStr(DontJustifDown, "," & Sender.Rows.Item(RowEdit).Cells(3).Value & ",") > 0 AndAlso InStr(DontJustifUP, "," & Sender.Rows.Item(RowEdit + 1).Cells(3).Value & ",") > 0 Then
                         Else
-                            If InStr(DontJustifUP, "," & Sender.Rows.Item(AAA).Cells(3).Value & ",") > 0 AndAlso InStr(DontJustifDown, "," & Sender.Rows.Item(AAA + 1).Cells(3).Value & ",") > 0 Then
+                            If InStr(DontJustifUP, "," & Sender.Rows.Item(RowEdit).Cells(3).Value & ",") > 0 AndAlso InStr(DontJustifDown, "," & Sender.Rows.Item(RowEdit + 1).Cells(3).Value & ",") > 0 Then
                             Else
-                                Dim TimeDownStart As Integer = Sender.Rows.Item(AAA + 1).Cells(1).Value.ToString.Replace(":", "")
-                                Dim TimeDownEnd As Integer = Sender.Rows.Item(AAA + 1).Cells(2).Value.ToString.Replace(":", "")
+                                Dim TimeDownStart As Integer = Sender.Rows.Item(RowEdit + 1).Cells(1).Value.ToString.Replace(":", "")
+                                Dim TimeDownEnd As Integer = Sender.Rows.Item(RowEdit + 1).Cells(2).Value.ToString.Replace(":", "")
                                 If TimeDownStart >= TimeDownEnd Then
                                     TimeDownEnd = TimeDownEnd + 2400
                                 End If
-                                Dim TimeUpStart As Integer = Sender.Rows.Item(AAA).Cells(1).Value.ToString.Replace(":", "")
-                                Dim TimeUpEnd As Integer = Sender.Rows.Item(AAA).Cells(2).Value.ToString.Replace(":", "")
+                                Dim TimeUpStart As Integer = Sender.Rows.Item(RowEdit).Cells(1).Value.ToString.Replace(":", "")
+                                Dim TimeUpEnd As Integer = Sender.Rows.Item(RowEdit).Cells(2).Value.ToString.Replace(":", "")
                                 If TimeUpStart >= TimeUpEnd Then
                                     TimeUpEnd = TimeUpEnd + 2400
                                 End If
                                 If TimeUpEnd > TimeDownStart AndAlso TimeUpStart < TimeDownEnd Then
                                     ' Left alone when the next row's end already equals the edited
                                     ' row's end.
-                                    If FormaterTid(TimeUpEnd) = Sender.Rows.Item(AAA + 1).Cells(2).Value.ToString Then
+                                    If FormaterTid(TimeUpEnd) = Sender.Rows.Item(RowEdit + 1).Cells(2).Value.ToString Then
                                     Else
                                         ' For example, 0800-1000 followed by 0800-1400 makes the
                                         ' next row 1000-1400.
                                         If TimeUpStart = TimeDownStart AndAlso TimeUpEnd <= TimeDownEnd Then
 
                                             If DoChange = True Then
-                                                Sender.Rows.Item(AAA + 1).Cells(1).Value = FormaterTid(TimeUpEnd)
+                                                Sender.Rows.Item(RowEdit + 1).Cells(1).Value = FormaterTid(TimeUpEnd)
                                             End If
 
                                             Changed = True
