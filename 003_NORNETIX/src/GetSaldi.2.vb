@@ -29,11 +29,11 @@ Partial Module GetSaldi
             Dim ShfData As New SHFDaysFunction.SHFStructure
             ShfData = SHFDaysFunction.SHFSaldi(p)
             Dim TotalSHFNormal As Integer = 0
-            Dim ddd As String = ""
+            Dim alle As String = ""
             Dim TotalBooket As Integer = 0
             Dim bok As String = ""
             Dim TotalPaid As Integer = 0
-            Dim ppp As String = ""
+            Dim betalt As String = ""
             Dim notPlaned As String = ""
             Dim TotalNotPlaned As Integer = 0
             Dim warning As String = ""
@@ -49,7 +49,7 @@ Partial Module GetSaldi
                         ' In these entries a "0" in field 4 marks a day with no plan date. Any
                         ' other value is treated as the planned date.
                         If tem(4) = "0" Then
-                            ddd = ddd + CStr(DatoHelper.datetodato(tem(0), "")) + " " + tem(2) & " #### Planlægges senest: " & CStr(DatoHelper.datetodato(tem(7), "")) & " ####" + vbNewLine
+                            alle = alle + CStr(DatoHelper.datetodato(tem(0), "")) + " " + tem(2) & " #### Planlægges senest: " & CStr(DatoHelper.datetodato(tem(7), "")) & " ####" + vbNewLine
                             ' An unplanned entry whose latest planning date falls within 56 days
                             ' of today counts in TotalNotPlaned and goes into the warning tooltip.
                             ' An unplanned entry with a later deadline only goes into notPlaned.
@@ -59,7 +59,7 @@ Partial Module GetSaldi
                             End If
 
                         Else
-                            ddd = ddd + CStr(DatoHelper.datetodato(tem(0), "")) + " " + tem(2) & " Planlagt: " & CStr(DatoHelper.datetodato(tem(4), "")) + vbNewLine
+                            alle = alle + CStr(DatoHelper.datetodato(tem(0), "")) + " " + tem(2) & " Planlagt: " & CStr(DatoHelper.datetodato(tem(4), "")) + vbNewLine
                         End If
                         If tem(4) <> "0" Then
                             TotalBooket = TotalBooket + 1
@@ -71,7 +71,7 @@ Partial Module GetSaldi
                         ' paid-out day is still counted as booked if field 4 holds a date.
                         If InStr(CStr(ShfData.AlleHelligdage(i)), "PaidOut") Then
                             TotalPaid = TotalPaid + 1
-                            ppp = ppp + CStr(DatoHelper.datetodato(tem(0), "")) + " " + tem(2) & " Planlagt: " & CStr(DatoHelper.datetodato(tem(4), "")) + vbNewLine
+                            betalt = betalt + CStr(DatoHelper.datetodato(tem(0), "")) + " " + tem(2) & " Planlagt: " & CStr(DatoHelper.datetodato(tem(4), "")) + vbNewLine
                         End If
                     End If
                 Next
@@ -100,9 +100,9 @@ Partial Module GetSaldi
                 End If
                 ' Tooltips always go on the last row, which is the row just added, because DGV2
                 ' starts empty.
-                DGV2.Rows(DGV2.Rows.Count - 1).Cells(2).ToolTipText = ddd
+                DGV2.Rows(DGV2.Rows.Count - 1).Cells(2).ToolTipText = alle
                 DGV2.Rows(DGV2.Rows.Count - 1).Cells(3).ToolTipText = bok
-                DGV2.Rows(DGV2.Rows.Count - 1).Cells(4).ToolTipText = ppp
+                DGV2.Rows(DGV2.Rows.Count - 1).Cells(4).ToolTipText = betalt
                 DGV2.Rows(DGV2.Rows.Count - 1).Cells(5).ToolTipText = notPlaned
                 DGV2.Rows(DGV2.Rows.Count - 1).Cells(6).ToolTipText = warning
 

@@ -292,26 +292,26 @@ Public Class Insertplan_New
                             ' field or another ordinary three-character code, ",," fills the
                             ' missing start and end times, so "X 947" becomes "X,,,947".
                             If arr2(j).Length = 3 Then
-                                Dim er888 As Boolean = False
+                                Dim er000EfterTider As Boolean = False
                                 If j > 2 Then
                                     ' A 000 that comes straight after two 4-digit times belongs to
                                     ' that time pair and is not a new group, so "D 0700 1500 000"
                                     ' gives "D,0700,1500,000".
                                     If arr2(j) = "000" AndAlso arr2(j - 1).Length = 4 AndAlso IsNumeric(arr2(j - 1)) AndAlso arr2(j - 2).Length = 4 AndAlso
-                                    IsNumeric(arr2(j - 2)) Then er888 = True
+                                    IsNumeric(arr2(j - 2)) Then er000EfterTider = True
                                 End If
-                                Dim er000 As Boolean = False
+                                Dim forrige000EfterTider As Boolean = False
                                 If j > 3 Then
                                     If arr2(j - 1) = "000" AndAlso arr2(j - 2).Length = 4 AndAlso IsNumeric(arr2(j - 2)) AndAlso arr2(j - 3).Length = 4 AndAlso
-                                    IsNumeric(arr2(j - 3)) Then er000 = True
+                                    IsNumeric(arr2(j - 3)) Then forrige000EfterTider = True
                                 End If
-                                If er888 = False Then
+                                If er000EfterTider = False Then
                                     If InStr(",888,777,000,", "," & arr2(j) & ",") = 0 Then
                                         If j = 1 Then Ansatnr &= ",,"
                                         If j > 1 Then
                                             If arr2(j - 1).Length = 3 AndAlso InStr(",888,777,000,", "," & arr2(j - 1) & ",") = 0 Then
                                                 Ansatnr &= ",,"
-                                            ElseIf arr2(j - 1).Length = 3 AndAlso (InStr(",000,", "," & arr2(j - 1) & ",") > 0) AndAlso er000 <> False Then
+                                            ElseIf arr2(j - 1).Length = 3 AndAlso (InStr(",000,", "," & arr2(j - 1) & ",") > 0) AndAlso forrige000EfterTider <> False Then
                                                 Ansatnr &= ",,"
                                             End If
                                         End If
@@ -319,7 +319,7 @@ Public Class Insertplan_New
                                 End If
                                 ' Any 888, 777 or 000 outside that pattern also gets a trailing
                                 ' comma, which leaves empty time fields before the next times.
-                                If InStr(",888,777,000,", "," & arr2(j) & ",") > 0 AndAlso er888 = False Then
+                                If InStr(",888,777,000,", "," & arr2(j) & ",") > 0 AndAlso er000EfterTider = False Then
                                     Ansatnr = Ansatnr & "," & arr2(j) & ","
                                 Else
                                     Ansatnr = Ansatnr & "," & arr2(j)
@@ -424,16 +424,16 @@ Public Class Insertplan_New
         Do Until r = Maxnavnid1
             navn(r, 0, 0) = ds_b.Tables("Bruger").Rows(r).Item("UserID")
             Dim Enkeltbruger As Object = New SingleUser
-            Dim arr27f3() As String = Ansat_Vikar_7_dage(ForsteDag, ds_b.Tables("Bruger").Rows(r).Item("Plan_Ansat").ToString, Plan_new.plannr, Enkeltbruger).ToString.Split(",")  ' FRIDAG AKA ønskeledig
+            Dim ansatDage() As String = Ansat_Vikar_7_dage(ForsteDag, ds_b.Tables("Bruger").Rows(r).Item("Plan_Ansat").ToString, Plan_new.plannr, Enkeltbruger).ToString.Split(",")  ' FRIDAG AKA ønskeledig
             ' Til lokalplan udskriv
             r1 = 0
             For r1 = 0 To 6
                 ' A day already imported for this person is forced to 0|0|0, so it counts as not
                 ' employed and is not written again.
                 If Importeret_denne_dag(Plan_new.plannr, ds_b.Tables("Bruger").Rows(r).Item("Plan_Ansat").ToString, datotodate(ForsteDag.AddDays(r1))) = "Ja" Then
-                    arr27f3(r1) = "0|0|0"
+                    ansatDage(r1) = "0|0|0"
                 End If
-                Dim workArr() As String = arr27f3(r1).Split("|")
+                Dim workArr() As String = ansatDage(r1).Split("|")
                 navn(r, 2 + r1, 0) = workArr(0)
                 navn(r, 2 + r1, 1) = workArr(1)
                 navn(r, 2 + r1, 1) = workArr(1)
@@ -681,11 +681,11 @@ Public Class Insertplan_New
             Dim Koder_Skal_Tjekkes As String = ","
             'Total antal èrsverk oplysning og genindlæs data bilæggende format.
             Dim sSQL2 As String = "select * from Ugeplanadmin where Aplan = " & Plan_new.plannr & "" & " and Lnogle = '" & Lokalnogle & "' and Fremmode_kategori = 4" & " and Funktions_Start <= " & datotodate(ForsteDag) & " and (Funktions_Slut >= " & datotodate(ForsteDag) & " or Funktions_Slut is null or Funktions_Slut = '')"
-            Dim Ds23156 As New DataSet
-            Ds23156 = SQL_con(sSQL2, "Koder", "Ugeplan ForvalgMTTkoder_SelectedIndexChanged", Nothing, False, True, "", "")
+            Dim dsKoder As New DataSet
+            dsKoder = SQL_con(sSQL2, "Koder", "Ugeplan ForvalgMTTkoder_SelectedIndexChanged", Nothing, False, True, "", "")
 
-            For z = 0 To Ds23156.Tables("Koder").Rows.Count - 1
-                Dim Koder_Der_Skal_Tjekkes() As String = Ds23156.Tables("Koder").Rows(z).Item("Tilhorende_koder").ToString.Split(",")  ' FRIDAG AKA ønskeledig
+            For z = 0 To dsKoder.Tables("Koder").Rows.Count - 1
+                Dim Koder_Der_Skal_Tjekkes() As String = dsKoder.Tables("Koder").Rows(z).Item("Tilhorende_koder").ToString.Split(",")  ' FRIDAG AKA ønskeledig
                 For zz = 0 To Koder_Der_Skal_Tjekkes.Length - 1
                     Koder_Der_Skal_Tjekkes(zz) = Koder_Der_Skal_Tjekkes(zz).Trim
                     If Koder_Der_Skal_Tjekkes(zz).Length > 1 Then

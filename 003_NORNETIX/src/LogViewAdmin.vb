@@ -511,7 +511,7 @@ Public Class LogViewAdmin
         ' Requires a ViewLog row for the current watcher and a current grid row.
         Dim InterestFunction As String = Viewlog.Tables("Viewlog").Rows(0)("InterestFunction").ToString
         Dim NotShowFunction As String = Viewlog.Tables("Viewlog").Rows(0)("NotShowFunction").ToString
-        Dim withz As Integer
+        Dim notShownPos As Integer
 
         CheckedListBox2.Items.Clear()
         Dim Liste As DataSet = New DataSet
@@ -540,8 +540,8 @@ Public Class LogViewAdmin
                     End If
                 Next
                 CheckedListBox2.Items.Add(New With {.Text = kompnavn + " / " + Plannavn, .Value = gruppe(d)})
-                withz = InStr(NotShowFunction, "-" & gruppe1(0) & "|" & gruppe1(1) & "-")
-                If withz = 0 Then
+                notShownPos = InStr(NotShowFunction, "-" & gruppe1(0) & "|" & gruppe1(1) & "-")
+                If notShownPos = 0 Then
                     CheckedListBox2.SetItemChecked(CheckedListBox2.Items.Count - 1, True)
                 End If
             End If

@@ -780,8 +780,8 @@ Module Module2
                         Nyheder.EmailDGV.Columns(g).Visible = False
 
                     Next
-                    Dim Sony1 As New DataGridViewImageColumn()
-                    Nyheder.EmailDGV.Columns.Add(Sony1)
+                    Dim bmpColumn As New DataGridViewImageColumn()
+                    Nyheder.EmailDGV.Columns.Add(bmpColumn)
                     Nyheder.EmailDGV.Columns(Nyheder.EmailDGV.Columns.Count - 1).Width = Nyheder.EmailDGV.Width - 20
                     Nyheder.EmailDGV.Columns(Nyheder.EmailDGV.Columns.Count - 1).DefaultCellStyle.Alignment = DataGridViewContentAlignment.TopLeft
                     Nyheder.EmailDGV.Columns(Nyheder.EmailDGV.Columns.Count - 1).Name = "bmp"
@@ -1356,8 +1356,8 @@ Module Module2
                         Nyheder.EmailDGV.Columns(g).Visible = False
 
                     Next
-                    Dim Sony1 As New DataGridViewImageColumn()
-                    Nyheder.EmailDGV.Columns.Add(Sony1)
+                    Dim bmpColumn As New DataGridViewImageColumn()
+                    Nyheder.EmailDGV.Columns.Add(bmpColumn)
                     Nyheder.EmailDGV.Columns(Nyheder.EmailDGV.Columns.Count - 1).Width = Nyheder.EmailDGV.Width - 20
                     Nyheder.EmailDGV.Columns(Nyheder.EmailDGV.Columns.Count - 1).DefaultCellStyle.Alignment = DataGridViewContentAlignment.TopLeft
                     Nyheder.EmailDGV.Columns(Nyheder.EmailDGV.Columns.Count - 1).Name = "bmp"
@@ -1584,8 +1584,8 @@ Module Module2
                         Nyheder.EmailDGV.Columns(g).Visible = False
 
                     Next
-                    Dim Sony1 As New DataGridViewImageColumn()
-                    Nyheder.EmailDGV.Columns.Add(Sony1)
+                    Dim bmpColumn As New DataGridViewImageColumn()
+                    Nyheder.EmailDGV.Columns.Add(bmpColumn)
                     Nyheder.EmailDGV.Columns(Nyheder.EmailDGV.Columns.Count - 1).Width = Nyheder.EmailDGV.Width - 20
                     Nyheder.EmailDGV.Columns(Nyheder.EmailDGV.Columns.Count - 1).DefaultCellStyle.Alignment = DataGridViewContentAlignment.TopLeft
                     Nyheder.EmailDGV.Columns(Nyheder.EmailDGV.Columns.Count - 1).Name = "bmp"

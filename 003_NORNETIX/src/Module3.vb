@@ -170,9 +170,9 @@ Module Module3
 
                                     Dim response As Independentsoft.Exchange.FindItemResponse = email_reg.FindItem(calendarId, AppointmentPropertyPath.AllPropertyPaths, view)
 
-                                    Dim dfg As Integer
+                                    Dim itemNr As Integer
 
-                                    For dfg = 0 To response.Items.Count - 1
+                                    For itemNr = 0 To response.Items.Count - 1
                                     Next
 
                                     hops += "10-"

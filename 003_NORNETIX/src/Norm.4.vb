@@ -586,9 +586,9 @@ Partial Public Class Norm
                         ' first query's saldo.
                         Try
                             If DateCheckLastNextsaturday < CInt((Depon(3))) Then
-                                Dim lkllk As String = "select top 1 OverfortNormSaldo,Dato from Ugeplan where Dato = " & CInt(Depon(3)) & "   and Lnogle = '" & Depon(0).Replace("'", "''") & "' and Aplan = " & Val(Depon(1)) & " order by Dato"
+                                Dim sqlNext As String = "select top 1 OverfortNormSaldo,Dato from Ugeplan where Dato = " & CInt(Depon(3)) & "   and Lnogle = '" & Depon(0).Replace("'", "''") & "' and Aplan = " & Val(Depon(1)) & " order by Dato"
                                 DsDep.Clear()
-                                DsDep = connect_db.SQL_con(lkllk, "Plan", "backWorker_DoWork nornmtimer", Nothing, False, False, "", "")
+                                DsDep = connect_db.SQL_con(sqlNext, "Plan", "backWorker_DoWork nornmtimer", Nothing, False, False, "", "")
                                 If DsDep.Tables("Plan").Rows.Count = 1 Then
                                     If OverfortSaldo <> "" Then
                                         OverfortSaldo += ";"
@@ -704,14 +704,14 @@ Partial Public Class Norm
                         Kodeheleuge = Plan_funk.Hent_Brugers_koder_i_dag(Id1, WorkSchedule(LoopUse, 1)).ToString
 
                     Else
-                        Dim wwp() As String = Plan_funk.Hent_Brugers_koder_i_dag(Id1, WorkSchedule(LoopUse, 1)).ToString.Split(Chr(254))
-                        If wwp.Length > 0 Then
-                            Kodeheleuge = wwp(0)
+                        Dim KodeDele() As String = Plan_funk.Hent_Brugers_koder_i_dag(Id1, WorkSchedule(LoopUse, 1)).ToString.Split(Chr(254))
+                        If KodeDele.Length > 0 Then
+                            Kodeheleuge = KodeDele(0)
                         End If
-                        For koi = 1 To wwp.Count - 1
-                            If InStr(wwp(koi), "|") > 0 Then
-                                Dim findsign As String = CStr(wwp(koi).IndexOf("|"))
-                                Kodeheleuge += wwp(koi).Substring(CInt((findsign)), CInt((wwp(koi).Length - findsign)))
+                        For koi = 1 To KodeDele.Count - 1
+                            If InStr(KodeDele(koi), "|") > 0 Then
+                                Dim findsign As String = CStr(KodeDele(koi).IndexOf("|"))
+                                Kodeheleuge += KodeDele(koi).Substring(CInt((findsign)), CInt((KodeDele(koi).Length - findsign)))
                             End If
                         Next
                     End If
@@ -729,21 +729,21 @@ Partial Public Class Norm
                                     Exit For
                                 Else
                                     If InStr(Kodeheleuge, "T") > 0 Then
-                                        Dim UseCodeIndayTypeHH_ggg() As String = Kodeheleuge.Split("|")
+                                        Dim UseCodeIndayTypeHH() As String = Kodeheleuge.Split("|")
                                         ' Starting at field 2, every third field is a time. The
                                         ' field after it is recalculated from that time and
                                         ' Antalhours when it holds a "T" value.
-                                        For jud = 2 To UseCodeIndayTypeHH_ggg.Length - 1 Step 3
-                                            If InStr(UseCodeIndayTypeHH_ggg(jud + 1), "T") > 0 Then
-                                                UseCodeIndayTypeHH_ggg(jud + 1) = Plan_Wish_Module.Ttime(UseCodeIndayTypeHH_ggg(jud), UseCodeIndayTypeHH_ggg(jud + 1), Antalhours)
+                                        For jud = 2 To UseCodeIndayTypeHH.Length - 1 Step 3
+                                            If InStr(UseCodeIndayTypeHH(jud + 1), "T") > 0 Then
+                                                UseCodeIndayTypeHH(jud + 1) = Plan_Wish_Module.Ttime(UseCodeIndayTypeHH(jud), UseCodeIndayTypeHH(jud + 1), Antalhours)
                                             End If
                                         Next
                                         Kodeheleuge = ""
-                                        For yg = 0 To UseCodeIndayTypeHH_ggg.Length - 1
+                                        For yg = 0 To UseCodeIndayTypeHH.Length - 1
                                             If Kodeheleuge <> "" Then
                                                 Kodeheleuge &= "|"
                                             End If
-                                            Kodeheleuge &= UseCodeIndayTypeHH_ggg(yg)
+                                            Kodeheleuge &= UseCodeIndayTypeHH(yg)
                                         Next
                                     End If
                                     CodeToFromDB.SaveCodeToUserCodeDBV2(Plannr, CStr(Id1.ToString.Replace("[", "").Replace("]", "")), CurrentDate, Kodeheleuge.Replace("[" & CStr(Id1) & "]|", ""), "", True, True, True, True)
@@ -1230,21 +1230,21 @@ Partial Public Class Norm
 
                             For ij = 0 To LogItems.Length - 1
                                 If LogItems(ij) <> "" Then
-                                    Dim dvdv() As String = LogItems(ij).Split("|")
+                                    Dim LogFields() As String = LogItems(ij).Split("|")
 
                                     ' Only entries dated between MTTSaldoOpgorelseDate and
                                     ' LastViewDate count. Entries have the form x|date|amount.
-                                    If dvdv(1) <= LastViewDate AndAlso
-                            dvdv(1) >= DivCount(K).MTTSaldoOpgorelseDate Then
+                                    If LogFields(1) <= LastViewDate AndAlso
+                            LogFields(1) >= DivCount(K).MTTSaldoOpgorelseDate Then
                                         ' "+-" is removed first, so "+-300" adds 300. An amount
                                         ' with "+" is subtracted: "+2000" takes 2000 off kred. Any
                                         ' other amount is added as it stands, so "-1500" adds
                                         ' -1500.
-                                        dvdv(2) = dvdv(2).Replace("+-", "")
-                                        If InStr(dvdv(2), "+") <> 0 Then
-                                            kred -= CInt(dvdv(2))
+                                        LogFields(2) = LogFields(2).Replace("+-", "")
+                                        If InStr(LogFields(2), "+") <> 0 Then
+                                            kred -= CInt(LogFields(2))
                                         Else
-                                            kred += CInt(dvdv(2))
+                                            kred += CInt(LogFields(2))
                                         End If
                                     End If
                                 End If
