@@ -967,7 +967,7 @@ Public Class Insertplan_New
         Catch ex As Exception
             ' Any error ends this week's import. The message is recorded in the newest PDFplaner
             ' row and Afbryd is set to "Ja".
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
             MsgBox("Der er sket en fejl og ugen er ikke opdateret korrekt - Prøv igen")
             SQL_command("Update PDFplaner Set IndsatTj = 'Der er sket en fejl og ugen er ikke opdateret korrekt - Prøv igen' where Dato = " & datotodate(Date.Now.ToShortDateString) & " and Lnogle = '" & Lokalnogle & "' and [Plan] = " & Plan_new.plannr & " and Id1 IN ( SELECT TOP(1) Id1 FROM PDFplaner ORDER BY Id1 DESC) ", "Indsatplan_Update_from_to KnapEnkeltePersoner_Click", Nothing, True, "")
             Indsatplan_Update_from_to.Afbryd = "Ja"

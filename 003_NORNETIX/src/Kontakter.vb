@@ -189,7 +189,7 @@ Public Class Kontakter
 
         Catch ex As Exception
 
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
 
         End Try
 

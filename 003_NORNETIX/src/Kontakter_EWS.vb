@@ -165,7 +165,7 @@ Public Class Kontakter_EWS
             End Using
 
         Catch ex As System.Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         Finally
             If dsLDAP IsNot Nothing Then dsLDAP.Dispose()
         End Try

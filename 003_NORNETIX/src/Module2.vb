@@ -208,7 +208,7 @@ Module Module2
                                 Catch ex As Exception
                                     Plan_new.ExchangePIX.Visible = True
 
-                                    Udskriv += DatoHelper.Id1toNavn(tmp(i)) & " " & ex.Message.ToString & Chr(13) & Chr(10)
+                                    Udskriv += DatoHelper.Id1toNavn(tmp(i)) & " " & ex.Message & Chr(13) & Chr(10)
 
                                 End Try
 
@@ -496,7 +496,7 @@ Module Module2
             Return List_folder_online_string
         Catch ex As Exception
             listfolder_treenode.Nodes.Clear()
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
 
     End Function
@@ -516,7 +516,7 @@ Module Module2
                 mailbox = resource.Mailbox
 
             Catch ex As Exception
-                MsgBox(ex.Message.ToString)
+                MsgBox(ex.Message)
                 Exit Sub
             End Try
             deleteFolder = mailbox.DeletedItems.ToString.Replace(" ", "%20").Replace("%C3%B8", "ø").Replace("%C3%98", "Ø").Replace("%C3%85", "Å").Replace("%C3%A5", "å").Replace("%C3%A6", "æ").Replace("%C3%86", "Æ")
@@ -542,7 +542,7 @@ Module Module2
 
                 End Try
             Catch ex As Exception
-                MsgBox(ex.Message.ToString)
+                MsgBox(ex.Message)
             End Try
         End If
     End Sub
@@ -565,7 +565,7 @@ Module Module2
             Try
                 resource.Move(old_Loc, ParameterGrouddata.ExchangeServer & "/exchange/" & ParameterGrouddata.emailaddress_Loginname_for_exchange & "/" & new_loc & filenavn, False, True)
             Catch ex As Exception
-                MsgBox(ex.Message.ToString)
+                MsgBox(ex.Message)
             End Try
         End If
 
@@ -622,7 +622,7 @@ Module Module2
                     Try
                         mailbox = resource.Mailbox
                     Catch ex As Exception
-                        MsgBox(ex.Message.ToString)
+                        MsgBox(ex.Message)
                         Exit Sub
                     End Try
 
@@ -790,7 +790,7 @@ Module Module2
 
 
                 Catch ex As Exception
-                    MsgBox(ex.Message.ToString)
+                    MsgBox(ex.Message)
                 End Try
 
                 Nyheder.Email_ProgressBar.Visible = False
@@ -1062,7 +1062,7 @@ Module Module2
         Try
             mailbox = resource.Mailbox
         Catch ex As Exception
-            MsgBox(ex.Message.ToString & " Prøv igen")
+            MsgBox(ex.Message & " Prøv igen")
             Exit Sub
         End Try
 
@@ -1131,7 +1131,7 @@ Module Module2
             Nyheder.WebBrowser1.DocumentText = body
 
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
 
 
@@ -1799,7 +1799,7 @@ Module Module2
             End If
 
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
     End Sub
     ''' <summary>
@@ -1854,7 +1854,7 @@ Module Module2
             End If
 
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -1896,7 +1896,7 @@ Module Module2
             End If
 
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -1933,7 +1933,7 @@ Module Module2
 
             Nyheder.Last.Visible = False
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -1985,7 +1985,7 @@ Module Module2
             Nyheder.EmailDGV.Rows(index).Visible = False
 
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
 
 
@@ -2203,7 +2203,7 @@ Module Module2
             mailbox = resource.Mailbox
 
         Catch ex As Exception
-            MsgBox(ex.Message.ToString & " - Prøv igen")
+            MsgBox(ex.Message & " - Prøv igen")
             Exit Sub
         End Try
         Message22 = resource.GetMessage(header)

@@ -200,7 +200,7 @@ Module Module3
                                 Catch ex As System.Exception
 
                                     Try
-                                        strBufferEMN += DatoHelper.Id1toNavn(brugere(i)) & " " & ex.Message.ToString & vbCrLf
+                                        strBufferEMN += DatoHelper.Id1toNavn(brugere(i)) & " " & ex.Message & vbCrLf
                                     Catch ex22 As Exception
 
                                     End Try
@@ -321,7 +321,7 @@ sprunghop:
                             Next
 
                         Catch ex As System.Exception
-                            Return "Fejl: " & "(" & ff & ") " & ex.Message.ToString
+                            Return "Fejl: " & "(" & ff & ") " & ex.Message
                         End Try
                     Else
                         Return "Bruger ingen regions email i profil"
@@ -333,7 +333,7 @@ sprunghop:
                 Return strRetur
 
             Catch ex As System.Exception
-                Return "Fejl: " & ex.Message.ToString
+                Return "Fejl: " & ex.Message
             End Try
         End If
 
@@ -1225,8 +1225,8 @@ sprunghop:
 
         Catch ex As System.Exception
 
-            MsgBox(ex.Message.ToString)
-            Nyheder.WebBrowser1.DocumentText = "Fejl ved indlæsning: " & ex.Message.ToString
+            MsgBox(ex.Message)
+            Nyheder.WebBrowser1.DocumentText = "Fejl ved indlæsning: " & ex.Message
         End Try
 
         Nyheder.webbrowserbusy = 0
@@ -1301,7 +1301,7 @@ sprunghop:
             Next i
 
         Catch ex As System.Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
 
         Return ss
@@ -1430,25 +1430,25 @@ sprunghop:
             Try
                 ds_Nyheder.Tables("Nyheder1").Rows(ds_Nyheder.Tables("Nyheder1").Rows.Count - 1).Item("Set1") = sett.ToString
             Catch ex As Exception
-                MsgBox("Fejl 1 email: " & ex.Message.ToString)
+                MsgBox("Fejl 1 email: " & ex.Message)
             End Try
 
             Try
                 ds_Nyheder.Tables("Nyheder1").Rows(ds_Nyheder.Tables("Nyheder1").Rows.Count - 1).Item("Dato") = DatoHelper.datotodate(dato1)
             Catch ex As Exception
-                MsgBox("Fejl 2 email: " & ex.Message.ToString)
+                MsgBox("Fejl 2 email: " & ex.Message)
             End Try
 
             Try
                 ds_Nyheder.Tables("Nyheder1").Rows(ds_Nyheder.Tables("Nyheder1").Rows.Count - 1).Item("Tid") = tid1
             Catch ex As Exception
-                MsgBox("Fejl 3 email: " & ex.Message.ToString)
+                MsgBox("Fejl 3 email: " & ex.Message)
             End Try
 
             Try
                 ds_Nyheder.Tables("Nyheder1").Rows(ds_Nyheder.Tables("Nyheder1").Rows.Count - 1).Item("Navn") = m.From.Name.ToString
             Catch ex As Exception
-                MsgBox("Fejl 4 email: " & ex.Message.ToString)
+                MsgBox("Fejl 4 email: " & ex.Message)
             End Try
 
             Try
@@ -1459,31 +1459,31 @@ sprunghop:
             Try
                 ds_Nyheder.Tables("Nyheder1").Rows(ds_Nyheder.Tables("Nyheder1").Rows.Count - 1).Item("FullEmail_adress") = m.ItemId
             Catch ex As Exception
-                MsgBox("Fejl 6 email: " & ex.Message.ToString)
+                MsgBox("Fejl 6 email: " & ex.Message)
             End Try
 
             Try
                 ds_Nyheder.Tables("Nyheder1").Rows(ds_Nyheder.Tables("Nyheder1").Rows.Count - 1).Item("Folder_adress") = folder.FolderId
             Catch ex As Exception
-                MsgBox("Fejl 7 email: " & ex.Message.ToString)
+                MsgBox("Fejl 7 email: " & ex.Message)
             End Try
 
             Try
                 ds_Nyheder.Tables("Nyheder1").Rows(ds_Nyheder.Tables("Nyheder1").Rows.Count - 1).Item("Type") = type.ToString
             Catch ex As Exception
-                MsgBox("Fejl 8 email: " & ex.Message.ToString)
+                MsgBox("Fejl 8 email: " & ex.Message)
             End Try
 
             Try
                 ds_Nyheder.Tables("Nyheder1").Rows(ds_Nyheder.Tables("Nyheder1").Rows.Count - 1).Item("Vedhaftninger") = attach.ToString
             Catch ex As Exception
-                MsgBox("Fejl 9 email: " & ex.Message.ToString)
+                MsgBox("Fejl 9 email: " & ex.Message)
             End Try
 
             Try
                 ds_Nyheder.Tables("Nyheder1").Rows(ds_Nyheder.Tables("Nyheder1").Rows.Count - 1).Item("DatoTid") = NORNETIX.DatoHelper.datotodate(dato1) & tid1.Replace(":", "")
             Catch ex As Exception
-                MsgBox("Fejl 10 email: " & ex.Message.ToString)
+                MsgBox("Fejl 10 email: " & ex.Message)
             End Try
 
             Dim replied_forward As String = ""
@@ -1820,7 +1820,7 @@ sprunghop:
             End If
 
         Catch ex As Exception
-            MsgBox("Fejl opstod til exchange server: " & ex.Message.ToString)
+            MsgBox("Fejl opstod til exchange server: " & ex.Message)
         End Try
 
     End Sub
@@ -1948,7 +1948,7 @@ sprunghop:
             Nyheder.Last.Visible = False
 
         Catch ex As System.Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -2021,7 +2021,7 @@ sprunghop:
             Nyheder.Last.Visible = False
 
         Catch ex As System.Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -2067,7 +2067,7 @@ sprunghop:
             Nyheder.Last.Visible = Not meeting.IsRead
 
         Catch ex As System.Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -2108,7 +2108,7 @@ sprunghop:
             Nyheder.EmailDGV.Rows(currentX).Visible = False
 
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -2148,7 +2148,7 @@ sprunghop:
             Nyheder.EmailDGV.Rows(currentX).Visible = False
 
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
 
     End Sub

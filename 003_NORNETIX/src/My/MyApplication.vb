@@ -102,7 +102,7 @@ Namespace My
                         Memory = p.ToString.Remove(0, 27).ToLower & " " & (p.WorkingSet64 / 1024).ToString("0,000") & " K"
                     End If
                 Next
-                Dim p123 = e.Exception.Message.ToString
+                Dim p123 = e.Exception.Message
                 ' The dialog is shown before any report is sent. OK ends the program, and Cancel
                 ' continues after the error.
                 Select Case MessageBox.Show(("En uforventet fejl er sket. Fejlen er:" + System.Environment.NewLine + System.Environment.NewLine + vbTab + e.Exception.Message + System.Environment.NewLine + System.Environment.NewLine + "Klik 'OK' for at afslutte programmet." + System.Environment.NewLine + "Klik 'Annuller' for at fortsætte." + System.Environment.NewLine + System.Environment.NewLine + "Bemærk at handlingen du er i gang med, IKKE kan garanteres for, hvis du vælger 'Annuller'."), ("Fejl"), System.Windows.Forms.MessageBoxButtons.OKCancel, System.Windows.Forms.MessageBoxIcon.Hand)
@@ -150,7 +150,7 @@ Namespace My
                             System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
                             Dim WebService As New Fejl_log_services.Fejl_logSoapClient
                             Dim Tjeksum As String = "YOUR_ERROR_LOG_CHECKSUM"
-                            Dim fejl As String = e.Exception.Message.ToString
+                            Dim fejl As String = e.Exception.Message
 
                             ' Any failure while sending is caught and only shown to the user. The
                             ' exit decision below applies either way.
@@ -200,7 +200,7 @@ Namespace My
                             System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
                             Dim WebService As New Fejl_log_services.Fejl_logSoapClient
                             Dim Tjeksum As String = "YOUR_ERROR_LOG_CHECKSUM"
-                            Dim fejl As String = e.Exception.Message.ToString
+                            Dim fejl As String = e.Exception.Message
 
                             Dim tmp As String = WebService.Fejl_log(Tjeksum, message, ParameterGrouddata.Ln + "_" + ParameterGrouddata.Lokalnogle, fejl)
                         Catch ex2 As Exception
