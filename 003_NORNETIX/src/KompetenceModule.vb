@@ -465,11 +465,11 @@ Module KompetenceModule
 
         If GridName(0) = "A" AndAlso NewDates <> "" Then
             dsKomp.Tables("Bruger").Rows(0)("Kompetence") += NewDates.Trim(",")
-            FullLog("Kompetence", CStr(GridName(1)), CStr(NewDatesAll).Replace(",", "."), "")
+            FullLog("Kompetence", GridName(1), NewDatesAll.Replace(",", "."), "")
         End If
         If NewDatesAll <> "" Then
             dsKomp.Tables("Bruger").Rows(0)("Kompetence_alle") += NewDatesAll.Trim(",")
-            FullLog("Kompetence (grøn)", CStr(GridName(1)), CStr(NewDatesAll).Replace(",", "."), "")
+            FullLog("Kompetence (grøn)", GridName(1), NewDatesAll.Replace(",", "."), "")
         End If
 
         ' Both fields must start with "-", because FindKompForNr and RemoveKompForNr only find

@@ -746,7 +746,7 @@ Partial Public Class Norm
                                             Kodeheleuge &= UseCodeIndayTypeHH(yg)
                                         Next
                                     End If
-                                    CodeToFromDB.SaveCodeToUserCodeDBV2(Plannr, CStr(Id1.ToString.Replace("[", "").Replace("]", "")), CurrentDate, Kodeheleuge.Replace("[" & CStr(Id1) & "]|", ""), "", True, True, True, True)
+                                    CodeToFromDB.SaveCodeToUserCodeDBV2(Plannr, Id1.ToString.Replace("[", "").Replace("]", ""), CurrentDate, Kodeheleuge.Replace("[" & CStr(Id1) & "]|", ""), "", True, True, True, True)
                                     Exit For
                                 End If
                             End If
@@ -1277,7 +1277,7 @@ Partial Public Class Norm
                     Dim DateUse As Integer = DatoHelper.datotodate(DatoHelper.datetodato(Dates_(ix - 1), "").AddDays(1))
                     If Dates_(ix) <> DateUse Then
                         ' TEst ansat i en del af perioden
-                        If Plan_funk.Ansat_I_En_Del_Af_Perioden_Fast(Plannr, AplanAnsat, CStr(DateUse), CStr(DatoHelper.datotodate(DatoHelper.datetodato(Dates_(ix), "").AddDays(-1)))) = "Ja" Then
+                        If Plan_funk.Ansat_I_En_Del_Af_Perioden_Fast(Plannr, AplanAnsat, CStr(DateUse), DatoHelper.datotodate(DatoHelper.datetodato(Dates_(ix), "").AddDays(-1))) = "Ja" Then
                             Fejl = False
                         End If
                     End If
@@ -1288,13 +1288,13 @@ Partial Public Class Norm
                     Not TypeIsToDate = Dates_(Dates_.Length - 1) AndAlso
                     DivCount(K).TypeDB.ToLower <> "afsp" Then
                     If Not TypeIsFromDate = Dates_(0) Then
-                        If Plan_funk.Ansat_I_En_Del_Af_Perioden_Fast(Plannr, AplanAnsat, TypeIsFromDate, CStr(DatoHelper.datotodate(DatoHelper.datetodato(Dates_(0), "").AddDays(-1)))) = "Ja" Then
+                        If Plan_funk.Ansat_I_En_Del_Af_Perioden_Fast(Plannr, AplanAnsat, TypeIsFromDate, DatoHelper.datotodate(DatoHelper.datetodato(Dates_(0), "").AddDays(-1))) = "Ja" Then
                             Fejl = False
                         End If
                     End If
                     If Not EmpSkema AndAlso
                         Not TypeIsToDate = Dates_(Dates_.Length - 1) Then
-                        If Plan_funk.Ansat_I_En_Del_Af_Perioden_Fast(Plannr, AplanAnsat, CStr(DatoHelper.datotodate(DatoHelper.datetodato(Dates_(Dates_.Length - 1), "").AddDays(1))), TypeIsToDate) = "Ja" Then
+                        If Plan_funk.Ansat_I_En_Del_Af_Perioden_Fast(Plannr, AplanAnsat, DatoHelper.datotodate(DatoHelper.datetodato(Dates_(Dates_.Length - 1), "").AddDays(1)), TypeIsToDate) = "Ja" Then
                             Fejl = False
                         End If
                     End If
