@@ -2145,8 +2145,7 @@ Module Module2
         Dim LnOgle As New DataSet
         Dim sql1 = "Select TOP 1 Signatur from Bruger_planer where Lnogle = '" & ParameterGrouddata.Lokalnogle.Replace("'", "''") & "' and UserID = " & Plan_funk.Logon_user.Id1
         LnOgle = connect_db.SQL_con(sql1, "Signatur", Reflection.MethodBase.GetCurrentMethod.DeclaringType.Name & " " & Reflection.MethodBase.GetCurrentMethod.Name, Nothing, False, True, "", "")
-        Dim Signatur As String = LnOgle.Tables("Signatur").Rows(0).Item("Signatur").ToString
-        Return Signatur
+        Return LnOgle.Tables("Signatur").Rows(0).Item("Signatur").ToString
 
     End Function
     Public Function convert_Html_rtf_uden_head(html As String, Optional WithSignatur As Boolean = True)

@@ -2444,11 +2444,9 @@ sprunghop:
         Dim cn3 As New SqlConnection
         Dim cb1 As New SqlCommandBuilder
         Dim eventdatarow As DataRow
-        Dim rowno As Integer
         Dim rowBuffer As Byte()
 
         Dim inStream As FileStream
-        Dim fileSize As Integer
 
         Dim conditionalRun2 As Boolean = False
         Dim i As Integer = 0

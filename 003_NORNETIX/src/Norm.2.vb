@@ -71,8 +71,6 @@ Partial Public Class Norm
                                    ByRef Overenskomst As Integer, ByRef OverenskomstHelligdage As Integer, ByRef IkkeHelligdageForOverenskomst As String, ByRef List As Object, AfspLocal As String, ByRef OverenskomstSD As String, ByRef SallarySort() As DataRow, Plannr As String,
                                    ByRef sallaryIndex As Dictionary(Of String, List(Of Data.DataRow)), Optional AutoPlanner As Boolean = False)
 
-    Dim SallaryDat As String
-    Dim SallaryDatTo As String
     Dim Ngt() As String
     Dim Ngt_SD() As String
 

@@ -790,7 +790,6 @@ Partial Public Class Norm
                     ' pattern puts an error line at the top of NormTekst.
                     Dim TelftUse As Integer = 4
                     Dim UseCodeIndayType_dd() As String = Kodeheleuge.Split("|")
-                    Dim qukk As Integer = 0
                     Dim xx As Integer = UseCodeIndayType_dd.Count - 2
                     If (xx) / 3 <> Int(xx / 3) Then
                         ReturnValues.NormTekst = "* Fejl i koder: " & CStr(DatoHelper.datetodato(CurrentDate, "")) & vbNewLine & ReturnValues.NormTekst

@@ -102,7 +102,6 @@ Namespace My
                         Memory = p.ToString.Remove(0, 27).ToLower & " " & (p.WorkingSet64 / 1024).ToString("0,000") & " K"
                     End If
                 Next
-                Dim p123 = e.Exception.Message
                 ' The dialog is shown before any report is sent. OK ends the program, and Cancel
                 ' continues after the error.
                 Select Case MessageBox.Show(("En uforventet fejl er sket. Fejlen er:" + System.Environment.NewLine + System.Environment.NewLine + vbTab + e.Exception.Message + System.Environment.NewLine + System.Environment.NewLine + "Klik 'OK' for at afslutte programmet." + System.Environment.NewLine + "Klik 'Annuller' for at fortsætte." + System.Environment.NewLine + System.Environment.NewLine + "Bemærk at handlingen du er i gang med, IKKE kan garanteres for, hvis du vælger 'Annuller'."), ("Fejl"), System.Windows.Forms.MessageBoxButtons.OKCancel, System.Windows.Forms.MessageBoxIcon.Hand)
