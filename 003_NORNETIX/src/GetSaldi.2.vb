@@ -121,9 +121,9 @@ Partial Module GetSaldi
             Dim event_planned As Decimal = senior.SelectToken("eventSums").SelectToken("planned")
             Dim endOfYear_balance As Decimal = senior.SelectToken("endOfYear").SelectToken("balance")
             Dim settlement_date_str As String = settlement_date.Substring(6, 2) + "/" + settlement_date.Substring(4, 2)
-            Dim settlement_balancePostReg_str As String = FormatNumber(CDec(settlement_balancePostReg), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
-            Dim event_planned_str As String = FormatNumber(CDec(event_planned), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
-            Dim endOfYear_balance_str As String = FormatNumber(CDec(endOfYear_balance), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            Dim settlement_balancePostReg_str As String = FormatNumber(settlement_balancePostReg, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            Dim event_planned_str As String = FormatNumber(event_planned, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            Dim endOfYear_balance_str As String = FormatNumber(endOfYear_balance, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
             Dim senior_year As String = settlement_date.Substring(0, 4)
             Dim events As JToken = senior.SelectToken("events")
             Dim ToolTipTekst1 As String = CStr(GetPlannedEventsV2(events, p.Type, "All", False, -999999D))
@@ -138,9 +138,9 @@ Partial Module GetSaldi
             Dim event_plannedCare As Decimal = care.SelectToken("eventSums").SelectToken("planned")
             Dim endOfYear_balanceCare As Decimal = care.SelectToken("endOfYear").SelectToken("balance")
             Dim SettlementCare_date_str As String = settlementCare_date.Substring(6, 2) + "/" + settlementCare_date.Substring(4, 2)
-            Dim settlementCare_balancePostReg_str As String = FormatNumber(CDec(settlementCare_balancePostReg), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
-            Dim event_planned_str2 As String = FormatNumber(CDec(event_plannedCare), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
-            Dim endOfYear_balance_strCare As String = FormatNumber(CDec(endOfYear_balanceCare), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            Dim settlementCare_balancePostReg_str As String = FormatNumber(settlementCare_balancePostReg, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            Dim event_planned_str2 As String = FormatNumber(event_plannedCare, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            Dim endOfYear_balance_strCare As String = FormatNumber(endOfYear_balanceCare, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
             Dim events2 As JToken = care.SelectToken("events")
             Dim ToolTipTekst2 As String = CStr(GetPlannedEventsV2(events2, p.Type, "All", False, -999999D))
 
@@ -151,9 +151,9 @@ Partial Module GetSaldi
                            SettlementCare_date_str, settlementCare_balancePostReg_str, event_planned_str2, endOfYear_balance_strCare)
             ' Cells show the post-regulated balance. The tooltip shows the settled balance before
             ' regulation.
-            DGV2.Rows(DGV2.Rows.Count - 1).Cells(2).ToolTipText = "Opgjort " + FormatNumber(CDec(settlement_balance), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            DGV2.Rows(DGV2.Rows.Count - 1).Cells(2).ToolTipText = "Opgjort " + FormatNumber(settlement_balance, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
             DGV2.Rows(DGV2.Rows.Count - 1).Cells(3).ToolTipText = ToolTipTekst1
-            DGV2.Rows(DGV2.Rows.Count - 1).Cells(7).ToolTipText = "Opgjort " + FormatNumber(CDec(settlementCare_balance), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            DGV2.Rows(DGV2.Rows.Count - 1).Cells(7).ToolTipText = "Opgjort " + FormatNumber(settlementCare_balance, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
             DGV2.Rows(DGV2.Rows.Count - 1).Cells(8).ToolTipText = ToolTipTekst2
         ElseIf p.Type = "6Ferie" Then
             Dim Indhold = JObject.Parse(CStr(calculateBalance(p.Type, p.TopInst, p.Inst, p.AfdCode, p.EmployeeId, p.Dat)))
@@ -182,11 +182,11 @@ Partial Module GetSaldi
             Dim event_planned_str2 As String = FormatNumber(event_planned, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
             ' Despite its name, this holds transferredSixthVacationWeekPostRegulated and fills the
             ' first balance column.
-            Dim endOfYear_balanceCare As String = FormatNumber(CDec(settlement_transferredweekSixPostReg), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            Dim endOfYear_balanceCare As String = FormatNumber(settlement_transferredweekSixPostReg, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
             Dim settlement_WithSalaryPostReg_str As String = FormatNumber(settlement_weekSixPostReg, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
             ' The end-of-year figure is the sixth vacation week plus the transferred amount. For
             ' example, 5 + 2.5 gives 7.50.
-            Dim settlementWO As String = FormatNumber((CDec(endOfYear_weekSix) + CDec(endOfYear_weekSixTransferred)), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            Dim settlementWO As String = FormatNumber((endOfYear_weekSix + endOfYear_weekSixTransferred), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
             ' A Decimal is assigned straight to a String here without FormatNumber. This column
             ' therefore does not get the fixed two decimals the other columns have.
             Dim settlementWithSalary As String = settlement_WithSalaryPostReg
@@ -238,18 +238,18 @@ Partial Module GetSaldi
             Dim endOfMonth_date As String = endOfMonth.SelectToken("date")
             Dim remaningBalance As Decimal = vacationBalances.SelectToken("remainingVacation").SelectToken("balance")
             Dim event_planned As Decimal = vacationBalances.SelectToken("eventSums").SelectToken("planned")
-            Dim event_plannedStr As String = FormatNumber(CDec(event_planned), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
-            Dim remaningBalanceStr As String = FormatNumber(CDec(remaningBalance), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
-            Dim monthsearnings_str As String = FormatNumber(CDec(endOfMonth_monthsearnings), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
-            Dim monthsearnings_trans_str As String = FormatNumber(CDec(endOfYear_transferredVacation), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            Dim event_plannedStr As String = FormatNumber(event_planned, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            Dim remaningBalanceStr As String = FormatNumber(remaningBalance, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            Dim monthsearnings_str As String = FormatNumber(endOfMonth_monthsearnings, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            Dim monthsearnings_trans_str As String = FormatNumber(endOfYear_transferredVacation, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
             Dim monthsearnings_balance_str As String = FormatNumber(CDec(settlement_PayedVacationPostReg + settlement_notPayedVacationPostReg), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
-            Dim monthsearnings_payed_str As String = FormatNumber(CDec(endOfMonth_monthsEndBalance), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            Dim monthsearnings_payed_str As String = FormatNumber(endOfMonth_monthsEndBalance, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
             ' Characters 2-5 are taken as yy and MM and shown as month/two-digit year. For
             ' example, "20240430" gives "04/24".
             Dim monthsearnings_date As String = endOfMonth_date.Substring(4, 2) + "/" + endOfMonth_date.Substring(2, 2)
-            Dim endOfYearBalanceStr As String = FormatNumber(CDec(endOfYear_balance), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
-            Dim settlement_PayedVacationPostStr As String = FormatNumber(CDec(settlement_PayedVacationPostReg), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
-            Dim settlement_notPayedStr As String = FormatNumber(CDec(settlement_notPayedVacationPostReg), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            Dim endOfYearBalanceStr As String = FormatNumber(endOfYear_balance, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            Dim settlement_PayedVacationPostStr As String = FormatNumber(settlement_PayedVacationPostReg, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            Dim settlement_notPayedStr As String = FormatNumber(settlement_notPayedVacationPostReg, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
             Dim SixthVacationWeek = Indhold.SelectToken("sixthVacationWeek")
             Dim SixthVacationWeekSettlement = SixthVacationWeek.SelectToken("settlement")
             Dim VacationBalanceSettlementDate As String = SixthVacationWeekSettlement.SelectToken("date").ToString.Substring(0, 4)
@@ -277,9 +277,9 @@ Partial Module GetSaldi
 
                 DGV2.Rows(DGV2.Rows.Count - 1).Cells(11).ToolTipText = ToolTipTekst1
                 DGV2.Rows(DGV2.Rows.Count - 1).Cells(5).ToolTipText = ToolTipTekst2
-                DGV2.Rows(DGV2.Rows.Count - 1).Cells(4).ToolTipText = "Opgjort " + FormatNumber(CDec(remainingVacation_remainingVacation), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+                DGV2.Rows(DGV2.Rows.Count - 1).Cells(4).ToolTipText = "Opgjort " + FormatNumber(remainingVacation_remainingVacation, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
                 DGV2.Rows(DGV2.Rows.Count - 1).Cells(1).ToolTipText = "Opgjort " + FormatNumber(CDec(settlement_PayedVacation + settlement_notPayedVacation), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
-                DGV2.Rows(DGV2.Rows.Count - 1).Cells(2).ToolTipText = "Opgjort " + FormatNumber(CDec(settlement_transferredVacation), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+                DGV2.Rows(DGV2.Rows.Count - 1).Cells(2).ToolTipText = "Opgjort " + FormatNumber(settlement_transferredVacation, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
 
             Catch ex As Exception
 
@@ -311,16 +311,16 @@ Partial Module GetSaldi
             ' The date here is read as "yyyy-MM-dd", unlike the yyyyMMdd dates in the other
             ' branches. For example, "2024-04-30" gives "30/04".
             Dim settlement_date_str As String = settlement_date.Substring(8, 2) + "/" + settlement_date.Substring(5, 2)
-            Dim settlement_balancePostReg_str As String = FormatNumber(CDec(settlement_balancePostReg), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            Dim settlement_balancePostReg_str As String = FormatNumber(settlement_balancePostReg, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
             ' The month column comes from p.Dat, not from the service response. It uses the same
             ' MM/yy layout, so 20240315 gives "03/24".
             Dim monthBalance_str As String = p.Dat.ToString.Substring(4, 2) + "/" + p.Dat.ToString.Substring(2, 2)
-            Dim balanceEndOFMonth_str As String = FormatNumber(CDec(endOfMonth_Balance), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
-            Dim criticalBalance_str As String = FormatNumber(CDec(endOfMonth_criticalBalance), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
-            Dim plannedEarnings_str As String = FormatNumber(CDec(event_plannedEarnings), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            Dim balanceEndOFMonth_str As String = FormatNumber(endOfMonth_Balance, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            Dim criticalBalance_str As String = FormatNumber(endOfMonth_criticalBalance, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            Dim plannedEarnings_str As String = FormatNumber(event_plannedEarnings, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
             ' The sign is flipped, so a plannedSpends of -7.5 shows as 7.50.
             Dim plannedSpends_str As String = FormatNumber(CDec(-event_plannedSpends), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
-            Dim FlexBalance_str As String = FormatNumber(CDec(flex_balance), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            Dim FlexBalance_str As String = FormatNumber(flex_balance, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
             ' The service value is divided by 100 before display. For example, 1250 shows as
             ' 12.50.
             Dim aftn_str As String = FormatNumber(CDec(aftn_balance / 100), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
@@ -346,14 +346,14 @@ Partial Module GetSaldi
 
 
             DGV2.Rows.Add(p.Id1, settlement_date_str, settlement_balancePostReg_str, monthBalance_str, balanceEndOFMonth_str, criticalBalance_str, plannedEarnings_str, plannedSpends_str, FlexBalance_str, aftn_str)
-            DGV2.Rows(DGV2.Rows.Count - 1).Cells(2).ToolTipText = "Opgjort " + FormatNumber(CDec(settlement_balance), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            DGV2.Rows(DGV2.Rows.Count - 1).Cells(2).ToolTipText = "Opgjort " + FormatNumber(settlement_balance, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
             DGV2.Rows(DGV2.Rows.Count - 1).Cells(6).ToolTipText = earnd
             DGV2.Rows(DGV2.Rows.Count - 1).Cells(7).ToolTipText = spent
-            DGV2.Rows(DGV2.Rows.Count - 1).Cells(8).ToolTipText = "Opgjort " + FormatNumber(CDec(settlementFlex), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault) + vbCrLf + earndFlex
-            DGV2.Rows(DGV2.Rows.Count - 1).Cells(9).ToolTipText = "Opgjort " + FormatNumber(CDec(settlementAftn337), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault) + vbCrLf + earndFlex337
+            DGV2.Rows(DGV2.Rows.Count - 1).Cells(8).ToolTipText = "Opgjort " + FormatNumber(settlementFlex, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault) + vbCrLf + earndFlex
+            DGV2.Rows(DGV2.Rows.Count - 1).Cells(9).ToolTipText = "Opgjort " + FormatNumber(settlementAftn337, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault) + vbCrLf + earndFlex337
             ' The critical-balance cell tooltip shows the lost critical balance, not the settled
             ' balance.
-            DGV2.Rows(DGV2.Rows.Count - 1).Cells(5).ToolTipText = "Mistet krit.: " + FormatNumber(CDec(endOfMonth_lostCriticalBalance), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            DGV2.Rows(DGV2.Rows.Count - 1).Cells(5).ToolTipText = "Mistet krit.: " + FormatNumber(endOfMonth_lostCriticalBalance, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
 
         End If
 

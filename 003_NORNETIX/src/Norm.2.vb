@@ -77,7 +77,7 @@ Partial Public Class Norm
     DatoHelper.datetodato(CStr(Dat), "")
 
     Dim D7 As Integer
-    D7 = CInt(Dat)
+    D7 = Dat
 
     If SingleUser.PlanAnsatSD = "" Then
     End If

@@ -390,10 +390,10 @@ Partial Public Class Norm
                                 End If
                             End If
                         ElseIf TriggetActivationDateSaldo = 2 AndAlso Norm_SUB.ErDetEnHelligdag(CurrentDay, CStr(TestDate), CStr(Context_ParameterEntryDate), DtAgreementDT, False) = True Then
-                            ReturnValues.NormInPeriode -= FormatNumber(7.4 * CDec(Antalhours) * Factor, 2)
+                            ReturnValues.NormInPeriode -= FormatNumber(7.4 * Antalhours * Factor, 2)
                             ' Entries are "date|hours|name;" and are listed as "Nedskrevet" lines
                             ' in the text below.
-                            AllreadyHandleBK_DayKey += CStr(TestDate) & "|" & FormatNumber(7.4 * CDec(Antalhours), 2) & "|" & Norm_SUB.HelligdagNavn(CStr(TestDate)) & ";"
+                            AllreadyHandleBK_DayKey += CStr(TestDate) & "|" & FormatNumber(7.4 * Antalhours, 2) & "|" & Norm_SUB.HelligdagNavn(CStr(TestDate)) & ";"
                         End If
                     End If
                     ' This counts the period days that come after today.
@@ -631,7 +631,7 @@ Partial Public Class Norm
 
                         ' This is the week's norm: 7.4 * Antalhours * 1000 per weekday, less
                         ' holidays. It is reset when the week closes.
-                        neskrivskema31_marts_2021 += FormatNumber(7.4 * CDec(Antalhours) * Factor, 2)
+                        neskrivskema31_marts_2021 += FormatNumber(7.4 * Antalhours * Factor, 2)
                     End If
 
                     Dim BooOldHoliday As Boolean = False
@@ -661,12 +661,12 @@ Partial Public Class Norm
                                Not FromRullePlan Then
                             ' Without an agreement, every holiday is counted here. It is taken off
                             ' the weekly norm only when TriggetActivationDateSaldo is 2.
-                            AntalDageAfviketAfNorm += 7.4 * CDec(Antalhours) * 1000
+                            AntalDageAfviketAfNorm += 7.4 * Antalhours * 1000
                         End If
                         If BooOldHoliday AndAlso
                             TriggetActivationDateSaldo = 2 AndAlso
                                Not FromRullePlan Then
-                            neskrivskema31_marts_2021 -= FormatNumber(7.4 * CDec(Antalhours) * Factor, 2)
+                            neskrivskema31_marts_2021 -= FormatNumber(7.4 * Antalhours * Factor, 2)
                         End If
                     End If
                     Dim TimeSpanDiff As TimeSpan = CurrentDate_SHtype.Subtract(EndOfMonth)
