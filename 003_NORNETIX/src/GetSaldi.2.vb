@@ -180,9 +180,8 @@ Partial Module GetSaldi
             Dim settlement_transferredweekSixPostReg As Decimal = settlement.SelectToken("transferredSixthVacationWeekPostRegulated")
             Dim event_planned As Decimal = weekSix.SelectToken("eventSums").SelectToken("planned")
             Dim event_planned_str2 As String = FormatNumber(event_planned, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
-            ' Despite its name, this holds transferredSixthVacationWeekPostRegulated and fills the
-            ' first balance column.
-            Dim endOfYear_balanceCare As String = FormatNumber(settlement_transferredweekSixPostReg, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            ' transferredSixthVacationWeekPostRegulated fills the first balance column.
+            Dim transferredWeekSixPostReg_str As String = FormatNumber(settlement_transferredweekSixPostReg, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
             Dim settlement_WithSalaryPostReg_str As String = FormatNumber(settlement_weekSixPostReg, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
             ' The end-of-year figure is the sixth vacation week plus the transferred amount. For
             ' example, 5 + 2.5 gives 7.50.
@@ -206,7 +205,7 @@ Partial Module GetSaldi
             Dim compensationSettlementBalance As Decimal = CDec(ComValue.SelectToken("settlement").SelectToken("balance").ToString.Replace(".", ","))
             Dim weekSixEvent As String = CStr(GetPlannedEventsV2(ComEvent, p.Type, "All", False, -999999D))
 
-            DGV2.Rows.Add(p.Id1, endOfYear_balanceCare, settlement_WithSalaryPostReg_str, event_planned_str2, settlementWO, settlementWithSalary, settlementWOPostReg,
+            DGV2.Rows.Add(p.Id1, transferredWeekSixPostReg_str, settlement_WithSalaryPostReg_str, event_planned_str2, settlementWO, settlementWithSalary, settlementWOPostReg,
                                      ComBalance, settlement_year, settlement_date)
             DGV2.Rows(DGV2.Rows.Count - 1).Cells(2).ToolTipText = "Opgjort " + FormatNumber(settlement_weekSix, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
             DGV2.Rows(DGV2.Rows.Count - 1).Cells(5).ToolTipText = "Opgjort " + FormatNumber(settlement_WithSalary, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
