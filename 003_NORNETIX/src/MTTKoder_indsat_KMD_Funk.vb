@@ -271,35 +271,33 @@ Module MTTKoder_indsat_KMD_Funk
                                             If ParameterMttKoder_Helligdage.MTTKoder(n, 1) = Page.rows(j).cells("Kode").value.ToString AndAlso ParameterMttKoder_Helligdage.MTTKoder(n, 7) <> "" AndAlso ParameterMttKoder_Helligdage.MTTKoder(n, 7) <> "0" Then
                                                 If Page.rows(j).cells("Fra").value.ToString <> "" Then
                                                     If Page.rows(j).cells("Til").value.ToString <> "" Then
-                                                        ' Despite the names, theTiltimef holds row j's start
-                                                        ' (Fra) and theFratimef holds its end (Til).
-                                                        Dim theTiltimef As Integer = Page.rows(j).cells("Fra").value.ToString.Replace(":", "")
-                                                        Dim theFratimef As Integer = Page.rows(j).cells("Til").value.ToString.Replace(":", "")
-                                                        If theTiltimef < lastdateJ And j > x And theFratimef < 1300 Then
+                                                        Dim theFratimef As Integer = Page.rows(j).cells("Fra").value.ToString.Replace(":", "")
+                                                        Dim theTiltimef As Integer = Page.rows(j).cells("Til").value.ToString.Replace(":", "")
+                                                        If theFratimef < lastdateJ And j > x And theTiltimef < 1300 Then
+                                                            theFratimef += 2400
                                                             theTiltimef += 2400
-                                                            theFratimef += 2400
                                                         End If
-                                                        If theFratimef > lastdateJ Then
-                                                            lastdateJ = theFratimef
+                                                        If theTiltimef > lastdateJ Then
+                                                            lastdateJ = theTiltimef
                                                         End If
-                                                        If theTiltimef >= theFratimef Then
-                                                            theFratimef += 2400
+                                                        If theFratimef >= theTiltimef Then
+                                                            theTiltimef += 2400
                                                         End If
                                                         ' The four tests cover: x starts inside j, x ends
                                                         ' inside j, j starts inside x, j ends inside x.
                                                         ' Periods that only touch, such as 08:00–12:00 and
                                                         ' 12:00–16:00, do not overlap. inde keeps the last
                                                         ' overlapping row found.
-                                                        If (theFratime >= theTiltimef AndAlso theFratime < theFratimef) Then
+                                                        If (theFratime >= theFratimef AndAlso theFratime < theTiltimef) Then
                                                             inde = j
                                                         End If
-                                                        If (theTiltime > theFratimef AndAlso theTiltime <= theTiltimef) Then
+                                                        If (theTiltime > theTiltimef AndAlso theTiltime <= theFratimef) Then
                                                             inde = j
                                                         End If
-                                                        If (theTiltimef >= theFratime AndAlso theTiltimef < theTiltime) Then
+                                                        If (theFratimef >= theFratime AndAlso theFratimef < theTiltime) Then
                                                             inde = j
                                                         End If
-                                                        If (theFratimef > theFratime AndAlso theFratimef <= theTiltime) Then
+                                                        If (theTiltimef > theFratime AndAlso theTiltimef <= theTiltime) Then
                                                             inde = j
                                                         End If
                                                     End If
