@@ -7,8 +7,8 @@ Imports NORNETIX.WebApiFunk
 Partial Module GetSaldi
 
     ''' <summary>
-    ''' Builds one text line per day from the "hours" of its events. Despite its name, sumMinutes
-    ''' holds hours here, and -999999 in BallancestringToPresent means no starting balance.
+    ''' Builds one text line per day from the "hours" of its events, summed in sumHours. -999999
+    ''' in BallancestringToPresent means no starting balance.
     ''' </summary>
     Private Function GetPlannedEventsV2(plannedEvents As Object, Type As String, SpentEarntAll As String, Optional PostReg As Boolean = False, Optional ByRef BallancestringToPresent As Decimal = -999999) As Object
 
@@ -19,7 +19,7 @@ Partial Module GetSaldi
 
             Dim Planned As Object = plannedEvents(p)
 
-            Dim sumMinutes As Decimal = 0
+            Dim sumHours As Decimal = 0
 
             If Type = "Afsp" Then
 
@@ -30,26 +30,26 @@ Partial Module GetSaldi
 
                         ' The dot is swapped for a comma, so the parse expects a culture that uses
                         ' a comma as its decimal separator.
-                        sumMinutes += CDbl(Event_.SelectToken("hours").ToString.Replace(".", ",")) '* 60
+                        sumHours += CDbl(Event_.SelectToken("hours").ToString.Replace(".", ",")) '* 60
 
-                        Dim sumMinutesX As Decimal = sumMinutes
+                        Dim sumHoursX As Decimal = sumHours
 
                         ' The filter tests the day's running total so far, not the single event.
-                        If (SpentEarntAll = "spent" AndAlso sumMinutesX < 0) OrElse
-                                                       (SpentEarntAll = "earnd" AndAlso sumMinutesX > 0) OrElse
+                        If (SpentEarntAll = "spent" AndAlso sumHoursX < 0) OrElse
+                                                       (SpentEarntAll = "earnd" AndAlso sumHoursX > 0) OrElse
                                                        SpentEarntAll = "All" Then
 
                             ' With a balance of 600 and a running total of -90, this shows (600 -
                             ' 90) / 60 = 8.50. The ByRef balance is then carried into the next
                             ' day.
-                            Dim temp = FormatNumber((BallancestringToPresent + sumMinutes) / 60, 2)
+                            Dim temp = FormatNumber((BallancestringToPresent + sumHours) / 60, 2)
                             If BallancestringToPresent = -999999 Then
                                 temp = ""
                             ElseIf e = .Count - 1 Then
-                                BallancestringToPresent += sumMinutes
+                                BallancestringToPresent += sumHours
                             End If
 
-                            If sumMinutesX < 0 Then sumMinutesX = sumMinutesX * -1
+                            If sumHoursX < 0 Then sumHoursX = sumHoursX * -1
 
 
                             addStringtoDetail = ""
@@ -58,9 +58,9 @@ Partial Module GetSaldi
                             ' the "(Efterreg.)" mark. Earlier events only move the balance.
                             If e = .Count - 1 Then
                                 If SpentEarntAll = "spent" Then
-                                    temp_string += CDate(Planned.SelectToken("date").ToString).ToShortDateString & " - " & FormatNumber(sumMinutesX, 2) & addStringtoDetail & " (" & temp & ")" & vbNewLine
+                                    temp_string += CDate(Planned.SelectToken("date").ToString).ToShortDateString & " - " & FormatNumber(sumHoursX, 2) & addStringtoDetail & " (" & temp & ")" & vbNewLine
                                 Else
-                                    temp_string += CDate(Planned.SelectToken("date").ToString).ToShortDateString & " + " & FormatNumber(sumMinutesX, 2) & addStringtoDetail & " (" & temp & ")" & vbNewLine
+                                    temp_string += CDate(Planned.SelectToken("date").ToString).ToShortDateString & " + " & FormatNumber(sumHoursX, 2) & addStringtoDetail & " (" & temp & ")" & vbNewLine
                                 End If
                             End If
 
@@ -77,31 +77,31 @@ Partial Module GetSaldi
                     For e = 0 To .Count - 1
                         Dim Event_ As Object = .Item(e)
 
-                        sumMinutes += CDec(Event_.SelectToken("hours").ToString.Replace(".", ",")) ' * 60
+                        sumHours += CDec(Event_.SelectToken("hours").ToString.Replace(".", ",")) ' * 60
 
-                        Dim sumMinutesX As Decimal = sumMinutes
+                        Dim sumHoursX As Decimal = sumHours
 
-                        If (SpentEarntAll = "spent" AndAlso sumMinutesX < 0) OrElse
-                                                       (SpentEarntAll = "earnd" AndAlso sumMinutesX > 0) OrElse
+                        If (SpentEarntAll = "spent" AndAlso sumHoursX < 0) OrElse
+                                                       (SpentEarntAll = "earnd" AndAlso sumHoursX > 0) OrElse
                                                        SpentEarntAll = "All" Then
 
 
                             ' The balance text is never blanked here, but this branch does not
                             ' print it.
-                            Dim temp = FormatNumber((BallancestringToPresent + sumMinutes) / 60, 2)
+                            Dim temp = FormatNumber((BallancestringToPresent + sumHours) / 60, 2)
                             If BallancestringToPresent <> -999999 AndAlso e = .Count - 1 Then
-                                BallancestringToPresent += sumMinutes
+                                BallancestringToPresent += sumHours
                             End If
 
-                            If sumMinutesX < 0 Then sumMinutesX = sumMinutesX * -1
+                            If sumHoursX < 0 Then sumHoursX = sumHoursX * -1
 
                             addStringtoDetail = ""
                             If Event_.SelectToken("sort").ToString = "P" Then addStringtoDetail = " (Efterreg.)"
                             If e = .Count - 1 Then
                                 If SpentEarntAll = "spent" Then
-                                    temp_string += CDate(Planned.SelectToken("date").ToString).ToShortDateString & " - " & FormatNumber(sumMinutesX, 2) & addStringtoDetail & vbNewLine
+                                    temp_string += CDate(Planned.SelectToken("date").ToString).ToShortDateString & " - " & FormatNumber(sumHoursX, 2) & addStringtoDetail & vbNewLine
                                 Else
-                                    temp_string += CDate(Planned.SelectToken("date").ToString).ToShortDateString & " + " & FormatNumber(sumMinutesX, 2) & addStringtoDetail & vbNewLine
+                                    temp_string += CDate(Planned.SelectToken("date").ToString).ToShortDateString & " + " & FormatNumber(sumHoursX, 2) & addStringtoDetail & vbNewLine
                                 End If
                             End If
 
