@@ -79,8 +79,7 @@ Partial Public Class Norm
         ' give 6, and DatTo becomes DatStart plus six days.
         If Not WorkSchedule_ Is Nothing Then
 
-            Dim lengt As Integer = WorkSchedule_.GetLength(0)
-            AntalDageLoaded = lengt - 1
+            AntalDageLoaded = WorkSchedule_.GetLength(0) - 1
             WorkPeriodeStart = DatStart
 
             Dim DatoEnd As Integer = DatoHelper.datotodate(DatePlanFrom.AddDays(AntalDageLoaded))

@@ -118,8 +118,7 @@ Namespace Keycloak
         ''' </summary>
         Public Shared Function TrySendCallback(uri As String) As Boolean
             Try
-                Dim pipeName = OAuthPipeServer.PipeName
-                Using client As New NamedPipeClientStream(".", pipeName, PipeDirection.Out)
+                Using client As New NamedPipeClientStream(".", OAuthPipeServer.PipeName, PipeDirection.Out)
                     ' Throws TimeoutException after 5000 ms when no server is listening.
                     client.Connect(ConnectTimeoutMs)
                     Using writer As New IO.StreamWriter(client, Encoding.UTF8)
