@@ -7,7 +7,7 @@ Module Get_Broken_Rules
     ''' palnansat skal være en ","  separeret liste 
     ''' </summary>
     Public Function GetWorkBreaks(ByVal AllId1 As String, ByVal Lokalnogle As String, ByVal Plannr As String, ByVal CountDatoFrom As Integer, ByVal CountDatoTo As Integer, ShowDatoFrom As Integer, ShowDatoTo As Integer, ByVal MMT_Koder(,) As String, ByVal Overenskomster(,) As String, ByVal OverenskomstRegler(,) As String, Optional StopAtError As Boolean = True, Optional dsWorkCodesFromRolePlan As DataSet = Nothing)
-        Dim debugSB As String = ""
+        Dim sqlText As String = ""
         Dim ReturnNedskrivningsdage(,) As String
         ' AllId1 must be a JSON array. Null entries are allowed and skipped throughout, and they
         ' still take a slot in the result array.
@@ -137,7 +137,7 @@ Module Get_Broken_Rules
 
         End If
         Dim dsUgeplanKonflikt1 As New DataSet
-        Dim dsteSttings As New DataSet
+        Dim dsSettings As New DataSet
         Dim SHFDagevagter As New DataSet
         Dim dsAccept As New DataSet
         Dim dsWishPlan As New DataSet
@@ -147,32 +147,32 @@ Module Get_Broken_Rules
         Dim PlanId As Integer = Integer.Parse(Plannr, Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture)
         ' Only the old engine reads this row, and it reads it by Rows(0), so the plan row must
         ' exist for that path.
-        debugSB = "SELECT TOP 1    NonCodesWeekendsHolydays,   StregdagEfterVagt ,WorkRules  FROM [plan] where Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and id = " & PlanId
-        dsteSttings = SQL_con(debugSB, "Plan", "Load_plan_data", Nothing, False, True, "", "")
+        sqlText = "SELECT TOP 1    NonCodesWeekendsHolydays,   StregdagEfterVagt ,WorkRules  FROM [plan] where Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and id = " & PlanId
+        dsSettings = SQL_con(sqlText, "Plan", "Load_plan_data", Nothing, False, True, "", "")
 
-        debugSB = "select Dato, Koder, Aplan, WishPlanActive, WishGroundVersion from WishPlan INNER JOIN [Plan] ON Aplan = id where  WishPlan.Dato >= " & CountDatoFrom & " and  WishPlan.Dato <= " & CountDatoTo & " and WishPlan.Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and Aplan = " & PlanId & " and  lock not like '%-1000-%' and WishPlanActive = 'True' and WishGroundVersion = 'False' order by WishPlan.Dato"
+        sqlText = "select Dato, Koder, Aplan, WishPlanActive, WishGroundVersion from WishPlan INNER JOIN [Plan] ON Aplan = id where  WishPlan.Dato >= " & CountDatoFrom & " and  WishPlan.Dato <= " & CountDatoTo & " and WishPlan.Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and Aplan = " & PlanId & " and  lock not like '%-1000-%' and WishPlanActive = 'True' and WishGroundVersion = 'False' order by WishPlan.Dato"
         If dsWorkCodesFromRolePlan IsNot Nothing Then
             ' With a role plan, Top 0 still returns the table schema but no rows. The code below
             ' can therefore use the tables without extra checks.
-            debugSB = "select Top 0  Dato, Koder, Aplan, WishPlanActive, WishGroundVersion from WishPlan INNER JOIN [Plan] ON Aplan = id where  WishPlan.Dato >= " & CountDatoFrom & " and  WishPlan.Dato <= " & CountDatoTo & " and WishPlan.Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and Aplan = " & PlanId & " and  lock not like '%-1000-%' and WishPlanActive = 'True' and WishGroundVersion = 'False' order by WishPlan.Dato"
+            sqlText = "select Top 0  Dato, Koder, Aplan, WishPlanActive, WishGroundVersion from WishPlan INNER JOIN [Plan] ON Aplan = id where  WishPlan.Dato >= " & CountDatoFrom & " and  WishPlan.Dato <= " & CountDatoTo & " and WishPlan.Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and Aplan = " & PlanId & " and  lock not like '%-1000-%' and WishPlanActive = 'True' and WishGroundVersion = 'False' order by WishPlan.Dato"
         End If
 
-        dsWishPlan = SQL_con(debugSB, "OnskePlan", "backWorker_DoWork nornmtimer", Nothing, False, False, "", "")
-        debugSB = "SELECT * FROM WishPlanOpsaetning where Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and Aplan = " & PlanId & " and Funktions_Slut >= " & CountDatoFrom & " And Funktions_Start <= " & CountDatoTo & " order by Sorter"
+        dsWishPlan = SQL_con(sqlText, "OnskePlan", "backWorker_DoWork nornmtimer", Nothing, False, False, "", "")
+        sqlText = "SELECT * FROM WishPlanOpsaetning where Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and Aplan = " & PlanId & " and Funktions_Slut >= " & CountDatoFrom & " And Funktions_Start <= " & CountDatoTo & " order by Sorter"
         If dsWorkCodesFromRolePlan IsNot Nothing Then
-            debugSB = "SELECT Top 0 * FROM WishPlanOpsaetning where Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and Aplan = " & PlanId & " and Funktions_Slut >= " & CountDatoFrom & " And Funktions_Start <= " & CountDatoTo & " order by Sorter"
+            sqlText = "SELECT Top 0 * FROM WishPlanOpsaetning where Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and Aplan = " & PlanId & " and Funktions_Slut >= " & CountDatoFrom & " And Funktions_Start <= " & CountDatoTo & " order by Sorter"
         End If
 
-        MarkeringSpecielleKoder1 = SQL_con(debugSB, "PlanAdmin", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " " & System.Reflection.MethodBase.GetCurrentMethod().Name, Nothing, False, True, "", "")
+        MarkeringSpecielleKoder1 = SQL_con(sqlText, "PlanAdmin", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " " & System.Reflection.MethodBase.GetCurrentMethod().Name, Nothing, False, True, "", "")
         ' With a role plan, week plan, accepts and SHF days are not loaded. In that case dsAccept
         ' has no "Accept" table, and the accept filters below are skipped.
         If dsWorkCodesFromRolePlan Is Nothing Then
-            debugSB = "Select Id1, Dato, Koder_I_Nornetix, Aplan from Ugeplan where    Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and  Aplan = " & PlanId & " and  Dato>= " & CountDatoFrom & " And Dato <= " & CountDatoTo & "   order by Dato"
-            dsUgeplanKonflikt1 = SQL_con(debugSB, "Plan", "arbejdtidsregler_udfor", Nothing, False, False, "", "")
-            debugSB = "select * from Ugeplan_Fejl_Accept where Dato >= " & CountDatoFrom & " and Dato <= " & CountDatoTo & " and Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and Aplan = " & PlanId
-            dsAccept = SQL_con(debugSB, "Accept", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " " & System.Reflection.MethodBase.GetCurrentMethod().Name, Nothing, False, True, "", "")
-            debugSB = "select * from SHFDays where PlannedDat >= " & CountDatoFrom & " and PlannedDat <= " & CountDatoTo & " "
-            SHFDagevagter = SQL_con(debugSB, "SHFDays", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " " & System.Reflection.MethodBase.GetCurrentMethod().Name, Nothing, False, True, "", "")
+            sqlText = "Select Id1, Dato, Koder_I_Nornetix, Aplan from Ugeplan where    Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and  Aplan = " & PlanId & " and  Dato>= " & CountDatoFrom & " And Dato <= " & CountDatoTo & "   order by Dato"
+            dsUgeplanKonflikt1 = SQL_con(sqlText, "Plan", "arbejdtidsregler_udfor", Nothing, False, False, "", "")
+            sqlText = "select * from Ugeplan_Fejl_Accept where Dato >= " & CountDatoFrom & " and Dato <= " & CountDatoTo & " and Lnogle = '" & Replace(Lokalnogle, "'", "''") & "' and Aplan = " & PlanId
+            dsAccept = SQL_con(sqlText, "Accept", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " " & System.Reflection.MethodBase.GetCurrentMethod().Name, Nothing, False, True, "", "")
+            sqlText = "select * from SHFDays where PlannedDat >= " & CountDatoFrom & " and PlannedDat <= " & CountDatoTo & " "
+            SHFDagevagter = SQL_con(sqlText, "SHFDays", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " " & System.Reflection.MethodBase.GetCurrentMethod().Name, Nothing, False, True, "", "")
             ' For dates on or after UserCodeTableFromDate, the codes from the code table replace
             ' Koder_I_Nornetix on the week plan rows.
             If ParameterGrouddata.UserCodeTableFromDate <= CountDatoTo Then
@@ -223,7 +223,7 @@ Module Get_Broken_Rules
                 If ParameterGrouddata.CompareRuleEngines Then
                     RuleEngineComparer.CompareEngines(Lokalnogle, AllWorkPlan(i12).SingleUser, Id1, AllWorkPlan(i12).LocalSingleRules, PlanAnsat, ArbejdsTiderKonflikter, ArbejdsregelText, dsUgeplanKonflikt1,
                                               dsWishPlan, SHFDagevagter, Plannr, CountDatoFrom, CountDatoTo, ShowDatoFrom, ShowDatoTo, MarkeringSpecielleKoder1, MMT_Koder, Overenskomster, OverenskomstRegler,
-                                              dsteSttings, ReturnNedskrivningsdage, dsAccept, StopAtError)
+                                              dsSettings, ReturnNedskrivningsdage, dsAccept, StopAtError)
                 Else
                     If ParameterGrouddata.UseNewRuleEngine Then
                         Dim inputX = New inputString() With {.Id1 = Id1, .LocalSingleRules = AllWorkPlan(i12).LocalSingleRules,
@@ -324,8 +324,8 @@ Module Get_Broken_Rules
 
                     Else
                         Dim v1 As New NORNETIX.ArbejdsTidsRegler
-                        v1.StregdagEfterVagt = dsteSttings.Tables("Plan").Rows(0)("StregdagEfterVagt").ToString
-                        v1.NonCodesWeekendsHolydays = dsteSttings.Tables("Plan").Rows(0)("NonCodesWeekendsHolydays").ToString
+                        v1.StregdagEfterVagt = dsSettings.Tables("Plan").Rows(0)("StregdagEfterVagt").ToString
+                        v1.NonCodesWeekendsHolydays = dsSettings.Tables("Plan").Rows(0)("NonCodesWeekendsHolydays").ToString
                         v1.ReturnNedskrivningsdageKommune = ReturnNedskrivningsdage
                         v1.TjekForArbejdsReglerV2(Lokalnogle, AllWorkPlan(i12).SingleUser, Id1, AllWorkPlan(i12).LocalSingleRules, PlanAnsat, ArbejdsTiderKonflikter, ArbejdsregelText, dsUgeplanKonflikt1, dsWishPlan, SHFDagevagter, Plannr, CountDatoFrom, CountDatoTo,
                         ShowDatoFrom, ShowDatoTo, MarkeringSpecielleKoder1, MMT_Koder, Overenskomster, OverenskomstRegler, dsAccept, StopAtError)
