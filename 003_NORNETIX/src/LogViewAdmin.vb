@@ -22,11 +22,11 @@ Public Class LogViewAdmin
         Me.OversigtDGV.Columns.Add("Medlemmer", "Medlemmer")
         Me.OversigtDGV.Columns.Add("InterUserNavne", "InterUserNavne")
         Me.OversigtDGV.Columns.Add("Antal", "Antal")
-        Dim i As DataGridViewImageColumn
-        i = New DataGridViewImageColumn()
+        Dim sletKolonne As DataGridViewImageColumn
+        sletKolonne = New DataGridViewImageColumn()
         ' This unnamed image column is index 5. OversigtDGV_CellMouseClick treats a click on index
         ' 5 as delete, so the column order here must stay in step with it.
-        Me.OversigtDGV.Columns.Add(i)
+        Me.OversigtDGV.Columns.Add(sletKolonne)
         Me.OversigtDGV.Columns("UserId").Visible = False
         Me.OversigtDGV.Columns("Medlemmer").Visible = False
         Me.OversigtDGV.Columns("InterUserNavne").Visible = False
@@ -35,11 +35,11 @@ Public Class LogViewAdmin
         Me.MedlemmerDGV.Columns.Add("Id1", "Id1")
         Me.MedlemmerDGV.Columns.Add("Navn", "Navn")
         Me.MedlemmerDGV.Columns.Add("Titel", "Titel")
-        Dim y As DataGridViewImageColumn
-        y = New DataGridViewImageColumn()
+        Dim fjernKolonne As DataGridViewImageColumn
+        fjernKolonne = New DataGridViewImageColumn()
         ' Image column at index 3. MedlemmerDGV_CellMouseClick treats a click on index 3 as
         ' removing a member.
-        Me.MedlemmerDGV.Columns.Add(y)
+        Me.MedlemmerDGV.Columns.Add(fjernKolonne)
         Me.MedlemmerDGV.Columns("Titel").Width = 40
         Me.MedlemmerDGV.Columns(3).Width = 22
         Me.MedlemmerDGV.Columns("Id1").Visible = False

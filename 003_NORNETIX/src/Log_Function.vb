@@ -37,14 +37,14 @@ Public Class Log_Function
         ' by the search button.
         DataGridView1.Rows.Clear()
 
-        Dim path As String = "SELECT * FROM Ugeplanadmin where Aplan = " & Plan_new.plannr & " and Lnogle = '" & Lokalnogle & "'"
+        Dim sqlText As String = "SELECT * FROM Ugeplanadmin where Aplan = " & Plan_new.plannr & " and Lnogle = '" & Lokalnogle & "'"
 
         ' This refills the function names that FindFunkName looks up for this plan.
-        dsstat = SQL_con(path, "Stat", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " " & System.Reflection.MethodBase.GetCurrentMethod().Name, Nothing, False, True, "", "")
+        dsstat = SQL_con(sqlText, "Stat", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " " & System.Reflection.MethodBase.GetCurrentMethod().Name, Nothing, False, True, "", "")
 
         Dim DSplan As New DataSet
-        path = "SELECT  Log_Function FROM Ugeplan where Dato >= " & datotodate(Plan_new.Datestart.Value.Date) & " and Dato <= " & datotodate(Plan_new.Dateslut.Value.Date) & " and Lnogle = '" & Lokalnogle & "' and Aplan = " & Plan_new.plannr & " order by Dato"
-        DSplan = SQL_con(path, "Plan", "Planfordel_new planfordeler", Nothing, False, True, "", "")
+        sqlText = "SELECT  Log_Function FROM Ugeplan where Dato >= " & datotodate(Plan_new.Datestart.Value.Date) & " and Dato <= " & datotodate(Plan_new.Dateslut.Value.Date) & " and Lnogle = '" & Lokalnogle & "' and Aplan = " & Plan_new.plannr & " order by Dato"
+        DSplan = SQL_con(sqlText, "Plan", "Planfordel_new planfordeler", Nothing, False, True, "", "")
         ' Exactly one plan row per day is required. Rows are ordered by Dato and row 0 is shown as
         ' Mandag, so the period is taken to start on a Monday. Any other count shows "Ingen log"
         ' and leaves the grid empty.
