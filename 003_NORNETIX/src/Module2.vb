@@ -808,7 +808,7 @@ Module Module2
             For y = 0 To Nyheder.ds_Nyheder.Tables("Nyheder1").Rows.Count - 1
                 If Nyheder.ds_Nyheder.Tables("Nyheder1").Rows(y).Item("Type").ToString = "Email" Then
                     Dim t As New Threading.Thread(AddressOf Opret_email_mappe)
-                    Dim test As String = Nyheder.ds_Nyheder.Tables("Nyheder1").Rows(y).Item("FullEmail_adress").ToString & Chr(255) & y
+                    Dim threadName As String = Nyheder.ds_Nyheder.Tables("Nyheder1").Rows(y).Item("FullEmail_adress").ToString & Chr(255) & y
                     Dim email_no_id As String = Nyheder.ds_Nyheder.Tables("Nyheder1").Rows(y).Item("FullEmail_adress").ToString
 
                     '##################################################################################
@@ -818,7 +818,7 @@ Module Module2
 
                     '#############################################################################################
                     If Not t.IsAlive Then
-                        t.Name = test
+                        t.Name = threadName
                         t.Start()
                     End If
 
