@@ -248,24 +248,24 @@ Partial Public Class Norm
                                 End If
 
 
-                                Dim Test As DataRow()
+                                Dim SallarySortRows As DataRow()
                                 If String.IsNullOrEmpty(OverenskomstSD) Then
-                                    Test = ParameterGrouddata.SallarySort.Tables(0).Select(Agrfilter, " SALARYSORT, AGREEMENTID DESC, POSTFIX DESC, PREFIX")
+                                    SallarySortRows = ParameterGrouddata.SallarySort.Tables(0).Select(Agrfilter, " SALARYSORT, AGREEMENTID DESC, POSTFIX DESC, PREFIX")
                                 Else
                                     ' The cache is keyed only by the SD agreement code, so the
                                     ' first row set built for a code is reused on every later
                                     ' call, whatever supplement rows or agreement IDs were in
                                     ' play. An empty code always bypasses the cache.
-                                    If Not SallarySortCache.TryGetValue(OverenskomstSD, Test) Then
-                                        Test = ParameterGrouddata.SallarySort.Tables(0).Select(Agrfilter, " SALARYSORT, AGREEMENTID DESC, POSTFIX DESC, PREFIX")
-                                        SallarySortCache(OverenskomstSD) = Test
+                                    If Not SallarySortCache.TryGetValue(OverenskomstSD, SallarySortRows) Then
+                                        SallarySortRows = ParameterGrouddata.SallarySort.Tables(0).Select(Agrfilter, " SALARYSORT, AGREEMENTID DESC, POSTFIX DESC, PREFIX")
+                                        SallarySortCache(OverenskomstSD) = SallarySortRows
                                     End If
                                 End If
                                 ' SallarySort is left unchanged when nothing matches. Clone copies
                                 ' the array, but the rows it holds are the same rows as in the
                                 ' cache.
-                                If Test.Length > 0 Then
-                                    SallarySort = Test.Clone
+                                If SallarySortRows.Length > 0 Then
+                                    SallarySort = SallarySortRows.Clone
                                 End If
                             End If
                         End If
