@@ -87,7 +87,7 @@ Partial Public Class Norm
       ' For a department norm the plan row is rebuilt as open-ended, from 19000101 to 30000101,
       ' with fraction 0. It keeps fields 4 to 8 of the current row, so that row must have at least
       ' nine parts.
-      SingleUser.PlanAnsat = Plan_funk.GetPlanAnsatFromPlanAnsatSD_Plustid(Plannr, Plannr & "|" & CStr(19000101) & "|" & CStr(30000101) & "|0|" & ngtparts(4) & "|" & ngtparts(5) & "|" & ngtparts(6) & "|" & ngtparts(7) & "|" & ngtparts(8) & "|M", SingleUser.PlanAnsatSD.ToString, SingleUser.TopInst.ToString, SingleUser.Inst.ToString, SingleUser.AfsCode.ToString, SingleUser.Plustid.ToString)
+      SingleUser.PlanAnsat = Plan_funk.GetPlanAnsatFromPlanAnsatSD_Plustid(Plannr, Plannr & "|" & 19000101 & "|" & 30000101 & "|0|" & ngtparts(4) & "|" & ngtparts(5) & "|" & ngtparts(6) & "|" & ngtparts(7) & "|" & ngtparts(8) & "|M", SingleUser.PlanAnsatSD.ToString, SingleUser.TopInst.ToString, SingleUser.Inst.ToString, SingleUser.AfsCode.ToString, SingleUser.Plustid.ToString)
     Else
       SingleUser.PlanAnsat = Plan_funk.GetPlanAnsatFromPlanAnsatSD_Plustid(Plannr, SingleUser.PlanAnsat.ToString, SingleUser.PlanAnsatSD.ToString, SingleUser.TopInst.ToString, SingleUser.Inst.ToString, SingleUser.AfsCode.ToString, SingleUser.Plustid.ToString)
     End If

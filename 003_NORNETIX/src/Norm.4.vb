@@ -1014,9 +1014,9 @@ Partial Public Class Norm
                                         FindSHFDays_return_array_s(w, 1) = DateSave(4)
 
                                         If CDbl(DateSave(4)) > 0 Then
-                                            FindSHFDays_return_array_s(w, 2) = CStr(True)
+                                            FindSHFDays_return_array_s(w, 2) = "True"
                                         Else
-                                            FindSHFDays_return_array_s(w, 2) = CStr(False)
+                                            FindSHFDays_return_array_s(w, 2) = "False"
                                         End If
                                     End If
                                 Next
