@@ -5,8 +5,8 @@ Public Class FunktionsType
         TypeDGV.Columns.Add("Id11", "Id11")
         TypeDGV.Columns.Add("Delete", "Delete")
 
-        Dim Clock = New DataGridViewImageColumn
-        TypeDGV.Columns.Add(Clock)
+        Dim sletKolonne = New DataGridViewImageColumn
+        TypeDGV.Columns.Add(sletKolonne)
 
 
         TypeDGV.Columns("Id1").Visible = False
@@ -26,8 +26,8 @@ Public Class FunktionsType
         Dim ds As DataSet = New DataSet()
         ds = SQL_con(strSQL, "Koder", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " " & System.Reflection.MethodBase.GetCurrentMethod().Name)
         Dim trashCan As Bitmap
-        Dim Clock = Image.FromFile(Application.StartupPath + "/Resources/minus.jpg")
-        trashCan = New Bitmap(Clock, 20, 20)
+        Dim minusBillede = Image.FromFile(Application.StartupPath + "/Resources/minus.jpg")
+        trashCan = New Bitmap(minusBillede, 20, 20)
 
 
         For i = 0 To ds.Tables("Koder").Rows.Count - 1
