@@ -26,11 +26,11 @@ Public NotInheritable Class KeycloakConfig
     Public Shared ReadOnly Property IsTestEnvironment As Boolean
         Get
             ' Test environment defined by Lokalnogle starting with "test"
-            Dim server = ParameterGrouddata.Lokalnogle
+            Dim key = ParameterGrouddata.Lokalnogle
             ' An empty or missing key means not a test environment. The check ignores case, so
             ' "Test01" counts as test.
-            If String.IsNullOrEmpty(server) Then Return False
-            Return server.ToLower().StartsWith("test")
+            If String.IsNullOrEmpty(key) Then Return False
+            Return key.ToLower().StartsWith("test")
         End Get
     End Property
 
