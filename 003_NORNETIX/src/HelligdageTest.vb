@@ -99,7 +99,7 @@ Public Class HelligdageTest
         pillClose.Size = New Size(100, 32)
         pillClose.Location = New Point((ClientSize.Width - pillClose.Width) \ 2, ClientSize.Height - 46)
         pillClose.Anchor = AnchorStyles.Bottom
-        AddHandler pillClose.Click, AddressOf os
+        AddHandler pillClose.Click, AddressOf LukForm
         Controls.Add(pillClose)
     End Sub
 
@@ -107,7 +107,7 @@ Public Class HelligdageTest
         Me.Close()
     End Sub
 
-    Private Sub os()
+    Private Sub LukForm()
         Me.Close()
     End Sub
 
