@@ -69,7 +69,7 @@ Partial Module GetSaldi
                         End If
                         ' PaidOut is searched for anywhere in the whole entry, not in one field. A
                         ' paid-out day is still counted as booked if field 4 holds a date.
-                        If InStr(CStr(ShfData.AlleHelligdage(i)), "PaidOut") Then
+                        If InStr(ShfData.AlleHelligdage(i), "PaidOut") Then
                             TotalPaid = TotalPaid + 1
                             betalt = betalt + CStr(DatoHelper.datetodato(tem(0), "")) + " " + tem(2) & " Planlagt: " & CStr(DatoHelper.datetodato(tem(4), "")) + vbNewLine
                         End If
