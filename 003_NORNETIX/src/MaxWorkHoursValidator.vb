@@ -55,13 +55,12 @@ Class MaxWorkHoursValidator
                 ' Check if this is still the same day
                 If i > 0 Then
                     Dim previousShift As ShiftInfo = shifts(i - 1)
-                    ' previousEnd holds the previous shift's start; it is used only to detect that
-                    ' shift passing midnight.
-                    Dim previousEnd As DateTime = ConvertToDateTime(previousShift.DateValue, previousShift.StartTime)
+                    ' previousStart is used only to detect that the previous shift passes midnight.
+                    Dim previousStart As DateTime = ConvertToDateTime(previousShift.DateValue, previousShift.StartTime)
                     Dim previousEndDateTime As DateTime = ConvertToDateTime(previousShift.DateValue, previousShift.EndTime)
 
                     ' Handle overnight shifts for previous end time
-                    If previousEndDateTime <= previousEnd Then
+                    If previousEndDateTime <= previousStart Then
                         previousEndDateTime = previousEndDateTime.AddDays(1)
                     End If
 
