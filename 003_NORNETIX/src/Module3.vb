@@ -29,7 +29,7 @@ Module Module3
 
         Return validServerVersion
     End Function
-    Sub ggg()
+    Sub CreateTestAppointmentEWS()
         Dim nc As System.Net.NetworkCredential
         nc = New System.Net.NetworkCredential("YOUR_USERNAME", "YOUR_PASSWORD")
         Dim service As Independentsoft.Exchange.Service = New Independentsoft.Exchange.Service(EWS_server, nc)
