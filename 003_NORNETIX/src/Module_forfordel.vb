@@ -424,7 +424,7 @@ Module Module_forfordel
                 ' when Dato falls among them and has a listed weekday; in a 30-day month that is
                 ' days 24 to 30.
                 For i As Integer = DaysInMonth To DaysInMonth - 6 Step -1
-                    Dim tempdate2 As Date = CStr(tempdate.Year) & "/" & CStr(tempdate.Month) & "/" & CStr(i)
+                    Dim tempdate2 As Date = tempdate.Year & "/" & tempdate.Month & "/" & i
                     If tempDato = tempdate2 AndAlso tempDato.DayOfWeek = tempdate2.DayOfWeek Then day_count += 1
                 Next
                 If day_count = 1 Then
