@@ -341,9 +341,9 @@ Partial Public Class Norm
 
                     ' Each distinct Antalhours fraction is recorded once for the text, with its
                     ' weekly hours. For example, 0.8 gives "0.8(29.60) /".
-                    If InStr(CalcNormHourlyReduceFactorDic, CStr(Antalhours) &
+                    If InStr(CalcNormHourlyReduceFactorDic, Antalhours &
                            "(" & FormatNumber(Antalhours * 37, 2) & ") /") = 0 Then
-                        CalcNormHourlyReduceFactorDic += CStr(Antalhours) &
+                        CalcNormHourlyReduceFactorDic += Antalhours &
                             "(" & FormatNumber(Antalhours * 37, 2) & ") /"
                         If CountTimerInWeekend Then
                             Addtext += FormatNumber(37 * Factor * Antalhours * NormUger / NormDage * 5 / 1000, 2) & " Timer"
@@ -392,7 +392,7 @@ Partial Public Class Norm
                             ReturnValues.NormInPeriode -= FormatNumber(7.4 * Antalhours * Factor, 2)
                             ' Entries are "date|hours|name;" and are listed as "Nedskrevet" lines
                             ' in the text below.
-                            AllreadyHandleBK_DayKey += CStr(TestDate) & "|" & FormatNumber(7.4 * Antalhours, 2) & "|" & Norm_SUB.HelligdagNavn(CStr(TestDate)) & ";"
+                            AllreadyHandleBK_DayKey += TestDate & "|" & FormatNumber(7.4 * Antalhours, 2) & "|" & Norm_SUB.HelligdagNavn(CStr(TestDate)) & ";"
                         End If
                     End If
                     ' This counts the period days that come after today.
@@ -555,11 +555,11 @@ Partial Public Class Norm
                 ' the period's first day, the second is the first day of its week, and both need
                 ' this Id1 in column 3 and permission to transfer. The third is the week start for
                 ' a FromDepNormP employee. None of them apply to a rolling-plan call.
-                If CurrentDate = DatFrom AndAlso InStr(WorkSchedule(LoopUse, 3), "[" & CStr(Id1) & "]") > 0 AndAlso
+                If CurrentDate = DatFrom AndAlso InStr(WorkSchedule(LoopUse, 3), "[" & Id1 & "]") > 0 AndAlso
                         NormSaldi.NormAllowToTransfere(Id1, WorkSchedule(LoopUse, 4), Lokalnogle) = True AndAlso
                         Not FromRullePlan OrElse (
                         CurrentDate = DateCheckLastNextsaturday AndAlso
-                        InStr(WorkSchedule(LoopUse, 3), "[" & CStr(Id1) & "]") > 0 AndAlso
+                        InStr(WorkSchedule(LoopUse, 3), "[" & Id1 & "]") > 0 AndAlso
                         NormSaldi.NormAllowToTransfere(Id1, WorkSchedule(LoopUse, 4), Lokalnogle) = True AndAlso
                         Not FromRullePlan) OrElse (
                         Not SingleUser.FromDepNormP = "" AndAlso
@@ -604,7 +604,7 @@ Partial Public Class Norm
 
                     For sa = 0 To FlexSatArray.Length - 1
                         Dim Kplan_s() As String = FlexSatArray(sa).Split(":")
-                        If Kplan_s(0) = "[" & CStr(FlexHoursNow) & "]" Then
+                        If Kplan_s(0) = "[" & FlexHoursNow & "]" Then
                             ReturnValues.NormTekst &= vbNewLine & "Overført fra sidste periode: " & FormatNumber(Convert.ToInt64(Kplan_s(1)) / Factor, 2)
                             OverfortTilDennePeriodeSumma_1 = Convert.ToInt64(Kplan_s(1))
                         End If
@@ -723,7 +723,7 @@ Partial Public Class Norm
                         For YY = 0 To (arrDivCodesEmp.Length / 2) - 1
                             If arrDivCodesEmp(YY, 1) = CurrentDate Then
                                 If (arrDivCodesEmp(YY, 0).ToString.Trim(",").Trim("|").Trim(",") = Kodeheleuge.Trim("|")) OrElse
-                                    (Kodeheleuge.Replace("[" & CStr(Id1) & "]|", "").Trim("|") = "" AndAlso arrDivCodesEmp(YY, 0).ToString.Trim(",") = "") Then
+                                    (Kodeheleuge.Replace("[" & Id1 & "]|", "").Trim("|") = "" AndAlso arrDivCodesEmp(YY, 0).ToString.Trim(",") = "") Then
 
                                     Exit For
                                 Else
@@ -745,7 +745,7 @@ Partial Public Class Norm
                                             Kodeheleuge &= UseCodeIndayTypeHH(yg)
                                         Next
                                     End If
-                                    CodeToFromDB.SaveCodeToUserCodeDBV2(Plannr, Id1.ToString.Replace("[", "").Replace("]", ""), CurrentDate, Kodeheleuge.Replace("[" & CStr(Id1) & "]|", ""), "", True, True, True, True)
+                                    CodeToFromDB.SaveCodeToUserCodeDBV2(Plannr, Id1.ToString.Replace("[", "").Replace("]", ""), CurrentDate, Kodeheleuge.Replace("[" & Id1 & "]|", ""), "", True, True, True, True)
                                     Exit For
                                 End If
                             End If
