@@ -36,7 +36,7 @@ Module Funktioner
                 ' Each entry holds booking numbers separated by "|". Wrapping both sides in "|"
                 ' means booking 12 does not match inside 112. This line is drawn last, so it
                 ' covers the booked or free colour.
-                If InStr("|" & b(i) & "|", "|" & CStr(BookingNr) & "|") > 0 Then
+                If InStr("|" & b(i) & "|", "|" & BookingNr & "|") > 0 Then
                     g.DrawLine(LokaleBooking.pen3, 0 + (i1 * 2) + 1, 0, 0 + (i1 * 2) + 1, 18)
                 End If
 
