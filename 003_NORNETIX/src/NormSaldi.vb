@@ -231,7 +231,7 @@ Module NormSaldi
             For oRowi As Integer = DSSaldi.Tables("Saldi").Rows.Count - 1 To 0 Step -1
                 If DSSaldi.Tables("Saldi").Rows(oRowi).Item("Id11").ToString = Id1 Then
 
-                    If DSSaldi.Tables("Saldi").Rows(oRowi).Item("TypeSaldi").ToString.ToString = DivCount(0).TypeDB.ToString Then
+                    If DSSaldi.Tables("Saldi").Rows(oRowi).Item("TypeSaldi").ToString = DivCount(0).TypeDB.ToString Then
 
                         If DSSaldi.Tables("Saldi").Rows(oRowi).Item("Year").ToString = DivCount(0).CountFromDate.ToString.Substring(0, 4) Then
                             If DSSaldi.Tables("Saldi").Rows(oRowi).Item("SaldiOpgjort").ToString <> "0" Then
@@ -257,13 +257,13 @@ Module NormSaldi
 
                     ' A row for the following year with OtherSaldi filled holds the amount moved
                     ' on to next year.
-                    If DSSaldi.Tables("Saldi").Rows(oRowi).Item("TypeSaldi").ToString.ToString = DivCount(0).TypeDB.ToString AndAlso
+                    If DSSaldi.Tables("Saldi").Rows(oRowi).Item("TypeSaldi").ToString = DivCount(0).TypeDB.ToString AndAlso
                                 DSSaldi.Tables("Saldi").Rows(oRowi).Item("Year").ToString = CInt(DivCount(0).CountFromDate.ToString.Substring(0, 4)) + 1 AndAlso
                                 DSSaldi.Tables("Saldi").Rows(oRowi).Item("OtherSaldi").ToString <> "" Then
                         DivCount(0).FerieTransferedToNextYear = DSSaldi.Tables("Saldi").Rows(oRowi).Item("OtherSaldi").ToString
                     End If
 
-                    If DSSaldi.Tables("Saldi").Rows(oRowi).Item("TypeSaldi").ToString.ToString = DivCount(1).TypeDB.ToString Then
+                    If DSSaldi.Tables("Saldi").Rows(oRowi).Item("TypeSaldi").ToString = DivCount(1).TypeDB.ToString Then
 
                         If DSSaldi.Tables("Saldi").Rows(oRowi).Item("Year").ToString = DivCount(1).CountFromDate.ToString.Substring(0, 4) Then
                             If DSSaldi.Tables("Saldi").Rows(oRowi).Item("SaldiOpgjort").ToString <> "0" Then
@@ -273,7 +273,7 @@ Module NormSaldi
                         End If
                     End If
 
-                    If DSSaldi.Tables("Saldi").Rows(oRowi).Item("TypeSaldi").ToString.ToString = DivCount(2).TypeDB.ToString Then
+                    If DSSaldi.Tables("Saldi").Rows(oRowi).Item("TypeSaldi").ToString = DivCount(2).TypeDB.ToString Then
 
                         If DSSaldi.Tables("Saldi").Rows(oRowi).Item("Year").ToString = DatStart.ToString.Substring(0, 4) Then
                             If DSSaldi.Tables("Saldi").Rows(oRowi).Item("SaldiOpgjort").ToString <> "0" Then
@@ -283,7 +283,7 @@ Module NormSaldi
                         End If
                     End If
 
-                    If DSSaldi.Tables("Saldi").Rows(oRowi).Item("TypeSaldi").ToString.ToString.ToLower = DivCount(3).TypeDB.ToString.ToLower Then
+                    If DSSaldi.Tables("Saldi").Rows(oRowi).Item("TypeSaldi").ToString.ToLower = DivCount(3).TypeDB.ToString.ToLower Then
 
                         ' Rows are read last to first, and the date guard keeps the first
                         ' settlement found, so for Afsp the row nearest the end of the table wins.
