@@ -178,7 +178,6 @@ Partial Public Class Nyheder
                                 Dim starttekst As String = ""
                                 Dim sluttekst As String = ""
                                 If Start > 0 Then starttekst = "..."
-                                Dim llll As String = ds.Tables("Vedhaft").Rows(z).Item("Tekst").ToString.Length
                                 If Slut < ds.Tables("Vedhaft").Rows(z).Item("Tekst").ToString.Length Then sluttekst = "..."
 
                                 tekst22 &= "<b><i> " & ds.Tables("Vedhaft").Rows(z).Item("Navn").ToString & ":</b></i> " & starttekst & ds.Tables("Vedhaft").Rows(z).Item("Tekst").ToString.Substring(Start, Slut - Start).Replace(vbCrLf, " ") & sluttekst & vbCrLf & vbCrLf
