@@ -15,7 +15,7 @@ Public Function SkrivoverHtml(ByVal dat As String)
         Dim dsplan As DataSet = New DataSet
 
         dsplan = connect_db.SQL_con("Select Navn, Front from [Plan] where Lnogle = '" & ParameterGrouddata.Lokalnogle & "' and Front = 'ja'", "Plan", "SkrivoverHtml", Nothing, False, False, "", "")
-        Dim ijaa As Integer
+        Dim rowIndex As Integer
 
         ' The old file is deleted first so the writer starts from an empty file.
         If System.IO.File.Exists(DatoHelper.DrevC("PlanerTXT") & "\Nornetix\HOStemp\Planertxt\Planoversigt.txt") = True Then
@@ -26,10 +26,10 @@ Public Function SkrivoverHtml(ByVal dat As String)
         ' First line: the attachment location without its trailing backslash, Chr(255), then
         ' "Planertxt\;". Each plan with Front = 'ja' follows on its own line, ending in ";".
         myfile.WriteLine(ParameterGrouddata.Encrypted_vedhaftninger_placering.TrimEnd("\") & Chr(255) & "Planertxt\;")
-        Do While ijaa < dsplan.Tables("Plan").Rows.Count
+        Do While rowIndex < dsplan.Tables("Plan").Rows.Count
 
-            myfile.WriteLine(dsplan.Tables("Plan").Rows(ijaa)("Navn").ToString & ";")
-            ijaa = ijaa + 1
+            myfile.WriteLine(dsplan.Tables("Plan").Rows(rowIndex)("Navn").ToString & ";")
+            rowIndex = rowIndex + 1
         Loop
 
         myfile.Close()
