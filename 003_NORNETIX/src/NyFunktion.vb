@@ -59,36 +59,36 @@ Public Class NyFunktion
     Private Sub UdfyldValgteFunktioner()
         Dim Celle As String
         Dim ds1 As DataSet
-        Dim utest() As String
+        Dim entries() As String
         ds1 = SQL_con("SELECT TOP 1 * FROM ViewLog where UserID = " & UserId & " and Lnogle = '" & Replace(Lokalnogle, "'", "''") & "'", "ViewLog", "NyFunktion Load", Nothing, False, True, "", "")
         ' Needs a ViewLog row for this user and Lnogle, because Rows(0) throws when there is none.
         ' Outer dashes are trimmed, and empty pieces are skipped below.
         Celle = ds1.Tables("ViewLog").Rows(0)("InterestFunction").ToString.Trim({"-"c})
-        utest = Celle.Split("-"c)
+        entries = Celle.Split("-"c)
         MedlemmerDGV.Rows.Clear()
-        For k As Integer = 0 To utest.Count - 1
-            If utest(k) <> "" Then
+        For k As Integer = 0 To entries.Count - 1
+            If entries(k) <> "" Then
                 Dim firma As String = ""
-                Dim utest2() As String
-                utest2 = utest(k).Split("|"c)
+                Dim entryParts() As String
+                entryParts = entries(k).Split("|"c)
 
                 For k2 = 0 To ComboBox1.Items.Count - 1
                     ' Items are rows of "SELECT id,Navn", so item 0 is the plan id and item 1 is
                     ' the plan name.
-                    If utest2(0) = ComboBox1.Items(k2).row.itemarray(0) Then
+                    If entryParts(0) = ComboBox1.Items(k2).row.itemarray(0) Then
                         firma = ComboBox1.Items(k2).row.itemarray(1)
                         Exit For
                     End If
                 Next
 
                 For k3 = 0 To dsFunktioner.Tables("Ugeplanadmin").Rows.Count - 1
-                    If dsFunktioner.Tables("Ugeplanadmin").Rows(k3)("Aplan") = utest2(0) AndAlso dsFunktioner.Tables("Ugeplanadmin").Rows(k3)("Nr") = utest2(1) Then
+                    If dsFunktioner.Tables("Ugeplanadmin").Rows(k3)("Aplan") = entryParts(0) AndAlso dsFunktioner.Tables("Ugeplanadmin").Rows(k3)("Nr") = entryParts(1) Then
                         ' Order key is the plan id followed by Gruppenr padded to 10 digits. For
                         ' example, plan 3 and Gruppenr 42 give "30000000042". The string sort
                         ' groups rows by plan, then by group number.
-                        Dim CDKCVR100 As String = "00000000000000" & dsFunktioner.Tables("Ugeplanadmin").Rows(k3)("Gruppenr")
-                        CDKCVR100 = CDKCVR100.Substring(CDKCVR100.Length - 10, 10)
-                        MedlemmerDGV.Rows.Add(utest(k), dsFunktioner.Tables("Ugeplanadmin").Rows(k3)("Navn"), firma, Image.FromFile(Application.StartupPath & "/Resources/minus.jpg"), utest2(0) & CDKCVR100)
+                        Dim paddedGruppenr As String = "00000000000000" & dsFunktioner.Tables("Ugeplanadmin").Rows(k3)("Gruppenr")
+                        paddedGruppenr = paddedGruppenr.Substring(paddedGruppenr.Length - 10, 10)
+                        MedlemmerDGV.Rows.Add(entries(k), dsFunktioner.Tables("Ugeplanadmin").Rows(k3)("Navn"), firma, Image.FromFile(Application.StartupPath & "/Resources/minus.jpg"), entryParts(0) & paddedGruppenr)
                         Exit For
                     End If
                 Next
