@@ -44,7 +44,6 @@ Module NormClassSD
             Exit Function
         End Try
 
-        Dim SDdato As Date = Date.Now.AddDays(-1)
         Dim BrugteKoder As String = ","
         For kodeIndex As Double = 0 To (Time.Length / 3) - 1
 

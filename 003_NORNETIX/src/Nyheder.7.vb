@@ -809,7 +809,6 @@ Partial Public Class Nyheder
             End If
 
         End If
-        Dim countminus As Integer = ds_funk.Tables("Bruger").Rows.Count
 
 
         While i < ds_funk.Tables("Bruger").Rows.Count

@@ -86,7 +86,6 @@ Public Class Oversigt
         Dim bmp As Bitmap
         Dim ColorConverter As Color
         Dim newColor As Color
-        Dim index As Integer = 0
         Try
             ' A missing registry value makes ToString throw, which falls back to 2. An empty value
             ' falls back to 4. When AdminPlaner is open, its selection wins over both.
@@ -219,7 +218,6 @@ Public Class Oversigt
         Dim adapter55 As New SqlDataAdapter(Billed, conn)
         adapter55.SelectCommand.Parameters.AddWithValue("@Lnogle", If(ParameterGrouddata.Lokalnogle, ""))
         adapter55.Fill(ds0, "Funktion")
-        Dim Funk_numbers As Integer = ds0.Tables("Funktion").Rows.Count
         Dim Visning(50, 7) As String
         Dim AntalLokaler As String
         ' Funktion_fra_Planadmin loses its first and last character, then splits on "-". Each
@@ -227,11 +225,9 @@ Public Class Oversigt
         ' value needs at least two characters or Substring throws.
         Dim Lokaler() As String = ds5.Tables("Oversigt").Rows(0).Item("Funktion_fra_Planadmin").ToString.Substring(1, ds5.Tables("Oversigt").Rows(0).Item("Funktion_fra_Planadmin").ToString.Length - 2).Split(New Char() {"-"c})
         Dim ViseLokal() As String = ds5.Tables("Oversigt").Rows(0).Item("Lokaler_der_skal_vises").ToString.Split(New Char() {"-"c})
-        Dim u As Integer = 0
 
         Dim findes As Boolean
         Dim Antal_lokaler As Integer = 0
-        Dim Num As Integer = 0
         Antal_lokaler += Lokaler.Count
         ' The grid grows with the room count: 22 rooms give 5 x 5, 40 give 6 x 7. Counts of 50 or
         ' more match no branch, so the previous values stay, and after a rebuild reset those are

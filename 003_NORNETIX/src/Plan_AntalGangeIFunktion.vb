@@ -451,7 +451,6 @@ Module Plan_AntalGangeIFunktion
             If sindstil.Count > 17 Then
                 sindOptaelMedregUgedage = sindstil(17)
             End If
-            Dim len = sindstil.Count
             If sindulig Then
                 Plan_new.DateTimePickerTaelFunktionStart.Value = Plan_new.Datestart.Value.AddDays(sindStartUge)
                 Plan_new.DateTimePickerTaelFunktionSlut.Value = Plan_new.Dateslut.Value.AddDays(sindSlutUge)
