@@ -398,19 +398,19 @@ Public Class Oversigt
                         fsv.Close()
                     End If
                     Dim img1 As Bitmap = Image.FromFile(DrevC("n") & "\Nornetix\HOStemp\Doc\" & ds.Tables("Bruger").Rows(0).Item("Id1") & ".jpg")
-                    Dim aa As Integer = img1.Height
-                    Dim bb As Integer = img1.Width
+                    Dim picHeight As Integer = img1.Height
+                    Dim picWidth As Integer = img1.Width
 
-                    Dim my As Decimal = aa / bb
+                    Dim my As Decimal = picHeight / picWidth
                     AfstandX = ((H2 / my) * (Pic_correction_procent / 100))
                     g.DrawImage(img1.Clone, 10, 46 + ((H2 + 7) * r), AfstandX, H2)
                 Else
                     Dim A1 As Bitmap = New Bitmap(80, 100)
 
-                    Dim aa As Integer = A1.Height
-                    Dim bb As Integer = A1.Width
+                    Dim picHeight As Integer = A1.Height
+                    Dim picWidth As Integer = A1.Width
 
-                    Dim my As Decimal = aa / bb
+                    Dim my As Decimal = picHeight / picWidth
                     AfstandX = ((H2 / my) * (Pic_correction_procent / 100))
                     g.DrawImage(A1.Clone, 10, 46 + ((H2 + 7) * r), AfstandX, H2)
                 End If
@@ -529,10 +529,10 @@ Public Class Oversigt
                             fsv.Close()
                         End If
                         Dim img1 As Bitmap = Image.FromFile(DrevC("n") & "\Nornetix\HOStemp\Doc\" & ds.Tables("Bruger").Rows(0).Item("Id1") & ".jpg")
-                        Dim aa As Integer = img1.Height
-                        Dim bb As Integer = img1.Width
+                        Dim picHeight As Integer = img1.Height
+                        Dim picWidth As Integer = img1.Width
 
-                        Dim my As Decimal = aa / bb
+                        Dim my As Decimal = picHeight / picWidth
                         ' This width keeps the photo's aspect at height H2 and is then scaled by
                         ' Pic_correction_procent. Example: a 300 x 400 photo with H2 = 65 and 100
                         ' % gives 65 / 1.333 = 48.75, stored as 49. The name starts at AfstandX +
@@ -545,10 +545,10 @@ Public Class Oversigt
                         ' when the user has no picture.
                         Dim A1 As Bitmap = New Bitmap(80, 100)
 
-                        Dim aa As Integer = A1.Height
-                        Dim bb As Integer = A1.Width
+                        Dim picHeight As Integer = A1.Height
+                        Dim picWidth As Integer = A1.Width
 
-                        Dim my As Decimal = aa / bb
+                        Dim my As Decimal = picHeight / picWidth
                         AfstandX = ((H2 / my) * (Pic_correction_procent / 100))
                         g.DrawImage(A1.Clone, 10, 46 + ((H2 + 7) * r), AfstandX, H2)
                     End If
