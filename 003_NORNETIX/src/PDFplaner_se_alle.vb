@@ -28,10 +28,10 @@ Public Class PDFplaner_se_alle
         Dim ds As New DataSet
         ds = SQL_con("Select TOP 1 * from PDFplaner where Id1 = " & DataGridView1.Rows(e.RowIndex).Cells("Id1").Value & " and Lnogle = '" & Replace(Lokalnogle, "'", "''") & "'", "MyImages", "PDFplaner_se_alle_Load DataGridView1_CellContentClick", Nothing, False, True, "", "")
         If ds.Tables("MyImages").Rows.Count = 0 Then MsgBox("Kunne ikke finde filen") : DataGridView1.Enabled = True : Exit Sub
-        Dim ooorow As DataRow = ds.Tables("MyImages").Rows(0)
+        Dim pdfRow As DataRow = ds.Tables("MyImages").Rows(0)
         ' A NULL PDF column converts to "", so it reaches the message below.
-        If ooorow.Item("PDF").ToString <> "" Then
-            Dim data() As Byte = ooorow.Item("PDF")
+        If pdfRow.Item("PDF").ToString <> "" Then
+            Dim data() As Byte = pdfRow.Item("PDF")
             Dim DataLenght As Int64 = UBound(data) + 1
 
             Directory.CreateDirectory(DrevC("n") & "\Nornetix\HOStemp")
