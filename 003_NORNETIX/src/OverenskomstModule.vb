@@ -131,8 +131,8 @@ Module OverenskomstModule
             ' "11|…".
             For Each Lnoglei As String In Data_Set.Tables("OverenskomstArbejdstidsRegler").Rows(row)("LnoglePlan").ToString.Trim("-").Split("-")
                 If InStr("-" & Lnoglei, "-" & ParameterGrouddata.Lokalnogle & "|") > 0 Then
-                    Dim Lnoglexx() As String = Lnoglei.Split("|")
-                    LnogleStr &= Lnoglexx(1) & "-"
+                    Dim LnogleParts() As String = Lnoglei.Split("|")
+                    LnogleStr &= LnogleParts(1) & "-"
                 End If
             Next
             ' Column 11 becomes "-" followed by each plan and a "-", e.g. "-4-7-", or just "-"
