@@ -423,12 +423,12 @@ Module Plan_Funk_Funk
     ''' </summary>
     Sub Accepter_Id1_resttimer(dag As Integer, Id1 As String, resttid As String)
         Dim dat As Date = Plan_new.Datestart.Value.AddDays(dag)
-        Dim datostring As Date = dat.Date
+        Dim dato As Date = dat.Date
         Dim tabel1an As New DataSet
         Dim SDA As SqlClient.SqlDataAdapter
         ' With the fifth argument True, SQL_con returns the dataset together with its adapter, and
         ' the save below needs the adapter.
-        Dim param() As Object = connect_db.SQL_con("select TOP 1 Id1, Rest_tid_accepteret from Ugeplan where Dato =" & DatoHelper.datotodate(datostring) & " and Lnogle = '" & Replace(ParameterGrouddata.Lokalnogle, "'", "''") & "' and Aplan = " & Plan_new.plannr & "", "Plan", "Accepter_Id1_resttimer", Nothing, True, True, "", "")
+        Dim param() As Object = connect_db.SQL_con("select TOP 1 Id1, Rest_tid_accepteret from Ugeplan where Dato =" & DatoHelper.datotodate(dato) & " and Lnogle = '" & Replace(ParameterGrouddata.Lokalnogle, "'", "''") & "' and Aplan = " & Plan_new.plannr & "", "Plan", "Accepter_Id1_resttimer", Nothing, True, True, "", "")
         tabel1an = param(0)
         SDA = param(1)
         ' A new id is appended. An existing id has its whole old record replaced, so each id
