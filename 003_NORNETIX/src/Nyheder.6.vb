@@ -48,10 +48,10 @@ Partial Public Class Nyheder
                 ds = dataA(0)
                 da = dataA(1)
 
-                Dim dt As String = ("SELECT Id1,id,Plan_Ansat,SendToMailSetAsRead,SendToMail,Exchange_Email FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = UserID where Lnogle = '" & ParameterGrouddata.Lokalnogle & "' and aktive = 1 order by id ")
+                Dim sql As String = ("SELECT Id1,id,Plan_Ansat,SendToMailSetAsRead,SendToMail,Exchange_Email FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = UserID where Lnogle = '" & ParameterGrouddata.Lokalnogle & "' and aktive = 1 order by id ")
                 Dim Ds1ansat As New DataSet
 
-                Ds1ansat = connect_db.SQL_con(dt, "Bruger", "Henter alle navne under udfylder plan", Nothing, False, True, "", "")
+                Ds1ansat = connect_db.SQL_con(sql, "Bruger", "Henter alle navne under udfylder plan", Nothing, False, True, "", "")
 
                 Dim Set1 As String = ds.Tables("Nyheder").Rows(0).Item("Set1").ToString
                 Dim Modtagere As New System.Collections.Generic.HashSet(Of String)
@@ -220,11 +220,11 @@ Partial Public Class Nyheder
                 ds = connect_db.SQL_con("Select top 1 Tilfoj,Id1,Overskrift,Nyheder,dato,Tid,Vis,Afsender from Nyheder where Oprettet = " & Logon_user.FatherID & " and Lnogle = '" & ParameterGrouddata.Lokalnogle & "' order by Id1 desc", "Nyheder", Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " " & Reflection.MethodInfo.GetCurrentMethod.Name, Nothing, False, True, "", "")
                 ' Files are stored under the new Id1 before any mail is sent.
                 Gem_filer_fra_nyheder_og_beskeder(ds.Tables("Nyheder").Rows(0).Item("Id1"), "N")
-                Dim dt As String = ("SELECT Id1,id,Plan_Ansat,SendToMailSetAsRead,SendToMail,Exchange_Email FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = UserID where Lnogle = '" & ParameterGrouddata.Lokalnogle & "' and aktive = 1 order by id ")
+                Dim sql As String = ("SELECT Id1,id,Plan_Ansat,SendToMailSetAsRead,SendToMail,Exchange_Email FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = UserID where Lnogle = '" & ParameterGrouddata.Lokalnogle & "' and aktive = 1 order by id ")
                 Dim Ds1ansat As New DataSet
 
 
-                Ds1ansat = connect_db.SQL_con(dt, "Bruger", "Henter alle navne under udfylder plan", Nothing, False, True, "", "")
+                Ds1ansat = connect_db.SQL_con(sql, "Bruger", "Henter alle navne under udfylder plan", Nothing, False, True, "", "")
                 Dim Set1 = "d-"
                 Dim Modtagere As New System.Collections.Generic.HashSet(Of String)
 
