@@ -393,8 +393,8 @@ Partial Public Class Nyheder
 
                 EmailDGV.DataSource = ds_Nyheder.Tables("Nyheder1")
 
-                Dim dsb As Integer = EmailDGV.Rows.Count - 1
-                For i99 As Integer = 0 To dsb
+                Dim lastRow As Integer = EmailDGV.Rows.Count - 1
+                For i99 As Integer = 0 To lastRow
 
                     EmailDGV.Rows(i99).Cells("Type").Value = Type
                     EmailDGV.Rows(i99).Cells("FullEmail_adress").Value = Nothing
