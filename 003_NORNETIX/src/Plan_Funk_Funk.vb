@@ -114,13 +114,13 @@ Module Plan_Funk_Funk
                 Slutvagt = CDate(Format(CDate(Date.Now.AddDays(1).ToShortDateString & " " & slut.Substring(0, 2) & ":" & slut.Substring(2, 2) & ":00"), ""))
             End If
 
-            If CDate(Startvagt) > Start_funktion Then
+            If Startvagt > Start_funktion Then
                 StartOverlap = Startvagt
             Else
                 StartOverlap = Start_funktion
             End If
 
-            If CDate(Slutvagt) > Slut_funktion Then
+            If Slutvagt > Slut_funktion Then
                 SlutOverlap = Slut_funktion
             Else
                 SlutOverlap = Slutvagt
