@@ -149,7 +149,7 @@ Partial Public Class Nyheder
                 Dim z As Integer = 0
                 Dim Start As Integer = 0
                 Dim Slut As Integer = 0
-                If Sogbox.Text.ToString.Length > 3 Then
+                If Sogbox.Text.Length > 3 Then
                     Do Until z >= ds.Tables("Vedhaft").Rows.Count
                         If Sogrum.Text = "Alle" Then
                             RumText &= " or  Nyheder.Id1 = " & ds.Tables("Vedhaft").Rows(z).Item("Id11").ToString()

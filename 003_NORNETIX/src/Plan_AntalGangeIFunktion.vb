@@ -367,7 +367,7 @@ Module Plan_AntalGangeIFunktion
             Dim tmp = ""
             For Each item As DataRowView In Plan_new.CheckedListBox1.CheckedItems
                 Dim f_nr As String = item("nr")
-                tmp = tmp & "-" & f_nr.ToString
+                tmp = tmp & "-" & f_nr
             Next
             aktindstillinger = Plan_new.plannr & Chr(&HFE) & Plan_new.GemOpsaetningText.Text & Chr(&HFE) & datotodate(Plan_new.DateTimePickerTaelFunktionStart.Value) & Chr(&HFE) & datotodate(Plan_new.DateTimePickerTaelFunktionSlut.Value) & Chr(&HFE) & Plan_new.CheckBoxFolgUgeIAntalFunktion.Checked & Chr(&HFE) & Plan_new.IforholdStartUge & Chr(&HFE) & Plan_new.IforholdSlutUge & Chr(&HFE) & Plan_new.CheckBoxVisKompIAntalIFunktion.Checked & Chr(&HFE) & Plan_new.NumericUpDownVisAntal.Value & Chr(&HFE) & LoadType & Chr(&HFE) & tmp.Trim("-") & Chr(&HFE) & Plan_new.OptaelTimer.Checked & Chr(&HFE) & Plan_new.OptaelKode.Text & Chr(&HFE) & Chr(&HFD) & "No" & Chr(&HFE) & ComboboxGrupperSelectedtext & Chr(&HFE) & Plan_new.TaelTimerFra.Text & Chr(&HFE) & Plan_new.TaelTimerTil.Text & Chr(&HFE) & Plan_new.OptaelMedregUgedage.Text
         End If
@@ -421,7 +421,7 @@ Module Plan_AntalGangeIFunktion
             Next
         End If
         If tag <> "" Then
-            Dim sindstil = tag.ToString.Split(Chr("254"))
+            Dim sindstil = tag.Split(Chr("254"))
             Dim plannr = CInt(sindstil(0))
             Dim sindNavn As String = sindstil(1)
             Dim sindDat1 = datetodato(sindstil(2))
