@@ -288,17 +288,17 @@ Public Class NormPerioderV2
         DataGridView1.Rows(DataGridView1.CurrentCellAddress.Y).Cells("Perioder").Value = s.Trim("|")
         Dim values As Object()
         Dim ds As DataSet
-        Dim Scom As SqlClient.SqlDataAdapter
+        Dim da As SqlClient.SqlDataAdapter
 
         values = SQL_con("SELECT * from Plan_Norm_Admin where Id1 = " & DataGridView1.Rows(DataGridView1.CurrentCellAddress.Y).Cells("Id1").Value & " and Lnogle = '" & Lokalnogle & "' and Aplan = " & Plannr, "Planer", "NormPeriodeGem", Nothing, True, True, "", "")
 
         ds = CType(values(0), DataSet)
-        Scom = CType(values(1), SqlClient.SqlDataAdapter)
+        da = CType(values(1), SqlClient.SqlDataAdapter)
 
         ' Rows(0) requires the SELECT above to return the current group's row. An empty grid
         ' stores "" and turns the name red below.
         ds.Tables("Planer").Rows(0)("Tid") = s.Trim("|")
-        SQL_SaveDataset(ds, Scom, "Planer", "NormPeriodeGem", Nothing, True, "", "", "")
+        SQL_SaveDataset(ds, da, "Planer", "NormPeriodeGem", Nothing, True, "", "", "")
 
         If s = "" Then
             DataGridView1.Rows(DataGridView1.CurrentCellAddress.Y).Cells("Navn").Style.BackColor = Color.Red
@@ -345,17 +345,17 @@ Public Class NormPerioderV2
 
                     Dim values As Object()
                     Dim ds As DataSet
-                    Dim Scom As SqlClient.SqlDataAdapter
+                    Dim da As SqlClient.SqlDataAdapter
 
                     values = SQL_con("SELECT * from Plan_Norm_Admin where Id1 = " & DataGridView1.Rows(DataGridView1.CurrentCellAddress.Y).Cells("Id1").Value & " and Lnogle = '" & Lokalnogle & "' and Aplan = " & Plannr, "Planer", "NormPeriodeGem", Nothing, True, True, "", "")
 
                     ds = CType(values(0), DataSet)
-                    Scom = CType(values(1), SqlClient.SqlDataAdapter)
+                    da = CType(values(1), SqlClient.SqlDataAdapter)
 
                     ' Rows(0) is the row selected by Id1, local key and plan. Delete marks it so
                     ' the save removes it from the table.
                     ds.Tables("Planer").Rows(0).Delete()
-                    SQL_SaveDataset(ds, Scom, "Planer", "NormPeriodeGem", Nothing, True, "", "", "")
+                    SQL_SaveDataset(ds, da, "Planer", "NormPeriodeGem", Nothing, True, "", "", "")
 
                     DataGridView1.Rows.Remove(DataGridView1.CurrentRow)
                 End If
@@ -373,7 +373,7 @@ Public Class NormPerioderV2
     Private Sub SaveNormGruppeNavn_Click(sender As Object, e As EventArgs) Handles SaveNormGruppeNavn.Click
         Dim values As Object()
         Dim ds As DataSet
-        Dim Scom As SqlClient.SqlDataAdapter
+        Dim da As SqlClient.SqlDataAdapter
         Dim sqltxt As String
 
         sqltxt = "SELECT TOP 1 * from Plan_Norm_Admin "
@@ -386,7 +386,7 @@ Public Class NormPerioderV2
         End If
         values = SQL_con(sqltxt, "Planer", "NormPeriodeGem", Nothing, True, True, "", "")
         ds = CType(values(0), DataSet)
-        Scom = CType(values(1), SqlClient.SqlDataAdapter)
+        da = CType(values(1), SqlClient.SqlDataAdapter)
 
 
         If Not IsNumeric(NormNameTextbox.Tag) Then
@@ -401,7 +401,7 @@ Public Class NormPerioderV2
             ds.Tables("Planer").Rows(0)("NormNavn") = NormNameTextbox.Text
         End If
 
-        SQL_SaveDataset(ds, Scom, "Planer", "NormPeriodeGem", Nothing, True, "", "", "")
+        SQL_SaveDataset(ds, da, "Planer", "NormPeriodeGem", Nothing, True, "", "", "")
         Panel2.Visible = False
         DataGridView2.Enabled = True
         DataGridView1.Enabled = True
