@@ -42,13 +42,13 @@ Public Class NyPerson
         Listbox.ValueMember = "Value"
 
         sql = "SELECT TOP 1 * FROM ViewLog where UserID = @UserID and Lnogle = @Lnogle"
-        Dim dr As New DataSet
+        Dim dsLog As New DataSet
         Dim daLog As SqlDataAdapter = New SqlDataAdapter(sql, conn(0))
         daLog.SelectCommand.Parameters.AddWithValue("@UserID", Logon_user.Id1)
         daLog.SelectCommand.Parameters.AddWithValue("@Lnogle", If(Lokalnogle, ""))
-        daLog.Fill(dr, "Viewlog")
+        daLog.Fill(dsLog, "Viewlog")
         ' A ViewLog row must exist for this user and Lnogle, otherwise Rows(0) throws.
-        Dim notshow As String = dr.Tables("Viewlog").Rows(0).Item("InterestGroup").ToString()
+        Dim interestGroup As String = dsLog.Tables("Viewlog").Rows(0).Item("InterestGroup").ToString()
 
         ListboxOptaget = 1
         For i = 0 To ds.Tables("Data").Rows.Count - 1
@@ -56,7 +56,7 @@ Public Class NyPerson
             Listbox.Items.Add(New With {.Text = Id1toNavn(ds.Tables("Data").Rows(i).Item("Fatherid")) & " (" & ds.Tables("Data").Rows(i).Item("id") & ")", .Value = ds.Tables("Data").Rows(i).Item("Id1")})
 
             ' Dashes on both sides stop Id1 1 from matching inside "-12-".
-            If InStr(notshow, "-" & ds.Tables("Data").Rows(i).Item("Id1") & "-") > 0 Then
+            If InStr(interestGroup, "-" & ds.Tables("Data").Rows(i).Item("Id1") & "-") > 0 Then
                 Me.Listbox.SetItemChecked(Listbox.Items.Count - 1, True)
                 MedlemmerDGV.Rows.Add(ds.Tables("Data").Rows(i).Item("Id1"), Id1toNavn(ds.Tables("Data").Rows(i).Item("Fatherid")) & " (" & ds.Tables("Data").Rows(i).Item("id") & ")", "", Image.FromFile(Application.StartupPath + "/Resources/minus.jpg"))
             End If
