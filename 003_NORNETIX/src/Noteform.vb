@@ -103,8 +103,8 @@ Public Class Noteform
         da.SelectCommand.Parameters.AddWithValue("@Bruger", Logon_user.Id1)
 
         da.Fill(ds, "Note")
-        Dim Monthtablecommand As New SqlCommandBuilder(da)
-        da.InsertCommand = Monthtablecommand.GetInsertCommand()
+        Dim cmdBuilder As New SqlCommandBuilder(da)
+        da.InsertCommand = cmdBuilder.GetInsertCommand()
         da.InsertCommand.CommandText &= "; SELECT Id1 FROM Brugernote WHERE Id1 = SCOPE_IDENTITY()"
         da.InsertCommand.UpdatedRowSource = UpdateRowSource.FirstReturnedRecord
 
@@ -176,7 +176,7 @@ Public Class Noteform
         da.SelectCommand.Parameters.AddWithValue("@Bruger", Logon_user.Id1)
 
         da.Fill(ds, "Note")
-        Dim Monthtablecommand As New SqlCommandBuilder(da)
+        Dim cmdBuilder As New SqlCommandBuilder(da)
 
         While Teller < NoteDGV.Rows.Count
 
