@@ -65,12 +65,12 @@ Public Class Noteform
         End If
     End Sub
     Private Sub DataGridView1_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles NoteDGV.EditingControlShowing
-        Try : RemoveHandler e.Control.KeyPress, AddressOf txtTelNo_KeyPress
+        Try : RemoveHandler e.Control.KeyPress, AddressOf NoteEditor_KeyPress
         Catch ex As Exception
         End Try
-        AddHandler e.Control.KeyPress, AddressOf txtTelNo_KeyPress
+        AddHandler e.Control.KeyPress, AddressOf NoteEditor_KeyPress
     End Sub
-    Private Sub txtTelNo_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub NoteEditor_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
         If Asc(e.KeyChar) = 13 Then
             'Enter
             NoteDGV.Rows(NoteDGV.CurrentCellAddress.Y).Height = NoteDGV.Rows(NoteDGV.CurrentCellAddress.Y).Cells(NoteDGV.CurrentCellAddress.X).Size.Height + 13
