@@ -183,11 +183,11 @@ Public Class OpenAbcens
             Dim a3 As String
             Dim lock1 As String = ""
             For spf As Integer = 4 To alist2.Count - 1 Step 3 'spf = splitfunction
-                OldCodeAktivitet = ConvertToNewCode(alist2(spf).ToString)
-                a1 = SplitCode1(alist2(spf).ToString, "1")
-                a2 = SplitCode1(alist2(spf).ToString, "2")
-                a3 = SplitCode1(alist2(spf).ToString, "3")
-                lock1 = SplitCode1(alist2(spf).ToString, "4")
+                OldCodeAktivitet = ConvertToNewCode(alist2(spf))
+                a1 = SplitCode1(alist2(spf), "1")
+                a2 = SplitCode1(alist2(spf), "2")
+                a3 = SplitCode1(alist2(spf), "3")
+                lock1 = SplitCode1(alist2(spf), "4")
                 If InStr(alist1(0, 0), "A†|") = 0 Then
                     alist2(spf) = a1 & "\" & a2 & "\" & a3 & "\" & "A†"
                 End If
@@ -288,7 +288,7 @@ Public Class OpenAbcens
             If IsNumeric(FunctionsInfo(0)) Then
                 SQL_command("Update Ugeplan Set r" & FunctionsInfo(0) & " =  r" & FunctionsInfo(0).ToString() & " + ',[" & UserID & "]" & FunctionsInfo(1).Replace("'", "''") & "', andret = '" & DateTime.Now.ToString().Replace("/", "-").Replace(".", ":") & "' where   Dato = " & Dat & " and  Lnogle = '" & Lokalnogle & "' and  Aplan = " & Aplan)
                 'do log also
-                Ugeplan_log_Function(UserID, "(Åbent fravær trukket tilbage)", FunctionsInfo(0).ToString(), Dat, Aplan, Logon_user.Id1, FunctionsInfo(1), "Ugeplan", "")
+                Ugeplan_log_Function(UserID, "(Åbent fravær trukket tilbage)", FunctionsInfo(0), Dat, Aplan, Logon_user.Id1, FunctionsInfo(1), "Ugeplan", "")
             End If
         Next
 
