@@ -115,7 +115,7 @@ Public Class NormOldVersion
                 ' The length is a number of weeks or "M" plus a number of months.
                 Dim Perioder() As String = NormTimerAdminDS.Tables("Norm").Rows(I)("Tid").ToString.Split("|")
                 For Y As Integer = 0 To Perioder.Count - 1
-                    Dim Periode() As String = Perioder(Y).ToString.Split(",")
+                    Dim Periode() As String = Perioder(Y).Split(",")
                     ' Only periods that cover all seven days from DatoStart are used.
                     If Periode(0) <= DatoHelper.datotodate(DatoStart.AddDays(0)) And Periode(2) >= DatoHelper.datotodate(DatoStart.AddDays(6)) Then
                         Dim Datoer() As String = StartStopNormtid(Periode(0), Periode(1), DatoStart.AddDays(0)).ToString.Split(Chr(255))

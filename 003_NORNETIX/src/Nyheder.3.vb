@@ -368,7 +368,7 @@ Partial Public Class Nyheder
                     For i As Integer = 0 To ids.Count - 1
                         If Not ids(i) = "" Then
                             Dim vedhaft_linie() As String = ids(i).Split("|")
-                            If vedhaft_linie(0).ToString = ds_Nyhederer.Tables("Nyheder1").Rows(i9).Item("Id1").ToString Then
+                            If vedhaft_linie(0) = ds_Nyhederer.Tables("Nyheder1").Rows(i9).Item("Id1").ToString Then
                                 ds_Nyhederer.Tables("Nyheder1").Rows(i9).Item("Nyheder") += vbCrLf & vbCrLf &
                         "<font size='1'>" &
                         "<b>Fundet i vedhæftede dokumenter: </b>" & vbCrLf & vbCrLf &

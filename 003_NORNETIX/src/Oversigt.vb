@@ -668,20 +668,20 @@ Public Class Oversigt
         For teller = 0 To 287
             If teller > 82 And teller < 228 Then
                 Dim i As Integer = teller - 83
-                If pieces(teller).ToString <> "0" Then
+                If pieces(teller) <> "0" Then
                     If teller / 2 = Int(teller / 2) Then
                         g.DrawLine(pen1, 0 + i * 2 + 1, 0, 0 + i * 2 + 1, 13)
                     Else
                         g.DrawLine(pen1_1, 0 + i * 2 + 1, 0, 0 + i * 2 + 1, 13)
                     End If
                 End If
-                If pieces(teller).ToString = "0" Then
+                If pieces(teller) = "0" Then
                     g.DrawLine(pen2, 0 + i * 2 + 1, 0, 0 + i * 2 + 1, 13)
                 End If
 
                 If InStr("|" & pieces(teller) & "|", "|" & RealBookingnr & "|") > 0 Then
                     g.DrawLine(pen3, 0 + i * 2 + 1, 0, 0 + i * 2 + 1, 13)
-                ElseIf pieces(teller).ToString <> "0" Then
+                ElseIf pieces(teller) <> "0" Then
                     g.DrawLine(pen4, 0 + i * 2 + 1, 0, 0 + i * 2 + 1, 13)
                 End If
             End If

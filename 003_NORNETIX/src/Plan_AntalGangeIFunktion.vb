@@ -156,7 +156,7 @@ Module Plan_AntalGangeIFunktion
                                         End If
                                     End If
                                 End If
-                                If Body(j).ToString.Length = 3 Then
+                                If Body(j).Length = 3 Then
                                     Body(j) = "0" & Body(j)
                                 End If
                                 If Body(j) <> "" AndAlso Body(j + 1) <> "" AndAlso Fnr <> 0 AndAlso cell_fnr1 > -1 AndAlso cell_fnr1 < Body(j + 1) Then
@@ -167,7 +167,7 @@ Module Plan_AntalGangeIFunktion
                                         Body(j + 1) = ""
                                     End If
                                 End If
-                                If Body(j + 1).ToString.Length = 3 Then Body(j + 1) = "0" & Body(j + 1)
+                                If Body(j + 1).Length = 3 Then Body(j + 1) = "0" & Body(j + 1)
                             Else
                                 If TaelTimerFra = "" Then TaelTimerFra = "0000"
                                 If TaelTimerTil = "" Then TaelTimerTil = "6000"
@@ -231,10 +231,10 @@ Module Plan_AntalGangeIFunktion
                                 If Body(j) > 2359 Then
                                     Body(j) = Body(j) - 2400
                                 End If
-                                If Body(j).ToString.Length < 4 Then
+                                If Body(j).Length < 4 Then
                                     Body(j) = "000" & Body(j)
                                 End If
-                                If Body(j + 1).ToString.Length < 4 Then
+                                If Body(j + 1).Length < 4 Then
                                     Body(j + 1) = "000" & Body(j + 1)
                                 End If
                                 Body(j) = Body(j).Substring(Body(j).Length - 4, 4)
