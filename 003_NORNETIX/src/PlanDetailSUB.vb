@@ -61,16 +61,16 @@ Public Class PlanDetailSUB
                             ' A duty ending at or before its start runs into the next day.
                             If CInt(ds.Tables("Plan").Rows(i).Item("Start").ToString) < CInt(ds.Tables("Plan").Rows(i).Item("Slut").ToString) Then
 
-                                Dim aa, bb As Date
-                                aa = DatoHelper.datetodato(Dat, "") & " " & ds.Tables("Plan").Rows(i).Item("Start").ToString.Substring(0, 2) & ":" & ds.Tables("Plan").Rows(i).Item("Start").ToString.Substring(2, 2)
-                                bb = DatoHelper.datetodato(Dat, "") & " " & ds.Tables("Plan").Rows(i).Item("Slut").ToString.Substring(0, 2) & ":" & ds.Tables("Plan").Rows(i).Item("Slut").ToString.Substring(2, 2)
-                                AllAnimationspoints += "Funk" & Chr(254) & aa & Chr(254) & bb & Chr(254) & ds.Tables("Plan").Rows(i).Item("Navn").ToString & Chr(254) & ds.Tables("Plan").Rows(i).Item("Farve_baggrund_funktion").ToString & Chr(255)
+                                Dim funkStart, funkSlut As Date
+                                funkStart = DatoHelper.datetodato(Dat, "") & " " & ds.Tables("Plan").Rows(i).Item("Start").ToString.Substring(0, 2) & ":" & ds.Tables("Plan").Rows(i).Item("Start").ToString.Substring(2, 2)
+                                funkSlut = DatoHelper.datetodato(Dat, "") & " " & ds.Tables("Plan").Rows(i).Item("Slut").ToString.Substring(0, 2) & ":" & ds.Tables("Plan").Rows(i).Item("Slut").ToString.Substring(2, 2)
+                                AllAnimationspoints += "Funk" & Chr(254) & funkStart & Chr(254) & funkSlut & Chr(254) & ds.Tables("Plan").Rows(i).Item("Navn").ToString & Chr(254) & ds.Tables("Plan").Rows(i).Item("Farve_baggrund_funktion").ToString & Chr(255)
                             Else
-                                Dim aa, bb As Date
-                                aa = DatoHelper.datetodato(Dat, "") & " " & ds.Tables("Plan").Rows(i).Item("Start").ToString.Substring(0, 2) & ":" & ds.Tables("Plan").Rows(i).Item("Start").ToString.Substring(2, 2)
+                                Dim funkStart, funkSlut As Date
+                                funkStart = DatoHelper.datetodato(Dat, "") & " " & ds.Tables("Plan").Rows(i).Item("Start").ToString.Substring(0, 2) & ":" & ds.Tables("Plan").Rows(i).Item("Start").ToString.Substring(2, 2)
                                 by = DatoHelper.datetodato(Dat, "")
-                                bb = by.AddDays(1) & " " & ds.Tables("Plan").Rows(i).Item("Slut").ToString.Substring(0, 2) & ":" & ds.Tables("Plan").Rows(i).Item("Slut").ToString.Substring(2, 2)
-                                AllAnimationspoints += "Funk" & Chr(254) & aa & Chr(254) & bb & Chr(254) & ds.Tables("Plan").Rows(i).Item("Navn").ToString & Chr(254) & ds.Tables("Plan").Rows(i).Item("Farve_baggrund_funktion").ToString & Chr(255)
+                                funkSlut = by.AddDays(1) & " " & ds.Tables("Plan").Rows(i).Item("Slut").ToString.Substring(0, 2) & ":" & ds.Tables("Plan").Rows(i).Item("Slut").ToString.Substring(2, 2)
+                                AllAnimationspoints += "Funk" & Chr(254) & funkStart & Chr(254) & funkSlut & Chr(254) & ds.Tables("Plan").Rows(i).Item("Navn").ToString & Chr(254) & ds.Tables("Plan").Rows(i).Item("Farve_baggrund_funktion").ToString & Chr(255)
 
                             End If
                         End If
@@ -97,10 +97,10 @@ Public Class PlanDetailSUB
         If TimeFra.Length <> 5 OrElse TimeTil.Length <> 5 Then
             For x As Integer = 0 To MyOptionAnimationsPoints.Count - 1
                 If MyOptionAnimationsPoints(x) <> "" Then
-                    Dim xxx() As String = MyOptionAnimationsPoints(x).Split(Chr(254))
-                    If IsDate(xxx(1)) And IsDate(xxx(2)) Then
-                        Dim nextstart As Date = xxx(1)
-                        Dim nextslut As Date = xxx(2)
+                    Dim pointParts() As String = MyOptionAnimationsPoints(x).Split(Chr(254))
+                    If IsDate(pointParts(1)) And IsDate(pointParts(2)) Then
+                        Dim nextstart As Date = pointParts(1)
+                        Dim nextslut As Date = pointParts(2)
 
                         If nextstart < MyEarliest Then MyEarliest = nextstart
                         If nextslut > MySlutest Then MySlutest = nextslut
