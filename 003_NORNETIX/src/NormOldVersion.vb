@@ -277,10 +277,8 @@ Public Class NormOldVersion
                         OverenskomstHelligdage = TAnsatArr(4)
                         IkkeHelligdageForOverenskomst = TAnsatArr(5)
 
-                        Dim Local As String = AfspLocal
 
-
-                        Dim AfspLocalArr() As String = Local.Split("#")
+                        Dim AfspLocalArr() As String = AfspLocal.Split("#")
                         Dim FTekst As String = ""
                         If Overenskomst = 3 Then 'Faktus
 
