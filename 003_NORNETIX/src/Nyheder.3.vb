@@ -158,7 +158,7 @@ Partial Public Class Nyheder
                         End If
 
                         Dim findestr As Integer = InStr(ds.Tables("Vedhaft").Rows(z).Item("Tekst").ToString(), Sogbox.Text)
-                        Dim tekst22 As String = ""
+                        Dim snippets As String = ""
                         Dim sogtekststart As Integer = 0
 
                         Try
@@ -180,14 +180,14 @@ Partial Public Class Nyheder
                                 If Start > 0 Then starttekst = "..."
                                 If Slut < ds.Tables("Vedhaft").Rows(z).Item("Tekst").ToString.Length Then sluttekst = "..."
 
-                                tekst22 &= "<b><i> " & ds.Tables("Vedhaft").Rows(z).Item("Navn").ToString & ":</b></i> " & starttekst & ds.Tables("Vedhaft").Rows(z).Item("Tekst").ToString.Substring(Start, Slut - Start).Replace(vbCrLf, " ") & sluttekst & vbCrLf & vbCrLf
+                                snippets &= "<b><i> " & ds.Tables("Vedhaft").Rows(z).Item("Navn").ToString & ":</b></i> " & starttekst & ds.Tables("Vedhaft").Rows(z).Item("Tekst").ToString.Substring(Start, Slut - Start).Replace(vbCrLf, " ") & sluttekst & vbCrLf & vbCrLf
                                 sogtekststart += 1
                             Loop
                         Catch ex As Exception
 
                         End Try
 
-                        vedhaftning_ids &= ds.Tables("Vedhaft").Rows(z).Item("Id11").ToString() & "|" & tekst22 & Chr(255)
+                        vedhaftning_ids &= ds.Tables("Vedhaft").Rows(z).Item("Id11").ToString() & "|" & snippets & Chr(255)
 
 
                         z += 1
