@@ -126,16 +126,16 @@ Partial Public Class Nyheder
         Nyhederdataset.Tables("Nyheder").Rows.Add(nyhederrow)
 
         connect_db.SQL_SaveDataset(Nyhederdataset, da, "Nyheder", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " " & System.Reflection.MethodBase.GetCurrentMethod().Name, Nothing, True, "", "", "")
-        Dim ds33 As New DataSet
+        Dim dsLastMail As New DataSet
 
-        ds33 = connect_db.SQL_con("Select top 1 * from Mail where Oprettet = " & Logon_user.FatherID & " order by Id1 desc", "Nyheder", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " " & System.Reflection.MethodBase.GetCurrentMethod().Name, Nothing, False, True, "", "")
+        dsLastMail = connect_db.SQL_con("Select top 1 * from Mail where Oprettet = " & Logon_user.FatherID & " order by Id1 desc", "Nyheder", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " " & System.Reflection.MethodBase.GetCurrentMethod().Name, Nothing, False, True, "", "")
 
-        If ds33.Tables("Nyheder").Rows.Count > 0 Then
-            Vedhaft_filer.Upload_filer(ds33.Tables("Nyheder").Rows(0).Item("Id1"))
+        If dsLastMail.Tables("Nyheder").Rows.Count > 0 Then
+            Vedhaft_filer.Upload_filer(dsLastMail.Tables("Nyheder").Rows(0).Item("Id1"))
         End If
-        Gem_filer_fra_nyheder_og_beskeder(ds33.Tables("Nyheder").Rows(0).Item("Id1"), "B")
+        Gem_filer_fra_nyheder_og_beskeder(dsLastMail.Tables("Nyheder").Rows(0).Item("Id1"), "B")
 
-        NotificationCenter.SendNotification1(tilforfemail, ParameterGrouddata.AfdKode, Overskrift.Text.Replace("åØå", ""), System.Text.RegularExpressions.Regex.Replace(nyhedstekst, "</?(font|div)[^>]*>", String.Empty, System.Text.RegularExpressions.RegexOptions.IgnoreCase), "Message", DatoHelper.datotodate(Date.Today.Date), ds33.Tables("Nyheder").Rows(0).Item("Id1"))
+        NotificationCenter.SendNotification1(tilforfemail, ParameterGrouddata.AfdKode, Overskrift.Text.Replace("åØå", ""), System.Text.RegularExpressions.Regex.Replace(nyhedstekst, "</?(font|div)[^>]*>", String.Empty, System.Text.RegularExpressions.RegexOptions.IgnoreCase), "Message", DatoHelper.datotodate(Date.Today.Date), dsLastMail.Tables("Nyheder").Rows(0).Item("Id1"))
         SkrivEnTil.Rows.Clear()
 
         Skrivalleknap.PerformClick()
