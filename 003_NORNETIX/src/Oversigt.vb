@@ -74,7 +74,7 @@ Public Class Oversigt
 
         conn.ConnectionString = DatoHelper.conn(0)
         conn.Open()
-        Dim Billed As String
+        Dim sql As String
         Dim ds As New DataSet
         Dim ds1 As New DataSet
         Dim ds2 As New DataSet
@@ -103,8 +103,8 @@ Public Class Oversigt
         End If
 
         Try
-            Billed = "SELECT TOP 1 * FROM RumOversigt1 where Id1 = @Id1 and Lnogle = @Lnogle"
-            Dim adapter5 As New SqlDataAdapter(Billed, conn)
+            sql = "SELECT TOP 1 * FROM RumOversigt1 where Id1 = @Id1 and Lnogle = @Lnogle"
+            Dim adapter5 As New SqlDataAdapter(sql, conn)
             adapter5.SelectCommand.Parameters.AddWithValue("@Id1", oversigt_Afd)
             adapter5.SelectCommand.Parameters.AddWithValue("@Lnogle", If(ParameterGrouddata.Lokalnogle, ""))
             adapter5.Fill(ds5, "Oversigt")
@@ -202,20 +202,20 @@ Public Class Oversigt
         Titel_afd = ds5.Tables("Oversigt").Rows(0).Item("Afd").ToString
         Opdateret_sidst = ds5.Tables("Oversigt").Rows(0).Item("opdater").ToString
 
-        Billed = "SELECT * FROM RumPlanoprettet where Lnogle = @Lnogle order by RumNavn"
+        sql = "SELECT * FROM RumPlanoprettet where Lnogle = @Lnogle order by RumNavn"
 
-        Dim adapter4 As New SqlDataAdapter(Billed, conn)
+        Dim adapter4 As New SqlDataAdapter(sql, conn)
         adapter4.SelectCommand.Parameters.AddWithValue("@Lnogle", If(ParameterGrouddata.Lokalnogle, ""))
         adapter4.Fill(ds4, "Rum")
         Dim ds0 As New DataSet
         Dim ds7 As New DataSet
-        Billed = "SELECT TOP 1 * FROM RumBooking where Dato = " & Dato & " and Lnogle = @Lnogle"
-        Dim adapter999 As New SqlDataAdapter(Billed, conn)
+        sql = "SELECT TOP 1 * FROM RumBooking where Dato = " & Dato & " and Lnogle = @Lnogle"
+        Dim adapter999 As New SqlDataAdapter(sql, conn)
         adapter999.SelectCommand.Parameters.AddWithValue("@Lnogle", If(ParameterGrouddata.Lokalnogle, ""))
         adapter999.Fill(ds7, "RumBooking")
 
-        Billed = "SELECT * FROM RumBookNr where Dato = " & Dato & " and Lnogle = @Lnogle"
-        Dim adapter55 As New SqlDataAdapter(Billed, conn)
+        sql = "SELECT * FROM RumBookNr where Dato = " & Dato & " and Lnogle = @Lnogle"
+        Dim adapter55 As New SqlDataAdapter(sql, conn)
         adapter55.SelectCommand.Parameters.AddWithValue("@Lnogle", If(ParameterGrouddata.Lokalnogle, ""))
         adapter55.Fill(ds0, "Funktion")
         Dim Visning(50, 7) As String
@@ -263,16 +263,16 @@ Public Class Oversigt
         For a1 = 0 To Lokaler.Count - 1
             Dim Lokalenumre() As String = Lokaler(a1).Split(New Char() {"|"c})
             ds2.Clear()
-            Billed = "SELECT TOP 1 * FROM Ugeplanadmin where Aplan = @Aplan and Lnogle = @Lnogle and Nr = @Nr"
-            Dim adapter4_1 As New SqlDataAdapter(Billed, conn)
+            sql = "SELECT TOP 1 * FROM Ugeplanadmin where Aplan = @Aplan and Lnogle = @Lnogle and Nr = @Nr"
+            Dim adapter4_1 As New SqlDataAdapter(sql, conn)
             adapter4_1.SelectCommand.Parameters.AddWithValue("@Aplan", Lokalenumre(1))
             adapter4_1.SelectCommand.Parameters.AddWithValue("@Lnogle", If(ParameterGrouddata.Lokalnogle, ""))
             adapter4_1.SelectCommand.Parameters.AddWithValue("@Nr", Lokalenumre(2))
             adapter4_1.Fill(ds2, "UgeplanAdmin")
             Dim Lokalenavn As String = ds2.Tables("UgeplanAdmin").Rows(0).Item("Navn").ToString
             ds.Clear()
-            Billed = "SELECT TOP 1 * FROM Ugeplan where Dato = " & Dato & " and Lnogle = @Lnogle and Aplan = @Aplan"
-            Dim adapter1 As New SqlDataAdapter(Billed, conn)
+            sql = "SELECT TOP 1 * FROM Ugeplan where Dato = " & Dato & " and Lnogle = @Lnogle and Aplan = @Aplan"
+            Dim adapter1 As New SqlDataAdapter(sql, conn)
             adapter1.SelectCommand.Parameters.AddWithValue("@Lnogle", If(ParameterGrouddata.Lokalnogle, ""))
             adapter1.SelectCommand.Parameters.AddWithValue("@Aplan", Lokalenumre(1))
             adapter1.Fill(ds, "Ugeplan")
@@ -345,7 +345,7 @@ Public Class Oversigt
         conn.ConnectionString = DatoHelper.conn(0)
         conn.Open()
         Dim ds As New DataSet
-        Dim Billed As String
+        Dim sql As String
         Dim Teller As Integer = 0
         Dim user() As String = Bruger_I_Rum.Split(New Char() {"|"c})
         Dim sf As StringFormat = New StringFormat
@@ -381,8 +381,8 @@ Public Class Oversigt
 
 
             If user(Teller) <> "" Then
-                Billed = "SELECT top 1 * FROM Bruger_a where Id1 = @Id1"
-                Dim adapter As New SqlDataAdapter(Billed, conn)
+                sql = "SELECT top 1 * FROM Bruger_a where Id1 = @Id1"
+                Dim adapter As New SqlDataAdapter(sql, conn)
                 adapter.SelectCommand.Parameters.AddWithValue("@Id1", user(Teller))
 
                 adapter.Fill(ds, "Bruger")
@@ -467,7 +467,7 @@ Public Class Oversigt
         conn.ConnectionString = DatoHelper.conn(0)
         conn.Open()
         Dim ds As New DataSet
-        Dim Billed As String
+        Dim sql As String
         Dim Teller As Integer = 0
         Dim user() As String = Id1_i_rum.Split(New Char() {"|"c})
         Dim sf As StringFormat = New StringFormat
@@ -509,8 +509,8 @@ Public Class Oversigt
                 g.FillRectangle(background, 8, 44 + ((H2 + 7) * r) + H2 + 3, 1, 1)
                 g.FillRectangle(background, 8 + W1 - 21, 44 + ((H2 + 7) * r) + H2 + 3, 1, 1)
                 If user(Teller) <> "" Then
-                    Billed = "SELECT top 1 * FROM Bruger_a where  Id1 = @Id1"
-                    Dim adapter As New SqlDataAdapter(Billed, conn)
+                    sql = "SELECT top 1 * FROM Bruger_a where  Id1 = @Id1"
+                    Dim adapter As New SqlDataAdapter(sql, conn)
                     adapter.SelectCommand.Parameters.AddWithValue("@Id1", user(Teller))
 
                     adapter.Fill(ds, "Bruger")
@@ -630,8 +630,8 @@ Public Class Oversigt
         Dim ds1 As New DataSet
         conn.ConnectionString = DatoHelper.conn(0)
         conn.Open()
-        Dim Billed5 As String = "SELECT * FROM Ugeplanadmin where Aplan = " & Plan & " and Lnogle = @Lnogle and NR = " & RumId1
-        Dim adapter5 As New SqlDataAdapter(Billed5, conn)
+        Dim sql As String = "SELECT * FROM Ugeplanadmin where Aplan = " & Plan & " and Lnogle = @Lnogle and NR = " & RumId1
+        Dim adapter5 As New SqlDataAdapter(sql, conn)
         adapter5.SelectCommand.Parameters.AddWithValue("@Lnogle", If(ParameterGrouddata.Lokalnogle, ""))
         adapter5.Fill(ds1, "Rum")
         If ds1.Tables("Rum").Rows.Count > 0 Then
@@ -793,8 +793,8 @@ Public Class Oversigt
             conn.ConnectionString = DatoHelper.conn(0)
             conn.Open()
             Dim ds As New DataSet
-            Dim Billed As String = "SELECT TOP 1 * FROM RumOversigt1 where Id1 = @Id1 and Lnogle = @Lnogle"
-            Dim adapter_opdater As New SqlDataAdapter(Billed, conn)
+            Dim sql As String = "SELECT TOP 1 * FROM RumOversigt1 where Id1 = @Id1 and Lnogle = @Lnogle"
+            Dim adapter_opdater As New SqlDataAdapter(sql, conn)
             adapter_opdater.SelectCommand.Parameters.AddWithValue("@Id1", oversigt_Afd)
             adapter_opdater.SelectCommand.Parameters.AddWithValue("@Lnogle", If(ParameterGrouddata.Lokalnogle, ""))
             adapter_opdater.Fill(ds, "opdater")
