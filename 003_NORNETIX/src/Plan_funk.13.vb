@@ -47,7 +47,7 @@ Partial Module Plan_funk
                                     For r As Integer = 2 To Kodeliste.Count - 2 Step 3
                                         Dim Starttid As String = Kodeliste(r)
                                         Dim Sluttid As String = Kodeliste(r + 1)
-                                        If CStr(DatoHelper.MTTKode2Kat(Kodeliste(r + 2))) = "0" AndAlso Starttid <> "" AndAlso Sluttid <> "" AndAlso CInt(Starttid) < 830 Then
+                                        If DatoHelper.MTTKode2Kat(Kodeliste(r + 2)) = "0" AndAlso Starttid <> "" AndAlso Sluttid <> "" AndAlso CInt(Starttid) < 830 Then
                                             Can_Plan_be_edited = "Ja"
                                         End If
                                     Next

@@ -11,7 +11,7 @@ Partial Module Plan_funk
             ' "4".
             Dim Antal As String = Super.Substring(pos1, pos2 - pos1 + 1).Replace("-" & Plannr, "").Replace("U", "").Replace("(", "").Replace(")", "")
             Dim aa As Date = DatoHelper.FindFirstDateInWeek(Date.Now)
-            Dim bb As String = CStr(DatoHelper.datotodate(CStr(aa.AddDays(7 * Antal - 1))))
+            Dim bb As String = DatoHelper.datotodate(CStr(aa.AddDays(7 * Antal - 1)))
             ' The window starts on the first day of the current week, so 4 weeks ends that day
             ' plus 27 days.
             Return aa.AddDays(7 * Antal - 1)

@@ -433,15 +433,15 @@ Partial Class Plan_new
             If plannr = 8 Then itm6.ShortcutKeys = Keys.Control + Keys.Space + Keys.ShiftKey + Keys.Back
             If plannr = 9 Then itm6.ShortcutKeys = Keys.Control + Keys.Space + Keys.ShiftKey + Keys.Back + Keys.LButton
         Else
-            If plannr = 10 Then itm6.ShortcutKeys = CType(Keys.Control, Keys) Or CType(Keys.A, Keys)
-            If plannr = 11 Then itm6.ShortcutKeys = CType(Keys.Control, Keys) Or CType(Keys.B, Keys)
-            If plannr = 12 Then itm6.ShortcutKeys = CType(Keys.Control, Keys) Or CType(Keys.D, Keys)
-            If plannr = 14 Then itm6.ShortcutKeys = CType(Keys.Control, Keys) Or CType(Keys.E, Keys)
-            If plannr = 15 Then itm6.ShortcutKeys = CType(Keys.Control, Keys) Or CType(Keys.F, Keys)
-            If plannr = 16 Then itm6.ShortcutKeys = CType(Keys.Control, Keys) Or CType(Keys.G, Keys)
-            If plannr = 17 Then itm6.ShortcutKeys = CType(Keys.Control, Keys) Or CType(Keys.H, Keys)
-            If plannr = 18 Then itm6.ShortcutKeys = CType(Keys.Control, Keys) Or CType(Keys.I, Keys)
-            If plannr = 19 Then itm6.ShortcutKeys = CType(Keys.Control, Keys) Or CType(Keys.J, Keys)
+            If plannr = 10 Then itm6.ShortcutKeys = Keys.Control Or Keys.A
+            If plannr = 11 Then itm6.ShortcutKeys = Keys.Control Or Keys.B
+            If plannr = 12 Then itm6.ShortcutKeys = Keys.Control Or Keys.D
+            If plannr = 14 Then itm6.ShortcutKeys = Keys.Control Or Keys.E
+            If plannr = 15 Then itm6.ShortcutKeys = Keys.Control Or Keys.F
+            If plannr = 16 Then itm6.ShortcutKeys = Keys.Control Or Keys.G
+            If plannr = 17 Then itm6.ShortcutKeys = Keys.Control Or Keys.H
+            If plannr = 18 Then itm6.ShortcutKeys = Keys.Control Or Keys.I
+            If plannr = 19 Then itm6.ShortcutKeys = Keys.Control Or Keys.J
         End If
         ' itm6 only carries the key value. It is never added to a menu.
         OversigtToolStripMenuItem1.ShortcutKeys = itm6.ShortcutKeys

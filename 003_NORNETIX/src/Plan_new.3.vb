@@ -781,7 +781,7 @@ Partial Public Class Plan_new
                 If datosidst.ToShortDateString = Date.Now.ToShortDateString Then
                     dato = "I dag"
                 Else
-                    dato = datosidst.ToShortDateString.ToString
+                    dato = datosidst.ToShortDateString
                 End If
 
                 Me.Text = "Plan " & Plannavn & " - Sidst redigeret: " & dato & " kl: " & datosidst.ToShortTimeString & " af " & datos
@@ -850,7 +850,7 @@ Partial Public Class Plan_new
                         ' The stored value is read as ';'-separated "date:value" pairs. Only pairs
                         ' dated inside the week are placed, in the DataGridView3 column named by
                         ' that date.
-                        Dim ListOfCombinations() As String = CStr(GetValuesFromDiff(ds5, PlanOversigtCountds3.Tables("Count").Rows(indPC)("Id1").ToString)).Trim(";").Split(";")
+                        Dim ListOfCombinations() As String = GetValuesFromDiff(ds5, PlanOversigtCountds3.Tables("Count").Rows(indPC)("Id1").ToString).Trim(";").Split(";")
 
                         For indEnuj As Integer = 0 To ListOfCombinations.Count - 1
                             Dim SingleCombination() As String = ListOfCombinations(indEnuj).Split(":")

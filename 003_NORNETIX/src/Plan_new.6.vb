@@ -53,7 +53,7 @@ Partial Public Class Plan_new
 
             ' Slashes in the short dates become dashes so each date stays a single URL path
             ' segment. The date text still follows the current culture's short date format.
-            Dim URL As New System.Uri("https://login.planner.example/infoapi/api/OptimaExtract/v2/GetShiftsAsTxt/" & datetodato(Ugedato, "").ToShortDateString().ToString().Replace("/", "-") & "/" & datetodato(Ugedato2, "").ToShortDateString().ToString().Replace("/", "-") & "")
+            Dim URL As New System.Uri("https://login.planner.example/infoapi/api/OptimaExtract/v2/GetShiftsAsTxt/" & datetodato(Ugedato, "").ToShortDateString().Replace("/", "-") & "/" & datetodato(Ugedato2, "").ToShortDateString().Replace("/", "-") & "")
 
             Dim Returnstring As String = SendRequestPostOptima(URL, "application/json", "POST", opimadep)
             Returnstring = Returnstring.Replace("Dec uge 1, 2024", "Dec uge 1, 2025")

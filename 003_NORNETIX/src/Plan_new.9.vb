@@ -30,7 +30,7 @@ Partial Public Class Plan_new
                     Id1_Timer(i, 3) = FormatNumber(FormatNumber(Id1_Timer(i, 3), 1), 2)
 
                     Dim Lvi(8) As String
-                    Lvi(0) = CStr(DatoHelper.Id1toID(Id1_Timer(i, 0), ""))
+                    Lvi(0) = DatoHelper.Id1toID(Id1_Timer(i, 0), "")
 
                     Dim Id1_Timer_10_decimal, Id1_Timer_11_decimal As Decimal
                     ' The FSH day counts are kept in thousandths, so 7500 shows as 7.5.

@@ -344,7 +344,7 @@ Partial Public Class Plan_new_OversigtLon
 
             ' A DBNull field gives an empty string here. A stored byte array does not, so only a
             ' missing manual reaches the else branch.
-            If CType(DS.Tables("Plan").Rows(0)("Manual").ToString, String) <> "" Then
+            If DS.Tables("Plan").Rows(0)("Manual").ToString <> "" Then
 
 
                 Dim data As Byte() = CType(DS.Tables("Plan").Rows(0)("Manual"), Byte())

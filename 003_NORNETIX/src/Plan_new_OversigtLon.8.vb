@@ -265,7 +265,7 @@ Partial Public Class Plan_new_OversigtLon
                         UpdateKontrolForces = False
                     End If
                     ' Separators are normalised before storing.
-                    dsUgePlanLoaded.Tables("Ugeplan").Rows(l)("andret") = ds.Tables("Ugeplan").Rows(r)("andret").ToString().ToString().Replace("/", "-").Replace(".", ":")
+                    dsUgePlanLoaded.Tables("Ugeplan").Rows(l)("andret") = ds.Tables("Ugeplan").Rows(r)("andret").ToString().Replace("/", "-").Replace(".", ":")
                     dsUgePlanLoaded.Tables("Ugeplan").Rows(l)("andret_af") = ds.Tables("Ugeplan").Rows(r)("andret_af").ToString()
                     dsUgePlanLoaded.Tables("Ugeplan").Rows(l)("Godkendt") = ds.Tables("Ugeplan").Rows(r)("Godkendt")
                     dsUgePlanLoaded.Tables("Ugeplan").Rows(l)("Koder_I_Nornetix") = ds.Tables("Ugeplan").Rows(r)("Koder_I_Nornetix").ToString()
