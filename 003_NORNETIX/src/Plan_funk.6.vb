@@ -373,38 +373,38 @@ Partial Module Plan_funk
                                         Dim type As String = ""
 
                                         If (art = 2 OrElse art = 1) Then
-                                            Dim ppp As Integer = 0
-                                            Do Until ppp >= maxMTTKoder
-                                                If MTTKoder(ppp, 1).ToLower = ConvertToNewCode(z(e + 2)).ToLower Then
-                                                    type = " " & MTTKoder(ppp, 3).ToLower
-                                                    If MTTKoder(ppp, 1) = "950" OrElse MTTKoder(ppp, 1) = "680" OrElse MTTKoder(ppp, 3).ToLower = "afsp" OrElse MTTKoder(ppp, 3) = "Ferie 6.uge" OrElse InStr(MTTKoder(ppp, 3), "Tj.frihed") > 0 OrElse MTTKoder(ppp, 3).ToLower = "kursus m/løn" Then
-                                                        Dim uu1 As String = z(e + 2 - 2)
-                                                        Dim uu2 As String = z(e + 2 - 1)
+                                            Dim MttIndex As Integer = 0
+                                            Do Until MttIndex >= maxMTTKoder
+                                                If MTTKoder(MttIndex, 1).ToLower = ConvertToNewCode(z(e + 2)).ToLower Then
+                                                    type = " " & MTTKoder(MttIndex, 3).ToLower
+                                                    If MTTKoder(MttIndex, 1) = "950" OrElse MTTKoder(MttIndex, 1) = "680" OrElse MTTKoder(MttIndex, 3).ToLower = "afsp" OrElse MTTKoder(MttIndex, 3) = "Ferie 6.uge" OrElse InStr(MTTKoder(MttIndex, 3), "Tj.frihed") > 0 OrElse MTTKoder(MttIndex, 3).ToLower = "kursus m/løn" Then
+                                                        Dim Starttid As String = z(e + 2 - 2)
+                                                        Dim Sluttid As String = z(e + 2 - 1)
 
-                                                        If uu1 = "" OrElse uu2 = "" Then
+                                                        If Starttid = "" OrElse Sluttid = "" Then
                                                             Exit Do
                                                         End If
-                                                        If uu1.Substring(2, 2) = "00" Then
-                                                            uu1 = uu1.Substring(0, 2)
+                                                        If Starttid.Substring(2, 2) = "00" Then
+                                                            Starttid = Starttid.Substring(0, 2)
                                                         Else
-                                                            uu1 = FormaterTid(uu1)
+                                                            Starttid = FormaterTid(Starttid)
                                                         End If
-                                                        If uu2.Substring(2, 2) = "00" Then
-                                                            uu2 = uu2.Substring(0, 2)
+                                                        If Sluttid.Substring(2, 2) = "00" Then
+                                                            Sluttid = Sluttid.Substring(0, 2)
                                                         Else
-                                                            uu2 = FormaterTid(uu2)
+                                                            Sluttid = FormaterTid(Sluttid)
                                                         End If
 
                                                         If art = 1 Then
-                                                            type = type & " #" & uu1 & "-" & uu2
+                                                            type = type & " #" & Starttid & "-" & Sluttid
                                                         End If
                                                         If art = 2 Then
-                                                            type = type & " " & uu1 & " - " & uu2
+                                                            type = type & " " & Starttid & " - " & Sluttid
                                                         End If
                                                         Exit Do
                                                     End If
                                                 End If
-                                                ppp = ppp + 1
+                                                MttIndex = MttIndex + 1
 
                                             Loop
                                         End If

@@ -269,9 +269,9 @@ foundit:
         Next
 
         For i As Integer = 0 To TempDataGridView.Rows.Count - 1
-            Dim abc As DataGridViewRow = TempDataGridView.Rows(i).Clone()
-            PrintDGV.Rows.Add(abc)
-            For i2 As Integer = 0 To abc.Cells.Count - 1
+            Dim RowCopy As DataGridViewRow = TempDataGridView.Rows(i).Clone()
+            PrintDGV.Rows.Add(RowCopy)
+            For i2 As Integer = 0 To RowCopy.Cells.Count - 1
                 PrintDGV.Rows(i).Cells(i2).Value = TempDataGridView.Rows(i).Cells(i2).Value
             Next
         Next

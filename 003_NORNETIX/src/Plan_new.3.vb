@@ -240,14 +240,14 @@ Partial Public Class Plan_new
             If dsbrugerallenavn.Tables("Bruger").Rows(x).Item("FatherId").ToString = "" Then dsbrugerallenavn.Tables("Bruger").Rows(x).Item("FatherId") = dsbrugerallenavn.Tables("Bruger").Rows(x).Item("Id1")
             allenavn(x, 14, 0) = dsbrugerallenavn.Tables("Bruger").Rows(x).Item("FatherId").ToString
 
-            Dim qqq As String() = Ansat_Vikar_7_dage(Datestart.Value.AddDays(0), dsbrugerallenavn.Tables("Bruger").Rows(x).Item("Plan_Ansat").ToString, plannr, tempSU).ToString.Split(",")
+            Dim AnsatVikarDage As String() = Ansat_Vikar_7_dage(Datestart.Value.AddDays(0), dsbrugerallenavn.Tables("Bruger").Rows(x).Item("Plan_Ansat").ToString, plannr, tempSU).ToString.Split(",")
 
             Indx = 0
             While Indx <= 6
 
-                Dim qqqq As String() = qqq(Indx).Split("|")
-                allenavn(x, 2 + Indx, 0) = qqqq(0)
-                allenavn(x, 2 + Indx, 1) = qqqq(1)
+                Dim OneDay As String() = AnsatVikarDage(Indx).Split("|")
+                allenavn(x, 2 + Indx, 0) = OneDay(0)
+                allenavn(x, 2 + Indx, 1) = OneDay(1)
 
                 Indx = Indx + 1
             End While
@@ -294,12 +294,12 @@ Partial Public Class Plan_new
                     navn(NavnIndex, 0, 0) = dsbrugernavn.Tables("Bruger").Rows(x).Item("UserID").ToString
                     AlleNavnPaaPlan = AlleNavnPaaPlan & navn(NavnIndex, 0, 0) & ","
                     navn(NavnIndex, 1, 0) = dsbrugernavn.Tables("Bruger").Rows(x).Item("id").ToString
-                    Dim qqq As String() = Ansat_Vikar_7_dage(Datestart.Value.AddDays(0), dsbrugernavn.Tables("Bruger").Rows(x).Item("Plan_Ansat").ToString, plannr, tempSU).ToString.Split(",")
+                    Dim AnsatVikarDage As String() = Ansat_Vikar_7_dage(Datestart.Value.AddDays(0), dsbrugernavn.Tables("Bruger").Rows(x).Item("Plan_Ansat").ToString, plannr, tempSU).ToString.Split(",")
 
                     Indx = 0
                     While Indx <= 6
 
-                        Dim OneDay As String() = qqq(Indx).Split("|")
+                        Dim OneDay As String() = AnsatVikarDage(Indx).Split("|")
                         ' A day counts as employed when its first flag is 1 and its second is 0. A
                         ' second flag of 1 puts the person in the vikar list instead. Ids are
                         ' stored as "[Id1]" and ",id," so each one can be found by plain substring
@@ -580,7 +580,7 @@ Partial Public Class Plan_new
             ' plan, the codes are not read from the closed table.
             If ParameterGrouddata.UserCodeTableFromDate <= dsPlanen.Tables("Ugeplan").Rows(0).Item("Dato").ToString Then
 
-                Dim qq3(6) As String
+                Dim AnsatOgVikarPrDag(6) As String
                 Dim ReadFromClosedTable As Boolean
 
                 Dim AnsatIdNumberDb2(,) As String
@@ -588,7 +588,7 @@ Partial Public Class Plan_new
 
                 For IndQW = 0 To 6
 
-                    qq3(IndQW) = Hvem_er_ansat_denne_dag(IndQW) & Hvem_er_vikar_denne_dag(IndQW)
+                    AnsatOgVikarPrDag(IndQW) = Hvem_er_ansat_denne_dag(IndQW) & Hvem_er_vikar_denne_dag(IndQW)
 
                 Next
 
@@ -596,7 +596,7 @@ Partial Public Class Plan_new
 
                 If WishPlanPlanned(1) = True Then ReadFromClosedTable = False
 
-                AnsatIdNumberDb2 = GetUserCodeFromDB(7, qq3, dsPlanen.Tables("Ugeplan").Rows(0).Item("Dato").ToString, ReadFromClosedTable, False)
+                AnsatIdNumberDb2 = GetUserCodeFromDB(7, AnsatOgVikarPrDag, dsPlanen.Tables("Ugeplan").Rows(0).Item("Dato").ToString, ReadFromClosedTable, False)
 
                 For IndQW = 0 To 6
 
@@ -898,7 +898,7 @@ Partial Public Class Plan_new
                 paArbid(6) = ""
 
 
-                Dim Indexqq As Integer = 0
+                Dim DagIndex As Integer = 0
                 ' This array has 301 rows and is indexed by the row number of dsUgeplanadmin, so
                 ' that table may hold at most 301 rows.
                 Dim UgeplanadminUgeplanadminfra2011_1_11(300, 2) As String
@@ -954,12 +954,12 @@ Partial Public Class Plan_new
                         ' whose Hent1 contains that key receives the rest of the entry with the
                         ' key removed.
                         For indWV = 0 To returnedString.Length - 1
-                            Dim qqqqq2 As String() = returnedString(indWV).Split(";")
+                            Dim EntryParts As String() = returnedString(indWV).Split(";")
 
                             For indEnsd = 0 To dsUgeplanadmin.Tables("Plan").Rows.Count - 1
 
-                                If InStr(UgeplanadminUgeplanadminfra2011_1_11(indEnsd, 1), qqqqq2(0), CompareMethod.Binary) > 0 Then
-                                    UgeplanadminUgeplanadminfra2011_1_11(indEnsd, 2) = returnedString(indWV).Replace(qqqqq2(0) & ";", "")
+                                If InStr(UgeplanadminUgeplanadminfra2011_1_11(indEnsd, 1), EntryParts(0), CompareMethod.Binary) > 0 Then
+                                    UgeplanadminUgeplanadminfra2011_1_11(indEnsd, 2) = returnedString(indWV).Replace(EntryParts(0) & ";", "")
                                     Exit For
                                 End If
 
@@ -1277,11 +1277,11 @@ Partial Public Class Plan_new
                             If Fremmode_kategori <> "1" Then
 
                                 Dim Fjern_Admin_Denne_Dag(6) As String
-                                Indexqq = 0
-                                While Indexqq <= 6
-                                    Fjern_Admin_Denne_Dag(Indexqq) = EjFjernDay(EjFjern, Indexqq)
+                                DagIndex = 0
+                                While DagIndex <= 6
+                                    Fjern_Admin_Denne_Dag(DagIndex) = EjFjernDay(EjFjern, DagIndex)
 
-                                    Indexqq = Indexqq + 1
+                                    DagIndex = DagIndex + 1
 
                                 End While
 

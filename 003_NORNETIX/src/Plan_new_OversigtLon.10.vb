@@ -70,7 +70,7 @@ Partial Public Class Plan_new_OversigtLon
                                                                            InfoStruc.SingleUser.Plustid.ToString)
 
 
-                                Dim qq
+                                Dim InputJson
 
                                 ' The lookup key is this JSON of PlanAnsat and PlanAnsatSD with
                                 ' outer commas trimmed. A stored row is reused only when its Input
@@ -81,10 +81,10 @@ Partial Public Class Plan_new_OversigtLon
                                 With v
                                     Dim InputId1 = InfoStruc.Id1
                                 End With
-                                qq = JsonConvert.SerializeObject(v)
+                                InputJson = JsonConvert.SerializeObject(v)
 
-                                Dim NormFilter As String = " UserID = " & InfoStruc.Id1 & " and startPeriode <= " & SingleBruger.Dat & " and endPeriode >= " & SingleBruger.Dat & " and Input = '" & qq & "'"
-                                Dim Resu = SingleBruger.DSNormFromDB.Tables(0).Select(" UserID = " & InfoStruc.Id1 & " and startPeriode <= " & SingleBruger.Dat & " and endPeriode >= " & SingleBruger.Dat & " and Input = '" & qq & "'")
+                                Dim NormFilter As String = " UserID = " & InfoStruc.Id1 & " and startPeriode <= " & SingleBruger.Dat & " and endPeriode >= " & SingleBruger.Dat & " and Input = '" & InputJson & "'"
+                                Dim Resu = SingleBruger.DSNormFromDB.Tables(0).Select(" UserID = " & InfoStruc.Id1 & " and startPeriode <= " & SingleBruger.Dat & " and endPeriode >= " & SingleBruger.Dat & " and Input = '" & InputJson & "'")
                                 ' Exactly one stored row is reused. Several rows delete the stored
                                 ' norm for this user and date, and no row at all sends the user to
                                 ' calculation.
