@@ -271,8 +271,7 @@ Module Plan_Wish_Module
         Next
 
 
-        Dim ReturnString = Id1 & Chr(255) & NewCodes
-        Return ReturnString
+        Return Id1 & Chr(255) & NewCodes
     End Function
 
 

@@ -150,8 +150,7 @@ Partial Public Class Plan_new_OversigtLon
                     MaxDatePos = MinDatePos
                 End If
 
-                Dim jk = Plan_new_Oversigt_Funk.GetFunktionForSharedEmployees(depKeys, fs.SingleUser.FromDepLnogle, fs.SingleUser.ToDepLnogle, MinDatePos, MaxDatePos, sharedEployeesFrom, sharedEployeesTo, ShowCodeAndPay)
-                Dim sharedEployeesCollection As Object(,,) = jk
+                Dim sharedEployeesCollection As Object(,,) = Plan_new_Oversigt_Funk.GetFunktionForSharedEmployees(depKeys, fs.SingleUser.FromDepLnogle, fs.SingleUser.ToDepLnogle, MinDatePos, MaxDatePos, sharedEployeesFrom, sharedEployeesTo, ShowCodeAndPay)
 
                 Dim coll0 = sharedEployeesCollection.GetLength(0)
                 Dim coll1 = sharedEployeesCollection.GetLength(1)
