@@ -37,11 +37,11 @@ Partial Public Class Plan_new
 
         End If
 
-        ' CInt(RowIndex) - 1 <> 0 excludes only row index 1. The column header row (-1) passes, so
+        ' hti.RowIndex - 1 <> 0 excludes only row index 1. The column header row (-1) passes, so
         ' right-clicking a day header also gets these items, with Tag "-1|column". The right-click
         ' branch below clears and reshows the same menu, so this one stays open only when that
         ' branch does not run.
-        If RoomPlan AndAlso e.Button = System.Windows.Forms.MouseButtons.Right AndAlso CInt(hti.RowIndex) - 1 <> 0 AndAlso hti.ColumnIndex >= 1 Then
+        If RoomPlan AndAlso e.Button = System.Windows.Forms.MouseButtons.Right AndAlso hti.RowIndex - 1 <> 0 AndAlso hti.ColumnIndex >= 1 Then
             contextMenuForColumn2.Items.Clear()
             'Fordel dag
             Dim fordelerDagItem As System.Windows.Forms.ToolStripMenuItem
