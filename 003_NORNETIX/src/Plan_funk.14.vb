@@ -272,7 +272,7 @@ Partial Module Plan_funk
 
                 If ZLFKodeVal Then
 
-                    If UserCodeFunction(q) <> "" AndAlso UserCodeFunction(q + 1) <> "" Then ' bug fix
+                    If UserCodeFunction(q) <> "" AndAlso UserCodeFunction(q + 1) <> "" Then
 
                         DelensPeriodeStart = UserCodeFunction(q)
                         DelensPeriodeSlut = UserCodeFunction(q + 1)
