@@ -26,7 +26,7 @@ Partial Module Plan_funk
     End Function
 
     Public Function GetAdvancedFunktionTime(ByVal MeetingTimeAdvanced As String, ByVal Dat As Integer)
-        Dim Antal As String() = MeetingTimeAdvanced.ToString.Split(Chr(255))
+        Dim Dage As String() = MeetingTimeAdvanced.ToString.Split(Chr(255))
         Dim Aa As Date = DatoHelper.datetodato(CStr(Dat), "")
         ' DayOfWeek counts Sunday as 0, so this makes Monday 0 and Sunday 6.
         Dim Bid As Integer = CInt(Aa.DayOfWeek) - 1
@@ -37,11 +37,11 @@ Partial Module Plan_funk
         If Int(DatoHelper.Date2Weeknumber(Aa)) / 2 <> Int(DatoHelper.Date2Weeknumber(Aa) / 2) Then
             ' Odd weeks use entries 8 to 14 only when the string holds them; otherwise they reuse
             ' the first seven.
-            If Antal.Count > (Bid + 7) Then
+            If Dage.Count > (Bid + 7) Then
                 Bid = Bid + 7
             End If
         End If
-        Dim ReturnTime As String() = Antal(Bid).Split(Chr(254))
+        Dim ReturnTime As String() = Dage(Bid).Split(Chr(254))
         Return ReturnTime(0) & "|" & ReturnTime(1)
     End Function
 

@@ -164,13 +164,13 @@ Partial Public Class Plan_new
         DataGridView1.Rows.Clear()
 
         Dim mandag, tirsdag, onsdag, torsdag, fredag, lordag, sondag As String
-        Dim tue, tirs, onsd, torsd, fred, lord, sond As String
+        Dim mand, tirs, onsd, torsd, fred, lord, sond As String
         Dim Sql1, Sql2 As String
         Dim Antal As Integer
 
 
         mandag = "" : tirsdag = "" : onsdag = "" : torsdag = "" : fredag = "" : lordag = "" : sondag = ""
-        tue = "" : tirs = "" : onsd = "" : torsd = "" : fred = "" : lord = "" : sond = ""
+        mand = "" : tirs = "" : onsd = "" : torsd = "" : fred = "" : lord = "" : sond = ""
         Sql1 = "" : Sql2 = ""
 
         Antal = 0
@@ -1102,7 +1102,7 @@ Partial Public Class Plan_new
                             ' reads the same cell at 988. Swapping these two blocks would build
                             ' the display text from the unconverted value.
                             dsPlanen.Tables("Ugeplan").Rows(0)("r" & ImportNr) = nr2onload(dsPlanen.Tables("Ugeplan").Rows(0)("r" & ImportNr).ToString, 0, r1row.Item("InsertTime").ToString, DataGridview1Date, modetid2, start_interval, slut_interval, r1row.Item("Fremmode_kategori").ToString)
-                            tue = dsPlanen.Tables("Ugeplan").Rows(0)("r" & ImportNr).ToString.Replace(vbCr, "").Replace(Chr(255), "")
+                            mand = dsPlanen.Tables("Ugeplan").Rows(0)("r" & ImportNr).ToString.Replace(vbCr, "").Replace(Chr(255), "")
                             dsPlanen.Tables("Ugeplan").Rows(1)("r" & ImportNr) = nr2onload(dsPlanen.Tables("Ugeplan").Rows(1)("r" & ImportNr).ToString, 1, r1row.Item("InsertTime").ToString, DataGridview1Date.AddDays(1), modetid2, start_interval, slut_interval, r1row.Item("Fremmode_kategori").ToString)
                             tirs = dsPlanen.Tables("Ugeplan").Rows(1)("r" & ImportNr).ToString.Replace(vbCr, "").Replace(Chr(255), "")
                             dsPlanen.Tables("Ugeplan").Rows(2)("r" & ImportNr) = nr2onload(dsPlanen.Tables("Ugeplan").Rows(2)("r" & ImportNr).ToString, 2, r1row.Item("InsertTime").ToString, DataGridview1Date.AddDays(2), modetid2, start_interval, slut_interval, r1row.Item("Fremmode_kategori").ToString)
@@ -1169,14 +1169,14 @@ Partial Public Class Plan_new
                                     Dim RumHoved = ImportNr
 
 
-                                    If InStr(tue, "SALG", CompareMethod.Binary) = 0 AndAlso dsPlanen.Tables("Ugeplan").Rows(0).Item("Dato") = rowsalg.Item("Dato") AndAlso RumHoved = RumID Then
+                                    If InStr(mand, "SALG", CompareMethod.Binary) = 0 AndAlso dsPlanen.Tables("Ugeplan").Rows(0).Item("Dato") = rowsalg.Item("Dato") AndAlso RumHoved = RumID Then
 
                                         If mandag <> "" Then
                                             mandag = mandag & vbCrLf
-                                            tue = tue & vbCrLf
+                                            mand = mand & vbCrLf
                                         End If
                                         mandag = mandag & "SALG"
-                                        tue = tue & "SALG"
+                                        mand = mand & "SALG"
 
                                     End If
 
@@ -1257,7 +1257,7 @@ Partial Public Class Plan_new
                             ' Brug_Paa_Arbejdsplan, each entry with a leading comma. That is why
                             ' it is cleared at the start of each load.
                             If r1row.Item("Brug_Paa_Arbejdsplan").ToString = "1" Then
-                                Vikar(0) = Vikar(0) & "," & tue
+                                Vikar(0) = Vikar(0) & "," & mand
                                 Vikar(1) = Vikar(1) & "," & tirs
                                 Vikar(2) = Vikar(2) & "," & onsd
                                 Vikar(3) = Vikar(3) & "," & torsd
@@ -1286,7 +1286,7 @@ Partial Public Class Plan_new
                                 End While
 
                                 If Fjern_Admin_Denne_Dag(0) <> "1" Then
-                                    paArb(0) = paArb(0) & "," & tue
+                                    paArb(0) = paArb(0) & "," & mand
                                 End If
 
                                 If Fjern_Admin_Denne_Dag(1) <> "1" Then
@@ -1398,7 +1398,7 @@ Partial Public Class Plan_new
 
 
                                 mandag = mandag.Replace(ClearThree, ClearTwo).Trim.Trim(vbCr).Trim(vbLf)
-                                tue = tue.Replace(ClearThree, ClearTwo)
+                                mand = mand.Replace(ClearThree, ClearTwo)
 
 
                                 tirsdag = tirsdag.Replace(ClearThree, ClearTwo).Trim.Trim(vbCr).Trim(vbLf)
@@ -1431,7 +1431,7 @@ Partial Public Class Plan_new
                             ' odd columns 1..13 show Monday..Sunday, and even columns 2..14 hold
                             ' that day's stored codes. For example, Wednesday is shown in column 5
                             ' and stored in column 6.
-                            DataGridView1.Rows.Add(r1row.Item("Navn").ToString & " " & klstr, mandag, tue, tirsdag, tirs,
+                            DataGridView1.Rows.Add(r1row.Item("Navn").ToString & " " & klstr, mandag, mand, tirsdag, tirs,
                                     onsdag, onsd, torsdag, torsd, fredag, fred, lordag, lord, sondag, sond)
 
 
@@ -1616,7 +1616,7 @@ Partial Public Class Plan_new
                                     End If
 
                                     Dim OneKompetenceDay() As String = DGV1ST(NyRow).OrgKompetenceForThisFunctionWeek.Trim("-").Split("-")(DayOfWeek).Split("|")
-                                    Dim FinderKompetenceDaykun As String = tue
+                                    Dim FinderKompetenceDaykun As String = mand
                                     If IndFindK3 = 3 Then FinderKompetenceDaykun = tirs
                                     If IndFindK3 = 5 Then FinderKompetenceDaykun = onsd
                                     If IndFindK3 = 7 Then FinderKompetenceDaykun = torsd
@@ -1831,9 +1831,9 @@ Partial Public Class Plan_new
 
                                         mandag = nr2brugerandenplan(dsAndenPlan.Tables("AndenPlan").Rows(0).Item("r" & r1row.Item("Hent1")).ToString)
 
-                                        tue = dsAndenPlan.Tables("AndenPlan").Rows(0).Item("r" & r1row.Item("Hent1")).ToString
+                                        mand = dsAndenPlan.Tables("AndenPlan").Rows(0).Item("r" & r1row.Item("Hent1")).ToString
                                         If ImportVikar = "4" Then
-                                            Hent_vikar_koder(tue, dsAndenPlan.Tables("AndenPlan").Rows(0)("Koder_I_Nornetix").ToString, 0, datotodate(Datestart.Value.Date.AddDays(0)), Mandag_Modetid_avanceret, plannr, ConvertImportCode)
+                                            Hent_vikar_koder(mand, dsAndenPlan.Tables("AndenPlan").Rows(0)("Koder_I_Nornetix").ToString, 0, datotodate(Datestart.Value.Date.AddDays(0)), Mandag_Modetid_avanceret, plannr, ConvertImportCode)
 
                                         End If
                                         tirsdag = nr2brugerandenplan(dsAndenPlan.Tables("AndenPlan").Rows(1).Item("r" & r1row.Item("Hent1")).ToString)
@@ -2006,7 +2006,7 @@ Partial Public Class Plan_new
                                     Dim keyString As String = "- - - - - - - - -"
 
                                     mandag = keyString
-                                    tue = ""
+                                    mand = ""
                                     tirsdag = keyString
                                     tirs = ""
                                     onsdag = keyString
@@ -2072,7 +2072,7 @@ Partial Public Class Plan_new
                                     ' shorter reply throws and the Catch blanks the whole week.
                                     Dim FunctionWeek() As String = UgeplanadminUgeplanadminfra2011_1_11(x, 2).Split(";")
                                     mandag = ""
-                                    tue = ""
+                                    mand = ""
                                     tirsdag = ""
                                     tirs = ""
                                     onsdag = ""
@@ -2101,7 +2101,7 @@ Partial Public Class Plan_new
                                         ' Each "[" in the stored codes becomes "[*", so imported
                                         ' ids are marked differently from ids entered on this
                                         ' plan.
-                                        tue = FunctionWeek(4).Replace("[", "[*")
+                                        mand = FunctionWeek(4).Replace("[", "[*")
 
                                         Dim DayParts1() As String = FunctionWeek(5).Split("ÿ")
                                         tirsdag = DayParts1(0)
@@ -2147,7 +2147,7 @@ Partial Public Class Plan_new
                                     End If
                                 Catch ex As Exception
                                     mandag = ""
-                                    tue = ""
+                                    mand = ""
                                     tirsdag = ""
                                     tirs = ""
                                     onsdag = ""
@@ -2166,7 +2166,7 @@ Partial Public Class Plan_new
 
                             ' The "* " prefix and the read-only row at 1965 set imported rows
                             ' apart from the plan's own functions.
-                            DataGridView1.Rows.Add("* " & firstname, mandag, tue, tirsdag, tirs,
+                            DataGridView1.Rows.Add("* " & firstname, mandag, mand, tirsdag, tirs,
                                     onsdag, onsd, torsdag, torsd, fredag, fred, lordag, lord, sondag, sond)
 
                             Dim NyRow2 As Integer = DataGridView1.Rows.Count - 1

@@ -65,12 +65,12 @@ Partial Public Class Plan_new_OversigtLon
             End If
             If BringToFront Then Me.BringToFront()
             Dim sw As New Stopwatch
-            Dim lom As String = ""
+            Dim UserIdList As String = ""
             ' The user ids come from the code line of each three-row group.
             For j As Integer = 1 To DataGridView1.Rows.Count - 1 Step 3
-                lom += DataGridView1.Rows(j).HeaderCell.Tag & "-"
+                UserIdList += DataGridView1.Rows(j).HeaderCell.Tag & "-"
             Next
-            Dim cpcode() As String = lom.Trim("-").Split("-")
+            Dim cpcode() As String = UserIdList.Trim("-").Split("-")
             Dim UserCodeArray(,) As String
             ' UserCodeArray is filled only when the last column is on or after
             ' UserCodeTableFromDate. It is read only for columns on or after that date, so it is
