@@ -1587,7 +1587,7 @@ Module Plan_Wish_Module
                 For i1 = 0 To DatoInterval.Days
                     For i = 0 To dssql1.Tables("Stat").Rows.Count - 1
                         If DatoHelper.datotodate(start_.AddDays(i1)) >= dssql1.Tables("Stat").Rows(i)("Funktions_Start") AndAlso DatoHelper.datotodate(start_.AddDays(i1)) <= dssql1.Tables("Stat").Rows(i)("Funktions_Slut") Then
-                            Dim nowDate = CDate(start_.AddDays(i1))
+                            Dim nowDate = start_.AddDays(i1)
                             ' Only templates with more than two Chr(255)-separated parts are
                             ' distributed.
                             If dssql1.Tables("Stat").Rows(i)("Skabelon").ToString.Split(Chr(255)).Count > 2 Then

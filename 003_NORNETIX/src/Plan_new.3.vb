@@ -679,16 +679,16 @@ Partial Public Class Plan_new
                     x = 0
                     Do While x < 7
                         SQL_command("IF NOT EXISTS (SELECT * FROM Ugeplan " &
-                        "       WHERE" & " Dato = " & datotodate(CDate(Datestart.Value).Date.AddDays(x)) &
+                        "       WHERE" & " Dato = " & datotodate(Datestart.Value.Date.AddDays(x)) &
                         "   AND Lnogle = '" & ParameterGrouddata.Lokalnogle & "' " &
                         " AND Aplan = " & plannr &
                         ") " &
                            "INSERT INTO Ugeplan " &
                         "(Dato,Lnogle,Aplan,Log_Function,log,CheckIn)" &
-                         " VALUES(" & datotodate(CDate(Datestart.Value).Date.AddDays(x)) & "," & "'" & ParameterGrouddata.Lokalnogle & "'" & "," & plannr & ",'','','') ", "", Nothing, True, "")
+                         " VALUES(" & datotodate(Datestart.Value.Date.AddDays(x)) & "," & "'" & ParameterGrouddata.Lokalnogle & "'" & "," & plannr & ",'','','') ", "", Nothing, True, "")
 
                         Dim row As DataRow = dsPlanen.Tables("Ugeplan").NewRow
-                        row("Dato") = datotodate(CDate(Datestart.Value).Date.AddDays(x))
+                        row("Dato") = datotodate(Datestart.Value.Date.AddDays(x))
                         row("Lnogle") = ParameterGrouddata.Lokalnogle
                         row("Aplan") = plannr
                         row("Bruger") = ""
@@ -706,8 +706,8 @@ Partial Public Class Plan_new
                     ' The year of weeks ahead is opened only from forms whose name lacks "NyPlan",
                     ' and only when the created week contains today.
                     If InStr(Me.Name, "NyPlan", CompareMethod.Binary) = 0 Then
-                        If CDate(Datestart.Value).Date.AddDays(0) <= Date.Now Then
-                            If CDate(Datestart.Value).Date.AddDays(6) >= Date.Now Then
+                        If Datestart.Value.Date.AddDays(0) <= Date.Now Then
+                            If Datestart.Value.Date.AddDays(6) >= Date.Now Then
                                 MsgBox("Opretter planer frem i tiden - ca 3 min.")
                                 OpenUgeplan1Year()
                             End If
