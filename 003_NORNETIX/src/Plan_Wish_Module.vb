@@ -535,7 +535,7 @@ Module Plan_Wish_Module
     ''' </summary>
     Public Function PresentCode(Code As String, NormSats As Decimal, Dat As Integer, Optional ByVal ShowAll As Boolean = False)
         'Find Koder
-        Dim CodeArray() As String = Code.ToString().Split(Chr(254))
+        Dim CodeArray() As String = Code.Split(Chr(254))
         Dim result As String = ""
 
         If Plan_funk.FindPayrolesystem(Dat) = "SD" Then
@@ -757,7 +757,7 @@ Module Plan_Wish_Module
     ''' </summary>
     Private Function FindFunk(FunktionValue(,) As String, Pakke As String)
         Dim FunkNr As Integer = -1
-        Dim PakkeSplit() As String = Pakke.ToString.Split(";")
+        Dim PakkeSplit() As String = Pakke.Split(";")
         For i = 0 To FunktionValue.GetLength(0) - 1
             If "F" & FunktionValue(i, 0) = PakkeSplit(0) Then
                 FunkNr = i
@@ -1761,9 +1761,9 @@ Module Plan_Wish_Module
         ' Int(w) / 2 equals Int(w / 2) only for even w: week 10 gives 5 and 5, while week 11 gives
         ' 5.5 and 5.
         If Int(DatoHelper.Date2Weeknumber(Dat)) / 2 = Int(DatoHelper.Date2Weeknumber(Dat) / 2) Then
-            WeekArray = Bemanding1.ToString.Split("-")
+            WeekArray = Bemanding1.Split("-")
         Else
-            WeekArray = Bemanding2.ToString.Split("-")
+            WeekArray = Bemanding2.Split("-")
         End If
 
         Dim NewDayOfWeek As Integer = CInt(Dat.DayOfWeek)

@@ -262,7 +262,7 @@ Partial Public Class Plan_Wish_Planner
             Dim w1 As Single = 180
             ' This right-aligns the value at 7 px per character. For "12.5" that gives x = X + 180
             ' - 7 - 28 = X + 145.
-            Dim x1 = CInt(e.CellBounds.X + w1 - 7 - STRNorms.ToString.Length * 7)
+            Dim x1 = CInt(e.CellBounds.X + w1 - 7 - STRNorms.Length * 7)
 
             Dim y1 = CInt(e.CellBounds.Y + e.CellBounds.Height - 16 - 1)
             Dim W2 As Single = 100
@@ -367,7 +367,7 @@ Partial Public Class Plan_Wish_Planner
                     If Id1_Timer(e.RowIndex, 9 + TimeCount) = Nothing Then Id1_Timer(e.RowIndex, 9 + TimeCount) = Chr(255) & "0"
                     Dim TimeToDisplay As String = Id1_Timer(e.RowIndex, 9 + TimeCount)
                     w1 = w1 + 50
-                    x1 = CInt(e.CellBounds.X + w1 - 7 - TimeToDisplay.ToString.Length * 7)
+                    x1 = CInt(e.CellBounds.X + w1 - 7 - TimeToDisplay.Length * 7)
                     y1 = CInt(e.CellBounds.Y + e.CellBounds.Height - 16)
                     Dim NameRectTimeDag1 = New RectangleF(x1, y1, W2, h2)
                     e.Graphics.DrawString(TimeToDisplay, New Font("Verdana", 8, FontStyle.Bold), Brushes.Black, NameRectTimeDag1, strFormat)
@@ -389,7 +389,7 @@ Partial Public Class Plan_Wish_Planner
 
                     Dim TimeToDisplay As String = RCell.Afsp
                     w1 = w1 + 20
-                    Dim x2 = CInt(e.CellBounds.X + w1 - 7 - TimeToDisplay.ToString.Length * 5)
+                    Dim x2 = CInt(e.CellBounds.X + w1 - 7 - TimeToDisplay.Length * 5)
                     Dim y2 = CInt(e.CellBounds.Y + e.CellBounds.Height - 16)
                     Dim NameRectTimeAften1 = New RectangleF(x2, y2, W2, h2)
                     If sender.name = "PrintDGV" Then ' --- Changes base on Print to Print PDF to print on A4 paper.
@@ -421,7 +421,7 @@ Partial Public Class Plan_Wish_Planner
 
                     TimeToDisplay = RCell.Omsg
                     w1 = w1 + 70
-                    x2 = CInt(e.CellBounds.X + w1 - 7 - TimeToDisplay.ToString.Length * 5)
+                    x2 = CInt(e.CellBounds.X + w1 - 7 - TimeToDisplay.Length * 5)
                     y2 = CInt(e.CellBounds.Y + e.CellBounds.Height - 16)
                     NameRectTimeAften1 = New RectangleF(x2, y2, W2, h2)
                     If sender.name = "PrintDGV" Then ' --- Changes base on Print to Print PDF to print on A4 paper.
@@ -447,7 +447,7 @@ Partial Public Class Plan_Wish_Planner
 
                     TimeToDisplay = RCell.Seniortimer
                     w1 = w1 + 70
-                    x2 = CInt(e.CellBounds.X + w1 - 7 - TimeToDisplay.ToString.Length * 5)
+                    x2 = CInt(e.CellBounds.X + w1 - 7 - TimeToDisplay.Length * 5)
                     y2 = CInt(e.CellBounds.Y + e.CellBounds.Height - 16)
                     NameRectTimeAften1 = New RectangleF(x2, y2, W2, h2)
                     If sender.name = "PrintDGV" Then ' --- Changes base on Print to Print PDF to print on A4 paper.
@@ -477,7 +477,7 @@ Partial Public Class Plan_Wish_Planner
 
                     TimeToDisplay = RCell.Ferie
                     w1 = w1 + 70
-                    x2 = CInt(e.CellBounds.X + w1 - 7 - TimeToDisplay.ToString.Length * 5)
+                    x2 = CInt(e.CellBounds.X + w1 - 7 - TimeToDisplay.Length * 5)
                     y2 = CInt(e.CellBounds.Y + e.CellBounds.Height - 16)
                     ' The extra 200 px fits the three Ferie values on screen. The print layout
                     ' below uses the normal width.
@@ -512,7 +512,7 @@ Partial Public Class Plan_Wish_Planner
 
                     TimeToDisplay = RCell.Ferie6uge
                     w1 = w1 + 160
-                    x2 = CInt(e.CellBounds.X + w1 - 7 - TimeToDisplay.ToString.Length * 5)
+                    x2 = CInt(e.CellBounds.X + w1 - 7 - TimeToDisplay.Length * 5)
                     y2 = CInt(e.CellBounds.Y + e.CellBounds.Height - 16)
                     NameRectTimeAften1 = New RectangleF(x2, y2, W2, h2)
                     If sender.name = "PrintDGV" Then ' --- Changes base on Print to Print PDF to print on A4 paper.

@@ -83,7 +83,7 @@ Partial Public Class Plan_Wish_Planner
                 'TEXT SIZE according zoom
                 Dim DpiScale As Single = 792 / e.Graphics.DpiX
                 'color
-                Dim textX As Single = e.CellBounds.X + (e.CellBounds.Width / 2) - ((text.ToString.Length * 7) / 2) - 5
+                Dim textX As Single = e.CellBounds.X + (e.CellBounds.Width / 2) - ((text.Length * 7) / 2) - 5
                 ' Below norm is red, above norm is yellow, and equal is green.
                 ColorRect.Dispose()
                 If Norm > DagNorm Then ColorRect = New SolidBrush(Color.Red)
@@ -145,7 +145,7 @@ Partial Public Class Plan_Wish_Planner
 
                     Dim fontVagter As New Font("Verdana", 8, FontStyle.Regular)
 
-                    Dim VagterX As Single = e.CellBounds.X + (e.CellBounds.Width - (text.ToString.Length * 7)) / 2
+                    Dim VagterX As Single = e.CellBounds.X + (e.CellBounds.Width - (text.Length * 7)) / 2
                     ColorRect.Dispose()
                     ColorRect = New SolidBrush(Color.Black)
                     Dim OffSet_Y As Single = e.CellBounds.Y + e.CellBounds.Height - 16

@@ -163,7 +163,7 @@ Partial Module Plan_funk
         ' Nothing or an empty string gives "Nej" instead of reaching Split.
         If dato IsNot Nothing Then
             If dato.ToString <> "" Then
-                Dim arraydato = dato.ToString.Split(",")
+                Dim arraydato = dato.Split(",")
                 For J = 0 To arraydato.Count - 1
                     Dim ardato = arraydato(J).Split("|")
                     If ardato.Count > 1 Then
@@ -372,7 +372,7 @@ Partial Module Plan_funk
 
     Function Tj_nr_denne_dag(Plan As String, Plan_Ansat As String, Dato As Integer)
         ' A shorter string cannot hold an entry, so "" is returned at once.
-        If Plan_Ansat Is Nothing OrElse Plan_Ansat.ToString.Length < 2 Then
+        If Plan_Ansat Is Nothing OrElse Plan_Ansat.Length < 2 Then
             Return ""
         End If
         Dim Tj_denne = ""
@@ -433,7 +433,7 @@ Partial Module Plan_funk
     End Function
 
     Function Ansat_denne_dag(Plan As String, Plan_Ansat As String, Dato As Integer, Optional AnsatSD As String = "")
-        If Plan_Ansat Is Nothing OrElse Plan_Ansat.ToString.Length < 2 Then
+        If Plan_Ansat Is Nothing OrElse Plan_Ansat.Length < 2 Then
             Return "Nej"
         End If
         Dim Ansatdenne = "Nej"
@@ -457,7 +457,7 @@ Partial Module Plan_funk
     End Function
 
     Function Importeret_denne_dag(Plan As String, Plan_Ansat As String, Dato As Integer)
-        If Plan_Ansat Is Nothing OrElse Plan_Ansat.ToString.Length < 2 Then
+        If Plan_Ansat Is Nothing OrElse Plan_Ansat.Length < 2 Then
             Return "Nej"
         End If
         Dim Ansatdenne = "Nej"

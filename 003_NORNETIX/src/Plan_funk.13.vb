@@ -339,7 +339,7 @@ Partial Module Plan_funk
                 Dim Vikar_start As String = "-1"
                 Dim Vikar_slut As String = "-1"
                 If ConvertImportCode Then
-                    Dim Modetid_avanceret2 As String() = Modetid_avanceret.ToString.Split(Chr(255))
+                    Dim Modetid_avanceret2 As String() = Modetid_avanceret.Split(Chr(255))
                     Dim _DayOfweek As Integer = Detdato.DayOfWeek - 1
                     If _DayOfweek = -1 Then _DayOfweek = 6
                     If Int(DatoHelper.Date2Weeknumber(Detdato)) / 2 <> Int(DatoHelper.Date2Weeknumber(Detdato) / 2) Then

@@ -9,7 +9,7 @@ Partial Module Plan_funk
         Dim ResultCodes$, FindCodes$()
         Dim RestCodes$ = ""
         ResultCodes$ = ""
-        FindCodes$ = Codes.ToString.Split("|")
+        FindCodes$ = Codes.Split("|")
         For i As Integer = 4 To FindCodes.Length - 1 Step 3
             RestCodes$ = RestCodes + FindCodes(i - 2) + "|" + FindCodes(i - 1) + "|" + FindCodes(i) + "#"
         Next
@@ -146,7 +146,7 @@ Partial Module Plan_funk
         'Find dagens normtid og ugen +i2 +4
         Dim tempvalue As String()
         Dim Startwork As Integer = 0, Endwork As Integer = 0
-        Dim DayType As String() = diffmodetid.ToString.Split(Chr(255))
+        Dim DayType As String() = diffmodetid.Split(Chr(255))
         ' DayOfWeek counts from Sunday = 0. This shifts it to Monday = 0 through Sunday = 6 to
         ' index the norm-time pattern.
         Dim WeekDay As Integer = Dat.DayOfWeek - 1

@@ -47,7 +47,7 @@ Partial Module Plan_funk
 		Else
 			Dim Insert_Fra As Integer = 0
 			Dim Insert_Til As Integer = 0
-			Dim Mode() As String = diffmodetid.ToString.Split(Chr(255))
+			Dim Mode() As String = diffmodetid.Split(Chr(255))
 			' DayOfWeek counts Sunday as 0. This remaps it so Monday is 0 and Sunday is 6.
 			Dim dayofweek As Integer = Dat.DayOfWeek - 1
 			If dayofweek = -1 Then dayofweek = 6

@@ -26,7 +26,7 @@ Partial Module Plan_funk
     End Function
 
     Public Function GetAdvancedFunktionTime(ByVal MeetingTimeAdvanced As String, ByVal Dat As Integer)
-        Dim Dage As String() = MeetingTimeAdvanced.ToString.Split(Chr(255))
+        Dim Dage As String() = MeetingTimeAdvanced.Split(Chr(255))
         Dim Aa As Date = DatoHelper.datetodato(CStr(Dat), "")
         ' DayOfWeek counts Sunday as 0, so this makes Monday 0 and Sunday 6.
         Dim Bid As Integer = CInt(Aa.DayOfWeek) - 1

@@ -250,7 +250,7 @@ Partial Module Plan_funk
                 Dim AllSendSalaryx As String = ""
                 ' Trimming '#' removes the leading "##". With no pairs, PlanInst is "#" and trims
                 ' to "", which gives one empty entry that the check below skips.
-                Dim indholdNyt() As String = PlanInst.ToString.Trim("#").Split("#")
+                Dim indholdNyt() As String = PlanInst.Trim("#").Split("#")
                 Try
                     For i1 As Integer = 0 To indholdNyt.Length - 1
                         Dim info2() As String = indholdNyt(i1).Split("|")

@@ -182,7 +182,7 @@ Partial Module Plan_funk
 
         Teksten = Differencer_Koder(Koder, plannr, Dat).ToString
 
-        Koderarr = Teksten.ToString.Split("|")
+        Koderarr = Teksten.Split("|")
 
         ' With no window given, the answer is "Ja" as soon as any code has MTT "0", whatever its
         ' times. Index 4 is the code of the first triplet.

@@ -380,7 +380,7 @@ foundit:
             Dim sf As New System.Drawing.Font("Verdana", 8, FontStyle.Regular)
             ' Text is centred by assuming about 7 pixels per character. A 4-character tag in an
             ' 80-pixel cell starts 26 pixels in, and it sits 16 pixels above the cell bottom.
-            Dim x As Single = e.CellBounds.X + (e.CellBounds.Width - (s.ToString().Length * 7)) / 2
+            Dim x As Single = e.CellBounds.X + (e.CellBounds.Width - (s.Length * 7)) / 2
             Dim b As New SolidBrush(Color.Black)
             Dim y As Single = e.CellBounds.Y + e.CellBounds.Height - 16
             Dim w As Single = 100

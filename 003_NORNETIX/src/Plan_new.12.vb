@@ -306,7 +306,7 @@ Partial Public Class Plan_new
 
             Dim totalHeight As Integer = FindTextHeightInCell(TextInField, DataGridView1.CurrentCellAddress.X, DataGridView1.CurrentCellAddress.Y)
 
-            Dim SplittedValue = FoundString.ToString.Split("-")
+            Dim SplittedValue = FoundString.Split("-")
             ' Band i is drawn upward from the bottom of the panel, so the reversed order puts the
             ' first id of the string in the top band.
             Array.Reverse(SplittedValue)

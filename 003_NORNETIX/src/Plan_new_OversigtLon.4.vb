@@ -180,7 +180,7 @@ Partial Public Class Plan_new_OversigtLon
                                     ' The comparison ignores case. Identical text gives -3, which
                                     ' skips the save, the grid update and the error message.
                                     Dim GemResult As Object = -3
-                                    If Not DataGridView1.Rows(i2).Cells(i).Tag.ToString.ToUpper = TekstPastet.ToString.ToUpper() Then GemResult = GemKoder(Plannr, MedarbejderID, DataGridView1.Rows(i2).Cells(i).Tag, TekstPastet, DataGridView1.Columns(i).Tag, False, BackForwardReturn, ExtraText, RemoveWithoutAsk, "")
+                                    If Not DataGridView1.Rows(i2).Cells(i).Tag.ToString.ToUpper = TekstPastet.ToUpper() Then GemResult = GemKoder(Plannr, MedarbejderID, DataGridView1.Rows(i2).Cells(i).Tag, TekstPastet, DataGridView1.Columns(i).Tag, False, BackForwardReturn, ExtraText, RemoveWithoutAsk, "")
                                     If Not IsNumeric(GemResult) AndAlso GemResult = "Error" Then
                                         Exit Try
                                     End If

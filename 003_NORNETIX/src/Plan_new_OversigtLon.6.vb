@@ -598,7 +598,7 @@ Partial Public Class Plan_new_OversigtLon
                                                     If DsUgeplanAdmin.Tables("Plan1").Rows(j)("Fremmode_kategori").ToString = "2" Then
                                                         KodeLovligt = False
                                                         For k_i = 0 To KoderListe.Length - 1
-                                                            If InStr(ActionText.ToString.ToLower, KoderListe(k_i).ToLower) > 0 Then
+                                                            If InStr(ActionText.ToLower, KoderListe(k_i).ToLower) > 0 Then
                                                                 KodeLovligt = True
                                                                 Exit For
                                                             End If

@@ -380,7 +380,7 @@ Partial Public Class Plan_new_OversigtLon
             If VisEnDag.Checked OrElse (DataGridView1.Columns(e.ColumnIndex).Tag >= a AndAlso DataGridView1.Columns(e.ColumnIndex).Tag <= b) Then
                 ' Centres the text assuming about 7 px per character, e.g. width 60 and 4
                 ' characters give an offset of 16.
-                Dim w = (e.CellBounds.X + (e.CellBounds.Width - (theGid.ToString.Length * 7)) / 2)
+                Dim w = (e.CellBounds.X + (e.CellBounds.Width - (theGid.Length * 7)) / 2)
                 Dim bgSolid As New SolidBrush(Color.Black)
                 'https://msdn.microsoft.com/en-us/library/t8sd8a87(v=vs.110).aspx
                 ' The bounding rectangle used to vertically align the text.
