@@ -693,7 +693,7 @@ Partial Public Class Plan_Wish_Planner
                     If InStr(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex).ToolTipText, Chr(187)) > 0 Then
                         Dim txtText() As String
 
-                        txtText = DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex).ToolTipText.ToString.Split(Chr(187))
+                        txtText = DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex).ToolTipText.Split(Chr(187))
                         DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex).ToolTipText = txtText(0)
                     End If
                 End If

@@ -16,7 +16,7 @@ Partial Public Class Plan_Wish_Planner_Overview
                             ' The full text is read from the tooltip, not from Value, so each run
                             ' trims again from the untrimmed lines and a widened column gets its
                             ' longer text back.
-                            Dim StrSplitList = DataGridView1.Rows(i).Cells(j).ToolTipText.ToString.Split(vbCr)
+                            Dim StrSplitList = DataGridView1.Rows(i).Cells(j).ToolTipText.Split(vbCr)
                             Dim DataWidth = DataGridView1.Columns(j).Width
                             Dim Dataformat = DataGridView1.DefaultCellStyle.Font
 

@@ -54,7 +54,7 @@ Partial Module Plan_funk
             Dim rowi2 As Integer = -1
             For i = 0 To Plan_new.DataGridView1.RowCount - 1
 
-                If Plan_new.DGV1ST(i).Nr = Nr.ToString Then
+                If Plan_new.DGV1ST(i).Nr = Nr Then
                     rowi2 = i
                     Fremmode_kategori = Plan_new.DGV1ST(i).Fremmode_kategori
                     Exit For

@@ -376,7 +376,7 @@ Partial Public Class Plan_new
 				' box column. Any error from resizing is ignored.
 				If udd1 Then
 					Try
-						If DataGridView1.Rows(x).Cells(1).OwningColumn.CellType.Name.ToString <> "DataGridViewTextBoxCell" Then
+						If DataGridView1.Rows(x).Cells(1).OwningColumn.CellType.Name <> "DataGridViewTextBoxCell" Then
 							DataGridView1.AutoResizeRow(x)
 						End If
 					Catch ex As Exception

@@ -302,7 +302,7 @@ Partial Public Class Plan_new_OversigtLon
                                             End If
                                             DataGridView1.Rows(i2).Cells(i).Value += Nav & NavNr
 
-                                            If Not DataGridView1.Rows(i2).Cells(i).ToolTipText Is Nothing AndAlso Not DataGridView1.Rows(i2).Cells(i).ToolTipText.ToString.Trim = "" Then
+                                            If Not DataGridView1.Rows(i2).Cells(i).ToolTipText Is Nothing AndAlso Not DataGridView1.Rows(i2).Cells(i).ToolTipText.Trim = "" Then
                                                 DataGridView1.Rows(i2).Cells(i).ToolTipText &= vbCrLf
                                             End If
                                             DataGridView1.Rows(i2).Cells(i).ToolTipText = DataGridView1.Rows(i2).Cells(i).Value
