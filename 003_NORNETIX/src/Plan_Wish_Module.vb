@@ -1671,12 +1671,12 @@ Module Plan_Wish_Module
                                                                     End If
                                                                 Next
 
-                                                                Dim test = Plan_Wish_Planner.TheDaysText(i1).Length - ModCode.Length
-                                                                Dim test1 = ("(Skbl:" & dssql1.Tables("Stat").Rows(i)("Navn").ToString & ")").ToString.Length
+                                                                Dim RemovedLength = Plan_Wish_Planner.TheDaysText(i1).Length - ModCode.Length
+                                                                Dim MarkerLength = ("(Skbl:" & dssql1.Tables("Stat").Rows(i)("Navn").ToString & ")").ToString.Length
 
                                                                 ' The Double quotient is rounded when it is stored
                                                                 ' in the Integer.
-                                                                AntalDage = (test / test1)
+                                                                AntalDage = (RemovedLength / MarkerLength)
 
 
                                                                 ' Once the day's staffing is reached, the remaining

@@ -171,9 +171,9 @@ Partial Public Class Plan_new_OversigtLon
                                         ' If all 21 slots are taken, this stays 0 and slot 0 is
                                         ' overwritten.
                                         Dim nextEmptyCounter As Integer = 0
-                                        For test2 = 0 To 20
-                                            If sharedEployeesParameter(zz + 1, columnId, test2, 0) Is Nothing Then
-                                                nextEmptyCounter = test2
+                                        For slot = 0 To 20
+                                            If sharedEployeesParameter(zz + 1, columnId, slot, 0) Is Nothing Then
+                                                nextEmptyCounter = slot
                                                 Exit For
                                             End If
                                         Next
