@@ -1672,7 +1672,7 @@ Module Plan_Wish_Module
                                                                 Next
 
                                                                 Dim RemovedLength = Plan_Wish_Planner.TheDaysText(i1).Length - ModCode.Length
-                                                                Dim MarkerLength = ("(Skbl:" & dssql1.Tables("Stat").Rows(i)("Navn").ToString & ")").ToString.Length
+                                                                Dim MarkerLength = ("(Skbl:" & dssql1.Tables("Stat").Rows(i)("Navn").ToString & ")").Length
 
                                                                 ' The Double quotient is rounded when it is stored
                                                                 ' in the Integer.
