@@ -88,7 +88,7 @@ Public Class Plan_Printvb
             ' For the first page to print set the cell widths.
             If bFirstPage Then
                 Dim p As Double = dataGridView1.RowHeadersWidth / CDbl(iTotalWidth) * CDbl(iTotalWidth)
-                iTmpWidth = Math.Floor(CDbl(p * (e.MarginBounds.Width / CDbl(iTotalWidth))))
+                iTmpWidth = Math.Floor(p * (e.MarginBounds.Width / CDbl(iTotalWidth)))
 
                 ' Slot 0 of both lists is the row-header column, fixed at 100 units and not
                 ' scaled; grid column n uses slot n+1.
@@ -101,7 +101,7 @@ Public Class Plan_Printvb
                     ' after the fixed 100-unit row-header slot. Example: width 200, total 1000,
                     ' margin width 650 gives Floor(200 * 550 / 900) = 122.
                     Dim r As Double = GridCol.Width / CDbl(iTotalWidth) * CDbl(iTotalWidth)
-                    iTmpWidth = Math.Floor(CDbl(r * ((e.MarginBounds.Width - 100) / CDbl(iTotalWidth - 100))))
+                    iTmpWidth = Math.Floor(r * ((e.MarginBounds.Width - 100) / CDbl(iTotalWidth - 100)))
 
 
                     ' Reassigned for every column, so the header row takes the height measured for
