@@ -46,7 +46,7 @@ Partial Public Class Plan_Wish_Planner
                             Dim PenIcon As Image
                             PenIcon = Image.FromFile(Application.StartupPath & "/Resources/A12.png")
                             e.Graphics.DrawImage(PenIcon.Clone(), e.CellBounds.X - 7, e.CellBounds.Y + 3, 12, 12)
-                            Dim rect As New Rectangle(CInt(e.CellBounds.X), CInt(e.CellBounds.Y), CInt(e.CellBounds.Width), 13)
+                            Dim rect As New Rectangle(e.CellBounds.X, e.CellBounds.Y, e.CellBounds.Width, 13)
                             Dim bg As New SolidBrush(Color.Khaki)
                             e.Graphics.FillRectangle(bg, rect)
                             Dim f As New Font("Verdana", 7)
@@ -834,7 +834,7 @@ Partial Public Class Plan_Wish_Planner
                                         Strcolor = New SolidBrush(ColorTranslator.FromHtml(ForeColorToUse))
 
                                         Dim Replace As Rectangle = New Rectangle
-                                        Replace.Y = CInt(e.CellBounds.Y)
+                                        Replace.Y = e.CellBounds.Y
                                         ' Bars sit below the 12 px code strip when short names are
                                         ' shown. Category "2" codes from FindKatForMTTKode sit a
                                         ' further 9 px lower.
@@ -938,7 +938,7 @@ Partial Public Class Plan_Wish_Planner
                                             Else
 
                                                 Dim Replace As Rectangle = New Rectangle()
-                                                Replace.Y = CInt(e.CellBounds.Y)
+                                                Replace.Y = e.CellBounds.Y
                                                 If ShortnameCheckbox.Checked = True Then
                                                     Replace.Y = Replace.Y + 13
                                                 End If
@@ -959,7 +959,7 @@ Partial Public Class Plan_Wish_Planner
                                             ' draws green from 60 to 88 px.
                                             If xStart <= (HalfCell * 15) AndAlso xEnd > (HalfCell * 7) Then
                                                 Dim Replace As Rectangle = New Rectangle()
-                                                Replace.Y = CInt(e.CellBounds.Y)
+                                                Replace.Y = e.CellBounds.Y
                                                 If ShortnameCheckbox.Checked = True Then
                                                     Replace.Y = Replace.Y + 13
                                                 End If
@@ -977,7 +977,7 @@ Partial Public Class Plan_Wish_Planner
                                             End If
                                             If xStart <= (HalfCell * 23) AndAlso xEnd > (HalfCell * 15) Then
                                                 Dim Replace As Rectangle = New Rectangle()
-                                                Replace.Y = CInt(e.CellBounds.Y)
+                                                Replace.Y = e.CellBounds.Y
                                                 If ShortnameCheckbox.Checked = True Then
                                                     Replace.Y = Replace.Y + 13
                                                 End If
@@ -998,7 +998,7 @@ Partial Public Class Plan_Wish_Planner
                                             ' night colour beyond the cell's right edge.
                                             If xStart <= (HalfCell * 32) AndAlso xEnd > (HalfCell * 23) Then
                                                 Dim Replace As Rectangle = New Rectangle()
-                                                Replace.Y = CInt(e.CellBounds.Y)
+                                                Replace.Y = e.CellBounds.Y
                                                 If ShortnameCheckbox.Checked = True Then
                                                     Replace.Y = Replace.Y + 13
                                                 End If
@@ -1016,7 +1016,7 @@ Partial Public Class Plan_Wish_Planner
                                             End If
                                             If xStart < (HalfCell * 7) AndAlso xEnd > (HalfCell * 0) Then
                                                 Dim Replace As Rectangle = New Rectangle()
-                                                Replace.Y = CInt(e.CellBounds.Y)
+                                                Replace.Y = e.CellBounds.Y
                                                 If ShortnameCheckbox.Checked = True Then
                                                     Replace.Y = Replace.Y + 13
                                                 End If
@@ -1125,7 +1125,7 @@ Partial Public Class Plan_Wish_Planner
                                     xEnd = CInt(xEnd - (HalfCell * 24))
                                     Strcolor = New SolidBrush(ColorTranslator.FromHtml(ForeColorToUse))
                                     Dim Replace As Rectangle = New Rectangle()
-                                    Replace.Y = CInt(e.CellBounds.Y)
+                                    Replace.Y = e.CellBounds.Y
                                     If ShortnameCheckbox.Checked = True Then
                                         Replace.Y = Replace.Y + 13
                                     End If
@@ -1220,7 +1220,7 @@ Partial Public Class Plan_Wish_Planner
                                             ' lower.
                                             If xStart < (HalfCell * 16) AndAlso xEnd > (HalfCell * 7) Then
                                                 Dim Replace As Rectangle = New Rectangle()
-                                                Replace.Y = CInt(e.CellBounds.Y)
+                                                Replace.Y = e.CellBounds.Y
                                                 If ShortnameCheckbox.Checked = True Then
                                                     Replace.Y = Replace.Y + 13
                                                 End If
@@ -1244,7 +1244,7 @@ Partial Public Class Plan_Wish_Planner
                                             End If
                                             If xStart < (HalfCell * 23) AndAlso xEnd > (HalfCell * 16) Then
                                                 Dim Replace As Rectangle = New Rectangle()
-                                                Replace.Y = CInt(e.CellBounds.Y)
+                                                Replace.Y = e.CellBounds.Y
                                                 If ShortnameCheckbox.Checked = True Then
                                                     Replace.Y = Replace.Y + 13
                                                 End If
@@ -1267,7 +1267,7 @@ Partial Public Class Plan_Wish_Planner
 
                                             If xStart < (HalfCell * 7) AndAlso xEnd > (HalfCell * 0) Then
                                                 Dim Replace As Rectangle = New Rectangle()
-                                                Replace.Y = CInt(e.CellBounds.Y)
+                                                Replace.Y = e.CellBounds.Y
                                                 If ShortnameCheckbox.Checked = True Then
                                                     Replace.Y = Replace.Y + 13
                                                 End If
@@ -1359,7 +1359,7 @@ Partial Public Class Plan_Wish_Planner
                     End Try
 
                 End If
-                Dim rect As New Rectangle(CInt(e.CellBounds.X), e.CellBounds.Y + 5 + (10 * i), 10, 10)
+                Dim rect As New Rectangle(e.CellBounds.X, e.CellBounds.Y + 5 + (10 * i), 10, 10)
                 e.Graphics.FillRectangle(Strcolor, rect)
                 Dim p As Pen = New Pen(Color.Black, 2)
                 p.DashStyle = Drawing2D.DashStyle.Custom
