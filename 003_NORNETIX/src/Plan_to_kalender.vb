@@ -134,31 +134,31 @@ Module Plan_to_kalender
         Dim ferie_tekst As String = ""
         Dim i8 As Integer = 0
 
-        Dim t_31 As Integer = 0
+        Dim planRaekke As Integer = 0
         Dim done_flag As Boolean = False
         Dim Godkendt_slut_status As String = "Godkendt"
 
-        While t_31 < dsplan.Tables("Plan").Rows.Count
-            If dsplan.Tables("Plan").Rows(t_31).Item("aplan") = Plan Then
+        While planRaekke < dsplan.Tables("Plan").Rows.Count
+            If dsplan.Tables("Plan").Rows(planRaekke).Item("aplan") = Plan Then
                 ferie_tekst = ""
-                Dim t_34 As Date = datetodato(dsplan.Tables("Plan").Rows(t_31).Item("Dato").ToString, "")
-                If t_34.DayOfWeek = DayOfWeek.Monday Then
+                Dim dagDato As Date = datetodato(dsplan.Tables("Plan").Rows(planRaekke).Item("Dato").ToString, "")
+                If dagDato.DayOfWeek = DayOfWeek.Monday Then
                     ' The Monday status carries over to the following days until the next Monday.
                     ' This relies on the dsplan rows being ordered by Dato.
-                    Godkendt_slut_status = dsplan.Tables("Plan").Rows(t_31).Item("Godkendt").ToString
+                    Godkendt_slut_status = dsplan.Tables("Plan").Rows(planRaekke).Item("Godkendt").ToString
                 End If
-                Dim Er_ansat As String = Ansat_denne_dag(Plan, B.PlanAnsat, dsplan.Tables("Plan").Rows(t_31).Item("Dato").ToString, "")
+                Dim Er_ansat As String = Ansat_denne_dag(Plan, B.PlanAnsat, dsplan.Tables("Plan").Rows(planRaekke).Item("Dato").ToString, "")
                 ' Days on which the member is not employed are always skipped. With
                 ' ShowOnlyAcceptPlans, a week whose Monday status is empty is skipped as well.
                 If (Godkendt_slut_status <> "" AndAlso ShowOnlyAcceptPlans = True AndAlso Er_ansat = "Ja") OrElse (ShowOnlyAcceptPlans = False AndAlso Er_ansat = "Ja") Then
                     'Tjekker her om der er ændret dato på tidligere plan.
-                    If ParameterGrouddata.UserCodeTableFromDate <= dsplan.Tables("Plan").Rows(t_31).Item("Dato") Then
-                        Dim koder_i_nornetix As String(,) = GetUserCodeFromDB(1, B.Id1.ToString.Split("["), dsplan.Tables("Plan").Rows(t_31).Item("Dato"), False, False)
+                    If ParameterGrouddata.UserCodeTableFromDate <= dsplan.Tables("Plan").Rows(planRaekke).Item("Dato") Then
+                        Dim koder_i_nornetix As String(,) = GetUserCodeFromDB(1, B.Id1.ToString.Split("["), dsplan.Tables("Plan").Rows(planRaekke).Item("Dato"), False, False)
                         ' This is written into the shared dsplan row. Every later member on this
                         ' plan and date reads these codes until the row is rewritten.
-                        dsplan.Tables("Plan").Rows(t_31).Item("Koder_I_Nornetix") = koder_i_nornetix(0, 0)
+                        dsplan.Tables("Plan").Rows(planRaekke).Item("Koder_I_Nornetix") = koder_i_nornetix(0, 0)
                     End If
-                    Dim Kode_list_person = Hent_Brugers_koder_i_dag(Id1, dsplan.Tables("Plan").Rows(t_31).Item("Koder_I_Nornetix").ToString).ToString
+                    Dim Kode_list_person = Hent_Brugers_koder_i_dag(Id1, dsplan.Tables("Plan").Rows(planRaekke).Item("Koder_I_Nornetix").ToString).ToString
                     'relevante friaktiviteter til denne medarbejder og plan
                     While i8 < ds.Tables("Planadmin").Rows.Count
                         ' Blanks are replaced in the shared dataset, so later calls for other
@@ -173,8 +173,8 @@ Module Plan_to_kalender
 
                         ' Dates are compared as yyyyMMdd integers, e.g. 20240115 >= 20000101, so
                         ' Dato and the filled-in defaults must stay in that form.
-                        If ds.Tables("Planadmin").Rows(i8).Item("Aplan").ToString = Plan AndAlso CInt(dsplan.Tables("Plan").Rows(t_31).Item("Dato")) >= CInt(ds.Tables("Planadmin").Rows(i8).Item("Funktions_Start").ToString) AndAlso CInt(dsplan.Tables("Plan").Rows(t_31).Item("Dato")) <= CInt(ds.Tables("Planadmin").Rows(i8).Item("Funktions_Slut").ToString) AndAlso ds.Tables("Planadmin").Rows(i8).Item("KunPlanlagger").ToString <> "True" Then
-                            If InStr(dsplan.Tables("Plan").Rows(t_31).Item("r" & ds.Tables("Planadmin").Rows(i8).Item("nr").ToString).ToString, "[" & Id1 & "]") > 0 Then
+                        If ds.Tables("Planadmin").Rows(i8).Item("Aplan").ToString = Plan AndAlso CInt(dsplan.Tables("Plan").Rows(planRaekke).Item("Dato")) >= CInt(ds.Tables("Planadmin").Rows(i8).Item("Funktions_Start").ToString) AndAlso CInt(dsplan.Tables("Plan").Rows(planRaekke).Item("Dato")) <= CInt(ds.Tables("Planadmin").Rows(i8).Item("Funktions_Slut").ToString) AndAlso ds.Tables("Planadmin").Rows(i8).Item("KunPlanlagger").ToString <> "True" Then
+                            If InStr(dsplan.Tables("Plan").Rows(planRaekke).Item("r" & ds.Tables("Planadmin").Rows(i8).Item("nr").ToString).ToString, "[" & Id1 & "]") > 0 Then
                                 If ds.Tables("Planadmin").Rows(i8).Item("Fremmode_kategori").ToString <> "2" And InStr(ferie_tekst, " " & ds.Tables("Planadmin").Rows(i8).Item("Navn")) = 0 Then
                                     If ferie_tekst <> "" Then
                                         ferie_tekst = ferie_tekst & " " & Chr(255) & " "
@@ -183,13 +183,13 @@ Module Plan_to_kalender
                                 End If
 
                                 If ds.Tables("Planadmin").Rows(i8).Item("Fremmode_kategori").ToString = "2" Then
-                                    Dim p As Integer = InStr(dsplan.Tables("Plan").Rows(t_31).Item("r" & ds.Tables("Planadmin").Rows(i8).Item("nr").ToString).ToString, "[" & Id1 & "]")
+                                    Dim p As Integer = InStr(dsplan.Tables("Plan").Rows(planRaekke).Item("r" & ds.Tables("Planadmin").Rows(i8).Item("nr").ToString).ToString, "[" & Id1 & "]")
                                     ' InStr is 1-based and "[Id1]" is the length of Id1 plus 2
                                     ' characters, so the text after the tag starts at index p +
                                     ' length + 1. Example: "[12]afsp,[7]" with Id1 12 gives p 1
                                     ' and start 4, which yields "afsp,[7]" and then "afsp" after
                                     ' the cut at the comma.
-                                    Dim temp2_1 As String = dsplan.Tables("Plan").Rows(t_31).Item("r" & ds.Tables("Planadmin").Rows(i8).Item("nr").ToString).ToString.Substring(p + Id1.ToString.Length + 1)
+                                    Dim temp2_1 As String = dsplan.Tables("Plan").Rows(planRaekke).Item("r" & ds.Tables("Planadmin").Rows(i8).Item("nr").ToString).ToString.Substring(p + Id1.ToString.Length + 1)
                                     Dim p2 As Integer = InStr(temp2_1, ",") 'Nu slettes overbliven tekst, udover koden, bemærk gensidig afhængigheden til at finde besked: kursus, afsp. ferie, sovedag....
                                     If p2 = 0 Then
                                         p2 = temp2_1.Length + 1
@@ -235,7 +235,7 @@ Module Plan_to_kalender
 
                     Try
                         If ferie_tekst.Length = 8 Then
-                            If InStr(dsplan.Tables("Plan").Rows(t_31).Item("arb").ToString, "[" & Id1 & "]") > 0 And InStr(ferie_tekst, " dag") = 0 Then
+                            If InStr(dsplan.Tables("Plan").Rows(planRaekke).Item("arb").ToString, "[" & Id1 & "]") > 0 And InStr(ferie_tekst, " dag") = 0 Then
                                 ferie_tekst &= "?"
                             End If
                         End If
@@ -249,16 +249,16 @@ Module Plan_to_kalender
                     ' looks like. A day with no codes and no absence text gets no event.
                     If (Kode_list_person.Replace("[" & Id1 & "]", "") <> "||||" OrElse ferie_tekst <> "") Then
                         CustTxtFile &= "BEGIN:VEVENT" & Chr(13) & Chr(10)
-                        Dim mystring = dsplan.Tables("Plan").Rows(t_31).Item("Dato").ToString & Kode_list_person.ToString & ferie_tekst.Replace(">>", "")
+                        Dim mystring = dsplan.Tables("Plan").Rows(planRaekke).Item("Dato").ToString & Kode_list_person.ToString & ferie_tekst.Replace(">>", "")
 
                         ' The UID is built from the date, codes and text with separators stripped.
                         ' An unchanged day keeps its UID across uploads, and any change to it
                         ' gives a new UID.
                         CustTxtFile &= "UID:" & "b" & mystring.Replace(":", "").Replace("-", "").Replace("/", "").Replace(" ", "").Replace("[", "").Replace("]", "").Replace("|", "").Replace(Chr(13) & Chr(10), "").Replace(" ", "").Replace(Chr(255), "").Replace("(", "").Replace(")", "").Replace(".", "").Replace(">", "").Replace("<", "") & Chr(13) & Chr(10)
-                        CustTxtFile += "DTSTAMP:" & dsplan.Tables("Plan").Rows(t_31).Item("Dato") & "T070000Z" & Chr(13) & Chr(10)
+                        CustTxtFile += "DTSTAMP:" & dsplan.Tables("Plan").Rows(planRaekke).Item("Dato") & "T070000Z" & Chr(13) & Chr(10)
                         ' Every event is a fixed one-hour slot from 07:00 to 08:00 UTC.
-                        CustTxtFile += "DTSTART:" & dsplan.Tables("Plan").Rows(t_31).Item("Dato") & "T070000Z" & Chr(13) & Chr(10)
-                        CustTxtFile += "DTEND:" & dsplan.Tables("Plan").Rows(t_31).Item("Dato") & "T080000Z" & Chr(13) & Chr(10)
+                        CustTxtFile += "DTSTART:" & dsplan.Tables("Plan").Rows(planRaekke).Item("Dato") & "T070000Z" & Chr(13) & Chr(10)
+                        CustTxtFile += "DTEND:" & dsplan.Tables("Plan").Rows(planRaekke).Item("Dato") & "T080000Z" & Chr(13) & Chr(10)
 
                         Dim desc_str As String = "DESCRIPTION:" & koder_to_string(Kode_list_person) & "    (" & "Ændret sidst: " & Date.Now & ")"
 
@@ -290,7 +290,7 @@ Module Plan_to_kalender
                     End If
                 End If
             End If
-            t_31 += 1
+            planRaekke += 1
         End While
 
         ' A calendar with no events gets one fixed placeholder event.
