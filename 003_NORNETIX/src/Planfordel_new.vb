@@ -285,12 +285,12 @@ Public Class Planfordel_new
                                                     End If
                                                     If ok = "ja" Then
 
-                                                        Dim XetXet As String
+                                                        Dim Skilletegn As String
                                                         If dsplan1.Tables("Plan1").Rows(dag).Item("r" & dsplan.Tables("Planadmin").Rows(RumType).Item("Nr")).ToString <> "" Then
                                                             ',[00001]+%
-                                                            XetXet = ","
+                                                            Skilletegn = ","
                                                         Else
-                                                            XetXet = ""
+                                                            Skilletegn = ""
                                                         End If
 
                                                         Dim plusOplæring As String = ""
@@ -304,7 +304,7 @@ Public Class Planfordel_new
                                                         ' dsplan2 never gets the training suffix.
                                                         If ok_planfunktionVisible Then
 
-                                                            dsplan1.Tables("Plan1").Rows(dag).Item("r" & dsplan.Tables("Planadmin").Rows(RumType).Item("Nr")) = dsplan1.Tables("Plan1").Rows(dag).Item("r" & dsplan.Tables("Planadmin").Rows(RumType).Item("Nr")) & XetXet & "[" & idnavn(Arr(x), 0) & "]" & plusOplæring
+                                                            dsplan1.Tables("Plan1").Rows(dag).Item("r" & dsplan.Tables("Planadmin").Rows(RumType).Item("Nr")) = dsplan1.Tables("Plan1").Rows(dag).Item("r" & dsplan.Tables("Planadmin").Rows(RumType).Item("Nr")) & Skilletegn & "[" & idnavn(Arr(x), 0) & "]" & plusOplæring
                                                             KompetenceModule.RefreshKompetenceForPlan(dsplan1.Tables("Plan1").Rows(dag).Item("Dato").ToString, dsplan1, -1)
                                                             Plan_log.Ugeplan_log_Function(idnavn(Arr(x), 0), "Statistik indsat (få komp): ", dsplan.Tables("Planadmin").Rows(RumType).Item("Nr"), dsplan1.Tables("Plan1").Rows(dag).Item("Dato"), Plan_new.plannr, Plan_funk.Logon_user.Id1, "", "Ugeplan", Planfordel_new_sub.FindSpcKompForRoom(dsplan.Tables("Planadmin").Rows(RumType).Item("Nr").ToString, Plan_new.DGV1ST).ToString)
                                                         End If
@@ -312,9 +312,9 @@ Public Class Planfordel_new
                                                         dsplan1.Tables("Plan1").Rows(dag).Item("Dato").ToString()
                                                         dsplan2.Tables("Plan").Rows(datomandag + dag).Item("Dato").ToString()
 
-                                                        dsplan2.Tables("Plan").Rows(datomandag + dag).Item("r" & dsplan.Tables("Planadmin").Rows(RumType).Item("Nr")) += XetXet & "[" & idnavn(Arr(x), 0) & "]"
+                                                        dsplan2.Tables("Plan").Rows(datomandag + dag).Item("r" & dsplan.Tables("Planadmin").Rows(RumType).Item("Nr")) += Skilletegn & "[" & idnavn(Arr(x), 0) & "]"
 
-                                                        XetXet = ""
+                                                        Skilletegn = ""
                                                         ' With EjFjern "1" for this day the person stays on
                                                         ' the unassigned list and can be placed in further
                                                         ' rooms.
@@ -448,12 +448,12 @@ Public Class Planfordel_new
         For i = 0 To Maxbruger - 1
             Dim myuser = New SingleUser
             ' Employment is read for seven days from the current date, not from the plan week.
-            Dim aaa As String = Plan_funk.Ansat_Vikar_7_dage(Date.Now, idnavn(i, 10), Plan_new.plannr, myuser)
-            Dim bb() As String = aaa.ToString.Split(",")
+            Dim ansatDage As String = Plan_funk.Ansat_Vikar_7_dage(Date.Now, idnavn(i, 10), Plan_new.plannr, myuser)
+            Dim dage() As String = ansatDage.ToString.Split(",")
             Dim senOK As Boolean = True
             For x = 0 To 6
-                Dim cc() As String = bb(x).Split("|")
-                If cc(1) = "0" Then senOK = False : Exit For
+                Dim dagFelter() As String = dage(x).Split("|")
+                If dagFelter(1) = "0" Then senOK = False : Exit For
             Next
             ' People whose every day has field 1 different from "0" are skipped, so only those
             ' with at least one "0" day are counted. The result must have at least seven comma
@@ -484,12 +484,12 @@ Public Class Planfordel_new
         For y = 2 To AntalFordel - 1
             For i = 0 To Maxbruger - 1
                 Dim myuser = New SingleUser
-                Dim aaa As String = Plan_funk.Ansat_Vikar_7_dage(Date.Now, idnavn(i, 10), Plan_new.plannr, myuser)
-                Dim bb() As String = aaa.ToString.Split(",")
+                Dim ansatDage As String = Plan_funk.Ansat_Vikar_7_dage(Date.Now, idnavn(i, 10), Plan_new.plannr, myuser)
+                Dim dage() As String = ansatDage.ToString.Split(",")
                 Dim senOK As Boolean = True
                 For x = 0 To 6
-                    Dim cc() As String = bb(x).Split("|")
-                    If cc(1) = "0" Then senOK = False : Exit For
+                    Dim dagFelter() As String = dage(x).Split("|")
+                    If dagFelter(1) = "0" Then senOK = False : Exit For
                 Next
                 If senOK = True Then Continue For
                 Dim ok As String = Plan_funk.Ansat_I_Fremtid(Plan_new.plannr, idnavn(i, 10), "", 0)
