@@ -82,20 +82,20 @@ Partial Public Class Planread2_new
                     Dim FremmoedeCelle() As String = All_Users.GetAllId1_fromCell(sender.Rows(e.RowIndex).Cells(e.ColumnIndex + 1).Value.ToString)
                     For n = 0 To FremmoedeCelle.Count - 1
                         Dim IndkommendeTekst = Plan_funk.Hent_Brugers_koder_i_dag(FremmoedeCelle(n), NorneTix_Koder(u)).ToString.Split("|")
-                        Dim aaa = ""
+                        Dim checkInVaerdi = ""
                         ' CheckInCodes records are separated by Chr(255) and their fields by
                         ' Chr(254): id, value, status. The first "In" record for the person is
                         ' used.
                         For o = 0 To CheckInCodes.Trim(Chr(255)).Split(Chr(255)).Length - 1
                             If CheckInCodes.Trim(Chr(255)).Split(Chr(255))(o) <> "" Then
-                                Dim Sdfd = CheckInCodes.Trim(Chr(255)).Split(Chr(255))(o).Split(Chr(254))
-                                If Sdfd(0) = FremmoedeCelle(n) AndAlso Sdfd(2) = "In" Then
-                                    aaa = Sdfd(1)
+                                Dim checkInFelter = CheckInCodes.Trim(Chr(255)).Split(Chr(255))(o).Split(Chr(254))
+                                If checkInFelter(0) = FremmoedeCelle(n) AndAlso checkInFelter(2) = "In" Then
+                                    checkInVaerdi = checkInFelter(1)
                                     Exit For
                                 End If
                             End If
                         Next
-                        If aaa <> "" Then
+                        If checkInVaerdi <> "" Then
                             ' SogtextSymbolExchange records have the form row, column, id, type
                             ' and extra, joined by Chr(254) and ended by Chr(255).
                             If InStr(Chr(255) + SogtextSymbolExchange, Chr(255) & e.RowIndex & Chr(254) & e.ColumnIndex & Chr(254) & DatoHelper.Id1toID(FremmoedeCelle(n), "") & Chr(254) & "CheckIn|flueben.gif" & Chr(255)) = 0 Then
@@ -197,23 +197,23 @@ Partial Public Class Planread2_new
                                     If InStr(tekstType, "Symbol|") > 0 Then
                                         Dim tt2 = tekstType.Split("|")
                                         Dim defaultImg2 As Image = Image.FromFile(Application.StartupPath + "/Resources/" + tt2(1))
-                                        Dim okgkel = 1
+                                        Dim symbolPlads = 1
                                         Dim s2 = Chr(255) + SymbolInsertet
                                         ' This counts the symbols already drawn at the same X and
                                         ' Y. Each one moves the new symbol 14 px further left. For
-                                        ' example, two earlier symbols give okgkel 3, so x = right
+                                        ' example, two earlier symbols give symbolPlads 3, so x = right
                                         ' edge - 42.
                                         While InStr(s2, Chr(255) + e.CellBounds.X.ToString + Chr(254) + (e.CellBounds.Y + tt).ToString + Chr(254)) > 0
                                             s2 = s2.Replace(Chr(255) + e.CellBounds.X.ToString + Chr(254) + (e.CellBounds.Y + tt).ToString + Chr(254), Chr(255) + Chr(254))
                                         End While
-                                        Dim jk3 As Integer = (SymbolInsertet.Length - s2.Length) / (e.CellBounds.X.ToString + Chr(254) + (e.CellBounds.Y + tt).ToString).Length
-                                        okgkel = okgkel + jk3
+                                        Dim tidligereSymboler As Integer = (SymbolInsertet.Length - s2.Length) / (e.CellBounds.X.ToString + Chr(254) + (e.CellBounds.Y + tt).ToString).Length
+                                        symbolPlads = symbolPlads + tidligereSymboler
                                         ' The same symbol file with the same linie(4) is drawn
                                         ' only once per point in a pass.
                                         If InStr(Chr(255) + SymbolInsertet + Chr(255), Chr(255) + e.CellBounds.X.ToString + Chr(254) + (e.CellBounds.Y + tt).ToString + Chr(254) + tt2(1) + Chr(254) + linie(4) + Chr(255)) = 0 Then
                                             SymbolInsertet += e.CellBounds.X.ToString + Chr(254) + (e.CellBounds.Y + tt).ToString + Chr(254) + tt2(1) + Chr(254) + linie(4) + Chr(255)
-                                            e.Graphics.DrawImage(defaultImg2.Clone, e.CellBounds.X + e.CellBounds.Width - (14 * (okgkel)), e.CellBounds.Y + tt, 12, 12)
-                                            Symbol_pos += Chr(255) + (e.CellBounds.X + e.CellBounds.Width - (14 * (okgkel))).ToString + Chr(254) + (e.CellBounds.Y + tt).ToString + Chr(254) + linie(4)
+                                            e.Graphics.DrawImage(defaultImg2.Clone, e.CellBounds.X + e.CellBounds.Width - (14 * (symbolPlads)), e.CellBounds.Y + tt, 12, 12)
+                                            Symbol_pos += Chr(255) + (e.CellBounds.X + e.CellBounds.Width - (14 * (symbolPlads))).ToString + Chr(254) + (e.CellBounds.Y + tt).ToString + Chr(254) + linie(4)
                                         End If
                                     End If
                                 Catch ex As Exception
@@ -295,15 +295,15 @@ Partial Public Class Planread2_new
                     If DataGridView1.Rows(e.RowIndex).Cells("Hent").Value.ToString <> "" Then
                         talatidag = Planfordel_new_sub.AntalIrumDenneDag(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex + 1).Value.ToString, "", DataGridView1.Rows(e.RowIndex).Cells("Hent").Value.ToString, DataGridView1.Columns(e.ColumnIndex).HeaderCell.Tag)
                     End If
-                    Dim itah = 0
+                    Dim hentAntal = 0
                     If DGV1ST(e.RowIndex).CountFromFunctions IsNot Nothing AndAlso DGV1ST(e.RowIndex).CountFromFunctions.ToString.Trim("-"c) <> "" Then
                         For w = 0 To DataGridView1.Rows.Count - 1
                             If InStr("-" + DGV1ST(e.RowIndex).CountFromFunctions.ToString + "-", "-" + DGV1ST(w).Nr + "-") > 0 Then
                                 talatidag = talatidag + Planfordel_new_sub.AntalIrumDenneDag(DataGridView1.Rows(w).Cells(e.ColumnIndex + 1).Value.ToString, Hvem_er_ansat_denne_dag(ugedag) & Hvem_er_vikar_denne_dag(ugedag), plannr, DataGridView1.Columns(e.ColumnIndex).HeaderCell.Tag)
                                 ' Replacing each three-character "# [" with two spaces shortens
                                 ' the text by 1, so the difference counts the occurrences. For
-                                ' example, two of them give itah 2.
-                                itah = itah + (DataGridView1.Rows(w).Cells(e.ColumnIndex + 1).Value.ToString.Length - DataGridView1.Rows(w).Cells(e.ColumnIndex + 1).Value.ToString.Replace("# [", "  ").Length)
+                                ' example, two of them give hentAntal 2.
+                                hentAntal = hentAntal + (DataGridView1.Rows(w).Cells(e.ColumnIndex + 1).Value.ToString.Length - DataGridView1.Rows(w).Cells(e.ColumnIndex + 1).Value.ToString.Replace("# [", "  ").Length)
                                 ' For source rows whose Hent is "-1", each "]" adds one to the
                                 ' day's count.
                                 If DGV1ST(w).Hent = "-1" Then talatidag = talatidag + (DataGridView1.Rows(w).Cells(e.ColumnIndex + 1).Value.ToString.Length - DataGridView1.Rows(w).Cells(e.ColumnIndex + 1).Value.ToString.Replace("]", "").Length)
@@ -312,11 +312,11 @@ Partial Public Class Planread2_new
                     End If
 
                     Dim GetHentCount = ""
-                    If itah > 0 Then
+                    If hentAntal > 0 Then
                         ' Counted entries are subtracted and shown in brackets, for example "5
                         ' (2)/6".
-                        talatidag = talatidag - itah
-                        GetHentCount = " (" & itah & ")"
+                        talatidag = talatidag - hentAntal
+                        GetHentCount = " (" & hentAntal & ")"
                     End If
                     Dim tekst = talatidag & GetHentCount & "/" & talmax
                     Dim f As New Font("Verdana", 8, FontStyle.Italic)
