@@ -191,12 +191,12 @@ Partial Public Class Planread1_new
             For i = 0 To Maxnavnid - 1
 
                 If InStr(dat, "[" & navnid(i, 0) & "]") > 0 Then
-                    Dim asd As Object
-                    asd = New SingleUser
+                    Dim ansatBruger As Object
+                    ansatBruger = New SingleUser
                     ' The user must be employed on this plan on Dato. Otherwise only the [id]
                     ' token is removed, and any reason text after it stays.
-                    All_Users.GetSingelUserFromId1(asd, navnid(i, 0))
-                    If Ansat_denne_dag(plannr, asd.PlanAnsat, Dato, asd.PlanAnsatSD) = "Ja" Then
+                    All_Users.GetSingelUserFromId1(ansatBruger, navnid(i, 0))
+                    If Ansat_denne_dag(plannr, ansatBruger.PlanAnsat, Dato, ansatBruger.PlanAnsatSD) = "Ja" Then
 
                         ' Kategori 3 never checks the code list, so the reason is shown only to
                         ' the user and to supers. Kategori 2 also lets listed codes through.
@@ -273,7 +273,7 @@ Partial Public Class Planread1_new
         Tæller = 0
         Do
             tæller2 = 0
-            Dim y1311 As String
+            Dim soegCelle As String
             Do
                 y11 = tæller2
                 ' Day Tæller uses column 1 + 2 * Tæller in DataGridView1 (0 → 1, 6 → 13) and
@@ -304,16 +304,16 @@ Partial Public Class Planread1_new
                     ' Wrapping the cell in "*" and turning "/", "(" and ")" into "*" makes the
                     ' term match only as a whole word. Its bounds can be these marks, a space or a
                     ' line break. For example, "AB" matches "(AB)" but not "ABC".
-                    y1311 = "*" & DataGridView1.Rows(y11).Cells(y21 - 1).Value.ToString.Replace("/", "*").Replace("(", "*").Replace(")", "*") & "*"
-                    If InStr(y1311, "*" & Sog.Text.ToUpper.Trim & "*") > 0 _
-                                OrElse InStr(y1311, "*" & Sog.Text.ToUpper.Trim & Environment.NewLine) > 0 _
-                                OrElse InStr(y1311, Environment.NewLine & Sog.Text.ToUpper.Trim & "*") > 0 _
-                                OrElse InStr(y1311, Environment.NewLine & Sog.Text.ToUpper.Trim & Environment.NewLine) > 0 _
-                                OrElse InStr(y1311, Environment.NewLine & Sog.Text.ToUpper.Trim & " ") > 0 _
-                                OrElse InStr(y1311, " " & Sog.Text.ToUpper.Trim & Environment.NewLine) > 0 _
-                                OrElse InStr(y1311, " " & Sog.Text.ToUpper.Trim & " ") > 0 _
-                                OrElse InStr(y1311, "*" & Sog.Text.ToUpper.Trim & " ") > 0 _
-                                OrElse InStr(y1311, " " & Sog.Text.ToUpper.Trim & "*") > 0 Then
+                    soegCelle = "*" & DataGridView1.Rows(y11).Cells(y21 - 1).Value.ToString.Replace("/", "*").Replace("(", "*").Replace(")", "*") & "*"
+                    If InStr(soegCelle, "*" & Sog.Text.ToUpper.Trim & "*") > 0 _
+                                OrElse InStr(soegCelle, "*" & Sog.Text.ToUpper.Trim & Environment.NewLine) > 0 _
+                                OrElse InStr(soegCelle, Environment.NewLine & Sog.Text.ToUpper.Trim & "*") > 0 _
+                                OrElse InStr(soegCelle, Environment.NewLine & Sog.Text.ToUpper.Trim & Environment.NewLine) > 0 _
+                                OrElse InStr(soegCelle, Environment.NewLine & Sog.Text.ToUpper.Trim & " ") > 0 _
+                                OrElse InStr(soegCelle, " " & Sog.Text.ToUpper.Trim & Environment.NewLine) > 0 _
+                                OrElse InStr(soegCelle, " " & Sog.Text.ToUpper.Trim & " ") > 0 _
+                                OrElse InStr(soegCelle, "*" & Sog.Text.ToUpper.Trim & " ") > 0 _
+                                OrElse InStr(soegCelle, " " & Sog.Text.ToUpper.Trim & "*") > 0 Then
                         DataGridView1.Rows(y11).Visible = True
                         Søgefundet = True
                         If dat = "Print" Then

@@ -156,10 +156,10 @@ Partial Public Class Planread2_new
             For i = 0 To Maxnavnid - 1
 
                 If InStr(dat, "[" & navnid(i, 0) & "]") > 0 Then
-                    Dim asd As Object
-                    asd = New SingleUser
-                    All_Users.GetSingelUserFromId1(asd, navnid(i, 0))
-                    If Ansat_denne_dag(plannr, asd.PlanAnsat, Dato, asd.PlanAnsatSD) = "Ja" Then
+                    Dim ansatBruger As Object
+                    ansatBruger = New SingleUser
+                    All_Users.GetSingelUserFromId1(ansatBruger, navnid(i, 0))
+                    If Ansat_denne_dag(plannr, ansatBruger.PlanAnsat, Dato, ansatBruger.PlanAnsatSD) = "Ja" Then
 
                         If Kategori = "2" OrElse Kategori = "3" Then
                             Dim tjeksag As String
