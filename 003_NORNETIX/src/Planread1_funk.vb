@@ -84,9 +84,9 @@ Module Planread1_funk
             '6 = the plan's rights (the view's OverviewAllPermission)
 
 
-            Dim tupper As SingleUser = New SingleUser
-            GetSingelUserFromId1(tupper, InsertMeData(2))
-            If Plan_new_OversigtLon.TjekPermission(CInt(InsertMeData(4)), "ChangeFunction", InsertMeData(2), tupper, InsertMeData(1), "," & InsertMeData(1) & ";" & InsertMeData(6), -1, True) = False Then
+            Dim tjekBruger As SingleUser = New SingleUser
+            GetSingelUserFromId1(tjekBruger, InsertMeData(2))
+            If Plan_new_OversigtLon.TjekPermission(CInt(InsertMeData(4)), "ChangeFunction", InsertMeData(2), tjekBruger, InsertMeData(1), "," & InsertMeData(1) & ";" & InsertMeData(6), -1, True) = False Then
                 hoved.Cursor = Cursors.Default
                 Exit Sub
             End If
@@ -368,32 +368,32 @@ EsleOne:
 
         If p.Y = 0 Then p.Y = 1
         Dim CharHeight2 As Decimal = CDec((RTB.Font.Height - RTB.Font.Size) / 2 - 1)
-        Dim Yen As Integer
+        Dim yPos As Integer
         ' CharHeight2 * (Nyline + 1) - CharHeight2 * Nyline is just CharHeight2, so the result is
         ' p.Y + CharHeight2 - 1, rounded. For example, Font.Height 13 and Size 8.25 give 1.375, so
-        ' Yen is p.Y + 0.375, which rounds to p.Y.
-        Yen = CInt(p.Y + CharHeight2 * (Nyline + 1) - CharHeight2 * (Nyline) - 1)
+        ' yPos is p.Y + 0.375, which rounds to p.Y.
+        yPos = CInt(p.Y + CharHeight2 * (Nyline + 1) - CharHeight2 * (Nyline) - 1)
         ' When CharHeight2 is exactly 2.6, the formula reduces to p.Y + 1.6 + Nyline, adding one
         ' extra pixel per line.
-        If CDbl(CharHeight2) = 2.6 Then Yen = CInt(p.Y + CharHeight2 * (Nyline + 1) - (Nyline) * (CharHeight2 - 1) - 1)
+        If CDbl(CharHeight2) = 2.6 Then yPos = CInt(p.Y + CharHeight2 * (Nyline + 1) - (Nyline) * (CharHeight2 - 1) - 1)
 
         ' These offsets apply only to that named box and only to whole font sizes. Sizes such as
         ' 8.25 match none of them.
-        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 8 Then Yen = Yen + 1
-        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 9 Then Yen = Yen + 2
-        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 10 Then Yen = Yen + 3
-        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 11 Then Yen = Yen + 4
-        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 12 Then Yen = Yen + 4
-        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 13 Then Yen = Yen + 7
-        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 14 Then Yen = Yen + 7
-        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 15 Then Yen = Yen + 8
-        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 16 Then Yen = Yen + 9
-        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 17 Then Yen = Yen + 10
-        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 18 Then Yen = Yen + 11
-        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 19 Then Yen = Yen + 12
-        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 20 Then Yen = Yen + 13
+        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 8 Then yPos = yPos + 1
+        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 9 Then yPos = yPos + 2
+        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 10 Then yPos = yPos + 3
+        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 11 Then yPos = yPos + 4
+        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 12 Then yPos = yPos + 4
+        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 13 Then yPos = yPos + 7
+        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 14 Then yPos = yPos + 7
+        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 15 Then yPos = yPos + 8
+        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 16 Then yPos = yPos + 9
+        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 17 Then yPos = yPos + 10
+        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 18 Then yPos = yPos + 11
+        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 19 Then yPos = yPos + 12
+        If RTB.Name = "RichTextBoxPlaner_flere" AndAlso RTB.Font.Size = 20 Then yPos = yPos + 13
 
-        Return Yen
+        Return yPos
 
     End Function
 
