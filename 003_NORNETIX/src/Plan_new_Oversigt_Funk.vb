@@ -186,9 +186,9 @@ Module Plan_new_Oversigt_Funk
                 ArFunk = FunkCOdes.ToString.Split(Chr(253))
                 Dim tempfu As String = ""
                 For i = 0 To ArFunk.Count - 1
-                    Dim Kopm() As String
-                    Kopm = ArFunk(i).Replace("ÿ", "").Split(Chr(254))
-                    tempfu = tempfu & Kopm(0) & "-"
+                    Dim kompDele() As String
+                    kompDele = ArFunk(i).Replace("ÿ", "").Split(Chr(254))
+                    tempfu = tempfu & kompDele(0) & "-"
                 Next
                 KompForAfd = tempfu
             End If
@@ -196,11 +196,11 @@ Module Plan_new_Oversigt_Funk
                 Dim ArFunk() As String
                 ArFunk = FunkCOdes.Split(Chr(253))
                 For i = 0 To ArFunk.Count - 1
-                    Dim Kopm() As String
-                    Kopm = ArFunk(i).Split("¨")(0).Replace("ÿ", "").Split(Chr(254))
-                    For a As Integer = 0 To Kopm.Length - 1
-                        If Kopm(a) <> "" Then
-                            KompForAfd = KompForAfd & Kopm(a) & "-"
+                    Dim kompDele() As String
+                    kompDele = ArFunk(i).Split("¨")(0).Replace("ÿ", "").Split(Chr(254))
+                    For a As Integer = 0 To kompDele.Length - 1
+                        If kompDele(a) <> "" Then
+                            KompForAfd = KompForAfd & kompDele(a) & "-"
                         End If
                     Next
                 Next

@@ -422,13 +422,13 @@ Module Planfordel_new_sub
             Dim rstart As String = start(0)
             Dim rslut As String = start(1)
 
-            Dim istuer As Integer = AntalIrumDenneDag(dsplan1.Tables("Plan1").Rows(d).Item("r" & dsplan.Tables("Planadmin").Rows(f).Item("Nr")).ToString, Plan_new.Hvem_er_ansat_denne_dag(d) & Plan_new.Hvem_er_vikar_denne_dag(d), Plan_new.plannr, dsplan1.Tables("Plan1").Rows(d).Item("Dato"))
+            Dim antalIRumNu As Integer = AntalIrumDenneDag(dsplan1.Tables("Plan1").Rows(d).Item("r" & dsplan.Tables("Planadmin").Rows(f).Item("Nr")).ToString, Plan_new.Hvem_er_ansat_denne_dag(d) & Plan_new.Hvem_er_vikar_denne_dag(d), Plan_new.plannr, dsplan1.Tables("Plan1").Rows(d).Item("Dato"))
 
             Dim VanlInt As String = "ja"
 
             ' A day with no demand, a full room, or the person already placed is not checked here.
             ' It still counts toward dage if the competence check passes.
-            If rumdag(d) > 0 AndAlso istuer < rumdag(d) AndAlso InStr(dsplan1.Tables("Plan1").Rows(d).Item("r" & dsplan.Tables("Planadmin").Rows(f).Item("Nr").ToString).ToString, "[" & Planfordel_new.idnavn(g, 0) & "]") = 0 Then
+            If rumdag(d) > 0 AndAlso antalIRumNu < rumdag(d) AndAlso InStr(dsplan1.Tables("Plan1").Rows(d).Item("r" & dsplan.Tables("Planadmin").Rows(f).Item("Nr").ToString).ToString, "[" & Planfordel_new.idnavn(g, 0) & "]") = 0 Then
                 ' AndAlso binds tighter than OrElse. With EjFjern "0" the person must still be
                 ' undistributed in the day shift; with "1" they need only be employed that day.
                 ' Both cases need "+d" in idnavn(g, 8) and duty inside the opening window.

@@ -184,10 +184,10 @@ Partial Public Class Planread1_new
         Dim SqlStr2 As String = _
             "SELECT TOP 7 andret FROM Ugeplan where Dato >= " & Ugedato & " and Dato <= " & Ugedato2 & " and Lnogle = '" & Replace(Lokalnogle, "'", "''") & _
             "' and Aplan = " & CInt(plannr) & " order by Dato"
-        Dim dsUgeplan2675 As New DataSet
-        dsUgeplan2675 = SQL_con(SqlStr2, "Plan", "Planread1 - timerupdate", Nothing, False, True, "", "")
+        Dim dsUge As New DataSet
+        dsUge = SQL_con(SqlStr2, "Plan", "Planread1 - timerupdate", Nothing, False, True, "", "")
         'Check the first seven days of the plan for updates
-        If dsUgeplan2675.Tables("Plan").Rows.Count = 0 Then
+        If dsUge.Tables("Plan").Rows.Count = 0 Then
             Exit Sub
         End If
 
@@ -215,8 +215,8 @@ Partial Public Class Planread1_new
 
         ' This expects seven rows, one per day in date order, lined up with PlanAendret. Fewer
         ' rows are checked only as far as they go.
-        For i As Integer = 0 To Math.Min(6, dsUgeplan2675.Tables("Plan").Rows.Count - 1)
-            If dsUgeplan2675.Tables("Plan").Rows(i).Item("andret").ToString <> PlanAendret(i) Then
+        For i As Integer = 0 To Math.Min(6, dsUge.Tables("Plan").Rows.Count - 1)
+            If dsUge.Tables("Plan").Rows(i).Item("andret").ToString <> PlanAendret(i) Then
 
                 'Immediate update of last change in planned day
                 Dim tmp2 As Integer = DataGridView1.FirstDisplayedScrollingRowIndex
@@ -538,16 +538,16 @@ Partial Public Class Planread1_new
                 Dim SqlStr2 As String = _
                     "SELECT TOP 1 * FROM Ugeplan where Dato = " & datotodate(System.DateTime.Now) & " and Lnogle = '" & Replace(Lokalnogle, "'", "''") & _
                     "' and Aplan = " & plannr & " order by Dato"
-                Dim dsUgeplan2675 As New DataSet
-                dsUgeplan2675 = SQL_con(SqlStr2, "Ugeplan", "plan_new udfyld henter plan ind 7 dage", Nothing, False, False, "", "")
+                Dim dsUge As New DataSet
+                dsUge = SQL_con(SqlStr2, "Ugeplan", "plan_new udfyld henter plan ind 7 dage", Nothing, False, False, "", "")
 
 
                 ' SQL_con may return Nothing, and this is tested before any table is read.
-                If Not dsUgeplan2675 Is Nothing AndAlso dsUgeplan2675.Tables("Ugeplan").Rows.Count = 1 Then
+                If Not dsUge Is Nothing AndAlso dsUge.Tables("Ugeplan").Rows.Count = 1 Then
                     ' The grid is repainted only when the day's CheckIn value has changed, not on
                     ' every tick.
-                    If Not CheckInCodes = dsUgeplan2675.Tables("Ugeplan").Rows(0).Item("CheckIn").ToString Then
-                        CheckInCodes = dsUgeplan2675.Tables("Ugeplan").Rows(0).Item("CheckIn").ToString
+                    If Not CheckInCodes = dsUge.Tables("Ugeplan").Rows(0).Item("CheckIn").ToString Then
+                        CheckInCodes = dsUge.Tables("Ugeplan").Rows(0).Item("CheckIn").ToString
                         DataGridView1.Refresh()
                     End If
                 End If

@@ -1,6 +1,6 @@
 Public Class Planread_new_login
     Public Shared Update
-    Dim Owver
+    Dim gemtOwner
     Public Shared CheckInCardReg As String = ""
     Public Shared CheckInNewCardUID As String = ""
 
@@ -144,7 +144,7 @@ Public Class Planread_new_login
         ' Owner must be set before Show, or this late-bound call fails.
         With CType(Owner, Object)
             .CheckBoxFremmodte.Checked = True
-            Owver = Owner
+            gemtOwner = Owner
         End With
         Dim myForm = New CheckInCard
         myForm.Owner = Me
