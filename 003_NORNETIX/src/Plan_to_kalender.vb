@@ -249,7 +249,7 @@ Module Plan_to_kalender
                     ' looks like. A day with no codes and no absence text gets no event.
                     If (Kode_list_person.Replace("[" & Id1 & "]", "") <> "||||" OrElse ferie_tekst <> "") Then
                         CustTxtFile &= "BEGIN:VEVENT" & Chr(13) & Chr(10)
-                        Dim mystring = dsplan.Tables("Plan").Rows(planRaekke).Item("Dato").ToString & Kode_list_person.ToString & ferie_tekst.Replace(">>", "")
+                        Dim mystring = dsplan.Tables("Plan").Rows(planRaekke).Item("Dato").ToString & Kode_list_person & ferie_tekst.Replace(">>", "")
 
                         ' The UID is built from the date, codes and text with separators stripped.
                         ' An unchanged day keeps its UID across uploads, and any change to it
@@ -271,7 +271,7 @@ Module Plan_to_kalender
                         CustTxtFile &= desc_str & Chr(13) & Chr(10)
 
                         Try
-                            If ferie_tekst.ToString.Length >= 5 Then
+                            If ferie_tekst.Length >= 5 Then
                                 ' " / " followed by CR LF is exactly five characters.
                                 If ferie_tekst.Substring(0, 5) = " / " & Chr(13) & Chr(10) Then
                                     ferie_tekst = ferie_tekst.Substring(5, ferie_tekst.Length - 5)
@@ -281,7 +281,7 @@ Module Plan_to_kalender
                         End Try
 
                         Try
-                            ferie_tekst = RemoveTimeInText(ferie_tekst.ToString, ShowCodeAndPay)
+                            ferie_tekst = RemoveTimeInText(ferie_tekst, ShowCodeAndPay)
                         Catch ex As Exception
                         End Try
                         CustTxtFile &= "SUMMARY:" & ferie_tekst.Replace(Chr(13) & Chr(10), " ") & Chr(13) & Chr(10)

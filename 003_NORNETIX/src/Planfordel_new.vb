@@ -449,7 +449,7 @@ Public Class Planfordel_new
             Dim myuser = New SingleUser
             ' Employment is read for seven days from the current date, not from the plan week.
             Dim ansatDage As String = Plan_funk.Ansat_Vikar_7_dage(Date.Now, idnavn(i, 10), Plan_new.plannr, myuser)
-            Dim dage() As String = ansatDage.ToString.Split(",")
+            Dim dage() As String = ansatDage.Split(",")
             Dim senOK As Boolean = True
             For x = 0 To 6
                 Dim dagFelter() As String = dage(x).Split("|")
@@ -485,7 +485,7 @@ Public Class Planfordel_new
             For i = 0 To Maxbruger - 1
                 Dim myuser = New SingleUser
                 Dim ansatDage As String = Plan_funk.Ansat_Vikar_7_dage(Date.Now, idnavn(i, 10), Plan_new.plannr, myuser)
-                Dim dage() As String = ansatDage.ToString.Split(",")
+                Dim dage() As String = ansatDage.Split(",")
                 Dim senOK As Boolean = True
                 For x = 0 To 6
                     Dim dagFelter() As String = dage(x).Split("|")

@@ -130,7 +130,7 @@ Module Planread1_funk
                     Call Ugeplan_log_Function(InsertMeData(2), "+(Indsat fra læseplan)", InsertMeData(3), InsertMeData(4), InsertMeData(1), CInt(InsertMeData(2)), "", "Ugeplan", "")
                 Else
                     If InStr(text_d1, "[" & InsertMeData(2) & "]", CompareMethod.Binary) > 0 Then
-                        Dim txtAfter As String = Get_text_after_userId1(text_d1.ToString, InsertMeData(2), False)
+                        Dim txtAfter As String = Get_text_after_userId1(text_d1, InsertMeData(2), False)
                         ' A whitespace-only note is treated as none, so only the bare bracket is
                         ' removed.
                         If txtAfter.Trim(" "c) = "" Then

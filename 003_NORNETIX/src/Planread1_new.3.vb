@@ -307,7 +307,7 @@ Partial Public Class Planread1_new
             DateEliment = "I dag"
 
         Else
-            DateEliment = LastDateUpdated.ToShortDateString.ToString
+            DateEliment = LastDateUpdated.ToShortDateString
 
         End If
 

@@ -11,14 +11,14 @@ Partial Public Class Planread1_new
         ' is "True", or when its row has a non-empty CountFromFunctions list after trimming
         ' dashes. Both cases need a data row, a column past the first, and a dated header tag.
         If VisAntalICelleBruger = "True" AndAlso (e.RowIndex > -1 AndAlso e.ColumnIndex > 0 AndAlso sender.Columns(e.ColumnIndex).HeaderCell.Tag IsNot Nothing) OrElse
-            ((e.ColumnIndex > 0 AndAlso e.RowIndex > -1) AndAlso (sender.Columns(e.ColumnIndex).HeaderCell.Tag IsNot Nothing)) AndAlso (DGV1ST(e.RowIndex).CountFromFunctions IsNot Nothing AndAlso DGV1ST(e.RowIndex).CountFromFunctions.ToString.Trim(CType("-", Char())).ToString() <> "") Then
+            ((e.ColumnIndex > 0 AndAlso e.RowIndex > -1) AndAlso (sender.Columns(e.ColumnIndex).HeaderCell.Tag IsNot Nothing)) AndAlso (DGV1ST(e.RowIndex).CountFromFunctions IsNot Nothing AndAlso DGV1ST(e.RowIndex).CountFromFunctions.ToString.Trim(CType("-", Char())) <> "") Then
             Dim datodatoString As DateTime = datetodato(sender.Columns(e.ColumnIndex).headercell.tag, "")
             DenneDagsIndex = datodatoString.DayOfWeek - 1
             ' DayOfWeek counts Sunday as 0, so this maps Monday..Sunday to 0..6 for the per-day
             ' arrays.
             If DenneDagsIndex = -1 Then DenneDagsIndex = 6
             Dim TalAvtalt() As String = NumberInRoomSettings(DataGridView1.Rows(e.RowIndex).Cells("Aben").Value.ToString, sender.Columns(e.ColumnIndex).HeaderCell.Tag, Helligdage, TaelSomAndenDag)
-            If (TalAvtalt.Length > DenneDagsIndex AndAlso IsNumeric(TalAvtalt(DenneDagsIndex)) AndAlso CInt(TalAvtalt(DenneDagsIndex)) > 0) OrElse ((e.ColumnIndex > 0 AndAlso e.RowIndex > -1) AndAlso (DGV1ST(e.RowIndex).CountFromFunctions IsNot Nothing AndAlso DGV1ST(e.RowIndex).CountFromFunctions.ToString.Trim(CType("-", Char())).ToString() <> "")) Then
+            If (TalAvtalt.Length > DenneDagsIndex AndAlso IsNumeric(TalAvtalt(DenneDagsIndex)) AndAlso CInt(TalAvtalt(DenneDagsIndex)) > 0) OrElse ((e.ColumnIndex > 0 AndAlso e.RowIndex > -1) AndAlso (DGV1ST(e.RowIndex).CountFromFunctions IsNot Nothing AndAlso DGV1ST(e.RowIndex).CountFromFunctions.ToString.Trim(CType("-", Char())) <> "")) Then
                 ' DataGridView1 holds the day's text one column to the right of the printed
                 ' column.
                 Dim NumberInRoom As Integer = If(TalAvtalt.Length > DenneDagsIndex AndAlso IsNumeric(TalAvtalt(DenneDagsIndex)), CDbl(TalAvtalt(DenneDagsIndex)), 0.0) + AntalEkstra_I_Funktion(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex + 1).Value.ToString)
@@ -29,7 +29,7 @@ Partial Public Class Planread1_new
                     AntalIRum = AntalIrumDenneDag(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex + 1).Value.ToString, "", DataGridView1.Rows(e.RowIndex).Cells("Hent").Value.ToString, DataGridView1.Columns(e.ColumnIndex).HeaderCell.Tag)
                 End If
                 Dim AntalPauser As Integer = 0
-                If (DGV1ST(e.RowIndex).CountFromFunctions IsNot Nothing AndAlso DGV1ST(e.RowIndex).CountFromFunctions.ToString.Trim(CType("-", Char())).ToString() <> "") Then
+                If (DGV1ST(e.RowIndex).CountFromFunctions IsNot Nothing AndAlso DGV1ST(e.RowIndex).CountFromFunctions.ToString.Trim(CType("-", Char())) <> "") Then
                     For i As Integer = 0 To DataGridView1.Rows.Count - 1
                         ' Wrapping both values in dashes forces whole-number matches. For example,
                         ' "3-12" matches Nr 3 and 12 but not 1 or 2.
@@ -55,13 +55,13 @@ Partial Public Class Planread1_new
                 Dim noroNewFont As New Font("Verdana", 8, FontStyle.Italic)
                 ' Assumes 7 px per character plus a 7 px margin. For example, "3/4" starts 28 px
                 ' left of the right edge.
-                Dim myX As Single = e.CellBounds.X + e.CellBounds.Width - 7 - (myString.ToString().Length * 7)
+                Dim myX As Single = e.CellBounds.X + e.CellBounds.Width - 7 - (myString.Length * 7)
                 Dim MinVejledBrush As SolidBrush = DirectCast(Brushes.DarkGray, SolidBrush)
                 If AntalIRum <> NumberInRoom Then
                     MinVejledBrush = DirectCast(Brushes.Black, SolidBrush)
                 End If
-                If DGV1ST(e.RowIndex).CountFromFunctions IsNot Nothing AndAlso DGV1ST(e.RowIndex).CountFromFunctions.ToString.Trim(CType("-", Char())).ToString() <> "" Then
-                    myX = e.CellBounds.X + (e.CellBounds.Width / 2) - 7 - (myString.ToString().Length * 7)
+                If DGV1ST(e.RowIndex).CountFromFunctions IsNot Nothing AndAlso DGV1ST(e.RowIndex).CountFromFunctions.ToString.Trim(CType("-", Char())) <> "" Then
+                    myX = e.CellBounds.X + (e.CellBounds.Width / 2) - 7 - (myString.Length * 7)
                     MinVejledBrush = DirectCast(Brushes.Black, SolidBrush)
                     Dim fontContent As Font = PrintDGV.Rows(e.RowIndex).DefaultCellStyle.Font
                     ' decrease font size by 2

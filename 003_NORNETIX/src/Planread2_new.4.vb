@@ -337,7 +337,7 @@ Partial Public Class Planread2_new
         If datodo.ToShortDateString = Date.Now.ToShortDateString Then
             dag = "I dag"
         Else
-            dag = datodo.ToShortDateString.ToString
+            dag = datodo.ToShortDateString
         End If
 
         Sidst.Text = "Sidst redigeret: " & dag & " kl: " & datodo.ToShortTimeString & " af " & idtext

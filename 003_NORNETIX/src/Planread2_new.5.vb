@@ -61,7 +61,7 @@ Partial Public Class Planread2_new
                 skrift = New Font("Verdana", 8.0F, FontStyle.Italic)
                 ' This assumes about 7 pixels per character, which right-aligns the text with a
                 ' 7-pixel margin.
-                xPos = e.CellBounds.X + e.CellBounds.Width - 7 - tekst.ToString().Length * 7
+                xPos = e.CellBounds.X + e.CellBounds.Width - 7 - tekst.Length * 7
                 pensel = DirectCast(Brushes.DarkGray, SolidBrush)
                 ' Black marks a cell whose staffing differs from the need. Rows that combine
                 ' functions are always black.
@@ -69,7 +69,7 @@ Partial Public Class Planread2_new
                     pensel = DirectCast(Brushes.Black, SolidBrush)
                 End If
                 If DGV1ST(e.RowIndex).CountFromFunctions IsNot Nothing AndAlso DGV1ST(e.RowIndex).CountFromFunctions.ToString().Trim("-"c) <> "" Then
-                    xPos = CSng(e.CellBounds.X + e.CellBounds.Width / 2 - 7 - tekst.ToString().Length * 7)
+                    xPos = CSng(e.CellBounds.X + e.CellBounds.Width / 2 - 7 - tekst.Length * 7)
                     pensel = DirectCast(Brushes.Black, SolidBrush)
                     Dim rowFont As Font = PrintDGV.Rows(e.RowIndex).DefaultCellStyle.Font
                     skrift.Dispose()
