@@ -299,13 +299,13 @@ Partial Public Class Planread1_new
         PrintDGV.Columns.Item("Rum").HeaderText = "Tjenesteplan uge: " & DatoHelper.Date2Weeknumber(Datestart.Value) & ControlChars.NewLine & "Udskrevet " & Now.ToShortDateString & " " & Now.ToShortTimeString
         Plan_udfyld()
         Me.MeResize()
-        Dim seite As New PrintDialog()
-        seite.Document = PrintDocument1
-        seite.UseEXDialog = True
+        Dim udskriftDialog As New PrintDialog()
+        udskriftDialog.Document = PrintDocument1
+        udskriftDialog.UseEXDialog = True
         Dim ib As Integer
-        If seite.ShowDialog() = DialogResult.OK Then
+        If udskriftDialog.ShowDialog() = DialogResult.OK Then
 
-            PrintDocument1.PrinterSettings = seite.PrinterSettings
+            PrintDocument1.PrinterSettings = udskriftDialog.PrinterSettings
             PrintDocument1.DefaultPageSettings.Landscape = PrintOptions.Landsacpe
             If PrintOptions.A4_ = True Then
                 ' PaperSize is in hundredths of an inch, so 827 x 1169 means 8.27 x 11.69 inches.

@@ -641,43 +641,43 @@ End_no_By_Time:
                             If DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("Aben").Value.ToString <> "" Then
 
                                 For dx As Integer = 0 To 6
-                                    Dim hgf As Integer = (dx * 2) + 2
+                                    Dim dagKolonne As Integer = (dx * 2) + 2
 
-                                    If Helligdage(hgf / 2 - 1, 1) = "Hel" Then
+                                    If Helligdage(dagKolonne / 2 - 1, 1) = "Hel" Then
 
 
                                         pdf = Antal_Fordel_til_rum(7, DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("Aben").Value.ToString)
 
                                     Else
 
-                                        pdf = Antal_Fordel_til_rum(hgf / 2, DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("Aben").Value.ToString)
+                                        pdf = Antal_Fordel_til_rum(dagKolonne / 2, DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("Aben").Value.ToString)
                                     End If
-                                    If InStr(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(hgf - 1).Value.ToString, "%") > 0 Then
-                                        pdf = pdf + Plan_Funk_Funk.AntalEkstra_I_Funktion(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(hgf - 1).Value.ToString)
+                                    If InStr(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Value.ToString, "%") > 0 Then
+                                        pdf = pdf + Plan_Funk_Funk.AntalEkstra_I_Funktion(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Value.ToString)
                                     End If
-                                    If InStr(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(hgf - 1).Value.ToString, "%%") > 0 Then
+                                    If InStr(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Value.ToString, "%%") > 0 Then
                                         pdf = 0
                                     End If
 
 
                                     Dim Antal_Värde As Integer = 0
-                                    If DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(hgf).Value <> Nothing Then
-                                        Antal_Värde = (DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(hgf).Value.ToString.Length - DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(hgf).Value.ToString.Replace("[", "").Length)
+                                    If DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne).Value <> Nothing Then
+                                        Antal_Värde = (DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne).Value.ToString.Length - DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne).Value.ToString.Replace("[", "").Length)
                                     End If
                                     Dim setcolor1 As Color = ColorTranslator.FromHtml(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("MinFarve").Value.ToString)
 
                                     If pdf > Antal_Värde Then
-                                        DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(hgf - 1).Style.BackColor = setcolor1
+                                        DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Style.BackColor = setcolor1
                                     End If
                                     Dim setcolor2 As Color = ColorTranslator.FromHtml(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("MaxFarve").Value.ToString)
 
                                     If pdf < Antal_Värde Then
 
-                                        DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(hgf - 1).Style.BackColor = setcolor2
+                                        DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Style.BackColor = setcolor2
                                     End If
 
                                     If pdf = 0 And Antal_Värde = 0 Then
-                                        DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(hgf - 1).Style.BackColor = Color.LightGray
+                                        DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Style.BackColor = Color.LightGray
                                     End If
 
                                 Next
@@ -1019,27 +1019,27 @@ End_no_By_Time:
                         Dim pdf As Integer = 0
                         If DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("Aben").Value.ToString <> "" Then
                             For dx As Integer = 0 To 6
-                                Dim hgf As Integer = (dx * 2) + 2
+                                Dim dagKolonne As Integer = (dx * 2) + 2
 
-                                If Helligdage(hgf / 2 - 1, 1) = "Hel" Then
+                                If Helligdage(dagKolonne / 2 - 1, 1) = "Hel" Then
                                     pdf = Antal_Fordel_til_rum(7, DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("Aben").Value.ToString)
 
                                 Else
 
-                                    pdf = Antal_Fordel_til_rum(hgf / 2, DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("Aben").Value.ToString)
+                                    pdf = Antal_Fordel_til_rum(dagKolonne / 2, DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("Aben").Value.ToString)
 
                                 End If
 
-                                If InStr(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(hgf - 1).Value.ToString, "%") > 0 Then
-                                    pdf = pdf + Plan_Funk_Funk.AntalEkstra_I_Funktion(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(hgf - 1).Value.ToString)
+                                If InStr(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Value.ToString, "%") > 0 Then
+                                    pdf = pdf + Plan_Funk_Funk.AntalEkstra_I_Funktion(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Value.ToString)
                                 End If
-                                If InStr(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(hgf - 1).Value.ToString, "%%") > 0 Then
+                                If InStr(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Value.ToString, "%%") > 0 Then
                                     pdf = 0
                                 End If
 
                                 Dim Antal_Värde As Integer = 0
-                                If DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(hgf).Value <> Nothing Then
-                                    Antal_Värde = (DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(hgf).Value.ToString.Length - DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(hgf).Value.ToString.Replace("[", "").Length)
+                                If DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne).Value <> Nothing Then
+                                    Antal_Värde = (DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne).Value.ToString.Length - DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne).Value.ToString.Replace("[", "").Length)
                                 End If
 
                                 Dim setcolor1 As Color = ColorTranslator.FromHtml(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("MinFarve").Value.ToString)
@@ -1047,17 +1047,17 @@ End_no_By_Time:
 
                                 If pdf > Antal_Värde Then
 
-                                    DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(hgf - 1).Style.BackColor = setcolor1
+                                    DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Style.BackColor = setcolor1
                                 End If
                                 Dim setcolor2 As Color = ColorTranslator.FromHtml(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("MaxFarve").Value.ToString)
 
                                 If pdf < Antal_Värde Then
 
-                                    DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(hgf - 1).Style.BackColor = setcolor2
+                                    DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Style.BackColor = setcolor2
                                 End If
 
                                 If pdf = 0 And Antal_Värde = 0 Then
-                                    DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(hgf - 1).Style.BackColor = Color.LightGray
+                                    DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Style.BackColor = Color.LightGray
                                 End If
 
                             Next
