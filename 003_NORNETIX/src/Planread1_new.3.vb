@@ -209,8 +209,7 @@ Partial Public Class Planread1_new
 
         'Load text in the 21 user cells
         If UserCodeTableFromDate <= datotodate(datetodato(Ugedato2, "").AddDays(7)) Then
-            Dim kaa = 21
-            BrugerKoderDB = CodeToFromDB.GetUserCodeFromDB(kaa, Hvem_er_ansat_denne_uge.Trim("-").Split("-"), datotodate(datetodato(Ugedato, "").AddDays(-7)), False, False)
+            BrugerKoderDB = CodeToFromDB.GetUserCodeFromDB(21, Hvem_er_ansat_denne_uge.Trim("-").Split("-"), datotodate(datetodato(Ugedato, "").AddDays(-7)), False, False)
         End If
 
 
