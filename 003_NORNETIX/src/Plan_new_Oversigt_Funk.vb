@@ -661,10 +661,7 @@ Module Plan_new_Oversigt_Funk
         Dim p As Date = datetodato(dat)
         Dim StrQ As String = "" : StrQ = "SELECT  * FROM Ugeplan_Comment where Dato >= " & dat &
                                                     " and Dato <= " & datotodate(p.AddDays(Days)) & " and Lnogle = '" & ParameterGrouddata.Lokalnogle & "' and Aplan = " & Plannr & " or EndDato >= " & dat & " and Dato <= " & datotodate(p.AddDays(Days)) & " and Lnogle = '" & ParameterGrouddata.Lokalnogle & "' and Aplan = " & Plannr & "  order by Dato"
-        Dim ds11 As New DataSet
-        ds11 = SQL_con(StrQ, "Comment", "GetDsCommnet")
-
-        Return ds11
+        Return SQL_con(StrQ, "Comment", "GetDsCommnet")
 
     End Function
 
@@ -672,10 +669,7 @@ Module Plan_new_Oversigt_Funk
         Dim p As Date = datetodato(dat)
         Dim StrQ As String = "" : StrQ = "SELECT  * FROM Ugeplan_MTT_andringer_Tekst where Dato >= " & dat &
                                                     " and Dato <= " & datotodate(p.AddDays(Days)) & " and Lnogle = '" & ParameterGrouddata.Lokalnogle & "' and Aplan = " & Plannr & "   order by Dato"
-        Dim ds11 As New DataSet
-        ds11 = SQL_con(StrQ, "Comment", "GetDsCommnet")
-
-        Return ds11
+        Return SQL_con(StrQ, "Comment", "GetDsCommnet")
 
     End Function
 
