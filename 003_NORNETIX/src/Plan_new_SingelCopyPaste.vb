@@ -217,7 +217,6 @@ slut:
     End Function
     Function Plan_new_dgvData_Copyed()
         Dim True_False As Boolean = False
-        Dim Copyed As String = String.Empty
         ' Every cell written by the copy routine ends with Chr(254), so its presence marks
         ' clipboard text that this grid can paste.
         If InStr(My.Computer.Clipboard.GetText, Chr(254)) > 0 Then
