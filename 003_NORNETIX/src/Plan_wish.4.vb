@@ -29,10 +29,10 @@ Partial Public Class Plan_wish
                 ' The leading Chr(255) lets a tag at the start of an entry match, and the trailing
                 ' one forces a whole-field match, so tag "1" does not hit an entry for "10".
                 ' Entries are separated by "|" and hold the tag, Chr(255), then the conflict text.
-                If InStr(Chr(255) & Split(I).ToString, CStr(Chr(255) _
+                If InStr(Chr(255) & Split(I), CStr(Chr(255) _
                 & DataGridView1.Columns(col).HeaderCell.Tag _
                 & Chr(255))) > 0 Then
-                    Dim Split2 As String() = Split(I).ToString.Split(CStr(Chr(255)))
+                    Dim Split2 As String() = Split(I).Split(CStr(Chr(255)))
                     ArbejdstidText.Text &= Split2(1) & vbNewLine
                     ' The conflict box is placed 14 px right of the clicked position.
                     ArbejdstidText.Left = Koordinate + 14
@@ -65,8 +65,8 @@ Partial Public Class Plan_wish
         Dim SqlPara(3) As SqlParameter
         SqlPara(0) = New SqlParameter("@Plannr", Plannr.ToString())
         SqlPara(1) = New SqlParameter("@Lokalnogle", Lokalnogle)
-        SqlPara(2) = New SqlParameter("@Start", datotodate(Start).ToString())
-        SqlPara(3) = New SqlParameter("@Slut", datotodate(Slut).ToString())
+        SqlPara(2) = New SqlParameter("@Start", datotodate(Start))
+        SqlPara(3) = New SqlParameter("@Slut", datotodate(Slut))
 
         sqltxt = " SELECT top #### GETDATE() as ServerTime, Dato, WishPlanAdmin.Runde1, WishPlanAdmin.Runde2, WishPlanAdmin.Runde_Lukke3, WishPlan.Lock FROM         WishPlanAdmin INNER JOIN WishPlan ON WishPlanAdmin.Lnogle = WishPlan.Lnogle " &
                 " where PeriodeStart = @Start and PeriodeSlut = @Slut and Dato  >= @Start and  Dato  <= @Slut " &
@@ -89,7 +89,7 @@ Partial Public Class Plan_wish
 
             For z = 0 To FunktionValue.GetLength(0) - 1
                 If FunktionValue(z, 19) <> Nothing AndAlso FunktionValue(z, 19) <> "False" Then
-                    If InStr(FunktionValue(z, 19).ToString, "-") > 0 Then
+                    If InStr(FunktionValue(z, 19), "-") > 0 Then
                         ' DayOfWeek counts Sunday as 0, so subtracting 1 and mapping -1 to 6 gives
                         ' Monday=0 through Sunday=6. The mask in column 19 is therefore
                         ' Monday-first: "1-0-0-0-0-0-1" locks the function on Mondays and Sundays.

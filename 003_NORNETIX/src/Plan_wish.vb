@@ -24,8 +24,8 @@ Partial Public Class Plan_wish
         Dim Para(4) As SqlParameter
         Para(0) = New SqlParameter("@Plannr", Plannr.ToString)
         Para(1) = New SqlParameter("@Lokalnogle", ParameterGrouddata.Lokalnogle)
-        Para(2) = New SqlParameter("@Start", datotodate(Start).ToString)
-        Para(3) = New SqlParameter("@Slut", datotodate(Slut).ToString)
+        Para(2) = New SqlParameter("@Start", datotodate(Start))
+        Para(3) = New SqlParameter("@Slut", datotodate(Slut))
         Para(4) = New SqlParameter("@LogonId1", Logon_user.Id1.ToString)
         Sqlselect = " SELECT * FROM WishPlanTekst where Id11 = @LogonId1 and Dato >= @Start and Dato <= @Slut and Lnogle =  @Lokalnogle and Aplan = @Plannr"
         Dim ds As New DataSet
@@ -76,8 +76,8 @@ Partial Public Class Plan_wish
         Dim Para(3) As SqlParameter
         Para(0) = New SqlParameter("@Plannr", Plannr.ToString)
         Para(1) = New SqlParameter("@Lokalnogle", ParameterGrouddata.Lokalnogle)
-        Para(2) = New SqlParameter("@Start", datotodate(Start).ToString)
-        Para(3) = New SqlParameter("@Slut", datotodate(Slut).ToString)
+        Para(2) = New SqlParameter("@Start", datotodate(Start))
+        Para(3) = New SqlParameter("@Slut", datotodate(Slut))
         Sqlselect = " SELECT * FROM Ugeplan where Lnogle = @Lokalnogle and Aplan = @Plannr and Dato >= @Start and Dato <= @Slut"
         Dim sdsUgeP As New DataSet
         sdsUgeP = SQL_conV2(Sqlselect, "Ugeplan", System.Reflection.MethodInfo.GetCurrentMethod.DeclaringType.Name & " " & System.Reflection.MethodInfo.GetCurrentMethod.Name, Para, False, True, "", "")
@@ -222,7 +222,7 @@ Partial Public Class Plan_wish
             Dim Para(2) As SqlParameter
             Para(0) = New SqlParameter("@Plannr", Plannr.ToString)
             Para(1) = New SqlParameter("@Lokalnogle", ParameterGrouddata.Lokalnogle)
-            Para(2) = New SqlParameter("@Dat", datotodate(Start1.Date.AddDays(x)).ToString)
+            Para(2) = New SqlParameter("@Dat", datotodate(Start1.Date.AddDays(x)))
             SQL_commandV2(" INSERT INTO WishPlan (Dato,Lnogle,Aplan,Koder,Lock) VALUES(@Dat,@Lokalnogle,@Plannr,'','')", "", Para, True, "")
         Next
     End Sub
