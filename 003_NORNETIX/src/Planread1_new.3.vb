@@ -1146,11 +1146,11 @@ End_no_By_Time:
         DataGridView1.Columns("Lørdag").HeaderCell.Tag = datotodate(Datestart.Value.AddDays(5).Date)
         DataGridView1.Columns("Søndag").HeaderCell.Tag = datotodate(Datestart.Value.AddDays(6).Date)
 
-        Dim fg1 As Color = Color.Gold
+        Dim helligdagFarve As Color = Color.Gold
 
         If Helligdage(0, 1) = "Hel" Then
 
-            DataGridView1.Columns("Mandag").HeaderCell.Style.BackColor = fg1
+            DataGridView1.Columns("Mandag").HeaderCell.Style.BackColor = helligdagFarve
 
         ElseIf Helligdage(0, 0) = "" Then
             DataGridView1.Columns("Mandag").HeaderCell.Style.BackColor = Color.Gainsboro
@@ -1160,7 +1160,7 @@ End_no_By_Time:
 
         If Helligdage(1, 1) = "Hel" Then
 
-            DataGridView1.Columns("Tirsdag").HeaderCell.Style.BackColor = fg1
+            DataGridView1.Columns("Tirsdag").HeaderCell.Style.BackColor = helligdagFarve
 
         ElseIf Helligdage(1, 0) = "" Then
             DataGridView1.Columns("Tirsdag").HeaderCell.Style.BackColor = Color.Gainsboro
@@ -1171,7 +1171,7 @@ End_no_By_Time:
 
         If Helligdage(2, 1) = "Hel" Then
 
-            DataGridView1.Columns("Onsdag").HeaderCell.Style.BackColor = fg1
+            DataGridView1.Columns("Onsdag").HeaderCell.Style.BackColor = helligdagFarve
 
         ElseIf Helligdage(2, 0) = "" Then
             DataGridView1.Columns("Onsdag").HeaderCell.Style.BackColor = Color.Gainsboro
@@ -1181,7 +1181,7 @@ End_no_By_Time:
 
         If Helligdage(3, 1) = "Hel" Then
 
-            DataGridView1.Columns("Torsdag").HeaderCell.Style.BackColor = fg1
+            DataGridView1.Columns("Torsdag").HeaderCell.Style.BackColor = helligdagFarve
 
         ElseIf Helligdage(3, 0) = "" Then
             DataGridView1.Columns("Torsdag").HeaderCell.Style.BackColor = Color.Gainsboro
@@ -1191,7 +1191,7 @@ End_no_By_Time:
 
         If Helligdage(4, 1) = "Hel" Then
 
-            DataGridView1.Columns("Fredag").HeaderCell.Style.BackColor = fg1
+            DataGridView1.Columns("Fredag").HeaderCell.Style.BackColor = helligdagFarve
 
         ElseIf Helligdage(4, 0) = "" Then
             DataGridView1.Columns("Fredag").HeaderCell.Style.BackColor = Color.Gainsboro
@@ -1201,7 +1201,7 @@ End_no_By_Time:
 
         If Helligdage(5, 1) = "Hel" Then
 
-            DataGridView1.Columns("Lørdag").HeaderCell.Style.BackColor = fg1
+            DataGridView1.Columns("Lørdag").HeaderCell.Style.BackColor = helligdagFarve
 
         ElseIf Helligdage(5, 0) = "" Then
             DataGridView1.Columns("Lørdag").HeaderCell.Style.BackColor = Color.Gainsboro
@@ -1211,7 +1211,7 @@ End_no_By_Time:
 
         If Helligdage(6, 1) = "Hel" Then
 
-            DataGridView1.Columns("Søndag").HeaderCell.Style.BackColor = fg1
+            DataGridView1.Columns("Søndag").HeaderCell.Style.BackColor = helligdagFarve
 
         ElseIf Helligdage(6, 0) = "" Then
             DataGridView1.Columns("Søndag").HeaderCell.Style.BackColor = Color.Gainsboro

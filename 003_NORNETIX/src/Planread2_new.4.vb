@@ -1290,11 +1290,11 @@ Partial Public Class Planread2_new
         DataGridView1.Columns("Søndag").HeaderCell.Tag = DatoHelper.datotodate(Datestart.Value.AddDays(6).Date)
 
 
-        Dim Goldd As Color = Color.Gold
+        Dim helligdagFarve As Color = Color.Gold
         ' Gold marks a full holiday ("Hel"), Gainsboro a day with no holiday text, and LightGreen
         ' any other holiday text.
         If Helligdage(0, 1) = "Hel" Then
-            DataGridView1.Columns("Mandag").HeaderCell.Style.BackColor = Goldd
+            DataGridView1.Columns("Mandag").HeaderCell.Style.BackColor = helligdagFarve
         ElseIf Helligdage(0, 0) = "" Then
             DataGridView1.Columns("Mandag").HeaderCell.Style.BackColor = Color.Gainsboro
         Else
@@ -1303,7 +1303,7 @@ Partial Public Class Planread2_new
         End If
 
         If Helligdage(1, 1) = "Hel" Then
-            DataGridView1.Columns("Tirsdag").HeaderCell.Style.BackColor = Goldd
+            DataGridView1.Columns("Tirsdag").HeaderCell.Style.BackColor = helligdagFarve
         ElseIf Helligdage(1, 0) = "" Then
             DataGridView1.Columns("Tirsdag").HeaderCell.Style.BackColor = Color.Gainsboro
         Else
@@ -1311,7 +1311,7 @@ Partial Public Class Planread2_new
         End If
 
         If Helligdage(2, 1) = "Hel" Then
-            DataGridView1.Columns("Onsdag").HeaderCell.Style.BackColor = Goldd
+            DataGridView1.Columns("Onsdag").HeaderCell.Style.BackColor = helligdagFarve
         ElseIf Helligdage(2, 0) = "" Then
             DataGridView1.Columns("Onsdag").HeaderCell.Style.BackColor = Color.Gainsboro
         Else
@@ -1319,7 +1319,7 @@ Partial Public Class Planread2_new
         End If
 
         If Helligdage(3, 1) = "Hel" Then
-            DataGridView1.Columns("Torsdag").HeaderCell.Style.BackColor = Goldd
+            DataGridView1.Columns("Torsdag").HeaderCell.Style.BackColor = helligdagFarve
         ElseIf Helligdage(3, 0) = "" Then
             DataGridView1.Columns("Torsdag").HeaderCell.Style.BackColor = Color.Gainsboro
         Else
@@ -1327,7 +1327,7 @@ Partial Public Class Planread2_new
         End If
 
         If Helligdage(4, 1) = "Hel" Then
-            DataGridView1.Columns("Fredag").HeaderCell.Style.BackColor = Goldd
+            DataGridView1.Columns("Fredag").HeaderCell.Style.BackColor = helligdagFarve
         ElseIf Helligdage(4, 0) = "" Then
             DataGridView1.Columns("Fredag").HeaderCell.Style.BackColor = Color.Gainsboro
         Else
@@ -1335,7 +1335,7 @@ Partial Public Class Planread2_new
         End If
 
         If Helligdage(5, 1) = "Hel" Then
-            DataGridView1.Columns("Lørdag").HeaderCell.Style.BackColor = Goldd
+            DataGridView1.Columns("Lørdag").HeaderCell.Style.BackColor = helligdagFarve
         ElseIf Helligdage(5, 0) = "" Then
             DataGridView1.Columns("Lørdag").HeaderCell.Style.BackColor = Color.Gainsboro
         Else
@@ -1343,7 +1343,7 @@ Partial Public Class Planread2_new
         End If
 
         If Helligdage(6, 1) = "Hel" Then
-            DataGridView1.Columns("Søndag").HeaderCell.Style.BackColor = Goldd
+            DataGridView1.Columns("Søndag").HeaderCell.Style.BackColor = helligdagFarve
         ElseIf Helligdage(6, 0) = "" Then
             DataGridView1.Columns("Søndag").HeaderCell.Style.BackColor = Color.Gainsboro
         Else
