@@ -308,7 +308,6 @@ Public Class PrintDGV_Maaned_new
                     End If
 
                     ColNo = 0
-                    Dim tbN As String = 0
                     ' i counts rows printed on this page only. The first row of each page is odd
                     ' and unshaded, and even rows get WhiteSmoke.
                     i = i + 1
