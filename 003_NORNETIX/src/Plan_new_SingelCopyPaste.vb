@@ -83,7 +83,6 @@ Module Plan_new_SingelCopyPaste
         If CopyPaste = "Paste" Then
             If Plan_new.dgvData.Focused = True Then
                 Plan_new.Cursor = Cursors.WaitCursor
-                Dim search As String = String.Empty
                 Dim ClipboardInfo As String() = My.Computer.Clipboard.GetText().Split(Chr(255))
                 Dim valgt_kol As Integer = -1
                 Dim valgt_kol_slut As Integer = -1

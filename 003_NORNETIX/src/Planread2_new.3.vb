@@ -56,7 +56,6 @@ Partial Public Class Planread2_new
 
         constring = DatoHelper.conn(0)
 
-        Dim MyDataSet As New DataSet
         Dim I As Integer
 
         Datotop.Text = "Uge:" & DatoHelper.Date2Weeknumber(Date.Now.Date) & " - " & Date.Now.Date

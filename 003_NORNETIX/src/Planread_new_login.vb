@@ -55,8 +55,6 @@ Public Class Planread_new_login
             ' here and is reported by the outer Catch.
             search.FindOne()
 
-            Dim NIC As Hashtable = New Hashtable
-
             ' Søg i mapper
 
             Using results As DirectoryServices.SearchResultCollection = search.FindAll
