@@ -43,7 +43,7 @@ Public Class Plan_new_Oversigt_sort
         ' heading A is 20 with its staff at 30, and heading B is 40 with its staff at 50.
         ' Employees before the first heading get 10.
         If InStr(OversigtSort, "¤") = 0 Then NoSort = True
-        Dim Ini As Integer = 0
+        Dim overskriftNr As Integer = 0
         DGV.Columns.Add("Navn", "Navn")
         DGV.Columns.Add("Initial", "Initial")
         DGV.Columns.Add("Id1", "Id1")
@@ -80,7 +80,7 @@ Public Class Plan_new_Oversigt_sort
                     ' the next save.
                     If ParameterGrouddata.navne(ij, 0) = Navn_Id AndAlso Ansat_I_Fremtid(Plannr_, ParameterGrouddata.navne(ij, 7), "", 0) = "Ja" Then
                         If NoSort = True And Nr = -1 Then
-                            Nr = Ini + 10
+                            Nr = overskriftNr + 10
                         End If
                         DGV.Rows.Add(ParameterGrouddata.navne(ij, 2), ParameterGrouddata.navne(ij, 1), ParameterGrouddata.navne(ij, 0), Nr)
                         Exit For
@@ -91,12 +91,12 @@ Public Class Plan_new_Oversigt_sort
                 If Not s(i) = "" Then
                     Dim sp As String() = s(i).Split(Chr(255))
                     Dim Nr As Integer = -1
-                    Ini = Ini + 20
+                    overskriftNr = overskriftNr + 20
                     If sp.Length = 3 Then
                         Nr = CInt(sp(2))
                     End If
                     If NoSort = True And Nr = -1 Then
-                        Nr = Ini
+                        Nr = overskriftNr
                     End If
                     DGV.Rows.Add(sp(0), "", -1, Nr)
                     If sp.Length > 1 AndAlso Not sp(1) = "" Then
