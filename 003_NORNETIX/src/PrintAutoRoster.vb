@@ -51,7 +51,7 @@ Public Class PrintAutoRoster
                             If cell.Style.BackColor = Color.Orange Then
                                 Dim colName As String = dgvOptal.Columns(cell.ColumnIndex).HeaderText
                                 Dim cellValue = cell.Value?.ToString()
-                                Dim tooltipText = cell.ToolTipText?.ToString()
+                                Dim tooltipText = cell.ToolTipText
 
                                 Dim warningText = $"{headerValue} - {colName}: {cellValue}"
                                 If Not String.IsNullOrEmpty(tooltipText) Then
@@ -210,7 +210,7 @@ Public Class PrintAutoRoster
         Dim GreyBox As Rectangle = e.MarginBounds
         ' For example, visible columns of 850 give a total of 1000; with a margin width of 900,
         ' the scale is 0.9, the name column is 135 and a 50-wide column is 45.
-        Dim scaleFactor As Double = CDbl(GreyBox.Width) / CDbl(TotalWidth)
+        Dim scaleFactor As Double = GreyBox.Width / TotalWidth
 
         ' Beregn kolonne positioner og bredder
         Dim left As Integer = GreyBox.Left
