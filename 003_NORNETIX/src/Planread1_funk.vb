@@ -321,43 +321,43 @@ EsleOne:
         Dim p As Point
         p.X = 0
         p.Y = 10
-        If CInt(RTB.Text.Length) >= CInt(NavnPaint.Length) AndAlso RTB.Text.Substring(0, NavnPaint.Length) = NavnPaint AndAlso CInt(RTB.Text.Length) = CInt(NavnPaint.Length) AndAlso line = -1 OrElse
-            CInt(RTB.Text.Length) >= CInt(NavnPaint.Length) AndAlso RTB.Text.Substring(0, NavnPaint.Length) = NavnPaint AndAlso CInt(RTB.Text.Length) > CInt(NavnPaint.Length) AndAlso RTB.Text.Substring(NavnPaint.Length, 1) = " " AndAlso line = -1 OrElse
-            CInt(RTB.Text.Length) >= CInt(NavnPaint.Length) AndAlso RTB.Text.Substring(0, NavnPaint.Length) = NavnPaint AndAlso CInt(RTB.Text.Length) > CInt(NavnPaint.Length) AndAlso RTB.Text.Substring(NavnPaint.Length, 1) = vbLf AndAlso line = -1 Then
+        If RTB.Text.Length >= NavnPaint.Length AndAlso RTB.Text.Substring(0, NavnPaint.Length) = NavnPaint AndAlso RTB.Text.Length = NavnPaint.Length AndAlso line = -1 OrElse
+            RTB.Text.Length >= NavnPaint.Length AndAlso RTB.Text.Substring(0, NavnPaint.Length) = NavnPaint AndAlso RTB.Text.Length > NavnPaint.Length AndAlso RTB.Text.Substring(NavnPaint.Length, 1) = " " AndAlso line = -1 OrElse
+            RTB.Text.Length >= NavnPaint.Length AndAlso RTB.Text.Substring(0, NavnPaint.Length) = NavnPaint AndAlso RTB.Text.Length > NavnPaint.Length AndAlso RTB.Text.Substring(NavnPaint.Length, 1) = vbLf AndAlso line = -1 Then
             line = 0
 
         End If
 
         ' Each pattern runs only while line is still -1, so the first matching pattern wins. The +
         ' 1 steps past the leading delimiter onto the name.
-        If CInt(RTB.Text.IndexOf(vbLf & NavnPaint & " ") > -1) AndAlso line = -1 Then line = CInt(RTB.Text.IndexOf(vbLf & NavnPaint & " ")) + 1
+        If RTB.Text.IndexOf(vbLf & NavnPaint & " ") > -1 AndAlso line = -1 Then line = RTB.Text.IndexOf(vbLf & NavnPaint & " ") + 1
 
-        If CInt(RTB.Text.IndexOf("(" & NavnPaint & ")") > -1) AndAlso line = -1 Then line = CInt(RTB.Text.IndexOf("(" & NavnPaint & ")")) + 1
+        If RTB.Text.IndexOf("(" & NavnPaint & ")") > -1 AndAlso line = -1 Then line = RTB.Text.IndexOf("(" & NavnPaint & ")") + 1
 
-        If CInt(RTB.Text.IndexOf(" " & NavnPaint & ")") > -1) AndAlso line = -1 Then line = CInt(RTB.Text.IndexOf(" " & NavnPaint & ")")) + 1
+        If RTB.Text.IndexOf(" " & NavnPaint & ")") > -1 AndAlso line = -1 Then line = RTB.Text.IndexOf(" " & NavnPaint & ")") + 1
 
-        If CInt(RTB.Text.IndexOf("(" & NavnPaint & " ") > -1) AndAlso line = -1 Then line = CInt(RTB.Text.IndexOf("(" & NavnPaint & " ")) + 1
-
-
-        If CInt(RTB.Text.IndexOf("""" & NavnPaint & """") > -1) AndAlso line = -1 Then line = CInt(RTB.Text.IndexOf("""" & NavnPaint & """")) + 1
+        If RTB.Text.IndexOf("(" & NavnPaint & " ") > -1 AndAlso line = -1 Then line = RTB.Text.IndexOf("(" & NavnPaint & " ") + 1
 
 
-        If CInt(RTB.Text.IndexOf(" " & NavnPaint & """") > -1) AndAlso line = -1 Then line = CInt(RTB.Text.IndexOf(" " & NavnPaint & """")) + 1
-        If CInt(RTB.Text.IndexOf("""" & NavnPaint & " ") > -1) AndAlso line = -1 Then line = CInt(RTB.Text.IndexOf("""" & NavnPaint & " ")) + 1
-        If CInt(RTB.Text.IndexOf(vbLf & NavnPaint & vbLf) > -1) AndAlso line = -1 Then
-            line = CInt(RTB.Text.IndexOf(vbLf & NavnPaint & vbLf)) + 1
+        If RTB.Text.IndexOf("""" & NavnPaint & """") > -1 AndAlso line = -1 Then line = RTB.Text.IndexOf("""" & NavnPaint & """") + 1
+
+
+        If RTB.Text.IndexOf(" " & NavnPaint & """") > -1 AndAlso line = -1 Then line = RTB.Text.IndexOf(" " & NavnPaint & """") + 1
+        If RTB.Text.IndexOf("""" & NavnPaint & " ") > -1 AndAlso line = -1 Then line = RTB.Text.IndexOf("""" & NavnPaint & " ") + 1
+        If RTB.Text.IndexOf(vbLf & NavnPaint & vbLf) > -1 AndAlso line = -1 Then
+            line = RTB.Text.IndexOf(vbLf & NavnPaint & vbLf) + 1
 
         End If
 
-        If CInt(RTB.Text.IndexOf(vbLf & NavnPaint & vbCr) > -1) AndAlso line = -1 Then line = CInt(RTB.Text.IndexOf(vbLf & NavnPaint & vbCr)) + 1
+        If RTB.Text.IndexOf(vbLf & NavnPaint & vbCr) > -1 AndAlso line = -1 Then line = RTB.Text.IndexOf(vbLf & NavnPaint & vbCr) + 1
         ' These three patterns leave the index on the space before the name rather than on the
         ' name.
-        If CInt(RTB.Text.IndexOf(" " & NavnPaint & vbLf) > -1) AndAlso line = -1 Then line = RTB.Text.IndexOf(" " & NavnPaint & vbLf)
-        If CInt(RTB.Text.IndexOf(" " & NavnPaint & vbCr) > -1) AndAlso line = -1 Then line = RTB.Text.IndexOf(" " & NavnPaint & vbCr)
-        If CInt(RTB.Text.IndexOf(" " & NavnPaint & " ") > -1) AndAlso line = -1 Then line = RTB.Text.IndexOf(" " & NavnPaint & " ")
+        If RTB.Text.IndexOf(" " & NavnPaint & vbLf) > -1 AndAlso line = -1 Then line = RTB.Text.IndexOf(" " & NavnPaint & vbLf)
+        If RTB.Text.IndexOf(" " & NavnPaint & vbCr) > -1 AndAlso line = -1 Then line = RTB.Text.IndexOf(" " & NavnPaint & vbCr)
+        If RTB.Text.IndexOf(" " & NavnPaint & " ") > -1 AndAlso line = -1 Then line = RTB.Text.IndexOf(" " & NavnPaint & " ")
         ' If the text ends with the name, the last character index is used.
-        If CInt(RTB.Text.Replace(vbLf, "").Length) >= CInt(NavnPaint.Length) AndAlso RTB.Text.Substring(RTB.Text.Length - NavnPaint.Length, NavnPaint.Length) = NavnPaint AndAlso line = -1 Then
-            line = CInt(RTB.Text.Length - 1)
+        If RTB.Text.Replace(vbLf, "").Length >= NavnPaint.Length AndAlso RTB.Text.Substring(RTB.Text.Length - NavnPaint.Length, NavnPaint.Length) = NavnPaint AndAlso line = -1 Then
+            line = RTB.Text.Length - 1
 
         End If
 
