@@ -543,7 +543,7 @@ Module Plan_new_Oversigt_Funk
 
         For i1 As Integer = 1 To Plan_new_OversigtLon.DataGridView1.Rows.Count - 1 Step 3
             Dim Rs As New Norm.ReturnStruct
-            Rs = (CType(CType(Plan_new_OversigtLon.DataGridView1.Rows.Item(i1).DefaultCellStyle, DataGridViewCellStyle).Tag, Norm.ReturnStruct))
+            Rs = (CType(Plan_new_OversigtLon.DataGridView1.Rows.Item(i1).DefaultCellStyle.Tag, Norm.ReturnStruct))
             If Plan_funk.Importeret_denne_dag(Plan_new_OversigtLon.plannr, Rs.PlanAnsat, Dat) = "Ja" Then
 
                 If InStr(Nornetix_kodes, "[" & Rs.Id1 & "]") > 0 Then
