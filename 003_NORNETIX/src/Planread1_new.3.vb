@@ -636,7 +636,7 @@ End_no_By_Time:
 
 
                             '---tjek celler for farve------------------------------
-                            Dim pdf As Integer = 0
+                            Dim oensketAntal As Integer = 0
                             If DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("Aben").Value.ToString <> "" Then
 
                                 For dx As Integer = 0 To 6
@@ -645,17 +645,17 @@ End_no_By_Time:
                                     If Helligdage(dagKolonne / 2 - 1, 1) = "Hel" Then
 
 
-                                        pdf = Antal_Fordel_til_rum(7, DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("Aben").Value.ToString)
+                                        oensketAntal = Antal_Fordel_til_rum(7, DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("Aben").Value.ToString)
 
                                     Else
 
-                                        pdf = Antal_Fordel_til_rum(dagKolonne / 2, DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("Aben").Value.ToString)
+                                        oensketAntal = Antal_Fordel_til_rum(dagKolonne / 2, DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("Aben").Value.ToString)
                                     End If
                                     If InStr(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Value.ToString, "%") > 0 Then
-                                        pdf = pdf + Plan_Funk_Funk.AntalEkstra_I_Funktion(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Value.ToString)
+                                        oensketAntal = oensketAntal + Plan_Funk_Funk.AntalEkstra_I_Funktion(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Value.ToString)
                                     End If
                                     If InStr(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Value.ToString, "%%") > 0 Then
-                                        pdf = 0
+                                        oensketAntal = 0
                                     End If
 
 
@@ -665,17 +665,17 @@ End_no_By_Time:
                                     End If
                                     Dim setcolor1 As Color = ColorTranslator.FromHtml(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("MinFarve").Value.ToString)
 
-                                    If pdf > Antal_Värde Then
+                                    If oensketAntal > Antal_Värde Then
                                         DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Style.BackColor = setcolor1
                                     End If
                                     Dim setcolor2 As Color = ColorTranslator.FromHtml(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("MaxFarve").Value.ToString)
 
-                                    If pdf < Antal_Värde Then
+                                    If oensketAntal < Antal_Värde Then
 
                                         DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Style.BackColor = setcolor2
                                     End If
 
-                                    If pdf = 0 And Antal_Värde = 0 Then
+                                    If oensketAntal = 0 And Antal_Värde = 0 Then
                                         DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Style.BackColor = Color.LightGray
                                     End If
 
@@ -1015,25 +1015,25 @@ End_no_By_Time:
                             DataGridView1.Rows(DataGridView1.Rows.Count - 1).DefaultCellStyle.Font = New System.Drawing.Font(Me.Font.FontFamily, Me.Font.Size, System.Drawing.FontStyle.Regular)
                         End If
                         '---tjek celler for farve------------------------------
-                        Dim pdf As Integer = 0
+                        Dim oensketAntal As Integer = 0
                         If DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("Aben").Value.ToString <> "" Then
                             For dx As Integer = 0 To 6
                                 Dim dagKolonne As Integer = (dx * 2) + 2
 
                                 If Helligdage(dagKolonne / 2 - 1, 1) = "Hel" Then
-                                    pdf = Antal_Fordel_til_rum(7, DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("Aben").Value.ToString)
+                                    oensketAntal = Antal_Fordel_til_rum(7, DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("Aben").Value.ToString)
 
                                 Else
 
-                                    pdf = Antal_Fordel_til_rum(dagKolonne / 2, DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("Aben").Value.ToString)
+                                    oensketAntal = Antal_Fordel_til_rum(dagKolonne / 2, DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("Aben").Value.ToString)
 
                                 End If
 
                                 If InStr(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Value.ToString, "%") > 0 Then
-                                    pdf = pdf + Plan_Funk_Funk.AntalEkstra_I_Funktion(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Value.ToString)
+                                    oensketAntal = oensketAntal + Plan_Funk_Funk.AntalEkstra_I_Funktion(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Value.ToString)
                                 End If
                                 If InStr(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Value.ToString, "%%") > 0 Then
-                                    pdf = 0
+                                    oensketAntal = 0
                                 End If
 
                                 Dim Antal_Värde As Integer = 0
@@ -1044,18 +1044,18 @@ End_no_By_Time:
                                 Dim setcolor1 As Color = ColorTranslator.FromHtml(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("MinFarve").Value.ToString)
 
 
-                                If pdf > Antal_Värde Then
+                                If oensketAntal > Antal_Värde Then
 
                                     DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Style.BackColor = setcolor1
                                 End If
                                 Dim setcolor2 As Color = ColorTranslator.FromHtml(DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells("MaxFarve").Value.ToString)
 
-                                If pdf < Antal_Värde Then
+                                If oensketAntal < Antal_Värde Then
 
                                     DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Style.BackColor = setcolor2
                                 End If
 
-                                If pdf = 0 And Antal_Värde = 0 Then
+                                If oensketAntal = 0 And Antal_Värde = 0 Then
                                     DataGridView1.Rows(alle_x_fall + Ekstrarow).Cells(dagKolonne - 1).Style.BackColor = Color.LightGray
                                 End If
 

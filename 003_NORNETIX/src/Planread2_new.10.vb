@@ -221,7 +221,7 @@ Partial Public Class Planread2_new
         Tæller = 0
         Do
             tæller2 = 0
-            Dim y1311 As String
+            Dim soegCelle As String
             Do
                 y11 = tæller2
                 y21 = 2 + Tæller * 2
@@ -244,16 +244,16 @@ Partial Public Class Planread2_new
 
                 If Sog.Text.Trim <> "" Then
 
-                    y1311 = "*" & DataGridView1.Rows(y11).Cells(y21 - 1).Value.ToString.Replace("/", "*").Replace("(", "*").Replace(")", "*") & "*"
-                    If InStr(y1311, "*" & Sog.Text.ToUpper.Trim & "*") > 0 _
-                                OrElse InStr(y1311, "*" & Sog.Text.ToUpper.Trim & Environment.NewLine) > 0 _
-                                OrElse InStr(y1311, Environment.NewLine & Sog.Text.ToUpper.Trim & "*") > 0 _
-                                OrElse InStr(y1311, Environment.NewLine & Sog.Text.ToUpper.Trim & Environment.NewLine) > 0 _
-                                OrElse InStr(y1311, Environment.NewLine & Sog.Text.ToUpper.Trim & " ") > 0 _
-                                OrElse InStr(y1311, " " & Sog.Text.ToUpper.Trim & Environment.NewLine) > 0 _
-                                OrElse InStr(y1311, " " & Sog.Text.ToUpper.Trim & " ") > 0 _
-                                OrElse InStr(y1311, "*" & Sog.Text.ToUpper.Trim & " ") > 0 _
-                                OrElse InStr(y1311, " " & Sog.Text.ToUpper.Trim & "*") > 0 Then
+                    soegCelle = "*" & DataGridView1.Rows(y11).Cells(y21 - 1).Value.ToString.Replace("/", "*").Replace("(", "*").Replace(")", "*") & "*"
+                    If InStr(soegCelle, "*" & Sog.Text.ToUpper.Trim & "*") > 0 _
+                                OrElse InStr(soegCelle, "*" & Sog.Text.ToUpper.Trim & Environment.NewLine) > 0 _
+                                OrElse InStr(soegCelle, Environment.NewLine & Sog.Text.ToUpper.Trim & "*") > 0 _
+                                OrElse InStr(soegCelle, Environment.NewLine & Sog.Text.ToUpper.Trim & Environment.NewLine) > 0 _
+                                OrElse InStr(soegCelle, Environment.NewLine & Sog.Text.ToUpper.Trim & " ") > 0 _
+                                OrElse InStr(soegCelle, " " & Sog.Text.ToUpper.Trim & Environment.NewLine) > 0 _
+                                OrElse InStr(soegCelle, " " & Sog.Text.ToUpper.Trim & " ") > 0 _
+                                OrElse InStr(soegCelle, "*" & Sog.Text.ToUpper.Trim & " ") > 0 _
+                                OrElse InStr(soegCelle, " " & Sog.Text.ToUpper.Trim & "*") > 0 Then
                         DataGridView1.Rows(y11).Visible = True
                         Søgefundet = True
                         If dat = "Print" Then
