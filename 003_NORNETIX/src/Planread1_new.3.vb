@@ -327,7 +327,7 @@ Partial Public Class Planread1_new
             maxid = 0
         End If
         Array.Clear(ImportFunktioen, 0, ImportFunktioen.Length - 1)
-        Dim sda As String = ""
+        Dim hentKilder As String = ""
 
         For y = 0 To ds.Tables("Plan").Rows.Count - 1
             If ds.Tables("Plan").Rows(y).Item("Hent1").ToString <> "" Then
@@ -338,7 +338,7 @@ Partial Public Class Planread1_new
                             ImportFunktioen(y, 1) = ds.Tables("Plan").Rows(y).Item("Hent1")
                             ImportFunktioen(y, 2) = ""
                             If InStr(ds.Tables("Plan").Rows(y).Item("Hent1").ToString, "[") = 0 Then
-                                sda += ds.Tables("Plan").Rows(y).Item("Hent1") & Chr(253)
+                                hentKilder += ds.Tables("Plan").Rows(y).Item("Hent1") & Chr(253)
                             End If
 
                         End If
@@ -347,8 +347,8 @@ Partial Public Class Planread1_new
             End If
         Next
 
-        If sda <> "" Then
-            sda = sda.Trim(Chr(253))
+        If hentKilder <> "" Then
+            hentKilder = hentKilder.Trim(Chr(253))
 
             ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
 
@@ -361,7 +361,7 @@ Partial Public Class Planread1_new
             AuthF.Password = ParameterGrouddata.WsAuthPassword
 
             Try
-            Dim result As String() = ws_f.GetFunctionForAWeekV3(AuthF, Lokalnogle, sda, datotodate(Datestart.Value.Date), "Readonly").Split(Chr(253))
+            Dim result As String() = ws_f.GetFunctionForAWeekV3(AuthF, Lokalnogle, hentKilder, datotodate(Datestart.Value.Date), "Readonly").Split(Chr(253))
             For t = 0 To result.Length - 1
 
                 Dim t_string As String() = result(t).Split(";")
