@@ -315,8 +315,8 @@ Partial Public Class Planread2_new
                     ' Duty is looked up for the week of Datestart, not Date_. The result must hold
                     ' at least Dag + 1 comma entries, each with two "|" fields, or the indexing
                     ' below throws.
-                    Dim test As String = Plan_funk.Ansat_Vikar_7_dage(Datestart.Value.AddDays(0), allenavn(i, 10, 0), Plan_nr, dummy).ToString
-                    Dim ArrAnsat() As String = test.Split(",")
+                    Dim ansatDage As String = Plan_funk.Ansat_Vikar_7_dage(Datestart.Value.AddDays(0), allenavn(i, 10, 0), Plan_nr, dummy).ToString
+                    Dim ArrAnsat() As String = ansatDage.Split(",")
                     Dim ArrAnsatDag() As String = ArrAnsat(Dag).Split("|")
 
                     If ArrAnsatDag(0) = "0" AndAlso ArrAnsatDag(1) = "0" Then
