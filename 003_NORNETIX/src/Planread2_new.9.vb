@@ -137,8 +137,8 @@ Partial Public Class Planread2_new
         End If
     End Sub
     Private Sub PrintDenneUgeTESTToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PrintDenneUgeToolStripMenuItem.Click
-        Dim xx As New PrintOptions
-        xx.ShowDialog(Me)
+        Dim udskriftValg As New PrintOptions
+        udskriftValg.ShowDialog(Me)
 
         If PrintOptions.Cancel = True Then
             Return
