@@ -43,8 +43,8 @@ Module Plan_new_SingelCopyPaste
 
 
             If Plan_new.dgvData.Focused = True Then
-                Dim tmp11 As String = ""
-                Dim tmp As String = ""
+                Dim raekkeSkille As String = ""
+                Dim kopiTekst As String = ""
                 ' Row 0 is never copied or pasted. Each selected cell is followed by Chr(254).
                 ' Chr(255) goes before a row's first selected cell once an earlier row has been
                 ' scanned, so rows with no selection leave no empty line.
@@ -53,26 +53,26 @@ Module Plan_new_SingelCopyPaste
 
                         If Plan_new.dgvData.Rows(I).Cells(x).Selected = True Then
 
-                            If tmp11 = Chr(255) Then
-                                If tmp <> "" Then tmp = tmp + tmp11
-                                tmp11 = ""
+                            If raekkeSkille = Chr(255) Then
+                                If kopiTekst <> "" Then kopiTekst = kopiTekst + raekkeSkille
+                                raekkeSkille = ""
                             End If
                             If Plan_new.dgvData.Rows(I).Cells(x).Value IsNot Nothing Then
-                                tmp = tmp & Plan_new.dgvData.Rows(I).Cells(x).Value.ToString & Chr(254)
+                                kopiTekst = kopiTekst & Plan_new.dgvData.Rows(I).Cells(x).Value.ToString & Chr(254)
                             Else
-                                tmp = tmp & Chr(254)
+                                kopiTekst = kopiTekst & Chr(254)
                             End If
 
                         End If
 
                     Next x
-                    tmp11 = Chr(255)
+                    raekkeSkille = Chr(255)
                 Next
                 ' Clipboard.SetText throws on an empty string, which happens when nothing is
                 ' selected, and can throw while another process holds the clipboard. In both cases
                 ' the clipboard is left unchanged.
                 Try
-                    My.Computer.Clipboard.SetText(tmp)
+                    My.Computer.Clipboard.SetText(kopiTekst)
                 Catch ex As Exception
 
 
