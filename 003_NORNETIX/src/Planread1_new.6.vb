@@ -12,8 +12,8 @@ Partial Public Class Planread1_new
         ' dashes. Both cases need a data row, a column past the first, and a dated header tag.
         If VisAntalICelleBruger = "True" AndAlso (e.RowIndex > -1 AndAlso e.ColumnIndex > 0 AndAlso sender.Columns(e.ColumnIndex).HeaderCell.Tag IsNot Nothing) OrElse
             ((e.ColumnIndex > 0 AndAlso e.RowIndex > -1) AndAlso (sender.Columns(e.ColumnIndex).HeaderCell.Tag IsNot Nothing)) AndAlso (DGV1ST(e.RowIndex).CountFromFunctions IsNot Nothing AndAlso DGV1ST(e.RowIndex).CountFromFunctions.ToString.Trim(CType("-", Char())) <> "") Then
-            Dim datodatoString As DateTime = datetodato(sender.Columns(e.ColumnIndex).headercell.tag, "")
-            DenneDagsIndex = datodatoString.DayOfWeek - 1
+            Dim kolonneDato As DateTime = datetodato(sender.Columns(e.ColumnIndex).headercell.tag, "")
+            DenneDagsIndex = kolonneDato.DayOfWeek - 1
             ' DayOfWeek counts Sunday as 0, so this maps Monday..Sunday to 0..6 for the per-day
             ' arrays.
             If DenneDagsIndex = -1 Then DenneDagsIndex = 6
