@@ -106,7 +106,7 @@ Partial Public Class Plan_wish
             Lock(i) = Ds.Tables("Plan").Rows(i).Item("Lock").ToString
             For FunkR = 0 To FunktionValue.GetLength(0) - 1 Step 1
                 If FunktionValue(FunkR, 19) <> Nothing AndAlso FunktionValue(FunkR, 19) <> "False" Then
-                    If InStr(FunktionValue(FunkR, 19).ToString, "-") > 0 Then
+                    If InStr(FunktionValue(FunkR, 19), "-") > 0 Then
                         ' .NET counts Sunday as 0, so subtracting 1 makes Monday 0. Sunday becomes
                         ' -1 and is moved to 6. A Sunday therefore reads the seventh
                         ' dash-separated flag.
