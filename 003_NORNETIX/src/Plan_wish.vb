@@ -110,14 +110,14 @@ Partial Public Class Plan_wish
                         ' .NET counts Sunday as 0, so subtracting 1 makes Monday 0. Sunday becomes
                         ' -1 and is moved to 6. A Sunday therefore reads the seventh
                         ' dash-separated flag.
-                        Dim DayOfWeek As Integer = datetodato(Ds.Tables("Plan").Rows(i).Item("Dato"), "").DayOfWeek - 1
-                        If DayOfWeek = -1 Then
-                            DayOfWeek = 6
+                        Dim Dayweek As Integer = datetodato(Ds.Tables("Plan").Rows(i).Item("Dato"), "").DayOfWeek - 1
+                        If Dayweek = -1 Then
+                            Dayweek = 6
                         End If
                         ' The weekday pattern is split on "-" and indexed by weekday, so it needs
                         ' seven entries. A "1" in that position adds the function code to the
                         ' day's lock string.
-                        If FunktionValue(FunkR, 19).Split("-")(DayOfWeek) = "1" Then
+                        If FunktionValue(FunkR, 19).Split("-")(Dayweek) = "1" Then
                             Lock(i) &= FunktionValue(FunkR, 0) & "-"
                         End If
                     End If
