@@ -242,9 +242,9 @@ Partial Public Class Planread1_new
                             Symbol_text.BringToFront()
                             If Symbol_text.Visible = False OrElse Symbol_text.Text <> Symbol_pos_array_sub(2) Then
                                 Symbol_text.Text = Symbol_pos_array_sub(2)
-                                Dim e2 As Graphics = Me.CreateGraphics
-                                Symbol_text.Width = e2.MeasureString(Symbol_text.Text, Symbol_text.Font).Width
-                                e2.Dispose()
+                                Dim grafik As Graphics = Me.CreateGraphics
+                                Symbol_text.Width = grafik.MeasureString(Symbol_text.Text, Symbol_text.Font).Width
+                                grafik.Dispose()
                                 If mousepos.Y + Symbol_text.Height + 20 > Me.Height Then
                                     Symbol_text.Top = mousepos.Y - Symbol_text.Height
                                 Else
