@@ -294,7 +294,7 @@ Module PlanerHtml_new
                                     For j = 0 To Ans.Length - 1 Step 1
                                         ' A day with nobody left splits to one empty string, which
                                         ' is skipped here.
-                                        If Ans(j).ToString <> "" Then
+                                        If Ans(j) <> "" Then
                                             ' A user whose codes for the day come back no longer
                                             ' than the id plus 6 characters leaves the unassigned
                                             ' list at once. For id 123 that means 9 characters or
