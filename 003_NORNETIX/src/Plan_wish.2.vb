@@ -228,7 +228,7 @@ ExitSub:
                     Dim Drp As String = GetKoderFromDGV(c)
                     Dim DrpArr() As String = Drp.Split("þ")
                     For x As Integer = 0 To DrpArr.Length - 1
-                        Dim kk() As String = DrpArr(x).ToString.Split("|")
+                        Dim kk() As String = DrpArr(x).Split("|")
 
                         ' Lock(c) is wrapped in "-" so the first and last ids also match. Only
                         ' locked functions' codes are carried over, each marked ",1".

@@ -149,7 +149,7 @@ Partial Public Class Plan_wish
         TekstUd = "Du kan ikke gå videre forend konflikter er rettet:" & vbNewLine
 
         For i As Integer = 0 To tekst1.Count() - 1
-            TekstUd &= tekst1(i).ToString() & vbNewLine
+            TekstUd &= tekst1(i) & vbNewLine
         Next
 
         MsgBox(TekstUd)
