@@ -127,11 +127,11 @@ Public Class Send_besked
         Dim HTML_Email As String = ConvertToHTML(Me.rtf1, False, Filename_InsideAttachement)
 
 
-        Dim jusi As Int32 = 0
+        Dim i As Int32 = 0
 
-        For jusi = 0 To 100
-            If System.IO.File.Exists(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & Filename_InsideAttachement & jusi & ".jpeg") Then
-                HTML_Email = HTML_Email.Replace("file:///" & DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & Filename_InsideAttachement & jusi & ".jpeg", "cid:" & Filename_InsideAttachement & jusi & ".jpeg@123456")
+        For i = 0 To 100
+            If System.IO.File.Exists(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & Filename_InsideAttachement & i & ".jpeg") Then
+                HTML_Email = HTML_Email.Replace("file:///" & DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & Filename_InsideAttachement & i & ".jpeg", "cid:" & Filename_InsideAttachement & i & ".jpeg@123456")
             Else
                 Exit For
             End If
@@ -149,16 +149,16 @@ Public Class Send_besked
         ' Addresses are separated by ";". Entries that are empty after trimming are skipped. Each
         ' kept entry is trimmed.
         Mailadr = Til_box.Text.Split(";")
-        For jusi = 0 To Mailadr.Count - 1
-            If Mailadr(jusi).Trim <> "" Then
-                item.ToRecipients.Add(New Mailbox(Mailadr(jusi).Trim))
+        For i = 0 To Mailadr.Count - 1
+            If Mailadr(i).Trim <> "" Then
+                item.ToRecipients.Add(New Mailbox(Mailadr(i).Trim))
             End If
         Next
 
         Mailadr_memo = CC_box.Text.Split(";")
-        For jusi = 0 To Mailadr_memo.Count - 1
-            If Mailadr_memo(jusi).Trim <> "" Then
-                item.CcRecipients.Add(New Mailbox(Mailadr_memo(jusi).Trim))
+        For i = 0 To Mailadr_memo.Count - 1
+            If Mailadr_memo(i).Trim <> "" Then
+                item.CcRecipients.Add(New Mailbox(Mailadr_memo(i).Trim))
             End If
         Next
 
@@ -183,18 +183,18 @@ Public Class Send_besked
         ' The inline images are uploaded with the same index order and file names as the earlier
         ' cid: replacement. ContentId must equal the cid text in the HTML, or the picture will not
         ' show in the body.
-        For jusi = 0 To 100
+        For i = 0 To 100
             Dim attachment_inline As FileAttachment
-            If System.IO.File.Exists(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & Filename_InsideAttachement & jusi & ".jpeg") Then
-                attachment_inline = New FileAttachment(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & Filename_InsideAttachement & jusi & ".jpeg")
-                attachment_inline.ContentId = Filename_InsideAttachement & jusi & ".jpeg@123456"
+            If System.IO.File.Exists(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & Filename_InsideAttachement & i & ".jpeg") Then
+                attachment_inline = New FileAttachment(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & Filename_InsideAttachement & i & ".jpeg")
+                attachment_inline.ContentId = Filename_InsideAttachement & i & ".jpeg@123456"
                 Dim id As AttachmentId = Exchange_service.CreateAttachment(attachment_inline, elm)
                 elm.ChangeKey = id.RootItemChangeKey
-                If System.IO.File.Exists(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & Filename_InsideAttachement & jusi & ".jpeg") Then
+                If System.IO.File.Exists(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & Filename_InsideAttachement & i & ".jpeg") Then
                     Try
                         ' A temp image is removed once it is uploaded. A failed delete is ignored,
                         ' and the file is cleared on the next conversion.
-                        System.IO.File.Delete(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & Filename_InsideAttachement & jusi & ".jpeg")
+                        System.IO.File.Delete(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & Filename_InsideAttachement & i & ".jpeg")
                     Catch ex As Exception
                     End Try
                 End If
@@ -228,14 +228,14 @@ Public Class Send_besked
         message.Subject = Me.Emne.Text
         message.HtmlDescription = ConvertToHTML(Me.rtf1, False, "image")
 
-        Dim jusi As Int32 = 0
+        Dim i As Int32 = 0
 
         ' The WebDAV path uses the fixed image name "image", so the files are image0.jpeg,
         ' image1.jpeg and so on.
-        For jusi = 0 To 100
-            If System.IO.File.Exists(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & "image" & jusi & ".jpeg") Then
-                message.HtmlDescription = message.HtmlDescription.Replace("file:///" & DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & "image" & jusi & ".jpeg", "cid:" & "image" & jusi & ".jpeg")
-                message.AddAttachment(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & "image" & jusi & ".jpeg")
+        For i = 0 To 100
+            If System.IO.File.Exists(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & "image" & i & ".jpeg") Then
+                message.HtmlDescription = message.HtmlDescription.Replace("file:///" & DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & "image" & i & ".jpeg", "cid:" & "image" & i & ".jpeg")
+                message.AddAttachment(DrevC("n") & "\Nornetix\HOStemp\TempFiler\Upload\InsideHTML\" & "image" & i & ".jpeg")
 
             Else
                 Exit For
@@ -243,20 +243,20 @@ Public Class Send_besked
 
         Next
 
-        ' The item is created once, after all inline images are attached. jusi is now the number
+        ' The item is created once, after all inline images are attached. i is now the number
         ' of inline images.
         Dim href As String = resource.CreateItem(message).Response(0).HRef
 
         ' The two properties set each inline attachment's cid name and its MIME type "image/jpeg".
         Dim imageIndex As Int32
-        For imageIndex = 0 To jusi - 1
+        For imageIndex = 0 To i - 1
             resource.SetProperty(href & "/" & "image" & imageIndex & ".jpeg", "x3712001f", "http://schemas.microsoft.com/mapi/proptag/", "image" & imageIndex & ".jpeg")
             resource.SetProperty(href & "/" & "image" & imageIndex & ".jpeg", "x370e001f", "http://schemas.microsoft.com/mapi/proptag/", "image/jpeg")
         Next
 
         ' Ordinary attachments come from each list item's Tag, which holds the full file path.
-        For jusi = 0 To ListViewFiler.Items.Count() - 1
-            message.AddAttachment(ListViewFiler.Items(jusi).Tag)
+        For i = 0 To ListViewFiler.Items.Count() - 1
+            message.AddAttachment(ListViewFiler.Items(i).Tag)
         Next
         resource.SendMessage(message)
 
