@@ -234,16 +234,16 @@ Partial Public Module SchedulerModuleV3
                                 If balanceBaseline.ContainsKey(emp.ID) AndAlso weekIdx < balanceBaseline(emp.ID).Length Then
                                     r2Used = balanceBaseline(emp.ID)(weekIdx)
                                 End If
-                                ' innovation is the hours added this week beyond the baseline.
+                                ' addedHours is the hours added this week beyond the baseline.
                                 ' With HoursBalance=24, 16 weeks and weekIdx=4, the per-week
                                 ' budget is 24/12=2, so an employee already 2 or more hours above
                                 ' baseline is skipped.
-                                Dim innovation = r1Used - r2Used
+                                Dim addedHours = r1Used - r2Used
                                 ' Vurder: Hvis tilvækst >= resterende kapacitet pr. uge
-                                Dim innovoPerWeek = emp.HoursBalance / remWeeks
+                                Dim budgetPerWeek = emp.HoursBalance / remWeeks
                                 ' A zero or negative balance gives no budget, and then the
                                 ' employee is never skipped here.
-                                If innovation >= innovoPerWeek AndAlso innovoPerWeek > 0D Then
+                                If addedHours >= budgetPerWeek AndAlso budgetPerWeek > 0D Then
                                     skippedByWeeklyBudget += 1
                                     Continue For
                                 End If
