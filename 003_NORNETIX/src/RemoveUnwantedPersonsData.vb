@@ -50,7 +50,7 @@ Public Class RemovePerson
                 Dim IDD As Double = dds.Tables("Bruger").Rows(i).Item("UserId").ToString
 
 
-                Dim has2005 As String = "" '0 er plan 2004 og 1 er plan 2005
+                Dim fremtidigePlaner As String = ""
 
                 ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
                 'Her må jeg altså gå hele Planer_ansat igennem, og se om der er nye planer
@@ -59,7 +59,7 @@ Public Class RemovePerson
                     ' matching plan 11.
                     If InStr(UgeDel2, "-" & f1.ToString & "-") > 0 Then
                         If Plan_funk.Ansat_I_Fremtid_Som_Fast_Timelønnede_Paa_Min_1_Plan_UdenAutomatiskoprettelse(f1.ToString, dds.Tables("Bruger").Rows(i).Item("Plan_Ansat").ToString) = "Ja" Then
-                            has2005 = has2005 + (DatoHelper.Id2Plan(f1.ToString) & vbNewLine)
+                            fremtidigePlaner = fremtidigePlaner + (DatoHelper.Id2Plan(f1.ToString) & vbNewLine)
 
                         End If
 
@@ -83,7 +83,7 @@ Public Class RemovePerson
                 ' An empty Log counts as an old creation date, so the user can be deactivated. The
                 ' value is only set in ds3, which is never saved.
                 If ds3.Tables("Bruger1").Rows(0).Item("Log").ToString = "" Then ds3.Tables("Bruger1").Rows(0).Item("Log") = "20100101"
-                Dim ldable As Date = DatoHelper.datetodato(ds3.Tables("Bruger1").Rows(0).Item("Log"), "")
+                Dim oprettetDato As Date = DatoHelper.datetodato(ds3.Tables("Bruger1").Rows(0).Item("Log"), "")
 
                 ' Users whose name contains "admin", in any case, are never deactivated.
                 If ds3.Tables("Bruger1").Rows(0).Item("Navn").ToString.ToLower.IndexOf("admin") = -1 Then
@@ -99,9 +99,9 @@ Public Class RemovePerson
                         aktivetlog = aktivetldate
                     End If
 
-                    If has2005 = "" Then
+                    If fremtidigePlaner = "" Then
                         'Hvis man er oprettet mere end 2mnd siden
-                        If ldable < Date.Now.AddMonths(-2) Then
+                        If oprettetDato < Date.Now.AddMonths(-2) Then
                             'Og aktiveret mere end 2 mnd siden
                             If aktivetlog < Date.Now.AddMonths(-2) Then
                                 ' Plan_Ansat holds comma-separated entries with fields separated
