@@ -76,12 +76,12 @@ Partial Public Class RedigerData
 
         DsTjek = connect_db.SQL_conV2(query, "Bruger", "Opretpersonale Button1_Click", pp, False, True, "", "")
         Brugernavn.Text = Brugernavn.Text.Replace(Chr(31), "")
-        Dim str53 = Brugernavn.Text
+        Dim nytBrugernavn = Brugernavn.Text
         ' A duplicate user name aborts at once. It is not collected with the other errors. The
         ' comparison ignores case and Chr(31).
         For i = 0 To DsTjek.Tables("Bruger").Rows.Count - 1
-            Dim str54 = DsTjek.Tables("Bruger").Rows(i).Item("Bruger").ToString.ToLower.Trim(Chr(31)).Trim.Replace(Chr(31), "")
-            If str53.ToLower = str54 Then
+            Dim eksisterendeBrugernavn = DsTjek.Tables("Bruger").Rows(i).Item("Bruger").ToString.ToLower.Trim(Chr(31)).Trim.Replace(Chr(31), "")
+            If nytBrugernavn.ToLower = eksisterendeBrugernavn Then
                 MsgBox("Brugernavn eksisterer allerede ")
                 Exit Sub
 
@@ -326,19 +326,19 @@ Partial Public Class RedigerData
             ' Only at this point can 'Ikke ansat' be refused. Aktive and Plan_Ansat have already
             ' been changed in memory, but nothing is written until the saves below, so leaving
             ' here keeps the database unchanged.
-            Dim Str25 As String = ""
+            Dim fremtidigePlaner As String = ""
             ' Plan numbers 1 to 99 are checked. A plan is listed only if the person is employed
             ' there in the future and its number appears as "-n-" in the active plans string.
             For ii = 1 To 99
                 If Plan_funk.Ansat_I_Fremtid(ii, dstjek1.Tables("Bruger1").Rows(i).Item("Plan_Ansat").ToString, "", 0) = "Ja" Then
                     If InStr(XDSplaner, "-" & ii & "-") > 0 Then
-                        Str25 += DatoHelper.Id2Plan(ii) & vbNewLine
+                        fremtidigePlaner += DatoHelper.Id2Plan(ii) & vbNewLine
                     End If
                 End If
             Next
 
-            If Str25 <> "" Then
-                MsgBox("Du kan ikke ændre til 'Ikke ansat', da personen er aktiv på følgende plan(er):" + vbNewLine + Str25)
+            If fremtidigePlaner <> "" Then
+                MsgBox("Du kan ikke ændre til 'Ikke ansat', da personen er aktiv på følgende plan(er):" + vbNewLine + fremtidigePlaner)
                 Me.Cursor = Cursors.Default
                 Exit Sub
             End If
