@@ -122,7 +122,6 @@ Public Class SHFDaysFunctions
             ' Norm_dato_til sets dato2 and timelønnet. Exit For leaves only the inner loop.
             If dato3 = NormTimerAdminDS.Tables("Norm").Rows(i)("Id1").ToString Then
                 Dim Tempstring() As String = NormTimerAdminDS.Tables("Norm").Rows(i)("Tid").ToString.Split("|")
-                Dim TidString123 As String = NormTimerAdminDS.Tables("Norm").Rows(i)("Tid").ToString
                 For i2 = 0 To Tempstring.Count - 1
                     If Tempstring(i2) <> "" Then
                         Dim Tempstring3() As String = Tempstring(i2).ToString.Split(",")
