@@ -220,10 +220,10 @@ Public Class PrintDGV_Maaned_new_Personlig
                     ' The title's own height is measured so that its bottom sits 13 units above
                     ' the top margin.
                     e.Graphics.DrawString(PrintTitle, New Font(dgv.Font, FontStyle.Bold), Brushes.Black, e.MarginBounds.Left, e.MarginBounds.Top - e.Graphics.MeasureString(PrintTitle, New Font(dgv.Font, FontStyle.Bold), e.MarginBounds.Width).Height - 13)
-                    Dim text000 As String = "Plan " & Now.ToLongDateString & " " & Now.ToShortTimeString
+                    Dim printedAt As String = "Plan " & Now.ToLongDateString & " " & Now.ToShortTimeString
                     Dim fontSize As Single = 7
                     Dim fontFamily As New Font("Microsoft Sans Serif", fontSize)
-                    e.Graphics.DrawString(text000, New Font(fontFamily, FontStyle.Bold), Brushes.Black, e.MarginBounds.Left + (e.MarginBounds.Width - e.Graphics.MeasureString(text000, New Font(dgv.Font, FontStyle.Bold), e.MarginBounds.Width).Width), e.MarginBounds.Top - 50 - e.Graphics.MeasureString(PrintTitle, New Font(New Font(dgv.Font, FontStyle.Bold), FontStyle.Bold), e.MarginBounds.Width).Height - 13)
+                    e.Graphics.DrawString(printedAt, New Font(fontFamily, FontStyle.Bold), Brushes.Black, e.MarginBounds.Left + (e.MarginBounds.Width - e.Graphics.MeasureString(printedAt, New Font(dgv.Font, FontStyle.Bold), e.MarginBounds.Width).Width), e.MarginBounds.Top - 50 - e.Graphics.MeasureString(PrintTitle, New Font(New Font(dgv.Font, FontStyle.Bold), FontStyle.Bold), e.MarginBounds.Width).Height - 13)
 
                     ' The header row starts 50 units above the margin, which moves the whole grid
                     ' up.
