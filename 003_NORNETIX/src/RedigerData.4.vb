@@ -62,8 +62,8 @@ Partial Public Class RedigerData
         ' profession.
         Dim pp(4) As SqlParameter
         pp(0) = New SqlParameter("@Lokalnogle", ParameterGrouddata.Lokalnogle)
-        pp(1) = New SqlParameter("@UserID_tjekText", UserID_tjek.Text.ToString)
-        pp(2) = New SqlParameter("@FatherID_tjekText", FatherID_tjek.Text.ToString)
+        pp(1) = New SqlParameter("@UserID_tjekText", UserID_tjek.Text)
+        pp(2) = New SqlParameter("@FatherID_tjekText", FatherID_tjek.Text)
         pp(3) = New SqlParameter("@Afd", "")
         pp(4) = New SqlParameter("@Bet", "")
 
@@ -148,8 +148,8 @@ Partial Public Class RedigerData
         Me.Refresh()
 
 
-        pp(3) = New SqlParameter("@Afd", Afd.Text.ToString)
-        pp(4) = New SqlParameter("@Bet", Pro.Text.ToString)
+        pp(3) = New SqlParameter("@Afd", Afd.Text)
+        pp(4) = New SqlParameter("@Bet", Pro.Text)
         query = " SELECT TOP 1 * FROM Bet where Lnogle = @Lokalnogle   and Bet = @Bet"
         DsProf = connect_db.SQL_conV2(query, "Bet", "Opretpersonale Button1_Click", pp, False, True, "", "")
         Xprof = 0
@@ -206,41 +206,41 @@ Partial Public Class RedigerData
         Dim AdapterBruger_plan As SqlDataAdapter = Resultat_pl(1)
 
 
-        DsTjek.Tables("Bruger1").Rows(i).Item("Navn") = Navn.Text.ToString.Trim
+        DsTjek.Tables("Bruger1").Rows(i).Item("Navn") = Navn.Text.Trim
         ' An empty field is stored as a single Chr(160) and never as an empty string. The textbox
         ' is changed too.
-        If Adresse.Text.ToString = "" Then
+        If Adresse.Text = "" Then
             Adresse.Text = Chr(160)
         End If
-        DsTjek.Tables("Bruger1").Rows(i).Item("Adr") = Adresse.Text.ToString
+        DsTjek.Tables("Bruger1").Rows(i).Item("Adr") = Adresse.Text
 
-        If PostBy.Text.ToString = "" Then
+        If PostBy.Text = "" Then
             PostBy.Text = Chr(160)
         End If
-        DsTjek.Tables("Bruger1").Rows(i).Item("Postby") = PostBy.Text.ToString
+        DsTjek.Tables("Bruger1").Rows(i).Item("Postby") = PostBy.Text
 
-        If Tlffast.Text.ToString = "" Then
+        If Tlffast.Text = "" Then
             Tlffast.Text = Chr(160)
         End If
-        DsTjek.Tables("Bruger1").Rows(i).Item("Tlf") = Tlffast.Text.ToString
+        DsTjek.Tables("Bruger1").Rows(i).Item("Tlf") = Tlffast.Text
 
-        If Tlfmob.Text.ToString = "" Then
+        If Tlfmob.Text = "" Then
             Tlfmob.Text = Chr(160)
         End If
-        DsTjek.Tables("Bruger1").Rows(i).Item("Tlfmob") = Tlfmob.Text.ToString
-        If Lokal.Text.ToString = "" Then
+        DsTjek.Tables("Bruger1").Rows(i).Item("Tlfmob") = Tlfmob.Text
+        If Lokal.Text = "" Then
             Lokal.Text = Chr(160)
         End If
-        If Email.Text.ToString = "" Then
+        If Email.Text = "" Then
             Email.Text = Chr(160)
         End If
-        If Emailexch.Text.ToString = "" Then
+        If Emailexch.Text = "" Then
             Emailexch.Text = Chr(160)
         End If
 
         DsTjek.Tables("Bruger1").Rows(i).Item("LDAPTitle") = Titel.Text
-        DsTjek.Tables("Bruger1").Rows(i).Item("Mail") = Email.Text.ToString
-        DsTjek.Tables("Bruger1").Rows(i).Item("Exchange_Email") = Emailexch.Text.ToString
+        DsTjek.Tables("Bruger1").Rows(i).Item("Mail") = Email.Text
+        DsTjek.Tables("Bruger1").Rows(i).Item("Exchange_Email") = Emailexch.Text
         ' This literal password value means the stored password is left as it is. Any other value
         ' is encoded and overwrites Pass.
         If Password.Text <> "0#0#0#0#0#" Then
@@ -256,21 +256,21 @@ Partial Public Class RedigerData
                 ' With the hash login method the text is TripleDES-encrypted first and the web
                 ' service returns the stored hash. Otherwise Encoder produces the stored value
                 ' locally.
-                Dim hashtekst = h.NewHash(hc, TripleDES.Encrypt(Password.Text.ToString))
+                Dim hashtekst = h.NewHash(hc, TripleDES.Encrypt(Password.Text))
                 DsTjek.Tables("Bruger1").Rows(i).Item("Pass") = hashtekst
             Else
-                DsTjek.Tables("Bruger1").Rows(i).Item("Pass") = Encoder.Encodetext(Password.Text.ToString)
+                DsTjek.Tables("Bruger1").Rows(i).Item("Pass") = Encoder.Encodetext(Password.Text)
             End If
         End If
-        DsTjek.Tables("Bruger1").Rows(i).Item("Bruger") = Brugernavn.Text.ToString.Trim(Chr(31)).Trim
+        DsTjek.Tables("Bruger1").Rows(i).Item("Bruger") = Brugernavn.Text.Trim(Chr(31)).Trim
 
         If Fastnr.Checked = True Then
             DsTjek.Tables("Bruger1").Rows(i).Item("Fnr") = "F"
         Else
             DsTjek.Tables("Bruger1").Rows(i).Item("Fnr") = "M"
         End If
-        dstjek1.Tables("Bruger1").Rows(i).Item("Lokal") = Lokal.Text.ToString
-        dstjek1.Tables("Bruger1").Rows(i).Item("ID") = Ini.Text.ToString.Trim(Chr(31)).Trim()
+        dstjek1.Tables("Bruger1").Rows(i).Item("Lokal") = Lokal.Text
+        dstjek1.Tables("Bruger1").Rows(i).Item("ID") = Ini.Text.Trim(Chr(31)).Trim()
         dstjek1.Tables("Bruger1").Rows(i).Item("Bet") = Xprof
         dstjek1.Tables("Bruger1").Rows(i).Item("Afd") = Xafd
         If Lja.Checked = True Then
@@ -355,8 +355,8 @@ Partial Public Class RedigerData
         For i = 0 To Personale.Rows.Count - 1
 
             If UserID_tjek.Text = Personale.Rows(i).Cells("Id1").Value Then
-                Personale.Rows(i).Cells("Navn").Value = Navn.Text.ToString.Trim(Chr(31)).Trim()
-                Personale.Rows(i).Cells("ID").Value = Ini.Text.ToString.Trim(Chr(31)).Trim()
+                Personale.Rows(i).Cells("Navn").Value = Navn.Text.Trim(Chr(31)).Trim()
+                Personale.Rows(i).Cells("ID").Value = Ini.Text.Trim(Chr(31)).Trim()
                 Exit For
             End If
         Next
