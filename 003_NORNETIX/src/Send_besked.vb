@@ -122,7 +122,7 @@ Public Class Send_besked
         ' A per-send image name built from the date, the short time with colons removed, and the
         ' seconds. For example, 14:05 with second 7 gives ...14057. Image files are this name plus
         ' index plus ".jpeg".
-        Dim Filename_InsideAttachement As String = datotodate(Date.Now.ToShortDateString) & Date.Now.ToShortTimeString.ToString.Replace(":", "") & Date.Now.Second
+        Dim Filename_InsideAttachement As String = datotodate(Date.Now.ToShortDateString) & Date.Now.ToShortTimeString.Replace(":", "") & Date.Now.Second
 
         Dim HTML_Email As String = ConvertToHTML(Me.rtf1, False, Filename_InsideAttachement)
 

@@ -150,7 +150,7 @@ Public Class Send_besked_Reply_Forward_EWS
         ' This stamp prefixes every inline image name, so one send's images stay apart from
         ' another's. For example, short time 14:05 at second 7 adds "14057" after the date part.
         ' Seconds are not zero-padded.
-        Dim folder As String = datotodate(System.DateTime.Now.ToShortDateString) & System.DateTime.Now.ToShortTimeString().ToString().Replace(":", "") & System.DateTime.Now.Second
+        Dim folder As String = datotodate(System.DateTime.Now.ToShortDateString) & System.DateTime.Now.ToShortTimeString().Replace(":", "") & System.DateTime.Now.Second
         Dim html As String = ConvertToHTML(rtf1, False, folder)
         Dim i As Integer = 0
 

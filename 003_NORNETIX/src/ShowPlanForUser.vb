@@ -33,7 +33,7 @@ Public Class ShowPlanForUser
         FirstDay = FirstDay.AddDays(-FindFirstSunDay - 7)
         Dim CountToFindDay As Integer = -1
         For i = 0 To 20
-            DataGridView1.Columns.Add(FirstDay.AddDays(i).ToShortDateString.ToString, DatoHelper.Dagiugen(FirstDay.AddDays(i).DayOfWeek, False) & Chr(13) & Chr(10) & FirstDay.AddDays(i).ToShortDateString.ToString)
+            DataGridView1.Columns.Add(FirstDay.AddDays(i).ToShortDateString, DatoHelper.Dagiugen(FirstDay.AddDays(i).DayOfWeek, False) & Chr(13) & Chr(10) & FirstDay.AddDays(i).ToShortDateString)
             ' The header Tag holds the integer date used in the SQL range filters and every date
             ' comparison below. Column 0 and the last column bound the window.
             DataGridView1.Columns(DataGridView1.Columns.Count - 1).HeaderCell.Tag = DatoHelper.datotodate(FirstDay.AddDays(i).ToShortDateString)
