@@ -389,7 +389,7 @@ Public Class PrintDGV_Maaned_new_Personlig
                 ' Paints a 400-unit white band right of the last column's right edge (left plus
                 ' twice its width). This covers text that spilled from the extra 20 units of
                 ' width.
-                e.Graphics.FillRectangle(New SolidBrush(Color.White), New Rectangle(CType(ColumnLefts(ColumnIndex - 1) + (ColumnWidths(ColumnIndex - 1) * 2) + 1, Integer), CType(Top - CellHeight, Short), CType(400, Integer), CellHeight))
+                e.Graphics.FillRectangle(New SolidBrush(Color.White), New Rectangle(CType(ColumnLefts(ColumnIndex - 1) + (ColumnWidths(ColumnIndex - 1) * 2) + 1, Integer), CType(Top - CellHeight, Short), 400, CellHeight))
 
                 RowPos += CType(1, Short)
 

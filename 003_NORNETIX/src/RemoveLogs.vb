@@ -32,7 +32,7 @@ Public Class RemoveLogs
                 ' Quotes are doubled because the key is pasted inside '...' literals in the
                 ' statements below. An apostrophe in the key would otherwise end the literal
                 ' early.
-                Dim nogleSql As String = Replace(CStr(ParameterGrouddata.Lokalnogle), "'", "''")
+                Dim nogleSql As String = Replace(ParameterGrouddata.Lokalnogle, "'", "''")
 
                 Try
                     ' Log rows older than 6 months are deleted, except Kompetence pages and
