@@ -100,8 +100,7 @@ Partial Public Module SchedulerModuleV2
 
                 ' An id that is not a key in UgeplanKoderData gives "", the same result as no id.
                 If Not String.IsNullOrEmpty(kodeId) AndAlso UgeplanKoderData.ContainsKey(kodeId) Then
-                    Dim vagtkode = UgeplanKoderData(kodeId)
-                    Return vagtkode
+                    Return UgeplanKoderData(kodeId)
                 End If
             Catch ex As Exception
                 Console.WriteLine($"[WARNING] Fejl ved hentning af Ugeplan koder: {ex.Message}")
