@@ -77,7 +77,7 @@ Public Class Printplanread2_new
 
     Private Sub Printplanread2_new_Load(sender As Object, e As EventArgs) Handles Me.Load
         Try
-            Dim hep As String = Write_to_file_txt.Get_value_from_txt("PrintPlan")
+            Dim PrintPlan As String = Write_to_file_txt.Get_value_from_txt("PrintPlan")
             ' Clearing every box first means only days named in the saved setting end up checked.
             ' Each change fires its CheckedChanged handler, so the day flags follow; Lørdag and
             ' Søndag start unchecked, so their flags are cleared here.
@@ -91,40 +91,40 @@ Public Class Printplanread2_new
             PrintOptionsread2_new.lørdag = 0
             PrintOptionsread2_new.søndag = 0
 
-            If InStr(hep, "man") > 0 Then
+            If InStr(PrintPlan, "man") > 0 Then
 
                 Mandag.Checked = True
             End If
-            If InStr(hep, "tir") > 0 Then
+            If InStr(PrintPlan, "tir") > 0 Then
 
                 Tirsdag.Checked = True
             End If
-            If InStr(hep, "ons") > 0 Then
+            If InStr(PrintPlan, "ons") > 0 Then
 
                 Onsdag.Checked = True
             End If
-            If InStr(hep, "tors") > 0 Then
+            If InStr(PrintPlan, "tors") > 0 Then
 
                 Torsdag.Checked = True
             End If
-            If InStr(hep, "fre") > 0 Then
+            If InStr(PrintPlan, "fre") > 0 Then
 
                 Fredag.Checked = True
             End If
-            If InStr(hep, "lor") > 0 Then
+            If InStr(PrintPlan, "lor") > 0 Then
 
                 Lørdag.Checked = True
             End If
-            If InStr(hep, "son") > 0 Then
+            If InStr(PrintPlan, "son") > 0 Then
 
                 Søndag.Checked = True
             End If
             ' Portrait is tested last, so it wins if both words appear. If neither appears, the
             ' designer default Portrait stays.
-            If InStr(hep, "Landscape") > 0 Then
+            If InStr(PrintPlan, "Landscape") > 0 Then
                 Landscape.Checked = True
             End If
-            If InStr(hep, "Portrait") > 0 Then
+            If InStr(PrintPlan, "Portrait") > 0 Then
                 Portrait.Checked = True
             End If
 
@@ -132,7 +132,7 @@ Public Class Printplanread2_new
             ' Mid is 1-based, so InStr plus one is the position just past the first colon. For
             ' example, "...:12" gives 12. A value outside 7–20 or a non-number throws, the Catch
             ' swallows it, and the day settings above remain.
-            Tekststr.Value = CDec(Mid(hep, InStr(hep, ":") + 1, 2))
+            Tekststr.Value = CDec(Mid(PrintPlan, InStr(PrintPlan, ":") + 1, 2))
         Catch
 
         End Try
