@@ -597,8 +597,7 @@ Partial Public Module SchedulerModuleV3
                     ' Tjek data-drevet om denne vagt er blokeret
                     Dim hasPrefBlock = False
                     For Each spec In weekendFunctions
-                        Dim piP = IsBlockedByPreferences(emp, cDay, spec, False)
-                        If piP Then
+                        If IsBlockedByPreferences(emp, cDay, spec, False) Then
                             hasPrefBlock = True
                             Exit For
                         End If
