@@ -85,32 +85,32 @@ Module SaldiTest
         End If
 
 
-        Dim testob As New Helper.PersonVirtually
-        testob.topInstitutionId = TopInst
-        testob.institutionId = Inst
-        testob.employeeId = employeeid
-        testob.ExemptHolydays = ExemptHolidays
-        testob.departmentId = Afsnit
-        testob.shifts = Records
+        Dim person As New Helper.PersonVirtually
+        person.topInstitutionId = TopInst
+        person.institutionId = Inst
+        person.employeeId = employeeid
+        person.ExemptHolydays = ExemptHolidays
+        person.departmentId = Afsnit
+        person.shifts = Records
         ' Dat must be yyyyMMdd with at least 8 characters. It becomes yyyy-MM-dd.
-        testob.calculationDate = Dat.Substring(0, 4) & "-" & Dat.Substring(4, 2) & "-" & Dat.Substring(6, 2)
-        Dim JSONString As Object = Newtonsoft.Json.JsonConvert.SerializeObject(testob)
+        person.calculationDate = Dat.Substring(0, 4) & "-" & Dat.Substring(4, 2) & "-" & Dat.Substring(6, 2)
+        Dim JSONString As Object = Newtonsoft.Json.JsonConvert.SerializeObject(person)
         Dim requestPayload = System.Text.Encoding.UTF8.GetBytes(JSONString)
         Try
             ' If the request or parsing throws, this Catch ignores it and the function returns
             ' Nothing.
-            Dim job3 = Newtonsoft.Json.JsonConvert.DeserializeObject(Helper.SendRequest(uri, requestPayload, "application/json", "POST"))
+            Dim response = Newtonsoft.Json.JsonConvert.DeserializeObject(Helper.SendRequest(uri, requestPayload, "application/json", "POST"))
             Try
-                Dim test1 As String = ""
+                Dim saldi As String = ""
                 ' The loop count is read from the response's last property while values come
                 ' from "buckets", so "buckets" must be the last property in the response.
-                For t = 0 To job3.Last.First.Count - 1
-                    Dim Type = (job3("buckets")(t)("shiftCounter"))
-                    Dim Earn As String = (job3("buckets")(t)("earned"))
+                For t = 0 To response.Last.First.Count - 1
+                    Dim Type = (response("buckets")(t)("shiftCounter"))
+                    Dim Earn As String = (response("buckets")(t)("earned"))
                     If Earn Is Nothing Then
                         Earn = 0
                     End If
-                    Dim Spent As String = (job3("buckets")(t)("spent"))
+                    Dim Spent As String = (response("buckets")(t)("spent"))
                     If Spent Is Nothing Then
                         Spent = 0
                     End If
@@ -194,10 +194,10 @@ Module SaldiTest
                     End If
                     ' Each entry is label|earned|spent|type|Dat with two decimals, and entries
                     ' are joined by "#".
-                    test1 += txt & "|" & FormatNumber(EarnDec, 2) & "|" & FormatNumber(SpentDec, 2) & "|" & Type & "|" & Dat & "#"
+                    saldi += txt & "|" & FormatNumber(EarnDec, 2) & "|" & FormatNumber(SpentDec, 2) & "|" & Type & "|" & Dat & "#"
                 Next
                 ' Removes the trailing "#". An empty bucket list gives "".
-                Return test1.Trim("#")
+                Return saldi.Trim("#")
             Catch ex As Exception
                 ' Errors while reading buckets show a message box, and the function then
                 ' returns Nothing.
