@@ -33,7 +33,7 @@ Module SaldiTest
                 DGV.AllowUserToAddRows = False
                 ' Fields from index 2 onward are read as Fra, Til, Kode triples, so the count
                 ' after the first two fields must be a multiple of three.
-                Dim Split() As String = CType(CellValue(DGV2LineNumber, tjek, 2), String).Trim(",").Split("|")
+                Dim Split() As String = CellValue(DGV2LineNumber, tjek, 2).Trim(",").Split("|")
                 DGV.Columns.Add("Fra", "Fra")
                 DGV.Columns.Add("Til", "Til")
                 DGV.Columns.Add("Kode", "Kode")
@@ -43,7 +43,7 @@ Module SaldiTest
                 Dim Records3 As New List(Of HelperClass.Record)
                 ' Column tjek is dated Dat plus (tjek2 - 1) days, and tjek2 restarts after 7,
                 ' so columns 0 to 6 cover Dat to Dat+6 and column 7 is dated Dat again.
-                Records3 = MakeRecords(DGV, CType(DatoHelper.datotodate(CType(DatoHelper.datetodato(Dat, "").AddDays(tjek2 - 1), String)), String), Inst, Afscode, Tjnr, BeregningsRegel, "")
+                Records3 = MakeRecords(DGV, DatoHelper.datotodate(CType(DatoHelper.datetodato(Dat, "").AddDays(tjek2 - 1), String)), Inst, Afscode, Tjnr, BeregningsRegel, "")
                 For tjek3 = 0 To Records3.Count - 1
 
                     Dim R1 As New HelperClass.Record
