@@ -1,15 +1,15 @@
 Public Class SeVagtSedler
     Dim plannr As String
     Private Sub SeVagtSedler_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim AtivePlans As String
+        Dim ActivePlans As String
         plannr = ""
 
-        AtivePlans = FindActivePlans()
+        ActivePlans = FindActivePlans()
         For i = 0 To 100
             If Ansat_I_Fremtid(i, Logon_user.PlanAnsat, "", 0) = "Ja" Then
                 ' Plan numbers 0 to 100 are checked. A plan counts only if the user is on it and
                 ' it appears as "-n-" in the active list.
-                If InStr(AtivePlans, "-" & i & "-") > 0 Then
+                If InStr(ActivePlans, "-" & i & "-") > 0 Then
                     plannr += i & "-"
                 End If
             End If
