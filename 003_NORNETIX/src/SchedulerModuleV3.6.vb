@@ -235,7 +235,7 @@ Partial Public Module SchedulerModuleV3
         Dim fairShare As Double = If(eligibleCount > 0, CDbl(totalNeed) / eligibleCount, 1.0)
 
         ' Trin 4: Multiplicér med faktor og rund op
-        Dim factor As Double = If(isFirstPass, MAX_ASSIGNMENT_FACTOR, 2.0)
+        Dim factor As Double = If(isFirstPass, MAX_ASSIGNMENT_FACTOR, MAX_ASSIGNMENT_FACTOR_ROUND2)
         ' Rounds up, so 10 needed days over 8 employees gives 1.25 × 1.5 = 1.875, capped at 2 in
         ' pass 1, and 1.25 × 2.0 = 2.5, capped at 3 in pass 2.
         Dim maxCap As Integer = CInt(Math.Ceiling(fairShare * factor))
