@@ -23,11 +23,8 @@ Public Class Signatur
     Private Sub Gem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Gem.Click
         Dim myds As DataSet = New DataSet
         Dim da As SqlDataAdapter
-        Dim dt As DataSet
         Dim dr As DataRow
         Dim res() As Object
-
-        dt = New DataSet
 
         res = connect_db.SQL_con("Select TOP 1 * from Bruger_planer where Lnogle = '" & Lokalnogle & "' and UserID = " & Plan_funk.Logon_user.Id1, "Signatur", System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " " & System.Reflection.MethodBase.GetCurrentMethod().Name, Nothing, True, True, "", "")
 
