@@ -25,7 +25,7 @@ Public Class RemovePerson
             End If
 
 
-            Dim SQL, testnr, UgeDel2 As String
+            Dim SQL, UgeDel2 As String
 
             Dim conn As New SqlClient.SqlConnection
             conn.ConnectionString = DatoHelper.conn(0)

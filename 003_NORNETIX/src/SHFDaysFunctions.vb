@@ -161,7 +161,6 @@ Public Class SHFDaysFunctions
             OrElse (DSshf.Tables("SHFDays").Rows(i)("Tjnr").ToString = SingleUser.Tjnr AndAlso DSshf.Tables("SHFDays").Rows(i)("TopInst").ToString = ParameterGrouddata.TopInst AndAlso DSshf.Tables("SHFDays").Rows(i)("Inst").ToString = SingleUser.Inst AndAlso DSshf.Tables("SHFDays").Rows(i)("PlannedDat").ToString >= Norm_dato_fraCurrent AndAlso DSshf.Tables("SHFDays").Rows(i)("PlannedDat").ToString <= PlanDayLast) Then
                 Dim dX As Date = DatoHelper.datetodato(DSshf.Tables("SHFDays").Rows(i)("PlannedDat").ToString, "")
                 Dim dFirstDay As Date = DatoHelper.datetodato(DSshf.Tables("SHFDays").Rows(i)("OrgDate").ToString, "")
-                Dim SpanDays As TimeSpan = dX - dFirstDay
                 Dim lok As Boolean = False
                 ' A day counts as takeable only if it is planned inside the window and the
                 ' original date is no more than three months earlier. For example, planned

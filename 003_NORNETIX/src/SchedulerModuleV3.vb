@@ -122,7 +122,6 @@ Partial Public Module SchedulerModuleV3
 
             ' 1) Byg medarbejder-listen (gem Excel-rækkefølge for indeksbaseret adgang)
             Dim staff = New List(Of SchedulerModuleV2.EmployeeInfo)()
-            Dim totalDays = weeks * 7
             For i As Integer = 0 To medarbejdere.GetLength(0) - 1
                 ' The first row with a blank ID ends the table, and any rows after it are ignored,
                 ' not skipped.

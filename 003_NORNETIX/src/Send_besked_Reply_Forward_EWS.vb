@@ -625,7 +625,6 @@ Public Class Send_besked_Reply_Forward_EWS
         OpenFileDialogupload.FileName = ""
         OpenFileDialogupload.Filter = "|*.*"
         Dim DialogResult As DialogResult = OpenFileDialogupload.ShowDialog
-        Dim FilePath As String = OpenFileDialogupload.FileName
 
         If Not (DialogResult = Windows.Forms.DialogResult.Cancel) Then
 

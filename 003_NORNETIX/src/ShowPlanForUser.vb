@@ -125,7 +125,6 @@ Public Class ShowPlanForUser
                 ' The size is fixed, so at most 500 functions plus the closing entry fit. Column
                 ' 22 is never filled.
                 Dim ShiftFunktion(500, 30) As String
-                Dim MangeValgteFunk(500, 30) As String
                 Dim Cont As Integer = 0
                 For rowCount1 = 0 To TempPlan.Length - 1
                     Cont = 0
