@@ -7,8 +7,6 @@ Module KMDString
         Dim Antalpos As Integer = -1
         ' Indices 0 to 1000 are read, so the loaded table must hold at least 1001 entries.
         For I As Integer = 0 To 1000
-            Dim t = ReadFileKmd.DataTableKMD(I)
-
             ' The table side is trimmed and lowercased but the argument is only lowercased, so
             ' callers must pass the record type and field name without padding.
             If ReadFileKmd.DataTableKMD(I).Individ IsNot Nothing AndAlso ReadFileKmd.DataTableKMD(I).Individ.ToLower().Trim() = Individ.ToLower() AndAlso ReadFileKmd.DataTableKMD(I).Datanavn.ToLower().Trim() = Datanavn.ToLower() Then
