@@ -494,8 +494,7 @@ Partial Public Module SchedulerModuleV3
             ' Depends on _currentStaff being set and non-empty. The expected share grows linearly
             ' by week: weekIndex=1 of 4 weeks with quota 8 expects 4, and 3 assigned adds +50.
             Dim expectedSoFar As Double = (weekIndex + 1) / (_currentStaff.First().Schedule.Length \ 7) * totalQuota
-            Dim deficit As Integer = assignedCount
-            score += (expectedSoFar - deficit) * 50
+            score += (expectedSoFar - assignedCount) * 50
         End If
 
         ' 3. Heavy load spreading: -20 pr. heavy vagt i denne uge - SKIP for BalanceDay
