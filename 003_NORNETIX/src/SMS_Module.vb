@@ -102,8 +102,7 @@ Module SMS_Module
                 da3.SelectCommand.Parameters.AddWithValue("@Lnogle", "" & ParameterGrouddata.Lokalnogle)
                 da3.Fill(ds3, "SMS")
 
-                Dim myrow As Integer = ds3.Tables("SMS").Rows.Count - 1
-                For i = 0 To myrow
+                For i = 0 To ds3.Tables("SMS").Rows.Count - 1
                     Dim submit As String = "Nej"
                     ' SMS holds entries like "Type,weeks" separated by "|". Entries one character
                     ' long or shorter are ignored. For date-based types, Celle(1) is a number of
