@@ -278,23 +278,23 @@ Partial Module SchedulerModule
         Private Function WeekendFairnessScore(emp As EmployeeInfo, day As Integer, funcName As String, week As Integer) As Double
             If Not OverlapsWeekendWindow(_specs, day, funcName) Then Return 1.0
 
-            Dim myWes = 0
+            Dim myWeekends = 0
             ' Only weeks before the current one count. In week 0 the gap is 0 and the score is
             ' neutral 1.0.
             For w = 0 To week - 1
-                If emp.WeekendWorkedWeek(w) Then myWes += 1
+                If emp.WeekendWorkedWeek(w) Then myWeekends += 1
             Next
 
-            Dim avgWes = 0
+            Dim totalWeekends = 0
             For Each other In _staff
                 For w = 0 To week - 1
-                    If other.WeekendWorkedWeek(w) Then avgWes += 1
+                    If other.WeekendWorkedWeek(w) Then totalWeekends += 1
                 Next
             Next
             ' Math.Max keeps an empty staff list from dividing by zero.
-            Dim avg = avgWes / Math.Max(1.0, CDbl(_staff.Count))
+            Dim avg = totalWeekends / Math.Max(1.0, CDbl(_staff.Count))
 
-            Dim gap = CDbl(myWes) - avg
+            Dim gap = CDbl(myWeekends) - avg
 
             ' Example: 1 weekend worked against an average of 2 gives gap -1 and score 1.8.
             If gap < -0.5 Then Return 1.8
