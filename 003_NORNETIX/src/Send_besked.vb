@@ -714,8 +714,8 @@ Public Class Send_besked
         If droppedFileList Is Nothing Then Exit Sub
 
         For Each fileItem As String In droppedFileList
-            Dim di As New IO.FileInfo(fileItem)
-            Dim filenavn As String = di.FullName
+            Dim fi As New IO.FileInfo(fileItem)
+            Dim filenavn As String = fi.FullName
             Dim FileExt As String = filenavn.Substring(filenavn.LastIndexOf(".") + 1, filenavn.Length - filenavn.LastIndexOf(".") - 1)
             Dim ico As Bitmap = IconHandler.IconFromExtension(FileExt, IconSize.Small).ToBitmap()
             Me.imageListSmall.Images.Add(ico)
