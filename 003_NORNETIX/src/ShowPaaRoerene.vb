@@ -3,7 +3,6 @@ Imports System.Data.SqlClient
 Public Class ShowPaaRoerene
     Public Shared Id1 As Integer
     Private Sub ShowPaaRoerene_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim ds3 = New DataSet
         ' Load sql data here 
         Dim raw As Byte()
         raw = Convert.FromBase64String(CType(connect_db.SQL_con("SELECT top 1 Bruger_a.*, Bruger_planer.* FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = UserID  where Lnogle = '" & Replace(ParameterGrouddata.Lokalnogle, "'", "''") & "' and Id1 = " & Id1 & "", "Bruger", "ShowPaaRoerene_Load", Nothing, False, True, "", ""), DataSet).Tables("Bruger").Rows(0).Item("PaaroerText").ToString)
