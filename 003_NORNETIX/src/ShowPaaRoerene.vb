@@ -18,9 +18,9 @@ Public Class ShowPaaRoerene
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        Dim params = connect_db.SQL_con("SELECT top 1 * From Bruger_a  where  Id1 = " & Id1 & "", "Bruger", "", Nothing, True, True, "", "")
-        Dim ds3 As DataSet = params(0)
-        Dim da3 As SqlDataAdapter = params(1)
+        Dim res = connect_db.SQL_con("SELECT top 1 * From Bruger_a  where  Id1 = " & Id1 & "", "Bruger", "", Nothing, True, True, "", "")
+        Dim ds3 As DataSet = res(0)
+        Dim da3 As SqlDataAdapter = res(1)
         Dim raw As Byte() = TripleDES.Encrypt(TextBox1.Text)
         ds3.Tables("Bruger").Rows(0).Item("PaaroerText") = Convert.ToBase64String(raw)
         connect_db.SQL_SaveDataset(ds3, da3, "Bruger", "ShowPaaRoerene_save", Nothing, True, "", "", "")
