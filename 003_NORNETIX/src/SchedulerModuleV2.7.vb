@@ -135,7 +135,7 @@ Partial Public Module SchedulerModuleV2
             Dim totalDaysForCodes = weeks * 7
             ' Brackets are stripped so the IDs match the form used with
             ' ExtractEmployeeCodesFromString further down.
-            Dim employeeIds = staff.Select(Function(e) e.ID.ToString().Trim({"["c, "]"c})).ToArray()
+            Dim employeeIds = staff.Select(Function(e) e.ID.Trim({"["c, "]"c})).ToArray()
             Dim ugeplanKoder As String(,) = Nothing
 
             ' If this fails, ugeplanKoder stays Nothing. Shifts from the r-columns still load, but
@@ -320,7 +320,7 @@ Partial Public Module SchedulerModuleV2
                                             ' directly to its first dimension. History days are
                                             ' never looked up here.
                                             Dim itemsStr = ugeplanKoder(dayIndex, 0)
-                                            Dim empIdNormalized = emp.ID.ToString().Trim({"["c, "]"c})
+                                            Dim empIdNormalized = emp.ID.Trim({"["c, "]"c})
                                             Dim extractedKoderStr = ExtractEmployeeCodesFromString(itemsStr, empIdNormalized)
                                             If Not String.IsNullOrEmpty(extractedKoderStr) Then
                                                 ' For ScheduleUgeplanKodeId: Sæt VagtNavn|Kode (uden empId)
@@ -393,7 +393,7 @@ Partial Public Module SchedulerModuleV2
                             ElseIf dayIndex >= 0 AndAlso dayIndex < emp.Schedule.Length AndAlso ugeplanKoder IsNot Nothing AndAlso dayIndex < ugeplanKoder.GetLength(0) Then
                                 ' Ingen gyldig vagt: vis arbejdstidskoden fra ugeplanen som planlagt
                                 Dim itemsStr = ugeplanKoder(dayIndex, 0)
-                                Dim empIdNormalized = emp.ID.ToString().Trim({"["c, "]"c})
+                                Dim empIdNormalized = emp.ID.Trim({"["c, "]"c})
                                 Dim empCodes = ExtractEmployeeCodesFromString(itemsStr, empIdNormalized)
                                 If Not String.IsNullOrEmpty(empCodes) Then
                                     Dim pipeIdx = empCodes.IndexOf("]|")
@@ -459,7 +459,7 @@ Partial Public Module SchedulerModuleV2
                     For dayIdx As Integer = 0 To totalDaysForCodes - 1
                         If dayIdx < extraEmp.Schedule.Length AndAlso extraEmp.Schedule(dayIdx) = "-" AndAlso dayIdx < ugeplanKoder.GetLength(0) Then
                             Dim itemsStr = ugeplanKoder(dayIdx, 0)
-                            Dim empIdNormalized = extraEmp.ID.ToString().Trim({"["c, "]"c})
+                            Dim empIdNormalized = extraEmp.ID.Trim({"["c, "]"c})
                             Dim empCodes = ExtractEmployeeCodesFromString(itemsStr, empIdNormalized)
                             If Not String.IsNullOrEmpty(empCodes) Then
                                 Dim pipeIdx = empCodes.IndexOf("]|")

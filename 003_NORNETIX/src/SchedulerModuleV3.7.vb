@@ -156,7 +156,7 @@ Partial Public Module SchedulerModuleV3
                                     ' The DB code is looked up for the calendar date of this day,
                                     ' counted from _schedulingFromDate. Only the first cell of the
                                     ' result is kept.
-                                    Dim kodeIDlocalPreSched(,) As String = CodeToFromDB.GetUserCodeFromDB(1, emp.ID.ToString.Split("["), DayToDate(dayIndex, _schedulingFromDate), False, False)
+                                    Dim kodeIDlocalPreSched(,) As String = CodeToFromDB.GetUserCodeFromDB(1, emp.ID.Split("["), DayToDate(dayIndex, _schedulingFromDate), False, False)
                                     emp.ScheduleUgeplanKodeId(dayIndex) = kodeIDlocalPreSched(0, 0)
 
                                     anzahlVagtIDSat += 1
