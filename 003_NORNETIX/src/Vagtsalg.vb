@@ -119,12 +119,12 @@ Public Class Vagtsalg
         VTSdgv.Columns("Kompetence").Visible = False
         VTSdgv.Columns.Add("VagtID", "VagtID")
         VTSdgv.Columns("VagtID").Visible = False
-        Dim rsaa As String
+        Dim aktivePlaner As String
         ansat.Text = Logon_user.Navn
-        rsaa = FindActivePlans()
+        aktivePlaner = FindActivePlans()
         For l As Integer = 0 To 100
             If Ansat_I_Fremtid_Som_Fast_Timelønnede_Paa_Min_1_Plan_UdenAutomatiskoprettelse(CStr(l), Logon_user.PlanAnsat) = "Ja" Then
-                If InStr(rsaa, "-" + CStr(l) + "-") > 0 Then
+                If InStr(aktivePlaner, "-" + CStr(l) + "-") > 0 Then
                     Plannr.Text += CStr(l) + "-"
                 End If
             End If
