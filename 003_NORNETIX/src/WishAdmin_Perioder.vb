@@ -173,15 +173,15 @@ Public Class WishAdmin_Perioder
         PeriodeDGV.Enabled = True
         Opretny.Enabled = True
         Panel1.Enabled = False
-        Dim aa1 As Integer = PeriodeDGV.FirstDisplayedScrollingRowIndex
-        Dim bb As Integer = PeriodeDGV.CurrentCellAddress.Y
+        Dim forsteSynligeRaekke As Integer = PeriodeDGV.FirstDisplayedScrollingRowIndex
+        Dim valgtRaekke As Integer = PeriodeDGV.CurrentCellAddress.Y
 
         WishAdmin_Perioder_Load()
         Try
-            If aa1 > -1 Then
-                PeriodeDGV.FirstDisplayedScrollingRowIndex = aa1
+            If forsteSynligeRaekke > -1 Then
+                PeriodeDGV.FirstDisplayedScrollingRowIndex = forsteSynligeRaekke
             End If
-            PeriodeDGV.Rows(bb).Cells("Start").Selected = True
+            PeriodeDGV.Rows(valgtRaekke).Cells("Start").Selected = True
         Catch ex As Exception
 
         End Try
