@@ -196,12 +196,12 @@ Public Class UploadUserFileToFTP
                         ' field 4 without "Tj:" becomes the service number. If no slot
                         ' matches, fasttjenesteSt stays 0, so this day's lines land in slot 0,
                         ' which the file writer never reads.
-                        Dim poas As Integer = 1
+                        Dim slot As Integer = 1
                         Do
-                            If AnsatIdent(startIndex, poas, 0) IsNot Nothing Then
-                                If Plan_funk.Ansat_denne_dag(plannr, "," & AnsatIdent(startIndex, poas, 0), DS_Ugeplan.Tables("Ugeplan").Rows(dag)("Dato"), "") = "Ja" Then
-                                    Dim xIndex As String() = AnsatIdent(startIndex, poas, 0).Split("|")
-                                    fasttjenesteSt = poas
+                            If AnsatIdent(startIndex, slot, 0) IsNot Nothing Then
+                                If Plan_funk.Ansat_denne_dag(plannr, "," & AnsatIdent(startIndex, slot, 0), DS_Ugeplan.Tables("Ugeplan").Rows(dag)("Dato"), "") = "Ja" Then
+                                    Dim xIndex As String() = AnsatIdent(startIndex, slot, 0).Split("|")
+                                    fasttjenesteSt = slot
                                     fasttjeneste = xIndex(4).Replace("Tj:", "").Trim
                                     If IsNumeric(fasttjeneste) Then
                                         Exit Do
@@ -209,8 +209,8 @@ Public Class UploadUserFileToFTP
                                     Exit Do
                                 End If
                             End If
-                            poas = poas + 1
-                        Loop Until poas = 11
+                            slot = slot + 1
+                        Loop Until slot = 11
                         Dim StartDate As String = ""
                         ' yyyymmdd is reordered to ddmmyy.
                         Dim StartDateKort0 As String = DS_Ugeplan.Tables("Ugeplan").Rows(dag)("Dato").ToString.Substring(6, 2) & DS_Ugeplan.Tables("Ugeplan").Rows(dag)("Dato").ToString.Substring(4, 2) & DS_Ugeplan.Tables("Ugeplan").Rows(dag)("Dato").ToString.Substring(2, 2)
@@ -303,11 +303,11 @@ Public Class UploadUserFileToFTP
         Next
 
         Dim Tempfilename As String
-        Dim Lovliger As New SaveFileDialog
-        Lovliger.FileName = "SaldiFil_Sydabex_" & DatoHelper.datetodato(Dat, "").ToShortDateString
-        Lovliger.Filter = "TXT Files (*.txt*)|*.txt"
-        If Lovliger.ShowDialog() = DialogResult.OK Then
-            Tempfilename = Lovliger.FileName
+        Dim gemDialog As New SaveFileDialog
+        gemDialog.FileName = "SaldiFil_Sydabex_" & DatoHelper.datetodato(Dat, "").ToShortDateString
+        gemDialog.Filter = "TXT Files (*.txt*)|*.txt"
+        If gemDialog.ShowDialog() = DialogResult.OK Then
+            Tempfilename = gemDialog.FileName
             Dim filewrite As StreamWriter = Nothing
             Try
 
@@ -419,7 +419,7 @@ Public Class UploadUserFileToFTP
 
 
     Public Shared Function Ansat_I_En_Del_Af_PeriodenV1(PlanNr As String, PlanAnsat As String, DatoFra As String, DatoTil As String)
-        Dim Vari As String = "Nej"
+        Dim ansatIPerioden As String = "Nej"
         If PlanAnsat IsNot Nothing Then
             If PlanAnsat.ToString <> "" Then
                 Dim tt1 As String = PlanAnsat.ToString
@@ -439,7 +439,7 @@ Public Class UploadUserFileToFTP
                                     ' den blev ansat i dette periode
 
 
-                                    Vari = "Ja"
+                                    ansatIPerioden = "Ja"
                                     Exit For
 
                                 End If
@@ -453,7 +453,7 @@ Public Class UploadUserFileToFTP
             End If
         End If
 
-        Return Vari
+        Return ansatIPerioden
     End Function
 
 
