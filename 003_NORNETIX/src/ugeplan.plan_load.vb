@@ -302,13 +302,13 @@ Partial Public Class Planread1_new
                     Dim Ansatbrugerteam As New SingleUser
                     Dim k = Datestart.Value
                     ' The result is split on "," and the part at index Dag is split on "|". Every
-                    ' part must contain "|", or terst(1) is out of range. With Dag = 2 and
-                    ' "a|b,c|d,0|0", terst is {"0","0"}.
-                    Dim terst = Plan_funk.Ansat_Vikar_7_dage(k.AddDays(0), allenavn(i, 10, 0), Plan_nr, Ansatbrugerteam).ToString().Split(",")(Dag).Split("|")
+                    ' part must contain "|", or dagDele(1) is out of range. With Dag = 2 and
+                    ' "a|b,c|d,0|0", dagDele is {"0","0"}.
+                    Dim dagDele = Plan_funk.Ansat_Vikar_7_dage(k.AddDays(0), allenavn(i, 10, 0), Plan_nr, Ansatbrugerteam).ToString().Split(",")(Dag).Split("|")
 
                     ' "0|0" drops the person's tag. Any other value replaces the tag with
                     ' allenavn(i, 1, 0).
-                    If terst(0) = "0" AndAlso terst(1) = "0" Then
+                    If dagDele(0) = "0" AndAlso dagDele(1) = "0" Then
                         dat = dat.Replace("[" & allenavn(i, 0, 0) & "]", "")
                     Else
                         dat = dat.Replace("[" & allenavn(i, 0, 0) & "]", allenavn(i, 1, 0))
