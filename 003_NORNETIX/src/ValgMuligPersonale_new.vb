@@ -56,7 +56,7 @@ Public Class ValgMuligPersonale_new
             byid1 = Plan_new.navn(x, 0, 0)
             If Plan_funk.Ansat_denne_dag(Plan_new.plannr, Plan_new.navn(x, 9, 1), Plan_new.DataGridView1.Columns(Rowx).HeaderCell.Tag, "") = "Ja" Then
                 'For Konf funktion
-                Dim testt As String = "-"
+                Dim kategorier As String = "-"
                 Dim f As Boolean
                 f = KompetenceModule.HasUserKomp(Plan_new.navn(x, 10, 0), Plan_new.plannr, Plan_new.DGV1ST(Rowy).Nr, DatoHelper.datotodate(Plan_new.Datestart.Value), DatoHelper.datotodate(Plan_new.Datestart.Value.AddDays(6)))
                 ' A person needs either competence to stay. With one, they are still skipped if
@@ -85,15 +85,15 @@ Public Class ValgMuligPersonale_new
                         konfliktrum = konfliktrum & Plan_new.DGV1ST(i).Rum & " " & tekst & Chr(CInt("13")) & Chr(CInt("10"))
                         konfliktantal = konfliktantal + 1
 
-                        testt = testt & Plan_new.DGV1ST(i).Fremmode_kategori & "-"
+                        kategorier = kategorier & Plan_new.DGV1ST(i).Fremmode_kategori & "-"
                     End If
                 Next
                 ' AndAlso binds tighter than OrElse, so a person is shown if they have no
                 ' category-3 booking and are not booked exactly once in category 2, or if "Vis
-                ' fravær" is ticked and that single booking is category 2. With no bookings testt
+                ' fravær" is ticked and that single booking is category 2. With no bookings kategorier
                 ' stays "-", so the person is shown. Bookings in categories 1 and 2 give "-1-2-",
                 ' shown either way.
-                If InStr(testt, "-3-") = 0 AndAlso testt <> "-2-" OrElse Fravar.Checked = True AndAlso testt = "-2-" Then
+                If InStr(kategorier, "-3-") = 0 AndAlso kategorier <> "-2-" OrElse Fravar.Checked = True AndAlso kategorier = "-2-" Then
                     ' The values must follow the column order set in Load, because Cells(4) is
                     ' assumed to be "ID".
                     DataGridView1.Rows.Add(DatoHelper.Id1toNavn(Plan_new.navn(x, 0, 0)), konfliktrum, Plan_new.navn(x, 0, 0), konfliktantal, Plan_new.navn(x, 1, 0))
