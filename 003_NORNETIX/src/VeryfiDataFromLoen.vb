@@ -156,7 +156,7 @@ Public Class VeryfiDataFromLoen
             'Finder ugenr og sætter i uge
             For z As Integer = i + 1 To strengarray.Count - 1
                 Dim strengcodearray2() As String = strengarray(z).Split("|")
-                Dim eescontinue As Boolean = False
+                Dim ugeFundet As Boolean = False
                 If strengcodearray2.Length = 1 Then
                     Dim semicolon As String() = strengcodearray2(0).Split(" ")
                     If semicolon.Length > 3 Then
@@ -167,13 +167,13 @@ Public Class VeryfiDataFromLoen
                         For y As Integer = 0 To ds_ugeplan.Tables("Ugeplan").Rows.Count - 1
                             If ds_ugeplan.Tables("Ugeplan").Rows(y).Item("Dato").ToString = uge Then
                                 idnummer = y
-                                eescontinue = True
+                                ugeFundet = True
                             End If
                         Next
                     End If
                 End If
 
-                If eescontinue = True Then
+                If ugeFundet = True Then
                     Exit For
                 End If
             Next
@@ -469,11 +469,11 @@ Public Class VeryfiDataFromLoen
                 Dim findlnr = "Mangler lønnummer!!"
                 For n As Integer = 0 To maxnavne - 1
                     If navne(n, 0) = manarray(mm) Then
-                        Dim mtest As String = Find_lonnummer(navne(n, 7).ToString.Split(","), weekstart, weekend)
-                        If mtest = "" OrElse mtest = "Tj: " Then
+                        Dim lonnr As String = Find_lonnummer(navne(n, 7).ToString.Split(","), weekstart, weekend)
+                        If lonnr = "" OrElse lonnr = "Tj: " Then
                             Exit For
                         Else
-                            findlnr = mtest
+                            findlnr = lonnr
                             Exit For
                         End If
                     End If
