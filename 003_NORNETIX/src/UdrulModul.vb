@@ -57,16 +57,16 @@ Module UdrulModul
         Dim startdag As Date = DatoHelper.datetodato(ds1.Tables("Admin").Rows(0).Item("StartFromDate"), "")
         Dim selectdag As Date = DatoHelper.datetodato(Dat, "")
         Dim diff As TimeSpan = selectdag.Subtract(startdag)
-        ' Math.Floor rather than integer division keeps resy in 0..count-1 even before
-        ' StartFromDate: 10 days with 4 entries gives antal 2, resy 2; -3 days gives antal -1,
-        ' resy 1.
+        ' Math.Floor rather than integer division keeps ruleIdx in 0..count-1 even before
+        ' StartFromDate: 10 days with 4 entries gives antal 2, ruleIdx 2; -3 days gives antal -1,
+        ' ruleIdx 1.
         Dim antal As Integer = Math.Floor(diff.TotalDays / rule.Count)
-        Dim resy As Integer = (diff.TotalDays - (rule.Count * antal))
+        Dim ruleIdx As Integer = (diff.TotalDays - (rule.Count * antal))
 
 
         ' The result is the matching persons joined by ";" (empty when none), then "¤", then the
         ' rule entry for the day.
-        FindPersonFunktion = PersInTask.Trim(";") & "¤" & rule(resy)
+        FindPersonFunktion = PersInTask.Trim(";") & "¤" & rule(ruleIdx)
     End Function
     ''' <summary>
     ''' Returns fields 1 and 2 of the first RuleName entry for track Rul, joined by ":"; with no
@@ -100,7 +100,7 @@ Module UdrulModul
         Dim cou As Integer = 0
         Dim PersInTask As String = ""
         Dim SelectedPerson2 As String = ""
-        Dim morn As Boolean = False
+        Dim flereFundet As Boolean = False
         Dim Ids As String = ""
 
         For i1 = 0 To PersonDGV.Rows.Count - 1
@@ -109,11 +109,11 @@ Module UdrulModul
                     If DatoHelper.datotodate(Date.Now.AddDays(i2)) >= DatoHelper.datotodate(PersonDGV.Rows(i1).Cells("DatoStart").Value) Then
                         If DatoHelper.datotodate(Date.Now.AddDays(i2)) <= DatoHelper.datotodate(PersonDGV.Rows(i1).Cells("DatoSlut").Value) Then
 
-                            ' Only the first match's name is kept here; a second match sets morn,
+                            ' Only the first match's name is kept here; a second match sets flereFundet,
                             ' which switches the result to the full list with periods.
-                            If morn = False Then
+                            If flereFundet = False Then
                                 If Not SelectedPerson2 = "" Then
-                                    morn = True
+                                    flereFundet = True
                                 Else
                                     SelectedPerson2 = DatoHelper.Id1toNavn(PersonDGV.Rows(i1).Cells("Id1").Value)
                                 End If
@@ -136,7 +136,7 @@ Module UdrulModul
         Next
         ' The result is text, Chr(255), match count, Chr(255), ids as "[id],[id]"; with one match
         ' the text is just the name, and with none it is empty.
-        If morn = False Then
+        If flereFundet = False Then
             FindPerson = SelectedPerson2 & Chr(255) & cou & Chr(255) & Ids.Trim(",")
         Else
             FindPerson = PersInTask & Chr(255) & cou & Chr(255) & Ids.Trim(",")
@@ -335,11 +335,11 @@ Module UdrulModul
                                     Dim NormfctRef As Integer = s1(0).Replace("normfctref(", "")
                                     Dim Redreal As String = s1(2).Trim(")").Replace("real(", "")
                                     Dim innerText As String = ParameterGrouddata.SD_Period.Tables(0).Select("PERIODID = " & NormfctRef, "")(0).Item("PERIODDEFN")
-                                    Dim xxx As Integer = 10
+                                    Dim dagType As Integer = 10
                                     If InStr(innerText, "daytypes") > 0 Then
                                         ' A PERIODDEFN of "daytypes([n])" sets the holiday type to
                                         ' match; other definitions match type 10.
-                                        xxx = innerText.Replace("daytypes([", "").Replace("])", "")
+                                        dagType = innerText.Replace("daytypes([", "").Replace("])", "")
                                     End If
 
                                     Dim rows1 As DataRow()
@@ -351,9 +351,9 @@ Module UdrulModul
                                     End If
                                     rows1 = ParameterGrouddata.SD_Holyday.Tables(0).Select("Date >= " & Dat & " And Date <= " & End1)
                                     For i4 = 0 To rows1.Length - 1
-                                        If (innerText = "holys()" AndAlso rows1(i4).Item("Type") = xxx) _
-                                            OrElse (InStr(innerText, "holy(") > 0 AndAlso InStr(innerText, rows1(i4).Item("DayInWeek")) > 0 AndAlso rows1(i4).Item("Type") = xxx) _
-                                            OrElse (InStr(innerText, "daytypes(") > 0 AndAlso rows1(i4).Item("Type") = xxx) Then
+                                        If (innerText = "holys()" AndAlso rows1(i4).Item("Type") = dagType) _
+                                            OrElse (InStr(innerText, "holy(") > 0 AndAlso InStr(innerText, rows1(i4).Item("DayInWeek")) > 0 AndAlso rows1(i4).Item("Type") = dagType) _
+                                            OrElse (InStr(innerText, "daytypes(") > 0 AndAlso rows1(i4).Item("Type") = dagType) Then
 
                                             Dim reduc As Decimal = Redreal
                                             Dim smh As Decimal = CDec(ReductionsText) / 5 / reduc * NormReducedBy
