@@ -163,13 +163,13 @@ Partial Public Class Systrayform
 
                         If ds_sql_.Tables("Ugeplan").Rows(short1).Item("Aplan").ToString = Planlagger_sql_ds.Tables("Plan").Rows(short2).Item("id").ToString Then
 
-                            Dim superb As Boolean = False
+                            Dim isSuperOrSelf As Boolean = False
 
                             ' And binds tighter than Or, so this is true when the logged-on user
                             ' is super for this plan ("-planid-" in Super) or is the person being
                             ' shown.
                             If Logon_user IsNot Nothing AndAlso InStr(Logon_user.Super, "-" & ds_sql_.Tables("Ugeplan").Rows(short1).Item("Aplan").ToString & "-") > 0 OrElse Logon_user IsNot Nothing AndAlso Logon_user.Id1 = NavnGridview.CurrentRow.Cells("Id1").Value Then
-                                superb = True
+                                isSuperOrSelf = True
                             End If
 
                             Dim short5 As Integer = 0
@@ -190,12 +190,12 @@ Partial Public Class Systrayform
 
 
                                         'Fjern kursus , Bf , Afs+
-                                        If superb = False Then
+                                        If isSuperOrSelf = False Then
                                             ' For viewers who are not super and not the person,
                                             ' category 2 or 3 text is kept only if it contains one
                                             ' of these words, otherwise it is blanked. "*" and "/"
                                             ' are matched as plain characters.
-                                            If Planlagger_sql_ds_2.Tables("Ugeplanadmin").Rows(short5).Item("Fremmode_kategori").ToString = "2" AndAlso superb = False OrElse Planlagger_sql_ds_2.Tables("Ugeplanadmin").Rows(short5).Item("Fremmode_kategori").ToString = "3" AndAlso superb = False Then
+                                            If Planlagger_sql_ds_2.Tables("Ugeplanadmin").Rows(short5).Item("Fremmode_kategori").ToString = "2" AndAlso isSuperOrSelf = False OrElse Planlagger_sql_ds_2.Tables("Ugeplanadmin").Rows(short5).Item("Fremmode_kategori").ToString = "3" AndAlso isSuperOrSelf = False Then
 
                                                 Dim match_inder_txt As String() = "Kursus|*|/|bf|afsp|fri|sovedag|sh-dag|møde|Tj.fri iht overenskomst|Ferie|vet".Split("|")
                                                 Dim findes As Boolean = False
@@ -205,7 +205,7 @@ Partial Public Class Systrayform
                                                     short4 += 1
                                                 End While
                                                 'Fjern tekst
-                                                If findes = False AndAlso superb = False Then p5 = ""
+                                                If findes = False AndAlso isSuperOrSelf = False Then p5 = ""
                                             End If
                                         End If
 
@@ -260,7 +260,7 @@ Partial Public Class Systrayform
 
                                     ' ShortResult is overwritten on each match, so the last
                                     ' matching code set is the one shown and logged.
-                                    ShortResult = Plan_new_OversigtLon.PresentCodev2(Me, Plan_new_Oversigt_Funk.FindShortCode(newtext, superb), False, False, False, Nothing, False)
+                                    ShortResult = Plan_new_OversigtLon.PresentCodev2(Me, Plan_new_Oversigt_Funk.FindShortCode(newtext, isSuperOrSelf), False, False, False, Nothing, False)
                                     planlaencodes = ""
                                 End If
                             End If
