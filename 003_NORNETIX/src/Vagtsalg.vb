@@ -193,11 +193,11 @@ Public Class Vagtsalg
             Dim i1 As Integer
             While i1 < ds3.Tables("Vagt").Rows.Count
                 tekst1 = ""
-                IO = CBool("False")
+                IO = False
                 For i As Integer = 0 To ds1.Tables("Vagt").Rows.Count - 1
                     If ds1.Tables("Vagt").Rows(i).Item("Dato") = ds3.Tables("Vagt").Rows(i1).Item("Dato") AndAlso ds1.Tables("Vagt").Rows(i).Item("Rum") = ds3.Tables("Vagt").Rows(i1).Item("Rum") AndAlso ds1.Tables("Vagt").Rows(i).Item("VagtID").ToString = "" OrElse
                         ds1.Tables("Vagt").Rows(i).Item("Dato") = ds3.Tables("Vagt").Rows(i1).Item("Dato") AndAlso ds1.Tables("Vagt").Rows(i).Item("Rum") = ds3.Tables("Vagt").Rows(i1).Item("Rum") AndAlso ds1.Tables("Vagt").Rows(i).Item("VagtID") = ds3.Tables("Vagt").Rows(i1).Item("Id1") Then
-                        IO = CBool("true")
+                        IO = True
                         tekst1 = ds1.Tables("Vagt").Rows(i)("Tekst").ToString
                     End If
                 Next
@@ -205,7 +205,7 @@ Public Class Vagtsalg
                 For i As Integer = 0 To ds2.Tables("Vagt").Rows.Count - 1
                     If ds2.Tables("Vagt").Rows(i).Item("Dato") = ds3.Tables("Vagt").Rows(i1).Item("Dato") AndAlso ds2.Tables("Vagt").Rows(i).Item("Rum") = ds3.Tables("Vagt").Rows(i1).Item("Rum") AndAlso ds2.Tables("Vagt").Rows(i).Item("VagtID").ToString = "" OrElse
                         ds2.Tables("Vagt").Rows(i).Item("Dato") = ds3.Tables("Vagt").Rows(i1).Item("Dato") AndAlso ds2.Tables("Vagt").Rows(i).Item("Rum") = ds3.Tables("Vagt").Rows(i1).Item("Rum") AndAlso ds2.Tables("Vagt").Rows(i)("VagtID").ToString = ds3.Tables("Vagt").Rows(i1).Item("Id1") Then
-                        IO1 = CBool("True")
+                        IO1 = True
                         Exit For
                     End If
                 Next
