@@ -315,7 +315,7 @@ Public Class Sydabex_to_SD
     ''' </summary>
     Public Shared Function Ansat_I_En_Del_Af_PeriodenV1(ByVal PlanNr As String, ByVal PlanAnsat As String, ByVal DatoFra As String, ByVal DatoTil As String)
         Dim Ansat As String = "Nej"
-        If Not PlanAnsat Is Nothing AndAlso PlanAnsat.ToString <> "" Then
+        If Not PlanAnsat Is Nothing AndAlso PlanAnsat <> "" Then
             Dim enkelteansatte As String() = PlanAnsat.Split(",")
             For ia As Integer = 0 To enkelteansatte.Count - 1 Step 1
                 Dim enkeltedele As String() = enkelteansatte(ia).Split("|")

@@ -257,7 +257,7 @@ Module UdrulModul
 
                 Dim Ansatte As New Dictionary(Of String, List(Of DataRow))(StringComparer.OrdinalIgnoreCase)
 
-                Norm.GetPeriodeData(Dat, SingleUser, "", Limit, NormReducedBy, NormType, DatofromStartOfweek, DatotoEndOfWeek, FromDate, skipDates1, Perioder.ToString, TilDate, rows, Plannr, Ansatte, False)
+                Norm.GetPeriodeData(Dat, SingleUser, "", Limit, NormReducedBy, NormType, DatofromStartOfweek, DatotoEndOfWeek, FromDate, skipDates1, Perioder, TilDate, rows, Plannr, Ansatte, False)
 
                 Dim OverenskomstID As String = NormClassSD.GetAgreementsIDs(TilDate)
                 Dim AnsatArbAfd_SH As Integer = 0

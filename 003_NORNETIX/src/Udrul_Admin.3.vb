@@ -106,7 +106,7 @@ Partial Public Class Udrul_Admin
                     Dim belobnUser = ""
                     Dim SingleUser = New SingleUser()
                     GetSingelUserFromId1(SingleUser, Users(i))
-                    belobnUser = CStr(SingleUser.navn & " ")
+                    belobnUser = SingleUser.navn & " "
                     ' Totals are divided by 60 for display. For example, 90 becomes 1,50 in a
                     ' Danish locale.
                     AfspList &= belobnUser & FormatNumber(differens / 60, 2)

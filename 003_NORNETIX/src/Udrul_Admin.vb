@@ -379,7 +379,7 @@ Partial Public Class Udrul_Admin
                         Senddata &= "|"
                     End If
                     ' Colons are dropped, so "08:00" is stored as "0800".
-                    Senddata &= MTTKoderRetteDGV.Rows(iº).Cells("Fra").Value.ToString.Replace(":", "") & "|" & MTTKoderRetteDGV.Rows(iº).Cells("Til").Value.ToString.Replace(":", "") & "|" & extCode.ToString
+                    Senddata &= MTTKoderRetteDGV.Rows(iº).Cells("Fra").Value.ToString.Replace(":", "") & "|" & MTTKoderRetteDGV.Rows(iº).Cells("Til").Value.ToString.Replace(":", "") & "|" & extCode
                     CodeCount += 1
                 End If
             Next

@@ -189,7 +189,7 @@ Public Class UpdatePersons
                 ' "afdelingssygeplejerske" ends as 1/3. If nothing matches, Forside stays -1 and
                 ' Beregningsregel keeps the raw field.
                 If Forside = -1 Then
-                    If InStr(Stilling.ToString.ToLower.ToString, "læge".ToLower) Then
+                    If InStr(Stilling.ToLower, "læge".ToLower) Then
                         Forside = 2
                         Beregningsregel = 1
                     End If

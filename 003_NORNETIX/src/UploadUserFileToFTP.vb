@@ -421,8 +421,8 @@ Public Class UploadUserFileToFTP
     Public Shared Function Ansat_I_En_Del_Af_PeriodenV1(PlanNr As String, PlanAnsat As String, DatoFra As String, DatoTil As String)
         Dim ansatIPerioden As String = "Nej"
         If PlanAnsat IsNot Nothing Then
-            If PlanAnsat.ToString <> "" Then
-                Dim tt1 As String = PlanAnsat.ToString
+            If PlanAnsat <> "" Then
+                Dim tt1 As String = PlanAnsat
                 Dim r1 As String() = tt1.Split(",")
 
 

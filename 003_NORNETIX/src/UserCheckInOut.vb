@@ -517,7 +517,7 @@ Public Class UserCheckInOut
 
         If UsersCodeThisDay <> "" Then
 
-            Dim USerCode As String() = UsersCodeThisDay.ToString.Split("|")
+            Dim USerCode As String() = UsersCodeThisDay.Split("|")
 
             ' Fields come in threes from index 2: from, to, code. Eight fields give (8-2)/3 = 2
             ' sets.
@@ -571,7 +571,7 @@ Public Class UserCheckInOut
 
             ' Sets UsersCodeThisDay directly as well as returning the codes.
             UsersCodeThisDay = Plan_funk.Hent_Brugers_koder_i_dag(UserID, DS1.Tables("Plan").Rows(0)("Koder_I_Nornetix").ToString).ToString
-            Koder = UsersCodeThisDay.ToString
+            Koder = UsersCodeThisDay
 
         End If
 

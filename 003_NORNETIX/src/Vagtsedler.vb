@@ -472,7 +472,7 @@ Public Class Vagtsedler
 
     Function IndsertCodeFromUser(Fra As String, Slut As String, Dagenskode As String, Optional Lonart As String = "")
 
-        Dim arr = Dagenskode.ToString.Split("|")
+        Dim arr = Dagenskode.Split("|")
         If arr.Length >= 5 Then
             Dim OldFra = arr(2)
             Dim OldSlut = arr(3)

@@ -186,7 +186,7 @@ Public Class VikarHelper
                 Dim Freefunk As String = FindIdForVagtsalgString(VagterTilSalg, Col, Row)
                 If Freefunk <> "" Then
                     ' One padding pair is added per index in Freefunk: "0-3" adds two pairs.
-                    For count = 0 To Freefunk.ToString.Split("-").Length - 1
+                    For count = 0 To Freefunk.Split("-").Length - 1
                         Datagridview1.Rows(Row).Cells(Col).Value += Chr(13) & Chr(10) & Chr(0) & Chr(13) & Chr(10) & Chr(0)
                     Next
                     Datagridview1.AutoResizeRow(Row)
@@ -427,14 +427,14 @@ Public Class VikarHelper
     '
     Public Shared Function RemoveNumberOfKompetences(Name As String)
         '---------------VikarFind numbers in brackets -------------------------
-        Dim Start = Name.ToString.IndexOf(" - (")
+        Dim Start = Name.IndexOf(" - (")
         ' "Nurse - (3)" becomes "Nurse", and a bracket that is not numeric is kept. A " - (" with
         ' no ")" after it makes Substring throw.
         If Start > -1 Then
-            Dim Slut = Name.ToString.IndexOf(")", Start)
-            Dim CheckIsnumber As String = Name.ToString.Substring(Start + 4, Slut - Start - 4)
+            Dim Slut = Name.IndexOf(")", Start)
+            Dim CheckIsnumber As String = Name.Substring(Start + 4, Slut - Start - 4)
             If IsNumeric(CheckIsnumber) Then
-                Name = Name.ToString.Replace(" - (" & CheckIsnumber & ")", "")
+                Name = Name.Replace(" - (" & CheckIsnumber & ")", "")
             End If
         End If
         Return Name
@@ -524,7 +524,7 @@ Public Class VikarHelper
                         ' of all agreements for the "Alle" row.
                         If InStr(ds.Tables("Overenskomst").Rows(row)("PersonsInThisOverenkomst").ToString, "[" & dsbrugernavn.Tables("Bruger").Rows(row1)("Id1").ToString & "]") = 0 Then
                             ds.Tables("Overenskomst").Rows(row)("PersonsInThisOverenkomst") += "[" & dsbrugernavn.Tables("Bruger").Rows(row1)("Id1").ToString & "],"
-                            If InStr(localPersons.ToString, "[" & dsbrugernavn.Tables("Bruger").Rows(row1)("Id1").ToString & "]") = 0 Then
+                            If InStr(localPersons, "[" & dsbrugernavn.Tables("Bruger").Rows(row1)("Id1").ToString & "]") = 0 Then
                                 localPersons &= "[" & dsbrugernavn.Tables("Bruger").Rows(row1)("Id1").ToString & "],"
                             End If
                         End If

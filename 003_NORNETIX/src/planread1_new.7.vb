@@ -403,7 +403,7 @@ Partial Public Class Planread1_new
                     Dim stringFont1 As Font = New Font("Verdana", 8, FontStyle.Italic)
                     ' The text is right-aligned at an estimated 7 px per character. For example,
                     ' "5 (2)/8" starts 56 px left of the right edge.
-                    Dim x1a As Single = e.CellBounds.X + e.CellBounds.Width - 7 - (s1.ToString.Length * 7)
+                    Dim x1a As Single = e.CellBounds.X + e.CellBounds.Width - 7 - (s1.Length * 7)
                     Dim stringBrush1 As Brush = Brushes.DarkGray
                     ' The text is grey when booked equals planned and black otherwise.
                     If omregnetTilat <> ifra11 Then stringBrush1 = Brushes.Black
@@ -411,7 +411,7 @@ Partial Public Class Planread1_new
                     If DGV1ST(e.RowIndex).CountFromFunctions IsNot Nothing AndAlso DGV1ST(e.RowIndex).CountFromFunctions.ToString.Trim("-") <> "" Then
                         ' Rows summing other functions are shifted left by half the cell width and
                         ' always drawn in black.
-                        x1a = e.CellBounds.X + (e.CellBounds.Width / 2) - 7 - (s1.ToString.Length * 7)
+                        x1a = e.CellBounds.X + (e.CellBounds.Width / 2) - 7 - (s1.Length * 7)
                         stringBrush1 = Brushes.Black
                     End If
 
