@@ -422,8 +422,7 @@ Public Class UploadUserFileToFTP
         Dim ansatIPerioden As String = "Nej"
         If PlanAnsat IsNot Nothing Then
             If PlanAnsat <> "" Then
-                Dim tt1 As String = PlanAnsat
-                Dim r1 As String() = tt1.Split(",")
+                Dim r1 As String() = PlanAnsat.Split(",")
 
 
                 For i = 0 To r1.Count - 1

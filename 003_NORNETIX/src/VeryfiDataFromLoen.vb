@@ -493,8 +493,7 @@ Public Class VeryfiDataFromLoen
         Dim Jan1Weekday = CInt(Jan1.DayOfWeek) - 1
         Dim FirstMonday = If(Jan1Weekday < System.DayOfWeek.Thursday, -Jan1Weekday, 7 - Jan1Weekday)
         Dim x As Integer = FirstMonday + (7 * (week - 1))
-        Dim dateval As Object = datotodate(Jan1.AddDays(x).ToShortDateString)
-        Return dateval
+        Return datotodate(Jan1.AddDays(x).ToShortDateString)
     End Function
 
     Private Sub VeryfiDataFromLoen_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
