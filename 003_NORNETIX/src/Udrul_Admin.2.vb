@@ -94,7 +94,7 @@ Partial Public Class Udrul_Admin
 
 
         Angiv(0, 0) = datotodate(IndtastetDato)
-        Angiv(0, 1) = TimerString.Trim(CType("|", Char)) & ","
+        Angiv(0, 1) = TimerString.Trim("|"c) & ","
         Angiv(0, 2) = "W"
 
         Dim gemmenormobj = New Norm(
