@@ -1008,10 +1008,10 @@ Public Class UdrulLukkePerioder
             Dim dageTailCount As Integer = dage.Count
 
             For Each emp As MedarbejderInfo In emps
-                Dim tempPlanNr() As String = {"[" & emp.Id1.ToString() & "]"}
+                Dim id1s() As String = {"[" & emp.Id1.ToString() & "]"}
                 ' Fetches dageTailCount consecutive days from fromDate per employee. Row i is
                 ' paired with dage(i) below.
-                Dim codesFromAndToDate(,) As String = CodeToFromDB.GetUserCodeFromDB(dageTailCount, tempPlanNr, fromDate, False, False)
+                Dim codesFromAndToDate(,) As String = CodeToFromDB.GetUserCodeFromDB(dageTailCount, id1s, fromDate, False, False)
 
                 For i As Integer = 0 To dageTailCount - 1
                     If codesFromAndToDate Is Nothing OrElse codesFromAndToDate(i, 0) Is Nothing Then Continue For
@@ -1377,11 +1377,11 @@ Public Class UdrulLukkePerioder
                     gemt += 1
 
                     ' Opdater fravær-funktioner
-                    Dim tempPlanNr As String = "[" & emp.Id1 & "]|" & dayNewKode
-                    IndsatFjern_I_Kursus_ferie_fri(Plannr, "[" & emp.Id1 & "]", datoInt, tempPlanNr, DSUgeplan, DSAdmin)
+                    Dim nyeKoder As String = "[" & emp.Id1 & "]|" & dayNewKode
+                    IndsatFjern_I_Kursus_ferie_fri(Plannr, "[" & emp.Id1 & "]", datoInt, nyeKoder, DSUgeplan, DSAdmin)
                     ' IndsatFjern_I_Syg can show a Yes/No dialog, so a rollout over many days and
                     ' employees can stop for input once per saved day.
-                    IndsatFjern_I_Syg(Plannr, "[" & emp.Id1 & "]", datoInt, tempPlanNr)
+                    IndsatFjern_I_Syg(Plannr, "[" & emp.Id1 & "]", datoInt, nyeKoder)
                 Next
             Next
 

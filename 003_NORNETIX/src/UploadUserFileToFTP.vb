@@ -200,9 +200,9 @@ Public Class UploadUserFileToFTP
                         Do
                             If AnsatIdent(startIndex, slot, 0) IsNot Nothing Then
                                 If Plan_funk.Ansat_denne_dag(plannr, "," & AnsatIdent(startIndex, slot, 0), DS_Ugeplan.Tables("Ugeplan").Rows(dag)("Dato"), "") = "Ja" Then
-                                    Dim xIndex As String() = AnsatIdent(startIndex, slot, 0).Split("|")
+                                    Dim felter As String() = AnsatIdent(startIndex, slot, 0).Split("|")
                                     fasttjenesteSt = slot
-                                    fasttjeneste = xIndex(4).Replace("Tj:", "").Trim
+                                    fasttjeneste = felter(4).Replace("Tj:", "").Trim
                                     If IsNumeric(fasttjeneste) Then
                                         Exit Do
                                     End If

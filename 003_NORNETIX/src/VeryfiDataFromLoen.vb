@@ -115,18 +115,18 @@ Public Class VeryfiDataFromLoen
         For z As Integer = 0 To strengarray.Count - 1
             Dim strengcodearray() As String = strengarray(z).Split("|")
             If strengcodearray.Length = 1 Then
-                Dim semicolon As String() = strengcodearray(0).Split(" ")
+                Dim ord As String() = strengcodearray(0).Split(" ")
                 If weekstart = "" Then
-                    If semicolon.Length > 3 Then
+                    If ord.Length > 3 Then
 
-                        weekstart = GetWeekStartDate(semicolon(3), semicolon(2).Replace(",", ""))
+                        weekstart = GetWeekStartDate(ord(3), ord(2).Replace(",", ""))
                     End If
 
                 End If
 
 
-                If semicolon.Length > 3 Then
-                    weekend = datotodate(datetodato(GetWeekStartDate(semicolon(3), semicolon(2).Replace(",", "")), "").AddDays(+7))
+                If ord.Length > 3 Then
+                    weekend = datotodate(datetodato(GetWeekStartDate(ord(3), ord(2).Replace(",", "")), "").AddDays(+7))
                 End If
 
             End If
@@ -158,9 +158,9 @@ Public Class VeryfiDataFromLoen
                 Dim strengcodearray2() As String = strengarray(z).Split("|")
                 Dim ugeFundet As Boolean = False
                 If strengcodearray2.Length = 1 Then
-                    Dim semicolon As String() = strengcodearray2(0).Split(" ")
-                    If semicolon.Length > 3 Then
-                        uge = GetWeekStartDate(semicolon(3), semicolon(2).Replace(",", ""))
+                    Dim ord As String() = strengcodearray2(0).Split(" ")
+                    If ord.Length > 3 Then
+                        uge = GetWeekStartDate(ord(3), ord(2).Replace(",", ""))
                     End If
                     If uge > 0 Then
                         idnummer = -1
