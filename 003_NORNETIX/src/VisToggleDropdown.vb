@@ -132,9 +132,7 @@ Public Class VisToggleDropdown
     Private Sub DrawToggleSwitch(g As Graphics, x As Single, y As Single, w As Single, h As Single, isOn As Boolean, accentColor As Color)
         Dim rect = New RectangleF(x, y, w, h)
         Dim radius = h / 2
-        ' The off colour uses PanelWidth (200) for all three channels, so changing PanelWidth
-        ' also changes this grey.
-        Dim bgColor = If(isOn, accentColor, Color.FromArgb(PanelWidth, PanelWidth, PanelWidth))
+        Dim bgColor = If(isOn, accentColor, Color.FromArgb(200, 200, 200))
 
         Using path = VagtplanColors.RoundedRectPath(rect, radius)
             Using br As New SolidBrush(bgColor)
