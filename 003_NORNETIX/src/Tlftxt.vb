@@ -15,8 +15,8 @@ Module Tlftxt
             Dim Da As SqlDataAdapter
             Dim Sqlq As String
             IO.Directory.CreateDirectory(MainFolder)
-            ' The folder must exist before ahy writes tlf.org into it.
-            ahy(MainFolder)
+            ' The folder must exist before SkrivTlfOrg writes tlf.org into it.
+            SkrivTlfOrg(MainFolder)
 
             con.ConnectionString = DatoHelper.conn(0)
             con.Open()
@@ -67,7 +67,7 @@ Module Tlftxt
     ''' Writes one line per entry as "category;field;field;...;". Any ";" inside a value becomes ":"
     ''' so the field count stays fixed. Always returns "ok".
     ''' </summary>
-    Public Function ahy(dir As String)
+    Public Function SkrivTlfOrg(dir As String)
 
         Dim Da As SqlDataAdapter
         Dim Sqlq As String
