@@ -29,8 +29,8 @@ Partial Public Class Udrul_Admin
             ' becomes a choice in ComboBox1.
             Dim Id1 = DataGridView2.Rows(DataGridView1.CurrentCell.RowIndex).HeaderCell.Tag.ToString
             Dim IdArray() As String = Id1.Split(",")
-            For iº = 0 To IdArray.Length - 1 Step 1
-                ComboArray.Add(New GroupItem(Id1toNavn(IdArray(iº)), IdArray(iº)))
+            For i = 0 To IdArray.Length - 1 Step 1
+                ComboArray.Add(New GroupItem(Id1toNavn(IdArray(i)), IdArray(i)))
             Next
             If IdArray.Length = 1 Then
                 ComboBox1.Visible = False
@@ -66,10 +66,10 @@ Partial Public Class Udrul_Admin
             ' Layer 1 of CellValue holds the day's entries, separated by Chr(254). An entry is a
             ' bare function number or "Nr|Fra|Til|Kode…" with repeated triples.
             Dim Values() As String = CellValue(e.RowIndex, e.ColumnIndex, 1).Split(Chr(254))
-            For iº = 0 To Values.Length - 1 Step 1
-                Dim Values1() As String = Values(iº).Split("|")
+            For i = 0 To Values.Length - 1 Step 1
+                Dim Values1() As String = Values(i).Split("|")
                 Dim Kode As String = ""
-                If Values(iº) <> "" Then
+                If Values(i) <> "" Then
                     Dim Tekst As String = ""
 
                     If Values1.Length = 1 Then
@@ -97,7 +97,7 @@ Partial Public Class Udrul_Admin
                     Else
                         ' An entry that already carries time fields is kept as stored, not
                         ' replaced by a standard code.
-                        Kode = Values(iº)
+                        Kode = Values(i)
                     End If
 
                     ' Wish plans have no text per function, and their Tekst column is hidden.
@@ -170,27 +170,27 @@ Partial Public Class Udrul_Admin
         End If
         Dim Farve As String = ""
         Dim Kodning As String = ""
-        For iº = 0 To FunktionDGV.Rows.Count - 1 Step 1
+        For i = 0 To FunktionDGV.Rows.Count - 1 Step 1
             ' Kodning holds "Nr|Fra|Til|Kode…". Field 0 is the function number used to look up its
             ' standard code.
-            Dim tmp() As String = FunktionDGV.Rows(iº).Cells("Kodning").Value.ToString.Split("|")
+            Dim tmp() As String = FunktionDGV.Rows(i).Cells("Kodning").Value.ToString.Split("|")
             If Kodning <> "" Then Kodning &= Chr(254)
-            Kodning &= FunktionDGV.Rows(iº).Cells("Kodning").Value.ToString
+            Kodning &= FunktionDGV.Rows(i).Cells("Kodning").Value.ToString
             If PlanType = "WishPlan" Then
                 ' A row whose Kodning equals its function's standard code is stored as the bare
                 ' function number, so only changed rows keep full time codes.
-                If GetStandardCodeFromFunk2(tmp(0), DataGridView2.Columns(DataGridView2.CurrentCellAddress.X).Tag, Plan_Wish_Planner.FunktionValue, KoderFromDate, "", Plannr) = FunktionDGV.Rows(iº).Cells("Kodning").Value.ToString Then
+                If GetStandardCodeFromFunk2(tmp(0), DataGridView2.Columns(DataGridView2.CurrentCellAddress.X).Tag, Plan_Wish_Planner.FunktionValue, KoderFromDate, "", Plannr) = FunktionDGV.Rows(i).Cells("Kodning").Value.ToString Then
                     Farve &= tmp(0) & Chr(254)
                 Else
-                    Farve &= FunktionDGV.Rows(iº).Cells("Kodning").Value.ToString & Chr(254)
+                    Farve &= FunktionDGV.Rows(i).Cells("Kodning").Value.ToString & Chr(254)
                 End If
             Else
                 If tmp(0).Length >= 2 AndAlso tmp(0).Substring(0, 2) = "{R" Then
                     Farve &= tmp(0) & Chr(254)
-                ElseIf GetStandardCodeFromVagtkode(tmp(0), FunktionCheckedListBox, dsVagtkoder) = FunktionDGV.Rows(iº).Cells("Kodning").Value.ToString Then
+                ElseIf GetStandardCodeFromVagtkode(tmp(0), FunktionCheckedListBox, dsVagtkoder) = FunktionDGV.Rows(i).Cells("Kodning").Value.ToString Then
                     Farve &= tmp(0) & Chr(254)
                 Else
-                    Farve &= FunktionDGV.Rows(iº).Cells("Kodning").Value.ToString & Chr(254)
+                    Farve &= FunktionDGV.Rows(i).Cells("Kodning").Value.ToString & Chr(254)
                 End If
             End If
 
@@ -209,8 +209,8 @@ Partial Public Class Udrul_Admin
             CellValue(DataGridView2.CurrentCellAddress.Y, DataGridView2.CurrentCellAddress.X, 2) = ConvertToNorneTixKoder3(Farve, DataGridView2.Columns(DataGridView2.CurrentCellAddress.X).Tag, PlanType, FunktionCheckedListBox, KoderFromDate, dsVagtkoder, "", Plannr, False, 0)
             If PlanType = "WishPlan" Then
                 Dim Values() As String = Farve.Split(Chr(254))
-                For iº = 0 To Values.Count - 1 Step 1
-                    Dim Values1() As String = Values(iº).Split("|")
+                For i = 0 To Values.Count - 1 Step 1
+                    Dim Values1() As String = Values(i).Split("|")
                     If Values1.Length = 1 Then
                         CellValue(DataGridView2.CurrentCellAddress.Y, DataGridView2.CurrentCellAddress.X, 3) = Nr2Color(Values1(0)) & Chr(13) & Chr(10)
                     Else
@@ -254,17 +254,17 @@ Partial Public Class Udrul_Admin
     Private Sub VisAlleKoder()
         AlleKoderLabel.Text = ""
         MTTKoderRetteDGV1.Rows.Clear()
-        For iº = 0 To FunktionDGV.Rows.Count - 1 Step 1
-            Dim tmp() As String = FunktionDGV.Rows(iº).Cells("Kodning").Value.ToString.Split("|")
+        For i = 0 To FunktionDGV.Rows.Count - 1 Step 1
+            Dim tmp() As String = FunktionDGV.Rows(i).Cells("Kodning").Value.ToString.Split("|")
 
             Dim Text As String = ""
             If tmp.Count > 2 Then
                 ' Fields after the function number come in triples Fra, Til, Kode, so Kodning must
                 ' have 1 + 3n fields. "12|0800|1600|A" gives one row. A short final triple would
                 ' index past the end.
-                For kº = 1 To tmp.Length - 1 Step 3
-                    Text = Text & tmp(kº) & " - " & tmp(kº + 1) & "   " & tmp(kº + 2) & vbNewLine
-                    MTTKoderRetteDGV1.Rows.Add(0, tmp(kº), tmp(kº + 1), Plan_funk.ConvertToNewCode(tmp(kº + 2)), SplitCode1(tmp(kº + 2), "Tj.kode"), SplitCode1(tmp(kº + 2), "Afd"), "")
+                For k = 1 To tmp.Length - 1 Step 3
+                    Text = Text & tmp(k) & " - " & tmp(k + 1) & "   " & tmp(k + 2) & vbNewLine
+                    MTTKoderRetteDGV1.Rows.Add(0, tmp(k), tmp(k + 1), Plan_funk.ConvertToNewCode(tmp(k + 2)), SplitCode1(tmp(k + 2), "Tj.kode"), SplitCode1(tmp(k + 2), "Afd"), "")
                 Next
             End If
             AlleKoderLabel.Text &= Text
@@ -298,11 +298,11 @@ Partial Public Class Udrul_Admin
             Dim Values() As String = FunktionDGV.Rows(e.RowIndex).Cells("Kodning").Value.ToString.Split("|")
 
             If Values.Count > 2 Then
-                For iº = 1 To Values.Length - 1 Step 3
+                For i = 1 To Values.Length - 1 Step 3
                     ' Made before it is added, as FunktionDGV's rows: Mono's Rows.Add(values) raises
                     ' CellValueChanged for each value it sets.
                     Dim Row As New DataGridViewRow
-                    Row.CreateCells(MTTKoderRetteDGV, e.RowIndex, FormaterTid(Values(iº)), FormaterTid(Values(iº + 1)), Plan_funk.ConvertToNewCode(Values(iº + 2)), DatoHelper.MTTKode2Forklaring(Values(iº + 2), Nothing), SplitCode1(Values(iº + 2), "Tj.kode"), SplitCode1(Values(iº + 2), "Afd"))
+                    Row.CreateCells(MTTKoderRetteDGV, e.RowIndex, FormaterTid(Values(i)), FormaterTid(Values(i + 1)), Plan_funk.ConvertToNewCode(Values(i + 2)), DatoHelper.MTTKode2Forklaring(Values(i + 2), Nothing), SplitCode1(Values(i + 2), "Tj.kode"), SplitCode1(Values(i + 2), "Afd"))
                     MTTKoderRetteDGV.Rows.Add(Row)
                 Next
             End If
@@ -357,20 +357,20 @@ Partial Public Class Udrul_Admin
             ' Kodning goes back to that row.
             Senddata = FunktionDGV.Rows(Id1Row.Text).Cells("Nr").Value.ToString & "|"
             Dim CodeCount As Integer = 0
-            For iº = 0 To MTTKoderRetteDGV.Rows.Count - 1
+            For i = 0 To MTTKoderRetteDGV.Rows.Count - 1
                 ' Empty new cells are Nothing. They are set to "" so the comparisons and the
                 ' concatenation below work.
-                If MTTKoderRetteDGV.Rows(iº).Cells("Fra").Value Is Nothing Then MTTKoderRetteDGV.Rows(iº).Cells("Fra").Value = ""
-                If MTTKoderRetteDGV.Rows(iº).Cells("Til").Value Is Nothing Then MTTKoderRetteDGV.Rows(iº).Cells("Til").Value = ""
-                If MTTKoderRetteDGV.Rows(iº).Cells("Kode").Value Is Nothing Then MTTKoderRetteDGV.Rows(iº).Cells("Kode").Value = ""
+                If MTTKoderRetteDGV.Rows(i).Cells("Fra").Value Is Nothing Then MTTKoderRetteDGV.Rows(i).Cells("Fra").Value = ""
+                If MTTKoderRetteDGV.Rows(i).Cells("Til").Value Is Nothing Then MTTKoderRetteDGV.Rows(i).Cells("Til").Value = ""
+                If MTTKoderRetteDGV.Rows(i).Cells("Kode").Value Is Nothing Then MTTKoderRetteDGV.Rows(i).Cells("Kode").Value = ""
 
-                If MTTKoderRetteDGV.Rows(iº).Cells("Tj.kode").Value Is Nothing Then MTTKoderRetteDGV.Rows(iº).Cells("Tj.kode").Value = ""
-                If MTTKoderRetteDGV.Rows(iº).Cells("Afd").Value Is Nothing Then MTTKoderRetteDGV.Rows(iº).Cells("Afd").Value = ""
+                If MTTKoderRetteDGV.Rows(i).Cells("Tj.kode").Value Is Nothing Then MTTKoderRetteDGV.Rows(i).Cells("Tj.kode").Value = ""
+                If MTTKoderRetteDGV.Rows(i).Cells("Afd").Value Is Nothing Then MTTKoderRetteDGV.Rows(i).Cells("Afd").Value = ""
 
                 ' A row is kept only if Fra, Til or Kode is set. Tj.kode or Afd alone is
                 ' discarded.
-                If MTTKoderRetteDGV.Rows(iº).Cells("Fra").Value <> "" OrElse MTTKoderRetteDGV.Rows(iº).Cells("Til").Value <> "" OrElse MTTKoderRetteDGV.Rows(iº).Cells("Kode").Value <> "" Then
-                    Dim extCode As String = (MTTKoderRetteDGV.Rows(iº).Cells("Kode").Value & "\" & MTTKoderRetteDGV.Rows(iº).Cells("Tj.kode").Value & "\" & MTTKoderRetteDGV.Rows(iº).Cells("Afd").Value)
+                If MTTKoderRetteDGV.Rows(i).Cells("Fra").Value <> "" OrElse MTTKoderRetteDGV.Rows(i).Cells("Til").Value <> "" OrElse MTTKoderRetteDGV.Rows(i).Cells("Kode").Value <> "" Then
+                    Dim extCode As String = (MTTKoderRetteDGV.Rows(i).Cells("Kode").Value & "\" & MTTKoderRetteDGV.Rows(i).Cells("Tj.kode").Value & "\" & MTTKoderRetteDGV.Rows(i).Cells("Afd").Value)
                     ' Trim only removes separators at the ends. "A" with empty Tj.kode and Afd
                     ' becomes "A\\" and then "A", but an empty middle part stays, as in "A\\7".
                     extCode = extCode.Trim("\")
@@ -379,7 +379,7 @@ Partial Public Class Udrul_Admin
                         Senddata &= "|"
                     End If
                     ' Colons are dropped, so "08:00" is stored as "0800".
-                    Senddata &= MTTKoderRetteDGV.Rows(iº).Cells("Fra").Value.ToString.Replace(":", "") & "|" & MTTKoderRetteDGV.Rows(iº).Cells("Til").Value.ToString.Replace(":", "") & "|" & extCode
+                    Senddata &= MTTKoderRetteDGV.Rows(i).Cells("Fra").Value.ToString.Replace(":", "") & "|" & MTTKoderRetteDGV.Rows(i).Cells("Til").Value.ToString.Replace(":", "") & "|" & extCode
                     CodeCount += 1
                 End If
             Next
