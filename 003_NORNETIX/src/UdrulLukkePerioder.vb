@@ -1458,7 +1458,7 @@ Public Class UdrulLukkePerioder
     ' ============================================================
 
     Private pnlFerieOptions As Panel
-    Private tglBaserPaaFremmoeде As ToggleSwitch
+    Private tglBaserPaaFremmoede As ToggleSwitch
     Private tglSammeMoenster As ToggleSwitch
     Private tglFuldeVagter As ToggleSwitch
     Private tglWeekendMoenster As ToggleSwitch
@@ -1478,14 +1478,14 @@ Public Class UdrulLukkePerioder
         grpVagtkode.Controls.Add(pnlFerieOptions)
 
         ' Række 1: "Basér på fremmøde" toggle + "Antal måneder" number input
-        tglBaserPaaFremmoeде = New ToggleSwitch()
-        tglBaserPaaFremmoeде.LabelText = "Basér på fremmøde"
-        tglBaserPaaFremmoeде.Size = New Size(200, 26)
-        tglBaserPaaFremmoeде.Location = New Point(0, 2)
-        tglBaserPaaFremmoeде.AccentColor = VagtplanColors.PillBlue
-        tglBaserPaaFremmoeде.IsOn = False
-        AddHandler tglBaserPaaFremmoeде.Toggled, AddressOf tglBaserPaaFremmoede_Toggled
-        pnlFerieOptions.Controls.Add(tglBaserPaaFremmoeде)
+        tglBaserPaaFremmoede = New ToggleSwitch()
+        tglBaserPaaFremmoede.LabelText = "Basér på fremmøde"
+        tglBaserPaaFremmoede.Size = New Size(200, 26)
+        tglBaserPaaFremmoede.Location = New Point(0, 2)
+        tglBaserPaaFremmoede.AccentColor = VagtplanColors.PillBlue
+        tglBaserPaaFremmoede.IsOn = False
+        AddHandler tglBaserPaaFremmoede.Toggled, AddressOf tglBaserPaaFremmoede_Toggled
+        pnlFerieOptions.Controls.Add(tglBaserPaaFremmoede)
 
         numAntalMaaneder = VagtplanUI.MakeNumericInput("Mdr", 90, VagtplanColors.PillBlue, 1, 12, 3)
         numAntalMaaneder.Location = New Point(220, 0)
@@ -1522,7 +1522,7 @@ Public Class UdrulLukkePerioder
     ''' </summary>
     Private Sub tglBaserPaaFremmoede_Toggled(sender As Object, e As EventArgs)
         ' Disable under-options når toggle is off
-        Dim isOn As Boolean = tglBaserPaaFremmoeде.IsOn
+        Dim isOn As Boolean = tglBaserPaaFremmoede.IsOn
         tglSammeMoenster.Enabled = isOn
         tglFuldeVagter.Enabled = isOn
         tglWeekendMoenster.Enabled = isOn
@@ -1537,7 +1537,7 @@ Public Class UdrulLukkePerioder
     End Function
 
     Private Function ErFerieMode() As Boolean
-        Return ErFerieValgt() AndAlso tglBaserPaaFremmoeде IsNot Nothing AndAlso tglBaserPaaFremmoeде.IsOn
+        Return ErFerieValgt() AndAlso tglBaserPaaFremmoede IsNot Nothing AndAlso tglBaserPaaFremmoede.IsOn
     End Function
 
     Private Sub ShowHideFerieOptions()
@@ -1564,7 +1564,7 @@ Public Class UdrulLukkePerioder
 
     Private Function GetFerieOptions() As FerieOptions
         Return New FerieOptions With {
-            .BaserPaaFremmoeде = tglBaserPaaFremmoeде.IsOn,
+            .BaserPaaFremmoeде = tglBaserPaaFremmoede.IsOn,
             .AntalMaaneder = numAntalMaaneder.Value,
             .SammeMoenster = tglSammeMoenster.IsOn,
             .FuldeVagter = tglFuldeVagter.IsOn,
