@@ -145,8 +145,7 @@ Public Class ToggleSwitch
             ' The label starts 1 px right of the track, fills the rest of the control and is
             ' centred vertically.
             Dim lx = CSng(_toggleW + 1)
-            Dim lc = Color.Black
-            Using br As New SolidBrush(lc)
+            Using br As New SolidBrush(Color.Black)
                 Dim sf As New StringFormat With {.LineAlignment = StringAlignment.Center}
                 g.DrawString(_labelText, _labelFont, br, New RectangleF(lx, 0, Width - lx, Height), sf)
                 sf.Dispose()
