@@ -68,7 +68,7 @@ Module Stat_new
                             Dim Kursusrum As String = Planfordel_new.rumnr(navn_index_rum)
                             Dim Startdate As Integer = datotodate(Plan_new.Datestart.Value)
                             Dim enddate As Integer = datotodate(Plan_new.Datestart.Value.AddDays(6))
-                            Dim src = KompetenceModule.GetUserKompProcentAndDates(Kursusbruger, Kursusplan, Kursusrum, CInt(Startdate), CInt(enddate)).ToString
+                            Dim src = KompetenceModule.GetUserKompProcentAndDates(Kursusbruger, Kursusplan, Kursusrum, Startdate, enddate).ToString
 
                             Dim srcparts = src.Split("|")
                             ' The lookup result is expected as from|to|percent.
