@@ -502,7 +502,7 @@ Public Class Vagtsedler
 
         If UserCodeTableFromDate <= Dat Then
             Dim Id1Array = Id1.ToString.Split("-")
-            Dim CodeTable(,) As String = GetUserCodeFromDB(1, Id1Array, CInt(Dat.ToString), False, False)
+            Dim CodeTable(,) As String = GetUserCodeFromDB(1, Id1Array, Dat, False, False)
             Dagenskode = CodeTable(0, 0).Trim(",")
             DagensOrgkode = CodeTable(0, 0).Trim(",")
             If CodeTable(0, 2) <> "" Then Exit Sub
