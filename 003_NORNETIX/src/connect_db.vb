@@ -192,7 +192,7 @@ Module connect_db
                             MsgBox("Kan ikke kontakte database")
                             ' Only users whose name starts with "admin", in any letter case, see
                             ' the raw error text.
-                            If Plan_funk.Logon_user IsNot Nothing AndAlso Plan_funk.Logon_user.Navn.ToString.ToLower.IndexOf("admin") = 0 Then MsgBox(Brw)
+                            If Plan_funk.Logon_user IsNot Nothing AndAlso Plan_funk.Logon_user.Navn.ToLower.IndexOf("admin") = 0 Then MsgBox(Brw)
                             Dim msg As String = "Vil du prøve igen?"
                             Dim title As String = "Prøv igen"
                             If MessageBox.Show(msg, title, MessageBoxButtons.YesNo) = DialogResult.No Then
@@ -356,12 +356,12 @@ Module connect_db
                                     ' first open form and waits until they are closed.
                                     Application.OpenForms(0).Invoke(New VoidDelegate(Sub()
                                                                                MsgBox("Kan ikke kontakte database")
-                                                                               If Plan_funk.Logon_user IsNot Nothing AndAlso Plan_funk.Logon_user.Navn.ToString.ToLower.IndexOf("admin") = 0 Then MsgBox(Brw)
+                                                                               If Plan_funk.Logon_user IsNot Nothing AndAlso Plan_funk.Logon_user.Navn.ToLower.IndexOf("admin") = 0 Then MsgBox(Brw)
                                                                            End Sub))
 
                                 Else
                                     MsgBox("Kan ikke kontakte database")
-                                    If Plan_funk.Logon_user IsNot Nothing AndAlso Plan_funk.Logon_user.Navn.ToString.ToLower.IndexOf("admin") = 0 Then MsgBox(Brw)
+                                    If Plan_funk.Logon_user IsNot Nothing AndAlso Plan_funk.Logon_user.Navn.ToLower.IndexOf("admin") = 0 Then MsgBox(Brw)
                                 End If
 
                                 Dim msg As String = "Vil du prøve igen?"
@@ -511,7 +511,7 @@ Module connect_db
                 Else
                     If StopAtError = False Then Exit Function
                     MsgBox("Kan ikke kontakte database")
-                    If Plan_funk.Logon_user IsNot Nothing AndAlso Plan_funk.Logon_user.Navn.ToString.ToLower.IndexOf("admin") = 0 Then MsgBox(Brw)
+                    If Plan_funk.Logon_user IsNot Nothing AndAlso Plan_funk.Logon_user.Navn.ToLower.IndexOf("admin") = 0 Then MsgBox(Brw)
                     Dim msg As String = "Vil du prøve igen?"
                     Dim title As String = "Prøv igen"
                     If MessageBox.Show(msg, title, MessageBoxButtons.YesNo) = DialogResult.No Then
@@ -638,7 +638,7 @@ Module connect_db
                 Else
                     If StopAtError = False Then Exit Function
                     MsgBox("Kan ikke kontakte database")
-                    If Plan_funk.Logon_user IsNot Nothing AndAlso Plan_funk.Logon_user.Navn.ToString.ToLower.IndexOf("admin") = 0 Then MsgBox(Brw)
+                    If Plan_funk.Logon_user IsNot Nothing AndAlso Plan_funk.Logon_user.Navn.ToLower.IndexOf("admin") = 0 Then MsgBox(Brw)
                     Dim msg As String = "Vil du prøve igen?"
                     Dim title As String = "Prøv igen"
                     If MessageBox.Show(msg, title, MessageBoxButtons.YesNo) = DialogResult.No Then
@@ -768,7 +768,7 @@ Module connect_db
                         Exit Function
                     End If
                     MsgBox("Kan ikke kontakte databasen. Handling ikke gemt")
-                    If Plan_funk.Logon_user IsNot Nothing AndAlso Plan_funk.Logon_user.Navn.ToString.ToLower.IndexOf("admin") = 0 Then MsgBox(er)
+                    If Plan_funk.Logon_user IsNot Nothing AndAlso Plan_funk.Logon_user.Navn.ToLower.IndexOf("admin") = 0 Then MsgBox(er)
                     Dim msg As String = "Vil du prøve igen?"
                     Dim title As String = "Prøv igen"
 
@@ -928,7 +928,7 @@ Module connect_db
                         Exit Function
                     End If
                     MsgBox("Kan ikke kontakte databasen. Handling ikke gemt")
-                    If Plan_funk.Logon_user IsNot Nothing AndAlso Plan_funk.Logon_user.Navn.ToString.ToLower.IndexOf("admin") = 0 Then MsgBox(er)
+                    If Plan_funk.Logon_user IsNot Nothing AndAlso Plan_funk.Logon_user.Navn.ToLower.IndexOf("admin") = 0 Then MsgBox(er)
                     Dim msg As String = "Vil du prøve igen?"
                     Dim title As String = "Prøv igen"
                     If MessageBox.Show(msg, title, MessageBoxButtons.YesNo) = DialogResult.No Then
