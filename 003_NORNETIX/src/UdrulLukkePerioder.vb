@@ -2083,16 +2083,16 @@ Public Class UdrulLukkePerioder
     End Function
 
     Private Function CreateToggleSwitch(original As CheckBox, text As String, w As Integer, accentColor As Color, parent As Control) As ToggleSwitch
-        Dim metroTgm As New ToggleSwitch()
-        metroTgm.LabelText = text : metroTgm.Size = New Size(w, 28)
-        metroTgm.Location = original.Location : metroTgm.Anchor = original.Anchor
-        metroTgm.AccentColor = accentColor : metroTgm.IsOn = original.Checked
+        Dim toggle As New ToggleSwitch()
+        toggle.LabelText = text : toggle.Size = New Size(w, 28)
+        toggle.Location = original.Location : toggle.Anchor = original.Anchor
+        toggle.AccentColor = accentColor : toggle.IsOn = original.Checked
         ' Keeps the toggle and the hidden checkbox in sync both ways. The rest of the code reads
         ' chkOverskriv, chkJusterSluttid and chkGemTilGenbrug, never the toggles.
-        AddHandler metroTgm.Toggled, Sub(s, ev) original.Checked = metroTgm.IsOn
-        AddHandler original.CheckedChanged, Sub(s, ev) metroTgm.IsOn = original.Checked
-        original.Visible = False : parent.Controls.Add(metroTgm)
-        Return metroTgm
+        AddHandler toggle.Toggled, Sub(s, ev) original.Checked = toggle.IsOn
+        AddHandler original.CheckedChanged, Sub(s, ev) toggle.IsOn = original.Checked
+        original.Visible = False : parent.Controls.Add(toggle)
+        Return toggle
     End Function
 
     Private Function CreateRadioPill(text As String, w As Integer) As PillButton
