@@ -23,7 +23,7 @@ Public Class RotationInfo
 End Class
 
 Public Class FerieOptions
-    Public Property BaserPaaFremmoeде As Boolean = False
+    Public Property BaserPaaFremmoede As Boolean = False
     Public Property AntalMaaneder As Integer = 3  ' Antal måneder klienten vil udfylde
     Public Property SammeMoenster As Boolean = True
     Public Property FuldeVagter As Boolean = False

@@ -1564,7 +1564,7 @@ Public Class UdrulLukkePerioder
 
     Private Function GetFerieOptions() As FerieOptions
         Return New FerieOptions With {
-            .BaserPaaFremmoeде = tglBaserPaaFremmoede.IsOn,
+            .BaserPaaFremmoede = tglBaserPaaFremmoede.IsOn,
             .AntalMaaneder = numAntalMaaneder.Value,
             .SammeMoenster = tglSammeMoenster.IsOn,
             .FuldeVagter = tglFuldeVagter.IsOn,
