@@ -360,7 +360,7 @@ Partial Public Class RedigerData
                 Exit For
             End If
         Next
-        Brugere_to_web.ra()
+        Brugere_to_web.Upload()
         ParameterGrouddata.loadGrundData()
 
         ' The competence prompt appears only for new records and only if periods exist. Nyoprettet
