@@ -969,7 +969,7 @@ Partial Public Class FunktionWIZ
 
             SeeIfFunktionHide()
 
-            dgvCombo_SelectedIndexChanged()
+            dgvCombo_TextChanged()
             ' When the days differ, the single start and end fields are locked in favour of the
             ' per-day fields.
             If Dif_modetider.Checked = True Then

@@ -138,7 +138,7 @@ Partial Public Class FunktionWIZ
     ''' Handles TextChanged despite its name. It resets the fields that do not apply to the chosen
     ''' category, clearing their values as well as disabling them.
     ''' </summary>
-    Private Sub dgvCombo_SelectedIndexChanged() Handles dgvCombo.TextChanged
+    Private Sub dgvCombo_TextChanged() Handles dgvCombo.TextChanged
 
         If Loading_Page = False Then
 
