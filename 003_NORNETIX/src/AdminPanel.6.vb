@@ -59,7 +59,7 @@ Partial Public Class AdminPanel
         ' ParameterGrouddata.Inst. Otherwise connStr1 stays empty.
         If ParameterGrouddata.Inst <> Inst1 Then
 
-            ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
+            ServicePointManager.SecurityProtocol = CType(3072, SecurityProtocolType)
 
             Dim objWSAUTH As Licensnogle_webservices.LnSoapClient = New Licensnogle_webservices.LnSoapClient()
             objWSAUTH.InnerChannel.OperationTimeout = New System.TimeSpan(0, 0, 60)
