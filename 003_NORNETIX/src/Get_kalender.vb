@@ -17,12 +17,13 @@ Module Get_kalender
         session.UserMailbox = ParameterGrouddata.ExchangeServer & "/exchange/".ToLower & ParameterGrouddata.emailaddress_Loginname_for_exchange.ToLower
         Dim lr As Resource
         Dim mailbox As Independentsoft.Webdav.Exchange.Mailbox
-        ' Only opening the resource and mailbox is caught. Errors from lr.Search further down are
-        ' not caught and reach the caller.
+        ' Only opening the resource and mailbox is caught, and its error is shown. Errors from
+        ' lr.Search further down are not caught and reach the caller.
         Try
             lr = New Resource(session)
             mailbox = lr.Mailbox
         Catch ex As Exception
+            MsgBox(ex.Message)
             Exit Sub
         End Try
 
@@ -186,6 +187,7 @@ Module Get_kalender
             lr = New Resource(session)
             mailbox = lr.Mailbox
         Catch ex As Exception
+            MsgBox(ex.Message)
             Exit Sub
         End Try
 
