@@ -100,6 +100,7 @@ Module Webbrowserview
         Dim Da1 As New SqlDataAdapter(sqle, BC)
         Da1.SelectCommand.Parameters.AddWithValue("@Id1", Nyheder.EmailDGV.Rows(datagridview1currentrow).Cells("Id1").Value)
         Da1.Fill(DS1, "Mail")
+        BC.Close()
         Dim modtinfo As String
         ' The full sender and recipient header is shown when the current user did not create the
         ' item or is in its "-id-" recipient list; the user's own sent items get the short header.
@@ -115,7 +116,6 @@ Module Webbrowserview
             ' last two characters are cut.
             modtinfo = DS1.Tables("Mail").Rows(0).Item("Til").ToString.Replace("d", "")
             modtinfo = modtinfo.Replace("--(0)-", "-")
-            BC.Close()
             Dim id1t As Integer
             Dim V1, V11 As Integer
             Do Until InStr(modtinfo, "-") = 0
@@ -259,11 +259,11 @@ Module Webbrowserview
             Da1.SelectCommand.Parameters.AddWithValue("@Tilfoj", Nyheder.EmailDGV.Rows(datagridview1currentrow).Cells("Id1").Value)
             Da1.SelectCommand.Parameters.AddWithValue("@Lnogle", Lokalnogle)
             Da1.Fill(DS1, "Nyheder")
-            BC.Close()
             If DS1.Tables("Nyheder").Rows.Count = 1 Then
                 flere = True
             End If
         End If
+        BC.Close()
 
         ' A post with Tilfoj 0 and nothing pointing to it is shown alone; otherwise the whole
         ' thread from Flerenyheder is shown.
