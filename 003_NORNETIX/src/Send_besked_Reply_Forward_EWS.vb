@@ -203,8 +203,9 @@ Public Class Send_besked_Reply_Forward_EWS
 
                 Dim replydItem As New Independentsoft.Exchange.ReplyItem(itemId)
                 replydItem.NewBody = New Independentsoft.Exchange.Body(html, Independentsoft.Exchange.BodyType.HTML)
+                AddEditedRecipients(service, replydItem)
                 ' CreateItem saves the reply first so file attachments can be added to it before
-                ' Send. Til_box and CC_box are not read in this branch.
+                ' Send.
                 Dim itemid_attachment As Independentsoft.Exchange.ItemId = service.CreateItem(replydItem)
                 AttachInlineImages(service, folder, itemid_attachment)
 
@@ -230,6 +231,7 @@ Public Class Send_besked_Reply_Forward_EWS
 
                 Dim replydItem As New Independentsoft.Exchange.ReplyAllItem(itemId)
                 replydItem.NewBody = New Independentsoft.Exchange.Body(html, Independentsoft.Exchange.BodyType.HTML)
+                AddEditedRecipients(service, replydItem)
                 Dim itemid_attachment As Independentsoft.Exchange.ItemId = service.CreateItem(replydItem)
                 AttachInlineImages(service, folder, itemid_attachment)
 
@@ -255,6 +257,26 @@ Public Class Send_besked_Reply_Forward_EWS
         ' the form open.
         If Not failed Then Me.Close()
 
+    End Sub
+
+    ' The server addresses a reply to the received message's sender, and a reply to all also to
+    ' its other recipients. Of the ";"-separated entries in Til_box and CC_box, those already
+    ' among them (by address, or by the display name Email_To_All_EWS puts in CC_box) are left
+    ' out and the rest are added, so the reply also reaches the recipients the user typed.
+    Private Sub AddEditedRecipients(ByVal service As Independentsoft.Exchange.Service, ByVal reply As Independentsoft.Exchange.ResponseItem)
+        Dim original As Independentsoft.Exchange.Message = service.GetMessage(header)
+        Dim given As New List(Of Independentsoft.Exchange.Mailbox) From {original.From}
+        If TypeOf reply Is Independentsoft.Exchange.ReplyAllItem Then
+            given.AddRange(original.ToRecipients)
+            given.AddRange(original.CcRecipients)
+        End If
+        Dim isGiven As Func(Of String, Boolean) = Function(adr) given.Exists(Function(m) m IsNot Nothing AndAlso (String.Equals(m.EmailAddress, adr, StringComparison.OrdinalIgnoreCase) OrElse String.Equals(m.Name, adr, StringComparison.OrdinalIgnoreCase)))
+        For Each adr As String In Til_box.Text.Split(";"c)
+            If adr.Trim() <> "" AndAlso Not isGiven(adr.Trim()) Then reply.ToRecipients.Add(New Independentsoft.Exchange.Mailbox(adr.Trim()))
+        Next
+        For Each adr As String In CC_box.Text.Split(";"c)
+            If adr.Trim() <> "" AndAlso Not isGiven(adr.Trim()) Then reply.CcRecipients.Add(New Independentsoft.Exchange.Mailbox(adr.Trim()))
+        Next
     End Sub
 
     Private Sub AttachInlineImages(ByVal service As Independentsoft.Exchange.Service, ByVal folder As String, ByVal parentId As Independentsoft.Exchange.ItemId)

@@ -46,13 +46,13 @@ Public Class MailTests
         Assert.Equal({"Email|carla@test.dk|Kursus,Email|bo@test.dk|Vagtbytte", "Kursus", "Vagtbytte|bo@test.dk|Kan du tage min vagt?"}, Run("Laes", False))
     End Sub
 
-    ' Bo's mail to Anne and Carla, with a file: Anne answers it, answers all and forwards it to Carla. The
-    ' answer comes to Bo, the answer to all to Bo and Carla, each under Anne's text with Bo's quoted, and the
-    ' forward to Carla with the file.
+    ' Bo's mail to Anne and Carla, with a file: Anne answers it with Carla added in "Cc", answers all and
+    ' forwards it to Carla. The answer comes to Bo and Carla, the answer to all to Bo and Carla, each once and
+    ' under Anne's text with Bo's quoted, and the forward to Carla with the file.
     <Fact>
     Public Sub Answers_and_a_forward_reach_the_recipients_with_the_mail_answered()
         For Each Ews In {True, False}
-            Assert.Equal({"bo|Alle", "bo|Ja", "carla|Alle", "carla|Se her|vagtplan.txt"}, Run("Svar", Ews))
+            Assert.Equal({"bo|Alle", "bo|Ja", "carla|Alle", "carla|Ja", "carla|Se her|vagtplan.txt"}, Run("Svar", Ews))
         Next
     End Sub
 
@@ -322,11 +322,12 @@ Public Class MailJobs
         Return Slut(r)
     End Function
 
-    Private Sub Skriv(Knap As Control, Tekst As String, Optional Til As String = "")
+    Private Sub Skriv(Knap As Control, Tekst As String, Optional Til As String = "", Optional Cc As String = "")
         Klik(Knap)
         Dim f As Form = If(Ews, CType(NORNETIX.My.MyProject.Forms.Send_besked_Reply_Forward_EWS, Form), NORNETIX.My.MyProject.Forms.Send_besked)
         Vent(Function() f.Visible)
         If Til <> "" Then f.Controls.Find("Til_box", True)(0).Text = Adresse(Til)
+        If Cc <> "" Then f.Controls.Find("CC_box", True)(0).Text = Adresse(Cc)
         CType(f.Controls.Find("rtf1", True)(0), RichTextBox).SelectionStart = 0
         CType(f.Controls.Find("rtf1", True)(0), RichTextBox).SelectedText = Tekst
         CType(f.Controls.Find("Button1", True)(0), Button).PerformClick()
@@ -340,7 +341,7 @@ Public Class MailJobs
         ' Over WebDAV the mail's files are fetched in the background for the forward.
         Vent(Function() Ews OrElse Directory.GetFiles(DatoHelper.DrevC("n") & "\Nornetix\HOStemp\TempFiler\emails", "vagtplan.txt", SearchOption.AllDirectories).Any)
         KlikRaekke(n.EmailDGV, 0)
-        Skriv(n.SvarEmail, "Ja")
+        Skriv(n.SvarEmail, "Ja", Cc:="carla")
         Skriv(n.SvarAlleEmail, "Alle")
         Skriv(n.Forward_email, "Se her", "carla")
         Dim r As New List(Of String)
