@@ -47,7 +47,7 @@ Module Get_kalender_EWS
         Dim view As New Exchange.CalendarView(FraDato.AddDays(-1), TilDato.AddDays(1))
 
         Try
-            ' Any failure during the fetch or the loop ends the fill without a message.
+            ' Any failure during the fetch or the loop ends the fill and is shown in a message.
             ' Appointments added before the failure stay in m_Appointments.
             Dim findItemResponse As Exchange.FindItemResponse = userExchange.FindItem(Exchange.StandardFolder.Calendar, Exchange.AppointmentPropertyPath.AllPropertyPaths, view)
             ' This field is not changed inside the loop, so every item passes the test below.
@@ -110,6 +110,7 @@ Module Get_kalender_EWS
             Next
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -51,6 +51,25 @@ Public Class MailAndCalendarTests
     End Sub
 
     <Fact>
+    Public Sub FetchingTheCalendar_TellsTheUserWhenItFails()
+        Directory.CreateDirectory(Path.Combine(Store, "alice@test.dk", "Calendar"))
+        IO.File.WriteAllText(Path.Combine(Store, "alice@test.dk", "Calendar", "defekt.xml"), "defekt")
+        Dim shown As New List(Of String)
+        Using closer As New System.Windows.Forms.Timer With {.Interval = 100}
+            AddHandler closer.Tick, Sub()
+                                        For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList
+                                            shown.Add(Beskedtekst(f))
+                                            f.Close()
+                                        Next
+                                    End Sub
+            closer.Start()
+            Run("Get_kalender_EWS", "Hent_app", #5/9/2024#, #5/9/2024#)
+        End Using
+
+        Assert.Single(shown)
+    End Sub
+
+    <Fact>
     Public Sub SendingAMail_DeliversItToTheRecipientAndKeepsItInSentItems()
         Using f As New Send_besked With {.Tag = "Ny_email"}
             f.Show()
