@@ -24,6 +24,17 @@ Public NotInheritable Class SCARD
         Public cbPciLength As Integer
     End Structure
 
+    ''' <summary>The card handles SCardConnect gave out that SCardDisconnect has not taken back.</summary>
+    Private Shared ReadOnly Connected As New List(Of IntPtr)
+
+    Public Shared ReadOnly Property OpenHandles As Integer
+        Get
+            SyncLock Readers
+                Return Connected.Count
+            End SyncLock
+        End Get
+    End Property
+
     Public Shared Sub PresentCard(reader As String, uid As Byte())
         SyncLock Readers
             Readers(reader) = uid
@@ -85,8 +96,16 @@ Public NotInheritable Class SCARD
             Dim uid As Byte() = Nothing
             If Not Readers.TryGetValue(reader, uid) OrElse uid Is Nothing Then Return &H8010000CUI
             card = New IntPtr(Readers.Keys.ToList().IndexOf(reader) + 1)
+            Connected.Add(card)
         End SyncLock
         activeProtocol = 2
+        Return 0
+    End Function
+
+    Public Shared Function SCardDisconnect(card As IntPtr, disposition As Integer) As UInteger
+        SyncLock Readers
+            If Not Connected.Remove(card) Then Return &H80100003UI
+        End SyncLock
         Return 0
     End Function
 
