@@ -808,6 +808,7 @@ Public Class UdrulLukkePerioder
                 Dim colSep As New DataGridViewTextBoxColumn()
                 colSep.Name = "sep_" & dag.ToString("yyyyMMdd")
                 colSep.HeaderText = ""
+                colSep.MinimumWidth = 3
                 colSep.Width = 3
                 colSep.Resizable = DataGridViewTriState.False
                 colSep.SortMode = DataGridViewColumnSortMode.NotSortable
