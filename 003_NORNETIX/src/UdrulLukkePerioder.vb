@@ -1006,17 +1006,18 @@ Public Class UdrulLukkePerioder
 
         Try
             Dim fromDate As Integer = CInt(dage.First.ToString("yyyyMMdd"))
-            Dim dageTailCount As Integer = dage.Count
+            Dim dageTailCount As Integer = (dage.Last - dage.First).Days + 1
 
             For Each emp As MedarbejderInfo In emps
                 Dim id1s() As String = {"[" & emp.Id1.ToString() & "]"}
-                ' Fetches dageTailCount consecutive days from fromDate per employee. Row i is
-                ' paired with dage(i) below.
+                ' Fetches dageTailCount consecutive days from fromDate per employee, gaps between
+                ' ranges included. dage(i) is paired below with the row of its own day.
                 Dim codesFromAndToDate(,) As String = CodeToFromDB.GetUserCodeFromDB(dageTailCount, id1s, fromDate, False, False)
 
-                For i As Integer = 0 To dageTailCount - 1
-                    If codesFromAndToDate Is Nothing OrElse codesFromAndToDate(i, 0) Is Nothing Then Continue For
-                    Dim rawKode As String = codesFromAndToDate(i, 0).ToString().Trim(","c)
+                For i As Integer = 0 To dage.Count - 1
+                    Dim raekke As Integer = (dage(i) - dage.First).Days
+                    If codesFromAndToDate Is Nothing OrElse codesFromAndToDate(raekke, 0) Is Nothing Then Continue For
+                    Dim rawKode As String = codesFromAndToDate(raekke, 0).ToString().Trim(","c)
                     If rawKode = "" OrElse rawKode.Split(CChar("|")).Length < 2 Then Continue For
                     ' Drops everything up to and including the first pipe, so the stored key holds
                     ' the code in the same form BuildKode and KonverterMedFravaer produce.
