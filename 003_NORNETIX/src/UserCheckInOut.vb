@@ -354,9 +354,8 @@ Public Class UserCheckInOut
                             If s(4) = "False" Then
                                 CorrectLogList += "ÿ" & Logs1(j)
                             Else
-                                ' Canceled entries are kept only when all logs are shown.
-                                ' Otherwise they are left out of the result and so of
-                                ' AllLogsThisDay.
+                                ' Canceled entries are kept only when ShowAllLogs is set.
+                                ' Otherwise they are left out of the result.
                                 If ShowAllLogs = True AndAlso s(4) = "True" Then
                                     CorrectLogList += "ÿ" & Logs1(j)
                                 End If
@@ -409,7 +408,9 @@ Public Class UserCheckInOut
 
         If DS1.Tables("Logs").Rows.Count > 0 Then
 
-            AllLogsThisDay = SortLogs(DS1.Tables("Logs").Rows(0)("Logs").ToString, ShowAllLogs.Checked)
+            ' Canceled entries are always read into the grid, and hidden below unless ShowAllLogs
+            ' is checked, so SaveAllLogs writes them back.
+            AllLogsThisDay = SortLogs(DS1.Tables("Logs").Rows(0)("Logs").ToString, True)
 
             Dim Logs As String() = AllLogsThisDay.Split("ÿ")
 

@@ -33,10 +33,11 @@ Public Class RotaTests
     End Sub
 
     ' "Tjek ind/ud" from Nyheder on a plan with check-in shown and flex settings of its own: "Tjek ind"
-    ' saves the time in the day's log (CheckInOutFlex) and lists it.
+    ' saves the time in the day's log (CheckInOutFlex) and lists it. A second check-in at 09:00, then
+    ' both cancelled one after the other with cancelled entries not shown: the log keeps both, cancelled.
     <Fact>
     Public Sub Checking_in_from_Nyheder_saves_the_time()
-        Assert.Equal({"CheckIn|08:00", "CheckIn|08:00"}, Run("TjekInd"))
+        Assert.Equal({"CheckIn|08:00", "CheckIn|08:00", "08:00|True;09:00|True"}, Run("TjekInd"))
     End Sub
 
     ' Plan_new's "Check personale ind..." on a plan with card check-in: an unknown card is registered to
@@ -220,10 +221,18 @@ Public Class RotaJobs
         Vent(300)
         Dim Logs = Sql("SELECT Logs FROM CheckInOutFlex WHERE Lnogle = @Lnogle").Rows(0)(0).ToString.Split("|"c)
         Dim g As DataGridView = Ctl(f, "DataGridViewLogCheckInOut")
-        Dim r = {Logs(1) & "|" & Logs(2), CStr(g.Rows(0).Cells("Handling").Value & "|" & g.Rows(0).Cells("Tid").Value)}
+        Dim r As New List(Of String) From {Logs(1) & "|" & Logs(2), CStr(g.Rows(0).Cells("Handling").Value & "|" & g.Rows(0).Cells("Tid").Value)}
+        CType(Ctl(f, "SlutTid"), TextBox).Text = "09:00"
+        CType(Ctl(f, "CheckIn"), Button).PerformClick()
+        For Each Tid In {"08:00", "09:00"}
+            Dim Raekke = g.Rows.Cast(Of DataGridViewRow).First(Function(x) x.Visible AndAlso CStr(x.Cells("Tid").Value) = Tid).Index
+            g.CurrentCell = g(3, Raekke)
+            Hæv(g, "OnCellContentClick", New DataGridViewCellEventArgs(3, Raekke))
+        Next
+        r.Add(String.Join(";", Sql("SELECT Logs FROM CheckInOutFlex WHERE Lnogle = @Lnogle").Rows(0)(0).ToString.Split("ÿ"c).Select(Function(x) x.Split("|"c)(2) & "|" & x.Split("|"c)(4))))
         f.Close()
         n.Close()
-        Return r
+        Return r.ToArray
     End Function
 
     Public Function Kort(k As String) As String()
