@@ -178,10 +178,10 @@ Public Class PrintAutoRoster
                 If warnings.Count > 0 Then
                     ' Start på warnings sektion
                     top += 40
-                    ' Warnings start 40 units below the last coverage row on the same page, and no
-                    ' further page follows.
+                    ' Warnings start 40 units below the last coverage row on the same page; those
+                    ' that do not fit are printed on further pages.
                     e.HasMorePages = PrintWarnings(e, top, left)
-                    warnings.Clear() ' Ryd advarslerne efter print
+                    If e.HasMorePages Then PageNo += 1
                 Else
                     ' Ingen warnings, printer er færdig
                     e.HasMorePages = False
@@ -328,8 +328,16 @@ Public Class PrintAutoRoster
         top += 20
 
         Dim pageNum As Integer = 1
+        Dim printed As Integer = 0
 
         For Each warning As String In warnings
+            ' CHECK MULIGHED FOR FORTSAT MULTI LINJE TEKST, inden næste advarsel.
+            If top > e.MarginBounds.Bottom - 100 Then
+                ' Limited space, the rest go on the next page
+                pageNum += 1
+                Exit For
+            End If
+
             Dim warningText = $"⚠ {warning}"
 
             ' Calculate needed height for txt
@@ -351,16 +359,12 @@ Public Class PrintAutoRoster
 
             ' Move down med så meget som faktisk blev brugt
             top += actualHeight + 3
-
-            ' CHECK MULIGHED FOR FORTSAT MULTI LINJE TEKST, inden næste advarsel.
-            If top > e.MarginBounds.Bottom - 100 Then
-                ' Limited space, clip warnings
-                pageNum += 1
-                Exit For
-            End If
+            printed += 1
         Next
 
-        Return False ' All done
+        ' Printed warnings are removed; any left ask for a further page.
+        warnings.RemoveRange(0, printed)
+        Return warnings.Count > 0
     End Function
 
 End Class
