@@ -166,6 +166,9 @@ Public Class CheckInCard
                                             '4) Communicate with smart card.
                                             rv = CType(SCARD.SCardTransmit(nCard, pioSendPci, SendBytes,
                                             SendBytes.Length, pioRecvPci, RecvBuff, RecvLen), UInt32)
+                                            ' The card is let go of (0, leave it as it is) once read,
+                                            ' before the next card's connect takes nCard.
+                                            SCARD.SCardDisconnect(nCard, 0)
 
                                             If rv = 0 Then
 

@@ -41,11 +41,11 @@ Public Class RotaTests
     End Sub
 
     ' Plan_new's "Check personale ind..." on a plan with card check-in: an unknown card is registered to
-    ' Anne, who is checked in; presented again it checks no one in twice. The program keeps running, and
-    ' the list and Ugeplan.CheckIn each hold her once.
+    ' Anne, who is checked in; presented again it checks no one in twice. The program keeps running, the
+    ' list and Ugeplan.CheckIn each hold her once, and the card was let go of after each reading.
     <Fact>
     Public Sub A_registered_card_checks_in_once()
-        Assert.Equal({"1", "1", "True"}, Run("Kort"))
+        Assert.Equal({"1", "1", "True", "0"}, Run("Kort"))
     End Sub
 
     ' In the rota editor (Udrul_Admin) a day of a code (Ugeplan_Koder) is double-clicked: the code panel
@@ -265,7 +265,7 @@ Public Class RotaJobs
         Vent(1500)
         Dim c As Form = Application.OpenForms.OfType(Of CheckIn).Single
         Dim Liste = c.Controls.OfType(Of ListBox).Single
-        Dim r = {CStr(Liste.Items.Count), CStr(Sql("SELECT CheckIn FROM Ugeplan WHERE Lnogle = @Lnogle AND Dato = " & DatoHelper.datotodate(Today)).Rows(0)(0).ToString.Split(Chr(255)).Count(Function(x) x.StartsWith(Id(0) & Chr(254)))), CStr(p.Visible)}
+        Dim r = {CStr(Liste.Items.Count), CStr(Sql("SELECT CheckIn FROM Ugeplan WHERE Lnogle = @Lnogle AND Dato = " & DatoHelper.datotodate(Today)).Rows(0)(0).ToString.Split(Chr(255)).Count(Function(x) x.StartsWith(Id(0) & Chr(254)))), CStr(p.Visible), CStr(SCARD.OpenHandles)}
         c.Close()
         p.Close()
         Return r
