@@ -98,7 +98,7 @@ Partial Public Class Planread2_new
                         If checkInVaerdi <> "" Then
                             ' SogtextSymbolExchange records have the form row, column, id, type
                             ' and extra, joined by Chr(254) and ended by Chr(255).
-                            If InStr(Chr(255) + SogtextSymbolExchange, Chr(255) & e.RowIndex & Chr(254) & e.ColumnIndex & Chr(254) & DatoHelper.Id1toID(FremmoedeCelle(n), "") & Chr(254) & "CheckIn|flueben.gif" & Chr(255)) = 0 Then
+                            If InStr(Chr(255) + SogtextSymbolExchange, Chr(255) & e.RowIndex & Chr(254) & e.ColumnIndex & Chr(254) & DatoHelper.Id1toID(FremmoedeCelle(n), "") & Chr(254) & "CheckIn|flueben.gif" & Chr(254) & "" & Chr(255)) = 0 Then
                                 SogtextSymbolExchange += e.RowIndex & Chr(254) & e.ColumnIndex & Chr(254) & DatoHelper.Id1toID(FremmoedeCelle(n), "") & Chr(254) & "CheckIn|flueben.gif" & Chr(254) & "" & Chr(255)
                                 ' A leading Chr(255) lets the Replace pattern, which starts with
                                 ' Chr(255), match the first record too. The udraab mark for this
@@ -117,7 +117,7 @@ Partial Public Class Planread2_new
                             For o = 2 To IndkommendeTekst.Count - 1 Step 3
                                 If InStr(AktivFremmode, IndkommendeTekst(o + 2)) > 0 AndAlso IsNumeric(IndkommendeTekst(o)) AndAlso IsNumeric(IndkommendeTekst(o + 1)) Then
                                     If CInt(IndkommendeTekst(o)) < natid Then
-                                        If InStr(Chr(255) + SogtextSymbolExchange, Chr(255) & e.RowIndex & Chr(254) & e.ColumnIndex & Chr(254) & DatoHelper.Id1toID(FremmoedeCelle(n), "") & Chr(254) & "CheckIn|udraab.gif" & Chr(255)) = 0 Then SogtextSymbolExchange += e.RowIndex & Chr(254) & e.ColumnIndex & Chr(254) & DatoHelper.Id1toID(FremmoedeCelle(n), "") & Chr(254) & "CheckIn|udraab.gif" & Chr(254) & "" & Chr(255)
+                                        If InStr(Chr(255) + SogtextSymbolExchange, Chr(255) & e.RowIndex & Chr(254) & e.ColumnIndex & Chr(254) & DatoHelper.Id1toID(FremmoedeCelle(n), "") & Chr(254) & "CheckIn|udraab.gif" & Chr(254) & "" & Chr(255)) = 0 Then SogtextSymbolExchange += e.RowIndex & Chr(254) & e.ColumnIndex & Chr(254) & DatoHelper.Id1toID(FremmoedeCelle(n), "") & Chr(254) & "CheckIn|udraab.gif" & Chr(254) & "" & Chr(255)
                                     End If
                                 End If
                             Next

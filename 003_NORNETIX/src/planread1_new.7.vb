@@ -124,7 +124,7 @@ Partial Public Class Planread1_new
                         Next
 
                         If Ind <> "" Then
-                            If InStr(Chr(255) & SogtextSymbolExchange, Chr(255) & e.RowIndex & Chr(254) & e.ColumnIndex & Chr(254) & DatoHelper.Id1toID(Bruger_koder(m)) & Chr(254) & "CheckIn|flueben.gif" & Chr(255)) = 0 Then
+                            If InStr(Chr(255) & SogtextSymbolExchange, Chr(255) & e.RowIndex & Chr(254) & e.ColumnIndex & Chr(254) & DatoHelper.Id1toID(Bruger_koder(m)) & Chr(254) & "CheckIn|flueben.gif" & Chr(254) & "" & Chr(255)) = 0 Then
                                 SogtextSymbolExchange += e.RowIndex & Chr(254) & e.ColumnIndex & Chr(254) & DatoHelper.Id1toID(Bruger_koder(m)) & Chr(254) & "CheckIn|flueben.gif" & Chr(254) & "" & Chr(255)
                                 ' A leading Chr(255) lets the Replace below match the first record
                                 ' too. The trim afterwards leaves exactly one trailing Chr(255),
@@ -148,7 +148,7 @@ Partial Public Class Planread1_new
                             For k As Integer = 2 To s.Count - 1 Step 3
                                 If InStr(AktivFremmode, s(k + 2)) > 0 AndAlso IsNumeric(s(k)) AndAlso IsNumeric(s(k + 1)) Then
                                     If CInt(s(k)) < aktuelTid Then
-                                        If InStr(Chr(255) & SogtextSymbolExchange, Chr(255) & e.RowIndex & Chr(254) & e.ColumnIndex & Chr(254) & DatoHelper.Id1toID(Bruger_koder(m)) & Chr(254) & "CheckIn|udraab.gif" & Chr(255)) = 0 Then
+                                        If InStr(Chr(255) & SogtextSymbolExchange, Chr(255) & e.RowIndex & Chr(254) & e.ColumnIndex & Chr(254) & DatoHelper.Id1toID(Bruger_koder(m)) & Chr(254) & "CheckIn|udraab.gif" & Chr(254) & "" & Chr(255)) = 0 Then
                                             SogtextSymbolExchange += e.RowIndex & Chr(254) & e.ColumnIndex & Chr(254) & DatoHelper.Id1toID(Bruger_koder(m)) & Chr(254) & "CheckIn|udraab.gif" & Chr(254) & "" & Chr(255)
                                         End If
                                     End If

@@ -6,8 +6,9 @@ Imports System.Windows.Forms
 Imports NORNETIX
 
 ''' <summary>
-''' The read-only plan view (Planread1_new) of the sample plan, which the test lets staff change
-''' ([Plan].ChangeOnReadonlyPlan, which no window sets), under a key of its own, behind the licence, bo logged in.
+''' The read-only plan views (Planread1_new, Planread2_new) of the sample plan, under a key of its own, behind the
+''' licence; for Indsæt mig the test lets staff change the plan ([Plan].ChangeOnReadonlyPlan, which no window sets)
+''' and bo logs in.
 ''' </summary>
 Public Class PlanViewsTests
 
@@ -29,6 +30,16 @@ Public Class PlanViewsTests
         StandIn.Soap()
         Assert.Equal({"Mandag,Tirsdag,Onsdag,Torsdag,Fredag,Lørdag,Søndag"},
                      CType(StandIn.InDomain(GetType(PlanViewsJobs), "NorneTix.exe.config", "Udskriv", "P" & Guid.NewGuid.ToString("N").Substring(0, 12)), String()))
+    End Sub
+
+    ' "Vis fremmødte" on today's day shift, where anne has checked in and bo, whose shift has begun, has not: each of
+    ' the two views marks anne with a tick and bo with a warning, once each, however often the grid is repainted.
+    <Fact>
+    Public Sub Vis_fremmoedte_marks_each_person_once_however_often_the_views_repaint()
+        StandIn.SqlServer()
+        StandIn.Soap()
+        Assert.Equal({"Planread1_new: ANNE CheckIn|flueben.gif, BO CheckIn|udraab.gif", "Planread2_new: ANNE CheckIn|flueben.gif, BO CheckIn|udraab.gif"},
+                     CType(StandIn.InDomain(GetType(PlanViewsJobs), "NorneTix.exe.config", "Fremmoedte", "P" & Guid.NewGuid.ToString("N").Substring(0, 12)), String()))
     End Sub
 End Class
 
@@ -135,6 +146,52 @@ Public Class PlanViewsJobs
             Fejl.Add("Fejl: " & ex.ToString)
         Finally
             Svar.Stop()
+            Closer.Stop()
+            For Each f In Application.OpenForms.Cast(Of Form).ToList
+                f.Dispose()
+            Next
+        End Try
+        Return r.Concat(Fejl).ToArray
+    End Function
+
+    Public Function Fremmoedte(k As String) As String()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
+        AddHandler Application.ThreadException, Sub(s, e) Fejl.Add("Fejl: " & e.Exception.ToString)
+        Eksempel("PlanViewsTests", k)
+        ' anne and bo on the day shift all week, anne checked in today, and bo's code today from 00:00.
+        Dim Id = Sql("SELECT Id1, Bruger FROM Bruger_a").Rows.Cast(Of DataRow).ToDictionary(Function(x) x("Bruger").ToString, Function(x) x("Id1").ToString)
+        Dim Mandag = DatoHelper.FindFirstDateInWeek(Today)
+        For d = 0 To 6
+            Sql("INSERT INTO Ugeplan (Lnogle, Aplan, Dato, r1, r2, Koder_I_Nornetix, Godkendt, Bruger, CheckIn) VALUES (@Lnogle, 1, @Dato, @r1, '', '', '', '', @CheckIn)",
+                New SqlParameter("@Lnogle", k), New SqlParameter("@Dato", DatoHelper.datotodate(Mandag.AddDays(d))), New SqlParameter("@r1", "[" & Id("anne") & "],[" & Id("bo") & "]"),
+                New SqlParameter("@CheckIn", Id("anne") & Chr(254) & "0800" & Chr(254) & "In" & Chr(255)))
+        Next
+        Dim Uge = DatoHelper.Date2Weeknumber(Mandag)
+        Sql("INSERT INTO User_Codes (UserID, Lnogle, Aplan, CPRSTR, Tjnr, AfdCode, Inst, Week, Year, MondayDate, Del, Day" & If(Today.DayOfWeek = DayOfWeek.Sunday, 7, CInt(Today.DayOfWeek)) & "Nornetix) " &
+            "SELECT a.Id1, p.Lnogle, 1, a.CPRSTR, p.Tjnummer, p.AfdKode, p.Inst, @Uge, @Aar, @Mandag, 0, 'Dag|0000|2359|D' FROM Bruger_a a JOIN Bruger_planer p ON p.UserID = a.Id1 WHERE p.Lnogle = @Lnogle AND a.Bruger = 'bo'",
+            New SqlParameter("@Lnogle", k), New SqlParameter("@Uge", Uge), New SqlParameter("@Aar", CInt(CodeToFromDB.FindYearOfWeek(Mandag, Uge))), New SqlParameter("@Mandag", CInt(DatoHelper.datotodate(Mandag))))
+        Closer.Start()
+        Dim r As New List(Of String)
+        Try
+            LogInd(k)
+            ' The log-in's message here (the SOAP stand-in has no user-code database) is not the views'.
+            Fejl.Clear()
+            ' The plan's menu item opens Planread1_new, and a second click Planread2_new.
+            For Each v As Form In {CType(NORNETIX.My.MyProject.Forms.Planread1_new, Form), NORNETIX.My.MyProject.Forms.Planread2_new}
+                Item(CType(Ctl(NORNETIX.My.MyProject.Forms.Nyheder, "PlejeplanToolStripMenuItem"), ToolStripMenuItem).DropDownItems, "Demoplan", "Plan").PerformClick()
+                Dim Grid As DataGridView = Ctl(v, "DataGridView1")
+                Vent(Function() Grid.Rows.Count > 0 AndAlso CStr(Grid(1, 0).Value) <> "")
+                CType(Ctl(v, "CheckBoxFremmodte"), CheckBox).Checked = True
+                For i = 1 To 3
+                    Grid.Refresh()
+                Next
+                ' The marks the view keeps (row, column, initials, mark, extra; each ended by Chr(255)).
+                Dim Marker = CStr(v.GetType.GetField("SogtextSymbolExchange", BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(v))
+                r.Add(v.Name & ": " & String.Join(", ", Marker.Split({Chr(255)}, StringSplitOptions.RemoveEmptyEntries).Select(Function(x) x.Split(Chr(254))(2) & " " & x.Split(Chr(254))(3))))
+            Next
+        Catch ex As Exception
+            Fejl.Add("Fejl: " & ex.ToString)
+        Finally
             Closer.Stop()
             For Each f In Application.OpenForms.Cast(Of Form).ToList
                 f.Dispose()
