@@ -127,6 +127,9 @@ Public Class ShowPlanForUser
                 Dim ShiftFunktion(500, 30) As String
                 Dim Cont As Integer = 0
                 For rowCount1 = 0 To TempPlan.Length - 1
+                    ' CodesNew holds only this plan's functions, so another plan's pass would find
+                    ' none and write its closing entry over slot 0.
+                    If TempPlan(rowCount1) <> TempPlan(rowcount) Then Continue For
                     Cont = 0
                     For i = 0 To CodesNew.Tables("PlanAdmin").Rows.Count - 1
                         If CodesNew.Tables("PlanAdmin").Rows(i).Item("Aplan").ToString = TempPlan(rowCount1) Then

@@ -38,10 +38,11 @@ Public Class OverviewMenuTests
         Assert.Equal({"3", "3", ""}, Run("Sorter"))
     End Sub
 
-    ' The cell menu's "Vis plan for" opens that person's plan around the clicked day.
+    ' The cell menu's "Vis plan for" opens that person's plan around the clicked day; for anne, on a second plan
+    ' too, plan 1 shows the wish function its wish plan gives her every day, with its code.
     <Fact>
     Public Sub Vis_plan_for_opens_the_persons_plan()
-        Assert.Equal({"Plan for 'ANNE'", ""}, Run("VisPlan"))
+        Assert.Equal({"Plan for 'ANNE'", "Demoplan:Dag (ø)|:07:00 - 15:00  D", ""}, Run("VisPlan"))
     End Sub
 
     ' A heading made with "Opret" in "Sorter rækkefølge" is opened again by a double-click, to be renamed or deleted.
@@ -97,9 +98,9 @@ Public Class OverviewMenuJobs
 
     ''' <summary>
     ''' The sample department under Key, with the state after the licence and log-in of Navn (Anne is the
-    ''' plan's planner and approves its salary).
+    ''' plan's planner and approves its salary). Mere is SQL run after the sample's, DEMO01 in it standing for Key.
     ''' </summary>
-    Private Sub Start(k As String, Navn As String)
+    Private Sub Start(k As String, Navn As String, Optional Mere As String = "")
         Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
         Key = k
         Closer.Start()
@@ -109,7 +110,7 @@ Public Class OverviewMenuJobs
         For Each t In {"Bruger_a", "Bruger_planer", "Bruger_Planer_Data_SD_Production", "User_Codes"}
             Sql("DELETE FROM " & t)
         Next
-        Sql(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")).Replace("DEMO01", k).Replace("'Demo'", "'" & k & "'"))
+        Sql((File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")) & Mere).Replace("DEMO01", k).Replace("'Demo'", "'" & k & "'"))
         ParameterGrouddata.Lokalnogle = k
         ParameterGrouddata.Afsnit = Sql("SELECT Id1 FROM Afd WHERE Lnogle = @k", New SqlParameter("@k", k)).Rows(0)(0).ToString
         Loginform_SUB.load_systraydata()
@@ -228,7 +229,14 @@ Public Class OverviewMenuJobs
     End Function
 
     Public Function VisPlan(k As String) As String()
-        Start(k, "anne")
+        ' Anne is on a second plan too, and plan 1's wish plan, active, puts her on its wish function Dag every day.
+        Start(k, "anne", vbCrLf & "INSERT INTO [Plan] (id, Lnogle, Navn, Front, Inst, AfdCode) VALUES (2, 'DEMO01', 'Andenplan', 'ja', '110', 'A1');" & vbCrLf &
+              "UPDATE [Plan] SET WishGroundVersion = 'False' WHERE Lnogle = 'DEMO01' AND id = 1;" & vbCrLf &
+              "UPDATE Bruger_planer SET Plan_Ansat = Plan_Ansat + ',2|20240101|30000101|0|Tj: 10001|1.0000|0|0|3|M' WHERE Lnogle = 'DEMO01' AND id = 'ANNE';")
+        Dim Oensker = "," & Sql("SELECT Id1 FROM Bruger_a WHERE Bruger = 'anne'").Rows(0)(0).ToString & Chr(255) & Sql("SELECT Id1 FROM WishPlanOpsaetning WHERE Lnogle = @k AND Aplan = 1 AND Nr = 1", New SqlParameter("@k", k)).Rows(0)(0).ToString
+        For d = -21 To 42
+            Sql("INSERT INTO WishPlan (Aplan, Dato, Koder, Lnogle, Lock) VALUES (1, @Dato, @Koder, @k, '')", New SqlParameter("@Dato", CInt(DatoHelper.datotodate(Today.AddDays(d)))), New SqlParameter("@Koder", Oensker), New SqlParameter("@k", k))
+        Next
         Plan_new_Oversigt_Funk.OpenOverview(New ToolStripMenuItem With {.Tag = "1|"}, EventArgs.Empty)
         Vent(500)
         Dim f = NORNETIX.My.MyProject.Forms.Plan_new_OversigtLon
@@ -237,7 +245,9 @@ Public Class OverviewMenuJobs
         Menu.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text.StartsWith("Vis plan for")).PerformClick()
         Vent(1000)
         Dim v = Application.OpenForms.OfType(Of ShowPlanForUser).FirstOrDefault
-        Dim r = {If(v Is Nothing, "", v.Text), String.Join("|", Beskeder)}
+        Dim g As DataGridView = Ctl(v, "DataGridView1")
+        ' Plan 1's two rows: the functions under the plan's name, and the codes.
+        Dim r = {If(v Is Nothing, "", v.Text), String.Join("|", Enumerable.Range(0, 2).Select(Function(i) CStr(g.Rows(i).HeaderCell.Value) & ":" & String.Join(",", g.Rows(i).Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value).Trim).Distinct))), String.Join("|", Beskeder)}
         f.Close()
         Return r
     End Function
