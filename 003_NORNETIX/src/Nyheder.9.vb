@@ -69,7 +69,7 @@ Partial Public Class Nyheder
             ' Mirror of the Up case: searches from the bottom for the last visible row.
             Dim i As Integer = SkrivEndgv.Rows.Count - 1
             Dim j As Integer = 0
-            Do Until j = 1 OrElse i >= SkrivEndgv.Rows.Count OrElse SkrivEndgv.Rows(i).Visible
+            Do Until j = 1 OrElse i < 0 OrElse SkrivEndgv.Rows(i).Visible
                 i -= 1
                 If i = -1 Then
                     i = 0
