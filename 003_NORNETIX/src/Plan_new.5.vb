@@ -347,7 +347,7 @@ Partial Public Class Plan_new
 
 
                 ' Stays -1 when Id1_Over is not among the first Maxnavnid1 navn entries. The
-                ' competence icon lookups are then skipped.
+                ' competence icon lookups and the conflict list are then skipped.
                 Dim SendFastIkon As Integer = -1
                 For aa As Integer = 0 To Maxnavnid1 - 1
                     If Id1_Over = navn(aa, 0, 0) Then
@@ -537,7 +537,7 @@ Partial Public Class Plan_new
 
                 contextMenuForColumn2.Items.Add("-")
 
-                If Id1_Timer(SendFastIkon, 49) <> "" Then
+                If SendFastIkon > -1 AndAlso Id1_Timer(SendFastIkon, 49) <> "" Then
                     ' Slot 49 holds CR-separated lines with LF dropped. Lines over 10 characters
                     ' start with a date in their first 10 characters. That date is converted with
                     ' the current culture and throws if it is not a date. Only lines for the

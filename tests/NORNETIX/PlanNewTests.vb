@@ -15,12 +15,13 @@ Public Class PlanNewTests
     ' A week not yet made is made when asked; the planner types a person into Monday's day shift and one into
     ' Tuesday's evening shift, whose code window takes the evening code. Opened again, the week shows both, the
     ' cells are saved in the functions' Ugeplan columns, the code in User_Codes, and Monday's list of who is
-    ' not placed leaves out the one placed.
+    ' not placed leaves out the one placed. A note typed into Wednesday's day shift with a number in brackets,
+    ' which the right-click takes for a person not on the plan, gets the cell's menu.
     <Fact>
     Public Sub People_typed_into_the_week_and_their_code_are_kept()
         StandIn.SqlServer()
         StandIn.Soap()
-        Assert.Equal({"Dagvagt|AB|", "Aftenvagt||BO", "[a]|", "|[b]", "|1500|2300|A", "Mandag (0/2) (BO),(CD)"}, CType(StandIn.InDomain(GetType(PlanNewJobs), "NorneTix.exe.config", "Uge", "T" & Guid.NewGuid.ToString("N")), String()))
+        Assert.Equal({"Dagvagt|AB|", "Aftenvagt||BO", "[a]|", "|[b]", "|1500|2300|A", "Mandag (0/2) (BO),(CD)", "Se log for funktionen;Opret kommentar..."}, CType(StandIn.InDomain(GetType(PlanNewJobs), "NorneTix.exe.config", "Uge", "T" & Guid.NewGuid.ToString("N")), String()))
     End Sub
 End Class
 
@@ -106,6 +107,16 @@ Public Class PlanNewJobs
             r.AddRange(Sql("SELECT r1, r2" & Fra).Rows.Cast(Of DataRow).Select(Function(x) String.Join("|", x.ItemArray).Replace("[" & a & "]", "[a]").Replace("[" & b & "]", "[b]")))
             r.Add(Sql("SELECT Day2Nornetix FROM User_Codes WHERE Lnogle = @Lnogle AND UserID = " & b).Rows(0)(0).ToString)
             r.Add(CType(Ctl(p, "Mandagrest"), Control).Text)
+            ' The note, and a right-click on it.
+            Skriv(g, 5, 0, "Kursus [2025]", 300)
+            Dim rc = g.GetCellDisplayRectangle(5, 0, False)
+            Dim pt As New Drawing.Point(rc.X + 5, rc.Y + 5)
+            Cursor.Position = g.PointToScreen(pt)
+            Hæv(g, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, pt.X, pt.Y, 0))
+            Hæv(g, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, pt.X, pt.Y, 0))
+            Dim Menu As ContextMenuStrip = Ctl(p, "contextMenuForColumn2")
+            r.Add(String.Join(";", Menu.Items.OfType(Of ToolStripMenuItem).Select(Function(x) x.Text).Where(Function(x) x = "Se log for funktionen" OrElse x = "Opret kommentar...")))
+            Menu.Close()
             p.Close()
             Return r.ToArray
         Finally
