@@ -272,7 +272,7 @@ Public Class NormOldVersion
                         End If
 
 
-                        Dim TAnsatArr() As String = "".Split("|")
+                        Dim TAnsatArr() As String = Plan_Wish_Module.FindNorm_Overenskomst(Plannr, PlanAnsat, Dat, False, IkkeHelligdageFraPlan, OverenskomstModule.Overenskomst, OverenskomstModule.OverenskomstRegler, New SingleUser).ToString.Split("|")
                         Overenskomst = TAnsatArr(3)
                         OverenskomstHelligdage = TAnsatArr(4)
                         IkkeHelligdageForOverenskomst = TAnsatArr(5)
