@@ -844,9 +844,9 @@ Partial Public Class FunktionWIZ
                 da.Update(objds, "Admin")
                 GemEnkeltFunktionsRegel(funktionsid)
                 objds.Clear()
-                ' Group numbers for all functions in the plan are rewritten from Printdgv1 by
-                ' matching Nr to Id1.
-                sql = "SELECT adminId1,Nr, Gruppenr  FROM Ugeplanadmin where Aplan = " & plannr & " and Lnogle = '" & Lokalnogle & "'"
+                ' Group numbers for all functions in the plan are rewritten from Printdgv1
+                ' (Gruppenr) and Printdgv2 (Gruppenr1) by matching Nr to Id1.
+                sql = "SELECT adminId1,Nr, Gruppenr,Gruppenr1  FROM Ugeplanadmin where Aplan = " & plannr & " and Lnogle = '" & Lokalnogle & "'"
                 da = New SqlDataAdapter(sql, conn)
                 da.Fill(objds, "Admin")
                 objCB = New SqlCommandBuilder(da)
@@ -862,7 +862,8 @@ Partial Public Class FunktionWIZ
                     y = 0
                     i = i + 1
                 End While
-                While i < AntalRows
+                i = 0
+                While i < Printdgv2.Rows.Count
                     While y < AntalDatagrid
                         If objds.Tables("Admin").Rows(y).Item("Nr").ToString = Printdgv2.Rows(i).Cells("Id1").Value.ToString Then
                             objds.Tables("Admin").Rows(y).Item("Gruppenr1") = Printdgv2.Rows(i).Cells("Gnr").Value.ToString

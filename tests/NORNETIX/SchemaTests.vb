@@ -27,10 +27,11 @@ Public Class SchemaTests
     End Sub
 
     ' "Rum / Funktioner..." opens the wizard on the plan's functions; a new function, named, given a
-    ' category and times and saved on the last page, is a row of the week plan once the wizard closes.
+    ' category and times and saved on the last page, is a row of the week plan once the wizard closes,
+    ' and the order set in "Sorter 2" on that page is saved as well (Gruppenr1).
     <Fact>
     Public Sub A_function_made_in_the_wizard_is_a_row_of_the_week()
-        Assert.Equal({"Dagvagt,Aftenvagt,Natvagt", "1|Dagvagt|,2|Aftenvagt|,3|Natvagt|0"}, Run("NyFunktion"))
+        Assert.Equal({"Dagvagt,Aftenvagt,Natvagt", "1|Dagvagt||1|2,2|Aftenvagt||2|1,3|Natvagt|0|3|3"}, Run("NyFunktion"))
     End Sub
 End Class
 
@@ -76,6 +77,11 @@ Public Class SchemaJobs
             Side = Side.Parent
         Loop
         CType(Ctl(w, "TabControl1"), TabControl).SelectedTab = Side
+        ' In "Sorter 2" the current row, Dagvagt, is moved one place down, below Aftenvagt.
+        w.Sorter2.Checked = True
+        Dim Ned As Button = Ctl(w, "Down1")
+        Ned.Focus()
+        Ned.PerformClick()
         w.gem.PerformClick()
         w.Close()
     End Sub
@@ -142,7 +148,7 @@ Public Class SchemaJobs
             Klik(p, "RumToolStripMenuItem")
             Dim g As DataGridView = Ctl(p, "DataGridView1")
             Dim r As New List(Of String) From {String.Join(",", g.Rows.Cast(Of DataGridViewRow).Select(Function(x) CStr(x.Cells(0).Value).Trim))}
-            r.Add(String.Join(",", Sql("SELECT Nr, Navn, Front FROM Ugeplanadmin WHERE Lnogle = @Lnogle ORDER BY Nr").Rows.Cast(Of DataRow).Select(Function(x) String.Join("|", x.ItemArray))))
+            r.Add(String.Join(",", Sql("SELECT Nr, Navn, Front, Gruppenr, Gruppenr1 FROM Ugeplanadmin WHERE Lnogle = @Lnogle ORDER BY Nr").Rows.Cast(Of DataRow).Select(Function(x) String.Join("|", x.ItemArray))))
             p.Close()
             Return r.ToArray
         Finally
