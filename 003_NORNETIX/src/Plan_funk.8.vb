@@ -191,13 +191,13 @@ Partial Module Plan_funk
 
                     If r.BeregnBemanding.ToString = "1" AndAlso ejfjern <> "1" Then
                         ' When the column's header tag is in TaelSomAndenDag ("tag;column" entries
-                        ' separated by "-"), that Aben column is assigned, not added.
+                        ' separated by "-"), that Aben column is added instead of the day's own.
                         If InStr(Plan_new.TaelSomAndenDag, Plan_new.copy_dgv.Columns(personer_kolonne).HeaderCell.Tag) > 0 Then
                             Dim Array1() As String = Plan_new.TaelSomAndenDag.Split("-")
                             For k = 0 To Array1.Length - 1
                                 Dim Array2() As String = Array1(k).Split(";")
                                 If Array2(0) = Plan_new.copy_dgv.Columns(personer_kolonne).HeaderCell.Tag Then
-                                    rest_tid(dagnr) = abenArr(Array2(1))
+                                    rest_tid(dagnr) += abenArr(Array2(1))
                                 End If
                             Next
                         Else

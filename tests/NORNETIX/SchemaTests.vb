@@ -33,6 +33,13 @@ Public Class SchemaTests
     Public Sub A_function_made_in_the_wizard_is_a_row_of_the_week()
         Assert.Equal({"Dagvagt,Aftenvagt,Natvagt", "1|Dagvagt||1|2,2|Aftenvagt||2|1,3|Natvagt|0|3|3"}, Run("NyFunktion"))
     End Sub
+
+    ' Both functions count toward the open places (BeregnBemanding) and the plan counts the week's Monday
+    ' as a Sunday (TaelSomAndenDag): Monday's header shows the Sunday places of both rows, 1 + 1.
+    <Fact>
+    Public Sub A_day_counted_as_another_day_sums_the_open_places_of_all_rows()
+        Assert.StartsWith("Mandag (0/2)", Assert.Single(Run("AndenDag")))
+    End Sub
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
@@ -96,12 +103,13 @@ Public Class SchemaJobs
     End Sub
 
     ''' <summary>The sample department under the key k, what the login does before Nyheder opens, and the plan's week in two weeks.</summary>
-    Private Function Aaben(k As String) As Form
+    Private Function Aaben(k As String, Optional Mere As String = "", Optional Parametre As SqlParameter() = Nothing) As Form
         Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
         Key = k
         Forbind("SchemaTests" & k)
         ParameterGrouddata.Lokalnogle = k
         connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")).Replace("DEMO01", k), "SchemaTests", Nothing, False)
+        If Mere <> "" Then connect_db.SQL_command(Mere, "SchemaTests", {New SqlParameter("@Lnogle", k)}.Concat(If(Parametre, {})).ToArray, False)
         Closer.Start()
         Loginform_SUB.load_systraydata()
         ParameterMttKoder_Helligdage.load_mttkoder(ParameterGrouddata.MTT_Koder_Version)
@@ -137,6 +145,21 @@ Public Class SchemaJobs
             Next
             p.Close()
             Return r.ToArray
+        Finally
+            Closer.Stop()
+        End Try
+    End Function
+
+    Public Function AndenDag(k As String) As String()
+        Try
+            Dim Mandag = DatoHelper.datotodate(DatoHelper.FindFirstDateInWeek(Today.AddDays(14)))
+            Dim p = Aaben(k, "UPDATE [Plan] SET TaelSomAndenDag = @Dag WHERE Lnogle = @Lnogle AND id = 1; UPDATE Ugeplanadmin SET BeregnBemanding = 1 WHERE Lnogle = @Lnogle",
+                          {New SqlParameter("@Dag", Mandag & ";6")})
+            Dim g As DataGridView = Ctl(p, "DataGridView1")
+            Vent(Function() CStr(g.Columns("Mandag").HeaderCell.Value).StartsWith("Mandag ("))
+            Dim r = CStr(g.Columns("Mandag").HeaderCell.Value)
+            p.Close()
+            Return {r}
         Finally
             Closer.Stop()
         End Try
