@@ -446,7 +446,7 @@ Module MTTKoder_indsat_Funk
                                                 ParameterMttKoder_Helligdage.MTTKoder(n2, 1) = Page.rows(Linie2).cells("Kode").value.ToString AndAlso
                                                 ParameterMttKoder_Helligdage.MTTKoder(n2, 7) <> "" AndAlso ParameterMttKoder_Helligdage.MTTKoder(n2, 7) <> "0" AndAlso
                                                 Page.rows(Linie2).cells("Fra").value.ToString <> "" AndAlso Page.rows(Linie2).cells("Til").value.ToString <> "") OrElse
-                                               (Runde = 2 AndAlso ParameterMttKoder_Helligdage.MTTKoder(n2, 9) = "True" AndAlso
+                                               (Runde = 1 AndAlso ParameterMttKoder_Helligdage.MTTKoder(n2, 9) = "True" AndAlso
                                                 ParameterMttKoder_Helligdage.MTTKoder(n2, 1) = Page.rows(Linie2).cells("Kode").value.ToString AndAlso
                                                 ParameterMttKoder_Helligdage.MTTKoder(n2, 7) <> "" AndAlso ParameterMttKoder_Helligdage.MTTKoder(n2, 7) <> "0" AndAlso
                                                 Page.rows(Linie2).cells("Fra").value.ToString <> "" AndAlso Page.rows(Linie2).cells("Til").value.ToString <> "") Then

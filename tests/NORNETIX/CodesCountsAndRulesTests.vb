@@ -62,6 +62,31 @@ Public Class CodesCountsAndRulesTests
         Assert.Equal("5|20240507|19|AB* - Der er overlap af arbejdstid" & Chr(255), konflikter)
     End Sub
 
+    ' The code lines of an employee's day (the lines window's own grid) are checked before they are saved:
+    ' two timed lines of a code whose column 9 is True that overlap in time are rejected.
+    <Fact>
+    Public Sub CodeLines_WithOverlappingTimes_AreRejected()
+        Database()
+        Dim Koder = ParameterMttKoder_Helligdage.MTTKoder.Clone, Antal = ParameterMttKoder_Helligdage.maxMTTKoder, Loen = ParameterGrouddata.LoenSystem
+        Try
+            ParameterGrouddata.LoenSystem = "SD,20000101,30000101"
+            ParameterMttKoder_Helligdage.maxMTTKoder = 1
+            For c As Integer = 0 To 22
+                ParameterMttKoder_Helligdage.MTTKoder(0, c) = Nothing
+            Next
+            ParameterMttKoder_Helligdage.MTTKoder(0, 1) = "N" : ParameterMttKoder_Helligdage.MTTKoder(0, 4) = "0" : ParameterMttKoder_Helligdage.MTTKoder(0, 5) = "0"
+            ParameterMttKoder_Helligdage.MTTKoder(0, 7) = "0.01" : ParameterMttKoder_Helligdage.MTTKoder(0, 9) = "True" : ParameterMttKoder_Helligdage.MTTKoder(0, 10) = "SD"
+            Using f As New MTTKoder_indsat
+                f.MTTKoderRetteDGV.Rows.Add("5", "14:00", "22:00", "N")
+                f.MTTKoderRetteDGV.Rows.Add("5", "20:00", "23:00", "N")
+                MTTKoder_indsat_Funk.Tjek_DGVKoder(1, 0, f.MTTKoderRetteDGV, 20240507, False)
+            End Using
+            Assert.Equal("Nej", MTTKoder_indsat_Funk.Koder_OK)
+        Finally
+            ParameterMttKoder_Helligdage.MTTKoder = CType(Koder, String(,)) : ParameterMttKoder_Helligdage.maxMTTKoder = Antal : ParameterGrouddata.LoenSystem = Loen
+        End Try
+    End Sub
+
     ' The plan's check of a period reads the week plan up to and with its last day, as the engine checks it.
     <Fact>
     Public Sub WorkBreaks_AreFoundOnThePeriodsLastDay()
