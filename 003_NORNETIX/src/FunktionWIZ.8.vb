@@ -45,7 +45,7 @@ Partial Public Class FunktionWIZ
             Printdgv1.Rows(Printdgv1.Rows.Count - 1).Cells(1).Selected = True
 
             Printdgv2.Rows.Add("-1", Navn.Text, tmp)
-            Printdgv2.Rows(Printdgv1.Rows.Count - 1).Cells(1).Selected = True
+            Printdgv2.Rows(Printdgv2.Rows.Count - 1).Cells(1).Selected = True
             ' AntalRows bounds the move-down check, so it must grow with every added row.
             AntalRows += 1
             AdminId1 = -1

@@ -40,6 +40,13 @@ Public Class SchemaTests
     Public Sub A_day_counted_as_another_day_sums_the_open_places_of_all_rows()
         Assert.StartsWith("Mandag (0/2)", Assert.Single(Run("AndenDag")))
     End Sub
+
+    ' "Inaktive funktioner" lists the ended function and a click shows it; a new function made right after
+    ' it is named and saved without a fault.
+    <Fact>
+    Public Sub A_function_made_after_showing_an_ended_one_is_saved()
+        Assert.Equal({"", "1|Dagvagt,2|Aftenvagt,3|Gammel,4|Natvagt"}, Run("NyEfterInaktiv"))
+    End Sub
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
@@ -50,11 +57,14 @@ Public Class SchemaJobs
     Private Fil As String
     Private ReadOnly Klaret As New HashSet(Of Form)
     Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 100}
+    Private Inaktiv As Boolean
+    Private Fejl As String = ""
 
     ''' <summary>
     ''' Message boxes are answered OK, a failed database call's "Prøv igen" No; the file window takes Fil;
     ''' the wizard makes "Natvagt" as a user does, posted so that this tick ends (a tick does not come
-    ''' again while one runs).
+    ''' again while one runs); with Inaktiv it first shows the first ended function, and a fault of the
+    ''' name field's leave is kept in Fejl.
     ''' </summary>
     Private Sub Closer_Tick() Handles Closer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
@@ -71,11 +81,21 @@ Public Class SchemaJobs
         Next
     End Sub
 
-    Private Shared Sub Opret(w As FunktionWIZ)
+    Private Sub Opret(w As FunktionWIZ)
+        If Inaktiv Then
+            CType(Ctl(w, "UdgaaetFunktioner"), CheckBox).Checked = True
+            Dim l As DataGridView = Ctl(w, "DataGridView1")
+            l.CurrentCell = l.Rows(0).Cells(1)
+            Hæv(l, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+        End If
         w.Opretny.PerformClick()
         w.Navn.Text = "Natvagt"
         w.Kortnavn.Text = "Nat"
-        GetType(Control).GetMethod("OnLeave", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Ctl(w, "GB2"), {EventArgs.Empty})
+        Try
+            GetType(Control).GetMethod("OnLeave", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Ctl(w, "GB2"), {EventArgs.Empty})
+        Catch ex As TargetInvocationException
+            Fejl = ex.InnerException.Message
+        End Try
         w.dgvCombo.SelectedItem = "Alm. tj."
         w.Tid1.Text = "23:00"
         w.Tid2.Text = "07:00"
@@ -160,6 +180,20 @@ Public Class SchemaJobs
             Dim r = CStr(g.Columns("Mandag").HeaderCell.Value)
             p.Close()
             Return {r}
+        Finally
+            Closer.Stop()
+        End Try
+    End Function
+
+    Public Function NyEfterInaktiv(k As String) As String()
+        Try
+            Inaktiv = True
+            Dim p = Aaben(k, "INSERT INTO Ugeplanadmin (Aplan, Lnogle, Nr, Navn, Gruppenr, Start, Slut, Funktions_Start, Funktions_Slut, Fremmode_kategori, KunPlanlagger, Hent_Fra_Anden_Plan, Overskrift, DagBemanding, Bemanding1, Bemanding2, Tilhorende_koder, Indsat_Ved_Indlasning) " &
+                             "VALUES (1, @Lnogle, 3, 'Gammel', '3', '0700', '1500', 20200101, 20200131, 0, 'False', 'False', 0, 0, '-1-1-1-1-1-1-1-', '-1-1-1-1-1-1-1-', 'D', 1)")
+            Klik(p, "RumToolStripMenuItem")
+            Dim r = {Fejl, String.Join(",", Sql("SELECT Nr, Navn FROM Ugeplanadmin WHERE Lnogle = @Lnogle ORDER BY Nr").Rows.Cast(Of DataRow).Select(Function(x) x(0) & "|" & x(1)))}
+            p.Close()
+            Return r
         Finally
             Closer.Stop()
         End Try
