@@ -69,7 +69,7 @@ Partial Public Class RedigerData
 
 
         If ParameterGrouddata.IndividualInstallation = True Then
-            query = " SELECT Bruger FROM Bruger_a INNER JOIN  Bruger_planer ON Id1 = FatherID  where Lnogle = @Lokalnogle and Bruger = @UserID_tjekText"
+            query = " SELECT Bruger FROM Bruger_a INNER JOIN  Bruger_planer ON Id1 = FatherID  where Lnogle = @Lokalnogle and Id1 <> @FatherID_tjekText"
         Else
             query = " SELECT Bruger FROM Bruger_a where Id1 <> @FatherID_tjekText"
         End If

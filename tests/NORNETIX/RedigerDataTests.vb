@@ -19,6 +19,16 @@ Public Class RedigerDataTests
         Assert.Equal({"Anne Berg|AB|1|5|Sygeplejerske|Medicin|Plan 1|7", "22334455|,1|20240101|30000101|0|Tj: 8|1.0000|0|0|3|M|105", "22334455|8"},
                      CType(StandIn.InDomain(GetType(RedigerDataJob), "NorneTix.exe.config", "Run", "T" & Guid.NewGuid.ToString("N")), String()))
     End Sub
+
+    ' In an individual installation a user name that another person of the department has is refused by
+    ' "Gem", and the person keeps his own.
+    <Fact>
+    Public Sub A_user_name_another_person_of_the_department_has_is_refused()
+        StandIn.SqlServer()
+        StandIn.Soap()
+        Assert.Equal({"Brugernavn eksisterer allerede", "anne"},
+                     CType(StandIn.InDomain(GetType(RedigerDataJob), "NorneTix.exe.config", "Brugernavn", "T" & Guid.NewGuid.ToString("N")), String()))
+    End Sub
 End Class
 
 ''' <summary>The job, run inside its own AppDomain; its own statements fail without a message box.</summary>
@@ -26,6 +36,18 @@ Public Class RedigerDataJob
     Inherits MarshalByRefObject
 
     Private Key As String
+    Private ReadOnly Beskeder As New List(Of String)
+    Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 100}
+
+    ''' <summary>Message boxes are noted and closed.</summary>
+    Private Sub Closer_Tick() Handles Closer.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+            If f.GetType.Name = "MessageBoxForm" Then
+                Beskeder.Add(Beskedtekst(f).Trim)
+                f.Close()
+            End If
+        Next
+    End Sub
 
     Private Function Sql(q As String) As DataTable
         Return CType(connect_db.SQL_con(q, "T", "RedigerDataTests", {New SqlParameter("@Lnogle", Key)}, False, False), DataSet).Tables("T")
@@ -37,17 +59,31 @@ Public Class RedigerDataJob
         Return f
     End Function
 
-    Public Function Run(k As String) As String()
+    ''' <summary>
+    ''' A department of its own (key k) with a profession, a section and plan 1, and on it a person for each
+    ''' "name|user name|initials" of Personer; returns their user ids.
+    ''' </summary>
+    Private Function Afdeling(k As String, ParamArray Personer() As String) As List(Of Integer)
         Key = k
         Forbind("RedigerDataTests")
         ParameterGrouddata.Lokalnogle = k
         Dim Bet = Sql("INSERT INTO Bet (Bet, Lnogle) VALUES ('Sygeplejerske', @Lnogle); SELECT SCOPE_IDENTITY() AS Id1").Rows(0)(0)
         Dim Afd = Sql("INSERT INTO Afd (Afd, Inaktiv, Lnogle) VALUES ('Medicin', 0, @Lnogle); SELECT SCOPE_IDENTITY() AS Id1").Rows(0)(0)
         connect_db.SQL_command("INSERT INTO [Plan] (id, Navn, Front, Lnogle) VALUES (1, 'Plan 1', 'ja', @Lnogle)", "RedigerDataTests", {New SqlParameter("@Lnogle", Key)}, False)
-        Dim Id1 = CInt(Sql("INSERT INTO Bruger_a (Navn, Bruger, Tlfmob, Fnr) VALUES ('Anne Berg', @Lnogle, '11111111', 'M'); SELECT SCOPE_IDENTITY() AS Id1").Rows(0)(0))
-        connect_db.SQL_command("INSERT INTO Bruger_planer (Lnogle, UserID, FatherID, id, Aktive, Afd, Bet, Ledelsen, beredskabsplan, transport, Plan_Ansat) VALUES (@Lnogle, @Id1, @Id1, 'AB', 1, @Afd, @Bet, 'Nej', 'ja', '105', ',1|20240101|30000101|0|Tj: 7|1.0000|0|0|3|M')", "RedigerDataTests",
-                               {New SqlParameter("@Lnogle", Key), New SqlParameter("@Id1", Id1), New SqlParameter("@Afd", Afd), New SqlParameter("@Bet", Bet)}, False)
+        Dim Ids As New List(Of Integer)
+        For Each p In Personer
+            Dim v = p.Split("|"c)
+            Dim Id1 = CInt(CType(connect_db.SQL_con("INSERT INTO Bruger_a (Navn, Bruger, Tlfmob, Fnr) VALUES (@Navn, @Bruger, '11111111', 'M'); SELECT SCOPE_IDENTITY() AS Id1", "T", "RedigerDataTests", {New SqlParameter("@Navn", v(0)), New SqlParameter("@Bruger", v(1))}, False, False), DataSet).Tables("T").Rows(0)(0))
+            connect_db.SQL_command("INSERT INTO Bruger_planer (Lnogle, UserID, FatherID, id, Aktive, Afd, Bet, Ledelsen, beredskabsplan, transport, Plan_Ansat) VALUES (@Lnogle, @Id1, @Id1, @Ini, 1, @Afd, @Bet, 'Nej', 'ja', '105', ',1|20240101|30000101|0|Tj: 7|1.0000|0|0|3|M')", "RedigerDataTests",
+                                   {New SqlParameter("@Lnogle", Key), New SqlParameter("@Id1", Id1), New SqlParameter("@Ini", v(2)), New SqlParameter("@Afd", Afd), New SqlParameter("@Bet", Bet)}, False)
+            Ids.Add(Id1)
+        Next
         ParameterGrouddata.loadGrundData()
+        Return Ids
+    End Function
+
+    Public Function Run(k As String) As String()
+        Dim Id1 = Afdeling(k, "Anne Berg|" & k & "|AB")(0)
         Dim r As New List(Of String)
 
         Dim f = Aaben(Id1)
@@ -66,5 +102,22 @@ Public Class RedigerDataJob
         r.Add(f.Tlfmob.Text & "|" & f.Ansat_Oversigt.Items(0).SubItems(3).Text)
         f.Dispose()
         Return r.ToArray
+    End Function
+
+    ''' <summary>
+    ''' Anne is given Bo's user name in an individual installation and saved: the messages shown, then the
+    ''' user name Anne has after it.
+    ''' </summary>
+    Public Function Brugernavn(k As String) As String()
+        ParameterGrouddata.IndividualInstallation = True
+        Dim Id1 = Afdeling(k, "Anne Berg|anne|AB", "Bo Dahl|bo|BD")(0)
+        Closer.Start()
+        Dim f = Aaben(Id1)
+        f.Brugernavn.Text = "bo"
+        f.Button1.PerformClick()
+        Closer.Stop()
+        f.Dispose()
+        Beskeder.Add(Sql("SELECT Bruger FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = FatherID WHERE Lnogle = @Lnogle AND id = 'AB'").Rows(0)(0).ToString)
+        Return Beskeder.ToArray
     End Function
 End Class
