@@ -73,6 +73,10 @@ Public Class UploadUserFileToFTP
             Next
 
             sftp = New SftpClient(ftpserver, Username, Pass)
+            ' Only the host key named for this server in the config's appSettings, "SftpHostKey:<server>",
+            ' is trusted, written as ssh-keygen -l prints it ("SHA256:..."). Another key, or none named,
+            ' makes Connect throw before the credentials are sent.
+            AddHandler sftp.HostKeyReceived, Sub(s, e) e.CanTrust = ("SHA256:" & Convert.ToBase64String(System.Security.Cryptography.SHA256.Create().ComputeHash(e.HostKey)).TrimEnd("="c) = Configuration.ConfigurationManager.AppSettings("SftpHostKey:" & ftpserver))
             Try
             sftp.Connect()
 

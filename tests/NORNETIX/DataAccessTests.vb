@@ -30,6 +30,37 @@ Public Class DataAccessTests
     Public Sub A_save_on_another_connection_does_not_need_the_programs_own_database()
         Assert.Equal({"True", "Anne Berg|12345678"}, Run("AnotherConn"))
     End Sub
+
+    ' The department's user list goes by SFTP only to a server that shows the host key the config names for
+    ' it (appSettings "SftpHostKey:<server>"): with another key named the connection ends before the log-in,
+    ' with the server's own key the log-in is tried (and refused, as the user is unknown). The server is
+    ' Debian's sshd (openssh-server) on 127.0.0.1:22 with a host key of the test's own.
+    <Fact>
+    Public Sub The_user_list_is_sent_only_to_a_server_with_the_host_key_named_for_it()
+        StandIn.SqlServer()
+        Dim d = Directory.CreateDirectory(Path.Combine(Path.GetTempPath, "Sftp-" & Guid.NewGuid.ToString("N"))).FullName
+        For Each Noegle In {"vaert", "anden"}
+            Process.Start(New ProcessStartInfo("ssh-keygen", "-q -t ed25519 -N """" -f " & d & "/" & Noegle) With {.UseShellExecute = False}).WaitForExit()
+        Next
+        File.WriteAllText(d & "/sshd_config", "ListenAddress 127.0.0.1" & vbLf & "Port 22" & vbLf & "HostKey " & d & "/vaert" & vbLf & "PidFile " & d & "/pid" & vbLf & "UsePAM no" & vbLf)
+        Directory.CreateDirectory("/run/sshd")
+        Dim sshd = Process.Start(New ProcessStartInfo("/usr/sbin/sshd", "-D -e -f " & d & "/sshd_config") With {.UseShellExecute = False})
+        Try
+            Vent(Function() File.Exists(d & "/pid"))
+            Dim r As New List(Of String)
+            For Each Noegle In {"anden", "vaert"}
+                Dim p = Process.Start(New ProcessStartInfo("ssh-keygen", "-lf " & d & "/" & Noegle & ".pub") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                Dim Config = d & "/" & Noegle & ".config"
+                File.WriteAllText(Config, File.ReadAllText(Path.Combine(Path.GetDirectoryName(GetType(DataAccessJobs).Assembly.Location), "NorneTix.exe.config")).Replace("<configuration>", "<configuration><appSettings><add key=""SftpHostKey:127.0.0.1"" value=""" & p.StandardOutput.ReadToEnd.Split(" "c)(1) & """ /></appSettings>"))
+                r.Add(CStr(StandIn.InDomain(GetType(DataAccessJobs), Config, "Sftp", "T" & Guid.NewGuid.ToString("N"))))
+            Next
+            Assert.Equal({"SshConnectionException", "SshAuthenticationException"}, r)
+        Finally
+            sshd.Kill()
+            sshd.WaitForExit()
+            Directory.Delete(d, True)
+        End Try
+    End Sub
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain with the program's config.</summary>
@@ -71,6 +102,17 @@ Public Class DataAccessJobs
         Dim r As New List(Of String) From {(connect_db.SQL_SaveDatasetV2(CType(o(0), DataSet), CType(o(1), SqlDataAdapter), "Tlf", "DataAccessTests", {New SqlParameter("@Lnogle", key)}, False, Anden) Is Nothing).ToString}
         r.Add(Rows(CType(connect_db.SQL_conV2("SELECT Navn, Tlf FROM Tlf WHERE Lnogle = @Lnogle", "Tlf", "DataAccessTests", P(key), False, False), DataSet).Tables("Tlf")))
         Return r.ToArray
+    End Function
+
+    ''' <summary>The department's user list sent to the SFTP server on 127.0.0.1: the type of the error it ends in.</summary>
+    Public Function Sftp(key As String) As String
+        P(key)
+        Try
+            UploadUserFileToFTP.UploadUserFilToFTP("127.0.0.1", "sftpukendt", "kode", "/tmp/Users.csv")
+            Return "sendt"
+        Catch ex As Exception
+            Return ex.GetType.Name
+        End Try
     End Function
 
     Public Function DayLog(key As String) As String()
