@@ -345,9 +345,10 @@ Public Class ParameterGrouddata
     End Function
     Public Shared Sub loadGrundData()
         ' The busy flag stops a second load while one is running. A call made during a load
-        ' returns without loading.
+        ' returns without loading. A load that throws clears it too.
         If Systrayform.LoadingGrunddataBusy = False Then
             Systrayform.LoadingGrunddataBusy = True
+            Try
             Dim DataSet As New DataSet
             UserHex = "USER_HEX_PLACEHOLDER"
             UserHex1 = "USER_HEX1_PLACEHOLDER"
@@ -462,7 +463,9 @@ Public Class ParameterGrouddata
             End While
             ' The department's norm periods, whose AutoSH the holiday codes read (UdrulModul).
             Plan_Norm_Admin = connect_db.SQL_con("SELECT * FROM Plan_Norm_Admin WHERE Lnogle = @Lnogle", "Norm", "loadGrundData", {New SqlClient.SqlParameter("@Lnogle", Lokalnogle)})
-            Systrayform.LoadingGrunddataBusy = False
+            Finally
+                Systrayform.LoadingGrunddataBusy = False
+            End Try
         End If
 
     End Sub

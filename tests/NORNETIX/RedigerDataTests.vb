@@ -29,6 +29,17 @@ Public Class RedigerDataTests
         Assert.Equal({"Brugernavn eksisterer allerede", "anne"},
                      CType(StandIn.InDomain(GetType(RedigerDataJob), "NorneTix.exe.config", "Brugernavn", "T" & Guid.NewGuid.ToString("N")), String()))
     End Sub
+
+    ' The department's data loaded while the database can't be reached: the user goes offline, and once he is
+    ' back ("Prøv igen" in the offline window) the next load reads the data again, so a profession added
+    ' meanwhile is offered when a person is saved by "Gem" and opened anew.
+    <Fact>
+    Public Sub Ground_data_load_again_after_a_load_the_database_failed()
+        StandIn.SqlServer()
+        StandIn.Soap()
+        Assert.Equal({"Kan ikke kontakte database", "Vil du prøve igen?", "NorneTix går i offline - beklager fejlen", "True"},
+                     CType(StandIn.InDomain(GetType(RedigerDataJob), "NorneTix.exe.config", "Grunddata", "T" & Guid.NewGuid.ToString("N")), String()))
+    End Sub
 End Class
 
 ''' <summary>The job, run inside its own AppDomain; its own statements fail without a message box.</summary>
@@ -39,12 +50,12 @@ Public Class RedigerDataJob
     Private ReadOnly Beskeder As New List(Of String)
     Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 100}
 
-    ''' <summary>Message boxes are noted and closed.</summary>
+    ''' <summary>Message boxes are noted and closed; "Vil du prøve igen?" is answered "Nej".</summary>
     Private Sub Closer_Tick() Handles Closer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             If f.GetType.Name = "MessageBoxForm" Then
                 Beskeder.Add(Beskedtekst(f).Trim)
-                f.Close()
+                If Beskeder.Last = "Vil du prøve igen?" Then f.DialogResult = DialogResult.No Else f.Close()
             End If
         Next
     End Sub
@@ -118,6 +129,33 @@ Public Class RedigerDataJob
         Closer.Stop()
         f.Dispose()
         Beskeder.Add(Sql("SELECT Bruger FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = FatherID WHERE Lnogle = @Lnogle AND id = 'AB'").Rows(0)(0).ToString)
+        Return Beskeder.ToArray
+    End Function
+
+    ''' <summary>
+    ''' The department is loaded again while the database can't be reached, "Nej" to trying again; back online
+    ''' by the offline window's "Prøv igen", a profession is added and Anne saved by "Gem": the messages shown,
+    ''' then whether Anne's profession list offers the new one.
+    ''' </summary>
+    Public Function Grunddata(k As String) As String()
+        Dim Id1 = Afdeling(k, "Anne Berg|" & k & "|AB")(0)
+        Closer.Start()
+        ParameterGrouddata.Serverstreng = "127.0.0.1,1;Connect Timeout=1"
+        Try
+            ParameterGrouddata.loadGrundData()
+        Catch
+            ' With no database the load ends in an error, which the program leaves to its caller.
+        End Try
+        Forbind("RedigerDataTests")
+        Hæv(CType(Ctl(NORNETIX.My.MyProject.Forms.Login_Offline, "Igen"), Button), "OnClick", EventArgs.Empty)
+        Sql("INSERT INTO Bet (Bet, Lnogle) VALUES ('Læge', @Lnogle)")
+        Dim f = Aaben(Id1)
+        f.Button1.PerformClick()
+        f.Dispose()
+        f = Aaben(Id1)
+        Beskeder.Add(f.Pro.Items.Contains("Læge").ToString)
+        f.Dispose()
+        Closer.Stop()
         Return Beskeder.ToArray
     End Function
 End Class
