@@ -217,6 +217,7 @@ Public Class LogViewAdmin
         Me.TextBox3.Text = ""
         ListboxOptaget = True
         Listbox.Sorted = False
+        ListBox1.Sorted = False
 
         ' Loops run backwards so RemoveAt does not shift the indexes still to be visited.
         For a = Me.Listbox3.Items.Count - 1 To 0 Step -1
@@ -269,6 +270,7 @@ Public Class LogViewAdmin
         Dim a As Integer
         ListboxOptaget = True
         Me.Listbox.Sorted = False
+        Me.ListBox1.Sorted = False
         For a = Me.ListBox2.Items.Count - 1 To 0 Step -1
             If InStr(id1toNavn(Me.ListBox2.Items(a).Value).ToString.ToLower, TextBox3.Text.ToLower) > 0 Then
                 Dim p As Boolean

@@ -31,6 +31,14 @@ Public Class WatchTests
     Public Sub The_admin_opened_again_shows_the_watcher()
         Assert.Equal({"True|Carla Dam ( CARLA)|1", "-CARLA-"}, Run.Job("Overvaagning"))
     End Sub
+
+    ' In the admin the name search, changed from "Carla" to "Bo", leaves Bo in both lists (watch list and
+    ' "Tilføj/fjern adgang"); so does "Bo" typed after the plan filter was set and taken off again, which
+    ' hides Ada (on another plan) and returns her.
+    <Fact>
+    Public Sub The_admins_name_search_and_plan_filter_keep_both_lists_alike()
+        Assert.Equal({"Bo Berg|Bo Berg", "Bo Berg|Bo Berg"}, Run.Job("Soegning"))
+    End Sub
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain with the program's config; message boxes are answered OK.</summary>
@@ -58,6 +66,7 @@ Public Class WatchJobs
         Key = k
         AddHandler Application.ThreadException, Sub(s, e) Fejl.Add(e.Exception.Message)
         Eksempel("WatchTests", Key)
+        Sql("INSERT INTO Bruger_a (Navn, Bruger, Titel, Oprettet) VALUES ('Ada Ahl', 'ada', 1, 20240101); INSERT INTO Bruger_planer (UserID, FatherID, Lnogle, id, Aktive, Afd, Bet, Super, SuperUser, Lokal, Plan_Ansat) SELECT Id1, Id1, @Lnogle, 'ADA', 1, '1', '1', '', '', '', ',2|20240101|30000101|0|Tj: 0|1.0000|0|0|3|M' FROM Bruger_a WHERE Bruger = 'ada'", New SqlParameter("@Lnogle", Key))
         Dim Id1 = Sql("SELECT UserID, id FROM Bruger_planer WHERE Lnogle = @Lnogle", New SqlParameter("@Lnogle", Key)).Rows.Cast(Of DataRow).ToDictionary(Function(x) x("id").ToString, Function(x) x("UserID").ToString)
         Closer.Start()
         Try
@@ -110,6 +119,21 @@ Public Class WatchJobs
                                         l.Listbox.SetItemChecked(Carla(), True)
                                         Return {Vist, Sql("SELECT InterestGroup FROM ViewLog WHERE Lnogle = @Lnogle", New SqlParameter("@Lnogle", Key)).Rows(0)(0).ToString.Replace(Id1("CARLA"), "CARLA")}
                                     End Function)
+            Koer(r, "Soegning", Function()
+                                    Menu("Rediger", "Overvågningsliste", "Admin")
+                                    Dim l = Aaben(Of LogViewAdmin)()
+                                    Dim Navne = Function() String.Join(",", l.Listbox.Items.Cast(Of Object).Select(Function(x) x.Text.Split("("c)(0))) & "|" & String.Join(",", l.ListBox1.Items.Cast(Of Object).Select(Function(x) x.Text.Split("("c)(0)))
+                                    l.TextBox3.Text = "Carla"
+                                    l.TextBox3.Text = "Bo"
+                                    Dim Soeg = Navne()
+                                    l.TextBox3.Text = ""
+                                    l.ComboBox1.SelectedIndex = 1
+                                    l.ComboBox1.SelectedIndex = 0
+                                    l.TextBox3.Text = "Bo"
+                                    Dim Plan = Navne()
+                                    l.Close()
+                                    Return {Soeg, Plan}
+                                End Function)
             Return r
         Finally
             Closer.Stop()
