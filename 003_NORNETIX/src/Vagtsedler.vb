@@ -464,7 +464,7 @@ Public Class Vagtsedler
                 Vagtsedler_MTTKoder_indsat.Dato = Vagtdgv.Rows(e.RowIndex).Cells("Dato").Tag.ToString
                 Vagtsedler_MTT_kode_info_NY.ShowDialog(Me)
                 If Vagtsedler_MTTKoder_indsat.Save_Cancel = "Save" Then
-                    Vagtdgv_CellContentClick(False)
+                    Vagtdgv_CellContentClick(True)
                 End If
             End If
         End If

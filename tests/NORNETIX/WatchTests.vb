@@ -5,9 +5,10 @@ Imports System.Windows.Forms
 Imports NORNETIX
 
 ''' <summary>
-''' The staff groups (Grupper) and the watch list's admin (LogViewAdmin), opened from Nyheder's menus after
-''' anne's log-in behind the licence, on the sample department under a random key in a database of its own;
-''' one run in an AppDomain of its own (the program's config, the Danish culture) clicks through the jobs.
+''' The staff groups (Grupper), the watch list's admin (LogViewAdmin) and the plan's shift notes (Vagtsedler),
+''' opened from Nyheder's menus after anne's log-in behind the licence, on the sample department under a random
+''' key in a database of its own; one run in an AppDomain of its own (the program's config, the Danish culture)
+''' clicks through the jobs.
 ''' </summary>
 Public Class WatchTests
     Implements IClassFixture(Of JobRun(Of WatchJobs))
@@ -38,6 +39,13 @@ Public Class WatchTests
     <Fact>
     Public Sub The_admins_name_search_and_plan_filter_keep_both_lists_alike()
         Assert.Equal({"Bo Berg|Bo Berg", "Bo Berg|Bo Berg"}, Run.Job("Soegning"))
+    End Sub
+
+    ' Demoplan › Vagt... › Vagtsedler...: Bo's approved shift note, double-clicked on its info cell, given the
+    ' evening code and saved (the code window saves), stays approved by Anne and ticked.
+    <Fact>
+    Public Sub A_code_saved_on_an_approved_shift_note_keeps_it_approved()
+        Assert.Equal({"Anne Andersen 03-06-2024 10:00:00", "True", "Save"}, Run.Job("Vagtseddel"))
     End Sub
 End Class
 
@@ -134,6 +142,55 @@ Public Class WatchJobs
                                     l.Close()
                                     Return {Soeg, Plan}
                                 End Function)
+            Koer(r, "Vagtseddel", Function()
+                                      ' Anne's own note, waiting, lists first: Mono's grid holds its first cell in edit from before its values were set.
+                                      For Each n In {"ANNE|Afventer", "BO|Anne Andersen 03-06-2024 10:00:00"}
+                                          Sql("INSERT INTO Vagtsedler (Lnogle, [Plan], Id11, Dato, Godkendt, Tekst, Kommentar, Oprettet, OrgCode, FinalCodesFromUser, Tidstarttimer, Tidstartmin, Tidsluttimer, Tidslutmin, Vagt_Afsp) VALUES (@Lnogle, 1, @Id, 20240603, @Godkendt, '', '', '', '', '', '', '', '', '', '')", New SqlParameter("@Lnogle", Key), New SqlParameter("@Id", CInt(Id1(n.Split("|"c)(0)))), New SqlParameter("@Godkendt", n.Split("|"c)(1)))
+                                      Next
+                                      Dim v As Vagtsedler = Nothing, m As Vagtsedler_MTTKoder_indsat = Nothing, Vist = ""
+                                      Dim tv As New Windows.Forms.Timer With {.Interval = 150}, tm As New Windows.Forms.Timer With {.Interval = 150}
+                                      AddHandler tm.Tick, Sub()
+                                                              m = Application.OpenForms.OfType(Of Vagtsedler_MTTKoder_indsat).FirstOrDefault(Function(x) x.Visible)
+                                                              If m Is Nothing Then Return
+                                                              tm.Stop()
+                                                              Try
+                                                                  ' Kode's steps; the OK button is the base window's.
+                                                                  Hæv(m.DGVkoder, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, m.DGVkoder.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(x.Cells("Kode").Value) = "A").Index))
+                                                                  m.MTTKoderRetteDGV.CurrentRow.Cells("Fra").Value = "15:00"
+                                                                  m.MTTKoderRetteDGV.CurrentRow.Cells("Til").Value = "23:00"
+                                                                  CType(GetType(MTTKoder_indsat).GetProperty("OK", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(m), Button).PerformClick()
+                                                              Finally
+                                                                  m.Close()
+                                                              End Try
+                                                          End Sub
+                                      AddHandler tv.Tick, Sub()
+                                                              v = Application.OpenForms.OfType(Of Vagtsedler).FirstOrDefault(Function(x) x.Visible)
+                                                              If v Is Nothing Then Return
+                                                              tv.Stop()
+                                                              Try
+                                                                  v.Fraogtil.Checked = True
+                                                                  v.DateTimePicker1.Value = New Date(2024, 6, 1)
+                                                                  v.DateTimePicker2.Value = New Date(2024, 6, 30)
+                                                                  Dim Bo = v.Vagtdgv.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(x.Cells("Id11").Value) = Id1("BO")).Index
+                                                                  v.Vagtdgv.CurrentCell = v.Vagtdgv(15, Bo)
+                                                                  tm.Start()
+                                                                  Hæv(v.Vagtdgv, "OnCellMouseDoubleClick", New DataGridViewCellMouseEventArgs(15, Bo, 5, 5, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)))
+                                                                  Vist = CStr(v.Vagtdgv.Rows(Bo).Cells(0).Value)
+                                                              Finally
+                                                                  v.Close()
+                                                              End Try
+                                                          End Sub
+                                      Item(CType(Ctl(NORNETIX.My.MyProject.Forms.Nyheder, "RedigereToolStripMenuItem"), ToolStripMenuItem).DropDownItems, "Demoplan", "Demoplan").PerformClick()
+                                      Dim p = Aaben(Of Plan_new)()
+                                      tv.Start()
+                                      Item(p.MenuStrip1.Items, "Vagt...", "Vagtsedler...").PerformClick()
+                                      tv.Dispose() : tm.Dispose()
+                                      ' The closed dialogs are let go of here: Mono's finalizer would take their owner on another thread.
+                                      m?.Dispose()
+                                      v?.Dispose()
+                                      p.Close()
+                                      Return {Sql("SELECT Godkendt FROM Vagtsedler WHERE Lnogle = @Lnogle AND Id11 = @Bo", New SqlParameter("@Lnogle", Key), New SqlParameter("@Bo", CInt(Id1("BO")))).Rows(0)(0).ToString, Vist, Vagtsedler_MTTKoder_indsat.Save_Cancel}
+                                  End Function)
             Return r
         Finally
             Closer.Stop()
