@@ -41,8 +41,8 @@ Public Class WatchTests
         Assert.Equal({"Bo Berg|Bo Berg", "Bo Berg|Bo Berg"}, Run.Job("Soegning"))
     End Sub
 
-    ' Demoplan › Vagt... › Vagtsedler...: Bo's approved shift note, double-clicked on its info cell, given the
-    ' evening code and saved (the code window saves), stays approved by Anne and ticked.
+    ' Demoplan › Vagt... › Vagtsedler...: Bo's approved shift note, the first row, double-clicked on its info cell,
+    ' given the evening code and saved (the code window saves), stays approved by Anne and ticked.
     <Fact>
     Public Sub A_code_saved_on_an_approved_shift_note_keeps_it_approved()
         Assert.Equal({"Anne Andersen 03-06-2024 10:00:00", "True", "Save"}, Run.Job("Vagtseddel"))
@@ -143,10 +143,7 @@ Public Class WatchJobs
                                     Return {Soeg, Plan}
                                 End Function)
             Koer(r, "Vagtseddel", Function()
-                                      ' Anne's own note, waiting, lists first: Mono's grid holds its first cell in edit from before its values were set.
-                                      For Each n In {"ANNE|Afventer", "BO|Anne Andersen 03-06-2024 10:00:00"}
-                                          Sql("INSERT INTO Vagtsedler (Lnogle, [Plan], Id11, Dato, Godkendt, Tekst, Kommentar, Oprettet, OrgCode, FinalCodesFromUser, Tidstarttimer, Tidstartmin, Tidsluttimer, Tidslutmin, Vagt_Afsp) VALUES (@Lnogle, 1, @Id, 20240603, @Godkendt, '', '', '', '', '', '', '', '', '', '')", New SqlParameter("@Lnogle", Key), New SqlParameter("@Id", CInt(Id1(n.Split("|"c)(0)))), New SqlParameter("@Godkendt", n.Split("|"c)(1)))
-                                      Next
+                                      Sql("INSERT INTO Vagtsedler (Lnogle, [Plan], Id11, Dato, Godkendt, Tekst, Kommentar, Oprettet, OrgCode, FinalCodesFromUser, Tidstarttimer, Tidstartmin, Tidsluttimer, Tidslutmin, Vagt_Afsp) VALUES (@Lnogle, 1, @Bo, 20240603, 'Anne Andersen 03-06-2024 10:00:00', '', '', '', '', '', '', '', '', '', '')", New SqlParameter("@Lnogle", Key), New SqlParameter("@Bo", CInt(Id1("BO"))))
                                       Dim v As Vagtsedler = Nothing, m As Vagtsedler_MTTKoder_indsat = Nothing, Vist = ""
                                       Dim tv As New Windows.Forms.Timer With {.Interval = 150}, tm As New Windows.Forms.Timer With {.Interval = 150}
                                       AddHandler tm.Tick, Sub()
@@ -189,7 +186,7 @@ Public Class WatchJobs
                                       m?.Dispose()
                                       v?.Dispose()
                                       p.Close()
-                                      Return {Sql("SELECT Godkendt FROM Vagtsedler WHERE Lnogle = @Lnogle AND Id11 = @Bo", New SqlParameter("@Lnogle", Key), New SqlParameter("@Bo", CInt(Id1("BO")))).Rows(0)(0).ToString, Vist, Vagtsedler_MTTKoder_indsat.Save_Cancel}
+                                      Return {Sql("SELECT Godkendt FROM Vagtsedler WHERE Lnogle = @Lnogle", New SqlParameter("@Lnogle", Key)).Rows(0)(0).ToString, Vist, Vagtsedler_MTTKoder_indsat.Save_Cancel}
                                   End Function)
             Return r
         Finally
