@@ -242,6 +242,9 @@ Public Class LogViewAdmin
             Exit Sub
         End If
         For a = Me.Listbox.Items.Count - 1 To 0 Step -1
+            ' A new user each time: GetSingelUserFromId1 leaves fields with an empty value as they were,
+            ' so a user on no plan would keep the plans of the one before.
+            User = New SingleUser
             GetSingelUserFromId1(User, Me.Listbox.Items(a).Value)
             If Ansat_I_Fremtid(Me.ComboBox1.SelectedValue, User.PlanAnsat, "", 0) <> "Ja" Then
                 Dim p As Boolean

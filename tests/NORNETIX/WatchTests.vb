@@ -34,11 +34,11 @@ Public Class WatchTests
     End Sub
 
     ' In the admin the name search, changed from "Carla" to "Bo", leaves Bo in both lists (watch list and
-    ' "Tilføj/fjern adgang"); so does "Bo" typed after the plan filter was set and taken off again, which
-    ' hides Ada (on another plan) and returns her.
+    ' "Tilføj/fjern adgang"); the plan filter on Demoplan hides Ada, who is on no plan, from both; "Bo" typed
+    ' after the filter is taken off again leaves Bo in both.
     <Fact>
     Public Sub The_admins_name_search_and_plan_filter_keep_both_lists_alike()
-        Assert.Equal({"Bo Berg|Bo Berg", "Bo Berg|Bo Berg"}, Run.Job("Soegning"))
+        Assert.Equal({"Bo Berg|Bo Berg", "Anne Andersen,Bo Berg,Carla Dam|Anne Andersen,Bo Berg,Carla Dam", "Bo Berg|Bo Berg"}, Run.Job("Soegning"))
     End Sub
 
     ' Demoplan › Vagt... › Vagtsedler...: Bo's approved shift note, the first row, double-clicked on its info cell,
@@ -74,7 +74,7 @@ Public Class WatchJobs
         Key = k
         AddHandler Application.ThreadException, Sub(s, e) Fejl.Add(e.Exception.Message)
         Eksempel("WatchTests", Key)
-        Sql("INSERT INTO Bruger_a (Navn, Bruger, Titel, Oprettet) VALUES ('Ada Ahl', 'ada', 1, 20240101); INSERT INTO Bruger_planer (UserID, FatherID, Lnogle, id, Aktive, Afd, Bet, Super, SuperUser, Lokal, Plan_Ansat) SELECT Id1, Id1, @Lnogle, 'ADA', 1, '1', '1', '', '', '', ',2|20240101|30000101|0|Tj: 0|1.0000|0|0|3|M' FROM Bruger_a WHERE Bruger = 'ada'", New SqlParameter("@Lnogle", Key))
+        Sql("INSERT INTO Bruger_a (Navn, Bruger, Titel, Oprettet) VALUES ('Ada Ahl', 'ada', 1, 20240101); INSERT INTO Bruger_planer (UserID, FatherID, Lnogle, id, Aktive, Afd, Bet, Super, SuperUser, Lokal, Plan_Ansat) SELECT Id1, Id1, @Lnogle, 'ADA', 1, '1', '1', '', '', '', '' FROM Bruger_a WHERE Bruger = 'ada'", New SqlParameter("@Lnogle", Key))
         Dim Id1 = Sql("SELECT UserID, id FROM Bruger_planer WHERE Lnogle = @Lnogle", New SqlParameter("@Lnogle", Key)).Rows.Cast(Of DataRow).ToDictionary(Function(x) x("id").ToString, Function(x) x("UserID").ToString)
         Closer.Start()
         Try
@@ -136,11 +136,12 @@ Public Class WatchJobs
                                     Dim Soeg = Navne()
                                     l.TextBox3.Text = ""
                                     l.ComboBox1.SelectedIndex = 1
+                                    Dim Plan = Navne()
                                     l.ComboBox1.SelectedIndex = 0
                                     l.TextBox3.Text = "Bo"
-                                    Dim Plan = Navne()
+                                    Dim Igen = Navne()
                                     l.Close()
-                                    Return {Soeg, Plan}
+                                    Return {Soeg, Plan, Igen}
                                 End Function)
             Koer(r, "Vagtseddel", Function()
                                       Sql("INSERT INTO Vagtsedler (Lnogle, [Plan], Id11, Dato, Godkendt, Tekst, Kommentar, Oprettet, OrgCode, FinalCodesFromUser, Tidstarttimer, Tidstartmin, Tidsluttimer, Tidslutmin, Vagt_Afsp) VALUES (@Lnogle, 1, @Bo, 20240603, 'Anne Andersen 03-06-2024 10:00:00', '', '', '', '', '', '', '', '', '', '')", New SqlParameter("@Lnogle", Key), New SqlParameter("@Bo", CInt(Id1("BO"))))
