@@ -57,7 +57,8 @@ Public Module Vindue
         Hæv(m.DGVkoder, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, m.DGVkoder.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("Kode").Value) = k(0)).Index))
         m.MTTKoderRetteDGV.CurrentRow.Cells("Fra").Value = k(1)
         m.MTTKoderRetteDGV.CurrentRow.Cells("Til").Value = k(2)
-        CType(Ctl(m, "OK"), Button).PerformClick()
+        ' OK is the code window's own (Private), also where a window built on it (Vagtsedler_MTTKoder_indsat) is given.
+        CType(GetType(MTTKoder_indsat).GetProperty("OK", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(m), Button).PerformClick()
     End Sub
 
     ''' <summary>Points the program at the database Navn on the SQL Server stand-in, in place of the licence file's server.</summary>

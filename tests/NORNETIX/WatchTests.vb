@@ -152,11 +152,7 @@ Public Class WatchJobs
                                                               If m Is Nothing Then Return
                                                               tm.Stop()
                                                               Try
-                                                                  ' Kode's steps; the OK button is the base window's.
-                                                                  Hæv(m.DGVkoder, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, m.DGVkoder.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(x.Cells("Kode").Value) = "A").Index))
-                                                                  m.MTTKoderRetteDGV.CurrentRow.Cells("Fra").Value = "15:00"
-                                                                  m.MTTKoderRetteDGV.CurrentRow.Cells("Til").Value = "23:00"
-                                                                  CType(GetType(MTTKoder_indsat).GetProperty("OK", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(m), Button).PerformClick()
+                                                                  Kode(m, "A|15:00|23:00")
                                                               Finally
                                                                   m.Close()
                                                               End Try
