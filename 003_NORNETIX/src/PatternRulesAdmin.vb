@@ -218,7 +218,10 @@ Public Class PatternRulesAdmin
     ''' </summary>
     Private Sub SaveReglerToDatabase()
         _saveOk = False
+        ' The delete and the inserts run in one transaction, so a failed insert leaves the rules saved before.
+        Dim cn As New SqlConnection(DatoHelper.conn(0)), tr As SqlTransaction = Nothing
         Try
+            cn.Open() : tr = cn.BeginTransaction()
             ' Slet alle eksisterende regler for denne lokation og plan
             Dim deletePars() As SqlParameter = {
                 New SqlParameter("@Lnogle", Lokalnogle),
@@ -227,7 +230,8 @@ Public Class PatternRulesAdmin
             ' Every rule for this location and plan is replaced on save; the rows are inserted
             ' again below with SortOrder equal to their list position, which is the order
             ' LoadReglerFromDatabase reads back.
-            SQL_conV2("DELETE FROM Plan_Autoroaster_PatternRules WHERE Lnogle = @Lnogle AND Aplan = @Aplan", "Delete", "Sletter gamle pattern rules", deletePars, False, True, "", "")
+            Dim deleteCmd As New SqlCommand("DELETE FROM Plan_Autoroaster_PatternRules WHERE Lnogle = @Lnogle AND Aplan = @Aplan", cn, tr)
+            deleteCmd.Parameters.AddRange(deletePars) : deleteCmd.ExecuteNonQuery()
 
             ' Gem hver pattern rule
             For i As Integer = 0 To Regler.Count - 1
@@ -282,8 +286,10 @@ Public Class PatternRulesAdmin
                     New SqlParameter("@SortOrder", i)
                 }
 
-                SQL_conV2(sql, "Insert", $"Gemmer pattern rule {i + 1}", pars, False, True, "", "")
+                Dim insertCmd As New SqlCommand(sql, cn, tr)
+                insertCmd.Parameters.AddRange(pars) : insertCmd.ExecuteNonQuery()
             Next
+            tr.Commit()
 
             Console.WriteLine($"Gemt {Regler.Count} pattern rules til database")
 
@@ -294,7 +300,10 @@ Public Class PatternRulesAdmin
             patternRules.AddRange(Regler)
             _saveOk = True
         Catch ex As Exception
+            If tr IsNot Nothing Then tr.Rollback()
             MessageBox.Show($"Fejl ved gemning til database: {ex.Message}", "Database fejl", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            cn.Close()
         End Try
     End Sub
 

@@ -28,6 +28,14 @@ Public Class BlockPreferencesTests
         Assert.Equal({"Mønster regler er gemt.", "Nat ""lang"""},
                      CType(StandIn.InDomain(GetType(BlockPreferencesJobs), "NorneTix.exe.config", "PatternRuleTitle"), String()))
     End Sub
+
+    ' A save whose insert fails (a title over Titel's 200 characters) keeps the rules saved before and says so.
+    <Fact>
+    Public Sub A_failed_pattern_rule_save_keeps_the_saved_rules()
+        StandIn.SqlServer()
+        Assert.Equal({"Mønster regler er gemt.", "Fejl ved gemning til database", "Nat"},
+                     CType(StandIn.InDomain(GetType(BlockPreferencesJobs), "NorneTix.exe.config", "PatternRuleTooLong"), String()))
+    End Sub
 End Class
 
 ''' <summary>The job, run inside its own AppDomain; message boxes are closed and kept as they show.</summary>
@@ -102,6 +110,27 @@ Public Class BlockPreferencesJobs
         f.TextBox_Titel.Text = "Nat ""lang"""
         f.Button_Gem.PerformClick()
         Dim r As New List(Of String) From {String.Join(",", Shown), CStr(CType(connect_db.SQL_con("SELECT Titel FROM Plan_Autoroaster_PatternRules", "T", "PatternTests", Nothing), DataSet).Tables("T").Rows(0)(0))}
+        f.Close()
+        Closer.Stop()
+        Return r.ToArray
+    End Function
+
+    Public Function PatternRuleTooLong() As String()
+        Closer.Start()
+        Forbind("PatternTests" & Guid.NewGuid.ToString("N"))
+        connect_db.SQL_command(File.ReadAllText(Path.Combine(StandIn.Top, "003_NORNETIX", "src", "Database", "sample.sql")), "PatternTests", Nothing, False)
+        ' The program's own table, with Titel's length checked as SQL Server checks VARCHAR(200), which the stand-in doesn't.
+        connect_db.SQL_command("CREATE TABLE Plan_Autoroaster_PatternRules (RuleID VARCHAR(50) PRIMARY KEY, Lnogle VARCHAR(50) NOT NULL, Titel VARCHAR(200) NOT NULL CHECK (LEN(Titel) <= 200), Beskrivelse VARCHAR(MAX), VagtID VARCHAR(50) NOT NULL, TriggerDOWs VARCHAR(50), Actions VARCHAR(MAX), Aplan INT NOT NULL DEFAULT 0, SortOrder INT NOT NULL DEFAULT 0, CreatedDate DATETIME DEFAULT GETDATE())", "PatternTests", Nothing, False)
+        ParameterGrouddata.Lokalnogle = "DEMO01"
+        Dim f As New PatternRulesAdmin With {.Plannr = 1}
+        f.Show()
+        f.Button_NyRegel.PerformClick()
+        f.TextBox_Titel.Text = "Nat"
+        f.Button_Gem.PerformClick()
+        f.TextBox_Titel.Text = New String("x"c, 201)
+        f.Button_Gem.PerformClick()
+        Dim r As New List(Of String)(Shown.Select(Function(m) m.Split(":"c)(0)))
+        r.Add(String.Join(",", CType(connect_db.SQL_con("SELECT Titel FROM Plan_Autoroaster_PatternRules", "T", "PatternTests", Nothing), DataSet).Tables("T").Rows.Cast(Of DataRow).Select(Function(x) CStr(x(0)))))
         f.Close()
         Closer.Stop()
         Return r.ToArray
