@@ -139,13 +139,13 @@ Module PersonupdateHelper
             ' If the user already has a plan under the global local key, a new "#Child#" user row
             ' is inserted and UserID is replaced by its identity. The new plan then belongs to
             ' that child rather than to the parent.
-            Dim DsC4 As DataSet = SQL_con("SELECT Top 1 * FROM Bruger_planer where UserID = " & UserID & " and  Lnogle = '" & SqlText(ParameterGrouddata.Lokalnogle) & "' ", "Bruger", "", Nothing, False, True, "", "")
+            Dim DsC4 As DataSet = SQL_con("SELECT Top 1 * FROM Bruger_planer where UserID = " & UserID & " and  Lnogle = '" & SqlText(ParameterGrouddata.Lokalnogle) & "' ", "Bruger", "", Nothing, False, True, anotherConn, "")
             Dim ErLokalbrugerUddat As Boolean = False
             If DsC4.Tables("Bruger").Rows.Count > 0 Then ErLokalbrugerUddat = True
 
             If ErLokalbrugerUddat Then
                 Dim qrybruger As String = "INSERT INTO Bruger_a (CPRSTR,Bruger,Oprettet,Adr,Tlf,Tlfmob,Fnr,Postby,Mail,Log_Ud_Tid,LDAPTitle,Titel,Oprettet_af,Exchange_Email) VALUES(@CPR,'#Child#'," & datotodate(DateTime.Now) & ",'','','','','','',20,'',0,0,''); Select @@IDENTITY as identityvalue;"
-                Using Scn1 As SqlClient.SqlConnection = New SqlClient.SqlConnection(conn(0))
+                Using Scn1 As SqlClient.SqlConnection = New SqlClient.SqlConnection(If(anotherConn <> "", anotherConn, conn(0)))
                 Scn1.Open()
                 Dim Cmd1 As SqlClient.SqlCommand = New SqlClient.SqlCommand("If col_length('Bruger_a','Oprettet_af') is null ALTER TABLE Bruger ADD Oprettet_af int", Scn1)
                 Dim Cmd2 As SqlClient.SqlCommand = New SqlClient.SqlCommand(qrybruger, Scn1)
@@ -191,7 +191,7 @@ Module PersonupdateHelper
                 '(1,20220101, 30000101,0, TJ 935,20.7,0, 95, 3| M)
                 DRBPlaner.Item("Plan_Ansat") += "," & Plannr & "|20220101|30000101|0|Tj: " & PStructure.Tjnummer & "|" &
                PStructure.Beskæftigelsesdecimal.Substring(0, 1) & "." & PStructure.Beskæftigelsesdecimal.Substring(1, 4) & "|0|" &
-               FindFirstNormPeriode(Plannr) & "|" & FKT & "|M"
+               FindFirstNormPeriode(Plannr, anotherConn) & "|" & FKT & "|M"
             Else
                 ' Other keys and shared positions take the imported start and end dates, a fixed
                 ' fraction of 1.0000 and norm period 0.
@@ -209,10 +209,10 @@ Module PersonupdateHelper
 
     ''' <summary>
     ''' Returns the Id1 of the lowest-Id1 norm row for the plan under the global local key, or -1
-    ''' when there is none.
+    ''' when there is none, read on anotherConn when given.
     ''' </summary>
-    Public Function FindFirstNormPeriode(Plannr As Integer)
-        Dim DsN As DataSet = SQL_con("SELECT Top 1 * FROM Plan_Norm_Admin where Lnogle  = '" & SqlText(ParameterGrouddata.Lokalnogle) & "' and Aplan = " & Plannr & " order by id1", "Norm", "norm", Nothing, False, True, "", "")
+    Public Function FindFirstNormPeriode(Plannr As Integer, Optional anotherConn As String = "")
+        Dim DsN As DataSet = SQL_con("SELECT Top 1 * FROM Plan_Norm_Admin where Lnogle  = '" & SqlText(ParameterGrouddata.Lokalnogle) & "' and Aplan = " & Plannr & " order by id1", "Norm", "norm", Nothing, False, True, anotherConn, "")
         Dim tempID As Integer = -1
         If DsN.Tables("Norm").Rows.Count = 0 Then
             tempID = -1
