@@ -352,8 +352,8 @@ Module Webbrowserview
     ''' <summary>
     ''' Searches dok without regard to case and inserts the same markup at the same offsets in dok
     ''' and dok1, then returns dok1. The two strings must therefore have equal length and layout,
-    ''' such as a lowercased copy and the original. With an empty search box the function returns
-    ''' Nothing.
+    ''' such as a lowercased copy and the original. With an empty search box dok1 is returned
+    ''' unchanged.
     ''' </summary>
     Public Function Make_sogeord_red(dok As String, dok1 As String)
         If Nyheder.Sogbox.Text.Length >= 1 Then
@@ -393,8 +393,8 @@ Module Webbrowserview
                 End If
 
             Loop
-            Make_sogeord_red = dok1
         End If
+        Make_sogeord_red = dok1
     End Function
 
 End Module

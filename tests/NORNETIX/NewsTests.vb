@@ -20,12 +20,13 @@ Public Class NewsTests
 
     ' Bo's own list holds his plan's news; "Se alle" lists all of the department's; the one he ticks as
     ' a favourite is what "Foretrukne" lists; "Søg" opens the search panel, whose "Søg" finds the news
-    ' with the word; the search button's "2 mdr. tilbage" and "Alt 2 mdr. tilbage" list his plan's and
-    ' all news of the last two months.
+    ' with the word, and a news item found still shows when clicked after the word is cleared; the
+    ' search button's "2 mdr. tilbage" and "Alt 2 mdr. tilbage" list his plan's and all news of the last
+    ' two months.
     <Fact>
     Public Sub The_buttons_list_all_news_the_favourites_and_what_is_searched()
         Assert.Equal({"Personalemøde,Ferieplan", "Kantinen lukker,Personalemøde,Ferieplan", "Kantinen lukker",
-                      "True", "Ferieplan", "Personalemøde", "Kantinen lukker,Personalemøde"}, Run("Lister"))
+                      "True", "Ferieplan", "True", "Personalemøde", "Kantinen lukker,Personalemøde"}, Run("Lister"))
     End Sub
 
     ' Anne's "Rette" on her own item edits it in place; "Tilføje indlæg" on it saves an addition under it.
@@ -125,6 +126,9 @@ Public Class NewsJobs
         n.Sogbox.Text = "ferie"
         n.Sogknap.PerformClick()
         r.Add(Liste(n))
+        n.Sogbox.Text = ""
+        Vaelg(n, "Ferieplan")
+        r.Add((InStr(n.WebBrowser1.DocumentText, "Ferieplan") > 0).ToString)
         Hæv(n.SogKnappen, "OnMouseHover", EventArgs.Empty)
         n.enmaned.PerformClick()
         r.Add(Liste(n))
