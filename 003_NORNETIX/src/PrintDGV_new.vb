@@ -348,7 +348,13 @@ Public Class PrintDGV_new
             Dim customFont1 As New Font("Microsoft Sans Serif", 11)
 
 
-            ' The calendar text is drawn at left 20, starting directly below the last printed row.
+            ' The calendar text is drawn at left 20, starting directly below the last printed row; text that
+            ' would cross the bottom margin goes to the top of a page of its own, as a row does.
+            If Top + e.Graphics.MeasureString(kal1, customFont1).Height >= e.MarginBounds.Bottom AndAlso Top > e.MarginBounds.Top Then
+                PageNo += 1
+                e.HasMorePages = True
+                Exit Sub
+            End If
             e.Graphics.DrawString(kal1, New Font(customFont1, FontStyle.Regular), Brushes.Black, 20, Top)
 
         Catch ex As Exception
