@@ -166,6 +166,7 @@ Public Class ValgMuligPersonale_new
         Me.Close()
     End Sub
     Private Sub Indsat_Click(sender As System.Object, e As System.EventArgs) Handles Indsat.Click
+        If DataGridView1.CurrentRow Is Nothing Then Exit Sub
         Plan_new.DataGridView1.Rows(Rowy).Cells(Rowx).Selected = True
 
         ' A cell that is empty or holds a single space takes the ID directly. Otherwise the ID

@@ -67,6 +67,13 @@ Public Class StaffTests
         Assert.Matches("\d\d-\d\d-\d{4} Påskedag \(Søndag\)", r(0))
         Assert.InRange(CInt(r(1)), 10, 11)
     End Sub
+
+    ' "Vælg mulige personale" on Sunday's day shift, where no one has the function's competence, lists no one;
+    ' its insert button then leaves the cell empty and the window open.
+    <Fact>
+    Public Sub Insert_with_no_possible_staff_leaves_the_cell_as_it_was()
+        Assert.Equal({"0", "|True"}, Run("MuligPersonale"))
+    End Sub
 End Class
 
 ''' <summary>The jobs, run inside their own AppDomain; message boxes are answered OK.</summary>
@@ -334,6 +341,30 @@ Public Class StaffJobs
                           All_Users.GetSingelUserFromId1(Bo_, Sql("SELECT UserID FROM Bruger_planer WHERE Lnogle = @Lnogle AND id = 'BO'").Rows(0)(0))
                           Dim Regel = Function(Dag As Date) OverenskomstModule.GetUserOverenskostRegler(CInt(Dag.ToString("yyyyMMdd")), CInt(Dag.ToString("yyyyMMdd")), "0", r(3), "", Bo_.PlanAnsat, "1", OverenskomstModule.Overenskomst, OverenskomstModule.OverenskomstRegler, Bo_)
                           r.Add(Regel(Today).NedsatHVTAktiv & "|" & Regel(Today.AddDays(8)).NedsatHVTAktiv & "|" & Regel(Today.AddDays(8)).NedsatHVTtimer)
+                          Return r.ToArray
+                      End Function)
+    End Function
+
+    Public Function MuligPersonale(k As String) As String()
+        Return Kultur(Function()
+                          Dim p = Ugeplan(k)
+                          Dim g As DataGridView = Ctl(p, "DataGridView1")
+                          Dim Celle = g.GetCellDisplayRectangle(13, 0, False)
+                          Cursor.Position = p.PointToScreen(New Drawing.Point(g.Left + Celle.X + 5, g.Top + Celle.Y + 3))
+                          Raise(g, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, Celle.X + 5, Celle.Y + 3, 0))
+                          Dim Menu As ContextMenuStrip = Ctl(p, "contextMenuForColumn2")
+                          Dim Vaelg = Menu.Items.OfType(Of ToolStripMenuItem).First(Function(x) x.Text = "Vælg mulige personale")
+                          Menu.Close()
+                          Vaelg.PerformClick()
+                          Dim f = Aaben(Of ValgMuligPersonale_new)()
+                          Dim r As New List(Of String) From {f.DataGridView1.Rows.Count.ToString}
+                          Try
+                              f.Indsat.PerformClick()
+                              r.Add(CStr(g(13, 0).Value) & "|" & f.Visible)
+                          Finally
+                              f.Close()
+                              p.Close()
+                          End Try
                           Return r.ToArray
                       End Function)
     End Function
