@@ -28,8 +28,8 @@ Module Planread1_funk
             ' The adapter is kept so the same DataSet can be written back by SQL_SaveDataset.
             Dim da As SqlClient.SqlDataAdapter = CType(r(1), SqlClient.SqlDataAdapter)
 
-            ' With no matching row, Rows(0) throws. The empty Catch then ends the method silently
-            ' without saving.
+            ' With no matching row, Rows(0) throws, and the Catch tells the user that nothing was
+            ' saved.
             Dim text_d1 As String = d1.Tables("Ugeplan").Rows(0)("r" & InsertMeData(2)).ToString
 
 
@@ -59,6 +59,7 @@ Module Planread1_funk
             End If
             hoved.Plan_udfyld()
         Catch ex As Exception
+            MsgBox("Der er opstået en fejl. Prøv igen")
         End Try
 
     End Sub

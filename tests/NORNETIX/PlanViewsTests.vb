@@ -41,6 +41,15 @@ Public Class PlanViewsTests
         Assert.Equal({"Planread1_new: ANNE CheckIn|flueben.gif, BO CheckIn|udraab.gif", "Planread2_new: ANNE CheckIn|flueben.gif, BO CheckIn|udraab.gif"},
                      CType(StandIn.InDomain(GetType(PlanViewsJobs), "NorneTix.exe.config", "Fremmoedte", "P" & Guid.NewGuid.ToString("N").Substring(0, 12)), String()))
     End Sub
+    ' Bo's right-click on Monday's day shift, which he is on, after that day's week row has gone from the database:
+    ' "Tekst..." tells him that his text was not saved.
+    <Fact>
+    Public Sub Tekst_on_a_day_whose_week_row_has_gone_says_the_text_was_not_saved()
+        StandIn.SqlServer()
+        StandIn.Soap()
+        Assert.Equal({"Besked: Der er opstået en fejl. Prøv igen"},
+                     CType(StandIn.InDomain(GetType(PlanViewsJobs), "NorneTix.exe.config", "Tekst", "P" & Guid.NewGuid.ToString("N").Substring(0, 12)), String()))
+    End Sub
 End Class
 
 ''' <summary>The job, run inside its own AppDomain: message boxes are noted and closed.</summary>
@@ -198,5 +207,45 @@ Public Class PlanViewsJobs
             Next
         End Try
         Return r.Concat(Fejl).ToArray
+    End Function
+
+    Public Function Tekst(k As String) As String()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
+        AddHandler Application.ThreadException, Sub(s, e) Fejl.Add("Fejl: " & e.Exception.ToString)
+        Eksempel("PlanViewsTests", k)
+        Dim Mandag = DatoHelper.datotodate(DatoHelper.FindFirstDateInWeek(Today))
+        Sql("UPDATE [Plan] SET ChangeOnReadonlyPlan = 'True' WHERE Lnogle = @Lnogle", New SqlParameter("@Lnogle", k))
+        Sql("UPDATE Bruger_a SET Pass = @Pass WHERE Bruger = 'bo'", New SqlParameter("@Pass", Encoder.Encodetext("hemmelig")))
+        For d = 0 To 6
+            Sql("INSERT INTO Ugeplan (Lnogle, Aplan, Dato, r1, r2, Koder_I_Nornetix, Godkendt, Bruger) SELECT @Lnogle, 1, @Dato, '[' + CAST(Id1 AS nvarchar) + ']', '', '', '', '' FROM Bruger_a WHERE Bruger = 'bo'",
+                New SqlParameter("@Lnogle", k), New SqlParameter("@Dato", DatoHelper.datotodate(DatoHelper.FindFirstDateInWeek(Today).AddDays(d))))
+        Next
+        Closer.Start()
+        Try
+            LogInd(k, "bo")
+            Item(CType(Ctl(NORNETIX.My.MyProject.Forms.Nyheder, "PlejeplanToolStripMenuItem"), ToolStripMenuItem).DropDownItems, "Demoplan", "Plan").PerformClick()
+            Dim v = NORNETIX.My.MyProject.Forms.Planread1_new
+            Dim Grid As DataGridView = Ctl(v, "DataGridView1")
+            Vent(Function() Grid.Rows.Count > 0 AndAlso CStr(Grid(1, 0).Value) <> "")
+            Fejl.Clear()
+            Sql("DELETE FROM Ugeplan WHERE Lnogle = @Lnogle AND Aplan = 1 AND Dato = @Dato", New SqlParameter("@Lnogle", k), New SqlParameter("@Dato", Mandag))
+            ' The right-click and the menu's item as in Mig.
+            Dim rc = Grid.GetCellDisplayRectangle(1, 0, False)
+            Dim Menu As ContextMenu = v.GetType.GetField("contextMenuForColumn1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(v)
+            Grid.BeginInvoke(New MethodInvoker(Sub()
+                                                   GetType(ContextMenu).GetMethod("Hide", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Menu, Nothing)
+                                                   Menu.MenuItems.Cast(Of MenuItem).First(Function(x) x.Text = "Tekst...").PerformClick()
+                                               End Sub))
+            Hæv(Grid, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, rc.X + 5, rc.Y + 5, 0))
+            Vent(1500)
+        Catch ex As Exception
+            Fejl.Add("Fejl: " & ex.ToString)
+        Finally
+            Closer.Stop()
+            For Each f In Application.OpenForms.Cast(Of Form).ToList
+                f.Dispose()
+            Next
+        End Try
+        Return Fejl.ToArray
     End Function
 End Class
