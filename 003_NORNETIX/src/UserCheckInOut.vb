@@ -193,11 +193,12 @@ Public Class UserCheckInOut
                 For j = 0 To Logs.Length - 1
                     If Sorting(i) <> "x" Then
                         Dim s As String() = Logs(j).Split("|")
-                        If Sorting(i) = s(2) Then
+                        If s.Length > 1 AndAlso Sorting(i) = s(2) Then
 
                             If s(4) = "False" Then
                                 'Det er kun den første CheckIn og den sidste 
                                 Sorting(i) = "x"
+                                Logs(j) = "x"
                                 If s(1) = "CheckIn" Then
                                     Start = s(2).Replace(":", "")
                                 End If

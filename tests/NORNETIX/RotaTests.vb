@@ -40,6 +40,13 @@ Public Class RotaTests
         Assert.Equal({"CheckIn|08:00", "CheckIn|08:00", "08:00|True;09:00|True"}, Run("TjekInd"))
     End Sub
 
+    ' "Tjek ind/ud": in at 08:00, out at 12:00, in again at 12:00 and out at 16:00. The flex measures both
+    ' pairs, the check-out and the check-in at 12:00 each used once.
+    <Fact>
+    Public Sub A_check_out_and_check_in_at_the_same_time_both_count_in_the_flex()
+        Assert.Equal("[ab]||0800|1200|100|1200|1600|100", Run("TjekUdInd").Single)
+    End Sub
+
     ' Plan_new's "Check personale ind..." on a plan with card check-in: an unknown card is registered to
     ' Anne, who is checked in; presented again it checks no one in twice. The program keeps running, the
     ' list and Ugeplan.CheckIn each hold her once, and the card was let go of after each reading.
@@ -233,6 +240,21 @@ Public Class RotaJobs
         f.Close()
         n.Close()
         Return r.ToArray
+    End Function
+
+    Public Function TjekUdInd(k As String) As String()
+        Dim n = Nyheder(k, "AB", "UPDATE [Plan] SET NoShowComponentsPlan = 'CheckInOutShow', FlexParameter = '20240101,30000101,Flex,0,0,False,0,0,0,0' WHERE Lnogle = @Lnogle")
+        PlanMenu(n, "Tjek ind/ud").PerformClick()
+        Vent(500)
+        Dim f = Application.OpenForms.OfType(Of UserCheckInOut).Single
+        For Each Tid In {"08:00|CheckIn", "12:00|CheckOut", "12:00|CheckIn", "16:00|CheckOut"}
+            CType(Ctl(f, "SlutTid"), TextBox).Text = Tid.Split("|"c)(0)
+            CType(Ctl(f, Tid.Split("|"c)(1)), Button).PerformClick()
+        Next
+        Dim r = {CStr(f.GetCodesFromLog(Plan_funk.Logon_user.Id1)).Replace("[" & Plan_funk.Logon_user.Id1 & "]", "[ab]")}
+        f.Close()
+        n.Close()
+        Return r
     End Function
 
     Public Function Kort(k As String) As String()
