@@ -7,8 +7,9 @@ Imports NORNETIX.WebApiFunk
 Partial Module GetSaldi
 
     ''' <summary>
-    ''' Builds one text line per day from the "hours" of its events, summed in sumHours. -999999
-    ''' in BallancestringToPresent means no starting balance.
+    ''' Builds one text line per day from the "hours" of its events, summed in sumHours. The
+    ''' balance BallancestringToPresent is in minutes, as in GetPlannedEvents; -999999 means no
+    ''' starting balance.
     ''' </summary>
     Private Function GetPlannedEventsV2(plannedEvents As Object, Type As String, SpentEarntAll As String, Optional PostReg As Boolean = False, Optional ByRef BallancestringToPresent As Decimal = -999999) As Object
 
@@ -39,14 +40,14 @@ Partial Module GetSaldi
                                                        (SpentEarntAll = "earnd" AndAlso sumHoursX > 0) OrElse
                                                        SpentEarntAll = "All" Then
 
-                            ' With a balance of 600 and a running total of -90, this shows (600 -
-                            ' 90) / 60 = 8.50. The ByRef balance is then carried into the next
-                            ' day.
-                            Dim temp = FormatNumber((BallancestringToPresent + sumHours) / 60, 2)
+                            ' With a balance of 600 minutes and a running total of -1.5 hours, this
+                            ' shows (600 - 90) / 60 = 8.50. The ByRef balance is then carried into
+                            ' the next day.
+                            Dim temp = FormatNumber((BallancestringToPresent + sumHours * 60) / 60, 2)
                             If BallancestringToPresent = -999999 Then
                                 temp = ""
                             ElseIf e = .Count - 1 Then
-                                BallancestringToPresent += sumHours
+                                BallancestringToPresent += sumHours * 60
                             End If
 
                             If sumHoursX < 0 Then sumHoursX = sumHoursX * -1
@@ -88,9 +89,9 @@ Partial Module GetSaldi
 
                             ' The balance text is never blanked here, but this branch does not
                             ' print it.
-                            Dim temp = FormatNumber((BallancestringToPresent + sumHours) / 60, 2)
+                            Dim temp = FormatNumber((BallancestringToPresent + sumHours * 60) / 60, 2)
                             If BallancestringToPresent <> -999999 AndAlso e = .Count - 1 Then
-                                BallancestringToPresent += sumHours
+                                BallancestringToPresent += sumHours * 60
                             End If
 
                             If sumHoursX < 0 Then sumHoursX = sumHoursX * -1
