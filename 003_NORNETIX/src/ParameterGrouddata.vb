@@ -411,9 +411,10 @@ Public Class ParameterGrouddata
 
             DataSet = connect_db.SQL_con("select Id1,Navn,id,TaelSomAndenDag,NoShowComponentsPlan,WorkRules from [Plan] where Lnogle = '" & Replace(Lokalnogle, "'", "''") & "'", "Plan", "loadGrundData", Nothing, False, True, "", "")
             MaxPlaner = 0
+            ' Planer is indexed by plan id, not by row, so each load sizes it anew to the highest
+            ' id, and to at least 100.
+            ReDim Planer(Math.Max(100, CInt(Val(DataSet.Tables("Plan").Compute("MAX(id)", "").ToString))), 4)
             While i < DataSet.Tables("Plan").Rows.Count
-                ' Planer is indexed by plan id, not by row, so ids must lie within 0 to 100. The
-                ' array is not resized, so entries for plans removed since an earlier load remain.
                 Planer(DataSet.Tables("Plan").Rows(i).Item("id").ToString(), 0) = DataSet.Tables("Plan").Rows(i).Item("id").ToString()
                 Planer(DataSet.Tables("Plan").Rows(i).Item("id").ToString(), 1) = DataSet.Tables("Plan").Rows(i).Item("Navn").ToString()
                 Planer(DataSet.Tables("Plan").Rows(i).Item("id").ToString(), 2) = DataSet.Tables("Plan").Rows(i).Item("TaelSomAndenDag").ToString()

@@ -40,6 +40,15 @@ Public Class RedigerDataTests
         Assert.Equal({"Kan ikke kontakte database", "Vil du prøve igen?", "NorneTix går i offline - beklager fejlen", "True"},
                      CType(StandIn.InDomain(GetType(RedigerDataJob), "NorneTix.exe.config", "Grunddata", "T" & Guid.NewGuid.ToString("N")), String()))
     End Sub
+
+    ' A department whose plans include one with an id above 100 loads, and a person employed on that plan
+    ' shows its name in his periods.
+    <Fact>
+    Public Sub A_plan_with_an_id_above_100_loads_and_shows_in_a_persons_periods()
+        StandIn.SqlServer()
+        StandIn.Soap()
+        Assert.Equal("Plan 101", CStr(StandIn.InDomain(GetType(RedigerDataJob), "NorneTix.exe.config", "StorPlan", "T" & Guid.NewGuid.ToString("N"))))
+    End Sub
 End Class
 
 ''' <summary>The job, run inside its own AppDomain; its own statements fail without a message box.</summary>
@@ -157,5 +166,17 @@ Public Class RedigerDataJob
         f.Dispose()
         Closer.Stop()
         Return Beskeder.ToArray
+    End Function
+
+    ''' <summary>The department also has plan 101 when it is loaded; Anne is then moved onto it: the plan her period shows.</summary>
+    Public Function StorPlan(k As String) As String
+        Key = k
+        Forbind("RedigerDataTests")
+        Sql("INSERT INTO [Plan] (id, Navn, Front, Lnogle) VALUES (101, 'Plan 101', 'ja', @Lnogle)")
+        Dim Id1 = Afdeling(k, "Anne Berg|" & k & "|AB")(0)
+        Sql("UPDATE Bruger_planer SET Plan_Ansat = ',101|20240101|30000101|0|Tj: 7|1.0000|0|0|3|M' WHERE Lnogle = @Lnogle")
+        Dim f = Aaben(Id1)
+        StorPlan = f.Ansat_Oversigt.Items(0).Text
+        f.Dispose()
     End Function
 End Class
