@@ -46,7 +46,7 @@ Public Class ParameterMttKoder_Helligdage
             Try
                 ' The text is decoded before it is stored, so the database cache holds decoded
                 ' text. Keep this replacement chain the same as the one in ParameterTitler.
-                MTTkoder_insat(SplitText(0).Replace("a_a", "å").Replace("A_A", "Ø").Replace("a_e", "æ").Replace("A_e", "æ").Replace("o_e", "ø").Replace("O_E", "Ø").Replace("__", "§"))
+                MTTkoder_insat(SplitText(0).Replace("a_a", "å").Replace("A_A", "Å").Replace("a_e", "æ").Replace("A_e", "æ").Replace("o_e", "ø").Replace("O_E", "Ø").Replace("__", "§"))
             Catch ex As Exception
                 ' An empty string makes the loader read the cached copy from Admin_server.
                 MTTkoder_insat("")
@@ -57,7 +57,7 @@ Public Class ParameterMttKoder_Helligdage
                 End If
             End Try
             Try
-                Helligdage_import(SplitText(1).Replace("a_a", "å").Replace("A_A", "Ø").Replace("a_e", "æ").Replace("A_e", "æ").Replace("o_e", "ø").Replace("O_E", "Ø").Replace("__", "§"))
+                Helligdage_import(SplitText(1).Replace("a_a", "å").Replace("A_A", "Å").Replace("a_e", "æ").Replace("A_e", "æ").Replace("o_e", "ø").Replace("O_E", "Ø").Replace("__", "§"))
             Catch ex As Exception
                 Helligdage_import("")
                 If Plan_funk.Logon_user IsNot Nothing Then

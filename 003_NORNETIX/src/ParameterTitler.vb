@@ -135,7 +135,7 @@ Public Class ParameterTitler
 
         ' The cache holds the encoded text, so decoding applies to both the web and cached
         ' sources.
-        Titler = Titler.Replace("a_a", "å").Replace("A_A", "Ø").Replace("a_e", "æ").Replace("A_e", "æ").Replace("o_e", "ø").Replace("O_E", "Ø").Replace("__", "§")
+        Titler = Titler.Replace("a_a", "å").Replace("A_A", "Å").Replace("a_e", "æ").Replace("A_e", "æ").Replace("o_e", "ø").Replace("O_E", "Ø").Replace("__", "§")
 
 
         Dim SplitText() As String = Titler.Split("|")

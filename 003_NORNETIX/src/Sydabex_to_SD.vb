@@ -50,7 +50,7 @@ Public Class Sydabex_to_SD
         Dim MTTKoder(1, 20) As String
         ' Placeholder sequences from the service are turned back into Danish letters and § before
         ' parsing.
-        MttArts(MTTKoder, MTT_Koder(0).Replace("a_a", "å").Replace("A_A", "Ø").Replace("a_e", "æ").Replace("A_e", "æ").Replace("o_e", "ø").Replace("O_E", "Ø").Replace("__", "§"))
+        MttArts(MTTKoder, MTT_Koder(0).Replace("a_a", "å").Replace("A_A", "Å").Replace("a_e", "æ").Replace("A_e", "æ").Replace("o_e", "ø").Replace("O_E", "Ø").Replace("__", "§"))
         Dim dsbruger As New DataSet
         dsbruger = connect_db.SQL_con("SELECT  Bruger,Exchange_Email,Mail, Lokal,UserID,Afd,Bet,Navn,Adr,Postby,Tlf,Tlfmob,Plan_Ansat,Titel,LDAPTitle FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = UserID  where Lnogle = '" & Replace(Lnogle, "'", "''") & "'  and Bruger <> 'Delete' order by Navn", "Bruger", " henter medarbejder",, False)
         'find bruger i userid

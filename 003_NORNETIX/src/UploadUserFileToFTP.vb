@@ -139,7 +139,7 @@ Public Class UploadUserFileToFTP
         End Try
 
         Dim MTTKoder(1, 20) As String
-        Call MttArts(MTTKoder, Tempstr(0).Replace("a_a", "å").Replace("A_A", "Ø").Replace("a_e", "æ").Replace("A_e", "æ").Replace("o_e", "ø").Replace("O_E", "Ø").Replace("__", "§"))
+        Call MttArts(MTTKoder, Tempstr(0).Replace("a_a", "å").Replace("A_A", "Å").Replace("a_e", "æ").Replace("A_e", "æ").Replace("o_e", "ø").Replace("O_E", "Ø").Replace("__", "§"))
 
         Dim DS_Medarb_Data As DataSet = connect_db.SQL_con("SELECT  Bruger,Exchange_Email,Mail, Lokal,UserID,Afd,Bet,Navn,Adr,Postby,Tlf,Tlfmob,Plan_Ansat,Titel,LDAPTitle FROM Bruger_a INNER JOIN Bruger_planer ON Id1 = UserID  where Lnogle = '" & Replace(Lnogle, "'", "''") & "'  and Bruger <> 'Delete' order by Navn", "Bruger", " henter medarbejder", Nothing, False, True, "", "")
 

@@ -71,9 +71,9 @@ Module Operations
         Return ds
     End Function
 
-    ''' <summary>The texts go as the program stores them: æ, ø, å and § written a_e, o_e, a_a and __.</summary>
+    ''' <summary>The texts go as the program stores them: æ, ø, Ø, å, Å and § written a_e, o_e, O_E, a_a, A_A and __.</summary>
     Function Encode(s As String) As String
-        Return s.Replace("å", "a_a").Replace("æ", "a_e").Replace("ø", "o_e").Replace("Ø", "O_E").Replace("§", "__")
+        Return s.Replace("å", "a_a").Replace("Å", "A_A").Replace("æ", "a_e").Replace("ø", "o_e").Replace("Ø", "O_E").Replace("§", "__")
     End Function
 
     ''' <summary>

@@ -68,4 +68,10 @@ Public Class ProgramSoapTests
     Public Sub The_job_titles_are_read_with_their_letters()
         Assert.Contains("Social- og sundhedshjælper", InProgramDomain(Function(p) p.Titles()))
     End Sub
+
+    ' A title that begins with an upper-case Å (sent as A_A) is read with its Å.
+    <Fact>
+    Public Sub A_job_title_with_an_upper_case_aa_is_read_with_it()
+        Assert.Contains("Årsvikar", InProgramDomain(Function(p) p.Titles()))
+    End Sub
 End Class
