@@ -73,10 +73,7 @@ Public Class PlanViewsJobs
         Dim Mandag = DatoHelper.datotodate(DatoHelper.FindFirstDateInWeek(Today))
         Sql("UPDATE [Plan] SET ChangeOnReadonlyPlan = 'True' WHERE Lnogle = @Lnogle", New SqlParameter("@Lnogle", k))
         Sql("UPDATE Bruger_a SET Pass = @Pass WHERE Bruger = 'bo'", New SqlParameter("@Pass", Encoder.Encodetext("hemmelig")))
-        For d = 0 To 6
-            Sql("INSERT INTO Ugeplan (Lnogle, Aplan, Dato, r1, r2, Koder_I_Nornetix, Godkendt, Bruger) SELECT @Lnogle, 1, @Dato, '[' + CAST(Id1 AS nvarchar) + ']', '', '', '', '' FROM Bruger_a WHERE Bruger = 'anne'",
-                New SqlParameter("@Lnogle", k), New SqlParameter("@Dato", DatoHelper.datotodate(DatoHelper.FindFirstDateInWeek(Today).AddDays(d))))
-        Next
+        Dagvagt(k, "anne")
         Dim Navn = Sql("SELECT Id1, Bruger FROM Bruger_a").Rows.Cast(Of DataRow).ToDictionary(Function(x) x("Id1").ToString, Function(x) x("Bruger").ToString.ToUpper)
         Dim Navne = Function(s As String) Navn.Aggregate(s, Function(t, n) t.Replace("[" & n.Key & "]", "[" & n.Value & "]"))
         Closer.Start()
@@ -90,16 +87,7 @@ Public Class PlanViewsJobs
             ' The log-in's message here (the SOAP stand-in has no user-code database) is not the view's.
             Fejl.Clear()
             For Each Punkt In {"Indsæt mig", "Fjern mig"}
-                ' A right-click on Monday's day shift, then the item of the menu it opens (Mono's ContextMenu.Show
-                ' waits in a loop of its own while the menu is open, which runs the click posted before it).
-                Dim rc = Grid.GetCellDisplayRectangle(1, 0, False)
-                Dim Menu As ContextMenu = v.GetType.GetField("contextMenuForColumn1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(v)
-                Grid.BeginInvoke(New MethodInvoker(Sub()
-                                                       GetType(ContextMenu).GetMethod("Hide", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Menu, Nothing)
-                                                       Menu.MenuItems.Cast(Of MenuItem).First(Function(x) x.Text = Punkt).PerformClick()
-                                                   End Sub))
-                Hæv(Grid, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, rc.X + 5, rc.Y + 5, 0))
-                Vent(1500)
+                Hoejreklik(v, Grid, Punkt)
                 Dim Dag = Sql("SELECT r1, Log_Function FROM Ugeplan WHERE Lnogle = @Lnogle AND Aplan = 1 AND Dato = @Dato", New SqlParameter("@Lnogle", k), New SqlParameter("@Dato", Mandag)).Rows(0)
                 r.Add(Punkt & ": " & Navne(Dag("r1").ToString) & String.Concat(Dag("Log_Function").ToString.Split({Chr(255)}, StringSplitOptions.RemoveEmptyEntries).Select(Function(x) "|" & Navn(x.Split(Chr(254))(0)) & " " & x.Split(Chr(254))(2) & " " & x.Split(Chr(254))(4))))
             Next
@@ -118,10 +106,7 @@ Public Class PlanViewsJobs
         Thread.CurrentThread.CurrentCulture = New CultureInfo("da-DK")
         AddHandler Application.ThreadException, Sub(s, e) Fejl.Add("Fejl: " & e.Exception.ToString)
         Eksempel("PlanViewsTests", k)
-        For d = 0 To 6
-            Sql("INSERT INTO Ugeplan (Lnogle, Aplan, Dato, r1, r2, Koder_I_Nornetix, Godkendt, Bruger) SELECT @Lnogle, 1, @Dato, '[' + CAST(Id1 AS nvarchar) + ']', '', '', '', '' FROM Bruger_a WHERE Bruger = 'anne'",
-                New SqlParameter("@Lnogle", k), New SqlParameter("@Dato", DatoHelper.datotodate(DatoHelper.FindFirstDateInWeek(Today).AddDays(d))))
-        Next
+        Dagvagt(k, "anne")
         ' The print options get every day but Friday and OK; the printer dialog is closed with its X.
         Dim Svar As New Windows.Forms.Timer With {.Interval = 100}
         AddHandler Svar.Tick, Sub()
@@ -216,10 +201,7 @@ Public Class PlanViewsJobs
         Dim Mandag = DatoHelper.datotodate(DatoHelper.FindFirstDateInWeek(Today))
         Sql("UPDATE [Plan] SET ChangeOnReadonlyPlan = 'True' WHERE Lnogle = @Lnogle", New SqlParameter("@Lnogle", k))
         Sql("UPDATE Bruger_a SET Pass = @Pass WHERE Bruger = 'bo'", New SqlParameter("@Pass", Encoder.Encodetext("hemmelig")))
-        For d = 0 To 6
-            Sql("INSERT INTO Ugeplan (Lnogle, Aplan, Dato, r1, r2, Koder_I_Nornetix, Godkendt, Bruger) SELECT @Lnogle, 1, @Dato, '[' + CAST(Id1 AS nvarchar) + ']', '', '', '', '' FROM Bruger_a WHERE Bruger = 'bo'",
-                New SqlParameter("@Lnogle", k), New SqlParameter("@Dato", DatoHelper.datotodate(DatoHelper.FindFirstDateInWeek(Today).AddDays(d))))
-        Next
+        Dagvagt(k, "bo")
         Closer.Start()
         Try
             LogInd(k, "bo")
@@ -229,15 +211,7 @@ Public Class PlanViewsJobs
             Vent(Function() Grid.Rows.Count > 0 AndAlso CStr(Grid(1, 0).Value) <> "")
             Fejl.Clear()
             Sql("DELETE FROM Ugeplan WHERE Lnogle = @Lnogle AND Aplan = 1 AND Dato = @Dato", New SqlParameter("@Lnogle", k), New SqlParameter("@Dato", Mandag))
-            ' The right-click and the menu's item as in Mig.
-            Dim rc = Grid.GetCellDisplayRectangle(1, 0, False)
-            Dim Menu As ContextMenu = v.GetType.GetField("contextMenuForColumn1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(v)
-            Grid.BeginInvoke(New MethodInvoker(Sub()
-                                                   GetType(ContextMenu).GetMethod("Hide", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Menu, Nothing)
-                                                   Menu.MenuItems.Cast(Of MenuItem).First(Function(x) x.Text = "Tekst...").PerformClick()
-                                               End Sub))
-            Hæv(Grid, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, rc.X + 5, rc.Y + 5, 0))
-            Vent(1500)
+            Hoejreklik(v, Grid, "Tekst...")
         Catch ex As Exception
             Fejl.Add("Fejl: " & ex.ToString)
         Finally
@@ -248,4 +222,27 @@ Public Class PlanViewsJobs
         End Try
         Return Fejl.ToArray
     End Function
+
+    ''' <summary>The user named on the day shift of each day of this week.</summary>
+    Private Sub Dagvagt(k As String, Bruger As String)
+        For d = 0 To 6
+            Sql("INSERT INTO Ugeplan (Lnogle, Aplan, Dato, r1, r2, Koder_I_Nornetix, Godkendt, Bruger) SELECT @Lnogle, 1, @Dato, '[' + CAST(Id1 AS nvarchar) + ']', '', '', '', '' FROM Bruger_a WHERE Bruger = @Bruger",
+                New SqlParameter("@Lnogle", k), New SqlParameter("@Dato", DatoHelper.datotodate(DatoHelper.FindFirstDateInWeek(Today).AddDays(d))), New SqlParameter("@Bruger", Bruger))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A right-click on Monday's day shift, then the item of the menu it opens (Mono's ContextMenu.Show waits in a
+    ''' loop of its own while the menu is open, which runs the click posted before it).
+    ''' </summary>
+    Private Sub Hoejreklik(v As Form, Grid As DataGridView, Punkt As String)
+        Dim rc = Grid.GetCellDisplayRectangle(1, 0, False)
+        Dim Menu As ContextMenu = v.GetType.GetField("contextMenuForColumn1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(v)
+        Grid.BeginInvoke(New MethodInvoker(Sub()
+                                               GetType(ContextMenu).GetMethod("Hide", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Menu, Nothing)
+                                               Menu.MenuItems.Cast(Of MenuItem).First(Function(x) x.Text = Punkt).PerformClick()
+                                           End Sub))
+        Hæv(Grid, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, rc.X + 5, rc.Y + 5, 0))
+        Vent(1500)
+    End Sub
 End Class

@@ -271,11 +271,7 @@ Public Class StaffJobs
                           ' The right click on Bo's line in Monday's day shift, as the mouse gives it.
                           Dim Celle = g.GetCellDisplayRectangle(1, 0, False)
                           Raise(g, "OnCellMouseMove", New DataGridViewCellMouseEventArgs(1, 0, 5, 3, New MouseEventArgs(MouseButtons.None, 0, Celle.X + 5, Celle.Y + 3, 0)))
-                          Cursor.Position = p.PointToScreen(New Drawing.Point(g.Left + Celle.X + 5, g.Top + Celle.Y + 3))
-                          Raise(g, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, Celle.X + 5, Celle.Y + 3, 0))
-                          Dim Menu As ContextMenuStrip = Ctl(p, "contextMenuForColumn2")
-                          Dim Rediger = Menu.Items.OfType(Of ToolStripMenuItem).First(Function(x) x.Text = "Rediger Kompetencer (BO)")
-                          Menu.Close()
+                          Dim Rediger = Menupunkt(p, g, 1, "Rediger Kompetencer (BO)")
                           Dim Klik = Sub(Raekke As String, Kolonne As String)
                                          Dim f = Aaben(Of NORNETIX.Kompetence)()
                                          Dim Rk = f.KompDGV.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(x.Cells(0).Value) = Raekke).Index
@@ -349,13 +345,7 @@ Public Class StaffJobs
         Return Kultur(Function()
                           Dim p = Ugeplan(k)
                           Dim g As DataGridView = Ctl(p, "DataGridView1")
-                          Dim Celle = g.GetCellDisplayRectangle(13, 0, False)
-                          Cursor.Position = p.PointToScreen(New Drawing.Point(g.Left + Celle.X + 5, g.Top + Celle.Y + 3))
-                          Raise(g, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, Celle.X + 5, Celle.Y + 3, 0))
-                          Dim Menu As ContextMenuStrip = Ctl(p, "contextMenuForColumn2")
-                          Dim Vaelg = Menu.Items.OfType(Of ToolStripMenuItem).First(Function(x) x.Text = "Vælg mulige personale")
-                          Menu.Close()
-                          Vaelg.PerformClick()
+                          Menupunkt(p, g, 13, "Vælg mulige personale").PerformClick()
                           Dim f = Aaben(Of ValgMuligPersonale_new)()
                           Dim r As New List(Of String) From {f.DataGridView1.Rows.Count.ToString}
                           Try
@@ -367,5 +357,15 @@ Public Class StaffJobs
                           End Try
                           Return r.ToArray
                       End Function)
+    End Function
+
+    ''' <summary>The right click on the week plan's first row in the column given, as the mouse gives it: the item of the menu it opens.</summary>
+    Private Function Menupunkt(p As Form, g As DataGridView, Kolonne As Integer, Tekst As String) As ToolStripMenuItem
+        Dim Celle = g.GetCellDisplayRectangle(Kolonne, 0, False)
+        Cursor.Position = p.PointToScreen(New Drawing.Point(g.Left + Celle.X + 5, g.Top + Celle.Y + 3))
+        Raise(g, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, Celle.X + 5, Celle.Y + 3, 0))
+        Dim Menu As ContextMenuStrip = Ctl(p, "contextMenuForColumn2")
+        Menupunkt = Menu.Items.OfType(Of ToolStripMenuItem).First(Function(x) x.Text = Tekst)
+        Menu.Close()
     End Function
 End Class
